@@ -1,0 +1,36 @@
+Imports System.Web
+
+Namespace BrivaVan
+
+    Public Class ErrorPage
+        Inherits System.Web.UI.Page
+
+        Private Shadows _portalSettings As beldaVan.Settings.PortalSettings = HttpContext.Current.Items("PortalSettings")
+
+#Region " Web Form Designer Generated Code "
+
+        'This call is required by the Web Form Designer.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+        End Sub
+
+        'NOTE: The following placeholder declaration is required by the Web Form Designer.
+        'Do not delete or move it.
+        Private designerPlaceholderDeclaration As System.Object
+
+        Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+            'CODEGEN: This method call is required by the Web Form Designer
+            'Do not modify it using the code editor.
+            InitializeComponent()
+        End Sub
+
+#End Region
+
+        Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+            Dim cur As Integer = 0
+            _portalSettings.Utilities.ScanExistingImages(Me.Controls)
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,40 @@
+Option Strict On
+Option Explicit On
+
+Imports System.Web
+Imports beldaVan
+Imports beldaVan.Settings
+Imports beldaVan.Core
+Imports beldaVan.Core.Support
+
+Namespace beldaVan
+    Public Class FileView
+        Inherits System.Web.UI.Page
+
+#Region " Web Form Designer Generated Code "
+
+        'This call is required by the Web Form Designer.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+        End Sub
+
+        'NOTE: The following placeholder declaration is required by the Web Form Designer.
+        'Do not delete or move it.
+        Private designerPlaceholderDeclaration As System.Object
+
+        Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+            'CODEGEN: This method call is required by the Web Form Designer
+            'Do not modify it using the code editor.
+            InitializeComponent()
+        End Sub
+
+#End Region
+
+        Private _portalSettings As PortalSettings = CType(HttpContext.Current.Items("PortalSettings"), PortalSettings)
+
+        Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+            _portalSettings.Utilities.ScanExistingImages(Me.Controls)
+        End Sub
+
+    End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace beldaVan
+
+Partial Public Class JavaUpload
+
+End Class
+End Namespace

@@ -1,0 +1,78 @@
+Imports System.Web
+Imports System.Web.Mail
+Imports System.IO
+Imports beldaVan.Settings
+Imports beldaVan.Security
+Imports Microsoft.ApplicationBlocks.ExceptionManagement
+Imports BrivaVan
+
+Namespace beldaVan
+Partial Public Class JavaUpload
+    Inherits System.Web.UI.Page
+    Private _portalSettings As PortalSettings = CType(HttpContext.Current.Items("PortalSettings"), PortalSettings)
+
+#Region " Codice generato da Progettazione Web Form "
+    
+    '''<summary>
+    ''' Metodo richiesto per il supporto della finestra di progettazione. Non modificare
+    ''' il contenuto del metodo con l'editor del codice.
+    '''</summary>
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+    Private designerPlaceholderDeclaration As System.Object
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'Inserire qui il codice utente necessario per inizializzare la pagina
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim fileCol As HttpFileCollection
+        Dim i As Integer
+        Dim fileName As String
+        Dim nameCheck As String
+        Dim iteration As Integer
+        Dim localPath As String
+        Try
+            fileCol = Me.Page.Request.Files
+            Session("UploadedFiles") = fileCol
+            If _portalSettings.CurrentUser.IsLoggedIn Then
+                localPath = Request.Headers("pathLocation")
+                localPath = Path.GetFullPath(localPath)
+                If localPath.ToLower.StartsWith(CStr(Context.Items("Common.ImagePath")).ToLower) Then
+                ElseIf localPath.ToLower.StartsWith(CStr(Context.Items("Common.AttachPath")).ToLower) Then
+                ElseIf UserProfile.IsInRole("SYS") Then
+                Else
+                    Exit Sub
+                End If
+                If Not localPath.EndsWith("\") Then localPath = localPath & "\"
+                If Not fileCol Is Nothing And fileCol.Count > 0 Then
+                    For i = 0 To fileCol.Count - 1
+                        fileName = System.IO.Path.GetFileName(fileCol(i).FileName)
+                        nameCheck = fileName
+                        iteration = 1
+                        Do While File.Exists(localPath & nameCheck)
+                            nameCheck = iteration & "_" & fileName
+                            iteration = iteration + 1
+                        Loop
+                        fileName = nameCheck
+                        Try
+                            If fileCol(i).ContentLength > 0 Then
+                                fileCol(i).SaveAs(localPath & fileName)
+                            End If
+                        Catch ex As Exception
+                            ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+                        End Try
+                    Next i
+                End If
+            End If
+        Catch ex As Exception
+            ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+        End Try
+    End Sub
+
+End Class
+End Namespace

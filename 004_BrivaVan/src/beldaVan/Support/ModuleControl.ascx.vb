@@ -1,0 +1,39 @@
+Imports BrivaVan
+Imports BrivaVan.AdditionalInfo
+
+Namespace beldaVan.Support
+    ''' <summary>
+    ''' A user control with no logic of its own. Page_Init only runs the designer's
+    ''' InitializeComponent, and Page_Load does nothing.
+    ''' </summary>
+    Public Class ModuleControl
+        Inherits System.Web.UI.UserControl
+
+#Region " Web Form Designer Generated Code "
+
+        'This call is required by the Web Form Designer.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+        End Sub
+
+        'NOTE: The following placeholder declaration is required by the Web Form Designer.
+        'Do not delete or move it.
+        Private designerPlaceholderDeclaration As System.Object
+
+#End Region
+
+        Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+            'CODEGEN: This method call is required by the Web Form Designer
+            'Do not modify it using the code editor.
+            InitializeComponent()
+        End Sub
+
+
+        Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+            'Put user code to initialize the page here
+
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,3 @@
+Namespace Core.Licensing
+
+End Namespace

@@ -1,0 +1,17 @@
+Imports Ralnorix.StateCoder
+''' <summary>
+''' Reports a message as ready every time, yet RetrieveMessage returns Nothing.
+''' </summary>
+Public Class AlwaysTrueMessageSource
+    Inherits GenericMessageSourceBase
+
+    Public Overrides ReadOnly Property MessageReady() As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    Public Overrides Function RetrieveMessage() As Object
+        Return Nothing
+    End Function
+End Class

@@ -1,0 +1,56 @@
+Namespace Support.Designers.Forms
+Partial Class EditHTML
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not components Is Nothing Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents Editor1 As PriteLix.Controls.Editor
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Editor1 = New PriteLix.Controls.Editor
+        Me.SuspendLayout()
+        '
+        'Editor1
+        '
+        Me.Editor1.CodeVisible = True
+        Me.Editor1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Editor1.Location = New System.Drawing.Point(0, 0)
+        Me.Editor1.MaxLength = 100
+        Me.Editor1.Name = "Editor1"
+        Me.Editor1.OKCancelVisible = True
+        Me.Editor1.PreviewVisible = True
+        Me.Editor1.RevertVisible = True
+        Me.Editor1.SaveVisible = True
+        Me.Editor1.Size = New System.Drawing.Size(400, 328)
+        Me.Editor1.TabIndex = 0
+        Me.Editor1.Value = ""
+        '
+        'EditHTML
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(400, 328)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.Editor1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.SizableToolWindow
+        Me.Name = "EditHTML"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Edit HTML Content"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class
+End Namespace
