@@ -1081,12 +1081,12 @@ namespace ALSARO.WebControls.Navigation
 			if (MenuStyle == ASPnetMenuStyle.FreeStyle) 
 				return;
 			if (group.GroupNode == StartGroupNode)
-				if (MenuStyle == ASPnetMenuStyle.ClassicVertical)
+				if (MenuStyle == ASPnetMenuStyle.ClassicVertical || MenuStyle == ASPnetMenuStyle.TreeView)
 					group.Orientation = "vertical";
 				else
 					group.Orientation = "horizontal";
 			else if (group.Orientation == null)
-				group.Orientation = "vertical";
+				group.Orientation = (MenuStyle == ASPnetMenuStyle.Icons) ? "horizontal" : "vertical";
 		}
 		void RenderGroup(HtmlTextWriter output,XmlElement groupNode)
 		{
@@ -1968,6 +1968,30 @@ namespace ALSARO.WebControls.Navigation
 				case ASPnetMenuAlignment.BottomRight:
 					AlignmentStr = "bottomright";
 					break;
+				case ASPnetMenuAlignment.Left:
+					AlignmentStr = "left";
+					break;
+				case ASPnetMenuAlignment.AbsRight:
+					AlignmentStr = "right";
+					break;
+				case ASPnetMenuAlignment.AbsTop:
+					AlignmentStr = "top";
+					break;
+				case ASPnetMenuAlignment.AbsBottom:
+					AlignmentStr = "bottom";
+					break;
+				case ASPnetMenuAlignment.AbsCenterX:
+					AlignmentStr = "centerx";
+					break;
+				case ASPnetMenuAlignment.AbsCenterY:
+					AlignmentStr = "centery";
+					break;
+				case ASPnetMenuAlignment.Center:
+					AlignmentStr = "center";
+					break;
+				case ASPnetMenuAlignment.OffsetXY:
+					AlignmentStr = "offsetxy";
+					break;
 			}
 			return AlignmentStr;
 		}
@@ -2235,7 +2259,7 @@ namespace ALSARO.WebControls.Navigation
 			string up = "";
 			string absPath = Context.Request.PhysicalPath.Replace(
 				Context.Request.PhysicalApplicationPath,"");
-			int absPathLength = absPath.Split('\\').Length - 1;
+			int absPathLength = absPath.Split('\\', '/').Length - 1;
 			for(int level = 0; level < absPathLength; level++)
 				up += "../";
 			return up;

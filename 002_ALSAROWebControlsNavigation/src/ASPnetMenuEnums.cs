@@ -14,16 +14,34 @@ namespace ALSARO.WebControls.Navigation
         /// </summary>
         ClassicHorizontal,
         ClassicVertical,
-        FreeStyle
+        FreeStyle,
+        /// <summary>
+        /// Every group is a horizontal bar, each sub-bar opening below its item.
+        /// </summary>
+        Icons,
+        /// <summary>
+        /// Every group is vertical, each sub-group opening inside its item, below the item's text.
+        /// </summary>
+        TreeView,
+        dropdown = ClassicHorizontal,
+        DynamicTop = ClassicVertical,
+        Dynamic = FreeStyle
     }
 
     public enum ASPnetMenuAlignment
     {
-        None, TopLeft, TopMiddle, TopRight, BottomLeft, BottomMiddle, BottomRight
+        None, TopLeft, TopMiddle, TopRight, BottomLeft, BottomMiddle, BottomRight,
+        AbsRight, AbsTop, AbsBottom, AbsCenterX, AbsCenterY, OffsetXY, Left, Center,
+        /// <summary>
+        /// The menu keeps its own place in the page, at the left.
+        /// </summary>
+        AbsLeft = None,
+        Right = AbsRight, Top = AbsTop, Bottom = AbsBottom
     }
 
     public enum ASPnetMenuEffect
     {
-        None, Fade, Inset, Pixelate, StretchLeftRight, StretchTopDown, Dissolve, SquareIris, Random
+        None, Fade, Inset, Pixelate, StretchLeftRight, StretchTopDown, Dissolve, SquareIris, Random,
+        GradientWipe, Iris, Slide, Wipe
     }
 }

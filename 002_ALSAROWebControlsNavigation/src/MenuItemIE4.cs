@@ -427,7 +427,9 @@ namespace ALSARO.WebControls.Navigation
 			else {
 				// Top-level items of a horizontal menu open below; all others open to the right.
 				if ( ( ItemNode.ParentNode == Menu.StartGroupNode ) && 
-					(Menu.MenuStyle == ASPnetMenuStyle.HorizontalStyle ) ) leftOrUp = "belowleft";
+					(Menu.MenuStyle == ASPnetMenuStyle.ClassicHorizontal ) ) leftOrUp = "belowleft";
+				else if ( Menu.MenuStyle == ASPnetMenuStyle.Icons ) leftOrUp = "belowleft";
+				else if ( Menu.MenuStyle == ASPnetMenuStyle.TreeView ) leftOrUp = "tree";
 				else leftOrUp = "rightdown";
 			}
 		

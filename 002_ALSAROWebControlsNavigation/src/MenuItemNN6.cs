@@ -346,12 +346,17 @@ namespace ALSARO.WebControls.Navigation
                 string expandDirection;
                 // An explicit ExpandDirection is honoured only in FreeStyle, and its value is
                 // lowercased. Otherwise, top-level items of a ClassicHorizontal menu open
-                // belowleft and all other items open rightdown.
+                // belowleft, items of an Icons menu open belowleft, those of a TreeView open as a
+                // tree, and all other items open rightdown.
                 if (Util.FindChildGroupNode(ItemNode).Attributes["ExpandDirection"]!=null && Menu.MenuStyle == ASPnetMenuStyle.FreeStyle)
                     expandDirection = Util.FindChildGroupNode( ItemNode ).Attributes["ExpandDirection"].Value.ToLower();
                 else if (((XmlNode)ItemNode).ParentNode == Menu.StartGroupNode
                     && Menu.MenuStyle == ASPnetMenuStyle.ClassicHorizontal)
                     expandDirection = "belowleft";
+                else if (Menu.MenuStyle == ASPnetMenuStyle.Icons)
+                    expandDirection = "belowleft";
+                else if (Menu.MenuStyle == ASPnetMenuStyle.TreeView)
+                    expandDirection = "tree";
                 else
                     expandDirection = "rightdown";
                 //expand offset   

@@ -202,6 +202,10 @@ internal abstract class MenuItemRenderBase: MenuItem
 						case ASPnetMenuEffect.SquareIris: effect = "'revealTrans(transition=1, duration=" + effectTime + ")'"; break;
 						case ASPnetMenuEffect.StretchLeftRight: effect = "'progid:DXImageTransform.Microsoft.Stretch(duration=" + effectTime + ")'"; break;
 						case ASPnetMenuEffect.StretchTopDown: effect = "'revealTrans(transition=16, duration=" + effectTime + ")'"; break;
+						case ASPnetMenuEffect.GradientWipe: effect = "'progid:DXImageTransform.Microsoft.GradientWipe(duration=" + effectTime + ")'"; break;
+						case ASPnetMenuEffect.Iris: effect = "'progid:DXImageTransform.Microsoft.Iris(duration=" + effectTime + ")'"; break;
+						case ASPnetMenuEffect.Slide: effect = "'progid:DXImageTransform.Microsoft.Slide(duration=" + effectTime + ")'"; break;
+						case ASPnetMenuEffect.Wipe: effect = "'revealTrans(transition=5, duration=" + effectTime + ")'"; break;
 				}
 		return effect;
 	}

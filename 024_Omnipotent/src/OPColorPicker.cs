@@ -142,6 +142,11 @@ namespace Omnipotent
          }
       }
 
+      private void CheckLicense()
+      {
+         _license = (OPLicense)LicenseManager.Validate(LicensedType, this);
+      }
+
 		/// <summary>
 		/// Accessor method for the AutoEnabled property which automatically selects a 'None color' when a text field is set to an invalid color
 		/// </summary>

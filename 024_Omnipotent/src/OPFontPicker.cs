@@ -45,6 +45,11 @@ namespace Omnipotent
 				return _license;
 			}
 		}
+
+		private void CheckLicense()
+		{
+			_license = (OPLicense)LicenseManager.Validate(_rendertype, this);
+		}
 		#endregion
 		#region properties
 	

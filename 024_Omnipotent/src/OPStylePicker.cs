@@ -27,11 +27,11 @@ namespace Omnipotent
 
 		private static OPLicense license = null;
 
-		override protected internal Type _controlType
+		override protected internal Type _rendertype
 		{ get { return typeof(OPStylePicker); } }
-		override protected string _webControlCode
+		override protected string _myselector
 		{ get { return "SP"; } }
-		override protected string _purchaseDescription
+		override protected string _expirytext1
 		{ 
 			get 
 			{ 
@@ -58,6 +58,11 @@ namespace Omnipotent
 					CheckLicense();
 				return license;
 			}
+		}
+
+		private void CheckLicense()
+		{
+			license = (OPLicense)LicenseManager.Validate(_rendertype, this);
 		}
 
 

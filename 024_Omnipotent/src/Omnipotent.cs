@@ -111,6 +111,11 @@ namespace Omnipotent
 
 		}
 
+		private void CheckLicense()
+		{
+			oplicense = (OPLicense)LicenseManager.Validate(RSClassName, this);
+		}
+
 		// The percentage zoom of items in the drop-down list
 		//
 		[ Bindable(true),
@@ -736,6 +741,11 @@ namespace Omnipotent
 					return oplicense;
 			}
 
+		}
+
+		private void CheckLicense()
+		{
+			oplicense = (OPLicense)LicenseManager.Validate(RSClassName, this);
 		}
 
 		// Mask on text field-date only at moment

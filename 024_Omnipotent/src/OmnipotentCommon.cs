@@ -46,7 +46,8 @@ namespace Omnipotent
 	{
 		Freeform, 
 		LimitToList, 
-		None
+		None,
+		Default = Freeform
 	}
 	public enum OPFontSource
 	{

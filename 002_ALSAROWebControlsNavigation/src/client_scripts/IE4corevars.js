@@ -1,0 +1,12 @@
+var aspnm_highlightExpanded = true;
+var aspnm_hideSelectElems = true;
+var aspnm_overlayWindowed = false;
+var aspnm_shadowEnabled = false;
+var aspnm_shadowColor = '#777777';
+var aspnm_shadowOffest = 4;
+var aspnm_mac = false;
+var aspnm_ie4 = false;
+var aspnm_menucount = 0;
+var aspnm_oldBodyOnLoad = [];
+var aspnm_accessKeys = [];
+var aspnm_contextMenus = [], aspnm_contextControls = [], aspnm_contextMenuCount = 0, aspnm_mainContextMenu = null;
