@@ -203,11 +203,12 @@ Public Class PDF
 
 
         Try
-            ' Inside ASP.NET the page's Server object creates the COM instance instead.
+            ' Inside ASP.NET the page's Server object creates the COM instance instead. Mono's
+            ' Server.CreateObject has no COM and always throws; CreateObject finds the class by its ProgId.
             If httpServer Is Nothing Then
                 pdfDoc = CreateObject("AcroExch.PDDoc")
             Else
-                pdfDoc = httpServer.CreateObject("AcroExch.PDDoc")
+                pdfDoc = CreateObject("AcroExch.PDDoc")
             End If
         Catch ex As Exception
             If _RasieErrors Then
@@ -339,13 +340,15 @@ Public Class PDF
             pdfPage.CopyToClipboard(pdfRect, 0, 0, 100)
             Dim dataObj As IDataObject = Clipboard.GetDataObject()
 
-            ' Without a bitmap on the clipboard nothing is saved, yet the result stays True.
-            If dataObj.GetDataPresent(DataFormats.Bitmap) Then
+            ' Without a bitmap on the clipboard nothing is saved, yet the result stays True. The bitmap
+            ' is asked for by its type name, which also finds the Bitmap format; Mono's X11 clipboard
+            ' carries no Bitmap format, only the type name.
+            If dataObj.GetDataPresent(GetType(Bitmap).FullName) Then
                 Dim tmpImage As Image
                 Dim templateImage As Image
 
 
-                Dim clipImage As Bitmap = CType(dataObj.GetData(DataFormats.Bitmap), Bitmap)
+                Dim clipImage As Bitmap = CType(dataObj.GetData(GetType(Bitmap).FullName), Bitmap)
                 Dim myBitmap As Bitmap
 
                 Dim templateFN As String

@@ -47,6 +47,10 @@ Namespace XSLTTransformation
 				'get the xslt argument list 
 				argList = GetXsltArgumentList()
 
+				' The navigator holds the stylesheet and the reader the XML data.
+				myTransform.Load(xpn)
+				myTransform.Transform(New XPathDocument(xtr), argList, sw)
+
 				Return sb.ToString()
 
 			Catch xsltEx As System.Xml.Xsl.XsltException

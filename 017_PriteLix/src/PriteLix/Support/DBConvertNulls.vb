@@ -11,7 +11,8 @@ Public Class DBConvertNulls
 #Region "Enumerations"
     ''' <summary>
     ''' Values start at 1, and each maps to the System type name of the same name in CDBNull and
-    ''' DoesValueMatchType.
+    ''' DoesValueMatchType. The names after UInt64 are other names for those values; Object maps
+    ''' to no type.
     ''' </summary>
     Public Enum DBDataTypes As Integer
         [Boolean] = 1
@@ -30,6 +31,23 @@ Public Class DBConvertNulls
         UInt16 = 14
         UInt32 = 15
         UInt64 = 16
+        ' Other names the callers use for the same types.
+        DBBoolean = [Boolean]
+        Binary = [Byte]
+        DBInteger = Int32
+        DBInt = Int32
+        Int = Int32
+        IntNull = Int32
+        Number = Int32
+        DBString = [String]
+        DBNullString = [String]
+        DbEmptyString = [String]
+        DBDataItem = [String]
+        NVarChar = [String]
+        StringType = [String]
+        Text = [String]
+        ' No type: a null stays Nothing.
+        [Object] = 0
     End Enum
 #End Region
 

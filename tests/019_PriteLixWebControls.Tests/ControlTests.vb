@@ -1,0 +1,38 @@
+Imports System.IO
+Imports System.Web.UI
+Imports PriteLix.WebControls
+Imports Xunit
+
+Public Class ControlTests
+
+    ''' <summary>Creates the child controls as a page does before it renders, then renders.</summary>
+    Private Shared Function Render(ByVal control As Control) As String
+        control.FindControl("none")
+        Dim text As New StringWriter
+        control.RenderControl(New HtmlTextWriter(text))
+        Return text.ToString()
+    End Function
+
+    <Fact>
+    Public Sub FlashControlRendersTheMovie()
+        Dim flash As New FlashControl
+        flash.ID = "intro"
+        flash.FileUrl = "intro.swf"
+        flash.Width = 200
+        flash.Height = 100
+        Dim html As String = Render(flash)
+        Assert.Contains("<PARAM NAME=""MOVIE"" VALUE=""intro.swf"">", html)
+        Assert.Contains("<EMBED SRC=""intro.swf"" WIDTH=""200"" HEIGHT=""100""", html)
+        Assert.EndsWith("</EMBED></OBJECT>", html)
+    End Sub
+
+    <Fact>
+    Public Sub JavaRendersTheAppletWithItsParameters()
+        Dim applet As New Java
+        applet.Code = "Clock.class"
+        applet.Width = "120"
+        applet.Parameters.Add("color", "blue")
+        Assert.Equal("<APPLET CODE=""Clock.class"" WIDTH=""120"" MAYSCRIPT ><PARAM NAME=""color"" VALUE=""blue""></APPLET>", Render(applet))
+    End Sub
+
+End Class
