@@ -1,0 +1,61 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+' The forms of these tests are made one at a time: WinForms under Mono is not safe across threads.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class EditorTests
+
+    ' Finds a control of the editor by its designer name.
+    Private Shared Function Find(Of T As Control)(ByVal owner As Control, ByVal name As String) As T
+        Return DirectCast(owner.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Function FindTool(ByVal owner As Control, ByVal caption As String) As ToolStripItem
+        For Each c As Control In owner.Controls
+            Dim strip As ToolStrip = TryCast(c, ToolStrip)
+            If strip IsNot Nothing Then
+                For Each item As ToolStripItem In strip.Items
+                    If item.Text = caption Then Return item
+                Next
+            End If
+            Dim inner As ToolStripItem = FindTool(c, caption)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub BoldButtonBoldsTheSelectionAndOKHandsBackTheHtml()
+        Using host As New Form, ed As New PriteLix.Controls.Editor
+            ed.Dock = DockStyle.Fill
+            ' Set as 011's EditHTML sets them, plus the formatting toolbar.
+            ed.MaxLength = 100
+            ed.OKCancelVisible = True
+            ed.FormattingVisible = True
+            ed.Value = "<p>Hello world</p>"
+            host.Controls.Add(ed)
+            host.Show()
+            Dim result As String = Nothing
+            AddHandler ed.OK, Sub(s, e) result = ed.ValueHTML
+
+            Dim html As RichTextBox = Find(Of RichTextBox)(ed, "htmlEditor")
+            html.Select(html.Text.IndexOf("world"), "world".Length)
+            FindTool(ed, "Bold").PerformClick()
+            Find(Of Button)(ed, "cmdOK").PerformClick()
+
+            Assert.Contains("<p>hello <b>world</b></p>", result.ToLower().Replace("strong>", "b>"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ContentLongerThanMaxLengthIsNotValidAndDisablesOK()
+        Using ed As New PriteLix.Controls.Editor
+            ed.MaxLength = 10
+            ed.Value = "<p>far more than ten characters</p>"
+            Assert.False(ed.Valid)
+            Assert.False(Find(Of Button)(ed, "cmdOK").Enabled)
+        End Using
+    End Sub
+
+End Class
