@@ -15,21 +15,21 @@ Public NotInheritable Class AlwaysSignaledMessageSource
 
     Private MyWaitObject As New AlwaysSignaledWaitHandle
 
-    Public ReadOnly Property Flags() As MessageSourceFlags
+    Public ReadOnly Property Flags() As MessageSourceFlags Implements IMessageSource.Flags
         Get
             ' Message source flags indicate that nothing will happen after we've been signalled
             Return MessageSourceFlags.None
         End Get
     End Property
 
-    Public ReadOnly Property MessageReady() As Boolean
+    Public ReadOnly Property MessageReady() As Boolean Implements IMessageSource.MessageReady
         Get
             'Always true
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property MessageReadySignal() As System.Threading.WaitHandle
+    Public ReadOnly Property MessageReadySignal() As System.Threading.WaitHandle Implements IMessageSource.MessageReadySignal
         Get
             'Always signalled - no trivial check necessary
             Return AlwaysSignaledWaitHandle.Handle
@@ -41,7 +41,7 @@ Public NotInheritable Class AlwaysSignaledMessageSource
         Return Nothing
     End Function
 
-    Public Property WaitExpiration() As Date
+    Public Property WaitExpiration() As Date Implements IMessageSource.WaitExpiration
         Get
             'The DateTime.Min and Nothing for a date/time are identical so this will reset our
             'value to DateTime.Min in a neutral fashion.

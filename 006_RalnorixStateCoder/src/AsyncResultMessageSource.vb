@@ -45,13 +45,13 @@ Public Class AsyncResultMessageSource
         Return MyAsyncResult
     End Function
 
-    Public ReadOnly Property MessageReady() As Boolean
+    Public ReadOnly Property MessageReady() As Boolean Implements IMessageSource.MessageReady
         Get
             If MyAsyncResult.CompletedSynchronously Or MyAsyncResult.IsCompleted Then Return True
         End Get
     End Property
 
-    Public ReadOnly Property MessageReadySignal() As System.Threading.WaitHandle
+    Public ReadOnly Property MessageReadySignal() As System.Threading.WaitHandle Implements IMessageSource.MessageReadySignal
         Get
             If MyAsyncResult.CompletedSynchronously Then Return AlwaysSignaledWaitHandle.Handle
             Return MyAsyncResult.AsyncWaitHandle
@@ -89,7 +89,7 @@ Public Class AsyncResultMessageSource
     Private MyWaitExpiration As Date
     Private MyAsyncResult As System.IAsyncResult
 
-    Public Overridable Property WaitExpiration() As Date
+    Public Overridable Property WaitExpiration() As Date Implements IMessageSource.WaitExpiration
         Get
             Return MyWaitExpiration
         End Get
@@ -98,7 +98,7 @@ Public Class AsyncResultMessageSource
         End Set
     End Property
 
-    Public Overridable ReadOnly Property Flags() As MessageSourceFlags
+    Public Overridable ReadOnly Property Flags() As MessageSourceFlags Implements IMessageSource.Flags
         Get
             'For a BinaryResult there is no more information to be had after the result is available.
             Return MessageSourceFlags.OneShot Or MessageSourceFlags.AutoDispose

@@ -73,6 +73,8 @@ Partial Friend Class ExecThread
           Finally
             inThreadReady = False
           End Try
+          ' Woken: start over, so pending aborts go out and the stack is checked again.
+          Continue Do
         End If
 
       End If

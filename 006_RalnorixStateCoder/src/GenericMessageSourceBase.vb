@@ -38,7 +38,7 @@ Partial Public MustInherit Class GenericMessageSourceBase
         End If
     End Sub
 
-    Public ReadOnly Property MessageReadySignal() As System.Threading.WaitHandle
+    Public ReadOnly Property MessageReadySignal() As System.Threading.WaitHandle Implements IMessageSource.MessageReadySignal
         Get
             'If our wait object doesn't exist, we have to take care of that separately.
             'For the possibility of having a null WaitHandle.
@@ -60,7 +60,7 @@ Partial Public MustInherit Class GenericMessageSourceBase
         End Get
     End Property
 
-    Public Overridable Property WaitExpiration() As Date
+    Public Overridable Property WaitExpiration() As Date Implements IMessageSource.WaitExpiration
         Get
             Return MyWaitExpiration
         End Get
@@ -69,7 +69,7 @@ Partial Public MustInherit Class GenericMessageSourceBase
         End Set
     End Property
 
-    Public ReadOnly Property Flags() As MessageSourceFlags
+    Public ReadOnly Property Flags() As MessageSourceFlags Implements IMessageSource.Flags
         Get
             Return SourceFlags
         End Get
@@ -87,6 +87,7 @@ Partial Public MustInherit Class GenericMessageSourceBase
     End Property
 
     ' The MessageReady property is implemented in the derived class
+    Public MustOverride ReadOnly Property MessageReady() As Boolean Implements IMessageSource.MessageReady
 
     Public Sub New()
 

@@ -133,6 +133,10 @@ Public MustInherit Class State
         ' By default, records the exception and moves to the machine's UnhandledState. If that
         ' transition also fails, the guard in NextState aborts the machine.
         mymachine.LastException = ex
+        ' DisplayExceptionDialog shows the error first; an abort is no error.
+        If (mymachine.mFlags And StateMachineFlags.DisplayExceptionDialog) <> 0 AndAlso Not TypeOf ex Is StateAbortException Then
+            System.Windows.Forms.MessageBox.Show(ex.Message, mymachine.ToString, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+        End If
         NextState(Machine.UnhandledState)
     End Sub
 

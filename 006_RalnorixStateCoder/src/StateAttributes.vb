@@ -29,6 +29,10 @@ Public Class ContainsStateAttribute
         Name = StateTypeName
     End Sub
 
+    Public Sub New(ByVal StateType As Type)
+        Name = StateType.FullName
+    End Sub
+
     ''' <summary>
     ''' Gets or sets the full type name of the state.
     ''' </summary>

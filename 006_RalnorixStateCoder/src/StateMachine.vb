@@ -93,7 +93,13 @@ Public MustInherit Class StateMachine
         ' There is no way to wake up if we change to the end state
         ' while not processing messages
         AttachToThread(False)
+        If (machineFlags And StateMachineFlags.RemoveWhenTerminate) <> 0 AndAlso Not wrActiveMessageSource Is Nothing Then
+          For Each msi As IMessageSource In wrActiveMessageSource
+            If TypeOf msi Is IDisposable Then CType(msi, IDisposable).Dispose()
+          Next
+        End If
         ActiveMessageSources = Nothing
+        FinalState(False)
       End If
 
     Else
@@ -112,12 +118,78 @@ Public MustInherit Class StateMachine
   ''' the IStateMachine interface.
   ''' </summary>
   Protected Overrides Sub SendMessage(ByVal msg As Object, ByVal source As IMessageSource) Implements IStateMachine.SendMessage
-    MyBase.SendMessage(msg, source)
+    RunOnSourceThread(Sub(o) MyBase.SendMessage(msg, source))
   End Sub
 
   Protected Overrides Sub SendException(ByVal ex As Exception) Implements IStateMachine.SendException
-    MyBase.SendException(ex)
+    RunOnSourceThread(Sub(o) MyBase.SendException(ex))
   End Sub
+
+  ''' <summary>
+  ''' With ExecuteOnSourceThread or SynchronousEvents the states run on the thread that started
+  ''' the machine, through its SynchronizationContext; otherwise on the calling worker thread.
+  ''' </summary>
+  Private Sub RunOnSourceThread(ByVal work As Threading.SendOrPostCallback)
+    If sourceContext Is Nothing OrElse (machineFlags And (StateMachineFlags.ExecuteOnSourceThread Or StateMachineFlags.SynchronousEvents)) = 0 Then
+      work(Nothing)
+    Else
+      sourceContext.Send(work, Nothing)
+    End If
+  End Sub
+
+  Private sourceContext As Threading.SynchronizationContext
+
+  ''' <summary>
+  ''' Enters the named state on the calling thread. The first enter registers the machine with
+  ''' StateManager, which puts it on a worker thread.
+  ''' </summary>
+  Private Overloads Sub AttachToThread(ByVal stateName As String)
+    sourceContext = Threading.SynchronizationContext.Current
+    SetState(stateName)
+  End Sub
+
+  ''' <summary>
+  ''' False takes the machine off its worker thread.
+  ''' </summary>
+  Private Overloads Sub AttachToThread(ByVal attach As Boolean)
+    If Not attach Then
+      StateManager.AbortStateMachine(Me)
+    End If
+  End Sub
+
+  Private ReadOnly Property startState() As String
+    Get
+      Return mStartupState
+    End Get
+  End Property
+
+  Private ReadOnly Property currentState() As State
+    Get
+      Return mCurrentState
+    End Get
+  End Property
+
+  Private ReadOnly Property STR_EndState() As String
+    Get
+      Return mEndState
+    End Get
+  End Property
+
+  Private ReadOnly Property machineFlags() As StateMachineFlags
+    Get
+      Return mFlags
+    End Get
+  End Property
+
+  ''' <summary>
+  ''' True once the end state is reached: as a message source the machine is then ready, it may
+  ''' be Reset and started again, and it takes no message sources until then.
+  ''' </summary>
+  Private ReadOnly Property hasMessageReady() As Boolean
+    Get
+      Return mInEndState
+    End Get
+  End Property
 
   Private ReadOnly Property IStateMachine_InEndState() As Boolean Implements IStateMachine.InEndState
     Get

@@ -229,7 +229,7 @@ Public MustInherit Class StateMachineBase
         End Try
 
         ' Traced after the switch so the event records the new state.
-        If mTraceSwitch.OnStateTransition Then
+        If mTraceSwitch.OnStateTransition OrElse (mFlags And StateMachineFlags.TraceState) <> 0 Then
             Trace.WriteLine(New StateCoderTraceEvent(SCTraceSwitch.TraceOptions.StateTransition, Me, Nothing, Nothing, Nothing), "StateCoder")
         End If
 
@@ -254,8 +254,80 @@ Public MustInherit Class StateMachineBase
             Trace.WriteLine(New StateCoderTraceEvent(SCTraceSwitch.TraceOptions.MessageReceived, Me, msg, source, Nothing), "StateCoder")
         End If
 
-        mCurrentState.MessageReceived(msg, source)
+        Dim pending As String
+        mInMessage = True
+        Try
+            mCurrentState.MessageReceived(msg, source)
+        Finally
+            mInMessage = False
+            pending = mPendingState
+            mPendingState = Nothing
+        End Try
+
+        ' TransitionOnMessage: the transition asked for by the handler runs once it has returned.
+        If Not pending Is Nothing Then
+            SetState(pending)
+        End If
     End Sub
+
+    Private mInMessage As Boolean
+    Private mPendingState As String
+
+    ''' <summary>
+    ''' Called by State.NextState. With TransitionOnMessage, a transition asked for while a
+    ''' message is handled waits until MessageReceived returns; otherwise it runs at once.
+    ''' </summary>
+    Friend Sub SetNextState(ByVal NextState As String)
+        If mInMessage AndAlso (mFlags And StateMachineFlags.TransitionOnMessage) <> 0 Then
+            GetState(NextState) 'an unknown name still fails here, in the caller's NextState
+            mPendingState = NextState
+        Else
+            SetState(NextState)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The state an exception that no state handles moves the machine to: its end state.
+    ''' </summary>
+    Friend ReadOnly Property UnhandledState() As String
+        Get
+            Return mEndState
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Set once an abort has been asked for; State.NextState then ignores transitions.
+    ''' Reset clears it.
+    ''' </summary>
+    Friend Property abortRequested() As Boolean
+        Get
+            Return mAborted
+        End Get
+        Set(ByVal value As Boolean)
+            mAborted = value
+        End Set
+    End Property
+
+    Friend ReadOnly Property myabort() As Boolean
+        Get
+            Return mAborted
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The shared StateCoder trace switch, under both names the engine's classes use.
+    ''' </summary>
+    Friend Shared ReadOnly Property TraceSwitch() As SCTraceSwitch
+        Get
+            Return mTraceSwitch
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property SCTraceSwitch() As SCTraceSwitch
+        Get
+            Return mTraceSwitch
+        End Get
+    End Property
 
     Public Overridable Property LastException() As Exception
         Get
@@ -323,7 +395,7 @@ Public MustInherit Class StateMachineBase
     ''' Created lazily; its initial state matches mInEndState, so a caller asking after the end
     ''' sees it already set. Re-registering undoes the SuppressFinalize from an earlier Dispose.
     ''' </summary>
-    Public ReadOnly Property MessageReadySignal() As Threading.WaitHandle
+    Public ReadOnly Property MessageReadySignal() As Threading.WaitHandle Implements IMessageSource.MessageReadySignal
         Get
             SyncLock mSignalLock
                 If mEndSignal Is Nothing Then
@@ -338,13 +410,13 @@ Public MustInherit Class StateMachineBase
     ''' <summary>
     ''' As a message source, the machine reports ready once it has ended.
     ''' </summary>
-    Public Overridable ReadOnly Property MessageReady() As Boolean
+    Public Overridable ReadOnly Property MessageReady() As Boolean Implements IMessageSource.MessageReady
         Get
             Return mInEndState
         End Get
     End Property
 
-    Public Overridable Property WaitExpiration() As DateTime
+    Public Overridable Property WaitExpiration() As DateTime Implements IMessageSource.WaitExpiration
         Get
             Return mWaitExpiration
         End Get
@@ -356,9 +428,15 @@ Public MustInherit Class StateMachineBase
     ''' <summary>
     ''' A machine ends once, so as a message source it is one-shot.
     ''' </summary>
-    Public Overridable ReadOnly Property Flags() As MessageSourceFlags
+    Public Overridable ReadOnly Property Flags() As MessageSourceFlags Implements IMessageSource.Flags
         Get
             Return MessageSourceFlags.OneShot
+        End Get
+    End Property
+
+    Public ReadOnly Property MessageSourceOptions() As MessageSourceFlags
+        Get
+            Return Flags
         End Get
     End Property
 
@@ -381,7 +459,7 @@ Public MustInherit Class StateMachineBase
         mEndState = States(UBound(States)).ToString
 
         For Each s As State In States
-            s.cc(Me)
+            s.SetMachine(Me)
 
             Dim stateName As String = s.ToString()
 
