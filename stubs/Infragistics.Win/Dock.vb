@@ -5,33 +5,24 @@ Imports Infragistics.Win
 Namespace Global.Infragistics.Win.UltraWinDock
 
     Public Enum DockedLocation
-        DockedLeft
         DockedRight
-        DockedTop
-        DockedBottom
-        Floating
     End Enum
 
     Public Enum DockedState
         Docked
-        Floating
     End Enum
 
     Public Enum WindowStyle
         [Default]
-        Standard
-        VisualStudio2005
     End Enum
 
-    Public Enum PaneButton
+    Friend Enum PaneButton
         Close
         Pin
     End Enum
 
     Public Class PaneSettings
         Public Property Appearance As Appearance
-        Public Property AllowClose As DefaultableBoolean
-        Public Property AllowPin As DefaultableBoolean
     End Class
 
     Public MustInherit Class DockablePaneBase
@@ -77,9 +68,9 @@ Namespace Global.Infragistics.Win.UltraWinDock
             End Get
         End Property
 
+        ''' <summary>Panes here never float: they are docked or hidden.</summary>
         Public ReadOnly Property DockedState As DockedState
             Get
-                If Area IsNot Nothing AndAlso Area.DockedLocation = DockedLocation.Floating Then Return DockedState.Floating
                 Return DockedState.Docked
             End Get
         End Property
@@ -176,12 +167,7 @@ Namespace Global.Infragistics.Win.UltraWinDock
 
         Friend ReadOnly Property Side As DockStyle
             Get
-                Select Case _location
-                    Case DockedLocation.DockedLeft : Return DockStyle.Left
-                    Case DockedLocation.DockedTop : Return DockStyle.Top
-                    Case DockedLocation.DockedBottom : Return DockStyle.Bottom
-                    Case Else : Return DockStyle.Right
-                End Select
+                Return DockStyle.Right
             End Get
         End Property
     End Class
@@ -298,22 +284,14 @@ Namespace Global.Infragistics.Win.UltraWinDock
     Public Class PaneButtonEventArgs
         Inherits EventArgs
         Private ReadOnly _pane As DockableControlPane
-        Private ReadOnly _button As PaneButton
 
-        Public Sub New(ByVal pane As DockableControlPane, ByVal button As PaneButton)
+        Public Sub New(ByVal pane As DockableControlPane)
             _pane = pane
-            _button = button
         End Sub
 
         Public ReadOnly Property Pane As DockableControlPane
             Get
                 Return _pane
-            End Get
-        End Property
-
-        Public ReadOnly Property Button As PaneButton
-            Get
-                Return _button
             End Get
         End Property
     End Class
@@ -347,8 +325,6 @@ Namespace Global.Infragistics.Win.UltraWinDock
         Public Property BorderStyleUnpinnedTabArea As UIElementBorderStyle
         Public Property CaptionButtonStyle As UIElementButtonStyle
         Public Property WindowStyle As WindowStyle
-        Public Property AnimationEnabled As Boolean
-        Public Property ShowCloseButton As Boolean = True
 
         Public ReadOnly Property DockAreas As DockAreasCollection
             Get
@@ -380,7 +356,7 @@ Namespace Global.Infragistics.Win.UltraWinDock
         End Sub
 
         Friend Sub OnPaneButtonClick(ByVal pane As DockableControlPane, ByVal button As PaneButton)
-            RaiseEvent AfterPaneButtonClick(Me, New PaneButtonEventArgs(pane, button))
+            RaiseEvent AfterPaneButtonClick(Me, New PaneButtonEventArgs(pane))
         End Sub
 
         Private Function Find(Of T As Control)(ByVal side As DockStyle, ByVal owner As Func(Of T, UltraDockManager), ByVal make As Func(Of T)) As T

@@ -1,4 +1,4 @@
-' Stand-in for Infragistics.Win.UltraWinEditors (text, numeric, combo, check and picture editors), written from its callers.
+' Stand-in for Infragistics.Win.UltraWinEditors (text, numeric, combo, check, picture editors), .UltraWinProgressBar and .UltraWinSchedule, written from its callers.
 Imports Infragistics.Win
 
 Namespace Global.Infragistics.Win.UltraWinEditors
@@ -103,17 +103,7 @@ Namespace Global.Infragistics.Win.UltraWinEditors
         Public Property Appearance As New Appearance()
         Public Property DisplayStyle As EmbeddableElementDisplayStyle
         Public Property ButtonStyle As UIElementButtonStyle
-        Public Property UseOsThemes As DefaultableBoolean
         Public Shadows Property BorderStyle As UIElementBorderStyle
-
-        Public Property Scrollbars As ScrollBars
-            Get
-                Return MyBase.ScrollBars
-            End Get
-            Set(ByVal value As ScrollBars)
-                MyBase.ScrollBars = value
-            End Set
-        End Property
 
         Public ReadOnly Property ButtonsRight As EditorButtonsCollection
             Get
@@ -171,11 +161,7 @@ Namespace Global.Infragistics.Win.UltraWinEditors
         End Property
 
         Public Property Appearance As New Appearance()
-        Public Property PromptChar As Char = "_"c
         Public Property DisplayStyle As EmbeddableElementDisplayStyle
-        Public Property SpinButtonDisplayStyle As Integer
-        Public Property NumericType As Integer
-        Public Property MaskInput As String
 
         Public Shadows Property Value As Object
             Get
@@ -239,7 +225,6 @@ Namespace Global.Infragistics.Win.UltraWinEditors
         Public Property Appearance As New Appearance()
         Public Property NullText As String
         Public Property AutoEdit As Boolean
-        Public Property SortStyle As Integer
         Public Property ButtonStyle As UIElementButtonStyle
 
         ''' <summary>The items as value-list items; kept in step with the combo's own item list.</summary>
@@ -370,10 +355,6 @@ Namespace Global.Infragistics.Win.UltraWinEditors
                 _owner.ValueList.ValueListItems.Remove(item)
             End Sub
 
-            Public Sub RemoveAt(ByVal index As Integer)
-                Remove(Item(index))
-            End Sub
-
             Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
                 Return Inner.GetEnumerator()
             End Function
@@ -383,9 +364,8 @@ Namespace Global.Infragistics.Win.UltraWinEditors
     Public Class UltraCheckEditor
         Inherits CheckBox
 
-        Public Property Appearance As New Appearance()
+        Public Shadows Property Appearance As New Appearance()
         Public Property Style As Integer
-        Public Property GlyphStyle As Integer
     End Class
 
     Public Class UltraPictureBox
@@ -395,9 +375,6 @@ Namespace Global.Infragistics.Win.UltraWinEditors
         Public Shadows Property BorderStyle As UIElementBorderStyle
         Public Property BorderShadowColor As Color
         Public Property Appearance As New Appearance()
-        Public Property DefaultImage As Object
-        Public Property ImageTransparentColor As Color
-        Public Property ScaleImage As Integer
 
         ''' <summary>An Image object; anything else shows nothing.</summary>
         Public Shadows Property Image As Object
@@ -421,7 +398,6 @@ Namespace Global.Infragistics.Win.UltraWinProgressBar
         Public Property Appearance As New Infragistics.Win.Appearance()
         Public Property FillAppearance As New Infragistics.Win.Appearance()
         Public Property BorderStyle As Infragistics.Win.UIElementBorderStyle
-        Public Property ShowLabel As Boolean
     End Class
 
 End Namespace
@@ -435,7 +411,6 @@ Namespace Global.Infragistics.Win.UltraWinSchedule
 
         Public Property DateButtons As New System.Collections.Generic.List(Of CalendarCombo.DateButton)
         Public Property NonAutoSizeHeight As Integer
-        Public Property NullDateLabel As String
 
         Public Shadows Property Value As Object
             Get

@@ -6,38 +6,30 @@ Namespace Global.Infragistics.Win.UltraWinExplorerBar
 
     Public Enum UltraExplorerBarStyle
         [Default]
-        ExplorerBar
         Listbar
         Office2003
-        OutlookNavigationPane
     End Enum
 
     Public Enum UltraExplorerBarViewStyle
         [Default]
-        Standard
         Office2003
-        XP
     End Enum
 
     Public Enum ItemStyle
         [Default]
-        Button
         StateButton
         ClientArea
     End Enum
 
     Public Enum ItemHotTrackStyle
         [Default]
-        None
         HotTrack
     End Enum
 
     Public Enum GroupStyle
         [Default]
-        SmallImagesWithText
         LargeImages
         Office2003Flat
-        OfficeFlat
     End Enum
 
     Public Class AppearancesHolder

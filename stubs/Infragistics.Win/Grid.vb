@@ -7,122 +7,85 @@ Namespace Global.Infragistics.Win.UltraWinGrid
     Public Enum SelectType
         [Default]
         None
-        [Single]
         Extended
     End Enum
 
     Public Enum CellClickAction
         [Default]
-        Edit
         RowSelect
-        CellSelect
     End Enum
 
     Public Enum AllowAddNew
         [Default]
         No
-        Yes
         TemplateOnTop
-        TemplateOnBottom
     End Enum
 
     Public Enum AllowColMoving
         [Default]
-        NotAllowed
-        WithinBand
         WithinGroup
     End Enum
 
     Public Enum ViewStyleBand
         [Default]
-        Vertical
-        Horizontal
         OutlookGroupBy
     End Enum
 
     Public Enum HeaderClickAction
         [Default]
-        [Select]
         SortSingle
         SortMulti
     End Enum
 
     Public Enum ChildRow
         First
-        Last
     End Enum
 
     Public Enum SiblingRow
-        First
-        Last
         [Next]
-        Previous
     End Enum
 
     Public Enum ScrollStyle
         [Default]
-        Deferred
         Immediate
     End Enum
 
     Public Enum ScrollBounds
         [Default]
         ScrollToLastItem
-        ScrollToFill
     End Enum
 
     Public Enum TabNavigation
         [Default]
-        NextCell
         NextControl
         NextControlOnLastCell
     End Enum
 
     Public Enum RowLayoutSizing
         [Default]
-        None
-        Horizontal
-        Vertical
-        Both
     End Enum
 
     Public Enum Activation
         [Default]
-        AllowEdit
-        ActivateOnly
-        NoEdit
         Disabled
     End Enum
 
     Public Enum ColumnAutoSizeMode
         [Default]
-        None
-        VisibleRows
         AllRowsInBand
     End Enum
 
     Public Enum AutoFitStyle
-        None
-        ResizeAllColumns
-        ExtendLastColumn
+        [Default]
     End Enum
 
     Public Enum SortIndicator
-        None
+        [Default]
         Ascending
-        Descending
-        Disabled
     End Enum
 
     Public Enum UltraGridAction
         EnterEditMode
-        ExitEditMode
-        NextRow
-        PrevRow
-        FirstRowInBand
-        LastRowInBand
-        DeleteRows
-        CommitRow
     End Enum
 
     ''' <summary>The header of a column or group.</summary>
@@ -156,8 +119,6 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Public Property SpanX As Integer
         Public Property SpanY As Integer
         Public Property PreferredCellSize As Size
-        Public Property PreferredLabelSize As Size
-        Public Property LabelPosition As Integer
     End Class
 
     ''' <summary>A column of a band, matched by key to a field of the bound data.</summary>
@@ -199,8 +160,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Public Property SupportDataErrorInfo As Integer
         Public Property Format As String
         Public Property Tag As Object
-        Public Property SortIndicator As SortIndicator
-        Public Property Nullable As Integer
+        Friend SortDescending As Boolean
 
         ''' <summary>A control whose kind draws the cells: a ProgressBar shows the value as a bar.</summary>
         Public Property EditorControl As Control
@@ -257,11 +217,6 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
-        Public Sub PerformAutoResize()
-            Dim c As DataGridViewColumn = GridColumn()
-            If c IsNot Nothing Then c.DataGridView.AutoResizeColumn(c.Index)
-        End Sub
-
         Friend Function GridColumn() As DataGridViewColumn
             If Band Is Nothing OrElse Band.Grid Is Nothing OrElse Band.Index <> 0 Then Return Nothing
             Dim g As UltraGrid = Band.Grid
@@ -279,7 +234,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             c.Visible = Not _hidden
             If _width > 0 Then c.Width = _width
             If _header.VisiblePosition >= 0 AndAlso _header.VisiblePosition < c.DataGridView.Columns.Count Then c.DisplayIndex = _header.VisiblePosition
-            c.ReadOnly = _activation = Activation.NoEdit OrElse _activation = Activation.Disabled OrElse _activation = Activation.ActivateOnly
+            c.ReadOnly = _activation = Activation.Disabled
             If CellAppearance IsNot Nothing Then
                 If Not CellAppearance.BackColor.IsEmpty Then c.DefaultCellStyle.BackColor = CellAppearance.BackColor
                 If Not CellAppearance.ForeColor.IsEmpty Then c.DefaultCellStyle.ForeColor = CellAppearance.ForeColor
@@ -372,10 +327,8 @@ Namespace Global.Infragistics.Win.UltraWinGrid
     ''' <summary>Defaults for what a user may do and how rows look, for the layout or one band.</summary>
     Public Class UltraGridOverride
         Public Property ActiveRowAppearance As Appearance
-        Public Property RowAppearance As Appearance
         Public Property CellAppearance As Appearance
         Public Property HeaderAppearance As Appearance
-        Public Property SelectedRowAppearance As Appearance
         Public Property AllowAddNew As AllowAddNew
         Public Property AllowDelete As DefaultableBoolean
         Public Property AllowUpdate As DefaultableBoolean
@@ -392,8 +345,6 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Public Property SelectTypeCol As SelectType
         Public Property SelectTypeRow As SelectType
         Public Property SelectTypeGroupByRow As SelectType
-        Public Property CellMultiLine As DefaultableBoolean
-        Public Property RowSizing As Integer
     End Class
 
     Public Class SortedColumnsCollection
@@ -411,7 +362,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
                 col = New UltraGridColumn(key)
                 col.Band = _band
             End If
-            col.SortIndicator = If(descending, SortIndicator.Descending, SortIndicator.Ascending)
+            col.SortDescending = descending
             Add(col)
             _band.ApplySort()
             Return col
@@ -454,7 +405,6 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Public Property UseRowLayout As Boolean
         Public Property Override As New UltraGridOverride()
         Public Property Hidden As Boolean
-        Public Property ColHeadersVisible As Boolean = True
 
         Public ReadOnly Property Index As Integer
             Get
@@ -468,7 +418,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             Dim last As UltraGridColumn = _sorted(_sorted.Count - 1)
             Dim c As DataGridViewColumn = last.GridColumn()
             If c Is Nothing OrElse Grid.DataSource Is Nothing Then Return
-            Grid.Sort(c, If(last.SortIndicator = SortIndicator.Descending, System.ComponentModel.ListSortDirection.Descending, System.ComponentModel.ListSortDirection.Ascending))
+            Grid.Sort(c, If(last.SortDescending, System.ComponentModel.ListSortDirection.Descending, System.ComponentModel.ListSortDirection.Ascending))
         End Sub
     End Class
 
@@ -511,9 +461,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
     Public Class GroupByBox
         Public Property Appearance As New Appearance()
         Public Property PromptAppearance As New Appearance()
-        Public Property BandLabelAppearance As New Appearance()
         Public Property Hidden As Boolean = True
-        Public Property Prompt As String
     End Class
 
     ''' <summary>The whole grid as a hit-test root.</summary>
@@ -594,9 +542,6 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Public Property ScrollBounds As ScrollBounds
         Public Property TabNavigation As TabNavigation
         Public Property AutoFitStyle As AutoFitStyle
-        Public Property MaxColScrollRegions As Integer
-        Public Property MaxRowScrollRegions As Integer
-        Public Property InterBandSpacing As Integer
     End Class
 
     ''' <summary>A cell: the value of one column in one row.</summary>
@@ -765,15 +710,9 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
-        Public ReadOnly Property ListObject As Object
+        Friend ReadOnly Property ListObject As Object
             Get
                 Return GridRow.DataBoundItem
-            End Get
-        End Property
-
-        Public ReadOnly Property IsAddRow As Boolean
-            Get
-                Return GridRow.IsNewRow
             End Get
         End Property
 
@@ -834,13 +773,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
 
         Public Function GetSibling(ByVal which As SiblingRow) As UltraGridRow
             Dim rows As DataGridViewRowCollection = GridRow.DataGridView.Rows
-            Dim i As Integer
-            Select Case which
-                Case SiblingRow.First : i = 0
-                Case SiblingRow.Last : i = LastDataRow(GridRow.DataGridView)
-                Case SiblingRow.Next : i = GridRow.Index + 1
-                Case Else : i = GridRow.Index - 1
-            End Select
+            Dim i As Integer = GridRow.Index + 1
             If i < 0 OrElse i > LastDataRow(GridRow.DataGridView) Then Return Nothing
             Return _grid.WrapRow(rows(i))
         End Function
@@ -850,24 +783,6 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             If n >= 0 AndAlso g.Rows(n).IsNewRow Then n -= 1
             Return n
         End Function
-
-        Public Overrides Function Equals(ByVal obj As Object) As Boolean
-            Dim other As UltraGridRow = TryCast(obj, UltraGridRow)
-            Return other IsNot Nothing AndAlso other.GridRow Is GridRow
-        End Function
-
-        Public Overrides Function GetHashCode() As Integer
-            Return GridRow.GetHashCode()
-        End Function
-
-        Public Shared Operator =(ByVal a As UltraGridRow, ByVal b As UltraGridRow) As Boolean
-            If a Is Nothing Then Return b Is Nothing
-            Return a.Equals(b)
-        End Operator
-
-        Public Shared Operator <>(ByVal a As UltraGridRow, ByVal b As UltraGridRow) As Boolean
-            Return Not a = b
-        End Operator
     End Class
 
     Public Class RowsCollection
@@ -943,22 +858,14 @@ Namespace Global.Infragistics.Win.UltraWinGrid
     Public Class InitializeRowEventArgs
         Inherits EventArgs
         Private ReadOnly _row As UltraGridRow
-        Private ReadOnly _reInitialize As Boolean
 
-        Public Sub New(ByVal row As UltraGridRow, ByVal reInitialize As Boolean)
+        Public Sub New(ByVal row As UltraGridRow)
             _row = row
-            _reInitialize = reInitialize
         End Sub
 
         Public ReadOnly Property Row As UltraGridRow
             Get
                 Return _row
-            End Get
-        End Property
-
-        Public ReadOnly Property ReInitialize As Boolean
-            Get
-                Return _reInitialize
             End Get
         End Property
     End Class
@@ -1058,9 +965,6 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
-        Public Property UseAppStyling As Boolean = True
-        Public Property UpdateMode As Integer
-        Public Property SyncWithCurrencyManager As Boolean = True
 
         Public Shadows ReadOnly Property Rows As RowsCollection
             Get
@@ -1133,7 +1037,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Public Function GetRow(ByVal which As ChildRow) As UltraGridRow
             Dim last As Integer = UltraGridRow.LastDataRow(Me)
             If last < 0 Then Return Nothing
-            Return WrapRow(MyBase.Rows(If(which = ChildRow.First, 0, last)))
+            Return WrapRow(MyBase.Rows(0))
         End Function
 
         Public Sub BeginUpdate()
@@ -1163,28 +1067,8 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         End Function
 
         Public Function PerformAction(ByVal action As UltraGridAction, ByVal shift As Boolean, ByVal control As Boolean) As Boolean
-            Select Case action
-                Case UltraGridAction.EnterEditMode : Return BeginEdit(True)
-                Case UltraGridAction.ExitEditMode : Return EndEdit()
-                Case UltraGridAction.CommitRow : Return EndEdit()
-                Case UltraGridAction.NextRow, UltraGridAction.PrevRow, UltraGridAction.FirstRowInBand, UltraGridAction.LastRowInBand
-                    Dim r As UltraGridRow = ActiveRow
-                    Dim target As UltraGridRow
-                    Select Case action
-                        Case UltraGridAction.NextRow : target = If(r Is Nothing, GetRow(ChildRow.First), r.GetSibling(SiblingRow.Next))
-                        Case UltraGridAction.PrevRow : target = If(r Is Nothing, GetRow(ChildRow.Last), r.GetSibling(SiblingRow.Previous))
-                        Case UltraGridAction.FirstRowInBand : target = GetRow(ChildRow.First)
-                        Case Else : target = GetRow(ChildRow.Last)
-                    End Select
-                    If target Is Nothing Then Return False
-                    ActiveRow = target
-                    Return True
-                Case UltraGridAction.DeleteRows
-                    For Each r As UltraGridRow In Selected.Rows
-                        r.Delete()
-                    Next
-                    Return True
-            End Select
+            ' other action codes have no meaning here and do nothing
+            If action = UltraGridAction.EnterEditMode Then Return BeginEdit(True)
             Return False
         End Function
 
@@ -1233,7 +1117,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             Dim allowUpdate As DefaultableBoolean = If(o.AllowUpdate <> DefaultableBoolean.Default, o.AllowUpdate, lo.AllowUpdate)
             MyBase.ReadOnly = allowUpdate = DefaultableBoolean.False
             Dim addNew As AllowAddNew = If(o.AllowAddNew <> AllowAddNew.Default, o.AllowAddNew, lo.AllowAddNew)
-            AllowUserToAddRows = addNew = AllowAddNew.Yes OrElse addNew = AllowAddNew.TemplateOnTop OrElse addNew = AllowAddNew.TemplateOnBottom
+            AllowUserToAddRows = addNew = AllowAddNew.TemplateOnTop
             Dim allowDelete As DefaultableBoolean = If(o.AllowDelete <> DefaultableBoolean.Default, o.AllowDelete, lo.AllowDelete)
             AllowUserToDeleteRows = allowDelete <> DefaultableBoolean.False
             Dim rowSelectors As DefaultableBoolean = If(o.RowSelectors <> DefaultableBoolean.Default, o.RowSelectors, lo.RowSelectors)
@@ -1241,14 +1125,8 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             Dim click As CellClickAction = If(o.CellClickAction <> CellClickAction.Default, o.CellClickAction, lo.CellClickAction)
             SelectionMode = If(click = CellClickAction.RowSelect, DataGridViewSelectionMode.FullRowSelect, DataGridViewSelectionMode.RowHeaderSelect)
             Dim selRow As SelectType = If(o.SelectTypeRow <> SelectType.Default, o.SelectTypeRow, lo.SelectTypeRow)
-            MultiSelect = selRow <> SelectType.Single AndAlso selRow <> SelectType.None
-            Dim headerClick As HeaderClickAction = If(o.HeaderClickAction <> HeaderClickAction.Default, o.HeaderClickAction, lo.HeaderClickAction)
-            Dim sortable As DataGridViewColumnSortMode = If(headerClick = HeaderClickAction.Select, DataGridViewColumnSortMode.NotSortable, DataGridViewColumnSortMode.Automatic)
-            For Each c As DataGridViewColumn In Columns
-                c.SortMode = sortable
-            Next
-            AllowUserToOrderColumns = (If(o.AllowColMoving <> AllowColMoving.Default, o.AllowColMoving, lo.AllowColMoving)) <> AllowColMoving.NotAllowed
-            If _layout.AutoFitStyle = AutoFitStyle.ResizeAllColumns Then AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+            MultiSelect = selRow <> SelectType.None
+            AllowUserToOrderColumns = (If(o.AllowColMoving <> AllowColMoving.Default, o.AllowColMoving, lo.AllowColMoving)) = AllowColMoving.WithinGroup
             If _layout.Appearance IsNot Nothing AndAlso Not _layout.Appearance.BackColor.IsEmpty Then BackgroundColor = _layout.Appearance.BackColor
             band.ApplySort()
         End Sub
@@ -1261,7 +1139,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             If newSource Then RaiseEvent InitializeLayout(Me, New InitializeLayoutEventArgs(_layout))
             ApplyLayout()
             For Each r As DataGridViewRow In MyBase.Rows
-                If Not r.IsNewRow Then RaiseEvent InitializeRow(Me, New InitializeRowEventArgs(WrapRow(r), Not newSource))
+                If Not r.IsNewRow Then RaiseEvent InitializeRow(Me, New InitializeRowEventArgs(WrapRow(r)))
             Next
         End Sub
 

@@ -14,7 +14,6 @@ Namespace Global.Infragistics.Win.Misc
 
     Public Enum GroupBoxExpansionIndicator
         [Default]
-        None
         Top
         CheckBox
         ExtendedCheck
@@ -26,11 +25,6 @@ Namespace Global.Infragistics.Win.Misc
         Private _appearance As New Appearance()
 
         Public Property ButtonStyle As UIElementButtonStyle
-        Public Property ShowFocusRect As Boolean = True
-        Public Property ShowOutline As Boolean = True
-        Public Property UseOsThemes As DefaultableBoolean
-        Public Property UseAppStyling As Boolean = True
-        Public Property ImageList As ImageList
 
         Public Property Appearance As Appearance
             Get
@@ -51,8 +45,6 @@ Namespace Global.Infragistics.Win.Misc
         Inherits Label
         Private _appearance As New Appearance()
 
-        Public Property UseAppStyling As Boolean = True
-        Public Property ImageList As ImageList
         Public Property WrapText As Boolean = True
         Public Property ImageSize As Size
 
@@ -106,8 +98,6 @@ Namespace Global.Infragistics.Win.Misc
         Private _expandedSize As Size
         Private Const HeaderHeight As Integer = 20
 
-        Public Event ExpandedStateChanged As EventHandler
-
         Private _appearance As New Appearance()
 
         Public Shadows Property BorderStyle As GroupBoxBorderStyle
@@ -153,7 +143,6 @@ Namespace Global.Infragistics.Win.Misc
                 For Each c As Control In Controls
                     c.Visible = value
                 Next
-                RaiseEvent ExpandedStateChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -175,11 +164,9 @@ Namespace Global.Infragistics.Win.Misc.CommonControls
 
     Public Enum AnimationType
         [Default]
-        Indeterminate
-        Custom
     End Enum
 
-    ''' <summary>A busy indicator: a moving bar while Animate is on.</summary>
+    ''' <summary>A busy indicator: a moving bar between Play and Stop.</summary>
     Public Class AnimationControl
         Inherits ProgressBar
 
@@ -188,37 +175,17 @@ Namespace Global.Infragistics.Win.Misc.CommonControls
             MarqueeAnimationSpeed = 0
         End Sub
 
-        Public Property AnimationType As AnimationType
         Public Property AnimationSource As AnimationType
         Public Property AutoCenter As Boolean
         Public Property BorderStyle As UIElementBorderStyle
-        Public Property Image As Image
 
         Public Sub Play()
-            Animate = True
+            MarqueeAnimationSpeed = 50
         End Sub
 
         Public Sub [Stop]()
-            Animate = False
+            MarqueeAnimationSpeed = 0
         End Sub
-
-        Public Property Animate As Boolean
-            Get
-                Return MarqueeAnimationSpeed > 0
-            End Get
-            Set(ByVal value As Boolean)
-                MarqueeAnimationSpeed = If(value, 50, 0)
-            End Set
-        End Property
-
-        Public Property AnimationEnabled As Boolean
-            Get
-                Return Animate
-            End Get
-            Set(ByVal value As Boolean)
-                Animate = value
-            End Set
-        End Property
     End Class
 
 End Namespace

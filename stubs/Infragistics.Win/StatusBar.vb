@@ -6,19 +6,14 @@ Namespace Global.Infragistics.Win.UltraWinStatusBar
 
     Public Enum PanelStyle
         [Default]
-        Text
         Button
         Control
         Progress
         ProgressBar
-        AutoStatusText
-        [Date]
-        Time
     End Enum
 
     Public Enum PanelSizingMode
         [Default]
-        Fixed
         Automatic
         Spring
     End Enum
@@ -37,7 +32,6 @@ Namespace Global.Infragistics.Win.UltraWinStatusBar
         Public Property Label As String
         Public Property FillAppearance As New Appearance()
         Public Property Appearance As New Appearance()
-        Public Property ShowLabel As Boolean
 
         Public Property Minimum As Integer
             Get
@@ -96,7 +90,6 @@ Namespace Global.Infragistics.Win.UltraWinStatusBar
         Public Property SizingMode As PanelSizingMode
         Public Property Appearance As New Appearance()
         Public Property Padding As Size
-        Public Property MinWidth As Integer
         Public Property ToolTipText As String
         Public Property BorderStyle As UIElementBorderStyle
 
@@ -320,25 +313,30 @@ Namespace Global.Infragistics.Win.UltraWinStatusBar
         Private Function TextPanel() As UltraStatusPanel
             Dim first As UltraStatusPanel = Nothing
             For Each p As UltraStatusPanel In _panels
-                If p.Style <> PanelStyle.Default AndAlso p.Style <> PanelStyle.Text AndAlso p.Style <> PanelStyle.AutoStatusText Then Continue For
-                If p.Style = PanelStyle.AutoStatusText OrElse p.SizingMode = PanelSizingMode.Spring Then Return p
+                If p.Style <> PanelStyle.Default Then Continue For
+                If p.SizingMode = PanelSizingMode.Spring Then Return p
                 If first Is Nothing Then first = p
             Next
             Return first
         End Function
         Public Property Appearance As New Appearance()
-        Public Property PanelAppearance As Appearance
         Public Property ImageList As ImageList
         Public Property ViewStyle As Integer
-        Public Property SizeGripVisible As DefaultableBoolean
         Public Property WrapText As Boolean
-        Public Property UseAppStyling As Boolean = True
 
         Public ReadOnly Property Panels As UltraStatusPanelsCollection
             Get
                 Return _panels
             End Get
         End Property
+
+        ''' <summary>Shows the panels' current text, images and progress, then repaints.</summary>
+        Public Overrides Sub Refresh()
+            For Each p As UltraStatusPanel In _panels
+                p.Refresh()
+            Next
+            MyBase.Refresh()
+        End Sub
 
         Friend Sub OnPanelButtonClick(ByVal panel As UltraStatusPanel)
             RaiseEvent ButtonClick(Me, New PanelEventArgs(panel))
@@ -381,7 +379,7 @@ Namespace Global.Infragistics.Win.UltraWinStatusBar
 
         Private Function PanelWidth(ByVal p As UltraStatusPanel) As Integer
             If p.SizingMode = PanelSizingMode.Automatic AndAlso p.Style <> PanelStyle.Control AndAlso p.Text <> "" Then
-                Return Math.Max(p.MinWidth, TextRenderer.MeasureText(p.Text, Font).Width + 24)
+                Return TextRenderer.MeasureText(p.Text, Font).Width + 24
             End If
             Return p.Width
         End Function

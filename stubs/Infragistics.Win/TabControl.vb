@@ -13,7 +13,6 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
 
     Public Enum ViewStyle
         [Default]
-        Standard
         Office2003
     End Enum
 
@@ -188,10 +187,8 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
     Public Class SelectedTabChangedEventArgs
         Inherits EventArgs
         Private ReadOnly _tab As UltraTab
-        Private ReadOnly _previous As UltraTab
 
-        Public Sub New(ByVal previousSelectedTab As UltraTab, ByVal tab As UltraTab)
-            _previous = previousSelectedTab
+        Public Sub New(ByVal tab As UltraTab)
             _tab = tab
         End Sub
 
@@ -201,11 +198,6 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
             End Get
         End Property
 
-        Public ReadOnly Property PreviousSelectedTab As UltraTab
-            Get
-                Return _previous
-            End Get
-        End Property
     End Class
 
     Public Class SelectedTabChangingEventArgs
@@ -229,7 +221,6 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
         Implements ISupportInitialize
 
         Private ReadOnly _tabs As UltraTabsCollection
-        Private _previous As UltraTab
         Private _syncing As Boolean
 
         Public Event SelectedTabChanging As EventHandler(Of SelectedTabChangingEventArgs)
@@ -245,31 +236,15 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
         Public Property TabStyle As TabStyle
         Public Property TabLayoutStyle As TabLayoutStyle
         Public Property TabHeaderAreaAppearance As Appearance
-        Public Property Appearance As New Appearance()
-        Public Property ActiveTabAppearance As Appearance
-        Public Property ClientAreaAppearance As Appearance
-        Public Property SelectedTabAppearance As Appearance
-        Public Property ImageList2 As ImageList
-        Public Property UseAppStyling As Boolean = True
-        Public Property InterTabSpacing As Integer
+        Public Shadows Property Appearance As New Appearance()
         Public Property FlatMode As Boolean
 
         Public Property TabOrientation As TabOrientation
             Get
-                Select Case Alignment
-                    Case TabAlignment.Bottom : Return TabOrientation.BottomLeft
-                    Case TabAlignment.Left : Return TabOrientation.LeftTop
-                    Case TabAlignment.Right : Return TabOrientation.RightTop
-                    Case Else : Return TabOrientation.TopLeft
-                End Select
+                Return If(Alignment = TabAlignment.Bottom, TabOrientation.BottomLeft, TabOrientation.TopLeft)
             End Get
             Set(ByVal value As TabOrientation)
-                Select Case value
-                    Case TabOrientation.BottomLeft, TabOrientation.BottomRight : Alignment = TabAlignment.Bottom
-                    Case TabOrientation.LeftTop : Alignment = TabAlignment.Left
-                    Case TabOrientation.RightTop : Alignment = TabAlignment.Right
-                    Case Else : Alignment = TabAlignment.Top
-                End Select
+                Alignment = If(value = TabOrientation.BottomLeft, TabAlignment.Bottom, TabAlignment.Top)
             End Set
         End Property
 
@@ -292,15 +267,6 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
             End Set
         End Property
 
-        Public Property ActiveTab As UltraTab
-            Get
-                Return SelectedTab
-            End Get
-            Set(ByVal value As UltraTab)
-                SelectedTab = value
-            End Set
-        End Property
-
         ''' <summary>Shows the pages of the visible tabs in the order of Tabs.</summary>
         Friend Sub SyncPages()
             _syncing = True
@@ -308,13 +274,18 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
                 Dim selected As TabPage = MyBase.SelectedTab
                 TabPages.Clear()
                 For Each t As UltraTab In _tabs
-                    If t.Visible AndAlso t.TabPage IsNot Nothing Then TabPages.Add(t.TabPage)
+                    If Not t.Visible OrElse t.TabPage Is Nothing Then Continue For
+                    If t.Appearance IsNot Nothing AndAlso TypeOf t.Appearance.Image Is Integer Then
+                        t.TabPage.ImageIndex = CInt(t.Appearance.Image)
+                    ElseIf t.Appearance IsNot Nothing AndAlso TypeOf t.Appearance.Image Is String Then
+                        t.TabPage.ImageKey = CStr(t.Appearance.Image)
+                    End If
+                    TabPages.Add(t.TabPage)
                 Next
                 If selected IsNot Nothing AndAlso TabPages.Contains(selected) Then MyBase.SelectedTab = selected
             Finally
                 _syncing = False
             End Try
-            _previous = SelectedTab
         End Sub
 
         Protected Overrides Function CreateControlsInstance() As Control.ControlCollection
@@ -335,9 +306,7 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
             MyBase.OnSelectedIndexChanged(e)
             If _syncing Then Return
             Dim current As UltraTab = SelectedTab
-            Dim previous As UltraTab = _previous
-            _previous = current
-            RaiseEvent SelectedTabChanged(Me, New SelectedTabChangedEventArgs(previous, current))
+            RaiseEvent SelectedTabChanged(Me, New SelectedTabChangedEventArgs(current))
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

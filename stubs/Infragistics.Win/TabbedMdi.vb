@@ -5,9 +5,7 @@ Namespace Global.Infragistics.Win.UltraWinTabbedMdi
 
     Public Enum MdiClientBorderStyle
         [Default]
-        None
         FixedSingle
-        Fixed3D
     End Enum
 
     Public Class TabGroupSettings
@@ -21,6 +19,7 @@ Namespace Global.Infragistics.Win.UltraWinTabbedMdi
 
         Private _parent As Form
         Private ReadOnly _strip As New ToolStrip()
+        Private ReadOnly _watched As New System.Collections.Generic.HashSet(Of Form)
 
         Public Sub New()
             _strip.GripStyle = ToolStripGripStyle.Hidden
@@ -62,7 +61,10 @@ Namespace Global.Infragistics.Win.UltraWinTabbedMdi
                 Dim b As New ToolStripButton(f.Text)
                 b.Checked = f Is _parent.ActiveMdiChild
                 AddHandler b.Click, Sub(s, ev) f.Activate()
-                AddHandler f.FormClosed, Sub(s, ev) Refresh(Nothing, EventArgs.Empty)
+                If _watched.Add(f) Then AddHandler f.FormClosed, Sub(s, ev)
+                                                                      _watched.Remove(f)
+                                                                      Refresh(Nothing, EventArgs.Empty)
+                                                                  End Sub
                 _strip.Items.Add(b)
             Next
             _strip.Visible = _strip.Items.Count > 0

@@ -8,16 +8,12 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
         [Default]
         Office2000
         Office2003
-        OfficeXP
     End Enum
 
     Public Enum ToolDisplayStyle
         [Default]
-        ImageOnlyOnToolbars
         ImageAndText
         TextOnlyAlways
-        TextOnlyInMenus
-        DefaultForToolType
     End Enum
 
     Public Enum DockedPosition
@@ -31,7 +27,6 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
     Public Enum NavigationButtonStyle
         [Default]
         Text
-        Image
     End Enum
 
     Public Class AppearancesHolder
@@ -56,11 +51,7 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
         Public Property ToolTipText As String
         Public Property ShowInCustomizer As Boolean = True
         Public Property Spring As Boolean
-        Public Property Category As String
-        Public Property Shortcut As Shortcut
-        Public Property CustomizerCaption As String
         Public Property Width As Integer
-        Public Property MergeOrder As Integer
 
         Public Property Caption As String
             Get
@@ -188,14 +179,7 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
                 Dim img As Image = app.GetImage(If(Manager Is Nothing, Nothing, Manager.ImageListSmall))
                 If img IsNot Nothing Then Item.Image = img
             End If
-            Select Case sp.DisplayStyle
-                Case ToolDisplayStyle.TextOnlyAlways, ToolDisplayStyle.TextOnlyInMenus
-                    Item.DisplayStyle = ToolStripItemDisplayStyle.Text
-                Case ToolDisplayStyle.ImageOnlyOnToolbars
-                    Item.DisplayStyle = If(Item.Image Is Nothing, ToolStripItemDisplayStyle.Text, ToolStripItemDisplayStyle.Image)
-                Case Else
-                    Item.DisplayStyle = ToolStripItemDisplayStyle.ImageAndText
-            End Select
+            Item.DisplayStyle = If(sp.DisplayStyle = ToolDisplayStyle.TextOnlyAlways, ToolStripItemDisplayStyle.Text, ToolStripItemDisplayStyle.ImageAndText)
         End Sub
 
         Public Overrides Function ToString() As String
@@ -226,7 +210,6 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
             _optionSetKey = optionSetKey
         End Sub
 
-        Public Property MenuDisplayStyle As Integer
 
         Public Property OptionSetKey As String
             Get
@@ -531,15 +514,6 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
             Next
         End Sub
 
-        Public Function AddTool(ByVal key As String) As ToolBase
-            Dim m As UltraToolbarsManager = OwnerManager()
-            If m Is Nothing Then Throw New InvalidOperationException("The toolbar is not in a manager")
-            Dim root As ToolBase = m.Tools(key)
-            Dim copy As ToolBase = DirectCast(Activator.CreateInstance(root.GetType(), root.Key), ToolBase)
-            Add(copy)
-            Return copy
-        End Function
-
         Private Function OwnerManager() As UltraToolbarsManager
             If Manager IsNot Nothing Then Return Manager
             If Toolbar IsNot Nothing Then Return Toolbar.Manager
@@ -586,12 +560,9 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
         Public Property AllowDockTop As DefaultableBoolean
         Public Property AllowDockLeft As DefaultableBoolean
         Public Property AllowDockBottom As DefaultableBoolean
-        Public Property AllowDockRight As DefaultableBoolean
         Public Property AllowCustomize As DefaultableBoolean
-        Public Property AllowFloating As DefaultableBoolean
         Public Property Appearance As Appearance
         Public Property BorderStyleDocked As UIElementBorderStyle
-        Public Property UseLargeImages As DefaultableBoolean
     End Class
 
     ''' <summary>A toolbar: its tools, where it docks and whether it shows.</summary>
@@ -619,7 +590,6 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
         Public Property FloatingLocation As Point
         Public Property FloatingSize As Size
         Public Property IsMainMenuBar As Boolean
-        Public Property ShowInToolbarList As Boolean = True
         Public Property Settings As New ToolbarSettings()
         Public Property Tag As Object
 
@@ -856,10 +826,7 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
         Public Property ImageListLarge As ImageList
         Public Property MdiMergeable As Boolean
         Public Property ShowQuickCustomizeButton As Boolean = True
-        Public Property LockToolbars As Boolean
-        Public Property MenuSettings As New ToolbarSettings()
         Public Property ToolbarSettings As New ToolbarSettings()
-        Public Property UseAppStyling As Boolean = True
 
         Public ReadOnly Property Tools As RootToolsCollection
             Get

@@ -9,7 +9,6 @@ Namespace Global.Infragistics.Win.UltraWinTree
         Public Property NodeAppearance As New Appearance()
         Public Property ExpandedNodeAppearance As New Appearance()
         Public Property SelectedNodeAppearance As New Appearance()
-        Public Property ActiveNodeAppearance As New Appearance()
         Public Property HotTracking As DefaultableBoolean
         Public Property ShowExpansionIndicator As Integer
     End Class
@@ -294,7 +293,6 @@ Namespace Global.Infragistics.Win.UltraWinTree
         Public Shadows Property BorderStyle As UIElementBorderStyle
         Public Property DisplayStyle As Integer
         Public Property ViewStyle As Integer
-        Public Property HideExpansionIndicators As DefaultableBoolean
         Public Property Override As New NodeOverride()
         Public Property Appearance As New Appearance()
 
@@ -304,26 +302,11 @@ Namespace Global.Infragistics.Win.UltraWinTree
             End Get
         End Property
 
-        Public Property ActiveNode As UltraTreeNode
-            Get
-                Return TryCast(SelectedNode, UltraTreeNode)
-            End Get
-            Set(ByVal value As UltraTreeNode)
-                SelectedNode = value
-            End Set
-        End Property
-
         Public ReadOnly Property SelectedNodes As SelectedNodesCollection
             Get
                 Return New SelectedNodesCollection(TryCast(SelectedNode, UltraTreeNode))
             End Get
         End Property
-
-        Public Function GetNodeByKey(ByVal key As String) As UltraTreeNode
-            Dim found() As TreeNode = MyBase.Nodes.Find(key, True)
-            If found.Length = 0 Then Return Nothing
-            Return TryCast(found(0), UltraTreeNode)
-        End Function
 
         Protected Overrides Sub OnBeforeSelect(ByVal e As TreeViewCancelEventArgs)
             MyBase.OnBeforeSelect(e)

@@ -1,4 +1,4 @@
-' Stand-in for Infragistics.Win (the WinForms suite's shared appearance, value-list and UI-element types), written from its callers.
+' Stand-in for Infragistics.Win (shared appearance, value-list and UI-element types) with .UltraWinScrollBar and .UltraWinTabs, written from its callers.
 Imports System.Collections.Generic
 
 Namespace Global.Infragistics.Win
@@ -11,16 +11,13 @@ Namespace Global.Infragistics.Win
 
     Public Enum HAlign
         [Default]
-        Left
         Center
         Right
     End Enum
 
     Public Enum VAlign
         [Default]
-        Top
         Middle
-        Bottom
     End Enum
 
     Public Enum UIElementBorderStyle
@@ -46,14 +43,11 @@ Namespace Global.Infragistics.Win
 
     Public Enum GradientStyle
         [Default]
-        None
         Horizontal
-        Vertical
     End Enum
 
     Public Enum EmbeddableElementDisplayStyle
         [Default]
-        Standard
         OfficeXP
     End Enum
 
@@ -63,7 +57,6 @@ Namespace Global.Infragistics.Win
         Public Property BackColor As Color = Color.Empty
         Public Property BackColor2 As Color = Color.Empty
         Public Property ForeColor As Color = Color.Empty
-        Public Property BorderColor As Color = Color.Empty
         Public Property BackGradientStyle As GradientStyle
         Public Property TextHAlign As HAlign
         Public Property TextVAlign As VAlign
@@ -79,7 +72,7 @@ Namespace Global.Infragistics.Win
         End Property
 
         ''' <summary>The image when it is a real picture, else Nothing.</summary>
-        Public Function GetImage(ByVal images As ImageList) As Image
+        Friend Function GetImage(ByVal images As ImageList) As Image
             If TypeOf _image Is Image Then Return DirectCast(_image, Image)
             If images Is Nothing OrElse _image Is Nothing Then Return Nothing
             If TypeOf _image Is Integer Then
@@ -167,7 +160,7 @@ Namespace Global.Infragistics.Win
         End Sub
 
         ''' <summary>The first item holding this value, or Nothing.</summary>
-        Public Function FindByValue(ByVal dataValue As Object) As ValueListItem
+        Friend Function FindByValue(ByVal dataValue As Object) As ValueListItem
             For Each i As ValueListItem In Me
                 If Object.Equals(i.DataValue, dataValue) Then Return i
                 If i.DataValue IsNot Nothing AndAlso dataValue IsNot Nothing AndAlso i.DataValue.ToString() = dataValue.ToString() Then Return i
@@ -189,7 +182,6 @@ Namespace Global.Infragistics.Win
         Public Property Key As String
         Public Property DropDownListMinWidth As Integer
         Public Property SelectedItem As ValueListItem
-        Public Property SortStyle As Integer
 
         Public ReadOnly Property ValueListItems As ValueListItemsCollection
             Get
@@ -209,7 +201,6 @@ Namespace Global.Infragistics.Win
             Next
         End Sub
 
-        Public Property Rect As Rectangle
 
         ''' <summary>The object of the given type that this element stands for, or Nothing.</summary>
         Public Function GetContext(ByVal type As Type) As Object
@@ -251,22 +242,16 @@ Namespace Global.Infragistics.Win.UltraWinTabs
     Public Enum TabOrientation
         [Default]
         TopLeft
-        TopRight
         BottomLeft
-        BottomRight
-        LeftTop
-        RightTop
     End Enum
 
     Public Enum TabStyle
         [Default]
-        Standard
         VisualStudio
     End Enum
 
     Public Enum TabLayoutStyle
         [Default]
-        SingleRowAutoSize
         MultiRowFixed
     End Enum
 
