@@ -326,7 +326,8 @@ namespace Infragistics.WebUI.WebSchedule
 	{
 		None,
 		On,
-		Off
+		Off,
+		Invalid
 	}
 
 	/// <summary>

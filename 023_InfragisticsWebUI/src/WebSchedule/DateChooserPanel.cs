@@ -43,7 +43,7 @@ namespace Infragistics.WebUI.WebSchedule
 				// A custom calendar replaces the built-in one; only one of the two is ever hosted.
 				if (this.parent.CustomCalendar != null)
 				{
-					this.Controls.Add(this.parent.CustomCalendar);
+					this.Controls.Add((Control)this.parent.CustomCalendar);
 					return;
 				}
 				this.Controls.Add(this.parent.Calendar);

@@ -11,7 +11,6 @@ namespace Infragistics.WebUI.WebSchedule
 	using Infragistics.WebUI.WebDropDown;
 	using Infragistics.WebUI.WebSchedule.Util;
 	using System.Globalization;
-	using Infragistics.WebUI.Shared.Design;
 	using Style = Infragistics.WebUI.Shared.Style;
 
 	/// <summary>
