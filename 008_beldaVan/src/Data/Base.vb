@@ -6,7 +6,6 @@ Imports PriteLix.Media
 
 Namespace Data
     Public MustInherit Class Base
-        Inherits Baseface
 
 #Region " ErrorHandling "
         ''' <summary>
@@ -39,6 +38,15 @@ Namespace Data
         End Sub
 
         Public ReadOnly Property ConnectionString() As String
+            Get
+                Return _Connection
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The connection string under the name the data classes of the widgets read it by.
+        ''' </summary>
+        Protected ReadOnly Property mConnection() As String
             Get
                 Return _Connection
             End Get

@@ -13,11 +13,11 @@ Namespace Data
         ''' The array is ByRef, but only its items are changed: each new item gets its ID from
         ''' SaveConfigFile.
         ''' </summary>
-        Public Function SaveAllConfigFile(ByRef objConfigFile() As ConfigFile) As Integer
+        Public Function SaveAllConfigFile(ByRef objConfigFile() As Transport.ConfigFile) As Integer
             ' -1 separates "no array given" from 0, which means an array was given but nothing was
             ' saved.
             If objConfigFile Is Nothing Then Return -1
-            Dim objItem As ConfigFile
+            Dim objItem As Transport.ConfigFile
             Dim result As Integer = 0
             Try
                 For Each objItem In objConfigFile
@@ -44,8 +44,8 @@ Namespace Data
         ''' <summary>
         ''' Builds a ConfigFile from the first row of lgk_GetSingleConfigFile, or returns Nothing.
         ''' </summary>
-        Public Function GetSingleConfigFileOBJ(ByVal IDConfigFile As Integer) As ConfigFile
-            Dim result As ConfigFile = Nothing
+        Public Function GetSingleConfigFileOBJ(ByVal IDConfigFile As Integer) As Transport.ConfigFile
+            Dim result As Transport.ConfigFile = Nothing
             Try
                 Dim myConnection As New SqlConnection(ConnectionString)
                 Dim myCommand As New SqlCommand("lgk_GetSingleConfigFile", myConnection)
@@ -62,7 +62,7 @@ Namespace Data
                 If Not dr Is Nothing Then
                     ' Only the first row is read. With no row, result stays Nothing.
                     If dr.Read() Then
-                        result = New ConfigFile()
+                        result = New Transport.ConfigFile()
                         result.IDConfigFile = dr("IDConfigFile")
                         result.ConfigID = dr("ConfigID")
                         result.FileTitle = dr("FileTitle")
@@ -135,7 +135,7 @@ Namespace Data
 
         End Function
 
-        Public Function SaveConfigFile(ByRef objConfigFile As ConfigFile) As Integer
+        Public Function SaveConfigFile(ByRef objConfigFile As Transport.ConfigFile) As Integer
             Dim result As Integer = 0
             If objConfigFile Is Nothing Then Return result
             Try
@@ -476,7 +476,7 @@ Namespace Data
         ''' <summary>
         ''' Turns every row for ConfigID into a ConfigFile, in the order the DataView returns them.
         ''' </summary>
-        Public Function GetConfigFileOBJ(ByVal ConfigID As Integer) As ConfigFile()
+        Public Function GetConfigFileOBJ(ByVal ConfigID As Integer) As Transport.ConfigFile()
             Try
 
                 Dim ds As DataSet = GetConfigFileDS(ConfigID)
@@ -485,13 +485,13 @@ Namespace Data
                 ' before indexing.
                 If dv.Count > 0 Then
                     ' Visual Basic array bounds are upper indexes, so 3 rows give indices 0 to 2.
-                    Dim arrList(dv.Count - 1) As ConfigFile
+                    Dim arrList(dv.Count - 1) As Transport.ConfigFile
                     Dim i As Integer = 0
                     Dim drv As DataRowView
                     For Each drv In dv
                         ' The arguments follow the constructor's parameter order. Adding a column
                         ' means changing both in step.
-                        arrList(i) = New ConfigFile(drv("IDConfigFile"), drv("ConfigID"), drv("FileTitle"), drv("FileName"), drv("FileSize"), drv("FileDate"), drv("FileMajor"), drv("FileMinor"), drv("LastUpdated"), drv("Description"), drv("FilePath"), drv("FileStatus"), drv("FileMD5"), drv("ConfigFileID"), drv("FileRev"), drv("FileBuild"), drv("FileIgnore"), drv("Release"))
+                        arrList(i) = New Transport.ConfigFile(drv("IDConfigFile"), drv("ConfigID"), drv("FileTitle"), drv("FileName"), drv("FileSize"), drv("FileDate"), drv("FileMajor"), drv("FileMinor"), drv("LastUpdated"), drv("Description"), drv("FilePath"), drv("FileStatus"), drv("FileMD5"), drv("ConfigFileID"), drv("FileRev"), drv("FileBuild"), drv("FileIgnore"), drv("Release"))
                         i += 1
                     Next
                     Return arrList

@@ -106,7 +106,7 @@ Public Class ConfigOperations
         End If
 
         Try
-            Dim mCon As New PriteLix.cssBELDANIA.ConfigDB(_ConnectionString)
+            Dim mCon As New ConfigDB(_ConnectionString)
             Dim mDS As DataSet = mCon.GetConfigFileDS(ConfigID)
             Dim mDV As DataView = New DataView(mDS.Tables(0))
             Dim mDRV As DataRowView
@@ -178,7 +178,7 @@ Public Class ConfigOperations
         End If
 
         Try
-            Dim mCon As New PriteLix.cssBELDANIA.ConfigDB(_ConnectionString)
+            Dim mCon As New ConfigDB(_ConnectionString)
             Dim mMDS As DataSet = mCon.GetConfigFileDS(-1)
             Dim mDS As DataSet = mCon.GetConfigFileDS(ConfigID)
             Dim mDV As DataView = New DataView(mDS.Tables(0))

@@ -642,12 +642,12 @@ Public Class GlobalTypesDB
         Return rtnVal
     End Function
 
-    Public Function SaveAllGlobalTypes(ByRef objGlobalTypes() As GlobalTypes) As Integer
+    Public Function SaveAllGlobalTypes(ByRef objGlobalTypes() As Transport.GlobalTypes) As Integer
         ' A Nothing array returns -1, which is distinct from the 0 returned for an array in which
         ' no item was saved.
         If objGlobalTypes Is Nothing Then Return -1
 
-        Dim tmpGlobalTypes As GlobalTypes
+        Dim tmpGlobalTypes As Transport.GlobalTypes
         Dim count As Integer = 0
 
         ' An exception ends the loop early and the count of items saved before it is returned.
@@ -677,8 +677,8 @@ Public Class GlobalTypesDB
     ''' Reads one record into a GlobalTypes object. Returns Nothing when no row matches or the read
     ''' fails.
     ''' </summary>
-    Public Function GetSingleGlobalTypesOBJ(ByVal IDGlobalTypes As Integer) As GlobalTypes
-        Dim returnGlobalTypes As GlobalTypes
+    Public Function GetSingleGlobalTypesOBJ(ByVal IDGlobalTypes As Integer) As Transport.GlobalTypes
+        Dim returnGlobalTypes As Transport.GlobalTypes
 
         Try
             Dim myConnection As New SqlConnection(Me.ConnectionString)
@@ -697,7 +697,7 @@ Public Class GlobalTypesDB
                 ' Returns Nothing when no row matches. A DBNull in any column makes its CStr,
                 ' CInt, CDate or CDbl throw, so that record is also handled by the Catch.
                 If myDataReader.Read Then
-                    returnGlobalTypes = New GlobalTypes
+                    returnGlobalTypes = New Transport.GlobalTypes
                     returnGlobalTypes.IDGlobalTypes = CInt(myDataReader("IDGlobalTypes"))
                     returnGlobalTypes.Title = CStr(myDataReader("Title"))
                     returnGlobalTypes.AuthorizedRoles = CStr(myDataReader("AuthorizedRoles"))
@@ -769,7 +769,7 @@ Public Class GlobalTypesDB
     ''' <summary>
     ''' Returns the stored ID, or 0 when the object is Nothing or the save fails.
     ''' </summary>
-    Public Function SaveGlobalTypes(ByRef objGlobalTypes As GlobalTypes) As Integer
+    Public Function SaveGlobalTypes(ByRef objGlobalTypes As Transport.GlobalTypes) As Integer
         Dim rtnVal As Integer = 0
         If objGlobalTypes Is Nothing Then Return rtnVal
         Try
@@ -805,10 +805,10 @@ Public Class GlobalTypesDB
         Return rtnVal
     End Function
 
-    Public Function GetGlobalTypesOBJ(ByVal GroupType As Integer, Optional ByVal PortalId As Integer = -1, Optional ByVal IsSort As Boolean = False, Optional ByVal ReleaseOnly As Boolean = True) As GlobalTypes()
+    Public Function GetGlobalTypesOBJ(ByVal GroupType As Integer, Optional ByVal PortalId As Integer = -1, Optional ByVal IsSort As Boolean = False, Optional ByVal ReleaseOnly As Boolean = True) As Transport.GlobalTypes()
 
         Dim aDC As DataSet
-        Dim rtnGlobalTypes As GlobalTypes()
+        Dim rtnGlobalTypes As Transport.GlobalTypes()
         Try
             aDC = GetGlobalTypes(GroupType, PortalId, IsSort, ReleaseOnly)
 
@@ -827,7 +827,7 @@ Public Class GlobalTypesDB
                 For Each rowItem In aDV
                     ' Every column goes through a strict conversion, so one DBNull field in any
                     ' row sends the whole call to the Catch and no array is returned.
-                    rtnGlobalTypes(i) = New GlobalTypes(CInt(rowItem("IDGlobalTypes")), CStr(rowItem("Title")), CStr(rowItem("AuthorizedRoles")), CInt(rowItem("Sort")), CInt(rowItem("Release")), CStr(rowItem("aValue")), CInt(rowItem("aNumber")), CDate(rowItem("LastUpdated")), CInt(rowItem("PortalID")), CStr(rowItem("Description")), CInt(rowItem("DisplayStats")), CInt(rowItem("GroupType")), CStr(rowItem("imgIcon")), CInt(rowItem("Extended")), CInt(rowItem("MasterTypeID")), CStr(rowItem("imgMedIcon")), CInt(rowItem("RatingType")), CInt(rowItem("SubGlobalType")), CDbl(rowItem("baseValue")))
+                    rtnGlobalTypes(i) = New Transport.GlobalTypes(CInt(rowItem("IDGlobalTypes")), CStr(rowItem("Title")), CStr(rowItem("AuthorizedRoles")), CInt(rowItem("Sort")), CInt(rowItem("Release")), CStr(rowItem("aValue")), CInt(rowItem("aNumber")), CDate(rowItem("LastUpdated")), CInt(rowItem("PortalID")), CStr(rowItem("Description")), CInt(rowItem("DisplayStats")), CInt(rowItem("GroupType")), CStr(rowItem("imgIcon")), CInt(rowItem("Extended")), CInt(rowItem("MasterTypeID")), CStr(rowItem("imgMedIcon")), CInt(rowItem("RatingType")), CInt(rowItem("SubGlobalType")), CDbl(rowItem("baseValue")))
 
                     i = i + 1
 

@@ -165,7 +165,7 @@ Namespace Data
 				myConnection.Close()
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
-					Base.RaiseError(Me, ex)
+					MyBase.RaiseError(Me, ex)
 				Else
 					ExceptionManager.Publish(ex)
 				End If
@@ -197,7 +197,7 @@ Namespace Data
 				Next
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
-					Base.RaiseError(Me, ex)
+					MyBase.RaiseError(Me, ex)
 				Else
 					ExceptionManager.Publish(ex)
 				End If
@@ -244,7 +244,7 @@ Namespace Data
                 End If
             Catch ex As Exception
                 If Me.ThrowErrors = True Then
-                    Base.RaiseError(Me, ex)
+                    MyBase.RaiseError(Me, ex)
                 Else
                     ExceptionManager.Publish(ex)
                 End If
@@ -271,7 +271,7 @@ Namespace Data
                 Return myDataSet
             Catch ex As Exception
                 If Me.ThrowErrors = True Then
-                    Base.RaiseError(Me, ex)
+                    MyBase.RaiseError(Me, ex)
                 Else
                     ExceptionManager.Publish(ex)
                 End If
@@ -306,7 +306,7 @@ Namespace Data
                 End If
             Catch ex As Exception
                 If Me.ThrowErrors = True Then
-                    Base.RaiseError(Me, ex)
+                    MyBase.RaiseError(Me, ex)
                 Else
                     ExceptionManager.Publish(ex)
                 End If
@@ -364,7 +364,7 @@ Namespace Data
                 AddUserRoles = CInt(parameterIDUserRoles.Value)
             Catch ex As Exception
                 If Me.ThrowErrors = True Then
-                    Base.RaiseError(Me, ex)
+                    MyBase.RaiseError(Me, ex)
                 Else
                     ExceptionManager.Publish(ex)
                 End If
@@ -413,7 +413,7 @@ Namespace Data
 
             Catch ex As Exception
                 If Me.ThrowErrors = True Then
-                    Base.RaiseError(Me, ex)
+                    MyBase.RaiseError(Me, ex)
                 Else
                     ExceptionManager.Publish(ex)
                 End If
@@ -492,7 +492,7 @@ Namespace Data
                 End If
             Catch ex As Exception
                 If Me.ThrowErrors = True Then
-                    Base.RaiseError(Me, ex)
+                    MyBase.RaiseError(Me, ex)
                 Else
                     ExceptionManager.Publish(ex)
                 End If
@@ -605,7 +605,7 @@ Namespace Data
 				myConnection.Close()
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
-					Base.RaiseError(Me, ex)
+					MyBase.RaiseError(Me, ex)
 				Else
 					ExceptionManager.Publish(ex)
 				End If
@@ -635,7 +635,7 @@ Namespace Data
 				Next
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
-					Base.RaiseError(Me, ex)
+					MyBase.RaiseError(Me, ex)
 				Else
 					ExceptionManager.Publish(ex)
 				End If
@@ -679,7 +679,7 @@ Namespace Data
 				End If
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
-					Base.RaiseError(Me, ex)
+					MyBase.RaiseError(Me, ex)
 				Else
 					ExceptionManager.Publish(ex)
 				End If
@@ -706,7 +706,7 @@ Namespace Data
 				Return myDataSet
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
-					Base.RaiseError(Me, ex)
+					MyBase.RaiseError(Me, ex)
 				Else
 					ExceptionManager.Publish(ex)
 				End If

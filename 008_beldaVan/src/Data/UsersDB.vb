@@ -15,7 +15,6 @@ Namespace Data
 		Inherits Base
 		Private _license As License = Nothing
 
-        Public Delegate Sub ReadFavoritesEventHandler(ByVal FavoriteOBJ As Transport.Favorites, ByVal RoleID As Integer)
         Public Event ReadFavorites As ReadFavoritesEventHandler
 
 		''' <summary>

@@ -223,7 +223,7 @@ Namespace Security
 		''' <remarks>
 		''' Possible filtering routine will access the Users object of Security
 		''' </remarks>
-		Public Function AllowAccess(ByRef aDataTable As DataTable, ByVal RoleField As String, Optional ByVal aSection As Integer = -1, Optional ByVal aIDField As String = "", Optional ByVal DefaultNoAccess As Boolean = False, Optional ByVal DeepValidate As AccessScan = AccessScan.Default, Optional ByVal theAccess As AccessResults = AccessResults.Access_Granted, Optional ByVal SkipInternal As Boolean = True) As Boolean
+		Public Overloads Function AllowAccess(ByRef aDataTable As DataTable, ByVal RoleField As String, Optional ByVal aSection As Integer = -1, Optional ByVal aIDField As String = "", Optional ByVal DefaultNoAccess As Boolean = False, Optional ByVal DeepValidate As AccessScan = AccessScan.Default, Optional ByVal theAccess As AccessResults = AccessResults.Access_Granted, Optional ByVal SkipInternal As Boolean = True) As Boolean
 			Dim aView As DataRowView
 			Dim X, ID As Integer
 

@@ -66,7 +66,7 @@ Namespace Settings
                     ' A non-zero IDFaceLink takes width, height and class from the oWidth, oHeight
                     ' and oClass columns instead of the pane's own. A DBNull in any column
                     ' assigned to a String field throws, and that ends in the Catch.
-                    If CDBNull(aSR("IDFaceLink"), DBDataTypes.vbInteger) <> 0 Then
+                    If CDBNull(aSR("IDFaceLink"), DBDataTypes.DBInteger) <> 0 Then
                         _fWidth = aSR("oWidth")
                         _fHeight = aSR("oHeight")
                         _CSSClass = aSR("oClass")
@@ -108,7 +108,7 @@ Namespace Settings
                     _fCol = aSR("fCol")
                     _PaneName = aSR("PaneName")
 
-                    If CDBNull(aSR("IDFaceLink"), DBDataTypes.vbInteger) <> 0 Then
+                    If CDBNull(aSR("IDFaceLink"), DBDataTypes.DBInteger) <> 0 Then
                         _fWidth = aSR("oWidth")
                         _fHeight = aSR("oHeight")
                         _CSSClass = aSR("oClass")

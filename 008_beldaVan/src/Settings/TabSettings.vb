@@ -112,7 +112,7 @@ Namespace Settings
 
             Return blnResult
         End Function
-		Public Function LoadTab(ByRef aSR As Data.SqlClient.SqlDataReader) As Boolean
+		Public Function LoadTab(ByRef aSR As System.Data.SqlClient.SqlDataReader) As Boolean
 			Dim blnResult As Boolean = True
 			Try
 				If Not aSR Is Nothing Then

@@ -14,7 +14,7 @@ Namespace Transport
     ''' </summary>
     <Serializable(), XmlRoot("ConfigFields")> _
     Public Class ConfigFields
-        Inherits beldaVan.Core.Base
+        Inherits Base
         Implements System.IConvertible
 
 #Region " Class Member Declarations "

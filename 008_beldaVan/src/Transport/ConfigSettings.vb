@@ -11,7 +11,7 @@ Namespace Transport
     ''' flag.
     ''' </summary>
     <Serializable(), XmlRoot("ConfigSettings")> Public Class ConfigSettings
-        Inherits beldaVan.Core.Support.Base
+        Inherits Base
         Implements IConvertible
 
 #Region "Private Variables"

@@ -7,7 +7,7 @@ Imports Microsoft.ApplicationBlocks.ExceptionManagement
 
 Namespace Transport
 	<Serializable(), XmlRoot("ConfigStyleLink")> Public Class ConfigStyleLink
-		Inherits beldaVan.Core.Base
+		Inherits Base
 		Implements IConvertible
 
 #Region "Define Variables"

@@ -37,7 +37,7 @@ Namespace Transport
                 ' The view is built with no sort or filter, so RowIndex counts rows in table
                 ' order. A TableIndex past the last table throws and lands in the Catch.
                 Dim aView As New System.Data.DataView(dsElements.Tables(TableIndex))
-                Dim aRowView As Data.DataRowView
+                Dim aRowView As System.Data.DataRowView
                 ' If RowIndex is at or past the end, the bag is returned with no row values copied
                 ' in. For a view of 3 rows, RowIndex 2 reads the last row and RowIndex 3 exits
                 ' here. A negative RowIndex is not stopped here; the indexer below throws and the
@@ -152,7 +152,7 @@ Namespace Transport
             Try
 
                 Dim aView As New System.Data.DataView(dsElements.Tables(TableIndex))
-                Dim aRowView As Data.DataRowView
+                Dim aRowView As System.Data.DataRowView
                 Dim aPropertyBag As beldaVan.Core.Support.PropertyBag
                 For Each aRowView In aView
                     ' This is a different outcome from the Catch below: a failed bag creation

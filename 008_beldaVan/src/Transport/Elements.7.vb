@@ -12,26 +12,6 @@ Namespace Transport
         Inherits Transport.Base
         Implements IConvertible
 
-#Region " Private Members "
-        Private m_iPopupBarID As Integer
-#End Region
-
-#Region " Public Propertites "
-
-        ''' <summary>
-        ''' A plain pass-through to the backing field with no range check. Any Integer, including
-        ''' zero and negative values, is stored as given.
-        ''' </summary>
-        Public Property PopupBarID() As Integer
-            Get
-                Return m_iPopupBarID
-            End Get
-            Set(ByVal Value As Integer)
-                m_iPopupBarID = Value
-            End Set
-        End Property
-#End Region
-
         ''' <summary>
         ''' Builds a fresh property bag describing this element's fields for a property editor. The
         ''' ByRef argument is always replaced, so anything the caller passed in is dropped rather

@@ -431,7 +431,7 @@ Namespace Transport
             Return Convert.ToSingle(_IDElements)
         End Function
 
-        Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
+        Shadows Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
             ' Formats the ID with Convert.ToString and ignores the provider. An ID of 42 gives
             ' "42".
             ToString = Convert.ToString(_IDElements)

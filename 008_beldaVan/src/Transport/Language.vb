@@ -9,7 +9,7 @@ Namespace Transport
     ''' </summary>
     <Serializable(), XmlRoot("Language")> _
     Public Class Language
-        Inherits beldaVan.Core.Base
+        Inherits Base
         Implements IConvertible
 
         ''' <summary>

@@ -17,7 +17,7 @@ Namespace Transport
     ''' </summary>
     <Serializable(), _
     XmlRootAttribute("ModuleList")> Public Class ModuleList
-        Inherits beldaVan.Core.Base
+        Inherits Base
         Implements IConvertible
 
 #Region "Class Property Declarations"

@@ -5,7 +5,7 @@ Namespace Transport
 
     <Serializable(), System.Xml.Serialization.XmlRootAttribute("SearchMatch")> _
         Public Class SearchMatch
-        Inherits beldaVan.Core.Base
+        Inherits Base
         Implements IConvertible
 
         ''' <summary>

@@ -10,7 +10,7 @@ Namespace Transport
 ''' </summary>
 <Serializable(), System.Xml.Serialization.XmlRoot("SearchPage")> _
 Public Class SearchPage
-  Inherits beldaVan.Core.Base
+  Inherits Base
 	Implements IConvertible
 
 	Public Overrides Sub Validate()

@@ -13,7 +13,7 @@ Imports beldaVan.Core.Support
 
 Namespace Transport
 	<Serializable(), XmlRoot("UserPreference")> Public Class UserPreference
-		Inherits beldaVan.Core.Base
+		Inherits Base
 		Implements IConvertible
 
 		''' <summary>

@@ -356,11 +356,11 @@ Namespace Transport
         ''' one is passed. Returns Nothing if the table cannot be created or a row fails. The array
         ''' itself is not changed.
         ''' </summary>
-        Public Function ToDataSet(Optional ByRef objWorkStep() As WorkStep = Nothing) As Data.DataSet
+        Public Function ToDataSet(Optional ByRef objWorkStep() As WorkStep = Nothing) As System.Data.DataSet
             Dim objQS As WorkStep
-            Dim dr, newrow As Data.DataRow
+            Dim dr, newrow As System.Data.DataRow
             Try
-                Dim myDataset As Data.DataSet
+                Dim myDataset As System.Data.DataSet
                 If CreateDataset(myDataset) Then
                     If objWorkStep Is Nothing Then
                         dr = myDataset.Tables("WorkStep").NewRow()
@@ -416,14 +416,14 @@ Namespace Transport
         ''' case the fields or array slots filled before the bad column or row keep their new
         ''' values.
         ''' </summary>
-        Public Function FromDataSet(ByRef dsWorkStep As Data.DataSet, Optional ByRef objWorkStep() As WorkStep = Nothing, Optional ByVal TableIndex As Integer = 0) As Boolean
-            Dim dr As Data.DataRowView
+        Public Function FromDataSet(ByRef dsWorkStep As System.Data.DataSet, Optional ByRef objWorkStep() As WorkStep = Nothing, Optional ByVal TableIndex As Integer = 0) As Boolean
+            Dim dr As System.Data.DataRowView
             If (dsWorkStep Is Nothing) Then Return False
             Dim bFillSuccess As Boolean = True
             Try
                 ' A DataView with no row filter shows only current rows, so rows marked deleted in
                 ' the table are skipped and not counted.
-                Dim objdv As New Data.DataView(dsWorkStep.Tables(TableIndex))
+                Dim objdv As New System.Data.DataView(dsWorkStep.Tables(TableIndex))
                 If objdv.Count > 0 Then
                     Dim rowsProcessed As Integer = 0
                     If objWorkStep Is Nothing Then
@@ -475,12 +475,12 @@ Namespace Transport
         ''' left holding whatever was built before the exception. The table name and the eleven
         ''' column names must match those used by ToDataSet, FromDataSet and the bag methods.
         ''' </summary>
-        Public Function CreateDataset(ByRef dsWorkStep As Data.DataSet) As Boolean
+        Public Function CreateDataset(ByRef dsWorkStep As System.Data.DataSet) As Boolean
             Dim bCreateDataset As Boolean = True
             Try
-                dsWorkStep = New Data.DataSet
+                dsWorkStep = New System.Data.DataSet
                 With dsWorkStep.Tables.Add("WorkStep")
-                    Dim keyColumn As Data.DataColumn
+                    Dim keyColumn As System.Data.DataColumn
                     keyColumn = .Columns.Add("IDWorkStep", Type.GetType("System.Int32"))
                     .Columns.Add("WorkListID", Type.GetType("System.Int32"))
                     .Columns.Add("WorkType", Type.GetType("System.Int32"))
@@ -494,7 +494,7 @@ Namespace Transport
                     .Columns.Add("CompleteUsersID", Type.GetType("System.Int32"))
                     ' Making IDWorkStep the primary key makes that column unique and non-null for
                     ' every row added.
-                    .PrimaryKey = New Data.DataColumn() {keyColumn}
+                    .PrimaryKey = New System.Data.DataColumn() {keyColumn}
 
                 End With
             Catch ex As Exception
@@ -571,13 +571,13 @@ Namespace Transport
                         , Optional ByVal DefaultProperty As String = Nothing _
                         , Optional ByVal DisplayProperty As String = Nothing _
                     ) As PropertyBag
-            Dim dr As Data.DataRowView
+            Dim dr As System.Data.DataRowView
             Dim pbBag As PropertyBag
             If dsWorkStep Is Nothing Then Return CreatePropertyBag(pbBag)
             Dim bFillSuccess As Boolean = True
             Try
                 If CreatePropertyBag(pbBag, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-                Dim objdv As New Data.DataView(dsWorkStep.Tables(TableIndex))
+                Dim objdv As New System.Data.DataView(dsWorkStep.Tables(TableIndex))
                 ' A RowIndex past the last row gives a bag with all specs but no values set. A
                 ' negative RowIndex passes this test, then throws on the lookup and yields
                 ' Nothing.
@@ -610,13 +610,13 @@ Namespace Transport
         ''' specs come from CreatePreviewBag and the bag is read-only.
         ''' </summary>
         Public Function ToPreviewBag(ByRef dsWorkStep As System.Data.DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
-            Dim dr As Data.DataRowView
+            Dim dr As System.Data.DataRowView
             Dim pbBag As PropertyBag
             If dsWorkStep Is Nothing Then Return CreatePropertyBag(pbBag)
             Dim bFillSuccess As Boolean = True
             Try
                 If CreatePreviewBag(pbBag, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-                Dim objdv As New Data.DataView(dsWorkStep.Tables(TableIndex))
+                Dim objdv As New System.Data.DataView(dsWorkStep.Tables(TableIndex))
                 If objdv.Count > RowIndex Then
                     dr = objdv(RowIndex)
                     pbBag.Properties("IDWorkStep").InitializeValues(dr("IDWorkStep"))
@@ -650,8 +650,8 @@ Namespace Transport
             Dim hashBags As New Hashtable
             If dsWorkStep Is Nothing Then Return hashBags
             Try
-                Dim objdv As New Data.DataView(dsWorkStep.Tables(TableIndex))
-                Dim dr As Data.DataRowView
+                Dim objdv As New System.Data.DataView(dsWorkStep.Tables(TableIndex))
+                Dim dr As System.Data.DataRowView
                 For Each dr In objdv
                     Dim pbBag As PropertyBag
                     ' A failed bag here returns Nothing, not an empty table, so callers must

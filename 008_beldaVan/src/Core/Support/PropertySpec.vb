@@ -483,8 +483,8 @@ Namespace Core.Support
     End Class
 
     ''' <summary>
-    ''' Keeps the read-only converter and ReadData from PropertyReadSpec and assigns a new EditText
-    ''' in each constructor.
+    ''' Keeps the read-only converter, ReadData and the EditText of PropertyReadSpec until
+    ''' PropertyBag.SetAllUserForm hands it a DesignerFormReader.
     ''' </summary>
     Public Class PropertyUserSpec
         Inherits PropertyReadSpec
@@ -493,54 +493,42 @@ Namespace Core.Support
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As String)
             MyBase.New(key, name, type)
-            ' Form here resolves to the DesignerFormReader-typed property shadowed in
-            ' PropertyReadSpec, not to the base property its constructors use.
-            Form = New EditText
         End Sub
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As Type)
             MyBase.New(key, name, type)
-            Form = New EditText
         End Sub
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As String, ByVal category As String)
             MyBase.New(key, name, type, category)
-            Form = New EditText
         End Sub
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As Type, ByVal category As String)
             MyBase.New(key, name, type, category)
-            Form = New EditText
         End Sub
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As String, ByVal category As String, ByVal description As String)
             MyBase.New(key, name, type, category, description)
-            Form = New EditText
         End Sub
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As Type, ByVal category As String, ByVal description As String)
             MyBase.New(key, name, type, category, description)
-            Form = New EditText
         End Sub
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As String, ByVal category As String, ByVal description As String, ByVal value As Object)
             MyBase.New(key, name, type, category, description, value)
-            Form = New EditText
         End Sub
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As Type, ByVal category As String, ByVal description As String, ByVal value As Object)
             MyBase.New(key, name, type, category, description, value)
-            Form = New EditText
         End Sub
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As String, ByVal category As String, ByVal description As String, ByVal value As Object, ByVal maxLength As Integer)
             MyBase.New(key, name, type, category, description, value)
-            Form = New EditText
         End Sub
 
         Public Sub New(ByVal key As String, ByVal name As String, ByVal type As Type, ByVal category As String, ByVal description As String, ByVal value As Object, ByVal maxLength As Integer)
             MyBase.New(key, name, type, category, description, value)
-            Form = New EditText
         End Sub
 
 #End Region
