@@ -27,7 +27,7 @@ Namespace CommonUtilsWS
             MyBase.New
             ' This is the default endpoint. Callers that target another server must set Url after
             ' construction and before the first call.
-            Me.Url = "http://localhost/services/commonutils.asmx"
+            Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("CommonUtilsWS.CommonUtilsWse"), "http://localhost/services/commonutils.asmx")
         End Sub
 
         <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/Services/CommonUtils/FaceDropdown", RequestNamespace:="http://tempuri.org/Services/CommonUtils", ResponseNamespace:="http://tempuri.org/Services/CommonUtils", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _

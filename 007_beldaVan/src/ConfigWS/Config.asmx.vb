@@ -288,6 +288,12 @@ Partial Public Class ConfigWse
         Return CType(results(0), System.Data.DataSet)
     End Function
 
+    <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/Services/Config/GetConfigPathsDS", RequestNamespace:="http://tempuri.org/Services/Config", ResponseNamespace:="http://tempuri.org/Services/Config", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)> _
+    Public Function GetConfigPathsDS(ByVal PortalID As Integer) As System.Data.DataSet
+        Dim results() As Object = Me.Invoke("GetConfigPathsDS", New Object() {PortalID})
+        Return CType(results(0), System.Data.DataSet)
+    End Function
+
     Public Function BeginGetConfigByPortalDS(ByVal PortalID As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("GetConfigByPortalDS", New Object() {PortalID}, callback, asyncState)
     End Function

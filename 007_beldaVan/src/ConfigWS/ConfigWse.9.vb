@@ -15,9 +15,8 @@ Namespace ConfigWS
         
         Public Function EndGetSingleConfigMenuDS(ByVal asyncResult As System.IAsyncResult) As System.Data.DataSet
             ' EndInvoke blocks until the call completes and rethrows any failure from it. Call it
-            ' once for each Begin call, passing the IAsyncResult that call returned. The cast only
-            ' selects the base class method.
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            ' once for each Begin call, passing the IAsyncResult that call returned.
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),System.Data.DataSet)
         End Function
         
@@ -43,7 +42,7 @@ Namespace ConfigWS
         Public Function EndGetSingleConfigMenuOBJ(ByVal asyncResult As System.IAsyncResult) As beldaVan.Transport.ConfigMenu
             ' A nil ConfigMenu element in the reply comes back as Nothing here, just as in the
             ' synchronous call.
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),beldaVan.Transport.ConfigMenu)
         End Function
         
@@ -62,7 +61,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndDeleteConfigPages(ByVal asyncResult As System.IAsyncResult) As Boolean
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),Boolean)
         End Function
         
@@ -82,7 +81,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndAddConfigPages(ByVal asyncResult As System.IAsyncResult) As Integer
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),Integer)
         End Function
         
@@ -106,7 +105,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndSaveAllConfigPages(ByVal asyncResult As System.IAsyncResult, ByRef objConfigPages() As beldaVan.Transport.ConfigPages) As Integer
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             ' As in the synchronous call, index 1 is the array from the reply and index 0 is the
             ' Integer result.
             objConfigPages = CType(results(1),beldaVan.Transport.ConfigPages())
@@ -127,7 +126,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndSaveConfigPages(ByVal asyncResult As System.IAsyncResult, ByRef ConfigPages As beldaVan.Transport.ConfigPages) As Integer
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             ' Index 1 carries the page returned by the service. The Begin call took it ByVal, so
             ' this is the only point where it reaches the caller.
             ConfigPages = CType(results(1),beldaVan.Transport.ConfigPages)
@@ -147,7 +146,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndUpdateConfigPages(ByVal asyncResult As System.IAsyncResult) As Boolean
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),Boolean)
         End Function
         
@@ -164,7 +163,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndFlipConfigPagesRelease(ByVal asyncResult As System.IAsyncResult) As Integer
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),Integer)
         End Function
         
@@ -181,7 +180,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndCopyConfigPages(ByVal asyncResult As System.IAsyncResult) As Integer
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),Integer)
         End Function
         
@@ -198,7 +197,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndGetConfigPagesDS(ByVal asyncResult As System.IAsyncResult) As System.Data.DataSet
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),System.Data.DataSet)
         End Function
         
@@ -215,7 +214,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndGetConfigPagesOBJ(ByVal asyncResult As System.IAsyncResult) As beldaVan.Transport.ConfigPages()
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),beldaVan.Transport.ConfigPages())
         End Function
         
@@ -230,7 +229,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndGetSingleConfigPagesDS(ByVal asyncResult As System.IAsyncResult) As System.Data.DataSet
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),System.Data.DataSet)
         End Function
         
@@ -245,7 +244,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndGetSingleConfigPagesOBJ(ByVal asyncResult As System.IAsyncResult) As beldaVan.Transport.ConfigPages
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),beldaVan.Transport.ConfigPages)
         End Function
         
@@ -260,7 +259,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndDeleteConfigRoles(ByVal asyncResult As System.IAsyncResult) As Boolean
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),Boolean)
         End Function
         
@@ -277,7 +276,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndAddConfigRoles(ByVal asyncResult As System.IAsyncResult) As Integer
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),Integer)
         End Function
         
@@ -299,7 +298,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndSaveAllConfigRoles(ByVal asyncResult As System.IAsyncResult, ByRef objConfigRoles() As beldaVan.Transport.ConfigRoles) As Integer
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             ' Same layout as the synchronous call: the Integer result is at index 0 and the
             ' returned array at index 1.
             objConfigRoles = CType(results(1),beldaVan.Transport.ConfigRoles())
@@ -320,7 +319,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndSaveConfigRoles(ByVal asyncResult As System.IAsyncResult, ByRef ConfigRoles As beldaVan.Transport.ConfigRoles) As Integer
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             ' Same layout as SaveConfigRoles: the Integer result is at index 0 and the returned
             ' role at index 1.
             ConfigRoles = CType(results(1),beldaVan.Transport.ConfigRoles)
@@ -339,7 +338,7 @@ Namespace ConfigWS
         End Function
         
         Public Function EndUpdateConfigRoles(ByVal asyncResult As System.IAsyncResult) As Boolean
-            Dim results() As Object = CType(Me,System.Web.Services.Protocols.SoapHttpClientProtocol).EndInvoke(asyncResult)
+            Dim results() As Object = Me.EndInvoke(asyncResult)
             Return CType(results(0),Boolean)
         End Function
         

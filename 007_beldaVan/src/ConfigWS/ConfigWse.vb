@@ -18,7 +18,7 @@ Namespace ConfigWS
       ' The default endpoint is the local machine. Set Url before the first call if the service
       ' runs elsewhere. Every Invoke and BeginInvoke below posts to whatever Url holds at the
       ' moment of the call.
-      Me.Url = "http://localhost/services/config.asmx"
+      Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("ConfigWS.ConfigWse"), "http://localhost/services/config.asmx")
     End Sub
 
     ' *****************************************************************************

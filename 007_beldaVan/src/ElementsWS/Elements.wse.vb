@@ -28,7 +28,7 @@ Namespace ElementsWS
             MyBase.New()
             ' This default only reaches the local machine. Callers must set Url before the first
             ' call to reach any other host.
-            Me.Url = "http://localhost/services/elements.asmx"
+            Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("ElementsWS.ElementsWse"), "http://localhost/services/elements.asmx")
         End Sub
 
         '''<remarks/>

@@ -31,7 +31,7 @@ Namespace GlobalTypesWS
             MyBase.New()
             ' The default address is the local machine. Assign Url before the first call to reach
             ' the service on another host.
-            Me.Url = "http://localhost/services/GlobalTypes.asmx"
+            Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("GlobalTypesWS.GlobalTypesWse"), "http://localhost/services/GlobalTypes.asmx")
         End Sub
 
 

@@ -20,7 +20,7 @@ Public Class ModulesWse
     ''' </summary>
     Public Sub New()
         MyBase.New()
-        Me.Url = "http://localhost/services/Modules.asmx"
+        Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("ModulesWS.ModulesWse"), "http://localhost/services/Modules.asmx")
     End Sub
 
     ''' <summary>

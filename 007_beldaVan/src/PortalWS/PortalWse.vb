@@ -32,7 +32,7 @@ Namespace PortalWS
         ''' </summary>
         Public Sub New()
             MyBase.New()
-            Me.Url = "http://localhost/services/Portal.asmx"
+            Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("PortalWS.PortalWse"), "http://localhost/services/Portal.asmx")
         End Sub
 
         ''' <summary>

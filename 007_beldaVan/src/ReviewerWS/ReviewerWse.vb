@@ -29,7 +29,7 @@ Namespace ReviewerWS
             MyBase.New
             ' Every call goes to this address unless the caller assigns Url after construction.
             ' Pointing at another server means setting Url on each new instance.
-            Me.Url = "http://localhost/services/reviewer.asmx"
+            Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("ReviewerWS.ReviewerWse"), "http://localhost/services/reviewer.asmx")
         End Sub
         
         '''<remarks/>

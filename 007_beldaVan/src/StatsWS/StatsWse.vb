@@ -29,7 +29,7 @@ Public Class StatsWse
         MyBase.New()
         ' This is only the default endpoint. Set Url after construction to reach another host.
         ' Each call uses whatever Url holds when it is made.
-        Me.Url = "http://localhost/services/Stats.asmx"
+        Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("StatsWS.StatsWse"), "http://localhost/services/Stats.asmx")
     End Sub
 
     ''' <summary>

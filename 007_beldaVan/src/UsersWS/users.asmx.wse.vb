@@ -31,7 +31,7 @@ Namespace UsersWS
 		''' </summary>
 		Public Sub New()
 			MyBase.New
-			Me.Url = "http://localhost/services/users.asmx"
+			Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("UsersWS.UsersWse"), "http://localhost/services/users.asmx")
 		End Sub
 		
 		''' <summary>

@@ -88,7 +88,7 @@ Namespace beldaVan.Connector
             End Set
         End Property
 
-        Public Property IDLanguage() As Integer
+        Public Property IDLanguage() As Integer Implements ISettable.IDLanguage
             Get
                 Return Me._IDLanguage
             End Get
@@ -275,7 +275,7 @@ Namespace beldaVan.Connector
             End Try
         End Function
 
-        Public Sub setConfigFile(ByVal aScope As beldaVan.Core.Support.ConfigFileTypes, Optional ByVal UseAppName As Boolean = False, Optional ByVal Filename As String = "")
+        Public Sub setConfigFile(ByVal aScope As beldaVan.Core.Support.ConfigFileTypes, Optional ByVal UseAppName As Boolean = False, Optional ByVal Filename As String = "") Implements ISettable.setConfigFile
             Me._configFileType = aScope
             InitializeConfigFile(UseAppName, Filename)
         End Sub

@@ -5,7 +5,7 @@ Imports beldaVan.Transport
 
 Imports System.Web.Services.Protocols
 Imports Microsoft.ApplicationBlocks.ExceptionManagement
-Imports beldaVan.Connector.ConfigWS
+Imports ConfigWS
 Imports System.Runtime.Serialization.Formatters.Soap
 Imports System.Runtime.Serialization.Formatters.Binary
 

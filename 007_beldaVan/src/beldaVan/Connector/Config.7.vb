@@ -763,6 +763,7 @@ Partial Public Class Config
                 Case "WS"
                     Dim dl As ConfigWS.ConfigWse
                     dl = GetProxy()
+                    GetConfigPathsDS = dl.GetConfigPathsDS(PortalID)
                 Case "LAN"
                     Dim dl As New beldaVan.Data.ConfigDB(Settings.LANLocation)
                     dl.ThrowErrors = True

@@ -14,7 +14,7 @@ Partial Public Class Config
         Try
             Select Case Settings.TypeOfConnection
                 Case "WS"
-                    Dim ws As New ConfigWS.ConfigWse
+                    Dim ws As ConfigWS.ConfigWse = GetProxy()
                     GetConfigDetailsDS = ws.GetConfigDetailsDS(ConfigID)
                 Case "LAN"
                     Dim da As New ConfigDB(Settings.LANLocation)
@@ -35,7 +35,7 @@ Partial Public Class Config
         Try
             Select Case Settings.TypeOfConnection
                 Case "WS"
-                    Dim ws As New ConfigWS.ConfigWse
+                    Dim ws As ConfigWS.ConfigWse = GetProxy()
                     GetConfigIDByConfigFieldsID = ws.GetConfigIDByConfigFieldsID(ConfigFieldsID)
                 Case "LAN"
                     Dim da As New ConfigDB(Settings.LANLocation)
@@ -53,7 +53,7 @@ Partial Public Class Config
         Try
             Select Case Settings.TypeOfConnection
                 Case "WS"
-                    Dim ws As New ConfigWS.ConfigWse
+                    Dim ws As ConfigWS.ConfigWse = GetProxy()
                     GetSingleConfigByMaster = ws.GetSingleConfigByMaster(MasterConfigID, PortalID)
                 Case "LAN"
                     Dim da As New ConfigDB(Settings.LANLocation)

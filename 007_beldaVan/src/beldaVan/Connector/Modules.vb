@@ -26,7 +26,7 @@ Public Class Modules
     ''' Only the reference is stored. TypeOfConnection and LANLocation are read again on every call,
     ''' so the backend is not fixed when the object is built.
     ''' </summary>
-    Sub New(ByRef Settings As beldaVan.Data.AppSettings)
+    Sub New(ByRef Settings As AppSettings)
         Me.Settings = Settings
     End Sub
     Public Function GetProxy() As ModulesWS.ModulesWse

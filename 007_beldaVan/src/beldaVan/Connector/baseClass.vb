@@ -50,6 +50,21 @@ Public Class BaseClass
         End Set
     End Property
 
+    ''' <summary>
+    ''' Drops one cached record, given by its key Table:ID (the key ReadRecord stores it under).
+    ''' </summary>
+    Protected Sub PurgeItem(ByVal ID As Integer, ByVal Key As String)
+        If Cache.Contains(Key) Then
+            Cache.Remove(Key.ToLower)
+        End If
+    End Sub
+    ''' <summary>
+    ''' Drops every data set cached for the table, so the next read loads it again.
+    ''' </summary>
+    Protected Sub PurgeList(ByVal Table As String)
+        Cache.RemoveTable(Table)
+    End Sub
+
     Private Function LoadBinaryData(ByVal path As String) As Object
         Dim fileStream As New FileStream(path, FileMode.Open)
 

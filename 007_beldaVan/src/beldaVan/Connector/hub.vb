@@ -5,6 +5,8 @@ Namespace beldaVan.Connector
     ''' <summary>
     ''' Gives one access point to every module client. Each client is built on its first read from
     ''' this object's Settings and then reused, so all clients built here share the same Settings.
+    ''' They also share this object's Cache: a data set missing from it is loaded by the client
+    ''' whose table it is (ReadDataSet/ReadRecord below) and stored there.
     ''' </summary>
     Public Class Hub
         Inherits BaseClass
@@ -19,6 +21,7 @@ Namespace beldaVan.Connector
                 ' be injected before first use.
                 If _Config Is Nothing Then
                     _Config = New Config(Settings)
+                    _Config.Cache = Cache
                 End If
                 Return _Config
             End Get
@@ -31,6 +34,7 @@ Namespace beldaVan.Connector
             Get
                 If _Elements Is Nothing Then
                     _Elements = New Elements(Settings)
+                    _Elements.Cache = Cache
                 End If
                 Return _Elements
             End Get
@@ -43,6 +47,7 @@ Namespace beldaVan.Connector
             Get
                 If _GlobalTypes Is Nothing Then
                     _GlobalTypes = New GlobalTypes(Settings)
+                    _GlobalTypes.Cache = Cache
                 End If
                 Return _GlobalTypes
             End Get
@@ -55,6 +60,7 @@ Namespace beldaVan.Connector
             Get
                 If _Modules Is Nothing Then
                     _Modules = New Modules(Settings)
+                    _Modules.Cache = Cache
                 End If
                 Return _Modules
             End Get
@@ -67,6 +73,7 @@ Namespace beldaVan.Connector
             Get
                 If _Portal Is Nothing Then
                     _Portal = New Portal(Settings)
+                    _Portal.Cache = Cache
                 End If
                 Return _Portal
             End Get
@@ -79,6 +86,7 @@ Namespace beldaVan.Connector
             Get
                 If _Reviewer Is Nothing Then
                     _Reviewer = New Reviewer(Settings)
+                    _Reviewer.Cache = Cache
                 End If
                 Return _Reviewer
             End Get
@@ -91,6 +99,7 @@ Namespace beldaVan.Connector
             Get
                 If _Stats Is Nothing Then
                     _Stats = New Stats(Settings)
+                    _Stats.Cache = Cache
                 End If
                 Return _Stats
             End Get
@@ -103,6 +112,7 @@ Namespace beldaVan.Connector
             Get
                 If _Users Is Nothing Then
                     _Users = New Users(Settings)
+                    _Users.Cache = Cache
                 End If
                 Return _Users
             End Get
@@ -114,6 +124,35 @@ Namespace beldaVan.Connector
 
 #End Region
 
+
+#Region "Cache"
+
+        ''' <summary>
+        ''' Each client's loader knows only its own tables and ignores the others.
+        ''' </summary>
+        Private Sub Hub_ReadDataSet(ByVal FunctionName As String, ByVal Table As String, ByVal expInfo As beldaVan.Cache.expParamters, ByRef exError As System.Exception, ByVal Parameters As beldaVan.Cache.funcParameters) Handles MyBase.ReadDataSet
+            Config.ReadDataSet(FunctionName, Table, expInfo, exError, Parameters)
+            Elements.ReadDataSet(FunctionName, Table, expInfo, exError, Parameters)
+            GlobalTypes.ReadDataSet(FunctionName, Table, expInfo, exError, Parameters)
+            Modules.ReadDataSet(FunctionName, Table, expInfo, exError, Parameters)
+            Portal.ReadDataSet(FunctionName, Table, expInfo, exError, Parameters)
+            Reviewer.ReadDataSet(FunctionName, Table, expInfo, exError, Parameters)
+            Stats.ReadDataSet(FunctionName, Table, expInfo, exError, Parameters)
+            Users.ReadDataSet(FunctionName, Table, expInfo, exError, Parameters)
+        End Sub
+
+        Private Sub Hub_ReadRecord(ByVal ID As Integer, ByVal Table As String, ByVal expInfo As beldaVan.Cache.expParamters, ByRef exError As System.Exception) Handles MyBase.ReadRecord
+            Config.ReadRecord(ID, Table, expInfo, exError)
+            Elements.ReadRecord(ID, Table, expInfo, exError)
+            GlobalTypes.ReadRecord(ID, Table, expInfo, exError)
+            Modules.ReadRecord(ID, Table, expInfo, exError)
+            Portal.ReadRecord(ID, Table, expInfo, exError)
+            Reviewer.ReadRecord(ID, Table, expInfo, exError)
+            Stats.ReadRecord(ID, Table, expInfo, exError)
+            Users.ReadRecord(ID, Table, expInfo, exError)
+        End Sub
+
+#End Region
 
 #Region "Utilities"
 
