@@ -12,6 +12,14 @@ Public Enum MessageSourceFlags
   ' if the message source is autodispose and also OneShot,
   ' it will also auto dispose itself
   AutoDispose = 2
+  ' the same as OneShot, under the name 011's machines use
+  StopOnFirstMessage = OneShot
+  ' Flags the callers pass that the engine only accepts: a source without OneShot stays
+  ' installed anyway.
+  Permanent = 4
+  IdleDelayOrInterval = 8
+  Simple = 16
+  InstallDefaultWhenFinished = 32
 End Enum
 
 ''' <summary>

@@ -16,7 +16,7 @@ Public Class DefineEventArgs
         _TaskID = tTaskID
     End Sub
 
-    Public Sub New(ByVal tTaskType As EventArgType, ByVal tResponse As EventLogEntryType, ByVal tMessage As String, ByVal tStackTrace As String)
+    Public Sub New(ByVal tTaskType As EventArgType, ByVal tResponse As EventLogEntryType, ByVal tMessage As String, Optional ByVal tStackTrace As String = "")
         MyBase.New(tTaskType, tResponse, tMessage, tStackTrace)
 
     End Sub

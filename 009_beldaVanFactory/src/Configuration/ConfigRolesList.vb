@@ -183,9 +183,9 @@ Public Class ConfigRolesList
         If drdList.Read Then
           ' Release is a Boolean, and VB turns True into -1, so Math.Abs stores 1 for True and 0
           ' for False, matching the literal 1 used by the second AddRole.
-          cDB.UpdateConfigRoles(dEle.ID, dEle.ConfigID, dEle.RolesCode, dEle.RolesName, dEle.Description, Math.Abs(dEle.Release))
+          cDB.UpdateConfigRoles(dEle.ID, dEle.ConfigID, dEle.RolesCode, dEle.RolesName, dEle.Description, Math.Abs(CInt(dEle.Release)))
         Else
-          dEle.ID = cDB.AddConfigRoles(dEle.ConfigID, dEle.RolesCode, dEle.RolesName, dEle.Description, Math.Abs(dEle.Release))
+          dEle.ID = cDB.AddConfigRoles(dEle.ConfigID, dEle.RolesCode, dEle.RolesName, dEle.Description, Math.Abs(CInt(dEle.Release)))
         End If
         drdList.Close()
       Next
@@ -210,9 +210,9 @@ Public Class ConfigRolesList
         Dim dEle As ConfigRoles = Me(aRoleCode)
         drdList = cDB.GetSingleConfigRoles(dEle.ID)
         If drdList.Read Then
-          cDB.UpdateConfigRoles(dEle.ID, dEle.ConfigID, dEle.RolesCode, dEle.RolesName, dEle.Description, Math.Abs(dEle.Release))
+          cDB.UpdateConfigRoles(dEle.ID, dEle.ConfigID, dEle.RolesCode, dEle.RolesName, dEle.Description, Math.Abs(CInt(dEle.Release)))
         Else
-          dEle.ID = cDB.AddConfigRoles(dEle.ConfigID, dEle.RolesCode, dEle.RolesName, dEle.Description, Math.Abs(dEle.Release))
+          dEle.ID = cDB.AddConfigRoles(dEle.ConfigID, dEle.RolesCode, dEle.RolesName, dEle.Description, Math.Abs(CInt(dEle.Release)))
         End If
         drdList.Close()
       Else

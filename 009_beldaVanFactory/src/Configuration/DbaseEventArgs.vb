@@ -15,13 +15,13 @@ Public Class DbaseEventArgs
     ''' <summary>
     ''' Sets every inherited field from the arguments, in one step.
     ''' </summary>
-    Public Sub New(ByVal tFunction As String, ByVal tEventType As EventArgType, ByVal tResponse As EventLogEntryType, ByVal tMessage As String, ByVal tStackTrace As String)
+    Public Sub New(ByVal tFunction As String, Optional ByVal tEventType As EventArgType = EventArgType.Message, Optional ByVal tResponse As EventLogEntryType = EventLogEntryType.Error, Optional ByVal tMessage As String = "", Optional ByVal tDetails As String = "")
         MyBase.New()
         _Function = tFunction
         TaskType = tEventType
         Response = tResponse
         aMessage = tMessage
-        StackTrace = tStackTrace
+        StackTrace = tDetails
 
     End Sub
 

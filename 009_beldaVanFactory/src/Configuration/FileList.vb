@@ -181,7 +181,7 @@ Public Class FileList
                 ' An ID not in the list, including 0, stops here and nothing is deleted from the
                 ' database.
                 If Not FileExists(IDConfigFile, lFile) Then
-                    RaiseEvent FileListError(Me, New Core.DbaseEventArgs("DeleteFile", Core.EventArgType.Message, EventLogEntryType.Error, "File already exists", ""))
+                    RaiseEvent FileListError(Me, New DbaseEventArgs("DeleteFile", Core.EventArgType.Message, EventLogEntryType.Error, "File already exists", ""))
                     Return False
                 End If
                 Dim oCDB As Data.ConfigDB
@@ -191,7 +191,7 @@ Public Class FileList
                 ' The database row is deleted only after the file has been taken out of the
                 ' collection under its lower-cased key.
                 If Not Remove(lFile.FilenamePath.ToLower) Then
-                    RaiseEvent FileListError(Me, New Core.DbaseEventArgs("DeleteFile", Core.EventArgType.Message, EventLogEntryType.Error, "File already exists", ""))
+                    RaiseEvent FileListError(Me, New DbaseEventArgs("DeleteFile", Core.EventArgType.Message, EventLogEntryType.Error, "File already exists", ""))
                     aState = False
                 Else
 
@@ -200,7 +200,7 @@ Public Class FileList
 
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
-                RaiseEvent FileListError(Me, New Core.DbaseEventArgs("DeleteFile", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
+                RaiseEvent FileListError(Me, New DbaseEventArgs("DeleteFile", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
                 aState = False
             End Try
             Return aState
@@ -214,7 +214,7 @@ Public Class FileList
                 AddHandler aFile.FileError, AddressOf SendFileListError
                 AddHandler aFile.VerboseEvent, AddressOf SendFileListVerbose
                 If IsExist(aFile.FilenamePath.ToLower()) Then
-                    RaiseEvent FileListError(Me, New Core.DbaseEventArgs("AddFile", Core.EventArgType.Message, EventLogEntryType.Error, "File already exists", ""))
+                    RaiseEvent FileListError(Me, New DbaseEventArgs("AddFile", Core.EventArgType.Message, EventLogEntryType.Error, "File already exists", ""))
                     Return False
                 End If
                 ' With SaveTheFile the record is written to the database before the file joins the
@@ -222,7 +222,7 @@ Public Class FileList
                 ' return True.
                 If SaveTheFile Then aState = SaveFile(aFile)
                 If Not Add(aFile, aFile.FilenamePath.ToLower) Then
-                    RaiseEvent FileListError(Me, New Core.DbaseEventArgs("AddFile", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add file: " & aFile.FilenamePath, ""))
+                    RaiseEvent FileListError(Me, New DbaseEventArgs("AddFile", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add file: " & aFile.FilenamePath, ""))
                     RemoveHandler aFile.FileError, AddressOf SendFileListError
                     RemoveHandler aFile.VerboseEvent, AddressOf SendFileListVerbose
                 Else
@@ -232,7 +232,7 @@ Public Class FileList
                 Return aState
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
-                RaiseEvent FileListError(Me, New Core.DbaseEventArgs("AddFile", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
+                RaiseEvent FileListError(Me, New DbaseEventArgs("AddFile", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
                 RemoveHandler aFile.FileError, AddressOf SendFileListError
                 RemoveHandler aFile.VerboseEvent, AddressOf SendFileListVerbose
                 ' Leaving here returns the default False.
@@ -241,7 +241,7 @@ Public Class FileList
         End Function
         Public Function SaveFile(ByRef aFile As File) As Boolean
             Dim aState As Boolean = True
-            If _ConnectionString.Length = 0 Then RaiseEvent FileListError(Me, New Core.DbaseEventArgs("SaveFile", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", "")) : Return False
+            If _ConnectionString.Length = 0 Then RaiseEvent FileListError(Me, New DbaseEventArgs("SaveFile", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", "")) : Return False
             Try
                 Dim oCDB As Data.ConfigDB
                 Dim oDR As SqlDataReader
@@ -265,7 +265,7 @@ Public Class FileList
                 oDR.Close()
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
-                RaiseEvent FileListError(Me, New Core.DbaseEventArgs("SaveFile", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
+                RaiseEvent FileListError(Me, New DbaseEventArgs("SaveFile", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
                 aState = False
             End Try
             Return aState
@@ -276,7 +276,7 @@ Public Class FileList
         ''' </summary>
         Public Function Save() As Boolean
             Dim aState As Boolean = True
-            If _ConnectionString.Length = 0 Then RaiseEvent FileListError(Me, New Core.DbaseEventArgs("Save", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", "")) : Return False
+            If _ConnectionString.Length = 0 Then RaiseEvent FileListError(Me, New DbaseEventArgs("Save", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", "")) : Return False
             Try
                 Dim oCDB As Data.ConfigDB
                 Dim aFile As File
@@ -294,7 +294,7 @@ Public Class FileList
                 Next
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
-                RaiseEvent FileListError(Me, New Core.DbaseEventArgs("Save", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
+                RaiseEvent FileListError(Me, New DbaseEventArgs("Save", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
                 aState = False
             End Try
             Return aState
@@ -313,7 +313,7 @@ Public Class FileList
 
             ' This check runs before ResetCollection, so a missing connection string leaves the
             ' current items in place.
-            If _ConnectionString.Length = 0 Then RaiseEvent FileListError(Me, New Core.DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", "")) : Return False
+            If _ConnectionString.Length = 0 Then RaiseEvent FileListError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", "")) : Return False
             ResetCollection()
             _ID = ConfigID
             ' Without FillObject the list is only cleared and bound to ConfigID, and True is
@@ -338,18 +338,18 @@ Public Class FileList
                                 ' Keys are lower-cased here as in AddFile, so FileExists and the
                                 ' indexer must be given lower-cased or case-free paths.
                                 If Not Add(aFile, aFile.FilenamePath.ToLower) Then
-                                    RaiseEvent FileListError(Me, New Core.DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add file: " & aFile.FilenamePath, ""))
+                                    RaiseEvent FileListError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add file: " & aFile.FilenamePath, ""))
                                     RemoveHandler aFile.FileError, AddressOf SendFileListError
                                     RemoveHandler aFile.VerboseEvent, AddressOf SendFileListVerbose
                                 End If
                             Else
-                                RaiseEvent FileListError(Me, New Core.DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ""))
+                                RaiseEvent FileListError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ""))
                                 RemoveHandler aFile.FileError, AddressOf SendFileListError
                                 RemoveHandler aFile.VerboseEvent, AddressOf SendFileListVerbose
                             End If
                         Catch ex As Exception
                             ExceptionManager.Publish(ex)
-                            RaiseEvent FileListError(Me, New Core.DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
+                            RaiseEvent FileListError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
                             RemoveHandler aFile.FileError, AddressOf SendFileListError
                             RemoveHandler aFile.VerboseEvent, AddressOf SendFileListVerbose
                             Err.Clear()
@@ -363,7 +363,7 @@ Public Class FileList
                 Return True
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
-                RaiseEvent FileListError(Me, New Core.DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
+                RaiseEvent FileListError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load file", ex.Message & ex.StackTrace & vbCrLf & Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
                 Err.Clear()
             End Try
             ' Reached only after the outer catch. aState is never assigned, so this returns False.

@@ -9,7 +9,7 @@ Namespace Configuration
 ''' string form of each module's ID.
 ''' </summary>
 Public Class ModuleDef
-  Inherits beldaVan.Core.SysBaseCollection
+  Inherits SysBaseCollection
 
 
 #Region " Events "

@@ -76,7 +76,7 @@ Namespace Configuration
                 AddHandler aRole.RoleError, AddressOf SendRoleListError
                 AddHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                 If Not Me.Add(aRole, aRole.RoleCode) Then
-                    RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("AddRole", tMessage:="Unable to add role"))
+                    RaiseEvent RoleListError(Me, New DbaseEventArgs("AddRole", tMessage:="Unable to add role"))
                     RemoveHandler aRole.RoleError, AddressOf SendRoleListError
                     RemoveHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                 End If
@@ -86,7 +86,7 @@ Namespace Configuration
                 Return True
             Catch er As Exception
                 ExceptionManagement.ExceptionManager.Publish(er)
-                RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("AddRole", tMessage:="Unable to add role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                RaiseEvent RoleListError(Me, New DbaseEventArgs("AddRole", tMessage:="Unable to add role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
                 Err.Clear()
             End Try
         End Function
@@ -108,14 +108,14 @@ Namespace Configuration
                 AddHandler aRole.RoleError, AddressOf SendRoleListError
                 AddHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                 If Not Me.Add(aRole, aRole.RoleCode) Then
-                    RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("AddRole", tMessage:="Unable to add role"))
+                    RaiseEvent RoleListError(Me, New DbaseEventArgs("AddRole", tMessage:="Unable to add role"))
                     RemoveHandler aRole.RoleError, AddressOf SendRoleListError
                     RemoveHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                 End If
                 Return True
             Catch er As Exception
                 ExceptionManagement.ExceptionManager.Publish(er)
-                RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("AddRole", tMessage:="Unable to add role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                RaiseEvent RoleListError(Me, New DbaseEventArgs("AddRole", tMessage:="Unable to add role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
                 Err.Clear()
             End Try
         End Function
@@ -148,11 +148,11 @@ Namespace Configuration
                     End If
                     Return True
                 Else
-                    RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("RemoveRole", tMessage:="Unable to remove role"))
+                    RaiseEvent RoleListError(Me, New DbaseEventArgs("RemoveRole", tMessage:="Unable to remove role"))
                 End If
             Catch er As Exception
                 ExceptionManagement.ExceptionManager.Publish(er)
-                RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("RemoveRole", tMessage:="Unable to remove role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                RaiseEvent RoleListError(Me, New DbaseEventArgs("RemoveRole", tMessage:="Unable to remove role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
             End Try
         End Function
         Public Function RemoveRole(ByVal tIDRole As Integer) As Boolean
@@ -172,14 +172,14 @@ Namespace Configuration
                             RemoveHandler aRole.RoleError, AddressOf SendRoleListError
                             RemoveHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                         Else
-                            RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("RemoveRole", tMessage:="Unable to remove role"))
+                            RaiseEvent RoleListError(Me, New DbaseEventArgs("RemoveRole", tMessage:="Unable to remove role"))
                         End If
                         Return True
                     End If
                 Next
             Catch er As Exception
                 ExceptionManagement.ExceptionManager.Publish(er)
-                RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("RemoveRole", tMessage:="Unable to remove role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                RaiseEvent RoleListError(Me, New DbaseEventArgs("RemoveRole", tMessage:="Unable to remove role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
                 Err.Clear()
             End Try
         End Function
@@ -189,7 +189,7 @@ Namespace Configuration
             ' Only an empty string is caught here. No database work is attempted without a
             ' connection string.
             If _ConnectionString.Length = 0 Then
-                RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("Load", tMessage:="Connection string not set"))
+                RaiseEvent RoleListError(Me, New DbaseEventArgs("Load", tMessage:="Connection string not set"))
                 Return False
             End If
             Try
@@ -210,7 +210,7 @@ Namespace Configuration
                 Next
             Catch er As Exception
                 ExceptionManagement.ExceptionManager.Publish(er)
-                RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("Save", tMessage:="Unable to load sp list", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                RaiseEvent RoleListError(Me, New DbaseEventArgs("Save", tMessage:="Unable to load sp list", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
                 Err.Clear()
             End Try
             ' flgSuccess is never cleared here, so Save returns True even after a caught
@@ -220,7 +220,7 @@ Namespace Configuration
         Public Function SaveRole(ByVal aRoleCode As String) As Boolean
             Dim flgSuccess As Boolean = True
             If _ConnectionString.Length = 0 Then
-                RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("SaveRole", tMessage:="Connection string not set"))
+                RaiseEvent RoleListError(Me, New DbaseEventArgs("SaveRole", tMessage:="Connection string not set"))
                 Return False
             End If
             Try
@@ -242,7 +242,7 @@ Namespace Configuration
                 End If
             Catch er As Exception
                 ExceptionManagement.ExceptionManager.Publish(er)
-                RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("SaveRole", tMessage:="Unable to load sp list", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                RaiseEvent RoleListError(Me, New DbaseEventArgs("SaveRole", tMessage:="Unable to load sp list", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
                 Err.Clear()
             End Try
             Return flgSuccess
@@ -251,7 +251,7 @@ Namespace Configuration
             Dim flgSuccess As Boolean
 
             If _ConnectionString.Length = 0 Then
-                RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("Load", tMessage:="Connection string not set"))
+                RaiseEvent RoleListError(Me, New DbaseEventArgs("Load", tMessage:="Connection string not set"))
                 flgSuccess = False
             Else
                 ' The collection is emptied and the portal ID replaced before the query runs, so a
@@ -278,18 +278,18 @@ Namespace Configuration
                                     ' load goes on and can still return True.
                                     If aRole.Load(ds.Tables(0).Rows(i)) Then
                                         If Not Me.Add(aRole, aRole.RoleCode) Then
-                                            RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("Load", tMessage:="Unable to add role"))
+                                            RaiseEvent RoleListError(Me, New DbaseEventArgs("Load", tMessage:="Unable to add role"))
                                             RemoveHandler aRole.RoleError, AddressOf SendRoleListError
                                             RemoveHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                                         End If
                                     Else
-                                        RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("Load", tMessage:="Unable to load role"))
+                                        RaiseEvent RoleListError(Me, New DbaseEventArgs("Load", tMessage:="Unable to load role"))
                                         RemoveHandler aRole.RoleError, AddressOf SendRoleListError
                                         RemoveHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                                     End If
                                 Catch er As Exception
                                     ExceptionManagement.ExceptionManager.Publish(er)
-                                    RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("Load", tMessage:="Unable to load role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                                    RaiseEvent RoleListError(Me, New DbaseEventArgs("Load", tMessage:="Unable to load role", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
                                     RemoveHandler aRole.RoleError, AddressOf SendRoleListError
                                     RemoveHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                                     Err.Clear()
@@ -305,7 +305,7 @@ Namespace Configuration
                     flgSuccess = True
                 Catch er As Exception
                     ExceptionManagement.ExceptionManager.Publish(er)
-                    RaiseEvent RoleListError(Me, New Core.DbaseEventArgs("Load", tMessage:="Unable to load sp list", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                    RaiseEvent RoleListError(Me, New DbaseEventArgs("Load", tMessage:="Unable to load sp list", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
                     Err.Clear()
                     Exit Try
                 End Try

@@ -19,23 +19,23 @@ Public Class Table
     ''' e is passed ByRef all the way from the field, so a handler that replaces the args object
     ''' hands the replacement back to the field that raised it.
     ''' </summary>
-    Public Event VerboseEvent(ByVal sender As Object, ByRef e As beldaVan.Factory.Configuration.IEventable)
+    Public Event VerboseEvent(ByVal sender As Object, ByRef e As IEventable)
     ''' <summary>
     ''' Record is a zero-based row index and Total is the last index, not the row count. For 5
     ''' fields the values run 0 to 4 with Total 4, so Record = Total marks the last one.
     ''' </summary>
     Public Event ProgressEvent(ByVal sender As Object, ByVal aMessage As String, ByVal Record As Integer, ByVal Total As Integer)
-    Public Event TableError(ByVal sender As Object, ByVal e As beldaVan.Factory.Configuration.IEventable)
+    Public Event TableError(ByVal sender As Object, ByVal e As IEventable)
 
     ''' <summary>
     ''' Field events are forwarded through this method so callers subscribe once to the table
     ''' instead of to each field.
     ''' </summary>
-    Private Sub SendTableVerbose(ByVal sender As Object, ByRef e As beldaVan.Factory.Configuration.IEventable)
+    Private Sub SendTableVerbose(ByVal sender As Object, ByRef e As IEventable)
         RaiseEvent VerboseEvent(sender, e)
     End Sub
 
-    Private Sub SendTableError(ByVal sender As Object, ByVal e As beldaVan.Factory.Configuration.IEventable)
+    Private Sub SendTableError(ByVal sender As Object, ByVal e As IEventable)
         RaiseEvent TableError(sender, e)
     End Sub
 

@@ -58,7 +58,7 @@ Namespace Configuration
         Public Function RemoveTask(ByVal id As Integer) As Boolean
             Dim aTaskDef As Task.TaskDefinition
             If _ConnectionString.Length = 0 Then
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("RemoveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("RemoveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
                 Return False
             End If
             If TaskExist(id, aTaskDef) Then
@@ -69,7 +69,7 @@ Namespace Configuration
                 Me.Remove(aTaskDef.TaskID.ToString())
                 Return True
             Else
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("RemoveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Task does not exist", ""))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("RemoveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Task does not exist", ""))
                 Return False
             End If
         End Function
@@ -79,7 +79,7 @@ Namespace Configuration
         Public Function RemoveTask(ByVal Name As String) As Boolean
             Dim aTaskDef As Task.TaskDefinition
             If _ConnectionString.Length = 0 Then
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("RemoveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("RemoveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
                 Return False
             End If
             If TaskExist(Name, aTaskDef) Then
@@ -88,7 +88,7 @@ Namespace Configuration
                 Me.Remove(aTaskDef.TaskID.ToString())
                 Return True
             Else
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("RemoveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Field does not exist", ""))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("RemoveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Field does not exist", ""))
                 Return False
             End If
         End Function
@@ -101,7 +101,7 @@ Namespace Configuration
             Dim aResult As Boolean
             Dim aTaskDef As New Task.TaskDefinition
             If _ConnectionString.Length = 0 Then
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
                 Return False
             End If
             ' This calls the string overload, so the check is by TaskID, not by row ID.
@@ -110,6 +110,7 @@ Namespace Configuration
                 ' Handlers are attached before Load so errors raised while loading are forwarded.
                 ' Every failure branch detaches them again, so a discarded definition stops
                 ' forwarding.
+                aTaskDef.Parent = Me
                 AddHandler aTaskDef.TaskError, AddressOf Me.SendTaskListError
                 AddHandler aTaskDef.VerboseEvent, AddressOf Me.SendTaskListVerbose
                 aTaskDef.TaskID = TaskID
@@ -135,7 +136,7 @@ Namespace Configuration
                         ' failure path below returns False.
                         aResult = Me.Add(aTaskDef, aTaskDef.TaskID.ToString)
                         If Not aResult Then
-                            RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add task", ""))
+                            RaiseEvent TaskListError(Me, New DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add task", ""))
                             RemoveHandler aTaskDef.TaskError, AddressOf Me.SendTaskListError
                             RemoveHandler aTaskDef.VerboseEvent, AddressOf Me.SendTaskListVerbose
                         Else
@@ -143,12 +144,12 @@ Namespace Configuration
                             Return True
                         End If
                     Else
-                        RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load task", ""))
+                        RaiseEvent TaskListError(Me, New DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load task", ""))
                         RemoveHandler aTaskDef.TaskError, AddressOf Me.SendTaskListError
                         RemoveHandler aTaskDef.VerboseEvent, AddressOf Me.SendTaskListVerbose
                     End If
                 Else
-                    RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load task from database", ""))
+                    RaiseEvent TaskListError(Me, New DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load task from database", ""))
                     RemoveHandler aTaskDef.TaskError, AddressOf Me.SendTaskListError
                     RemoveHandler aTaskDef.VerboseEvent, AddressOf Me.SendTaskListVerbose
                 End If
@@ -162,11 +163,12 @@ Namespace Configuration
         Public Function AddTask(ByRef aTask As Task.TaskDefinition) As Boolean
             Dim aResult As Boolean
             If _ConnectionString.Length = 0 Then
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
                 Return False
             End If
             If Not Me.TaskExist(aTask.ID) Then
                 Dim dbTables As New Data.ConfigDB(_ConnectionString)
+                aTask.Parent = Me
                 AddHandler aTask.TaskError, AddressOf Me.SendTaskListError
                 AddHandler aTask.VerboseEvent, AddressOf Me.SendTaskListVerbose
                 aTask.ID = dbTables.AddConfigTasks(_ID, aTask.Title, _
@@ -188,7 +190,7 @@ Namespace Configuration
                     If aTask.Load(tasks) Then
                         aResult = Me.Add(aTask, aTask.TaskID.ToString)
                         If Not aResult Then
-                            RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add task", ""))
+                            RaiseEvent TaskListError(Me, New DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add task", ""))
                             RemoveHandler aTask.TaskError, AddressOf Me.SendTaskListError
                             RemoveHandler aTask.VerboseEvent, AddressOf Me.SendTaskListVerbose
                         Else
@@ -196,12 +198,12 @@ Namespace Configuration
                             Return True
                         End If
                     Else
-                        RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load task", ""))
+                        RaiseEvent TaskListError(Me, New DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load task", ""))
                         RemoveHandler aTask.TaskError, AddressOf Me.SendTaskListError
                         RemoveHandler aTask.VerboseEvent, AddressOf Me.SendTaskListVerbose
                     End If
                 Else
-                    RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load task from database", ""))
+                    RaiseEvent TaskListError(Me, New DbaseEventArgs("AddTask", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load task from database", ""))
                     RemoveHandler aTask.TaskError, AddressOf Me.SendTaskListError
                     RemoveHandler aTask.VerboseEvent, AddressOf Me.SendTaskListVerbose
                 End If
@@ -257,7 +259,7 @@ Namespace Configuration
         Public Function SaveTask(ByVal ID As Integer) As Boolean
             Dim aTask As Task.TaskDefinition
             If _ConnectionString.Length = 0 Then
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("SaveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("SaveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
                 Return False
             End If
             If Me.TaskExist(ID, aTask) Then
@@ -297,7 +299,7 @@ Namespace Configuration
                 tasks.Close()
                 Return True
             Else
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("SaveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Field does not exist", ""))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("SaveTask", Core.EventArgType.Message, EventLogEntryType.Error, "Field does not exist", ""))
                 Return False
             End If
         End Function
@@ -307,7 +309,7 @@ Namespace Configuration
         ''' </summary>
         Public Function Load(ByVal ConfigID As Integer, Optional ByVal FillObject As Boolean = False) As Boolean
             If _ConnectionString.Length = 0 Then
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
                 Return False
             End If
             ' Clearing happens before ConfigID is taken, so a failed fill never leaves tasks from
@@ -324,18 +326,19 @@ Namespace Configuration
                     Dim i As Integer
                     For i = 0 To aDS.Tables(0).Rows.Count - 1
                         Dim aTask As New Task.TaskDefinition
+                        aTask.Parent = Me
                         AddHandler aTask.TaskError, AddressOf Me.SendTaskListError
                         AddHandler aTask.VerboseEvent, AddressOf Me.SendTaskListVerbose
                         ' A row that fails to load or add is reported and skipped. The remaining
                         ' rows still load, and Load still returns True.
                         If aTask.Load(aDS.Tables(0).Rows(i)) Then
                             If Not Me.Add(aTask, aTask.TaskID.ToString) Then
-                                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add table", ""))
+                                RaiseEvent TaskListError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to add table", ""))
                                 RemoveHandler aTask.TaskError, AddressOf Me.SendTaskListError
                                 RemoveHandler aTask.VerboseEvent, AddressOf Me.SendTaskListVerbose
                             End If
                         Else
-                            RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load table", ""))
+                            RaiseEvent TaskListError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load table", ""))
                             RemoveHandler aTask.TaskError, AddressOf Me.SendTaskListError
                             RemoveHandler aTask.VerboseEvent, AddressOf Me.SendTaskListVerbose
                         End If
@@ -345,7 +348,7 @@ Namespace Configuration
                 Return True
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
-                RaiseEvent TaskListError(Me, New Core.DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load table list", ex.Message & ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(ex.InnerException)))
+                RaiseEvent TaskListError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load table list", ex.Message & ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(ex.InnerException)))
                 ' Resets the VB Err object so later On Error checks do not see this exception.
                 Err.Clear()
             End Try

@@ -100,7 +100,7 @@ Namespace Hub
                 ' The state stays Hub after a failure, so the next message runs the whole check
                 ' again.
                 Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
-                Machine.SendHubError(Machine, New HubEventArgs(Machine.ID, EventArgType.ErrorEvent, System.Diagnostics.EventLogEntryType.Error, ex.Message, ex.StackTrace & vbCrLf & ReturnInnerException(ex.InnerException)), False)
+                Machine.SendHubError(Machine, New HubEventArgs(Machine.ID, EventArgType.ErrorEvent, System.Diagnostics.EventLogEntryType.Error, ex.Message, ex.StackTrace & vbCrLf & Utilities.ReturnInnerException(ex.InnerException)), False)
                 Err.Clear()
             End Try
         End Sub
@@ -147,7 +147,7 @@ Namespace Hub
 
             Catch ex As Exception
                 Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
-                SendPortalError(Machine, New HubEventArgs(Machine.ID, EventArgType.ErrorEvent, System.Diagnostics.EventLogEntryType.Error, ex.Message, ex.StackTrace & vbCrLf & ReturnInnerException(ex.InnerException)), CancelOperation)
+                SendPortalError(Machine, New HubEventArgs(Machine.ID, EventArgType.ErrorEvent, System.Diagnostics.EventLogEntryType.Error, ex.Message, ex.StackTrace & vbCrLf & Utilities.ReturnInnerException(ex.InnerException)), CancelOperation)
 
                 Err.Clear()
             End Try
@@ -189,7 +189,7 @@ Namespace Hub
                 End If
             Catch ex As Exception
                 Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
-                SendPortalError(Machine, New HubEventArgs(Machine.ID, EventArgType.ErrorEvent, System.Diagnostics.EventLogEntryType.Error, ex.Message, ex.StackTrace & vbCrLf & ReturnInnerException(ex.InnerException)), False)
+                SendPortalError(Machine, New HubEventArgs(Machine.ID, EventArgType.ErrorEvent, System.Diagnostics.EventLogEntryType.Error, ex.Message, ex.StackTrace & vbCrLf & Utilities.ReturnInnerException(ex.InnerException)), False)
                 Err.Clear()
             End Try
         End Sub

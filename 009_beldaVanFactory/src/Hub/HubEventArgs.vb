@@ -54,9 +54,9 @@ Namespace Hub
             End Set
         End Property
         ''' <summary>
-        ''' Reached as Message through IEventable; aMessage is the name only on this class.
+        ''' The message text, read as aMessage through IEventable.
         ''' </summary>
-        Public Property aMessage() As String Implements IEventable.Message
+        Public Property aMessage() As String Implements IEventable.aMessage
             Get
                 Return _aMessage
             End Get

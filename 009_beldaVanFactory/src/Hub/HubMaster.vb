@@ -85,7 +85,7 @@ Namespace Hub
         ''' Events from the task list are re-stamped with this hub's id before they are passed on,
         ''' so the host sees the hub that owns the list.
         ''' </summary>
-        Private Sub _Tasks_HubError(ByVal sender As Object, ByRef e As beldaVan.Factory.Hub.IEventable) Handles _Tasklist.HubError
+        Private Sub _Tasks_HubError(ByVal sender As Object, ByRef e As IEventable) Handles _Tasklist.HubError
 
             If TypeOf e Is DefineEventArgs Then
                 If CType(e, DefineEventArgs).HubID <> _ID Then
@@ -96,7 +96,7 @@ Namespace Hub
             ' task list never sees it.
             RaiseEvent HubError(sender, CType(e, IEventable), False)
         End Sub
-        Private Sub _Tasks_VerboseEvent(ByVal sender As Object, ByRef e As beldaVan.Factory.Hub.IEventable) Handles _Tasklist.VerboseEvent
+        Private Sub _Tasks_VerboseEvent(ByVal sender As Object, ByRef e As IEventable) Handles _Tasklist.VerboseEvent
 
             If TypeOf e Is DefineEventArgs Then
                 If CType(e, DefineEventArgs).HubID <> _ID Then
@@ -352,11 +352,11 @@ Namespace Hub
             End Set
         End Property
         <System.ComponentModel.Description("Whether the service executes the hub automatically"), System.ComponentModel.Category("Status")> _
-        Property State() As Common.Schedule.SettingState
+        Property State() As SettingState
             Get
                 Return _State
             End Get
-            Set(ByVal Value As Common.Schedule.SettingState)
+            Set(ByVal Value As SettingState)
                 _State = Value
             End Set
         End Property
@@ -1199,6 +1199,13 @@ Namespace Hub
         ''' This only marks states and returns Stopping; it does not wait for any pipe to exit.
         ''' Portals already at ExitNow are left unchanged.
         ''' </summary>
+        ''' <summary>
+        ''' The portal with this ID (a number or its text), or Nothing.
+        ''' </summary>
+        Friend Function PortalFromID(ByVal PortalID As Object) As PortalMaster
+            Return Portals(CStr(PortalID))
+        End Function
+
         Public Function StopAll() As StateMachineState
 
             _ForceExit = True

@@ -46,8 +46,8 @@ Public Class Portal
                 Dim child As TaskMaster
                 For Each child In Machine
                     If Machine.IsExist(child.Task.ID, True) Then
-                        If Machine.Item(child.Task.ID).TaskState = TaskMasterState.NotReady Or (Machine.Item(child.Task.ID).TaskStatus = TaskMasterStatus.Starting Or Machine.Item(child.Task.ID).TaskStatus = TaskMasterStatus.Skipping) Then
-                            Machine.Item(child.Task.ID).ForceExit = True
+                        If Machine.Tasks(child.Task.ID).TaskState = TaskMasterState.NotReady Or (Machine.Tasks(child.Task.ID).TaskStatus = TaskMasterStatus.Starting Or Machine.Tasks(child.Task.ID).TaskStatus = TaskMasterStatus.Skipping) Then
+                            Machine.Tasks(child.Task.ID).ForceExit = True
                             mPortalFlag = True
                         End If
                     End If
@@ -58,19 +58,19 @@ Public Class Portal
                     ' VB gives And a higher precedence than Or and does not short-circuit. This
                     ' reads as (not ExitNow And Enable) Or (Force And Not ForceExit And status
                     ' NotFound or dbMissing).
-                    If Not Machine.Item(child.Task.ID).TaskState = TaskMasterState.ExitNow And child.Task.Enable Or child.Task.Force And Not child.ForceExit And (child.Task.Status = ITaskable.TaskStatus.NotFound Or child.Task.Status = ITaskable.TaskStatus.dbMissing) Then
+                    If Not Machine.Tasks(child.Task.ID).TaskState = TaskMasterState.ExitNow And child.Task.Enable Or child.Task.Force And Not child.ForceExit And (child.Task.Status = ITaskable.TaskStatus.NotFound Or child.Task.Status = ITaskable.TaskStatus.dbMissing) Then
                         mPortalFlag = True
                     End If
                     ' A child starts only if it is enabled, or forced with a non-zero Count and a
                     ' NotFound or dbMissing status. It must also pass Validate(Now), be Ready, and
                     ' be neither Starting nor Quit.
-                    If (child.Task.Enable Or child.Task.Force And Not child.Count = 0 And (child.Task.Status = ITaskable.TaskStatus.NotFound Or child.Task.Status = ITaskable.TaskStatus.dbMissing)) And child.Task.Validate(Now) And Machine.Item(child.Task.ID).TaskState = TaskMasterState.Ready And Not (Machine.Item(child.Task.ID).TaskStatus = TaskMasterStatus.Starting Or Machine.Item(child.Task.ID).TaskStatus = TaskMasterStatus.Quit) Then
+                    If (child.Task.Enable Or child.Task.Force And Not child.Count = 0 And (child.Task.Status = ITaskable.TaskStatus.NotFound Or child.Task.Status = ITaskable.TaskStatus.dbMissing)) And child.Task.Validate(Now) And Machine.Tasks(child.Task.ID).TaskState = TaskMasterState.Ready And Not (Machine.Tasks(child.Task.ID).TaskStatus = TaskMasterStatus.Starting Or Machine.Tasks(child.Task.ID).TaskStatus = TaskMasterStatus.Quit) Then
                         ' Marked NotReady before Start so that a later message does not start the
                         ' same child a second time.
-                        Machine.Item(child.Task.ID).TaskState = TaskMasterState.NotReady
-                        Machine.Item(child.Task.ID).xmlDoc = Machine.xmlDoc
-                        Machine.Item(child.Task.ID).Parent = Machine
-                        Machine.Item(child.Task.ID).xmlFile = Machine.xmlFile
+                        Machine.Tasks(child.Task.ID).TaskState = TaskMasterState.NotReady
+                        Machine.Tasks(child.Task.ID).xmlDoc = Machine.xmlDoc
+                        Machine.Tasks(child.Task.ID).Parent = Machine
+                        Machine.Tasks(child.Task.ID).xmlFile = Machine.xmlFile
                         ' Handlers are attached on every start and removed in ReachedEndState.
                         ' Skipping that removal would make each event fire once per earlier run.
                         AddHandler Machine(child.Task.ID).ReachedEndState, AddressOf ReachedEndState
@@ -78,8 +78,8 @@ Public Class Portal
                         AddHandler Machine(child.Task.ID).VerboseEvent, AddressOf VerboseEvent
                         AddHandler Machine(child.Task.ID).EndTask, AddressOf EndTask
                         AddHandler Machine(child.Task.ID).TaskError, AddressOf TaskError
-                        Machine.Item(child.Task.ID).ActiveMessageSource = New AlarmMessageSource(TimeSpan.FromSeconds(1), TimeSpan.FromSeconds(5), MessageSourceFlags.Permanent)
-                        Machine.Item(child.Task.ID).Start()
+                        Machine.Tasks(child.Task.ID).ActiveMessageSource = New AlarmMessageSource(TimeSpan.FromSeconds(1), TimeSpan.FromSeconds(5), MessageSourceFlags.Permanent)
+                        Machine.Tasks(child.Task.ID).Start()
                     End If
                 Next
             End If
@@ -162,7 +162,7 @@ Public Class Portal
             Dim mTask As TaskMaster
             mTask = CType(sender, TaskMaster)
             If Machine.IsExist(mTask.Task.ID.ToString) Then
-                If Not IsNothing(Machine.Item(mTask.Task.ID.ToString)) Then
+                If Not IsNothing(Machine.Tasks(mTask.Task.ID.ToString)) Then
                     RemoveHandler Machine(mTask.Task.ID.ToString).ReachedEndState, AddressOf ReachedEndState
                     RemoveHandler Machine(mTask.Task.ID.ToString).StartTask, AddressOf StartTask
                     RemoveHandler Machine(mTask.Task.ID.ToString).VerboseEvent, AddressOf VerboseEvent

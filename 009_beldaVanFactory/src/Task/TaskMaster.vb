@@ -69,7 +69,7 @@ Namespace Task
                 If Not _Task Is Nothing Then _Task.Enable = Value
             End Set
         End Property
-        <Category("Configuration"), Description("The title of the task")> Public Property Title() As String
+        <Category("Configuration"), Description("The title of the task")> Public Property Title() As String Implements IMasterable.Title
             Get
                 If _Task Is Nothing Then
                     ' With no task, this returns the text "False", which is CStr(False).
@@ -108,7 +108,7 @@ Namespace Task
                 If Not _Task Is Nothing Then _Task.Force = Value
             End Set
         End Property
-        Public ReadOnly Property ID() As Integer
+        Public ReadOnly Property ID() As Integer Implements IMasterable.ID
             Get
                 If _Task Is Nothing Then
                     ' -1 means no task is attached. RemoveTask also uses -1 to mean all children.
@@ -179,6 +179,12 @@ Namespace Task
                 End Try
             End Get
         End Property
+
+        ' A task as a parent master: version and pipe state are kept but not used.
+        Private Property Major() As Integer Implements IMasterable.Major
+        Private Property Minor() As Integer Implements IMasterable.Minor
+        Private Property Revision() As Integer Implements IMasterable.Revision
+        Private Property PipeState() As PipeMasterState Implements IMasterable.PipeState
 
         Private _ChildState As Hashtable
         Private _TaskStatus As TaskMasterStatus = TaskMasterStatus.Unknown
