@@ -519,20 +519,20 @@ Partial Public Class BaseClass
                                         ' another pack's module always carries the qpGUID, whether
                                         ' the dependency was new or already present.
                                         ndeItem.SetAttribute("qpguid", CStr(dtrConfigList.Item("qpGUID")))
-                                        SendMsgInfo(Me, New QuickPackEventArgs("Automatically added dependency becuase of a reference in the page settings: " & dtrList.Item("name")))
+                                        SendMsgInfo(Me, New QuickPackEventArgs(CStr("Automatically added dependency becuase of a reference in the page settings: " & dtrList.Item("name"))))
                                     End If
                                 Else
                                     ' A missing owning configuration, or a missing module
                                     ' definition, is recorded as an error attribute on the page.
                                     ' The page is still exported and the function still returns
                                     ' True.
-                                    SendMsgError(Me, New QuickPackEventArgs("Can not locate configuration for the Module Definition specified for page setting: " & dtrList.Item("name")))
+                                    SendMsgError(Me, New QuickPackEventArgs(CStr("Can not locate configuration for the Module Definition specified for page setting: " & dtrList.Item("name"))))
                                     ndeItem.SetAttribute("error", "Configuration not found")
                                 End If
                                 dtrConfigList.Close()
                             End If
                         Else
-                            SendMsgError(Me, New QuickPackEventArgs("Can not locate Module Definition specified for page setting: " & dtrList.Item("name")))
+                            SendMsgError(Me, New QuickPackEventArgs(CStr("Can not locate Module Definition specified for page setting: " & dtrList.Item("name"))))
                             ndeItem.SetAttribute("error", "Module not found")
                         End If
                         If Not dtrMDFSingle Is Nothing Then dtrMDFSingle.Close()

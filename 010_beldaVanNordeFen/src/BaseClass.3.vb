@@ -156,7 +156,7 @@ Partial Public Class BaseClass
                         Else
                             ' This is the only case where a dropped cross-configuration link
                             ' is reported to the user.
-                            SendMsgError(Me, New eventargs.QuickPackEventArgs("Can not locate configuration for the reference in the task link: " & drwChildTask("title")))
+                            SendMsgError(Me, New QuickPackEventArgs(CStr("Can not locate configuration for the reference in the task link: " & drwChildTask("title"))))
                         End If
                         dtrGetConfig.Close()
                     End If
@@ -220,7 +220,7 @@ Partial Public Class BaseClass
                         ' moves on to the next link. The section as a whole still returns
                         ' True.
                         If ReadTaskLinks(aConfigID, CType(dtrTaskLinks("IDConfigTaskLink"), Integer), aPortalID, ndeTask) = False Then
-                            SendMsgError(Me, New eventargs.QuickPackEventArgs("Failed to identify task chain for top task link: " & dtrTaskLinks("title")))
+                            SendMsgError(Me, New QuickPackEventArgs(CStr("Failed to identify task chain for top task link: " & dtrTaskLinks("title"))))
                             Continue Do
                         End If
 
@@ -350,7 +350,7 @@ Partial Public Class BaseClass
                                     If strField.Length = 0 Then
                                         'field may have been removed from configfields, so update
                                         If objConfig.UpdateConfigFields(CType(dtrTBField("IDConfigFields"), Integer), CType(dtrTables("IDConfigTables"), Integer), CType(dtrTBField("title"), String), CType(dtrTBField("name"), String), CType(dtrTBField("fdsort"), Integer), CType(dtrTBField("fdtype"), Integer), CType(dtrTBField("fdsize"), Integer), CType(dtrTBField("translated"), Integer), CType(dtrTBField("logging"), Integer), CType(dtrTBField("release"), Integer), CType(dtrTBField("tblversion"), Integer), CType(dtrTBField("description"), String), CType(dtrTBField("fddefault"), String), CType(dtrTBField("fdnull"), Boolean), CType(dtrTBField("fdidentity"), Boolean), CType(dtrTBField("fdseed"), Integer), CType(dtrTBField("fdincrement"), Integer), CType(dtrTBField("fdcollate"), String), CType(dtrTBField("fdprimary"), Integer), 0, CType(dtrTBField("clonetype"), Integer), CType(dtrTBField("packtype"), Integer), CType(dtrTBField("configstylesid"), Integer), CType(dtrTBField("managetype"), Integer)) = False Then
-                                            SendMsgError(Me, New eventargs.QuickPackEventArgs("Can not locate field link - removing reference, " & dtrTBField("ConfigFieldsID") & " for table: " & dtrTables("name") & " - field: " & dtrTBField("title")))
+                                            SendMsgError(Me, New QuickPackEventArgs(CStr("Can not locate field link - removing reference, " & dtrTBField("ConfigFieldsID") & " for table: " & dtrTables("name") & " - field: " & dtrTBField("title"))))
                                         End If
                                     End If
                                     ndeTBField.SetAttribute("configfield", strField)
@@ -430,12 +430,12 @@ Partial Public Class BaseClass
                                     If bolTable = False Then
                                         objConfig.AddConfigDepend(_ConfigID, CType(dtrGetConfig("Title"), String), CType(dtrGetConfig("Name"), String), CType(dtrGetConfig("qpGUID"), String), CType(dtrGetConfig("cMajor"), Integer), CType(dtrGetConfig("cMinor"), Integer), CType(dtrGetConfig("cRev"), Integer), CType(dtrGetConfig("Description"), String), "Required by stored procedure: " & dtrSPs("name"))
                                         ndeTable.SetAttribute("qpguid", CType(dtrGetConfig("qpGUID"), String))
-                                        SendMsgError(Me, New eventargs.QuickPackEventArgs("Automatically added dependency because of a reference in the stored procedure: " & dtrSPs("name")))
+                                        SendMsgError(Me, New QuickPackEventArgs(CStr("Automatically added dependency because of a reference in the stored procedure: " & dtrSPs("name"))))
                                     End If
                                 Else
                                     ' The configuration row is missing, so the table is
                                     ' written with only its name and no qpguid.
-                                    SendMsgError(Me, New eventargs.QuickPackEventArgs("Can not locate configuration for the reference in the stored procedure: " & dtrSPs("name")))
+                                    SendMsgError(Me, New QuickPackEventArgs(CStr("Can not locate configuration for the reference in the stored procedure: " & dtrSPs("name"))))
                                 End If
                                 dtrGetConfig.Close()
                             End If

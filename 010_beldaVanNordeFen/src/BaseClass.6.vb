@@ -86,12 +86,12 @@ Partial Public Class BaseClass
                         ' kept.
                         If FixOrdinalCount Then
                             If intCount <> intOrdinalPosition Then
-                                SendMsgInfo(Me, New QuickPackEventArgs("SQL Server possibly has an outdated ordinal count for table:" & drRead("name") & ", field: " & drField("COLUMN_NAME")))
+                                SendMsgInfo(Me, New QuickPackEventArgs(CStr("SQL Server possibly has an outdated ordinal count for table:" & drRead("name") & ", field: " & drField("COLUMN_NAME"))))
                                 intOrdinalPosition = intCount
                             End If
                         Else
                             If intCount <> intOrdinalPosition Then
-                                SendMsgError(Me, New QuickPackEventArgs("SQL Server possibly has an outdated ordinal count for table:" & drRead("name") & ", field: " & drField("COLUMN_NAME")))
+                                SendMsgError(Me, New QuickPackEventArgs(CStr("SQL Server possibly has an outdated ordinal count for table:" & drRead("name") & ", field: " & drField("COLUMN_NAME"))))
                             End If
                         End If
                         'Set primary
@@ -175,7 +175,7 @@ Partial Public Class BaseClass
                         End If
                     Loop
                 Else
-                    SendMsgInfo(Me, New QuickPackEventArgs("Table not found in database: " & drRead("name")))
+                    SendMsgInfo(Me, New QuickPackEventArgs(CStr("Table not found in database: " & drRead("name"))))
                     ' A table with no columns in the schema views is treated as gone, and its
                     ' config table entry is deleted.
                     objConfig.DeleteConfigTables(ConfigTableID)
@@ -233,13 +233,13 @@ Partial Public Class BaseClass
                         ' A failed sync is reported, and the table is still built from
                         ' whatever config it has.
                         If Not SyncField(CInt(dr("IDConfigTables"))) Then
-                            SendMsgError(Me, New QuickPackEventArgs("Failed to sync fields for " & dr("name")))
+                            SendMsgError(Me, New QuickPackEventArgs(CStr("Failed to sync fields for " & dr("name"))))
                         End If
                     End If
                     ' A failure is reported and the loop goes on. The function still returns
                     ' True when individual tables fail.
                     If Not BuildTable(CStr(dr("name")), CInt(dr("IDConfigTables"))) Then
-                        SendMsgError(Me, New QuickPackEventArgs("Failed to build table for " & dr("name")))
+                        SendMsgError(Me, New QuickPackEventArgs(CStr("Failed to build table for " & dr("name"))))
                     End If
 
                 Next intRow

@@ -149,7 +149,7 @@ Partial Public Class BaseClass
                         'Update procedure id with new SP's id,  sp.Text holds value of new procedure text
                       Case Else
                         'Load data from database - master in case of a conflict
-                        If CStr(CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).Text) <> CStr(DecompressZLibText(CDBNull(dvSP(0).Item("spBody"), DBDataTypes.dbt_String))) Then
+                        If CStr(CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).Text) <> CStr(DecompressZLibText(CDBNull(dvSP(0).Item("spBody"), DBDataTypes.DBString))) Then
                           ChangeMajor = True
                           ' Only the stored major number is raised; the in-memory sp.Major keeps
                           ' its loaded value.
@@ -201,7 +201,7 @@ Partial Public Class BaseClass
               If ClearMissingSPs Then
                 objConfig.DeleteConfigSP(CType(ds1.Tables(0).Rows(i).Item("IDConfigSP"), Integer))
               End If
-              SendMsgInfo(Me, New QuickPackEventArgs("Stored Procedure not found in database: " & ds1.Tables(0).Rows(i).Item("Name")))
+              SendMsgInfo(Me, New QuickPackEventArgs(CStr("Stored Procedure not found in database: " & ds1.Tables(0).Rows(i).Item("Name"))))
             End If
             dvConfigSP.RowFilter = ""
           Next

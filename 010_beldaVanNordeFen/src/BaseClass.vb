@@ -13,10 +13,10 @@ Partial Public Class BaseClass
 
 #Region " Events "
 
-    Public Event SetStatusStep(ByVal index As Integer, ByVal OverrideTitle As String)
-    Public Event msgError(ByVal sender As Object, ByVal e As QuickPackEventArgs)
-    Public Event ProgressEvent(ByVal Record As Integer, ByVal aMessage As String, ByVal Total As Integer, ByRef Cancel As Boolean)
-    Public Event msgInfo(ByVal sender As Object, ByVal e As QuickPackEventArgs)
+    Public Event SetStatusStep As SetStatusStepEventHandler
+    Public Event msgError As msgErrorEventHandler
+    Public Event ProgressEvent As ProgressEventEventHandler
+    Public Event msgInfo As msgInfoEventHandler
 
     ''' <summary>
     ''' Visual Basic lets only the declaring class raise its events, so these Friend wrappers let

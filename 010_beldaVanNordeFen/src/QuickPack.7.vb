@@ -19,7 +19,7 @@ Imports System.Threading
 Partial Public Class QuickPack
     Inherits System.Windows.Forms.Form
 
-    Private Sub UnPack_PackEvent(ByVal IsAnError As Boolean, ByVal e As beldaVan.NordeFen.Common.QuickPackEventArgs) Handles UnPack.PackEvent
+    Private Sub UnPack_PackEvent(ByVal IsAnError As Boolean, ByVal e As QuickPackEventArgs) Handles UnPack.PackEvent
         Dim ctl As ListViewItem
         Dim sub_ctl As ListViewItem.ListViewSubItem
         If IsAnError Then
@@ -261,14 +261,14 @@ Partial Public Class QuickPack
             SetInterface()
             Me.Refresh()
             Select Case Me._PackOperation
-                Case Common.PackOperations.Pack
+                Case PackOperations.Pack
                     ' An existing state machine is reused, so one assigned before the form loads
                     ' keeps its state.
                     If Pack Is Nothing Then Pack = New PackStateMachine()
                     SetPackInfo(Me._PackInfo)
                     PrepPack()
 
-                Case Common.PackOperations.UnPack
+                Case PackOperations.UnPack
                     If UnPack Is Nothing Then UnPack = New UnPackStateMachine()
                     ' ConfigurationList is assigned before Configuration is read below.
                     UnPack.ConfigurationList = ConfigurationList
@@ -321,7 +321,7 @@ Partial Public Class QuickPack
         Dim lvItem As ListViewItem
         Try
             Select Case Me._PackOperation
-                Case Common.PackOperations.Pack
+                Case PackOperations.Pack
                     ' With no row selected, SelectedItems(0) throws, and the outer handler
                     ' publishes the exception.
                     lvItem = Me.lsvFiles.SelectedItems(0)
@@ -358,7 +358,7 @@ Partial Public Class QuickPack
                         End If
                     End If
                 ' Double-click does nothing during an unpack.
-                Case Common.PackOperations.UnPack
+                Case PackOperations.UnPack
 
             End Select
 

@@ -63,7 +63,7 @@ Partial Public Class QuickPack
                                 ' error and flags. The entry is marked settled only once the file
                                 ' is in place. Overwrite is True, so an existing file at the
                                 ' target is replaced.
-                                File.Copy(OpenFileDialog1.FileName, Pack.Configuration.WebDirectory & lsvFiles.SelectedItems(0).SubItems(4).Text & "\" & lsvFiles.SelectedItems(0).SubItems(1).Text, True)
+                                IO.File.Copy(OpenFileDialog1.FileName, Pack.Configuration.WebDirectory & lsvFiles.SelectedItems(0).SubItems(4).Text & "\" & lsvFiles.SelectedItems(0).SubItems(1).Text, True)
                                 ' The operator's file is now in place. The entry is flagged
                                 ' qpignore and qpvalid and its error is cleared, and the row reads
                                 ' "Pending".

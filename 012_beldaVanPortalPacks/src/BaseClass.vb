@@ -43,7 +43,7 @@ Public Class BaseClass
         RaiseEvent SetStatusStep(index, OverrideTitle)
     End Sub
 
-    Friend Sub SendProgress(ByVal Record As Integer, ByVal aMessage As String, ByVal Total As Integer, ByRef Cancel As Boolean)
+    Friend Sub SendProgress(ByVal Record As Integer, ByVal aMessage As String, ByVal Total As Integer, Optional ByRef Cancel As Boolean = False)
         RaiseEvent ProgressEvent(Record, aMessage, Total, Cancel)
     End Sub
 
@@ -652,7 +652,7 @@ Public Class BaseClass
         'but does not copy the files or process in any way
 
         'verify the pack exists
-        If Not File.Exists(filename) Then
+        If Not IO.File.Exists(filename) Then
             SendMsgError(Me, New PortalPackEventArgs("File not found: " & filename))
             ReturnString = "File not found: " & filename
             PreviewPortalPack = False
@@ -704,7 +704,7 @@ Public Class BaseClass
         Loop
 
         ' If the archive held no config.xml, the result stays False and no message is sent.
-        If File.Exists(aTempFile & "config.xml") Then
+        If IO.File.Exists(aTempFile & "config.xml") Then
             PreviewPortalPack = ReadConfiguration(aTempFile & "config.xml")
         End If
 
@@ -718,7 +718,7 @@ Public Class BaseClass
         '  and then copies files to the production web site.
 
         'verify the pack exists
-        If Not File.Exists(_PortalPack) Then
+        If Not IO.File.Exists(_PortalPack) Then
             SendMsgError(Me, New PortalPackEventArgs("File not found: " & _PortalPack))
             ReturnString = "File not found: " & _PortalPack
             ReadPortalPack = False
@@ -745,7 +745,7 @@ Public Class BaseClass
         SetConnection()
 
         If filename.Length = 0 Then filename = _InstallDirectory & "config.xml"
-        If Not File.Exists(filename) Then
+        If Not IO.File.Exists(filename) Then
             SendMsgError(Me, New PortalPackEventArgs("File not found: " & filename))
             ReadConfiguration = False
             Exit Function
@@ -993,7 +993,7 @@ Public Class BaseClass
                         If srdrMod.Read Then
                             ndePage.SetAttribute("mdguid", srdrMod("mdGUID"))
                         Else
-                            SendMsgError(Me, New PortalPackEventArgs("Can not locate Module Definition specified for page setting: " & SRDR("name")))
+                            SendMsgError(Me, New PortalPackEventArgs("Can not locate Module Definition specified for page setting: " & CStr(SRDR("name"))))
                             ndePage.SetAttribute("error", "Module not found")
                         End If
                         If Not srdrMod Is Nothing Then srdrMod.Close()
@@ -1105,7 +1105,7 @@ Public Class BaseClass
                             End If
                             SRDRDepends.Close()
                         Else
-                            SendMsgError(Me, New PortalPackEventArgs("Can not locate configuration for the reference in the task link: " & dr("title")))
+                            SendMsgError(Me, New PortalPackEventArgs("Can not locate configuration for the reference in the task link: " & CStr(dr("title"))))
                         End If
                         qSRDR.Close()
                     End If
@@ -1165,7 +1165,7 @@ Public Class BaseClass
                         aLink.SetAttribute("timeinterval", SRDR("timeinterval"))
                         aLink.SetAttribute("date", SRDR("lastupdated"))
                         If Not ReadTaskLinks(aConfigID, SRDR("IDConfigTaskLink"), aPortalID, aLink) Then
-                            SendMsgError(Me, New PortalPackEventArgs("Failed to identify task chain for top task link: " & SRDR("title")))
+                            SendMsgError(Me, New PortalPackEventArgs("Failed to identify task chain for top task link: " & CStr(SRDR("title"))))
                         Else
                             ' Appended after ReadTaskLinks, so each top link follows all of its
                             ' descendants.
@@ -1486,7 +1486,7 @@ Public Class BaseClass
 
             For Each aFile In Directory.GetFiles(aDir)
                 Try
-                    File.Delete(aFile)
+                    IO.File.Delete(aFile)
                 Catch ex As Exception
                     SendMsgError(Me, New PortalPackEventArgs("fialed to delete file: " & aFile))
                     ExceptionManager.Publish(ex)

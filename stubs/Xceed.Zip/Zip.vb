@@ -66,7 +66,7 @@ Namespace Zip
         Private _updates As Integer
         Private ReadOnly _pending As New List(Of Tuple(Of String, Byte(), Boolean))
         ' Password used to read encrypted entries (set by QuickZip).
-        Friend DecryptionPassword As String
+        Public Property DefaultDecryptionPassword As String = ""
 
         Public Sub New(ByVal zipFile As DiskFile)
             MyBase.New(Nothing, "")
@@ -112,9 +112,9 @@ Namespace Zip
                 Dim entry As Ionic.Zip.ZipEntry = zip(entryName)
                 Using data As New MemoryStream
                     If entry.UsesEncryption Then
-                        If String.IsNullOrEmpty(DecryptionPassword) Then Throw New InvalidDecryptionPasswordException(entryName)
+                        If String.IsNullOrEmpty(DefaultDecryptionPassword) Then Throw New InvalidDecryptionPasswordException(entryName)
                         Try
-                            entry.ExtractWithPassword(data, DecryptionPassword)
+                            entry.ExtractWithPassword(data, DefaultDecryptionPassword)
                         Catch ex As Ionic.Zip.BadPasswordException
                             Throw New InvalidDecryptionPasswordException(entryName)
                         End Try
@@ -216,7 +216,7 @@ Namespace Zip
             Try
                 If Not File.Exists(DiskFolder.LocalPath(zipFileName)) Then Throw New FileNotFoundException("The zip file was not found.", zipFileName)
                 Dim archive As New ZipArchive(New DiskFile(zipFileName))
-                archive.DecryptionPassword = password
+                archive.DefaultDecryptionPassword = password
                 Dim destination As New DiskFolder(destinationFolder)
                 For Each item As AbstractFile In archive.GetFiles(recursive, filesToUnzip)
                     destination.ReceiveFile(item, If(preservePaths, item.RelativeName, item.Name), replaceExistingFiles)

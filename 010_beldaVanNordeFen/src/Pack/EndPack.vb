@@ -13,7 +13,7 @@ Friend Class EndPack
     End Property
 
     Public Overrides Sub EnterState()
-        Machine.SendStatusStep(7)
+        Machine.SendStatusStep(7, "")
         Machine.SendEndPack()
     End Sub
 

@@ -1864,6 +1864,7 @@ Namespace UnPack
                 Try
                     zip = New ZipArchive(New DiskFile(_QuickPack))
                     destFolder = New DiskFolder(_InstallDirectory)
+                    zip.DefaultDecryptionPassword = _Password
 
                     zip.CopyFilesTo(fiEvents, True, destFolder, True, True, "*")
                     Return True

@@ -34,7 +34,7 @@ Public Class UnpackLibrary
         MyBase.New()
     End Sub
     Function ValidateElements(ByRef tConfigurationList As ConfigurationList) As Boolean
-        Dim thisConfig As Configuration
+        Dim thisConfig As beldaVan.Factory.Configuration.Configuration
         ValidateElements = True
         Try
 
@@ -225,7 +225,7 @@ Public Class UnpackLibrary
             Dim tableFile As String = Me._InstallDirectory & tableName & ".xml"
             If Not skipFile Then
                 'check if file exists
-                If Not File.Exists(tableFile) Then
+                If Not IO.File.Exists(tableFile) Then
                     'record event, return true
                     SendMsgInfo(Me, New PortalPackEventArgs(New Exception("File not found: " & tableFile & " - possibly because no records existed")))
                     Return True
@@ -1627,6 +1627,7 @@ Public Class UnpackLibrary
 
             myPack = New Xceed.Zip.ZipArchive(New Xceed.FileSystem.DiskFile(Me._PortalPack))
             tFolder = New Xceed.FileSystem.DiskFolder(Me._InstallDirectory)
+            myPack.DefaultDecryptionPassword = Me._Password
 
             myPack.CopyFilesTo(Me.fiEvents, True, tFolder, True, True, "*")
             If _Password.Length <> 0 Then
