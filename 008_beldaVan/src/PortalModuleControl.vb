@@ -341,7 +341,7 @@ Public Class PortalModuleControl
         End Set
     End Property
 
-    Public Function RecordOperation(ByVal Operation As OperationFunction, Optional ByVal Notes As String = "") As Boolean
+    Public Function RecordOperation(Optional ByVal Operation As OperationFunction = OperationFunction.System, Optional ByVal Notes As String = "") As Boolean
         ' Any nonzero result from the recording call counts as success.
         If CInt(Utilities.RecordOperation(PortalSettings.ActiveElement.ElementID, PortalSettings.CurrentUser.UserID, Operation, _moduleConfiguration.IDModules, Notes)) <> 0 Then
             Return True

@@ -19,7 +19,8 @@ namespace Omnipotent
 		ForeColor,
 		FillColor,
 		LineColor,
-		Custom
+		Custom,
+		ColorPicker
 	}
 	/// <summary>
 	/// Emitted to the browser by name through ToString, so renaming a member changes what client

@@ -85,10 +85,25 @@ Namespace Coalesys.PanelBar
         End Property
     End Class
 
+    ''' <summary>Where an item's icon stands beside its caption; items are written icon first.</summary>
+    Public Enum IconPositionConstants
+        Left = 0
+    End Enum
+
+    ''' <summary>
+    ''' How groups open, as the tab lists store it (0 and 1 single, 2 multi): one group at a time,
+    ''' several at once, or None, where every group stays open.
+    ''' </summary>
+    Public Enum ExpandModeConstants
+        None = -1
+        SingleExpandAutoCollapse = 0
+        NonExclusiveExpansion = 2
+    End Enum
+
     ''' <summary>
     ''' Renders each group as a button followed, when expanded, by its items as links. Pressing a
-    ''' button posts back and opens that group (GroupSelected); with ExpandMode 0 only one group is
-    ''' open at a time. The groups are built by the page on each request.
+    ''' button posts back and opens that group (GroupSelected); with ExpandMode 0 or 1 only one group
+    ''' is open at a time, from 2 up the groups marked Expanded stay open too, and below 0 all are. The groups are built by the page on each request.
     ''' </summary>
     Public Class PanelBar
         Inherits WebControl
@@ -138,8 +153,6 @@ Namespace Coalesys.PanelBar
         Public Top As Integer
         Public AutoSizeToFrame As Boolean
         Public FollowYScroll As Boolean
-        Public GenerateOnLoadEvent As Boolean
-        Public GenerateOnResizeEvent As Boolean
         Public InsertHandlers As Boolean
         ''' <summary>The product's licence text; kept as given.</summary>
         Public UserData As String = ""
@@ -153,6 +166,17 @@ Namespace Coalesys.PanelBar
                 ViewState("GeneratedPrefix") = value
             End Set
         End Property
+
+        ''' <summary>The script the page runs on load: the bar fits itself (see Fit below).</summary>
+        Public Function GenerateOnLoadEvent() As String
+            If GeneratedPrefix.Length = 0 Then Return ""
+            Return GeneratedPrefix & "Fit()"
+        End Function
+
+        ''' <summary>The script the page runs on resize; the same fit as on load.</summary>
+        Public Function GenerateOnResizeEvent() As String
+            Return GenerateOnLoadEvent()
+        End Function
 
         Public ReadOnly Property Groups() As GroupCollection
             Get
@@ -176,12 +200,16 @@ Namespace Coalesys.PanelBar
 
         Protected Overrides Sub RenderContents(ByVal writer As HtmlTextWriter)
             If GeneratedPrefix.Length > 0 Then
-                writer.Write("<script type=""text/javascript"">function " & GeneratedPrefix & "SetHeight(h){var e=document.getElementById('" & ClientID & "');if(e&&h>0)e.style.height=h+'px';}</script>")
+                writer.Write("<script type=""text/javascript"">function " & GeneratedPrefix & "SetHeight(h){var e=document.getElementById('" & ClientID & "');if(e&&h>0)e.style.height=h+'px';}")
+                ' Fit: with AutoSizeToFrame the bar takes the window's height below Top.
+                writer.Write("function " & GeneratedPrefix & "Fit(){")
+                If AutoSizeToFrame Then writer.Write(GeneratedPrefix & "SetHeight((window.innerHeight||document.body.clientHeight)-" & Top & ");")
+                writer.Write("}</script>")
             End If
             If BackgroundColor.Length > 0 Then writer.AddStyleAttribute("background-color", BackgroundColor)
             writer.RenderBeginTag(HtmlTextWriterTag.Div)
             For Each g As Group In _groups
-                Dim open As Boolean = g.ID = GroupSelected OrElse (g.Expanded AndAlso (ExpandMode <> 0 OrElse GroupSelected.Length = 0))
+                Dim open As Boolean = ExpandMode < 0 OrElse g.ID = GroupSelected OrElse (g.Expanded AndAlso (ExpandMode >= 2 OrElse GroupSelected.Length = 0))
                 If GroupSpacing > 0 AndAlso GroupSpacingColor.Length > 0 Then writer.AddStyleAttribute("border-top", GroupSpacing & "px solid " & GroupSpacingColor)
                 writer.AddStyleAttribute("display", "block")
                 Dim css As String = ButtonFont.ToCss()

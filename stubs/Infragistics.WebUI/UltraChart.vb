@@ -1,4 +1,4 @@
-' Stand-in for Infragistics.WebUI.UltraWebChart.UltraChart: a chart of a data table, shown as a table with bars.
+' Stand-in for Infragistics.WebUI.UltraWebChart.UltraChart (with the Infragistics.UltraChart styles and appearance classes it uses): a chart of a data table, shown as a table with bars.
 Imports System.Data
 Imports System.Globalization
 Imports System.Web.UI
@@ -26,6 +26,21 @@ Namespace Infragistics.UltraChart.Shared.Styles
         Image
         Table
     End Enum
+End Namespace
+
+Namespace Infragistics.UltraChart.Resources.Appearance
+    ''' <summary>The plotting area of a composite chart.</summary>
+    Public Class ChartArea
+    End Class
+
+    ''' <summary>One layer of a composite chart, drawn as ChartType.</summary>
+    Public Class ChartLayerAppearance
+        Public ChartType As Infragistics.UltraChart.Shared.Styles.ChartType = Infragistics.UltraChart.Shared.Styles.ChartType.ColumnChart
+    End Class
+
+    ''' <summary>An axis of a chart area.</summary>
+    Public Class AxisItem
+    End Class
 End Namespace
 
 Namespace Infragistics.WebUI.UltraWebChart

@@ -119,6 +119,24 @@ Namespace Infragistics.WebUI.UltraWebNavigator
             End Set
         End Property
 
+        Public Property ExpandImage() As String
+            Get
+                Return CStr(If(ViewState("ExpandImage"), ""))
+            End Get
+            Set(ByVal value As String)
+                ViewState("ExpandImage") = value
+            End Set
+        End Property
+
+        Public Property CollapseImage() As String
+            Get
+                Return CStr(If(ViewState("CollapseImage"), ""))
+            End Get
+            Set(ByVal value As String)
+                ViewState("CollapseImage") = value
+            End Set
+        End Property
+
         Public Sub ExpandAll()
             For Each n As Node In _nodes
                 n.Expand(True)
@@ -140,6 +158,14 @@ Namespace Infragistics.WebUI.UltraWebNavigator
             For Each n As Node In list
                 Dim isSelected As Boolean = n Is SelectedNode
                 writer.RenderBeginTag(HtmlTextWriterTag.Li)
+                ' A node with children shows CollapseImage when open and ExpandImage when closed.
+                Dim sign As String = If(n.Nodes.Count = 0, "", Image(If(n.Expanded, CollapseImage, ExpandImage)))
+                If sign.Length > 0 Then
+                    writer.AddAttribute(HtmlTextWriterAttribute.Src, sign)
+                    writer.AddAttribute(HtmlTextWriterAttribute.Alt, If(n.Expanded, "-", "+"))
+                    writer.RenderBeginTag(HtmlTextWriterTag.Img)
+                    writer.RenderEndTag()
+                End If
                 Dim img As String = Image(If(isSelected AndAlso n.SelectedImageUrl.Length > 0, n.SelectedImageUrl, n.ImageUrl))
                 If img.Length > 0 Then
                     writer.AddAttribute(HtmlTextWriterAttribute.Src, img)

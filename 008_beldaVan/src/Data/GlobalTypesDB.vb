@@ -418,7 +418,7 @@ Public Class GlobalTypesDB
         End If
     End Function
 
-    Public Sub GlobalTypeDropdown(ByVal GroupType As Integer, ByVal SelectedNumber As Integer, ByRef aDrop As DropDownList, Optional ByVal portalID As Integer = -1, Optional ByVal FirstElement As String = "", Optional ByVal UseValue As Boolean = False)
+    Public Sub GlobalTypeDropdown(ByVal GroupType As Integer, ByVal SelectedNumber As Integer, ByRef aDrop As DropDownList, Optional ByVal portalID As Integer = -1, Optional ByVal FirstElement As String = "", Optional ByVal UseValue As Boolean = False, Optional ByVal UseID As Boolean = False)
         ' This calls GetGlobalTypes with its defaults, so IsSort is False and ReleaseOnly is True.
         Dim myGlobalTypes As DataSet = GetGlobalTypes(GroupType, portalID)
         ' Items are cleared first so that binding the same list again does not add duplicate
@@ -437,11 +437,12 @@ Public Class GlobalTypesDB
 
             For i As Integer = 0 To myGlobalTypes.Tables(0).Rows.Count - 1
                 Try
+                    ' UseID makes IDGlobalTypes the item value; selection still compares aNumber.
                     If UseValue Then
-                        myList = New ListItem(CStr(myGlobalTypes.Tables(0).Rows(i).Item("aValue")), CStr(myGlobalTypes.Tables(0).Rows(i).Item("aNumber")))
+                        myList = New ListItem(CStr(myGlobalTypes.Tables(0).Rows(i).Item("aValue")), CStr(myGlobalTypes.Tables(0).Rows(i).Item(If(UseID, "IDGlobalTypes", "aNumber"))))
 
                     Else
-                        myList = New ListItem(CStr(myGlobalTypes.Tables(0).Rows(i).Item("Title")), CStr(myGlobalTypes.Tables(0).Rows(i).Item("aNumber")))
+                        myList = New ListItem(CStr(myGlobalTypes.Tables(0).Rows(i).Item("Title")), CStr(myGlobalTypes.Tables(0).Rows(i).Item(If(UseID, "IDGlobalTypes", "aNumber"))))
                     End If
                     ' The row value is an Object, so this comparison is late-bound. When several
                     ' rows share SelectedNumber, the last one seen is the one kept.

@@ -330,6 +330,195 @@ Namespace Core.Support
         End Function
 
         ''' <summary>
+        ''' Release states as a filter. ShowAll puts an "All Statuses" item of value -2 (any
+        ''' status) first; ShowInternal lists Internal Only.
+        ''' </summary>
+        Public Shared Function StatusFilterDropdown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = -2, Optional ByVal ShowAll As Boolean = True, Optional ByVal ShowInternal As Boolean = True) As DropDownList
+            ReleaseDropdown(aDrop, Selected, ShowInternal)
+            If ShowAll Then
+                aDrop.Items.Insert(0, New ListItem("All Statuses", "-2"))
+                If Selected = -2 Then aDrop.ClearSelection() : aDrop.Items(0).Selected = True
+            End If
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' Whether a role may only view or also manage; ManagePrint gives the text.
+        ''' </summary>
+        Public Shared Function ManageDropdown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = 0) As DropDownList
+            Return FillList(aDrop, Selected, "", New String() {"0|View", "1|Manage"})
+        End Function
+
+        ''' <summary>
+        ''' Where a title bar shows its image: 0 left of the title, 1 right of it, 2 above, 3 below.
+        ''' With SelectText, a first item of value -1 asks for a choice.
+        ''' </summary>
+        Public Shared Function AlignImageDropdown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = -1, Optional ByVal SelectText As String = "") As DropDownList
+            Return FillList(aDrop, Selected, SelectText, New String() {"0|Left", "1|Right", "2|Top", "3|Bottom"})
+        End Function
+
+        ''' <summary>
+        ''' Which source file of a module definition or template the face files list checks:
+        ''' desktop, mobile, or edit (the layout source for templates).
+        ''' </summary>
+        Public Shared Function ModuleSelectDropDown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = 0) As DropDownList
+            Return FillList(aDrop, Selected, "", New String() {"0|Desktop", "1|Mobile", "2|Edit / Layout"})
+        End Function
+
+        ''' <summary>
+        ''' What the face files list shows: templates, module definitions or user controls.
+        ''' </summary>
+        Public Shared Function ModTypeSelectDropDown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = 0) As DropDownList
+            Return FillList(aDrop, Selected, "", New String() {"0|Templates", "1|Modules", "2|User Controls"})
+        End Function
+
+        ''' <summary>
+        ''' The kind of a module definition (defType): a desktop module or a management module.
+        ''' </summary>
+        Public Shared Function DefinitionDropdown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = 0) As DropDownList
+            Return FillList(aDrop, Selected, "", New String() {"0|Desktop", "1|Management"})
+        End Function
+
+        ''' <summary>
+        ''' The global types of GroupType (-1 lists the type groups themselves), through GlobalTypesDB.
+        ''' </summary>
+        Public Sub GlobalTypeDropdown(ByVal GroupType As Integer, Optional ByVal SelectedNumber As Integer = -1, Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal portalID As Integer = -1, Optional ByVal FirstElement As String = "", Optional ByVal UseValue As Boolean = False, Optional ByVal UseID As Boolean = False)
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.GlobalTypesDB(mConnection)
+            aData.GlobalTypeDropdown(GroupType, SelectedNumber, aDrop, portalID, FirstElement, UseValue, UseID)
+        End Sub
+
+        ''' <summary>
+        ''' The configurations of a portal (-1 all), keyed by IDConfig.
+        ''' </summary>
+        Public Function ConfigDropdown(ByRef aDrop As DropDownList, Optional ByVal SelectedConfig As Integer = -1, Optional ByVal NoText As String = "No Configurations", Optional ByVal AllText As String = "All Configurations", Optional ByVal PortalID As Integer = -1) As DropDownList
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.ConfigDB(mConnection)
+            FillRows(aDrop, aData.GetConfigDS(PortalID), "Title", "IDConfig", SelectedConfig, NoText, AllText)
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' The tables of a configuration, keyed by IDConfigTables.
+        ''' </summary>
+        Public Function ConfigTablesDropdown(ByRef aDrop As DropDownList, Optional ByVal SelectedTable As Integer = -1, Optional ByVal NoText As String = "No Tables", Optional ByVal AllText As String = "All Tables", Optional ByVal ConfigID As Integer = -1) As DropDownList
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.ConfigDB(mConnection)
+            FillRows(aDrop, aData.GetConfigTablesDS(ConfigID), "Title", "IDConfigTables", SelectedTable, NoText, AllText)
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' Module definitions of a configuration and portal (-1 any), keyed by IDModuleDef;
+        ''' ShowAll lists the unreleased ones too.
+        ''' </summary>
+        Public Function ModuleDropdown(ByRef aDrop As DropDownList, Optional ByVal SelectedDef As Integer = -1, Optional ByVal ConfigID As Integer = -1, Optional ByVal PortalID As Integer = -1, Optional ByVal NoText As String = "No Modules", Optional ByVal AllText As String = "All Modules", Optional ByVal ShowAll As Boolean = True) As DropDownList
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.ModulesDB(mConnection)
+            FillRows(aDrop, aData.GetModuleDefDS(ConfigID, PortalID, ShowAll), "FriendlyName", "IDModuleDef", SelectedDef, NoText, AllText)
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' The modules placed on a page (and face, -1 any), keyed by IDModules.
+        ''' </summary>
+        Public Function ModulePageDropdown(ByRef aDrop As DropDownList, ByVal ElementID As Integer, Optional ByVal SelectedModule As Integer = -1, Optional ByVal FacesID As Integer = -1, Optional ByVal NoText As String = "No Modules", Optional ByVal AllText As String = "All Modules") As DropDownList
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.ModulesDB(mConnection)
+            FillRows(aDrop, aData.GetModulesByElementIDDS(ElementID, FacesID), "ModuleTitle", "IDModules", SelectedModule, NoText, AllText)
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' The pages of a tab and portal (-1 any), keyed by IDElements, leaving out ExcludeID
+        ''' (the page being copied to); ShowAll lists unreleased pages too.
+        ''' </summary>
+        Public Function ElementDropdown(ByRef aDrop As DropDownList, Optional ByVal SelectedElement As Integer = -1, Optional ByVal TabID As Integer = -1, Optional ByVal PortalID As Integer = -1, Optional ByVal NoText As String = "No Pages", Optional ByVal AllText As String = "All Pages", Optional ByVal ShowAll As Boolean = True, Optional ByVal ExcludeID As Integer = 0, Optional ByVal ShowTabName As Boolean = False) As DropDownList
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.ElementsDB(mConnection)
+            FillRows(aDrop, aData.GetElementsDS(TabID, PortalID, ShowAll, ShowTabName), "ElName", "IDElements", SelectedElement, NoText, AllText, "-1", CStr(ExcludeID))
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' The skins of a portal, keyed by IDSkins; AllText (value -1) stands for the default.
+        ''' </summary>
+        Public Function SkinDropdown(ByRef aDrop As DropDownList, Optional ByVal SelectedSkin As Integer = -1, Optional ByVal PortalID As Integer = -1, Optional ByVal NoText As String = "No Skins", Optional ByVal AllText As String = "All Skins") As DropDownList
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.ElementsDB(mConnection)
+            FillRows(aDrop, aData.GetSkinsDS(PortalID), "Title", "IDSkins", SelectedSkin, NoText, AllText)
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' The faces (templates) of a portal, keyed by IDFaces; AllText (value -1) stands for the default.
+        ''' </summary>
+        Public Function FaceDropdown(ByRef aDrop As DropDownList, Optional ByVal SelectedFace As Integer = -1, Optional ByVal PortalID As Integer = -1, Optional ByVal NoText As String = "No Faces", Optional ByVal AllText As String = "All Faces") As DropDownList
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.ElementsDB(mConnection)
+            FillRows(aDrop, aData.GetFacesDS(PortalID), "Title", "IDFaces", SelectedFace, NoText, AllText)
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' The face groups of a portal. Without RootPath the items are keyed by IDFaceGroups and
+        ''' SelectedGroup selects; with a RootPath they carry the groups' folders (FilePath), the
+        ''' first item stands for RootPath, and SelectedPath selects.
+        ''' </summary>
+        Public Function FaceGroupDropdown(ByRef aDrop As DropDownList, Optional ByVal SelectedGroup As Integer = -1, Optional ByVal PortalID As Integer = -1, Optional ByVal NoText As String = "No Face Groups", Optional ByVal AllText As String = "All Face Groups", Optional ByVal SelectedPath As String = "", Optional ByVal RootPath As String = "") As DropDownList
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.ElementsDB(mConnection)
+            If RootPath.Length = 0 Then
+                FillRows(aDrop, aData.GetFaceGroupsDS(PortalID), "Title", "IDFaceGroups", SelectedGroup, NoText, AllText)
+            Else
+                FillRows(aDrop, aData.GetFaceGroupsDS(PortalID), "Title", "FilePath", SelectedPath, NoText, AllText, RootPath)
+            End If
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' The languages of a portal, keyed by IDLanguage; ShowAll lists unreleased ones too.
+        ''' </summary>
+        Public Function LanguageDropdown(ByRef aDrop As DropDownList, Optional ByVal SelectedLanguage As Integer = -1, Optional ByVal PortalID As Integer = -1, Optional ByVal NoText As String = "No Languages", Optional ByVal AllText As String = "All Languages", Optional ByVal ShowAll As Boolean = False) As DropDownList
+            If aDrop Is Nothing Then aDrop = New DropDownList
+            Dim aData As New beldaVan.Data.PortalDB(mConnection)
+            FillRows(aDrop, aData.GetLanguageDS(PortalID, ShowAll), "Title", "IDLanguage", SelectedLanguage, NoText, AllText)
+            Return aDrop
+        End Function
+
+        ''' <summary>
+        ''' The roles of a portal, keyed by IDRoles, into a drop-down list or a list box.
+        ''' </summary>
+        Public Function RolesDropdown(ByVal aDrop As ListControl, Optional ByVal SelectedRole As Integer = -1, Optional ByVal PortalID As Integer = -1, Optional ByVal NoText As String = "No Roles", Optional ByVal AllText As String = "") As ListControl
+            Dim aData As New beldaVan.Data.UsersDB(mConnection)
+            Return FillRows(aDrop, aData.GetRolesDS(PortalID), "RoleName", "IDRoles", SelectedRole, NoText, AllText)
+        End Function
+
+        ''' <summary>
+        ''' Fills aDrop from the first table of ds: an AllText item of value FirstValue when AllText
+        ''' is given, then one item per row (a row whose fields can't be read is skipped, as is the
+        ''' one of value ExcludeValue); with no rows only a NoText item of value FirstValue. The
+        ''' item of value Selected is marked.
+        ''' </summary>
+        Private Shared Function FillRows(ByVal aDrop As ListControl, ByVal ds As DataSet, ByVal TextField As String, ByVal ValueField As String, ByVal Selected As String, ByVal NoText As String, ByVal AllText As String, Optional ByVal FirstValue As String = "-1", Optional ByVal ExcludeValue As String = Nothing) As ListControl
+            aDrop.Items.Clear()
+            If ds.Tables(0).Rows.Count > 0 Then
+                If Not AllText Is Nothing AndAlso AllText.Length > 0 Then aDrop.Items.Add(New ListItem(AllText, FirstValue))
+                For Each row As DataRow In ds.Tables(0).Rows
+                    Try
+                        If CStr(row(ValueField)) <> ExcludeValue Then aDrop.Items.Add(New ListItem(CStr(row(TextField)), CStr(row(ValueField))))
+                    Catch ex As InvalidCastException
+                    End Try
+                Next
+            ElseIf Not NoText Is Nothing AndAlso NoText.Length > 0 Then
+                aDrop.Items.Add(New ListItem(NoText, FirstValue))
+            End If
+            Dim iSel As ListItem = aDrop.Items.FindByValue(Selected)
+            If Not iSel Is Nothing Then iSel.Selected = True
+            Return aDrop
+        End Function
+
+        ''' <summary>
         ''' Fills aDrop (a new list when Nothing) with "value|text" entries, after a SelectText item
         ''' of value -1 when one is given, and marks the item of value Selected.
         ''' </summary>

@@ -1084,7 +1084,7 @@ Namespace Core.Support
             End Try
         End Function
 
-        Overloads Function StoreCache(ByVal Key As String, ByRef aDataSet As DataSet, ByVal ForceCacheTime As Integer, Optional ByVal onlyRecordID As Integer = 0, Optional ByVal UpdateIfPresent As Boolean = False, _
+        Overloads Function StoreCache(ByVal Key As String, ByRef aDataSet As DataSet, Optional ByVal ForceCacheTime As Integer = -1, Optional ByVal onlyRecordID As Integer = 0, Optional ByVal UpdateIfPresent As Boolean = False, _
             Optional ByRef tDataSet As DataSet = Nothing) As Boolean
 
             'Key param is name of the Session variable for caching the merged dataset
@@ -1126,9 +1126,10 @@ Namespace Core.Support
         ''' <summary>
         ''' Stores anObject itself, not a copy, so later changes to it show in the cache. When an
         ''' entry exists and UpdateIfPresent is off, anObject is replaced by the cached object and
-        ''' False is returned.
+        ''' False is returned. Without ForceCacheTime the entry goes to the page cache for 30 minutes,
+        ''' where the readers of such per-user entries (ReadAnyCache with 30) look.
         ''' </summary>
-        Function StoreAnyCache(ByVal Key As String, ByRef anObject As Object, ByVal ForceCacheTime As Integer, Optional ByVal UpdateIfPresent As Boolean = False) As Boolean
+        Function StoreAnyCache(ByVal Key As String, ByRef anObject As Object, Optional ByVal ForceCacheTime As Integer = 30, Optional ByVal UpdateIfPresent As Boolean = False) As Boolean
 
             'Key param is name of the Session variable for caching the merged dataset
             ' if forcecachetime is 0, will not cache... not sure if thats the correct assumption here...
@@ -1224,7 +1225,7 @@ Namespace Core.Support
         ''' Hands back a copy, so callers can change the dataset without altering the cached one. A
         ''' cached value that is not a DataSet fails the cast and gives False.
         ''' </summary>
-        Overloads Function ReadCache(ByVal Key As String, ByRef aDataSet As DataSet, ByVal ForceCacheTime As Integer) As Boolean
+        Overloads Function ReadCache(ByVal Key As String, ByRef aDataSet As DataSet, Optional ByVal ForceCacheTime As Integer = -1) As Boolean
             Try
                 ' check cache time
                 Select Case ForceCacheTime
@@ -3274,12 +3275,12 @@ GetResults:             If ReturnNothing Then
         ''' is returned.
         ''' </summary>
         Function BuildLink(ByVal Internal As Boolean, _
-            ByVal TypeID As Integer, _
-            ByVal ItemID As Integer, _
-            ByVal IDElements As Integer, _
-            ByVal IDTab As Integer, _
-            ByVal URL As String, ByVal PortalID As Integer, _
-            ByVal _AppendPath As String, _
+            Optional ByVal TypeID As Integer = 0, _
+            Optional ByVal ItemID As Integer = 0, _
+            Optional ByVal IDElements As Integer = -1, _
+            Optional ByVal IDTab As Integer = -1, _
+            Optional ByVal URL As String = "", Optional ByVal PortalID As Integer = -1, _
+            Optional ByVal _AppendPath As String = "", _
             Optional ByVal AppendVarAddition As Boolean = False) As String
             Dim retVal As String = ""
             If _AppendPath Is Nothing Then _AppendPath = ""
