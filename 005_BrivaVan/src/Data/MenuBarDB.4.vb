@@ -19,7 +19,7 @@ Partial Public Class MenuBarDB
     ''' Nothing rather than an empty array, so callers must test for Nothing before using the
     ''' result.
     ''' </summary>
-    Public Function GetMenuItemOBJ(ByVal ParentItemID As Integer, Optional ByVal portalID As Integer = -1, Optional ByVal ShowAll As Boolean = False) As MenuItem()
+    Public Function GetMenuItemOBJ(ByVal ParentItemID As Integer, Optional ByVal portalID As Integer = -1, Optional ByVal ShowAll As Boolean = False) As Transport.MenuItem()
         'OBJECT
         Try
 
@@ -35,13 +35,13 @@ Partial Public Class MenuBarDB
             If dv.Count > 0 Then
                 ' VB sizes arrays by upper bound, so Count - 1 gives exactly Count slots; e.g. 5
                 ' rows make list(4), indexes 0 to 4.
-                Dim list(dv.Count - 1) As MenuItem
+                Dim list(dv.Count - 1) As Transport.MenuItem
                 Dim i As Integer = 0
                 For Each r In dv
                     ' Argument order must match the MenuItem constructor's parameter order, since
                     ' everything is passed by position. A NULL or missing column in any row fails
                     ' its cast and goes to the Catch, so no partial list is ever returned.
-                    list(i) = New MenuItem( _
+                    list(i) = New Transport.MenuItem( _
                     CType(r("IDMenuItem"), Integer), _
                     CType(r("iName"), String), _
                     CType(r("Title"), String), _

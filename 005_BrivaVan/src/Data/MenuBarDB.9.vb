@@ -87,9 +87,9 @@ Namespace Data
                 ConfigureMenus(TheMenu, MenuBarID, MenuBarGroupID, objPageUtils)
                 'Load the DS
                 'The results of this query get a lot of sorting and processing, so stash it in cache
-                If Not objPageUtils.ReadCache("MenuItems:" & MenuBarID, objDataSet) Then
+                If Not objPageUtils.ReadCache("MenuItems:" & MenuBarID, objDataSet, -1) Then
                     objDataSet = GetMenuLinkDetailsDS(MenuBarID)
-                    objPageUtils.StoreCache("MenuItems:" & MenuBarID, objDataSet)
+                    objPageUtils.StoreCache("MenuItems:" & MenuBarID, objDataSet, -1)
                 End If
                 ' This runs before addSubMenu so SelectedToolID is set for the current request.
                 ScanLink(objDataSet.Tables(0), CurrentUserID, CurrentLink)

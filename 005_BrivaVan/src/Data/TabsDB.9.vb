@@ -75,7 +75,7 @@ CheckOffImage:
                             Item.CaptionCssClass = dIcssOff
                         End If
 
-                        Item.URL = objPageUtils.BuildLink(dr("LinkInternal"), dr("ElType"), dr("ElItemID"), dr("LinkelID"), dr("LinkTabID"), dr("ElURL"), dr("PortalID"))
+                        Item.URL = objPageUtils.BuildLink(dr("LinkInternal"), dr("ElType"), dr("ElItemID"), dr("LinkelID"), dr("LinkTabID"), dr("ElURL"), dr("PortalID"), "")
 
                         Dim s As String = DirectCast(objPageUtils.Context.Items("System.Sections"), Sections).Section("Element").Code & "=" & CStr(elID)
 

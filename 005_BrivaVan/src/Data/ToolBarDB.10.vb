@@ -26,9 +26,9 @@ Namespace Data
                 Dim UserID As Integer = 0
                 ' The cache key is per toolbar, so every menu for the same ToolBarID shares one
                 ' DataSet until the cache entry is dropped.
-                If Not aPageUtils.ReadCache("ToolBar:" & ToolBarID, objDS) Then
+                If Not aPageUtils.ReadCache("ToolBar:" & ToolBarID, objDS, -1) Then
                     objDS = GetToolBarDetailsDS(ToolBarID)
-                    aPageUtils.StoreCache("ToolBar:" & ToolBarID, objDS)
+                    aPageUtils.StoreCache("ToolBar:" & ToolBarID, objDS, -1)
                 End If
 
 
@@ -75,7 +75,7 @@ Namespace Data
                             ' becomes 30. Non-numeric sizes are left as they are.
                             If groupHeight.Length > 0 Then
                                 Dim enumerate As MenuItems.ItemEnumerator = SubMenu.TopGroup.Items.GetEnumerator
-                                Dim iterate As MenuItem
+                                Dim iterate As ALSARO.WebControls.Navigation.MenuItem
                                 While enumerate.MoveNext
                                     iterate = enumerate.Current
                                     If IsNumeric(iterate.Height) And IsNumeric(groupHeight) Then
@@ -86,7 +86,7 @@ Namespace Data
 
                             If groupWidth.Length > 0 Then
                                 Dim enumerate As MenuItems.ItemEnumerator = SubMenu.TopGroup.Items.GetEnumerator
-                                Dim iterate As MenuItem
+                                Dim iterate As ALSARO.WebControls.Navigation.MenuItem
                                 While enumerate.MoveNext
                                     iterate = enumerate.Current
                                     If IsNumeric(iterate.Width) And IsNumeric(groupWidth) Then

@@ -65,10 +65,10 @@ Partial Public Class ToolBarDB
 
     End Function
 
-    Public Function SaveAllToolItem(ByRef objToolItem() As ToolItem) As Integer
+    Public Function SaveAllToolItem(ByRef objToolItem() As Transport.ToolItem) As Integer
 
         Dim intProcessed As Integer
-        Dim objc As ToolItem
+        Dim objc As Transport.ToolItem
 
         ' object returned will be null if there is no record
         If objToolItem Is Nothing Then
@@ -101,7 +101,7 @@ Partial Public Class ToolBarDB
 
     End Function
 
-    Public Function GetSingleToolItemOBJ(ByVal IDToolItem As Integer) As ToolItem
+    Public Function GetSingleToolItemOBJ(ByVal IDToolItem As Integer) As Transport.ToolItem
 
         Try
 
@@ -125,7 +125,7 @@ Partial Public Class ToolBarDB
                 ' With no row the function returns Nothing.
                 If reader.Read Then
 
-                    GetSingleToolItemOBJ = New ToolItem
+                    GetSingleToolItemOBJ = New Transport.ToolItem
 
                     ' Every column read below must be non-NULL, since CType cannot convert DBNull.
                     ' A failed cast jumps to Catch with the function result already holding the
@@ -325,7 +325,7 @@ Partial Public Class ToolBarDB
     ''' <summary>
     ''' Returns the saved item's ID on success. Returns 0 on failure or for a Nothing argument.
     ''' </summary>
-    Public Function SaveToolItem(ByRef objToolItem As ToolItem) As Integer
+    Public Function SaveToolItem(ByRef objToolItem As Transport.ToolItem) As Integer
 
         Dim outNew As Integer = 0
 
@@ -369,7 +369,7 @@ Partial Public Class ToolBarDB
 
     End Function
 
-    Public Function GetToolItemOBJ(ByVal ToolBarID As Integer) As ToolItem()
+    Public Function GetToolItemOBJ(ByVal ToolBarID As Integer) As Transport.ToolItem()
         Try
             Dim ds As DataSet
             ds = GetToolItemDS(ToolBarID)
@@ -382,7 +382,7 @@ Partial Public Class ToolBarDB
 
             If dataView.Count > 0 Then
 
-                Dim TabControl(dataView.Count - 1) As ToolItem
+                Dim TabControl(dataView.Count - 1) As Transport.ToolItem
                 ' q is the next free slot, one per row, so it never passes dataView.Count - 1.
                 Dim q As Integer = 0
                 For Each dr As DataRowView In dataView
@@ -391,7 +391,7 @@ Partial Public Class ToolBarDB
                     ' parameter order exactly. Unlike the insert and update calls, this one
                     ' includes LastUpdated. Any NULL column fails its cast, and the whole call
                     ' then returns Nothing.
-                    TabControl(q) = New ToolItem(CType(dr("IDToolItem"), Integer), CType(dr("ToolBarID"), Integer), CType(dr("iName"), String), CType(dr("Title"), String), CType(dr("iAlt"), String), CType(dr("Sort"), Integer), CType(dr("AppendVars"), String), CType(dr("tabType"), Integer), CType(dr("tabItemID"), Integer), CType(dr("Selected"), Integer), CType(dr("Internal"), Boolean), CType(dr("TabID"), Integer), CType(dr("ElementsID"), Integer), CType(dr("PortalID"), Integer), CType(dr("EnableCounts"), Integer), CType(dr("spCountType"), String), CType(dr("AuthorizedRoles"), String), CType(dr("RequireLogin"), Integer), CType(dr("Release"), Integer), CType(dr("LastUpdated"), Date), CType(dr("iURL"), String), CType(dr("ShowTitle"), Boolean), CType(dr("ShowImage"), Boolean), CType(dr("gCss"), String), CType(dr("gHeight"), String), CType(dr("gItemSpacing"), Integer), CType(dr("gSelectedCss"), String), CType(dr("gWidth"), String), CType(dr("iCausesValidation"), Boolean), CType(dr("iClientSideOnClick"), String), CType(dr("iCssDown"), String), CType(dr("iCssOver"), String), CType(dr("iHeight"), String), CType(dr("GroupID"), String), CType(dr("iID"), String), CType(dr("iImage"), String), CType(dr("iImageDown"), String), CType(dr("iImageOver"), String), CType(dr("iIsDisabled"), Boolean), CType(dr("iItemType"), Integer), CType(dr("iShortCut"), String), CType(dr("iLIcon"), String), CType(dr("iLIconDown"), String), CType(dr("iLIconOver"), String), CType(dr("iLIconWidth"), Integer), CType(dr("iLIconHeight"), Integer), CType(dr("iRIcon"), String), CType(dr("iRIconDown"), String), CType(dr("iRIconOver"), String), CType(dr("iRIconWidth"), Integer), CType(dr("iRIconHeight"), Integer), CType(dr("NoWrap"), Boolean), CType(dr("iSearchText"), String), CType(dr("iSCssDown"), String), CType(dr("iSCssOver"), String), CType(dr("iSImage"), String), CType(dr("iSImageDown"), String), CType(dr("iSImageOver"), String), CType(dr("iSLIcon"), String), CType(dr("iSLIconDown"), String), CType(dr("iSLIconOver"), String), CType(dr("iSRIcon"), String), CType(dr("iSRIconDown"), String), CType(dr("iSRIconOver"), String), CType(dr("iURLTarget"), String), CType(dr("iCss"), String), CType(dr("iSCss"), String), CType(dr("iTextAlign"), Integer), CType(dr("iWidth"), String))
+                    TabControl(q) = New Transport.ToolItem(CType(dr("IDToolItem"), Integer), CType(dr("ToolBarID"), Integer), CType(dr("iName"), String), CType(dr("Title"), String), CType(dr("iAlt"), String), CType(dr("Sort"), Integer), CType(dr("AppendVars"), String), CType(dr("tabType"), Integer), CType(dr("tabItemID"), Integer), CType(dr("Selected"), Integer), CType(dr("Internal"), Boolean), CType(dr("TabID"), Integer), CType(dr("ElementsID"), Integer), CType(dr("PortalID"), Integer), CType(dr("EnableCounts"), Integer), CType(dr("spCountType"), String), CType(dr("AuthorizedRoles"), String), CType(dr("RequireLogin"), Integer), CType(dr("Release"), Integer), CType(dr("LastUpdated"), Date), CType(dr("iURL"), String), CType(dr("ShowTitle"), Boolean), CType(dr("ShowImage"), Boolean), CType(dr("gCss"), String), CType(dr("gHeight"), String), CType(dr("gItemSpacing"), Integer), CType(dr("gSelectedCss"), String), CType(dr("gWidth"), String), CType(dr("iCausesValidation"), Boolean), CType(dr("iClientSideOnClick"), String), CType(dr("iCssDown"), String), CType(dr("iCssOver"), String), CType(dr("iHeight"), String), CType(dr("GroupID"), String), CType(dr("iID"), String), CType(dr("iImage"), String), CType(dr("iImageDown"), String), CType(dr("iImageOver"), String), CType(dr("iIsDisabled"), Boolean), CType(dr("iItemType"), Integer), CType(dr("iShortCut"), String), CType(dr("iLIcon"), String), CType(dr("iLIconDown"), String), CType(dr("iLIconOver"), String), CType(dr("iLIconWidth"), Integer), CType(dr("iLIconHeight"), Integer), CType(dr("iRIcon"), String), CType(dr("iRIconDown"), String), CType(dr("iRIconOver"), String), CType(dr("iRIconWidth"), Integer), CType(dr("iRIconHeight"), Integer), CType(dr("NoWrap"), Boolean), CType(dr("iSearchText"), String), CType(dr("iSCssDown"), String), CType(dr("iSCssOver"), String), CType(dr("iSImage"), String), CType(dr("iSImageDown"), String), CType(dr("iSImageOver"), String), CType(dr("iSLIcon"), String), CType(dr("iSLIconDown"), String), CType(dr("iSLIconOver"), String), CType(dr("iSRIcon"), String), CType(dr("iSRIconDown"), String), CType(dr("iSRIconOver"), String), CType(dr("iURLTarget"), String), CType(dr("iCss"), String), CType(dr("iSCss"), String), CType(dr("iTextAlign"), Integer), CType(dr("iWidth"), String))
                     q = q + 1
                 Next
 

@@ -1445,11 +1445,11 @@ Namespace Data
         ''' with a positive ID. Example: 5 items with one Nothing element and one failed update
         ''' return 3.
         ''' </summary>
-        Public Function SaveAllTreeItem(ByRef objTreeItem() As TreeItem) As Integer
+        Public Function SaveAllTreeItem(ByRef objTreeItem() As Transport.TreeItem) As Integer
 
             If objTreeItem Is Nothing Then Return -1
 
-            Dim SingleTreeItem As TreeItem
+            Dim SingleTreeItem As Transport.TreeItem
             Dim RecordCount As Integer = 0
 
             Try
@@ -1476,9 +1476,9 @@ Namespace Data
         ''' <summary>
         ''' This returns Nothing when no row exists for the ID. Only the first row is read.
         ''' </summary>
-        Public Function GetSingleTreeItemOBJ(ByVal IDTreeItem As Integer) As TreeItem
+        Public Function GetSingleTreeItemOBJ(ByVal IDTreeItem As Integer) As Transport.TreeItem
 
-            Dim objTreeItem As TreeItem = Nothing
+            Dim objTreeItem As Transport.TreeItem = Nothing
 
             Try
                 'Initialize the Connection 
@@ -1504,7 +1504,7 @@ Namespace Data
 
                 If objReader Is Nothing = False Then
                     If objReader.Read Then
-                        objTreeItem = New TreeItem
+                        objTreeItem = New Transport.TreeItem
 
                         ' Every column is converted without a NULL test. A NULL in any of them
                         ' raises InvalidCastException, which is handled by the catch below.
@@ -1596,7 +1596,7 @@ Namespace Data
         ''' <summary>
         ''' This returns the item's ID when the save succeeds, and 0 for Nothing or any failure.
         ''' </summary>
-        Public Function SaveTreeItem(ByRef objTreeItem As TreeItem) As Integer
+        Public Function SaveTreeItem(ByRef objTreeItem As Transport.TreeItem) As Integer
             Dim RecordCount As Integer = 0
 
             If objTreeItem Is Nothing Then
@@ -1635,7 +1635,7 @@ Namespace Data
         ''' This returns Nothing when the parent has no rows and also when an error occurs. Callers
         ''' must check for Nothing before looping.
         ''' </summary>
-        Public Function GetTreeItemOBJ(ByVal ParentItemID As Integer, Optional ByVal portalID As Integer = -1, Optional ByVal ShowAll As Boolean = False) As TreeItem()
+        Public Function GetTreeItemOBJ(ByVal ParentItemID As Integer, Optional ByVal portalID As Integer = -1, Optional ByVal ShowAll As Boolean = False) As Transport.TreeItem()
             Try
                 Dim DSs As DataSet = GetTreeItemDS(ParentItemID, portalID, ShowAll)
 
@@ -1645,7 +1645,7 @@ Namespace Data
 
                 If DVs.Count > 0 Then
                     ' The array holds one slot per row. Example: 3 child rows give indexes 0 to 2.
-                    Dim myObjCollection(DVs.Count - 1) As TreeItem
+                    Dim myObjCollection(DVs.Count - 1) As Transport.TreeItem
                     Dim CurrentRowView As DataRowView
                     Dim intCount As Integer = 0
 
@@ -1654,7 +1654,7 @@ Namespace Data
                         ' The arguments are positional and must follow the parameter order of the
                         ' TreeItem constructor. A NULL in any column throws during conversion and
                         ' sends the whole call to the catch below.
-                        myObjCollection(intCount) = New TreeItem( _
+                        myObjCollection(intCount) = New Transport.TreeItem( _
                         CInt(CurrentRowView("IDTreeItem")), _
                         CStr(CurrentRowView("NodeName")), _
                         CInt(CurrentRowView("StartItemID")), _

@@ -45,7 +45,7 @@ Namespace Data
                     ' ********************************************************************************************************
                     ' Start Build The Panel
                     ' ********************************************************************************************************
-                    If Not objPageUtils.ReadCache("TabList:" & TabListID, dsTab) Then
+                    If Not objPageUtils.ReadCache("TabList:" & TabListID, dsTab, -1) Then
                         ' On a cache miss the data set is loaded and cached. A failed store does
                         ' not stop the build, which still uses the freshly loaded rows.
                         dsTab = GetTabLinkDS(TabListID, False)
@@ -56,7 +56,7 @@ Namespace Data
 
                     ' A visitor refused access to the tab table gets False straight away, and
                     ' TheNav visibility is left untouched.
-                    If objUser.AllowAccess(dsTab.Tables(0)) = False Then
+                    If objUser.AllowAccess(dsTab.Tables(0), "AuthorizedRoles") = False Then
                         Return False
                     End If
 

@@ -663,17 +663,17 @@ Namespace Transport
 		End Property
 
 		Public Function ToDataSet( _
-				Optional ByRef objGraph As Graph() = nothing) As Data.DataSet
+				Optional ByRef objGraph As Graph() = nothing) As System.Data.DataSet
 			
 			Dim obj as Graph
 			Try
-				Dim dsGraph As Data.DataSet
+				Dim dsGraph As System.Data.DataSet
 				If me.CreateDataset(dsGraph) Then
 					' Without an array, one row is written from this instance. With an array, one
 					' row is written per element, and this instance's own values are ignored. An
 					' empty array gives a data set whose table has no rows.
 					if objGraph Is Nothing then
-						Dim newrow As Data.DataRow
+						Dim newrow As System.Data.DataRow
 						newrow = dsGraph.Tables("Graph").NewRow
 						newrow("IDGraph") = _IDGraph
 						newrow("CreatedByUsersID") = _CreatedByUsersID
@@ -701,7 +701,7 @@ Namespace Transport
 
 						dsGraph.Tables("Graph").Rows.Add(newrow)
 					Else
-						Dim newrow As Data.DataRow
+						Dim newrow As System.Data.DataRow
 						For Each obj in objGraph
 							newrow = dsGraph.Tables("Graph").NewRow
 							' A Nothing element in the array makes this line throw, which ends the
@@ -755,7 +755,7 @@ Namespace Transport
 		End Function
 
 		Public Function FromDataSet( _
-				ByRef dsGraph As Data.DataSet, _
+				ByRef dsGraph As System.Data.DataSet, _
 				Optional ByRef objGraph As Graph() = nothing, _
 				Optional TableIndex As Integer = 0) As Boolean
 			if dsGraph Is Nothing then
@@ -763,16 +763,16 @@ Namespace Transport
 			end if
 			Dim ReturnValue As Boolean = true
 			Try
-			Dim dvData As Data.DataView
+			Dim dvData As System.Data.DataView
 			' TableIndex selects the table. An index out of range is caught and reported as False.
-			dvData = New Data.DataView(dsGraph.Tables(TableIndex))
+			dvData = New System.Data.DataView(dsGraph.Tables(TableIndex))
 			if dvData.Count > 0 then
 				Dim dataCounter As Integer = 0
 				' Passing any array, even an empty one, selects array mode. Passing Nothing loads
 				' only the first row into this instance. That single-row load writes fields
 				' directly, so no change events fire and the dirty flag is untouched.
 				if objGraph is Nothing then
-					Dim drvData As Data.DataRowView = dvData.Item(0)
+					Dim drvData As System.Data.DataRowView = dvData.Item(0)
 
 					' A DBNull in any column makes its CType throw, and the catch then returns
 					' False. Fields assigned above the failing one keep their new values, so the
@@ -805,7 +805,7 @@ Namespace Transport
 					' to 2. If a row fails to convert, the entries from that row on stay Nothing
 					' and the method returns False.
 					Redim objGraph(dvData.Count-1)
-					Dim newrow As Data.DataRowView
+					Dim newrow As System.Data.DataRowView
 					For Each newrow In dvData
 						objGraph(dataCounter) = New Graph
 						' Fill writes the fields directly, so the new records start out not dirty
@@ -835,13 +835,13 @@ Namespace Transport
 		End Function
 
 		Public Function CreateDataset( _
-				ByRef dsGraph As Data.DataSet) As Boolean
+				ByRef dsGraph As System.Data.DataSet) As Boolean
 
 			Dim ReturnValue As Boolean = true
 			Try
-				dsGraph = new Data.DataSet
-				Dim newtable As Data.DataTable = dsGraph.Tables.Add("Graph")
-				Dim newcolumn As Data.DataColumn
+				dsGraph = new System.Data.DataSet
+				Dim newtable As System.Data.DataTable = dsGraph.Tables.Add("Graph")
+				Dim newcolumn As System.Data.DataColumn
 				newcolumn = newtable.Columns.Add("IDGraph", Type.GetType("System.Int32"))
 				newtable.Columns.Add("CreatedByUsersID", Type.GetType("System.Int32"))
 				newtable.Columns.Add("CreatedDate", Type.GetType("System.DateTime"))
@@ -868,7 +868,7 @@ Namespace Transport
 				' Making IDGraph the primary key is what rejects duplicate IDs in ToDataSet. The
 				' column names here must match the names read and written in ToDataSet,
 				' FromDataSet and the bag methods.
-				newtable.PrimaryKey = New Data.DataColumn () {newcolumn}
+				newtable.PrimaryKey = New System.Data.DataColumn () {newcolumn}
 				Catch ex As System.Exception
 				if me.ThrowErrors then
 					me.RaiseError(me, ex)				
@@ -955,7 +955,7 @@ Namespace Transport
 		End Function
 
 		Public Function ToPropertyBag( _
-			ByRef dsGraph As Data.DataSet, _
+			ByRef dsGraph As System.Data.DataSet, _
 			Optional RowIndex As Integer = 0, _
 			Optional TableIndex As Integer = 0, _
 			Optional DefaultProperty As String = nothing, _
@@ -971,13 +971,13 @@ Namespace Transport
 				If me.CreatePropertyBag(ToPropertyBag, DefaultProperty, DisplayProperty) Is nothing then
 					return nothing
 				end if
-				Dim dvData As Data.DataView
-				dvData = New Data.DataView(dsGraph.Tables(TableIndex))
+				Dim dvData As System.Data.DataView
+				dvData = New System.Data.DataView(dsGraph.Tables(TableIndex))
 				' A RowIndex at or past the row count returns a bag that has its specs but no
 				' values. A negative RowIndex passes this test and then fails in Item, which the
 				' catch turns into Nothing.
 				if dvData.Count > RowIndex then
-					Dim drvData As Data.DataRowView = dvData.Item(RowIndex)
+					Dim drvData As System.Data.DataRowView = dvData.Item(RowIndex)
 
 					ToPropertyBag.Properties("IDGraph").InitializeValues(drvData.Item("IDGraph"))
 					ToPropertyBag.Properties("CreatedByUsersID").InitializeValues(drvData.Item("CreatedByUsersID"))
@@ -1015,7 +1015,7 @@ Namespace Transport
 		End Function
 
 		Public Function ToPreviewBag( _
-			ByRef dsGraph As Data.DataSet, _
+			ByRef dsGraph As System.Data.DataSet, _
 			Optional RowIndex As Integer = 0, _
 			Optional TableIndex As Integer = 0, _
 			Optional DefaultProperty As String = nothing, _
@@ -1032,11 +1032,11 @@ Namespace Transport
 				If me.CreatePreviewBag(ToPreviewBag, true, DefaultProperty, DisplayProperty) Is nothing then
 					return nothing
 				end if
-				Dim dvData As Data.DataView
-				dvData = New Data.DataView(dsGraph.Tables(TableIndex))
+				Dim dvData As System.Data.DataView
+				dvData = New System.Data.DataView(dsGraph.Tables(TableIndex))
 				' As in ToPropertyBag, a RowIndex past the rows gives a bag without values.
 				if dvData.Count > RowIndex then
-					Dim drvData As Data.DataRowView = dvData.Item(RowIndex)
+					Dim drvData As System.Data.DataRowView = dvData.Item(RowIndex)
 
 					ToPreviewBag.Properties("IDGraph").InitializeValues(drvData.Item("IDGraph"))
 					ToPreviewBag.Properties("CreatedByUsersID").InitializeValues(drvData.Item("CreatedByUsersID"))
@@ -1074,7 +1074,7 @@ Namespace Transport
 		End Function
 
 		Public Function ToPreviewBags( _
-			ByRef dsGraph As Data.DataSet, _
+			ByRef dsGraph As System.Data.DataSet, _
 			Optional ByVal aHash As beldaVan.Core.Support.SerialHashTable = nothing, _
 			Optional TableIndex As Integer = 0, _
 			Optional DefaultProperty As String = nothing, _
@@ -1086,8 +1086,8 @@ Namespace Transport
 				return ReturnValue
 			end if
 			Try
-				Dim dvData As Data.DataView = New Data.DataView(dsGraph.Tables(TableIndex))
-				Dim drvData As Data.DataRowView
+				Dim dvData As System.Data.DataView = New System.Data.DataView(dsGraph.Tables(TableIndex))
+				Dim drvData As System.Data.DataRowView
 				For Each drvData in dvData
 					Dim currentPB As beldaVan.Core.Support.PropertyBag
 					' If building a bag fails, the whole call returns Nothing, while an exception

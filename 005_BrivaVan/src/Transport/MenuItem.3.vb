@@ -23,6 +23,286 @@ Partial Public Class MenuItem
     Private _PortalID As Integer
     Private _EnableCounts As Integer
 
+    <System.ComponentModel.Browsable(False), System.Xml.Serialization.XmlIgnore()> Public Overrides Property ID() As Integer
+        Get
+            Return _IDMenuItem
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _IDMenuItem Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "IDMenuItem", Value, _IDMenuItem, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _IDMenuItem = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("IDMenuItem")> _
+    Public Property IDMenuItem() As Integer
+        Get
+            Return _IDMenuItem
+        End Get
+        Set(ByVal Value As Integer)
+            Me.ID = Value
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("iName")> _
+    Public Property iName() As String
+        Get
+            Return _iName
+        End Get
+        Set(ByVal Value As String)
+            If Value <> _iName Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "iName", Value, _iName, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _iName = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("Title")> _
+    Public Property Title() As String
+        Get
+            Return _Title
+        End Get
+        Set(ByVal Value As String)
+            If Value <> _Title Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "Title", Value, _Title, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _Title = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("StartItemID")> _
+    Public Property StartItemID() As Integer
+        Get
+            Return _StartItemID
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _StartItemID Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "StartItemID", Value, _StartItemID, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _StartItemID = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("ParentItemID")> _
+    Public Property ParentItemID() As Integer
+        Get
+            Return _ParentItemID
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _ParentItemID Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "ParentItemID", Value, _ParentItemID, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _ParentItemID = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("Sort")> _
+    Public Property Sort() As Integer
+        Get
+            Return _Sort
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _Sort Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "Sort", Value, _Sort, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _Sort = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("AppendVars")> _
+    Public Property AppendVars() As String
+        Get
+            Return _AppendVars
+        End Get
+        Set(ByVal Value As String)
+            If Value <> _AppendVars Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "AppendVars", Value, _AppendVars, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _AppendVars = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("tabType")> _
+    Public Property tabType() As Integer
+        Get
+            Return _tabType
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _tabType Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "tabType", Value, _tabType, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _tabType = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("tabItemID")> _
+    Public Property tabItemID() As Integer
+        Get
+            Return _tabItemID
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _tabItemID Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "tabItemID", Value, _tabItemID, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _tabItemID = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("Selected")> _
+    Public Property Selected() As Integer
+        Get
+            Return _Selected
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _Selected Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "Selected", Value, _Selected, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _Selected = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("Internal")> _
+    Public Property Internal() As Boolean
+        Get
+            Return _Internal
+        End Get
+        Set(ByVal Value As Boolean)
+            If Value <> _Internal Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "Internal", Value, _Internal, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _Internal = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("TabID")> _
+    Public Property TabID() As Integer
+        Get
+            Return _TabID
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _TabID Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "TabID", Value, _TabID, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _TabID = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("ElementsID")> _
+    Public Property ElementsID() As Integer
+        Get
+            Return _ElementsID
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _ElementsID Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "ElementsID", Value, _ElementsID, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _ElementsID = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("PortalID")> _
+    Public Property PortalID() As Integer
+        Get
+            Return _PortalID
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _PortalID Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "PortalID", Value, _PortalID, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _PortalID = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("EnableCounts")> _
+    Public Property EnableCounts() As Integer
+        Get
+            Return _EnableCounts
+        End Get
+        Set(ByVal Value As Integer)
+            If Value <> _EnableCounts Then
+                Dim internalChange As Boolean = False
+                PropertyChange(Me, "EnableCounts", Value, _EnableCounts, internalChange)
+                If Not internalChange Then
+                    _IsDirty = True
+                    _EnableCounts = Value
+                    Me.Validate()
+                End If
+            End If
+        End Set
+    End Property
+
+
 
 
 
@@ -30,6 +310,10 @@ Partial Public Class MenuItem
 
 
 #Region " Public Methods "
+
+    Public Overrides Sub Validate()
+        _Valid = True
+    End Sub
 
     ''' <summary>
     ''' Builds a table named MenuItem: one row from this object when no array is given, or one row

@@ -11,16 +11,119 @@ Namespace Transport
         Implements IConvertible
 
 #Region " Constructors / Destructors / Finalizers "
+        Public Sub New()
+            MyBase.New("MenuItem")
+            Validate()
+        End Sub
+
+        Public Sub New(ByVal IDMenuItem As Integer, ByVal iName As String, ByVal Title As String, ByVal StartItemID As Integer, ByVal ParentItemID As Integer, ByVal Sort As Integer, ByVal AppendVars As String, ByVal tabType As Integer, ByVal tabItemID As Integer, ByVal Selected As Integer, ByVal Internal As Boolean, ByVal TabID As Integer, ByVal ElementsID As Integer, ByVal PortalID As Integer, ByVal EnableCounts As Integer, ByVal spCountType As String, ByVal AuthorizedRoles As String, ByVal Release As Integer, ByVal LastUpdated As DateTime, ByVal RequireLogin As Integer, ByVal ShowTitle As Boolean, ByVal ShowImage As Boolean, ByVal gChildSelectedCss As String, ByVal gExpandDirection As Integer, ByVal gExpandEffect As Integer, ByVal gExpandOffsetX As Integer, ByVal gExpandOffsetY As Integer, ByVal gOrientation As Integer, ByVal iChildExpandedCss As String, ByVal iChildExpandedImage As String, ByVal iChildExpandedLIcon As String, ByVal iChildExpandedRIcon As String, ByVal iChildSelectedCss As String, ByVal iChildSelectedCssDown As String, ByVal iChildSelectedCssOver As String, ByVal iChildSelectedImage As String, ByVal iChildSelectedImageDown As String, ByVal iChildSelectedImageOver As String, ByVal iChildRSelectedIcon As String, ByVal iChildRSelectedIconDown As String, ByVal iChildRSelectedIconOver As String, ByVal iChildLSelectedIcon As String, ByVal iChildLSelectedIconDown As String, ByVal iChildLSelectedIconOver As String, ByVal gCss As String, ByVal gHeight As String, ByVal GroupID As String, ByVal gItemSpacing As Integer, ByVal gSelectedCss As String, ByVal gWidth As String, ByVal iAlt As String, ByVal iCausesValidation As Boolean, ByVal iClientSideOnClick As String, ByVal iCss As String, ByVal iCssDown As String, ByVal iCssOver As String, ByVal iHeight As String, ByVal iID As String, ByVal iImage As String, ByVal iImageDown As String, ByVal iImageOver As String, ByVal iIsDisabled As Boolean, ByVal iItemType As Integer, ByVal iShortCut As String, ByVal iLIcon As String, ByVal iLIconDown As String, ByVal iLIconOver As String, ByVal iLIconWidth As Integer, ByVal iLIconHeight As Integer, ByVal iRIcon As String, ByVal iRIconDown As String, ByVal iRIconOver As String, ByVal iRIconWidth As Integer, ByVal iRIconHeight As Integer, ByVal NoWrap As Boolean, ByVal iSearchText As String, ByVal iSCss As String, ByVal iSCssDown As String, ByVal iSCssOver As String, ByVal iSImage As String, ByVal iSImageDown As String, ByVal iSImageOver As String, ByVal iSLIcon As String, ByVal iSLIconDown As String, ByVal iSLIconOver As String, ByVal iSRIcon As String, ByVal iSRIconDown As String, ByVal iSRIconOver As String, ByVal iTextAlign As Integer, ByVal iURL As String, ByVal iURLTarget As String, ByVal iWidth As String)
+            MyBase.New("MenuItem")
+            Fill(IDMenuItem, iName, Title, StartItemID, ParentItemID, Sort, AppendVars, tabType, tabItemID, Selected, Internal, TabID, ElementsID, PortalID, EnableCounts, spCountType, AuthorizedRoles, Release, LastUpdated, RequireLogin, ShowTitle, ShowImage, gChildSelectedCss, gExpandDirection, gExpandEffect, gExpandOffsetX, gExpandOffsetY, gOrientation, iChildExpandedCss, iChildExpandedImage, iChildExpandedLIcon, iChildExpandedRIcon, iChildSelectedCss, iChildSelectedCssDown, iChildSelectedCssOver, iChildSelectedImage, iChildSelectedImageDown, iChildSelectedImageOver, iChildRSelectedIcon, iChildRSelectedIconDown, iChildRSelectedIconOver, iChildLSelectedIcon, iChildLSelectedIconDown, iChildLSelectedIconOver, gCss, gHeight, GroupID, gItemSpacing, gSelectedCss, gWidth, iAlt, iCausesValidation, iClientSideOnClick, iCss, iCssDown, iCssOver, iHeight, iID, iImage, iImageDown, iImageOver, iIsDisabled, iItemType, iShortCut, iLIcon, iLIconDown, iLIconOver, iLIconWidth, iLIconHeight, iRIcon, iRIconDown, iRIconOver, iRIconWidth, iRIconHeight, NoWrap, iSearchText, iSCss, iSCssDown, iSCssOver, iSImage, iSImageDown, iSImageOver, iSLIcon, iSLIconDown, iSLIconOver, iSRIcon, iSRIconDown, iSRIconOver, iTextAlign, iURL, iURLTarget, iWidth)
+        End Sub
+
+        Public Sub Fill(ByVal IDMenuItem As Integer, ByVal iName As String, ByVal Title As String, ByVal StartItemID As Integer, ByVal ParentItemID As Integer, ByVal Sort As Integer, ByVal AppendVars As String, ByVal tabType As Integer, ByVal tabItemID As Integer, ByVal Selected As Integer, ByVal Internal As Boolean, ByVal TabID As Integer, ByVal ElementsID As Integer, ByVal PortalID As Integer, ByVal EnableCounts As Integer, ByVal spCountType As String, ByVal AuthorizedRoles As String, ByVal Release As Integer, ByVal LastUpdated As DateTime, ByVal RequireLogin As Integer, ByVal ShowTitle As Boolean, ByVal ShowImage As Boolean, ByVal gChildSelectedCss As String, ByVal gExpandDirection As Integer, ByVal gExpandEffect As Integer, ByVal gExpandOffsetX As Integer, ByVal gExpandOffsetY As Integer, ByVal gOrientation As Integer, ByVal iChildExpandedCss As String, ByVal iChildExpandedImage As String, ByVal iChildExpandedLIcon As String, ByVal iChildExpandedRIcon As String, ByVal iChildSelectedCss As String, ByVal iChildSelectedCssDown As String, ByVal iChildSelectedCssOver As String, ByVal iChildSelectedImage As String, ByVal iChildSelectedImageDown As String, ByVal iChildSelectedImageOver As String, ByVal iChildRSelectedIcon As String, ByVal iChildRSelectedIconDown As String, ByVal iChildRSelectedIconOver As String, ByVal iChildLSelectedIcon As String, ByVal iChildLSelectedIconDown As String, ByVal iChildLSelectedIconOver As String, ByVal gCss As String, ByVal gHeight As String, ByVal GroupID As String, ByVal gItemSpacing As Integer, ByVal gSelectedCss As String, ByVal gWidth As String, ByVal iAlt As String, ByVal iCausesValidation As Boolean, ByVal iClientSideOnClick As String, ByVal iCss As String, ByVal iCssDown As String, ByVal iCssOver As String, ByVal iHeight As String, ByVal iID As String, ByVal iImage As String, ByVal iImageDown As String, ByVal iImageOver As String, ByVal iIsDisabled As Boolean, ByVal iItemType As Integer, ByVal iShortCut As String, ByVal iLIcon As String, ByVal iLIconDown As String, ByVal iLIconOver As String, ByVal iLIconWidth As Integer, ByVal iLIconHeight As Integer, ByVal iRIcon As String, ByVal iRIconDown As String, ByVal iRIconOver As String, ByVal iRIconWidth As Integer, ByVal iRIconHeight As Integer, ByVal NoWrap As Boolean, ByVal iSearchText As String, ByVal iSCss As String, ByVal iSCssDown As String, ByVal iSCssOver As String, ByVal iSImage As String, ByVal iSImageDown As String, ByVal iSImageOver As String, ByVal iSLIcon As String, ByVal iSLIconDown As String, ByVal iSLIconOver As String, ByVal iSRIcon As String, ByVal iSRIconDown As String, ByVal iSRIconOver As String, ByVal iTextAlign As Integer, ByVal iURL As String, ByVal iURLTarget As String, ByVal iWidth As String)
+            _IDMenuItem = IDMenuItem
+            _iName = iName
+            _Title = Title
+            _StartItemID = StartItemID
+            _ParentItemID = ParentItemID
+            _Sort = Sort
+            _AppendVars = AppendVars
+            _tabType = tabType
+            _tabItemID = tabItemID
+            _Selected = Selected
+            _Internal = Internal
+            _TabID = TabID
+            _ElementsID = ElementsID
+            _PortalID = PortalID
+            _EnableCounts = EnableCounts
+            _spCountType = spCountType
+            _AuthorizedRoles = AuthorizedRoles
+            _Release = Release
+            _LastUpdated = LastUpdated
+            _RequireLogin = RequireLogin
+            _ShowTitle = ShowTitle
+            _ShowImage = ShowImage
+            _gChildSelectedCss = gChildSelectedCss
+            _gExpandDirection = gExpandDirection
+            _gExpandEffect = gExpandEffect
+            _gExpandOffsetX = gExpandOffsetX
+            _gExpandOffsetY = gExpandOffsetY
+            _gOrientation = gOrientation
+            _iChildExpandedCss = iChildExpandedCss
+            _iChildExpandedImage = iChildExpandedImage
+            _iChildExpandedLIcon = iChildExpandedLIcon
+            _iChildExpandedRIcon = iChildExpandedRIcon
+            _iChildSelectedCss = iChildSelectedCss
+            _iChildSelectedCssDown = iChildSelectedCssDown
+            _iChildSelectedCssOver = iChildSelectedCssOver
+            _iChildSelectedImage = iChildSelectedImage
+            _iChildSelectedImageDown = iChildSelectedImageDown
+            _iChildSelectedImageOver = iChildSelectedImageOver
+            _iChildRSelectedIcon = iChildRSelectedIcon
+            _iChildRSelectedIconDown = iChildRSelectedIconDown
+            _iChildRSelectedIconOver = iChildRSelectedIconOver
+            _iChildLSelectedIcon = iChildLSelectedIcon
+            _iChildLSelectedIconDown = iChildLSelectedIconDown
+            _iChildLSelectedIconOver = iChildLSelectedIconOver
+            _gCss = gCss
+            _gHeight = gHeight
+            _GroupID = GroupID
+            _gItemSpacing = gItemSpacing
+            _gSelectedCss = gSelectedCss
+            _gWidth = gWidth
+            _iAlt = iAlt
+            _iCausesValidation = iCausesValidation
+            _iClientSideOnClick = iClientSideOnClick
+            _iCss = iCss
+            _iCssDown = iCssDown
+            _iCssOver = iCssOver
+            _iHeight = iHeight
+            _iID = iID
+            _iImage = iImage
+            _iImageDown = iImageDown
+            _iImageOver = iImageOver
+            _iIsDisabled = iIsDisabled
+            _iItemType = iItemType
+            _iShortCut = iShortCut
+            _iLIcon = iLIcon
+            _iLIconDown = iLIconDown
+            _iLIconOver = iLIconOver
+            _iLIconWidth = iLIconWidth
+            _iLIconHeight = iLIconHeight
+            _iRIcon = iRIcon
+            _iRIconDown = iRIconDown
+            _iRIconOver = iRIconOver
+            _iRIconWidth = iRIconWidth
+            _iRIconHeight = iRIconHeight
+            _NoWrap = NoWrap
+            _iSearchText = iSearchText
+            _iSCss = iSCss
+            _iSCssDown = iSCssDown
+            _iSCssOver = iSCssOver
+            _iSImage = iSImage
+            _iSImageDown = iSImageDown
+            _iSImageOver = iSImageOver
+            _iSLIcon = iSLIcon
+            _iSLIconDown = iSLIconDown
+            _iSLIconOver = iSLIconOver
+            _iSRIcon = iSRIcon
+            _iSRIconDown = iSRIconDown
+            _iSRIconOver = iSRIconOver
+            _iTextAlign = iTextAlign
+            _iURL = iURL
+            _iURLTarget = iURLTarget
+            _iWidth = iWidth
+            Validate()
+        End Sub
 #End Region
 #Region " Methods "
 
         ''' <summary>
         ''' Copies one row of the menu item data set into a new property bag, one property per
-        ''' column. This hides the base ToPropertyBag rather than overriding it, so calls made
-        ''' through a Base reference do not reach this version. The data set is only read here,
-        ''' never reassigned.
+        ''' column. The data set is only read here, never reassigned.
         ''' </summary>
-        Public Shadows Function ToPropertyBag(ByRef dsMenuItem As System.Data.DataSet, Optional ByVal RowIndex As Integer = 0, _
+        Public Function ToPropertyBag(ByRef dsMenuItem As System.Data.DataSet, Optional ByVal RowIndex As Integer = 0, _
                                     Optional ByVal TableIndex As Integer = 0, _
                                     Optional ByVal DefaultProperty As String = Nothing, _
                                     Optional ByVal DisplayProperty As String = Nothing) As beldaVan.Core.Support.PropertyBag

@@ -24,7 +24,7 @@ Partial Public Class MenuItem
         ' A missing data set returns before the Try block, so nothing is published for it. Its
         ' result comes from CreatePropertyBag, not from the preview path below.
         If dsMenuItem Is Nothing Then
-            Return MyBase.CreatePropertyBag(objPropertyBag, Nothing, Nothing)
+            Return Me.CreatePropertyBag(objPropertyBag, Nothing, Nothing)
         End If
 
         Dim partialUpdate As Boolean = True
@@ -33,7 +33,7 @@ Partial Public Class MenuItem
             ' Every line below reads objPropertyBag, so it depends on this call filling it. If the
             ' bag were still Nothing, the first property access would throw and the Catch would
             ' return Nothing.
-            If MyBase.CreatePreviewBag(objPropertyBag, True, DefaultProperty, DisplayProperty) Is Nothing Then
+            If Me.CreatePreviewBag(objPropertyBag, True, DefaultProperty, DisplayProperty) Is Nothing Then
                 Return Nothing
             End If
 

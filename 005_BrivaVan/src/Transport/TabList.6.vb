@@ -19,7 +19,7 @@ Namespace Transport
     ''' Nothing is returned when CreatePropertyBag gives Nothing, and also when an error is caught
     ''' and not raised. A caller must check for Nothing before reading Properties.
     ''' </summary>
-    Public Function ToPropertyBag(Optional ByRef objTabList As TabList = Nothing, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
+    Public Overloads Function ToPropertyBag(Optional ByRef objTabList As TabList = Nothing, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
       ' Starting at Nothing gives the method a defined return value on every path, including the
       ' one where CreatePropertyBag fails before assigning it.
       Dim objPropertyBag As PropertyBag = Nothing

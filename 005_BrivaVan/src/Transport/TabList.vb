@@ -22,7 +22,7 @@ Namespace Transport
     ''' Returns only the id as text; for example, a record with IDTabList 42 gives "42". Records
     ''' that share an id therefore give the same text.
     ''' </summary>
-    Function ToString() As String
+    Overloads Function ToString() As String
         Return _IDTabList.ToString
     End Function
 

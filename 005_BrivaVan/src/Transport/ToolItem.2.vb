@@ -9,6 +9,10 @@ Partial Public Class ToolItem
 
 
 #Region "Methods"
+    Public Overrides Sub Validate()
+        _Valid = True
+    End Sub
+
     ''' <summary>
     ''' Builds a one-table dataset. With no array, the single row comes from this instance's fields;
     ''' with an array, there is one row per element in array order, taking the key from each

@@ -54,6 +54,584 @@ Namespace Transport
 
 #End Region
 
+        <System.ComponentModel.Browsable(False), System.Xml.Serialization.XmlIgnore()> Public Overrides Property ID() As Integer
+            Get
+                Return _IDToolItem
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _IDToolItem Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "IDToolItem", Value, _IDToolItem, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _IDToolItem = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("IDToolItem")> _
+        Public Property IDToolItem() As Integer
+            Get
+                Return _IDToolItem
+            End Get
+            Set(ByVal Value As Integer)
+                Me.ID = Value
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("ToolBarID")> _
+        Public Property ToolBarID() As Integer
+            Get
+                Return _ToolBarID
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _ToolBarID Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "ToolBarID", Value, _ToolBarID, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _ToolBarID = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("iName")> _
+        Public Property iName() As String
+            Get
+                Return _iName
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _iName Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "iName", Value, _iName, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _iName = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("Title")> _
+        Public Property Title() As String
+            Get
+                Return _Title
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _Title Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "Title", Value, _Title, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _Title = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("iAlt")> _
+        Public Property iAlt() As String
+            Get
+                Return _iAlt
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _iAlt Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "iAlt", Value, _iAlt, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _iAlt = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("Sort")> _
+        Public Property Sort() As Integer
+            Get
+                Return _Sort
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _Sort Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "Sort", Value, _Sort, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _Sort = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("AppendVars")> _
+        Public Property AppendVars() As String
+            Get
+                Return _AppendVars
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _AppendVars Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "AppendVars", Value, _AppendVars, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _AppendVars = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("tabType")> _
+        Public Property tabType() As Integer
+            Get
+                Return _tabType
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _tabType Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "tabType", Value, _tabType, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _tabType = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("tabItemID")> _
+        Public Property tabItemID() As Integer
+            Get
+                Return _tabItemID
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _tabItemID Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "tabItemID", Value, _tabItemID, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _tabItemID = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("Selected")> _
+        Public Property Selected() As Integer
+            Get
+                Return _Selected
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _Selected Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "Selected", Value, _Selected, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _Selected = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("Internal")> _
+        Public Property Internal() As Boolean
+            Get
+                Return _Internal
+            End Get
+            Set(ByVal Value As Boolean)
+                If Value <> _Internal Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "Internal", Value, _Internal, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _Internal = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("TabID")> _
+        Public Property TabID() As Integer
+            Get
+                Return _TabID
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _TabID Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "TabID", Value, _TabID, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _TabID = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("ElementsID")> _
+        Public Property ElementsID() As Integer
+            Get
+                Return _ElementsID
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _ElementsID Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "ElementsID", Value, _ElementsID, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _ElementsID = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("PortalID")> _
+        Public Property PortalID() As Integer
+            Get
+                Return _PortalID
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _PortalID Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "PortalID", Value, _PortalID, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _PortalID = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("EnableCounts")> _
+        Public Property EnableCounts() As Integer
+            Get
+                Return _EnableCounts
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _EnableCounts Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "EnableCounts", Value, _EnableCounts, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _EnableCounts = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("spCountType")> _
+        Public Property spCountType() As String
+            Get
+                Return _spCountType
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _spCountType Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "spCountType", Value, _spCountType, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _spCountType = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("AuthorizedRoles")> _
+        Public Property AuthorizedRoles() As String
+            Get
+                Return _AuthorizedRoles
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _AuthorizedRoles Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "AuthorizedRoles", Value, _AuthorizedRoles, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _AuthorizedRoles = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("RequireLogin")> _
+        Public Property RequireLogin() As Integer
+            Get
+                Return _RequireLogin
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _RequireLogin Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "RequireLogin", Value, _RequireLogin, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _RequireLogin = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("Release")> _
+        Public Property Release() As Integer
+            Get
+                Return _Release
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _Release Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "Release", Value, _Release, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _Release = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("LastUpdated")> _
+        Public Property LastUpdated() As Date
+            Get
+                Return _LastUpdated
+            End Get
+            Set(ByVal Value As Date)
+                If Value <> _LastUpdated Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "LastUpdated", Value, _LastUpdated, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _LastUpdated = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("iURL")> _
+        Public Property iURL() As String
+            Get
+                Return _iURL
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _iURL Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "iURL", Value, _iURL, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _iURL = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("ShowTitle")> _
+        Public Property ShowTitle() As Boolean
+            Get
+                Return _ShowTitle
+            End Get
+            Set(ByVal Value As Boolean)
+                If Value <> _ShowTitle Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "ShowTitle", Value, _ShowTitle, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _ShowTitle = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("ShowImage")> _
+        Public Property ShowImage() As Boolean
+            Get
+                Return _ShowImage
+            End Get
+            Set(ByVal Value As Boolean)
+                If Value <> _ShowImage Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "ShowImage", Value, _ShowImage, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _ShowImage = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("gCss")> _
+        Public Property gCss() As String
+            Get
+                Return _gCss
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _gCss Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "gCss", Value, _gCss, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _gCss = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("gHeight")> _
+        Public Property gHeight() As String
+            Get
+                Return _gHeight
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _gHeight Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "gHeight", Value, _gHeight, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _gHeight = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("gItemSpacing")> _
+        Public Property gItemSpacing() As Integer
+            Get
+                Return _gItemSpacing
+            End Get
+            Set(ByVal Value As Integer)
+                If Value <> _gItemSpacing Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "gItemSpacing", Value, _gItemSpacing, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _gItemSpacing = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        <System.ComponentModel.Description(""), System.Xml.Serialization.XmlAttribute("gSelectedCss")> _
+        Public Property gSelectedCss() As String
+            Get
+                Return _gSelectedCss
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _gSelectedCss Then
+                    Dim internalChange As Boolean = False
+                    PropertyChange(Me, "gSelectedCss", Value, _gSelectedCss, internalChange)
+                    If Not internalChange Then
+                        _IsDirty = True
+                        _gSelectedCss = Value
+                        Me.Validate()
+                    End If
+                End If
+            End Set
+        End Property
+
+        Public Sub New()
+            MyBase.New("ToolItem")
+            Validate()
+        End Sub
+
+        Public Sub New(ByVal IDToolItem As Integer, ByVal ToolBarID As Integer, ByVal iName As String, ByVal Title As String, ByVal iAlt As String, ByVal Sort As Integer, ByVal AppendVars As String, ByVal tabType As Integer, ByVal tabItemID As Integer, ByVal Selected As Integer, ByVal Internal As Boolean, ByVal TabID As Integer, ByVal ElementsID As Integer, ByVal PortalID As Integer, ByVal EnableCounts As Integer, ByVal spCountType As String, ByVal AuthorizedRoles As String, ByVal RequireLogin As Integer, ByVal Release As Integer, ByVal LastUpdated As Date, ByVal iURL As String, ByVal ShowTitle As Boolean, ByVal ShowImage As Boolean, ByVal gCss As String, ByVal gHeight As String, ByVal gItemSpacing As Integer, ByVal gSelectedCss As String, ByVal gWidth As String, ByVal iCausesValidation As Boolean, ByVal iClientSideOnClick As String, ByVal iCssDown As String, ByVal iCssOver As String, ByVal iHeight As String, ByVal GroupID As String, ByVal iID As String, ByVal iImage As String, ByVal iImageDown As String, ByVal iImageOver As String, ByVal iIsDisabled As Boolean, ByVal iItemType As Integer, ByVal iShortCut As String, ByVal iLIcon As String, ByVal iLIconDown As String, ByVal iLIconOver As String, ByVal iLIconWidth As Integer, ByVal iLIconHeight As Integer, ByVal iRIcon As String, ByVal iRIconDown As String, ByVal iRIconOver As String, ByVal iRIconWidth As Integer, ByVal iRIconHeight As Integer, ByVal NoWrap As Boolean, ByVal iSearchText As String, ByVal iSCssDown As String, ByVal iSCssOver As String, ByVal iSImage As String, ByVal iSImageDown As String, ByVal iSImageOver As String, ByVal iSLIcon As String, ByVal iSLIconDown As String, ByVal iSLIconOver As String, ByVal iSRIcon As String, ByVal iSRIconDown As String, ByVal iSRIconOver As String, ByVal iURLTarget As String, ByVal iCss As String, ByVal iSCss As String, ByVal iTextAlign As Integer, ByVal iWidth As String)
+            MyBase.New("ToolItem")
+            Fill(IDToolItem, ToolBarID, iName, Title, iAlt, Sort, AppendVars, tabType, tabItemID, Selected, Internal, TabID, ElementsID, PortalID, EnableCounts, spCountType, AuthorizedRoles, RequireLogin, Release, LastUpdated, iURL, ShowTitle, ShowImage, gCss, gHeight, gItemSpacing, gSelectedCss, gWidth, iCausesValidation, iClientSideOnClick, iCssDown, iCssOver, iHeight, GroupID, iID, iImage, iImageDown, iImageOver, iIsDisabled, iItemType, iShortCut, iLIcon, iLIconDown, iLIconOver, iLIconWidth, iLIconHeight, iRIcon, iRIconDown, iRIconOver, iRIconWidth, iRIconHeight, NoWrap, iSearchText, iSCssDown, iSCssOver, iSImage, iSImageDown, iSImageOver, iSLIcon, iSLIconDown, iSLIconOver, iSRIcon, iSRIconDown, iSRIconOver, iURLTarget, iCss, iSCss, iTextAlign, iWidth)
+        End Sub
+
+        Public Sub Fill(ByVal IDToolItem As Integer, ByVal ToolBarID As Integer, ByVal iName As String, ByVal Title As String, ByVal iAlt As String, ByVal Sort As Integer, ByVal AppendVars As String, ByVal tabType As Integer, ByVal tabItemID As Integer, ByVal Selected As Integer, ByVal Internal As Boolean, ByVal TabID As Integer, ByVal ElementsID As Integer, ByVal PortalID As Integer, ByVal EnableCounts As Integer, ByVal spCountType As String, ByVal AuthorizedRoles As String, ByVal RequireLogin As Integer, ByVal Release As Integer, ByVal LastUpdated As Date, ByVal iURL As String, ByVal ShowTitle As Boolean, ByVal ShowImage As Boolean, ByVal gCss As String, ByVal gHeight As String, ByVal gItemSpacing As Integer, ByVal gSelectedCss As String, ByVal gWidth As String, ByVal iCausesValidation As Boolean, ByVal iClientSideOnClick As String, ByVal iCssDown As String, ByVal iCssOver As String, ByVal iHeight As String, ByVal GroupID As String, ByVal iID As String, ByVal iImage As String, ByVal iImageDown As String, ByVal iImageOver As String, ByVal iIsDisabled As Boolean, ByVal iItemType As Integer, ByVal iShortCut As String, ByVal iLIcon As String, ByVal iLIconDown As String, ByVal iLIconOver As String, ByVal iLIconWidth As Integer, ByVal iLIconHeight As Integer, ByVal iRIcon As String, ByVal iRIconDown As String, ByVal iRIconOver As String, ByVal iRIconWidth As Integer, ByVal iRIconHeight As Integer, ByVal NoWrap As Boolean, ByVal iSearchText As String, ByVal iSCssDown As String, ByVal iSCssOver As String, ByVal iSImage As String, ByVal iSImageDown As String, ByVal iSImageOver As String, ByVal iSLIcon As String, ByVal iSLIconDown As String, ByVal iSLIconOver As String, ByVal iSRIcon As String, ByVal iSRIconDown As String, ByVal iSRIconOver As String, ByVal iURLTarget As String, ByVal iCss As String, ByVal iSCss As String, ByVal iTextAlign As Integer, ByVal iWidth As String)
+            _IDToolItem = IDToolItem
+            _ToolBarID = ToolBarID
+            _iName = iName
+            _Title = Title
+            _iAlt = iAlt
+            _Sort = Sort
+            _AppendVars = AppendVars
+            _tabType = tabType
+            _tabItemID = tabItemID
+            _Selected = Selected
+            _Internal = Internal
+            _TabID = TabID
+            _ElementsID = ElementsID
+            _PortalID = PortalID
+            _EnableCounts = EnableCounts
+            _spCountType = spCountType
+            _AuthorizedRoles = AuthorizedRoles
+            _RequireLogin = RequireLogin
+            _Release = Release
+            _LastUpdated = LastUpdated
+            _iURL = iURL
+            _ShowTitle = ShowTitle
+            _ShowImage = ShowImage
+            _gCss = gCss
+            _gHeight = gHeight
+            _gItemSpacing = gItemSpacing
+            _gSelectedCss = gSelectedCss
+            _gWidth = gWidth
+            _iCausesValidation = iCausesValidation
+            _iClientSideOnClick = iClientSideOnClick
+            _iCssDown = iCssDown
+            _iCssOver = iCssOver
+            _iHeight = iHeight
+            _GroupID = GroupID
+            _iID = iID
+            _iImage = iImage
+            _iImageDown = iImageDown
+            _iImageOver = iImageOver
+            _iIsDisabled = iIsDisabled
+            _iItemType = iItemType
+            _iShortCut = iShortCut
+            _iLIcon = iLIcon
+            _iLIconDown = iLIconDown
+            _iLIconOver = iLIconOver
+            _iLIconWidth = iLIconWidth
+            _iLIconHeight = iLIconHeight
+            _iRIcon = iRIcon
+            _iRIconDown = iRIconDown
+            _iRIconOver = iRIconOver
+            _iRIconWidth = iRIconWidth
+            _iRIconHeight = iRIconHeight
+            _NoWrap = NoWrap
+            _iSearchText = iSearchText
+            _iSCssDown = iSCssDown
+            _iSCssOver = iSCssOver
+            _iSImage = iSImage
+            _iSImageDown = iSImageDown
+            _iSImageOver = iSImageOver
+            _iSLIcon = iSLIcon
+            _iSLIconDown = iSLIconDown
+            _iSLIconOver = iSLIconOver
+            _iSRIcon = iSRIcon
+            _iSRIconDown = iSRIconDown
+            _iSRIconOver = iSRIconOver
+            _iURLTarget = iURLTarget
+            _iCss = iCss
+            _iSCss = iSCss
+            _iTextAlign = iTextAlign
+            _iWidth = iWidth
+            Validate()
+        End Sub
+
 
 #Region " Public Methods "
 

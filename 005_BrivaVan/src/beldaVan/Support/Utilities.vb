@@ -20,7 +20,7 @@ Namespace Global.beldaVan.Support
 		Inherits beldaVan.Core.Support.Utilities
 		Private _SectionTypes As eform.Sections
 		Private jumpNode As Telerik.WebControls.RadEditorUtils.Link
-		Private pageNode As Xml.XmlNode
+		Private pageNode As System.Xml.XmlNode
 
 		Sub New(ByVal theConnection As String)
 			MyBase.New(theConnection)
@@ -829,7 +829,7 @@ Namespace Global.beldaVan.Support
 					Else
 						jumpNode = anEditor.Links.Add("Jump Pages", "")
 						While thisData.Read
-							tLink = BuildLink(CBool(thisData("Internal")), CInt(thisData("JumpType")), CInt(thisData("JumpItemID")), CInt(thisData("ElementsID")), CInt(thisData("TabID")), CStr(thisData("URL")), CInt(thisData("PortalID")))
+							tLink = BuildLink(CBool(thisData("Internal")), CInt(thisData("JumpType")), CInt(thisData("JumpItemID")), CInt(thisData("ElementsID")), CInt(thisData("TabID")), CStr(thisData("URL")), CInt(thisData("PortalID")), "")
 							If tLink.Length <> 0 Then
 								jumpNode.Add(CStr(thisData("Title")), tLink)
 							End If
