@@ -33,7 +33,7 @@ Namespace Global.Infragistics.Win.UltraWinExplorerBar
     End Enum
 
     Public Class AppearancesHolder
-        Public Property Appearance As Appearance
+        Public Property Appearance As New Appearance()
     End Class
 
     Public Class ItemSettings

@@ -1131,6 +1131,13 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             band.ApplySort()
         End Sub
 
+        ''' <summary>A DataSet bound with no DataMember shows its first table, as the grid's first band.</summary>
+        Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
+            Dim ds As System.Data.DataSet = TryCast(DataSource, System.Data.DataSet)
+            If ds IsNot Nothing AndAlso String.IsNullOrEmpty(DataMember) AndAlso ds.Tables.Count > 0 Then DataMember = ds.Tables(0).TableName
+            MyBase.OnDataSourceChanged(e)
+        End Sub
+
         Protected Overrides Sub OnDataBindingComplete(ByVal e As DataGridViewBindingCompleteEventArgs)
             MyBase.OnDataBindingComplete(e)
             Dim newSource As Boolean = _boundSource IsNot DataSource

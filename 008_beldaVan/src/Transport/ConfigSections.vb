@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Xml.Serialization
 Imports System.ComponentModel
 Imports beldaVan.Core.Support
@@ -717,7 +718,7 @@ Namespace Transport
         ''' <summary>
         ''' A bag of this record's fields (or of objX's), for editing in a PropertyGrid.
         ''' </summary>
-        Public Function ToPropertyBag(Optional ByRef objConfigSections As ConfigSections = Nothing, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
+        Public Overloads Function ToPropertyBag(Optional ByRef objConfigSections As ConfigSections = Nothing, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
             Dim pbBag As PropertyBag
             If CreatePropertyBag(pbBag, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
             If objConfigSections Is Nothing Then objConfigSections = Me
@@ -850,6 +851,23 @@ Namespace Transport
             pbBag.Properties.Add(New PropertySpec("ReleaseVal", "ReleaseVal", GetType(System.Int32), "ConfigSections", ""))
             pbBag.Properties.Add(New PropertySpec("EditLink", "EditLink", GetType(System.String), "ConfigSections", ""))
             pbBag.Properties("IDConfigSections").IsReadOnly = True
+            Return pbBag
+        End Function
+
+        ''' <summary>
+        ''' A bag of the section row at RowIndex of the data set; a spec whose column the row
+        ''' lacks stays empty.
+        ''' </summary>
+        Public Overloads Function ToPropertyBag(ByRef dsConfigSections As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
+            Dim pbBag As PropertyBag
+            If CreatePropertyBag(pbBag, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
+            If dsConfigSections Is Nothing Then Return pbBag
+            Dim dvConfigSections As New DataView(dsConfigSections.Tables(TableIndex))
+            If dvConfigSections.Count > RowIndex Then
+                For Each spec As PropertySpec In pbBag.Properties
+                    If dvConfigSections.Table.Columns.Contains(spec.Key) Then spec.InitializeValues(dvConfigSections(RowIndex)(spec.Key))
+                Next
+            End If
             Return pbBag
         End Function
 

@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Xml.Serialization
 Imports System.ComponentModel
 Imports beldaVan.Core.Support
@@ -884,6 +885,24 @@ Namespace Transport
                 End If
             End Set
         End Property
+
+        ''' <summary>
+        ''' A bag of the user row at RowIndex of the data set, one spec a column, for the user
+        ''' pickers' property grids.
+        ''' </summary>
+        Public Function ToPropertyBag(ByRef dsUsers As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
+            If dsUsers Is Nothing Then Return Nothing
+            Dim pbBag As New PropertyBag
+            pbBag.DefaultProperty = If(DefaultProperty, "IDUsers")
+            pbBag.DisplayProperty = DisplayProperty
+            Dim dvUsers As New DataView(dsUsers.Tables(TableIndex))
+            For Each column As DataColumn In dvUsers.Table.Columns
+                Dim spec As New PropertySpec(column.ColumnName, column.ColumnName, column.DataType, "Users")
+                If dvUsers.Count > RowIndex Then spec.InitializeValues(dvUsers(RowIndex)(column.ColumnName))
+                pbBag.Properties.Add(spec)
+            Next
+            Return pbBag
+        End Function
 
     End Class
 

@@ -240,6 +240,19 @@ Namespace Core.Support
         End Property
 
         ''' <summary>
+        ''' How many specs hold another value than the one they were loaded with.
+        ''' </summary>
+        Public ReadOnly Property ChangedCount() As Integer
+            Get
+                Dim count As Integer = 0
+                For Each spec As PropertySpec In _Properties
+                    If Not Object.Equals(spec.Value, spec.OrginalValue) Then count += 1
+                Next
+                Return count
+            End Get
+        End Property
+
+        ''' <summary>
         ''' e.newValue comes in as the spec's value and goes out as the value shown.
         ''' </summary>
         Protected Overridable Sub OnGetValue(ByRef e As PropertySpecEventArgs)

@@ -159,7 +159,7 @@ Namespace StatesMachines.Config
 
                     Machine.sectionGrid.BeginUpdate()
 
-                    Machine.dsSections = Machine.Hub.Cache.GetDS("GetConfigSectionsDS", "ConfigSections", , Machine.Refresh, -1)
+                    Machine.dsSections = Machine.Hub.Cache.GetDS("GetConfigSectionsDS", "ConfigSections", Nothing, Machine.Refresh, -1)
                     Machine.sectionGrid.DataSource = Machine.dsSections
                     Machine.sectionGrid.DataBind()
 
@@ -167,7 +167,7 @@ Namespace StatesMachines.Config
 
                     Machine.settingGrid.BeginUpdate()
 
-                    Machine.dsSettings = Machine.Hub.Cache.GetDS("GetConfigSettingsDS", "ConfigSettings", , Machine.Refresh, -1)
+                    Machine.dsSettings = Machine.Hub.Cache.GetDS("GetConfigSettingsDS", "ConfigSettings", Nothing, Machine.Refresh, -1)
                     Machine.settingGrid.DataSource = Machine.dsSettings
                     Machine.settingGrid.DataBind()
 
@@ -175,7 +175,7 @@ Namespace StatesMachines.Config
 
                     Machine.pageGrid.BeginUpdate()
 
-                    Machine.dsPages = Machine.Hub.Cache.GetDS("GetConfigPagesDS", "ConfigPages", , Machine.Refresh, -1)
+                    Machine.dsPages = Machine.Hub.Cache.GetDS("GetConfigPagesDS", "ConfigPages", Nothing, Machine.Refresh, -1)
                     Machine.pageGrid.DataSource = Machine.dsPages
                     Machine.pageGrid.DataBind()
 

@@ -1105,19 +1105,19 @@ Public Class WorkerThread
                         GoTo TheEnd
                     End If
 
-                    Dim overrideLogin As Boolean = CBool(aSettings("override"))
-                    Dim aServer As String = CStr(aSettings("ftpserver"))
-                    Dim aUserName As String = CStr(aSettings("username"))
-                    Dim aPassword As String = CStr(aSettings("password"))
-                    Dim initDir As String = CStr(aSettings("initdir"))
+                    Dim overrideLogin As Boolean = CBool(aSettings("Override"))
+                    Dim aServer As String = CStr(aSettings("FTPServer"))
+                    Dim aUserName As String = CStr(aSettings("Username"))
+                    Dim aPassword As String = CStr(aSettings("Password"))
+                    Dim initDir As String = CStr(aSettings("InitDir"))
                     ' Admin preferences only fill fields left empty in the per-directory settings;
                     ' a non-empty value is never replaced.
                     aSettings = Machine.Hub.Settings.GetSettings("Preferences/Directory/admin/admin", Core.Support.ConfigFileTypes.UserPreferences)
                     If Not aSettings Is Nothing Then
-                        If aServer.Length = 0 Then aServer = CStr(aSettings("ftpserver"))
-                        If initDir.Length = 0 Then initDir = CStr(aSettings("initdir"))
-                        If aUserName.Length = 0 Then aUserName = CStr(aSettings("username"))
-                        If aPassword.Length = 0 Then aPassword = CStr(aSettings("password"))
+                        If aServer.Length = 0 Then aServer = CStr(aSettings("FTPServer"))
+                        If initDir.Length = 0 Then initDir = CStr(aSettings("InitDir"))
+                        If aUserName.Length = 0 Then aUserName = CStr(aSettings("Username"))
+                        If aPassword.Length = 0 Then aPassword = CStr(aSettings("Password"))
                     End If
 
                     ' An open session is reused only when server, user name and password all

@@ -1,6 +1,5 @@
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic
-Imports beldaVan.Interfaces.Base
 Imports beldaVan.Connector
 Imports beldaVan.Interfaces
 Imports beldaVan.Core

@@ -363,18 +363,6 @@ Namespace StatesMachines.Directory
 
     End Class
 
-    <InitialState()> _
-    Friend Class stateInitDirectoryService
-        Inherits State
-
-    End Class
-
-    <FinalState()> _
-    Friend Class stateEndDirectoryService
-        Inherits State
-
-    End Class
-
 #End Region
 
 End Namespace

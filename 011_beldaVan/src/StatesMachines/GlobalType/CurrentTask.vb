@@ -1,7 +1,6 @@
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic
 Imports beldaVan.StatesMachines
-Imports beldaVan.Interfaces.Base
 Imports beldaVan.Connector
 Imports beldaVan.Interfaces
 Imports beldaVan.Core

@@ -2,7 +2,6 @@ Imports System.ComponentModel
 Imports System.Windows.Forms
 Imports beldaVan.Connector
 Imports beldaVan.Interfaces
-Imports beldaVan.Interfaces.Base
 Imports beldaVan.Core.Support
 Imports beldaVan.Core.Support.Data
 Imports beldaVan.Core.Support.Base
@@ -78,7 +77,7 @@ Public Class BaseControl
 
 #Region " Protected: "
 #Region " Extended Settings "
-    Protected Property ExtendedSettings() As beldaVan.Forms.BaseEventArgs
+    Protected Property ExtendedSettings() As beldaVan.Forms.BaseEventArgs Implements beldaVan.Interfaces.Control.ExtendedSettings
         Get
             Return _ExtendedSettings
         End Get
@@ -142,7 +141,7 @@ Public Class BaseControl
             End If
             ' The four editors are cached on the hub under fixed keys. Every panel sharing that
             ' hub reuses one instance of each, and the first call creates them.
-            Dim HTMLForm As EditHTML, UserForm As EditUser, TextForm As EditText, RoleForm As EditRole
+            Dim HTMLForm As EditHTML, UserForm As EditUser, TextForm As Core.Support.Designers.Forms.EditText, RoleForm As EditRole
             '----Check if already created
             If Hub.Cache.Contains("Support:HTML") = True Then
                 HTMLForm = Hub.Cache.Item("Support:HTML")
@@ -157,7 +156,7 @@ Public Class BaseControl
                 TextForm = Hub.Cache.Item("Support:Text")
             End If
             If TextForm Is Nothing Then
-                TextForm = New EditText()
+                TextForm = New Core.Support.Designers.Forms.EditText()
                 Hub.Cache.Add("Support:Text", TextForm)
             End If
 
@@ -224,24 +223,24 @@ Public Class BaseControl
         RaiseEvent RequestTask(sender, e)
     End Sub
 
-  Public Overridable Sub EnableControls(ByVal bEnable As beldaVan.Forms.AppState)
+  Public Overridable Sub EnableControls(ByVal bEnable As beldaVan.Forms.AppState) Implements beldaVan.Interfaces.Control.EnableControls
   End Sub
 
     ''' <summary>
     ''' The default only enables every control. An override that skips MyBase must set the control
     ''' state itself.
     ''' </summary>
-    Public Overridable Sub LoadData(Optional ByRef e As beldaVan.Forms.BaseEventArgs = Nothing)
+    Public Overridable Sub LoadData(Optional ByRef e As beldaVan.Forms.BaseEventArgs = Nothing) Implements beldaVan.Interfaces.Control.LoadData
         EnableControls(beldaVan.Forms.AppState.EnableAllControls)
     End Sub
   ''' <summary>
   ''' Call this before the control loads, or the Load handler resets the controls.
   ''' </summary>
-  Public Overridable Sub LoadSettings()
+  Public Overridable Sub LoadSettings() Implements beldaVan.Interfaces.Control.LoadSettings
     _LoadedSettings = True
   End Sub
 
-  Public Overridable Sub SetControl(ByRef bHub As Hub, ByRef bSettings As AppSettings, Optional ByRef bLogger As UserControl = Nothing)
+  Public Overridable Sub SetControl(ByRef bHub As Hub, ByRef bSettings As AppSettings, Optional ByRef bLogger As UserControl = Nothing) Implements beldaVan.Interfaces.Control.SetControl
     Try
       _Hub = bHub
       _Settings = bSettings
@@ -255,13 +254,13 @@ Public Class BaseControl
   ''' <summary>
   ''' Passing Nothing keeps the current extended settings.
   ''' </summary>
-  Public Overridable Sub SetExtendedSettings(ByRef e As beldaVan.Forms.BaseEventArgs)
+  Public Overridable Sub SetExtendedSettings(ByRef e As beldaVan.Forms.BaseEventArgs) Implements beldaVan.Interfaces.Control.SetExtendedSettings
     If e Is Nothing Then
     Else
       _ExtendedSettings = e
     End If
   End Sub
-  Public Overridable Sub RefreshData(ByVal bForce As Boolean)
+  Public Overridable Sub RefreshData(ByVal bForce As Boolean) Implements beldaVan.Interfaces.Control.RefreshData
     LoadData(Nothing)
   End Sub
 
@@ -277,7 +276,7 @@ Public Class BaseControl
 #End Region
 
 #Region " Receive Methods "
-  Public Sub ReceiveTask(ByVal sender As Object, ByRef e As beldaVan.Forms.BaseEventArgs)
+  Public Sub ReceiveTask(ByVal sender As Object, ByRef e As beldaVan.Forms.BaseEventArgs) Implements beldaVan.Interfaces.Control.ReceiveTask
   End Sub
 #End Region
 #End Region

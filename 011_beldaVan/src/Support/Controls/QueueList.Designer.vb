@@ -1,6 +1,6 @@
 Namespace Support.Controls
     Partial Class QueueList
-        Inherits beldaVan.Forms.BaseControl
+        Inherits beldaVan.Support.Controls.BaseControl
 
         'UserControl overrides dispose to clean up the component list.
         Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -5,7 +5,6 @@ Imports beldaVan.Forms
 Imports beldaVan.StatesMachines.Directory
 Imports Microsoft.ApplicationBlocks.Updater
 Imports beldaVan.Interfaces.Data
-Imports beldaVan.Interfaces.Base
 Imports Infragistics.Win
 Imports Infragistics.Win.UltraWinGrid
 Imports Infragistics.Win.UltraWinStatusBar

@@ -32,17 +32,17 @@ Public Class UserSelect
         Try
             Select Case bEnable
                 ' Busy and Default both lock the search inputs. Only Ready unlocks them.
-                Case Forms.AppState.Busy
+                Case beldaVan.Forms.AppState.Busy
                     cboSearch.Enabled = False
                     cboTypes.Enabled = False
                     lsvNames.Enabled = False
 
-                Case Forms.AppState.Default
+                Case beldaVan.Forms.AppState.Default
                     cboSearch.Enabled = False
                     cboTypes.Enabled = False
                     lsvNames.Enabled = False
 
-                Case Forms.AppState.Ready
+                Case beldaVan.Forms.AppState.Ready
                     cboSearch.Enabled = True
                     cboTypes.Enabled = True
                     lsvNames.Enabled = True
@@ -63,7 +63,7 @@ Public Class UserSelect
         End Try
     End Sub
 
-    Public Overrides Sub LoadData(Optional ByRef e As Forms.BaseEventArgs = Nothing)
+    Public Overrides Sub LoadData(Optional ByRef e As beldaVan.Forms.BaseEventArgs = Nothing)
         Try
 
             If (Not e Is Nothing) Then

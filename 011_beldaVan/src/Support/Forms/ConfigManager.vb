@@ -201,7 +201,7 @@ Public Class ConfigManager
                     ' The key "Section", lower-cased, is what SingleConfig1_LoadSection and
                     ' SingleConfig1_SaveSection switch on. The row's IDConfigSections value
                     ' identifies the item.
-                    SingleConfig1.LoadData(New beldaVan.Forms.BaseEventArgs("Section", "View", aRow.Cells("IDConfigSections").Value))
+                    SingleConfig1.LoadData(New beldaVan.Forms.BaseEventArgs("Section", "View", CInt(aRow.Cells("IDConfigSections").Value)))
                     ' The Tasks pane is shown with the editor selected, even if the Editors button
                     ' had hidden it.
                     CType(tbMain.Toolbars("Tasks"), Infragistics.Win.UltraWinToolbars.UltraTaskPaneToolbar).SelectedTaskPaneTool = tbMain.Tools("ConfigEditor")
@@ -275,7 +275,7 @@ Public Class ConfigManager
                     tbMain.Tools("ConfigEditor").SharedProps.Visible = True
                     ' The key "Setting", lower-cased, must match the case labels in the
                     ' LoadSection and SaveSection handlers.
-                    SingleConfig1.LoadData(New beldaVan.Forms.BaseEventArgs("Setting", "View", aRow.Cells("IDConfigSettings").Value))
+                    SingleConfig1.LoadData(New beldaVan.Forms.BaseEventArgs("Setting", "View", CInt(aRow.Cells("IDConfigSettings").Value)))
 
                     CType(tbMain.Toolbars("Tasks"), Infragistics.Win.UltraWinToolbars.UltraTaskPaneToolbar).SelectedTaskPaneTool = tbMain.Tools("ConfigEditor")
                     CType(tbMain.Toolbars("Tasks"), Infragistics.Win.UltraWinToolbars.UltraTaskPaneToolbar).Visible = True
@@ -350,7 +350,7 @@ Public Class ConfigManager
                     tbMain.Tools("ConfigEditor").SharedProps.Visible = True
                     ' The key "Page", lower-cased, must match the case labels in the LoadSection
                     ' and SaveSection handlers.
-                    SingleConfig1.LoadData(New beldaVan.Forms.BaseEventArgs("Page", "View", aRow.Cells("IDConfigPages").Value))
+                    SingleConfig1.LoadData(New beldaVan.Forms.BaseEventArgs("Page", "View", CInt(aRow.Cells("IDConfigPages").Value)))
                     CType(tbMain.Toolbars("Tasks"), Infragistics.Win.UltraWinToolbars.UltraTaskPaneToolbar).SelectedTaskPaneTool = tbMain.Tools("ConfigEditor")
                     CType(tbMain.Toolbars("Tasks"), Infragistics.Win.UltraWinToolbars.UltraTaskPaneToolbar).Visible = True
                     tabMain.Tabs("Page").Selected = True

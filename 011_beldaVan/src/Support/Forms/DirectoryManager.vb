@@ -93,7 +93,7 @@ Public Class DirectoryManager
         End Try
     End Sub
 
-    Public Property ExtendedSettings() As beldaVan.Forms.BaseEventArgs
+    Public Property ExtendedSettings() As beldaVan.Forms.BaseEventArgs Implements beldaVan.Interfaces.Form.ExtendedSettings
         Get
             Return _ExtendedSettings
         End Get

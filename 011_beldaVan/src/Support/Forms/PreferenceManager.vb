@@ -1,4 +1,3 @@
-Imports beldaVan.Interfaces.Base
 Imports beldaVan.Forms
 Imports beldaVan.Support.Preferences
 Imports System.ComponentModel
@@ -36,7 +35,7 @@ Partial Public Class PreferenceManager
 
     End Sub
 
-    Public Property ExtendedSettings() As BaseEventArgs
+    Public Property ExtendedSettings() As BaseEventArgs Implements beldaVan.Interfaces.Base.ExtendedSettings
         Get
             Return _ExtendedSettings
         End Get
@@ -104,7 +103,7 @@ Partial Public Class PreferenceManager
                 ' A number here is an index into ImageList1, the bar's large image list.
                 FProperty.Settings.AppearancesLarge.Appearance.Image = 0
                 expMain.Groups(0).Items.Add(FProperty)
-                LoadMdiChild(FProperty.Key, "beldaVan.Support.SupportForms.AboutPreferences", "beldaVan.Support")
+                LoadMdiChild(FProperty.Key, "beldaVan.Support.Preferences.AboutPreferences", "beldaVan.Support")
             Else
                 'Extract the setting groups
                 For Each bkey As String In CType(ExtendedSettings.Settings, Support.Preferences.Preferences).Keys
@@ -190,7 +189,7 @@ Partial Public Class PreferenceManager
     ''' </summary>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Public Sub ActivateData(Optional ByRef e As BaseEventArgs = Nothing) Implements beldaVan.Interfaces.Base.ActivateData
+    Public Sub ActivateData(Optional ByRef e As BaseEventArgs = Nothing) Implements beldaVan.Interfaces.Form.ActivateData
         ' Data is reloaded only when the arguments differ from the current ones.
         If Not e.Equals(ExtendedSettings) Then
             LoadData(e)
@@ -203,11 +202,11 @@ Partial Public Class PreferenceManager
     ''' then it can be made available to the child directly.
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub LoadInterface() Implements beldaVan.Interfaces.Base.LoadInterface
+    Public Sub LoadInterface() Implements beldaVan.Interfaces.Form.LoadInterface
 
     End Sub
 
-    Public Sub MainForm(ByRef aForm As System.Windows.Forms.Form) Implements beldaVan.Interfaces.Base.MainForm
+    Public Sub MainForm(ByRef aForm As System.Windows.Forms.Form) Implements beldaVan.Interfaces.Form.MainForm
         MasterForm = aForm
     End Sub
 #End Region

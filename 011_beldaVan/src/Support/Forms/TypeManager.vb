@@ -5,7 +5,6 @@ Option Explicit On
 Imports System.Windows.Forms
 Imports beldaVan.StatesMachines
 Imports beldaVan.Interfaces
-Imports beldaVan.Interfaces.Form
 Imports System.ComponentModel
 Imports beldaVan.Connector
 Imports Infragistics.Win.UltraWinGrid
@@ -40,7 +39,7 @@ Public Class TypeManager
     Private _LoadedSettings As Boolean = False
 
     'State Machines
-    Event RequestTask As beldaVan.Interfaces.Base.RequestTaskEventHandler Implements beldaVan.Interfaces.Base.IFunctionWindow.RequestTask
+    Event RequestTask As beldaVan.Interfaces.Base.RequestTaskEventHandler Implements beldaVan.Interfaces.Form.RequestTask
     Private WithEvents _GlobalSM As StatesMachines.GlobalType.GlobalTypeStateMachine
 
     Private _ExtendedSettings As New beldaVan.Forms.BaseEventArgs
@@ -54,7 +53,7 @@ Public Class TypeManager
 #End Region
 
 #Region " Enable Controls "
-    Public Sub ReceiveTask(ByVal sender As Object, ByRef e As beldaVan.Forms.BaseEventArgs)
+    Public Sub ReceiveTask(ByVal sender As Object, ByRef e As beldaVan.Forms.BaseEventArgs) Implements beldaVan.Interfaces.Form.ReceiveTask
 
     End Sub
 
@@ -351,7 +350,7 @@ Public Class TypeManager
                     ' After a successful save the editor returns to view mode. The bag is rebuilt
                     ' from the saved object, set read-only, Save is disabled and Edit is
                     ' unchecked.
-                    Me.SingleType1.SetBag(Me.aGlobal.ToPropertyBag(Nothing, Nothing, Nothing))
+                    Me.SingleType1.SetBag(Me.aGlobal.ToPropertyBag(CType(Nothing, beldaVan.Transport.GlobalTypes), Nothing, Nothing))
                     Me.SingleType1.propBag.IsReadOnly = True
                     Me.SingleType1.propGrid.SelectedObject = Me.SingleType1.propBag
                     Me.SingleType1.tbMain.Tools("Save").SharedProps.Enabled = False

@@ -25,7 +25,7 @@ Public Class Updater
     Private manifests As Manifest()
 
 
-    Public Property a() As ApplicationUpdaterManager
+    Public Property Updater() As ApplicationUpdaterManager
         Get
             Return _updater
         End Get
@@ -80,7 +80,7 @@ Public Class Updater
                         ' to choose.
                         manifest.Apply = True
                     Next
-                    a.BeginDownload(manifests)
+                    _updater.BeginDownload(manifests)
                 Else
                     SetState(UpdateState.NoUpdate)
                     SetStatus("Unknown error has occured.")

@@ -1,6 +1,5 @@
 Imports beldaVan.Support.Controls
 Imports beldaVan.Cache
-Imports beldaVan.Interfaces.Base
 
 
 Namespace Support.Preferences
@@ -17,7 +16,7 @@ Implements beldaVan.Interfaces.Form
         'Add any initialization after the InitializeComponent() call
     End Sub
 
-    Public Event RequestTask As RequestTaskEventHandler Implements beldaVan.Interfaces.Form.RequestTask
+    Public Event RequestTask As beldaVan.Interfaces.Base.RequestTaskEventHandler Implements beldaVan.Interfaces.Form.RequestTask
 
     Public Sub ReceiveTask(ByVal sender As Object, ByRef e As beldaVan.Forms.BaseEventArgs) Implements beldaVan.Interfaces.Form.ReceiveTask
     End Sub
@@ -60,7 +59,7 @@ Implements beldaVan.Interfaces.Form
         Dim workDataSet As DataSet
         Dim workDataView As DataView
         Try
-            workDataSet = Hub.Cache.GetDS("GetConfigPathsDS", "Config", , True, Settings.IDPortal, True)
+            workDataSet = Hub.Cache.GetDS("GetConfigPathsDS", "Config", Nothing, True, Settings.IDPortal, True)
             workDataView = New DataView(workDataSet.Tables(0))
 
             dirTree.BeginUpdate()
@@ -149,7 +148,7 @@ Implements beldaVan.Interfaces.Form
     Public Sub LoadInterface() Implements beldaVan.Interfaces.Form.LoadInterface
 
     End Sub
-    Sub MainForm(ByRef aForm As System.Windows.Forms.Form)
+    Sub MainForm(ByRef aForm As System.Windows.Forms.Form) Implements beldaVan.Interfaces.Form.MainForm
         MasterForm = aForm
     End Sub
 #End Region

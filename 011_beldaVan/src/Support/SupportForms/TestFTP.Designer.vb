@@ -47,7 +47,7 @@ Partial Public Class TestFTP
         Me.txtServer.Name = "txtServer"
         Me.txtServer.Size = New System.Drawing.Size(272, 21)
         Me.txtServer.TabIndex = 0
-        Me.txtServer.Text = "203.0.113.10"
+        Me.txtServer.Text = "127.0.0.1"
         '
         'txtPassword
         '

@@ -4,7 +4,7 @@ Partial Public Class TestFTP
     Inherits System.Windows.Forms.Form
     Implements Interfaces.Form
 
-    Public Event RequestTask(ByVal Sender As Object, ByRef args As Forms.BaseEventArgs) Implements Interfaces.Form.RequestTask
+    Public Event RequestTask(ByVal Sender As Object, ByRef args As beldaVan.Forms.BaseEventArgs) Implements Interfaces.Form.RequestTask
     ''' <summary>
     ''' WithEvents lets aFTP_Progress bind to this client through its Handles clause.
     ''' </summary>

@@ -26,7 +26,7 @@ Public Class EditRole
     Private _Logger As beldaVan.Support.Controls.AppLogger
     Private _HasPrepped As Boolean = False
 
-    Public Property Hub() As beldaVan.Connector.Hub Implements beldaVan.Core.Support.Designers.DesignerForm.Hub
+    Public Property Hub() As beldaVan.Connector.Hub
         Get
             Hub = Me._Hub
         End Get
@@ -36,7 +36,7 @@ Public Class EditRole
     End Property
 
 
-    Public Property Logger() As beldaVan.Support.Controls.AppLogger Implements beldaVan.Core.Support.Designers.DesignerForm.Logger
+    Public Property Logger() As beldaVan.Support.Controls.AppLogger
         Get
             Logger = Me._Logger
         End Get
@@ -103,7 +103,7 @@ Public Class EditRole
         End Set
     End Property
 
-    Public Sub PrepForm() Implements beldaVan.Core.Support.Designers.DesignerForm.PrepForm
+    Public Sub PrepForm()
         Try
             If Not Me._HasPrepped Then
                 ' Set before the work so Load and any outside caller cannot add the columns or
