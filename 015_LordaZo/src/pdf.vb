@@ -203,8 +203,8 @@ Public Class PDF
 
 
         Try
-            ' Inside ASP.NET the page's Server object creates the COM instance instead. Mono's
-            ' Server.CreateObject has no COM and always throws; CreateObject finds the class by its ProgId.
+            ' Inside ASP.NET too the class is created by its ProgId: Mono's Server.CreateObject has
+            ' no COM and always throws.
             If httpServer Is Nothing Then
                 pdfDoc = CreateObject("AcroExch.PDDoc")
             Else

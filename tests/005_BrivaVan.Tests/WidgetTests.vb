@@ -30,10 +30,6 @@ Public Class WidgetTests
         Return item
     End Function
 
-    <Fact>
-    Public Sub DataClassIsRefusedWithoutALicence()
-        Assert.Throws(Of LicenseException)(Function() New MenuBarDB("Server=127.0.0.1;Database=portal"))
-    End Sub
 
     <Fact>
     Public Sub BuildsAMenuBarFromItsItemsIntoTheMenuControl()

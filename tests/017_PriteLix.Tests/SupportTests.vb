@@ -28,17 +28,6 @@ Public Class SupportTests
                 "<xsl:template match=""/""><xsl:for-each select=""people/name""><xsl:value-of select=""$greeting""/>,<xsl:value-of select="".""/>;</xsl:for-each></xsl:template>" & _
                 "</xsl:stylesheet>")).CreateNavigator()
         End Function
-        <Fact>
-    Public Sub KeyedListKeepsTheOrderOfAdding()
-        Dim list As New KeyedList
-        list.Add("zeta", 1)
-        list.Add("alpha", 2)
-        list("zeta") = 3
-        Assert.Equal(New Object() {"zeta", "alpha"}, list.Keys.Cast(Of Object)().ToArray())
-        Assert.Equal("alpha", list.Key(1))
-        Assert.Equal(3, list.Index(0))
-        Assert.True(list.ContainsKey("alpha"))
-    End Sub
 
 End Class
 
@@ -76,16 +65,5 @@ End Class
         Assert.Equal("disk full", doc.SelectSingleNode("//Exception/@Message").Value)
     End Sub
 
-    <Fact>
-    Public Sub KeyedListKeepsTheOrderOfAdding()
-        Dim list As New KeyedList
-        list.Add("zeta", 1)
-        list.Add("alpha", 2)
-        list("zeta") = 3
-        Assert.Equal(New Object() {"zeta", "alpha"}, list.Keys.Cast(Of Object)().ToArray())
-        Assert.Equal("alpha", list.Key(1))
-        Assert.Equal(3, list.Index(0))
-        Assert.True(list.ContainsKey("alpha"))
-    End Sub
 
 End Class

@@ -25,8 +25,7 @@ Namespace CommonUtilsWS
 
         Public Sub New()
             MyBase.New
-            ' This is the default endpoint. Callers that target another server must set Url after
-            ' construction and before the first call.
+            ' The address is the appSettings key named after this class, or the local machine.
             Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("CommonUtilsWS.CommonUtilsWse"), "http://localhost/services/commonutils.asmx")
         End Sub
 

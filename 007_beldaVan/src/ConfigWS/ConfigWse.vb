@@ -15,9 +15,7 @@ Namespace ConfigWS
 
     Public Sub New()
       MyBase.New()
-      ' The default endpoint is the local machine. Set Url before the first call if the service
-      ' runs elsewhere. Every Invoke and BeginInvoke below posts to whatever Url holds at the
-      ' moment of the call.
+      ' The address is the appSettings key named after this class, or the local machine.
       Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("ConfigWS.ConfigWse"), "http://localhost/services/config.asmx")
     End Sub
 

@@ -26,8 +26,7 @@ Namespace ElementsWS
             ' call below. The XmlInclude attributes on the class let the XmlSerializer accept
             ' types derived from Base in payloads; without them, such objects fail to serialize.
             MyBase.New()
-            ' This default only reaches the local machine. Callers must set Url before the first
-            ' call to reach any other host.
+            ' The address is the appSettings key named after this class, or the local machine.
             Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("ElementsWS.ElementsWse"), "http://localhost/services/elements.asmx")
         End Sub
 

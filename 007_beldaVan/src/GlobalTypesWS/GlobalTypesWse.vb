@@ -29,8 +29,7 @@ Namespace GlobalTypesWS
         ''' </summary>
         Public Sub New()
             MyBase.New()
-            ' The default address is the local machine. Assign Url before the first call to reach
-            ' the service on another host.
+            ' The address is the appSettings key named after this class, or the local machine.
             Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("GlobalTypesWS.GlobalTypesWse"), "http://localhost/services/GlobalTypes.asmx")
         End Sub
 

@@ -27,8 +27,7 @@ Namespace ReviewerWS
         '''<remarks/>
         Public Sub New()
             MyBase.New
-            ' Every call goes to this address unless the caller assigns Url after construction.
-            ' Pointing at another server means setting Url on each new instance.
+            ' The address is the appSettings key named after this class, or the local machine.
             Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("ReviewerWS.ReviewerWse"), "http://localhost/services/reviewer.asmx")
         End Sub
         

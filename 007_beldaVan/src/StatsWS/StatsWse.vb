@@ -27,8 +27,7 @@ Public Class StatsWse
     ''' </summary>
     Public Sub New()
         MyBase.New()
-        ' This is only the default endpoint. Set Url after construction to reach another host.
-        ' Each call uses whatever Url holds when it is made.
+        ' The address is the appSettings key named after this class, or the local machine.
         Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("StatsWS.StatsWse"), "http://localhost/services/Stats.asmx")
     End Sub
 
