@@ -176,7 +176,7 @@ namespace BrileRix
     /// by dispid behave the same on either interface.
     /// </summary>
     [ComImport, Guid("2ED3E4BF-30BF-4D63-8B1F-7DA5C3E77EAE"), TypeLibType(0x10d0)]
-    public interface ICustomizeImageEdit
+    public partial interface ICustomizeImageEdit
     {
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(-550)]
         void Refresh();
@@ -338,7 +338,7 @@ namespace BrileRix
     /// every slot after it and calls the wrong native method.
     /// </summary>
     [ComImport, TypeLibType(0x10d0), Guid("EF0BCFCC-10AE-4A22-86BB-A8262477057C")]
-    public interface IDockStudio
+    public partial interface IDockStudio
     {
         /// <summary>
         /// DispId -512 is the standard Font property. The let_ prefix with SpecialName marks a

@@ -8,7 +8,7 @@ namespace BrileRix
     /// Licensed image-editor control wrapper; events come through the named source interface.
     /// </summary>
     [ComSourceInterfaces("BrileRix._ICustomizeImageEditEvents\0\0"), ComImport, ClassInterface(ClassInterfaceType.None), Guid("C5C86ADB-C8E3-42AF-B035-45B13E71D1AA"), TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl)]
-    public class CustomizeImageEditClass : ICustomizeImageEdit, CustomizeImageEdit, _ICustomizeImageEditEvents_Event
+    public partial class CustomizeImageEditClass : ICustomizeImageEdit, CustomizeImageEdit, _ICustomizeImageEditEvents_Event
     {
         /// <summary>
         /// Members bind by DispId, not by declaration order; the Shift methods use 7 (left), 8

@@ -9,7 +9,7 @@ namespace BrileRix
     /// Main licensed docking control; events come through the named source interface.
     /// </summary>
     [ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("BrileRix._IDockStudioEvents\0\0"), Guid("9E4AA864-FF2D-4168-A2D5-908F0137D376"), TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl), ComImport]
-    public class DockStudioClass : IDockStudio, DockStudio, _IDockStudioEvents_Event
+    public partial class DockStudioClass : IDockStudio, DockStudio, _IDockStudioEvents_Event
     {
         /// <summary>
         /// Standard Font property (DispId -512), assigned by value.

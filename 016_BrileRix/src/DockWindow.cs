@@ -8,7 +8,7 @@ namespace BrileRix
     /// Dual interface that is not extensible, so only the declared members can be dispatched.
     /// </summary>
     [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDual), Guid("BB79DAE8-C77C-4BFC-B56A-D1B293C11EC1"), ComImport]
-    public interface DockWindow
+    public partial interface DockWindow
     {
         /// <summary>
         /// DispId -801 is the standard Delete identifier.

@@ -9,7 +9,7 @@ namespace BrileRix
     /// DockWindow's (-801, 8, 14, 0x15, 0x1d).
     /// </summary>
     [ComImport, Guid("310EEDFC-5702-4506-AD99-52837106D325"), ComSourceInterfaces("BrileRix._IDockWindowFormEvents\0\0"), ClassInterface(ClassInterfaceType.None)]
-    public class DockWindowFormClass : IDockWindowForm, DockWindowForm, _IDockWindowFormEvents_Event
+    public partial class DockWindowFormClass : IDockWindowForm, DockWindowForm, _IDockWindowFormEvents_Event
     {
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(-801)]
         public virtual extern void Delete();

@@ -9,7 +9,7 @@ namespace BrileRix
     /// entry points kept alongside the current ones, each on its own DispId.
     /// </summary>
     [ComImport, ClassInterface((short)0), Guid("7FDE5F35-1EFB-4383-836C-8FA6FA24A857")]
-    public class DocumentWindowsClass : IDocumentWindows, DocumentWindows, IEnumerable
+    public partial class DocumentWindowsClass : IDocumentWindows, DocumentWindows, IEnumerable
     {
         [DispId(3)]
         [MethodImpl(MethodImplOptions.InternalCall)]

@@ -9,7 +9,7 @@ namespace BrileRix {
     [System.Runtime.InteropServices.ComImport()]
     [System.Runtime.InteropServices.GuidAttribute("F8B9E20F-52B8-40FC-B994-8F1CE3CCFB9F")]
     [System.Runtime.InteropServices.TypeLibTypeAttribute(System.Runtime.InteropServices.TypeLibTypeFlags.FHidden | System.Runtime.InteropServices.TypeLibTypeFlags.FDual | System.Runtime.InteropServices.TypeLibTypeFlags.FNonExtensible | System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
-    public interface IDocumentWindows : System.Collections.IEnumerable {
+    public partial interface IDocumentWindows : System.Collections.IEnumerable {
         
         /// <summary>
         /// DispId -4 is the standard COM enumerator slot (DISPID_NEWENUM). The custom marshaler

@@ -3,7 +3,7 @@ namespace BrileRix {
     
     /// <summary>_ICommandComboBoxEvents_EventProvider</summary>
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
-    [global::System.Runtime.InteropServices.CLSCompliantAttribute(false)]
+    [global::System.CLSCompliantAttribute(false)]
     internal sealed partial class _ICommandComboBoxEvents_EventProvider : _ICommandComboBoxEvents_Event, System.IDisposable {
         /// <summary>
         /// Each provider connects .NET handlers to one COM event interface. The container comes
@@ -632,7 +632,7 @@ namespace BrileRix {
     
     /// <summary>_ICustomizeHotKeysEditEvents_EventProvider</summary>
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
-    [global::System.Runtime.InteropServices.CLSCompliantAttribute(false)]
+    [global::System.CLSCompliantAttribute(false)]
     internal sealed partial class _ICustomizeHotKeysEditEvents_EventProvider : _ICustomizeHotKeysEditEvents_Event, System.IDisposable {
         /// <summary>
         /// Same lazy connect and release scheme as the combo box provider, for the single Change
@@ -732,7 +732,7 @@ namespace BrileRix {
     
     /// <summary>_IClientEvents_EventProvider</summary>
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
-    [global::System.Runtime.InteropServices.CLSCompliantAttribute(false)]
+    [global::System.CLSCompliantAttribute(false)]
     internal sealed partial class _IClientEvents_EventProvider : _IClientEvents_Event, System.IDisposable {
         /// <summary>
         /// Same lazy connect and release scheme, for the Resize event of this interface.
@@ -830,7 +830,7 @@ namespace BrileRix {
     
     /// <summary>_ICustomizeCategoriesListEvents_EventProvider</summary>
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
-    [global::System.Runtime.InteropServices.CLSCompliantAttribute(false)]
+    [global::System.CLSCompliantAttribute(false)]
     internal sealed partial class _ICustomizeCategoriesListEvents_EventProvider : _ICustomizeCategoriesListEvents_Event, System.IDisposable {
         /// <summary>
         /// Same lazy connect and release scheme, for the Click event of this interface.

@@ -50,7 +50,7 @@ Public Class XML
             ' declaration node, so OuterXml does not emit one.
             Response.Write("<?xml version=""1.0"" ?> " & vbCrLf)
 
-            If Not Request(_portalSettings.SectionTypes.GetSection("RSS").Code) Is Nothing AndAlso IsNumeric(Request(_portalSettings.SectionTypes.GetSection("RSS").Code)) Then
+            If Not Request(_portalSettings.SectionTypes.Section("RSS").Code) Is Nothing AndAlso IsNumeric(Request(_portalSettings.SectionTypes.Section("RSS").Code)) Then
             End If
 
             Response.Write(xmlDoc.OuterXml)
@@ -108,8 +108,8 @@ Public Class RSS
             ' Only a numeric value under the RSS section's code selects one feed; a missing or
             ' non-numeric value lists every feed. A value IsNumeric accepts but CInt cannot hold,
             ' such as 1e10, throws OverflowException, which goes to the Catch below.
-            If Not Request(_portalSettings.SectionTypes.GetSection("RSS").Code) Is Nothing AndAlso IsNumeric(Request(_portalSettings.SectionTypes.GetSection("RSS").Code)) Then
-                xmlDoc = SpecificFeed(CInt(Request(_portalSettings.SectionTypes.GetSection("RSS").Code)))
+            If Not Request(_portalSettings.SectionTypes.Section("RSS").Code) Is Nothing AndAlso IsNumeric(Request(_portalSettings.SectionTypes.Section("RSS").Code)) Then
+                xmlDoc = SpecificFeed(CInt(Request(_portalSettings.SectionTypes.Section("RSS").Code)))
             Else
                 xmlDoc = DisplayFeeds()
             End If
@@ -151,21 +151,21 @@ Public Class RSS
 
                 '  Build out our elements
                 Dim desc As String = CStr(dReader("SyndicateURL"))
-                Dim rDesc As String = _portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).DescField
+                Dim rDesc As String = _portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).DescField
 
                 ' An empty SyndicateURL falls back to the feed's own page link from the RSS
                 ' section.
                 If desc.Length <= 0 Then
-                    desc = _portalSettings.SectionTypes.GetSection("RSS").PrintLink(CInt(dReader("IDRSSFeeds")), -1, -1, False)
+                    desc = _portalSettings.SectionTypes.Section("RSS").PrintLink(CInt(dReader("IDRSSFeeds")), -1, -1, False)
                 End If
 
                 BuildChannel(xmlDoc, channelNode, CStr(dReader("Title")), desc, _
                         CStr(dReader("Description")), CStr(dReader("Copyright")), CInt(dReader("LanguageID")), CInt(dReader("ttlNumber")), _
                         CStr(dReader("Email")), CStr(Context.Items("Common.SupportEmail")), objPageUtils.BuildImagePath(CStr(dReader("rssImage")), False, CType(0, beldaVan.Core.Support.NothingTypes), False, ""), _
-                        _portalSettings.SectionTypes.GetSection("RSS").Title)
+                        _portalSettings.SectionTypes.Section("RSS").Title)
 
-                dr = _portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).GetAllItems( _
-                _portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).GlobalType, _
+                dr = _portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).GetAllItems( _
+                _portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).GlobalType, _
                 "", CInt(dReader("numElements")), "", CInt(dReader("PortalID")), 0, -1, _
                 CInt(dReader("ListType")), False, False, 0, False, CStr(dReader("altTitle")), CStr(dReader("SuggestedFlag")), _
                 "", True, -2, #1/1/1970#, "", 0, True)
@@ -199,8 +199,8 @@ Public Class RSS
 
                         ' When the section names no date field, each row must have a LastUpdated
                         ' column.
-                        If _portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).DateField.Length > 0 Then
-                            dateUpdated = CType(drv(_portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).DateField), Date)
+                        If _portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).DateField.Length > 0 Then
+                            dateUpdated = CType(drv(_portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).DateField), Date)
                         Else
                             dateUpdated = CType(drv("LastUpdated"), Date)
                         End If
@@ -209,15 +209,15 @@ Public Class RSS
                         ' nonzero and a locator exists; otherwise the section builds its own page
                         ' link.
                         If Not dReader("filterResponses") = 0 And Not Context.Items("Common.RSSLocator") Is Nothing Then
-                            lngLink = CStr(objPageUtils.BuildLink(Context.Items("Common.RSSLocator"), _portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).Code & "=" & drv(_portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).IDField), True))
+                            lngLink = CStr(objPageUtils.BuildLink(Context.Items("Common.RSSLocator"), _portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).Code & "=" & drv(_portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).IDField), True))
                         Else
-                            lngLink = _portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).PrintLink(CInt(drv(_portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).IDField)), -1, -1, False)
+                            lngLink = _portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).PrintLink(CInt(drv(_portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).IDField)), -1, -1, False)
                         End If
 
                         ' An empty name leaves the category out, since BuildItem skips empty
                         ' categories.
-                        If _portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).ListField.Length > 0 Then
-                            strName = CStr(drv(_portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).ListField))
+                        If _portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).ListField.Length > 0 Then
+                            strName = CStr(drv(_portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).ListField))
                         Else
                             strName = ""
                         End If
@@ -233,7 +233,7 @@ Public Class RSS
                         If dReader("UseGUID") <> 0 Then
                             Dim postGUID As String = ""
                             Dim postLink As String = ""
-                            rssView.RowFilter = "rssItemID=" & drv(_portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).IDField)
+                            rssView.RowFilter = "rssItemID=" & drv(_portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).IDField)
                             If rssView.Count > 0 Then
                                 postGUID = CStr(rssView(0)("rssGUID"))
                             Else
@@ -242,7 +242,7 @@ Public Class RSS
                                 ' above and the item keeps the same guid.
                                 Dim newID As Guid = Guid.NewGuid
                                 postGUID = newID.ToString
-                                objHub.RSS.AddRSSGUID(_portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).Value, drv(_portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).IDField), postGUID)
+                                objHub.RSS.AddRSSGUID(_portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).Value, drv(_portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).IDField), postGUID)
                             End If
                             ' Clears the filter so the view is unfiltered again before the next
                             ' item sets its own.
@@ -255,10 +255,10 @@ Public Class RSS
                             Else
                                 postLink = postGUID
                             End If
-                            BuildItem(xmlDoc, channelNode, CStr(drv(_portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).TitleField)), _
+                            BuildItem(xmlDoc, channelNode, CStr(drv(_portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).TitleField)), _
                                 lngLink, link, strName, postLink, dateUpdated)
                         Else
-                            BuildItem(xmlDoc, channelNode, CStr(drv(_portalSettings.SectionTypes.GetSection(CInt(dReader("SectionType"))).TitleField)), _
+                            BuildItem(xmlDoc, channelNode, CStr(drv(_portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).TitleField)), _
                                 lngLink, link, strName, "", dateUpdated)
                         End If
 
@@ -307,12 +307,12 @@ Public Class RSS
         Try
 
             BuildChannel(xmlDoc, channelNode, CStr(Context.Items("Common.Title")), CStr(Context.Items("System.Address")), "Available RSS Feed listings", CStr("Copyright " & Now.Year & ", " & Context.Items("Common.Title")), CInt(Context.Items("Common.DefaultLanguageID")), 60, "", CStr(Context.Items("Common.SupportEmail")), "", _
-                _portalSettings.SectionTypes.GetSection("RSS").Title)
+                _portalSettings.SectionTypes.Section("RSS").Title)
 
 
             '  Added to make sure that old feeds are converted to using
             '  a unique Hub ID
-            dr = objHub.RSS.GetRSSGUIDDS(_portalSettings.SectionTypes.GetSection("RSS").Value)
+            dr = objHub.RSS.GetRSSGUIDDS(_portalSettings.SectionTypes.Section("RSS").Value)
             dvGUID = New DataView(dr.Tables(0))
 
 
@@ -325,14 +325,14 @@ Public Class RSS
                     dvGUID.RowFilter = "rssItemID=" & dReader("IDRSSFeeds")
                     If dvGUID.Count > 0 Then
                         BuildItem(xmlDoc, channelNode, CStr(dReader("Title")), _
-                            _portalSettings.SectionTypes.GetSection("RSS").PrintLink(CInt(dReader("IDRSSFeeds")), -1, -1, False), _
+                            _portalSettings.SectionTypes.Section("RSS").PrintLink(CInt(dReader("IDRSSFeeds")), -1, -1, False), _
                             CStr(dReader("Description")), "Feed Listing", CStr(dvGUID(0)("rssGUID")), CType(dReader("LastUpdated"), Date))
                     Else
                         rssGuid = Guid.NewGuid
                         RSSURL = rssGuid.ToString
-                        objHub.RSS.AddRSSGUID(_portalSettings.SectionTypes.GetSection("RSS").Value, CInt(dReader("IDRSSFeeds")), RSSURL)
+                        objHub.RSS.AddRSSGUID(_portalSettings.SectionTypes.Section("RSS").Value, CInt(dReader("IDRSSFeeds")), RSSURL)
                         BuildItem(xmlDoc, channelNode, CStr(dReader("Title")), _
-                                    _portalSettings.SectionTypes.GetSection("RSS").PrintLink(CInt(dReader("IDRSSFeeds")), -1, -1, False), _
+                                    _portalSettings.SectionTypes.Section("RSS").PrintLink(CInt(dReader("IDRSSFeeds")), -1, -1, False), _
                                     CStr(dReader("Description")), "Feed Listing", RSSURL, CType(dReader("LastUpdated"), Date))
                     End If
                     dvGUID.RowFilter = ""

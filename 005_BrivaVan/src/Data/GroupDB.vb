@@ -2125,7 +2125,7 @@ Namespace Data
             Return result
         End Function
 
-        Public Function GetSingleSectionGroupID(ByVal aSection As Integer, ByVal ItemID As Integer, ByVal GroupSection As Integer, Optional ByVal PortalID As Integer = -1, Optional ByVal ShowAll As Boolean = False) As Integer
+        Public Function GetSingleSectionGroupID(ByVal aSection As Integer, ByVal ItemID As Integer, Optional ByVal GroupSection As Integer = 0, Optional ByVal PortalID As Integer = -1, Optional ByVal ShowAll As Boolean = False) As Integer
             Dim myConnection As New SqlConnection(mConnection)
             ' Create a new SqlCommand object
             Dim myCommand As New SqlCommand("lgk_GetSingleSectionGroupID", myConnection)

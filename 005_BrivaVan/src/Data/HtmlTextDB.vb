@@ -233,7 +233,7 @@ Namespace Data
             End Try
         End Function
 
-        Public Function AddHtmlText(ByVal CreatedByUsersID As Integer, ByVal OwnerUserID As Integer, ByVal CreatedDate As Date, ByVal Title As String, ByVal DesktopHtml As String, ByVal MobileSummary As String, ByVal MobileDetails As String, ByVal PortalID As Integer, ByVal Release As Integer, ByVal HTMLTypeID As Integer, ByVal SuggestedFlag As Integer, ByVal AutoActivate As Boolean, ByVal cssContainer As String) As Integer
+        Public Function AddHtmlText(ByVal CreatedByUsersID As Integer, ByVal OwnerUserID As Integer, ByVal CreatedDate As Date, ByVal Title As String, Optional ByVal DesktopHtml As String = "", Optional ByVal MobileSummary As String = "", Optional ByVal MobileDetails As String = "", Optional ByVal PortalID As Integer = 0, Optional ByVal Release As Integer = 0, Optional ByVal HTMLTypeID As Integer = 0, Optional ByVal SuggestedFlag As Integer = 0, Optional ByVal AutoActivate As Boolean = False, Optional ByVal cssContainer As String = "") As Integer
             Const cSource As String = "[HTMLText.Data.AddHtmlText]"
             Try
                 Dim mConn As New SqlConnection(mConnection)

@@ -676,7 +676,7 @@ Namespace Data
         ByVal tabid As Integer, _
         ByVal elid As Integer, _
         ByVal NodePortalID As Integer, _
-        ByVal UsersID As Integer _
+        Optional ByVal UsersID As Integer = 0 _
         ) As Integer
 
             Try
@@ -924,7 +924,7 @@ Namespace Data
         ByVal tabid As Integer, _
         ByVal elid As Integer, _
         ByVal NodePortalID As Integer, _
-        ByVal UsersID As Integer _
+        Optional ByVal UsersID As Integer = 0 _
         ) As Boolean
 
             Dim blnSuccess As Boolean = True

@@ -161,7 +161,7 @@ Namespace BrivaVan.Control
                     GraphGrid.Visible = False
                 End If
 
-                PerPageDropdown(ps, beldaVan.Settings.PortalSettings.ReturnInt(ps.SelectedValue, 0), drGraph("numElements"), 5, " items/page")
+                beldaVan.Core.Support.DropDowns.PerPageDropdown(ps, beldaVan.Settings.PortalSettings.ReturnInt(ps.SelectedValue, 0), drGraph("numElements"), 5, " items/page")
                 If Not Page.IsPostBack Then
                     GraphGrid.PageSize = drGraph("numElements")
                     GraphGrid.CurrentPageIndex = 0

@@ -74,7 +74,7 @@ Namespace BrivaVan.EditMods
                                     ' real word ID.
                                     gAlsoSee.Items.Add(New ListItem("No words", -1))
                                 End If
-                                gGlossaryType.SetType(oReader("GlossaryTypeID"), "Glossary", PortalList.SelectedValue, "", False, False)
+                                gGlossaryType.SetType(CInt(oReader("GlossaryTypeID")), "Glossary", CInt(PortalList.SelectedValue), "", False, False)
                                 EditGlossaryPane.Visible = True
                                 theMessage.MessageType = TypMessages.Warning
                                 theMessage.TextMessage = "word edit-mode enabled."

@@ -510,11 +510,11 @@ Namespace BrivaVan.EditMods
             If Not Me.IDGraph = 0 Then
                 ' Math.Abs turns a Boolean into 0 or 1: True converts to -1 in VB, and Abs(-1) is
                 ' 1.
-                Me.objHub.Graph.UpdateGraph(Me.IDGraph, Me.portalModule.CurrentUser.UserID, Now, Me.sTitle.Text, Me.sHeader.Text, ReturnInt(Me.sPortalID.SelectedValue, -1), ReturnInt(Me.sNumOfElements.Text, -1), Math.Abs(Me.sShowPaging.Checked), Math.Abs(Me.sShowGraph.Checked), Math.Abs(Me.sShowData.Checked), Me.sCSSHighlight.Text, CType(Me.sRelease.SelectedValue(), Integer), CType(Me.sGraphWidth.Text, Integer), CType(Me.sGraphHeight.Text, Integer), CType(Me.sGraphType.SelectedValue(), Integer), CInt(Me.sLegendMode.SelectedValue()), Me.sLegendFormat.Text, CInt(Me.sGraphScroll.SelectedValue()), Me.sGraphColor.Text, CInt(Me.sChartPeriod.SelectedValue()), CInt(Me.sOutputType.SelectedValue()), Me.sFooter.Text)
+                Me.objHub.Graph.UpdateGraph(Me.IDGraph, Me.portalModule.CurrentUser.UserID, Now, Me.sTitle.Text, Me.sHeader.Text, ReturnInt(Me.sPortalID.SelectedValue, -1), ReturnInt(Me.sNumOfElements.Text, -1), Math.Abs(CInt(Me.sShowPaging.Checked)), Math.Abs(CInt(Me.sShowGraph.Checked)), Math.Abs(CInt(Me.sShowData.Checked)), Me.sCSSHighlight.Text, CType(Me.sRelease.SelectedValue(), Integer), CType(Me.sGraphWidth.Text, Integer), CType(Me.sGraphHeight.Text, Integer), CType(Me.sGraphType.SelectedValue(), Integer), CInt(Me.sLegendMode.SelectedValue()), Me.sLegendFormat.Text, CInt(Me.sGraphScroll.SelectedValue()), Me.sGraphColor.Text, CInt(Me.sChartPeriod.SelectedValue()), CInt(Me.sOutputType.SelectedValue()), Me.sFooter.Text)
             Else
                 ' The ID returned by AddGraph becomes current, so series can be added to the new
                 ' graph straight away.
-                Me.IDGraph = Me.objHub.Graph.AddGraph(Me.portalModule.CurrentUser.UserID, Now, Me.sTitle.Text, Me.sHeader.Text, ReturnInt(Me.sPortalID.SelectedValue, -1), ReturnInt(Me.sNumOfElements.Text, -1), Math.Abs(Me.sShowPaging.Checked), Math.Abs(Me.sShowGraph.Checked), Math.Abs(Me.sShowData.Checked), Me.sCSSHighlight.Text, CType(Me.sRelease.SelectedValue(), Integer), CType(Me.sGraphWidth.Text, Integer), CType(Me.sGraphHeight.Text, Integer), CType(Me.sGraphType.SelectedValue(), Integer), CInt(Me.sLegendMode.SelectedValue()), Me.sLegendFormat.Text, CInt(Me.sGraphScroll.SelectedValue()), Me.sGraphColor.Text, CInt(Me.sChartPeriod.SelectedValue()), CInt(Me.sOutputType.SelectedValue()), Me.sFooter.Text)
+                Me.IDGraph = Me.objHub.Graph.AddGraph(Me.portalModule.CurrentUser.UserID, Now, Me.sTitle.Text, Me.sHeader.Text, ReturnInt(Me.sPortalID.SelectedValue, -1), ReturnInt(Me.sNumOfElements.Text, -1), Math.Abs(CInt(Me.sShowPaging.Checked)), Math.Abs(CInt(Me.sShowGraph.Checked)), Math.Abs(CInt(Me.sShowData.Checked)), Me.sCSSHighlight.Text, CType(Me.sRelease.SelectedValue(), Integer), CType(Me.sGraphWidth.Text, Integer), CType(Me.sGraphHeight.Text, Integer), CType(Me.sGraphType.SelectedValue(), Integer), CInt(Me.sLegendMode.SelectedValue()), Me.sLegendFormat.Text, CInt(Me.sGraphScroll.SelectedValue()), Me.sGraphColor.Text, CInt(Me.sChartPeriod.SelectedValue()), CInt(Me.sOutputType.SelectedValue()), Me.sFooter.Text)
             End If
             Me.EditStatsPane.Visible = False
             Me.theMessage.MessageType = beldaVan.TypMessages.None
@@ -678,7 +678,7 @@ Namespace BrivaVan.EditMods
                     ' the picker is hidden.
                     Me.pDate.Value = objDR.Item("theDate")
                     'can the unknown option if it is a default date
-                    If DateDiff(DateInterval.Day, objDR.Item("theDate"), "1/1/1970") = 0 Then
+                    If DateDiff(DateInterval.Day, CDate(objDR.Item("theDate")), #1/1/1970#) = 0 Then
                         Me.pSetDate.Text = "Set Date"
                         Me.pDate.Visible = False
                     Else

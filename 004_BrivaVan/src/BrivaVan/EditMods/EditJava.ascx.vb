@@ -814,7 +814,7 @@ Public Class EditJava
                 objControlUtils.PortalDropdown(jPortalID, myReader("PortalID"), "No Portals", True, beldaVan.PortalModuleControl.ReturnInt(Context.Items("Common.PortalID"), -1))
                 ' The type list is built for the portal chosen in PortalList, with the applet's
                 ' type selected.
-                jJavaType.SetType(myReader("JavaTypeID"), "Java", PortalList.SelectedValue, "", False, False)
+                jJavaType.SetType(CInt(myReader("JavaTypeID")), "Java", CInt(PortalList.SelectedValue), "", False, False)
 
                 jCode.Text = CType(myReader("Code"), String)
                 jName.Text = CType(myReader("aName"), String)
@@ -933,7 +933,7 @@ Public Class EditJava
             curJavaTextID.Text = "0"
             jTitle.Text = ""
             objControlUtils.PortalDropdown(jPortalID, PortalList.SelectedValue, "No Portals", True, beldaVan.PortalModuleControl.ReturnInt(Context.Items("Common.PortalID"), -1))
-            jJavaType.SetType(-1, "Java", PortalList.SelectedValue, "", False, False)
+            jJavaType.SetType(-1, "Java", CInt(PortalList.SelectedValue), "", False, False)
 
             jCode.Text = ""
             jName.Text = ""

@@ -485,7 +485,7 @@ Public Class EditLayout
     Private Sub AddModuleBtn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddModuleBtn.Click
         Try
             Dim objLayoutManager As beldaVan.EditMods.Layouts.layoutManager
-            Dim moduleControl As Control
+            Dim moduleControl As System.Web.UI.Control
             ' LoadElements leaves at most one layout manager in the panel, and the first match is
             ' used.
             For Each moduleControl In layoutPanel.Controls
@@ -536,7 +536,7 @@ Public Class EditLayout
     Private Sub updateModules_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles updateModules.Click
         Try
             Dim objLayoutManager As beldaVan.EditMods.Layouts.layoutManager
-            Dim moduleControl As Control
+            Dim moduleControl As System.Web.UI.Control
             For Each moduleControl In layoutPanel.Controls
                 If TypeOf moduleControl Is beldaVan.EditMods.Layouts.layoutManager Then
                     objLayoutManager = CType(moduleControl, beldaVan.EditMods.Layouts.layoutManager)

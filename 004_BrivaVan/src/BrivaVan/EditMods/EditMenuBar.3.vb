@@ -83,14 +83,14 @@ Partial Public Class EditMenuBar
 
                 ' theMessage and theMessage2 always get the same type and text, because both
                 ' message areas are shown at the end of the handler.
-                theMessage.MessageType = TypMessages.Info
+                theMessage.MessageType = beldaVan.TypMessages.Info
                 theMessage.TextMessage = "Menu edit-mode enabled."
-                theMessage2.MessageType = TypMessages.Info
+                theMessage2.MessageType = beldaVan.TypMessages.Info
                 theMessage2.TextMessage = "Menu edit-mode enabled."
             Else
-                theMessage.MessageType = TypMessages.Warning
+                theMessage.MessageType = beldaVan.TypMessages.Warning
                 theMessage.TextMessage = "Error reading the Menu."
-                theMessage2.MessageType = TypMessages.Warning
+                theMessage2.MessageType = beldaVan.TypMessages.Warning
                 theMessage2.TextMessage = "Error reading the Menu."
                 EditMenuBarPane.Visible = False
             End If
@@ -99,9 +99,9 @@ Partial Public Class EditMenuBar
             ' not a row was read.
             If reader IsNot Nothing Then reader.Close()
         Else
-            theMessage.MessageType = TypMessages.Hint
+            theMessage.MessageType = beldaVan.TypMessages.Hint
             theMessage.TextMessage = "Please select a Menu to edit first"
-            theMessage2.MessageType = TypMessages.Hint
+            theMessage2.MessageType = beldaVan.TypMessages.Hint
             theMessage2.TextMessage = "Please select a Menu to edit first"
             EditMenuBarPane.Visible = False
         End If
@@ -187,9 +187,9 @@ Partial Public Class EditMenuBar
         ' stay in the form while the hint is shown. Leaving here saves nothing and leaves the
         ' caches and preview untouched.
         If miiName.Text.Length = 0 Then
-            theMessage.MessageType = TypMessages.Hint
+            theMessage.MessageType = beldaVan.TypMessages.Hint
             theMessage.TextMessage = "You must enter an internal name"
-            theMessage2.MessageType = TypMessages.Hint
+            theMessage2.MessageType = beldaVan.TypMessages.Hint
             theMessage2.TextMessage = "You must enter an internal name"
             Exit Sub
         End If
@@ -409,9 +409,9 @@ Partial Public Class EditMenuBar
         ' The item pane is hidden only after a save, so a missing name keeps it open for
         ' correction.
         EditMenuItemPane.Visible = False
-        theMessage.MessageType = TypMessages.Success
+        theMessage.MessageType = beldaVan.TypMessages.Success
         theMessage.TextMessage = "The menu item was updated"
-        theMessage2.MessageType = TypMessages.Success
+        theMessage2.MessageType = beldaVan.TypMessages.Success
         theMessage2.TextMessage = "The menu item was updated"
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True

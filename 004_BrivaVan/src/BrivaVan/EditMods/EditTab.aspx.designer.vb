@@ -129,7 +129,7 @@ Partial Public Class EditTab
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents tGroupsID As Global.BrivaVan.Support.GroupControl
+    Protected WithEvents tGroupsID As Global.beldaVan.Support.GroupControl
 
     '''<summary>
     '''tSectionsID control.
@@ -336,7 +336,6 @@ Partial Public Class EditTab
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents tiRelease As Global.System.Web.UI.WebControls.DropDownList
 
     '''<summary>
     '''tbEffect control.
@@ -579,7 +578,6 @@ Partial Public Class EditTab
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents tbSButtonBackgroundImage As Global.beldaVan.Support.ImageControl
 
     '''<summary>
     '''SystemMSG1 control.
@@ -660,7 +658,6 @@ Partial Public Class EditTab
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents tiImageOn As Global.beldaVan.Support.ImageControl
 
     '''<summary>
     '''tbBHoverFontColor control.
@@ -948,7 +945,6 @@ Partial Public Class EditTab
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents tiImage As Global.beldaVan.Support.ImageControl
 
     '''<summary>
     '''TabListReleaseBtn control.
@@ -1281,7 +1277,6 @@ Partial Public Class EditTab
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents tiIconOn As Global.beldaVan.Support.ImageControl
 
     '''<summary>
     '''titleRelease control.
@@ -1533,7 +1528,6 @@ Partial Public Class EditTab
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents tRequireLogin As Global.System.Web.UI.WebControls.DropDownList
 
     '''<summary>
     '''tbLoadingText control.

@@ -9,8 +9,6 @@ Imports System.Data
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
 Imports System.collections
-Imports System.collections.ICollection
-Imports System.collections.IDictionary
 Imports BrivaVan.Data
 Imports beldaVan.WebControls
 Imports beldaVan.Control

@@ -434,7 +434,7 @@ Public Class EditTreeBar
         If Not dtrTreeBar Is Nothing AndAlso dtrTreeBar.HasRows Then
             Dim noName As String
             While dtrTreeBar.Read
-                If objUtils.CDBNull(dtrTreeBar.Item("NodeName")) <> "" Then noName = dtrTreeBar.Item("NodeName") Else noName = "<blank>"
+                If objUtils.CDBNull(dtrTreeBar.Item("NodeName"), PriteLix.Support.DBConvertNulls.DBDataTypes.Text) <> "" Then noName = dtrTreeBar.Item("NodeName") Else noName = "<blank>"
                 If dtrTreeBar.Item("Release") >= TreeItem Then
                     TreeItemList.Items.Add(New ListItem("( ON ) " & noName, dtrTreeBar.Item("IDTreeItem")))
                 Else
@@ -584,7 +584,7 @@ Public Class EditTreeBar
                 e.Item.Attributes.Add("onmouseout", "this.className='" & EnumGrid.AlternatingItemStyle.CssClass.ToString & "'")
             End If
 
-            If objUtils.CDBNull(DataBinder.Eval(e.Item.DataItem, "Title")) = "" Then
+            If objUtils.CDBNull(DataBinder.Eval(e.Item.DataItem, "Title"), PriteLix.Support.DBConvertNulls.DBDataTypes.Text) = "" Then
                 enumTitle.Text = "blank title"
             Else
                 enumTitle.Text = DataBinder.Eval(e.Item.DataItem, "Title")

@@ -591,7 +591,7 @@ Public MustInherit Class EditFlash
                 beldaVan.Core.Support.DropDowns.ReleaseDropdown(fRelease, CInt(dr.Item("Release")), False, "Internal Only", "")
                 ' The type list is built for the portal selected in PortalList, not for the
                 ' entry's own PortalID.
-                fFlashType.SetType(CInt(dr.Item("FlashTypeID")), "Flash", PortalList.SelectedValue, "", False, False)
+                fFlashType.SetType(CInt(dr.Item("FlashTypeID")), "Flash", CInt(PortalList.SelectedValue), "", False, False)
 
                 LoadFlash = True
             End If
@@ -653,7 +653,7 @@ Public MustInherit Class EditFlash
             fIsLoop.Checked = True
             fExpire.Text = ""
             fSuggestedFlag.Text = "0"
-            fFlashType.SetType(-1, "Flash", PortalList.SelectedValue, "", False, False)
+            fFlashType.SetType(-1, "Flash", CInt(PortalList.SelectedValue), "", False, False)
             LoadData()
 
         Catch exc As Exception

@@ -18,8 +18,8 @@ Partial Public MustInherit Class EditHTML
     Dim ItemID As Integer = -1
     Dim ResultCount As Integer
     Dim objUtils As PriteLix.Support.DBConvertNulls
-    Dim objControlUtils As Support.DropDowns
-    Dim objPageUtils As Support.Utilities
+    Dim objControlUtils As beldaVan.Support.DropDowns
+    Dim objPageUtils As beldaVan.Support.Utilities
     Dim objHub As Data.Hub
     Private portalModule As PortalModuleControl = Me
 
@@ -38,12 +38,12 @@ Partial Public MustInherit Class EditHTML
         InitializeComponent()
         ' An instance already stored under this key is reused. Otherwise one is built from the
         ' request's connection string and stored under the key.
-        If Not portalModule.ReadObject("System.Dropdowns", GetType(Support.DropDowns), objControlUtils) Then
-            objControlUtils = portalModule.SetObject("System.Dropdowns", New Support.DropDowns(CType(Context.Items("connectionString"), String), Context, Request))
+        If Not portalModule.ReadObject("System.Dropdowns", GetType(beldaVan.Support.DropDowns), objControlUtils) Then
+            objControlUtils = portalModule.SetObject("System.Dropdowns", New beldaVan.Support.DropDowns(CType(Context.Items("connectionString"), String), Context, Request))
         End If
 
-        If Not portalModule.ReadObject("System.Utilities", GetType(Support.Utilities), objPageUtils) Then
-            objPageUtils = portalModule.SetObject("System.Utilities", New Support.Utilities(CType(Context.Items("connectionString"), String), Context, Request, Application, Server))
+        If Not portalModule.ReadObject("System.Utilities", GetType(beldaVan.Support.Utilities), objPageUtils) Then
+            objPageUtils = portalModule.SetObject("System.Utilities", New beldaVan.Support.Utilities(CType(Context.Items("connectionString"), String), Context, Request, Application, Server))
         End If
 
         If Not portalModule.ReadObject("System.Hub", GetType(Data.Hub), objHub) Then
@@ -187,7 +187,7 @@ Partial Public MustInherit Class EditHTML
             EnumGrid.Visible = False
         End If
 
-        Support.DropDowns.PerPageDropdown(ps, ReturnInt(ps.SelectedValue, 0), 10, 5, " items/page")
+        beldaVan.Core.Support.DropDowns.PerPageDropdown(ps, ReturnInt(ps.SelectedValue, 0), 10, 5, " items/page")
 
         If Not Page.IsPostBack Then
             ' On the first request the page size is 10 whatever ps holds.
@@ -472,7 +472,7 @@ Partial Public MustInherit Class EditHTML
                 hSuggestedFlag.Text = CType(hReader("SuggestedFlag"), String)
                 cssContainer.Text = CType(hReader("cssContainer"), String)
 
-                Support.DropDowns.ReleaseDropdown(hRelease, CType(hReader("Release"), Integer))
+                beldaVan.Core.Support.DropDowns.ReleaseDropdown(hRelease, CType(hReader("Release"), Integer))
                 hHTMLType.SetType(CType(hReader("HTMLTypeID"), Integer), "HTML", CType(PortalList.SelectedValue, Integer))
 
                 bSuccess = True
@@ -535,7 +535,7 @@ Partial Public MustInherit Class EditHTML
             hMobile.Text = ""
             hAutoActivate.Checked = True
             hSuggestedFlag.Text = "0"
-            Support.DropDowns.ReleaseDropdown(hRelease, 0)
+            beldaVan.Core.Support.DropDowns.ReleaseDropdown(hRelease, 0)
             hHTMLType.SetType(-1, "HTML", CType(PortalList.SelectedValue, Integer))
         Catch ex As Exception
             ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))

@@ -629,7 +629,7 @@ Namespace BrivaVan.Manage
                     ' Placeholder entry with value -1. updateGlossary saves every entry of this
                     ' list, so a word saved with only the placeholder stores "-1".
                     gAlsoSee.Items.Add(New ListItem("No words", -1))
-                    gGlossaryType.SetType(-1, "Glossary", PortalList.SelectedValue, "", False, False)
+                    gGlossaryType.SetType(-1, "Glossary", CInt(PortalList.SelectedValue), "", False, False)
 
                     tblLink.Visible = False
                     tblItem.Visible = False
@@ -803,7 +803,7 @@ Namespace BrivaVan.Manage
                     tblItem.Visible = False
                     tblTable.Visible = True
                     ' The word form is shown in table mode, whatever TreeIndex holds.
-                    gGlossaryType.SetType(myData("GlossaryTypeID"), "Glossary", PortalList.SelectedValue, "", False, False)
+                    gGlossaryType.SetType(CInt(myData("GlossaryTypeID")), "Glossary", CInt(PortalList.SelectedValue), "", False, False)
                     EditGlossaryPane.Visible = True
                     ViewGlossaryPane.Visible = False
 

@@ -112,51 +112,31 @@ Namespace BrivaVan.Manage
         Protected WithEvents grpFilter As System.Web.UI.WebControls.DropDownList
         Protected WithEvents filterbutton As System.Web.UI.WebControls.LinkButton
 
-        Protected WithEvents tblItemList As System.Web.UI.HtmlControls.HtmlTable
-        Protected WithEvents pageItem As System.Web.UI.HtmlControls.HtmlTable
-        Protected WithEvents tblItemEdit As System.Web.UI.HtmlControls.HtmlTable
-        Protected WithEvents tblGroupList As System.Web.UI.HtmlControls.HtmlTable
         Protected WithEvents tablePanel As System.Web.UI.HtmlControls.HtmlTable
         ''' <summary>
         ''' A Label keeps its Text in view state, so a value placed here survives postbacks while
         ''' view state stays enabled, unlike the plain fields.
         ''' </summary>
-        Protected WithEvents curGroupID As System.Web.UI.WebControls.Label
-        Protected WithEvents pageCount As System.Web.UI.WebControls.Label
         ''' <summary>
         ''' Controls inside an UltraWebTab are created as children of the tab. They are reached
         ''' through these fields only when their IDs match the names declared here.
         ''' </summary>
         Protected WithEvents tabGroup As Infragistics.WebUI.UltraWebTab.UltraWebTab
-        Protected WithEvents cancelItem As System.Web.UI.WebControls.ImageButton
         Protected WithEvents theMessage2 As beldaVan.Control.MessageControl
         Protected WithEvents SystemMSG2 As System.Web.UI.WebControls.Panel
-        Protected WithEvents gShowImage As System.Web.UI.WebControls.CheckBox
         Protected WithEvents showItemListing As System.Web.UI.WebControls.HyperLink
         Protected WithEvents PageOptions As System.Web.UI.HtmlControls.HtmlContainerControl
-        Protected WithEvents LastIbutton As System.Web.UI.WebControls.ImageButton
         Protected WithEvents Lastbutton As System.Web.UI.WebControls.ImageButton
         Protected WithEvents gIcon As beldaVan.Support.ImageControl
-        Protected WithEvents NextIbutton As System.Web.UI.WebControls.ImageButton
         Protected WithEvents Nextbutton As System.Web.UI.WebControls.ImageButton
-        Protected WithEvents gAutoActivate As System.Web.UI.WebControls.CheckBox
-        Protected WithEvents gCellSpacing As System.Web.UI.WebControls.TextBox
-        Protected WithEvents PrevIbutton As System.Web.UI.WebControls.ImageButton
         Protected WithEvents Prevbutton As System.Web.UI.WebControls.ImageButton
         Protected WithEvents gPortalID As System.Web.UI.WebControls.DropDownList
         Protected WithEvents Firstbutton As System.Web.UI.WebControls.ImageButton
-        Protected WithEvents gAltColor1 As beldaVan.Support.CssControl
-        Protected WithEvents gAltColor2 As beldaVan.Support.CssControl
         Protected WithEvents updateIbutton As System.Web.UI.WebControls.LinkButton
-        Protected WithEvents gCssDesc As beldaVan.Support.CssControl
-        Protected WithEvents gCssImage As beldaVan.Support.CssControl
         Protected WithEvents gImgName As beldaVan.Support.ImageControl
         Protected WithEvents psItem As System.Web.UI.WebControls.DropDownList
-        Protected WithEvents lblNoItem_1 As System.Web.UI.WebControls.Label
-        Protected WithEvents curItemSort As System.Web.UI.WebControls.Label
         Protected WithEvents gSelectType As beldaVan.Support.SectionControl
         Protected WithEvents gIName As System.Web.UI.WebControls.TextBox
-        Protected WithEvents lblItemCount As System.Web.UI.WebControls.Label
         Protected WithEvents addItem As System.Web.UI.WebControls.ImageButton
         Protected WithEvents showIItemListing As System.Web.UI.WebControls.HyperLink
         Protected WithEvents showGroupListing As System.Web.UI.WebControls.HyperLink
@@ -173,20 +153,13 @@ Namespace BrivaVan.Manage
         ''' Label Text is carried in view state, so this value lasts across postbacks only while
         ''' view state is on for the label and its containers.
         ''' </summary>
-        Protected WithEvents curItemID As System.Web.UI.WebControls.Label
-        Protected WithEvents gNameWidth As System.Web.UI.WebControls.TextBox
         Protected WithEvents gShowTitle As System.Web.UI.WebControls.CheckBox
-        Protected WithEvents gDescWidth As System.Web.UI.WebControls.TextBox
         Protected WithEvents gShowDescription As System.Web.UI.WebControls.CheckBox
         Protected WithEvents gNumElements As System.Web.UI.WebControls.TextBox
         Protected WithEvents gShowPaging As System.Web.UI.WebControls.CheckBox
         Protected WithEvents gTitle As System.Web.UI.WebControls.TextBox
         Protected WithEvents gSort As System.Web.UI.WebControls.Label
-        Protected WithEvents iCssName As beldaVan.Support.CssControl
         Protected WithEvents tabItem As Infragistics.WebUI.UltraWebTab.UltraWebTab
-        Protected WithEvents cancelGroup As System.Web.UI.WebControls.ImageButton
-        Protected WithEvents NoInfo As System.Web.UI.HtmlControls.HtmlTableRow
-        Protected WithEvents ItemCount As System.Web.UI.WebControls.Label
         Protected WithEvents gRelease As System.Web.UI.WebControls.DropDownList
 #End Region
 

@@ -9,7 +9,6 @@ Imports System.Net.Mail
 Imports ActiveUp.Mail
 Imports BrivaVan.Data
 Imports beldaVan.PortalModuleControl
-Imports ALSARO = ALSARO.WebControls.Navigation
 Imports ActiveUp.WebControls.HTMLTextBox
 Imports HtmlTextBox = ActiveUp.WebControls.HTMLTextBox
 Imports beldaVan.httpHandlerSupport

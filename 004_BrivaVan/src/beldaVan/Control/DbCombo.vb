@@ -12,6 +12,13 @@ Imports EeekSoft.Web.PopupWin
 Namespace beldaVan.Control
     Public Class DbCombo
         Inherits Cambro.Web.DbCombo.DbCombo
+        ''' <summary>List orders of SetSectionData's ListType: 1 suggested first, 2 latest, 3 by title; any other value the most requested.</summary>
+        Public Enum LimitType
+            Popular = 0
+            SuggestedList = 1
+            Latest = 2
+            ChildSort = 3
+        End Enum
         Private hash As Hashtable
 
         Sub New()

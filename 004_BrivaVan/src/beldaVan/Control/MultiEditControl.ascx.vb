@@ -274,7 +274,7 @@ Namespace beldaVan.Control
             RaiseEvent UpdateControl()
         End Sub
 
-        Public Sub SetTheMessage(ByVal theMess As String, ByVal theType As beldaVan.Control.TypMessages)
+        Public Sub SetTheMessage(ByVal theMess As String, ByVal theType As beldaVan.TypMessages)
             ' An empty message hides the control but still stores its type and text.
             If theMess.Length = 0 Then
                 theMessage2.MessageType = theType

@@ -28,8 +28,8 @@ Namespace beldaVan.Control
         Private ResultCount As Integer
 
         Private objUtils As DBConvertNulls
-        Private objControlUtils As DropDowns
-        Private objPageUtils As Utilities
+        Private objControlUtils As beldaVan.Support.DropDowns
+        Private objPageUtils As beldaVan.Support.Utilities
         Private objHub As Hub
 
         Protected WithEvents elementPrint As HyperLink
@@ -95,16 +95,16 @@ Namespace beldaVan.Control
                 ' These helpers are shared through the portal settings under fixed keys. One is
                 ' created and stored only when none is stored yet, so other controls reuse the
                 ' same instance.
-                If Not _portalSettings.ReadObject("System.Dropdowns", GetType(DropDowns), objControlUtils) Then
-                    objControlUtils = _portalSettings.SetObject("System.Dropdowns", New DropDowns(Context.Items("connectionString"), Context, Context.Request))
+                If Not _portalSettings.ReadObject("System.Dropdowns", GetType(beldaVan.Support.DropDowns), objControlUtils) Then
+                    objControlUtils = _portalSettings.SetObject("System.Dropdowns", New beldaVan.Support.DropDowns(Context.Items("connectionString"), Context, Context.Request))
                 End If
 
                 If Not _portalSettings.ReadObject("System.Hub", GetType(Hub), objHub) Then
                     objHub = _portalSettings.SetObject("System.Hub", New Hub(Context.Items("connectionString")))
                 End If
 
-                If Not _portalSettings.ReadObject("System.Utilities", GetType(Utilities), objPageUtils) Then
-                    objPageUtils = _portalSettings.SetObject("System.Utilities", New Utilities(Context.Items("connectionString"), Context, Request, Application, Server))
+                If Not _portalSettings.ReadObject("System.Utilities", GetType(beldaVan.Support.Utilities), objPageUtils) Then
+                    objPageUtils = _portalSettings.SetObject("System.Utilities", New beldaVan.Support.Utilities(Context.Items("connectionString"), Context, Request, Application, Server))
                 End If
             End If
         End Sub
@@ -199,7 +199,7 @@ Namespace beldaVan.Control
             Try
                 ' ForceView skips the access check. Without it, a user who lacks view rights gets
                 ' no fields filled, and the function returns False through its default value.
-                If Not (ForceView OrElse _portalSettings.CurrentUser.AllowAccess(_portalSettings.SectionTypes.Section("Element").Value, CInt(srElement("IDElements")), _portalSettings.CurrentUser.UserID, "SYS").allowView) Then
+                If Not (ForceView OrElse _portalSettings.CurrentUser.AllowAccess(_portalSettings.SectionTypes.Section("Element").Value, CInt(srElement("IDElements")), _portalSettings.CurrentUser.UserID, "SYS") > -2) Then
                     Exit Function
                 End If
 
@@ -209,8 +209,8 @@ Namespace beldaVan.Control
                 If Not Me.pTitle Is Nothing Then pTitle.Text = srElement("ElName")
                 If Not Me.pType Is Nothing Then pType.Text = srElement("Description")
                 If Not Me.pSecure Is Nothing Then pSecure.Text = srElement("IsSecure")
-                If Not Me.pReviewer Is Nothing Then pReviewer.Text = DropDowns.ReviewStatusPrint(CInt(srElement("ElStatus")))
-                If Not Me.pStatus Is Nothing Then pStatus.Text = DropDowns.ReleasePrint(CInt(srElement("Release")))
+                If Not Me.pReviewer Is Nothing Then pReviewer.Text = beldaVan.Core.Support.DropDowns.ReviewStatusPrint(CInt(srElement("ElStatus")))
+                If Not Me.pStatus Is Nothing Then pStatus.Text = beldaVan.Core.Support.DropDowns.ReleasePrint(CInt(srElement("Release")))
                 If Not Me.pDescription Is Nothing Then pDescription.Text = srElement("MetaDesc")
                 If Not Me.pAuthor Is Nothing Then pAuthor.Text = srElement("MetaAuthor")
                 If Not Me.pLocation Is Nothing Then pLocation.Text = srElement("MetaLocation")

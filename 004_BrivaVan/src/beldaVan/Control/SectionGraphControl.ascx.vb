@@ -147,7 +147,7 @@ Namespace beldaVan.Control
 					LoadGraph = False
 				End If
 			Catch ex As Exception
-				ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+				ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
 			End Try
 		End Function
 
@@ -183,7 +183,7 @@ Namespace beldaVan.Control
 					LoadGraph = False
 				End If
 			Catch ex As Exception
-				ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+				ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
 			End Try
 		End Function
 

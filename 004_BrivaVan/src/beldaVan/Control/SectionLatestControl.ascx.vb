@@ -173,7 +173,7 @@ Namespace beldaVan.Control
 					LoadTable = False
 				End If
 			Catch ex As Exception
-				ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+				ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
 			End Try
 		End Function
 
@@ -205,7 +205,7 @@ Namespace beldaVan.Control
 					LoadTable = False
 				End If
 			Catch ex As Exception
-				ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+				ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
 			End Try
 		End Function
 
@@ -273,7 +273,7 @@ Namespace beldaVan.Control
 					End If
 				End If
 			Catch ex As Exception
-				ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+				ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
 			End Try
 		End Sub
 

@@ -38,9 +38,9 @@ Namespace beldaVan.EditMods
             Catch exc As Exception
                 ' Every status is written to both theMessage and theMessage2, and both panels are
                 ' made visible, so the two stay in step. Change them together.
-                theMessage.MessageType = Messages.TypMessages.Fail
+                theMessage.MessageType = beldaVan.TypMessages.Fail
                 theMessage.TextMessage = exc.Message
-                theMessage2.MessageType = Messages.TypMessages.Fail
+                theMessage2.MessageType = beldaVan.TypMessages.Fail
                 theMessage2.TextMessage = exc.Message
             End Try
 
@@ -58,9 +58,9 @@ Namespace beldaVan.EditMods
         ''' </summary>
         Private Sub cancelPages_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelPages.Click
             EditPagesPane.Visible = False
-            theMessage.MessageType = Messages.TypMessages.Info
+            theMessage.MessageType = beldaVan.TypMessages.Info
             theMessage.TextMessage = "The operation was canceled"
-            theMessage2.MessageType = Messages.TypMessages.Info
+            theMessage2.MessageType = beldaVan.TypMessages.Info
             theMessage2.TextMessage = "The operation was canceled"
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
@@ -69,9 +69,9 @@ Namespace beldaVan.EditMods
 
         Private Sub cancelSections_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelSections.Click
             EditSectionsPane.Visible = False
-            theMessage.MessageType = Messages.TypMessages.Info
+            theMessage.MessageType = beldaVan.TypMessages.Info
             theMessage.TextMessage = "The operation was canceled"
-            theMessage2.MessageType = Messages.TypMessages.Info
+            theMessage2.MessageType = beldaVan.TypMessages.Info
             theMessage2.TextMessage = "The operation was canceled"
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
@@ -80,9 +80,9 @@ Namespace beldaVan.EditMods
 
         Private Sub cancelSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelSettings.Click
             EditSettingsPane.Visible = False
-            theMessage.MessageType = Messages.TypMessages.Info
+            theMessage.MessageType = beldaVan.TypMessages.Info
             theMessage.TextMessage = "The operation was canceled"
-            theMessage2.MessageType = Messages.TypMessages.Info
+            theMessage2.MessageType = beldaVan.TypMessages.Info
             theMessage2.TextMessage = "The operation was canceled"
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
@@ -91,9 +91,9 @@ Namespace beldaVan.EditMods
 
         Private Sub cancelCF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelcf.Click
             EditcfPane.Visible = False
-            theMessage.MessageType = Messages.TypMessages.Info
+            theMessage.MessageType = beldaVan.TypMessages.Info
             theMessage.TextMessage = "The operation was canceled"
-            theMessage2.MessageType = Messages.TypMessages.Info
+            theMessage2.MessageType = beldaVan.TypMessages.Info
             theMessage2.TextMessage = "The operation was canceled"
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
@@ -119,9 +119,9 @@ Namespace beldaVan.EditMods
                 ' Zero in curSettingsID marks add mode; the delete handlers reset it to zero as
                 ' well.
                 curSettingsID.Text = "0"
-                theMessage.MessageType = Messages.TypMessages.Pass
+                theMessage.MessageType = beldaVan.TypMessages.Pass
                 theMessage.TextMessage = "Add-mode enabled"
-                theMessage2.MessageType = Messages.TypMessages.Pass
+                theMessage2.MessageType = beldaVan.TypMessages.Pass
                 theMessage2.TextMessage = "Add-mode enabled"
 
                 ' The selector is reset before its properties are set, so nothing from an earlier
@@ -147,9 +147,9 @@ Namespace beldaVan.EditMods
                 beldaVan.Core.Support.DropDowns.ConfigTypesDropdown(sType, 0)
 
             Else
-                theMessage.MessageType = Messages.TypMessages.Fail
+                theMessage.MessageType = beldaVan.TypMessages.Fail
                 theMessage.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
-                theMessage2.MessageType = Messages.TypMessages.Fail
+                theMessage2.MessageType = beldaVan.TypMessages.Fail
                 theMessage2.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
             End If
 
@@ -161,9 +161,9 @@ Namespace beldaVan.EditMods
         Private Sub SectionsAddBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles SectionsAddBtn.Click
             If CInt(cfPortals.SelectedValue) = -1 Then
                 curSectionsID.Text = "0"
-                theMessage.MessageType = Messages.TypMessages.Pass
+                theMessage.MessageType = beldaVan.TypMessages.Pass
                 theMessage.TextMessage = "Add-mode enabled"
-                theMessage2.MessageType = Messages.TypMessages.Pass
+                theMessage2.MessageType = beldaVan.TypMessages.Pass
                 theMessage2.TextMessage = "Add-mode enabled"
 
                 EditSectionsPane.Visible = True
@@ -203,9 +203,9 @@ Namespace beldaVan.EditMods
                 cGlobalType.SetType(-1, -1, -1, "Not Applicable", False, False)
                 beldaVan.Core.Support.DropDowns.ConfigStartDropdown(cUseStartDir, 0)
             Else
-                theMessage.MessageType = Messages.TypMessages.Fail
+                theMessage.MessageType = beldaVan.TypMessages.Fail
                 theMessage.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
-                theMessage2.MessageType = Messages.TypMessages.Fail
+                theMessage2.MessageType = beldaVan.TypMessages.Fail
                 theMessage2.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
             End If
 
@@ -217,9 +217,9 @@ Namespace beldaVan.EditMods
         Private Sub PagesAddBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles PagesAddBtn.Click
             If CInt(cfPortals.SelectedValue) = -1 Then
                 curPagesID.Text = "0"
-                theMessage.MessageType = Messages.TypMessages.Pass
+                theMessage.MessageType = beldaVan.TypMessages.Pass
                 theMessage.TextMessage = "Add-mode enabled"
-                theMessage2.MessageType = Messages.TypMessages.Pass
+                theMessage2.MessageType = beldaVan.TypMessages.Pass
                 theMessage2.TextMessage = "Add-mode enabled"
 
                 EditPagesPane.Visible = True
@@ -246,9 +246,9 @@ Namespace beldaVan.EditMods
                 lstTabs.Items.Clear()
                 lstPages.Items.Clear()
             Else
-                theMessage.MessageType = Messages.TypMessages.Fail
+                theMessage.MessageType = beldaVan.TypMessages.Fail
                 theMessage.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
-                theMessage2.MessageType = Messages.TypMessages.Fail
+                theMessage2.MessageType = beldaVan.TypMessages.Fail
                 theMessage2.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
             End If
 
@@ -264,9 +264,9 @@ Namespace beldaVan.EditMods
         ''' master configuration must be picked from cfMaster.
         ''' </summary>
         Private Sub CFAddBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles cfAddBtn.Click
-            theMessage.MessageType = Messages.TypMessages.Pass
+            theMessage.MessageType = beldaVan.TypMessages.Pass
             theMessage.TextMessage = "Add-mode enabled."
-            theMessage2.MessageType = Messages.TypMessages.Pass
+            theMessage2.MessageType = beldaVan.TypMessages.Pass
             theMessage2.TextMessage = "Add-mode enabled"
 
             ' curcfID is set to zero before the branch, so both forms start in add mode.
@@ -322,24 +322,24 @@ Namespace beldaVan.EditMods
                 ' edit pane is hidden so a stale form is not left on screen.
                 If Not SettingsList.SelectedItem Is Nothing Then
                     objHub.Config.DeleteConfigSettings(CInt(SettingsList.SelectedValue))
-                    theMessage.MessageType = Messages.TypMessages.Info
+                    theMessage.MessageType = beldaVan.TypMessages.Info
                     theMessage.TextMessage = "Setting deleted"
-                    theMessage2.MessageType = Messages.TypMessages.Info
+                    theMessage2.MessageType = beldaVan.TypMessages.Info
                     theMessage2.TextMessage = "Setting deleted"
                     ' The ID is cleared after the delete so the form no longer points at the
                     ' removed setting.
                     curSettingsID.Text = "0"
                 Else
-                    theMessage.MessageType = Messages.TypMessages.Warning
+                    theMessage.MessageType = beldaVan.TypMessages.Warning
                     theMessage.TextMessage = "Please select a setting to delete first"
-                    theMessage2.MessageType = Messages.TypMessages.Warning
+                    theMessage2.MessageType = beldaVan.TypMessages.Warning
                     theMessage2.TextMessage = "Please select a setting to delete first"
                     EditSettingsPane.Visible = False
                 End If
             Else
-                theMessage.MessageType = Messages.TypMessages.Fail
+                theMessage.MessageType = beldaVan.TypMessages.Fail
                 theMessage.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
-                theMessage2.MessageType = Messages.TypMessages.Fail
+                theMessage2.MessageType = beldaVan.TypMessages.Fail
                 theMessage2.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
             End If
             SystemMSG1.Visible = True
@@ -352,24 +352,24 @@ Namespace beldaVan.EditMods
             If CInt(cfPortals.SelectedValue) = -1 Then
                 If Not SectionsList.SelectedItem Is Nothing Then
                     objHub.Config.DeleteConfigSections(CInt(SectionsList.SelectedValue))
-                    theMessage.MessageType = Messages.TypMessages.Info
+                    theMessage.MessageType = beldaVan.TypMessages.Info
                     theMessage.TextMessage = "Section deleted"
-                    theMessage2.MessageType = Messages.TypMessages.Info
+                    theMessage2.MessageType = beldaVan.TypMessages.Info
                     theMessage2.TextMessage = "Section deleted"
                     ' The ID is cleared after the delete so the form no longer points at the
                     ' removed section.
                     curSectionsID.Text = "0"
                 Else
-                    theMessage.MessageType = Messages.TypMessages.Warning
+                    theMessage.MessageType = beldaVan.TypMessages.Warning
                     theMessage.TextMessage = "Please select a section to delete first"
-                    theMessage2.MessageType = Messages.TypMessages.Warning
+                    theMessage2.MessageType = beldaVan.TypMessages.Warning
                     theMessage2.TextMessage = "Please select a section to delete first"
                     EditSectionsPane.Visible = False
                 End If
             Else
-                theMessage.MessageType = Messages.TypMessages.Fail
+                theMessage.MessageType = beldaVan.TypMessages.Fail
                 theMessage.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
-                theMessage2.MessageType = Messages.TypMessages.Fail
+                theMessage2.MessageType = beldaVan.TypMessages.Fail
                 theMessage2.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
             End If
             SystemMSG1.Visible = True
@@ -384,24 +384,24 @@ Namespace beldaVan.EditMods
                     objHub.Config.DeleteConfigPages(CInt(PagesList.SelectedValue))
                     ' This message is set through setMessage with SystemMSG1, while theMessage2 is
                     ' set directly. Both panels are made visible below either way.
-                    theMessage.setMessage("Page deleted", Messages.TypMessages.Info, SystemMSG1)
-                    theMessage2.MessageType = Messages.TypMessages.Info
+                    theMessage.setMessage("Page deleted", beldaVan.TypMessages.Info, SystemMSG1)
+                    theMessage2.MessageType = beldaVan.TypMessages.Info
                     theMessage2.TextMessage = "Page deleted"
                     ' The ID is cleared after the delete so the form no longer points at the
                     ' removed page.
                     curPagesID.Text = "0"
                 Else
-                    theMessage.MessageType = Messages.TypMessages.Warning
+                    theMessage.MessageType = beldaVan.TypMessages.Warning
                     theMessage.TextMessage = "Please select a page to delete first"
-                    theMessage2.MessageType = Messages.TypMessages.Warning
+                    theMessage2.MessageType = beldaVan.TypMessages.Warning
                     theMessage2.TextMessage = "Please select a page to delete first"
                     EditPagesPane.Visible = False
 
                 End If
             Else
-                theMessage.MessageType = Messages.TypMessages.Fail
+                theMessage.MessageType = beldaVan.TypMessages.Fail
                 theMessage.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
-                theMessage2.MessageType = Messages.TypMessages.Fail
+                theMessage2.MessageType = beldaVan.TypMessages.Fail
                 theMessage2.TextMessage = "You can not add or delete from a portal.  This must be applied to all portals."
             End If
             SystemMSG1.Visible = True
@@ -424,14 +424,14 @@ Namespace beldaVan.EditMods
                 objHub.Config.DeleteAllConfig(prevID.Text)
 
                 curcfID.Text = "0"
-                theMessage.MessageType = Messages.TypMessages.Info
+                theMessage.MessageType = beldaVan.TypMessages.Info
                 theMessage.TextMessage = "Configuration deleted"
-                theMessage2.MessageType = Messages.TypMessages.Info
+                theMessage2.MessageType = beldaVan.TypMessages.Info
                 theMessage2.TextMessage = "Configuration deleted"
             Else
-                theMessage.MessageType = Messages.TypMessages.Fail
+                theMessage.MessageType = beldaVan.TypMessages.Fail
                 theMessage.TextMessage = "The system is unable to determine the correct module definition to remove.  Please contact PriteLix Inc."
-                theMessage2.MessageType = Messages.TypMessages.Fail
+                theMessage2.MessageType = beldaVan.TypMessages.Fail
                 theMessage2.TextMessage = "The system is unable to determine the correct module definition to remove.  Please contact PriteLix Inc."
             End If
             ' The OK and Cancel controls and the warning row are hidden on both paths, so a second
@@ -455,9 +455,9 @@ Namespace beldaVan.EditMods
             cfCancel.Visible = False
             rowForSure.Visible = False
             EditcfPane.Visible = False
-            theMessage.MessageType = Messages.TypMessages.Info
+            theMessage.MessageType = beldaVan.TypMessages.Info
             theMessage.TextMessage = "The operation was canceled"
-            theMessage2.MessageType = Messages.TypMessages.Info
+            theMessage2.MessageType = beldaVan.TypMessages.Info
             theMessage2.TextMessage = "The operation was canceled"
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
@@ -475,20 +475,20 @@ Namespace beldaVan.EditMods
                 rowForSure.Visible = True
 
                 msgDeleteWarning.TextMessage = "For safety - Please click OK to remove the configuration from the portal.  WARNING: <b>ALL</b> referenced configuration, in <b>ALL</b> portals, will be removed as well as <b>ALL</b> modules definitions, in <b>ALL</b> portals, and their modules.  Be <b>SURE</b> this is something you want to do."
-                msgDeleteWarning.MessageType = Messages.TypMessages.Warning
+                msgDeleteWarning.MessageType = beldaVan.TypMessages.Warning
                 ' The value is converted to Integer first, so a non-integer list value throws here
                 ' and never reaches prevID. Assigning the Integer back to the Label's Text relies
                 ' on implicit conversion.
                 prevID.Text = CType(cfList.SelectedValue, Integer)
-                theMessage.MessageType = Messages.TypMessages.Warning
+                theMessage.MessageType = beldaVan.TypMessages.Warning
                 theMessage.TextMessage = "For safety - Please click OK to remove the configuration from the portal.  WARNING: <b>ALL</b> referenced configuration, in <b>ALL</b> portals, will be removed as well as <b>ALL</b> modules definitions, in <b>ALL</b> portals, and their modules.  Be <b>SURE</b> this is something you want to do."
-                theMessage2.MessageType = Messages.TypMessages.Warning
+                theMessage2.MessageType = beldaVan.TypMessages.Warning
                 theMessage2.TextMessage = "For safety - Please click OK to remove the configuration from the portal.  WARNING: <b>ALL</b> referenced configuration, in <b>ALL</b> portals, will be removed as well as <b>ALL</b> modules definitions, in <b>ALL</b> portals, and their modules.  Be <b>SURE</b> this is something you want to do."
 
             Else
-                theMessage.MessageType = Messages.TypMessages.Warning
+                theMessage.MessageType = beldaVan.TypMessages.Warning
                 theMessage.TextMessage = "Please select a configuration to delete first"
-                theMessage2.MessageType = Messages.TypMessages.Warning
+                theMessage2.MessageType = beldaVan.TypMessages.Warning
                 theMessage2.TextMessage = "Please select a configuration to delete first"
                 EditcfPane.Visible = False
             End If

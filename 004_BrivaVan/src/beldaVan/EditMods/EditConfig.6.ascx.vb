@@ -166,9 +166,9 @@ Namespace beldaVan.EditMods
                                 sSelectType.Visible = False
                                 sGlobalType.Visible = True
                                 If IsNumeric(editDR("aValue")) = True Then
-                                    sGlobalType.SetType(editDR("aValue"), -1, cfPortals.SelectedValue, "Select a global type", False, False)
+                                    sGlobalType.SetType(CStr(editDR("aValue")), -1, CInt(cfPortals.SelectedValue), "Select a global type", False, False)
                                 Else
-                                    sGlobalType.SetType(-1, -1, cfPortals.SelectedValue, "Select a global type", False, False)
+                                    sGlobalType.SetType(-1, -1, CInt(cfPortals.SelectedValue), "Select a global type", False, False)
                                 End If
                             Case Else
                                 If editDR("cType") = 12 Then sValue.PasswordMode = True

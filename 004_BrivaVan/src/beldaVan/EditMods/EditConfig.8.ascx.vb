@@ -138,15 +138,15 @@ Partial Class EditConfig
                 Loop
                 ' Success is shown even when errors is above zero, so only the counts reveal
                 ' failures.
-                theMessage.MessageType = CommonModule.TypMessages.Success
-                theMessage2.MessageType = CommonModule.TypMessages.Success
+                theMessage.MessageType = beldaVan.TypMessages.Success
+                theMessage2.MessageType = beldaVan.TypMessages.Success
                 theMessage.TextMessage = "Page settings updated: Success = " & success & ", Error = " & errors
                 theMessage2.TextMessage = "Page settings updated: Success = " & success & ", Error = " & errors
             Else
-                theMessage.MessageType = CommonModule.TypMessages.Warning
+                theMessage.MessageType = beldaVan.TypMessages.Warning
                 theMessage.TextMessage = "The configuration does not have any page settings"
 
-                theMessage2.MessageType = CommonModule.TypMessages.Warning
+                theMessage2.MessageType = beldaVan.TypMessages.Warning
                 theMessage2.TextMessage = "The configuration does not have any page settings"
             End If
         Catch ex As Exception

@@ -138,9 +138,9 @@ Partial Public Class EditConfig
     ''' A new control instance is built for each request, so these lists start empty on every
     ''' postback. Nothing put in them carries over to the next request.
     ''' </summary>
-    Private UniqueCode As New KeyedList
-    Private UniqueVal As New KeyedList
-    Private UniqueName As New KeyedList
+    Private UniqueCode As New Core.Support.KeyedList
+    Private UniqueVal As New Core.Support.KeyedList
+    Private UniqueName As New Core.Support.KeyedList
     Private itemId As Integer = 0
     ''' <summary>
     ''' These four are only declared, so they are Nothing until assigned. Any member that uses them
@@ -149,7 +149,7 @@ Partial Public Class EditConfig
     Private objUtils As PriteLix.Support.DBConvertNulls
     Private objControlUtils As beldaVan.Support.DropDowns
     Private objPageUtils As beldaVan.Support.Utilities
-    Private objHub As Hub
+    Private objHub As beldaVan.Data.Hub
     ''' <summary>
     ''' Field initializers run inside New right after MyBase.New, so this holds the control itself,
     ''' typed as the base class. It is not a separate module instance.

@@ -17,7 +17,7 @@ Imports PriteLix.SupportModule
 
 Namespace beldaVan.EditMods
         Partial Public Class EditConfig
-        Inherits BrivaVan.Components.PortalModuleControl
+        Inherits beldaVan.PortalModuleControl
 
     End Class
   

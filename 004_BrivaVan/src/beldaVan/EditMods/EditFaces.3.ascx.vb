@@ -315,23 +315,23 @@ Namespace beldaVan.EditMods
             If System.IO.File.Exists(FilePath) Then
                 Try
                     System.IO.File.Delete(FilePath)
-                    theMessage.MessageType = BrivaVan.Common.TypMessages.OK
+                    theMessage.MessageType = beldaVan.TypMessages.OK
                     theMessage.TextMessage = "File deleted."
-                    theMessage2.MessageType = BrivaVan.Common.TypMessages.OK
+                    theMessage2.MessageType = beldaVan.TypMessages.OK
                     theMessage2.TextMessage = "File deleted."
                     ModuleListing()
                 Catch ex As Exception
-                    theMessage.MessageType = BrivaVan.Common.TypMessages.ErrorMessage
+                    theMessage.MessageType = beldaVan.TypMessages.ErrorMessage
                     theMessage.TextMessage = ex.Message
-                    theMessage2.MessageType = BrivaVan.Common.TypMessages.ErrorMessage
+                    theMessage2.MessageType = beldaVan.TypMessages.ErrorMessage
                     theMessage2.TextMessage = ex.Message
                 End Try
             Else
                 ' A file that is already gone is reported as an alert, not an error, and the grid
                 ' is left as it was.
-                theMessage.MessageType = Common.TypMessages.AlertMessage
+                theMessage.MessageType = beldaVan.TypMessages.AlertMessage
                 theMessage.TextMessage = "Can not locate file on server to delete."
-                theMessage2.MessageType = Common.TypMessages.AlertMessage
+                theMessage2.MessageType = beldaVan.TypMessages.AlertMessage
                 theMessage2.TextMessage = "Can not locate file on server to delete."
             End If
             ' Both panels are shown for every outcome, since each branch above sets a message.
@@ -361,9 +361,9 @@ Namespace beldaVan.EditMods
                     ' ignored below, so a successful download is not published as an error.
                     Response.Redirect(Context.Items("System.Address") & CStr(sender.CommandArgument).Replace(System.IO.Path.GetExtension(sender.CommandArgument), ".zip"))
                 Else
-                    theMessage.MessageType = Common.TypMessages.ErrorMessage
+                    theMessage.MessageType = beldaVan.TypMessages.ErrorMessage
                     theMessage.TextMessage = "Error zipping file for delivery."
-                    theMessage2.MessageType = Common.TypMessages.ErrorMessage
+                    theMessage2.MessageType = beldaVan.TypMessages.ErrorMessage
                     theMessage2.TextMessage = "Error zipping file for delivery."
                 End If
 
@@ -400,9 +400,9 @@ Namespace beldaVan.EditMods
                     ' Rebinding shows the new copy as existing and hides Clone for that row.
                     ModuleListing()
                 Catch ex As Exception
-                    theMessage.MessageType = Common.TypMessages.ErrorMessage
+                    theMessage.MessageType = beldaVan.TypMessages.ErrorMessage
                     theMessage.TextMessage = "Error cloning original file."
-                    theMessage2.MessageType = Common.TypMessages.ErrorMessage
+                    theMessage2.MessageType = beldaVan.TypMessages.ErrorMessage
                     theMessage2.TextMessage = "Error cloning original file."
                 End Try
 

@@ -8,7 +8,7 @@ Imports beldaVan
 
 Namespace beldaVan.EditMods
 Partial Public Class EditFaces
-    Inherits Entities.Modules.PortalModuleControl
+    Inherits beldaVan.PortalModuleControl
 
     ''' <summary>
     ''' These fields are Protected, not Private, so the class built from the markup, which derives

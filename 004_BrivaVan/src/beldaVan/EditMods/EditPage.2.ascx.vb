@@ -15,7 +15,7 @@ Imports Microsoft.Web.Services2
 Imports Microsoft.Web.Services2.Security.X509
 Namespace beldaVan.EditMods
 Partial Class EditPage
-    Inherits beldaVan.Support.PortalModuleControl
+    Inherits beldaVan.PortalModuleControl
 
 #Region " Classes "
 
@@ -315,9 +315,9 @@ Partial Class EditPage
             ' Calls with any other ID just rebuild the lists. On postback mvarPit is not restored,
             ' so it holds 0 unless set earlier in the same request.
             If TheID > 0 And mvarPit = TheID Then
-                theMessage.MessageType = beldaVan.Control.TypMessages.Tip
+                theMessage.MessageType = beldaVan.TypMessages.Tip
                 theMessage.TextMessage = "Edit-mode enabled for page."
-                theMessage2.MessageType = beldaVan.Control.TypMessages.Tip
+                theMessage2.MessageType = beldaVan.TypMessages.Tip
                 theMessage2.TextMessage = "Edit-mode enabled for page."
                 LoadPage(TheID)
             End If

@@ -292,7 +292,7 @@ Namespace beldaVan.EditMods
                 End If
 
                 ' **  Determines what record to start with '
-                DropDowns.PerPageDropdown(ps, ReturnInt(ps.SelectedValue, 0), 10, 5, " items/page")
+                beldaVan.Core.Support.DropDowns.PerPageDropdown(ps, ReturnInt(ps.SelectedValue, 0), 10, 5, " items/page")
 
                 ' The first load always starts at page 0 with 10 rows per page.
                 If Me.Page.IsPostBack = False Then

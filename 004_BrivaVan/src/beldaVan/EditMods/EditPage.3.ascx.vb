@@ -155,9 +155,9 @@ Namespace beldaVan.EditMods
                         Support.DropDowns.ReleaseDropdown(pRelease, thePage("Release"), False, "Internal Only", "")
                     Else
                         ' The two message controls are always given matching type and text.
-                        theMessage.MessageType = GUIStrings.WarningMessage
+                        theMessage.MessageType = beldaVan.TypMessages.WarningMessage
                         theMessage.TextMessage = "Error reading page."
-                        theMessage2.MessageType = GUIStrings.WarningMessage
+                        theMessage2.MessageType = beldaVan.TypMessages.WarningMessage
                         theMessage2.TextMessage = "Error reading page."
                     End If
                     ' The reader is closed only on this path; both the found and not-found
@@ -195,9 +195,9 @@ Namespace beldaVan.EditMods
                 ' Hiding the pane discards the form values shown; nothing typed into it is saved
                 ' by this handler.
                 EditPagePane.Visible = False
-                theMessage.MessageType = GUIStrings.InfoMessage
+                theMessage.MessageType = beldaVan.TypMessages.InfoMessage
                 theMessage.TextMessage = "The operation was canceled"
-                theMessage2.MessageType = GUIStrings.InfoMessage
+                theMessage2.MessageType = beldaVan.TypMessages.InfoMessage
                 theMessage2.TextMessage = "The operation was canceled"
                 ' Both message panels are made visible and carry the same text, so the notice
                 ' shows in each place.
@@ -221,14 +221,14 @@ Namespace beldaVan.EditMods
                     ' This flips the stored value rather than setting one, so a second click
                     ' undoes the first.
                     objHub.Element.FlipElementsRelease(PageList.SelectedValue)
-                    theMessage.MessageType = GUIStrings.InfoMessage
+                    theMessage.MessageType = beldaVan.TypMessages.InfoMessage
                     theMessage.TextMessage = "The page was updated."
-                    theMessage2.MessageType = GUIStrings.InfoMessage
+                    theMessage2.MessageType = beldaVan.TypMessages.InfoMessage
                     theMessage2.TextMessage = "The page was updated."
                 Else
-                    theMessage.MessageType = GUIStrings.WarningMessage
+                    theMessage.MessageType = beldaVan.TypMessages.WarningMessage
                     theMessage.TextMessage = "Please select a page to update."
-                    theMessage2.MessageType = GUIStrings.WarningMessage
+                    theMessage2.MessageType = beldaVan.TypMessages.WarningMessage
                     theMessage2.TextMessage = "Please select a page to update."
                 End If
                 EditPagePane.Visible = False

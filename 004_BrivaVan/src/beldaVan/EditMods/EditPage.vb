@@ -194,7 +194,7 @@ Namespace beldaVan.EditMods
                     pViewRoles.Items.Add(cItem)
                 Loop
                 If objRole IsNot Nothing Then objRole.Close()
-                pPageTypeID.SetType(-1, "Element", PortalList.SelectedValue, "Select a page type", False, False)
+                pPageTypeID.SetType(-1, "Element", CInt(PortalList.SelectedValue), "Select a page type", False, False)
                 pTitle.Text = ""
                 pMobile.Text = ""
                 objControlUtils.TitleDropdown(pTitleBar, -1, PortalList.SelectedValue, "No TitleBars", "Not Applicable")

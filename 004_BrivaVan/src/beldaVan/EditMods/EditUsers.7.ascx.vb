@@ -20,11 +20,11 @@ Partial Public Class EditUsers
             ' reaches UpdateUserPWD.
             If uPassword.Text.Length < 3 Then
                 '' passiwrd is too short
-                theMessage.MessageType = Control.TypMessages.Warning
+                theMessage.MessageType = beldaVan.TypMessages.Warning
                 ' Both message controls always get the same type and text, one for each message
                 ' panel.
                 theMessage.TextMessage = "The password must be at least 3 characters"
-                theMessage2.MessageType = Control.TypMessages.Warning
+                theMessage2.MessageType = beldaVan.TypMessages.Warning
                 theMessage2.TextMessage = "The password must be at least 3 characters"
                 ' Replaces the typed text with the prompt after every attempt.
                 uPassword.Text = "<Enter Password - then press Set>"
@@ -32,14 +32,14 @@ Partial Public Class EditUsers
 
             Else
                 If objHub.User.UpdateUserPWD(CInt(curUserID.Text), uPassword.Text) Then
-                    theMessage.MessageType = Control.TypMessages.Good
+                    theMessage.MessageType = beldaVan.TypMessages.Good
                     theMessage.TextMessage = "The password was updated"
-                    theMessage2.MessageType = Control.TypMessages.Good
+                    theMessage2.MessageType = beldaVan.TypMessages.Good
                     theMessage2.TextMessage = "The password was updated"
                 Else
-                    theMessage.MessageType = Control.TypMessages.Bad
+                    theMessage.MessageType = beldaVan.TypMessages.Bad
                     theMessage.TextMessage = "The password failed to update"
-                    theMessage2.MessageType = Control.TypMessages.Bad
+                    theMessage2.MessageType = beldaVan.TypMessages.Bad
                     theMessage2.TextMessage = "The password failed to update"
                 End If
 
@@ -50,9 +50,9 @@ Partial Public Class EditUsers
 
 
         Else
-            theMessage.MessageType = Control.TypMessages.Warning
+            theMessage.MessageType = beldaVan.TypMessages.Warning
             theMessage.TextMessage = "Please select a user to set the password"
-            theMessage2.MessageType = Control.TypMessages.Warning
+            theMessage2.MessageType = beldaVan.TypMessages.Warning
             theMessage2.TextMessage = "Please select a user to set the password"
 
         End If
@@ -67,9 +67,9 @@ Partial Public Class EditUsers
             ' compared.
             If uPassword.Text.Length < 3 Then
                 '' passiwrd is too short
-                theMessage.MessageType = Control.TypMessages.Warning
+                theMessage.MessageType = beldaVan.TypMessages.Warning
                 theMessage.TextMessage = "The password must be at least 3 characters"
-                theMessage2.MessageType = Control.TypMessages.Warning
+                theMessage2.MessageType = beldaVan.TypMessages.Warning
                 theMessage2.TextMessage = "The password must be at least 3 characters"
                 uPassword.Text = "<Enter Password - then press Set>"
             Else
@@ -79,25 +79,25 @@ Partial Public Class EditUsers
                 Select Case st
                     Case -2
                         ''System error
-                        theMessage.MessageType = Control.TypMessages.Bad
-                        theMessage2.MessageType = Control.TypMessages.Bad
+                        theMessage.MessageType = beldaVan.TypMessages.Bad
+                        theMessage2.MessageType = beldaVan.TypMessages.Bad
                         theMessage.TextMessage = "System error"
                         theMessage2.TextMessage = "System error"
                     Case -1
-                        theMessage.MessageType = Control.TypMessages.Bad
-                        theMessage2.MessageType = Control.TypMessages.Bad
+                        theMessage.MessageType = beldaVan.TypMessages.Bad
+                        theMessage2.MessageType = beldaVan.TypMessages.Bad
                         theMessage.TextMessage = "User not found"
                         theMessage2.TextMessage = "User not found"
                         ''' user selected does not exist
                     Case 0
-                        theMessage.MessageType = Control.TypMessages.Warning
-                        theMessage2.MessageType = Control.TypMessages.Warning
+                        theMessage.MessageType = beldaVan.TypMessages.Warning
+                        theMessage2.MessageType = beldaVan.TypMessages.Warning
                         theMessage.TextMessage = "The password does not match"
                         theMessage2.TextMessage = "The password does not match"
                         '' user credentials dont math
                     Case Else
-                        theMessage.MessageType = Control.TypMessages.Good
-                        theMessage2.MessageType = Control.TypMessages.Good
+                        theMessage.MessageType = beldaVan.TypMessages.Good
+                        theMessage2.MessageType = beldaVan.TypMessages.Good
                         theMessage.TextMessage = "The password matches"
                         theMessage2.TextMessage = "The password matches"
                 End Select
@@ -106,9 +106,9 @@ Partial Public Class EditUsers
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
         Else
-            theMessage.MessageType = Control.TypMessages.Warning
+            theMessage.MessageType = beldaVan.TypMessages.Warning
             theMessage.TextMessage = "Please select a user to set the password"
-            theMessage2.MessageType = Control.TypMessages.Warning
+            theMessage2.MessageType = beldaVan.TypMessages.Warning
             theMessage2.TextMessage = "Please select a user to set the password"
 
         End If
@@ -160,9 +160,9 @@ Partial Public Class EditUsers
             End If
             WebUserSR.Close()
 
-            theMessage.MessageType = Control.TypMessages.HighLite
+            theMessage.MessageType = beldaVan.TypMessages.HighLite
             theMessage.TextMessage = "Link-mode enabled"
-            theMessage2.MessageType = Control.TypMessages.HighLite
+            theMessage2.MessageType = beldaVan.TypMessages.HighLite
             theMessage2.TextMessage = "Link-mode enabled"
 
         Else
@@ -173,9 +173,9 @@ Partial Public Class EditUsers
             tblItem.Visible = False
 
 
-            theMessage.MessageType = Control.TypMessages.Warning
+            theMessage.MessageType = beldaVan.TypMessages.Warning
             theMessage.TextMessage = "Select a user first"
-            theMessage2.MessageType = Control.TypMessages.Warning
+            theMessage2.MessageType = beldaVan.TypMessages.Warning
             theMessage2.TextMessage = "Select a user first"
         End If
             ' Both panels are shown in either branch, so the link-mode or warning message appears.

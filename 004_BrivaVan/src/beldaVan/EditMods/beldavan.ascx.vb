@@ -10,7 +10,7 @@ Imports Infragistics.WebUI.UltraWebGrid
 
 Namespace beldaVan.EditMods
 Partial Public Class EditPage
-    Inherits beldaVan.Module.PortalModuleControl
+    Inherits beldaVan.PortalModuleControl
 
 #Region "Copy Page Controls"
     ''' <summary>

@@ -1373,6 +1373,24 @@ Public Class Config
     End Function
 
     ''' <summary>
+    ''' The configuration paths of the portal, which the connector's Config.GetConfigPathsDS reads
+    ''' over web services. An unauthenticated call returns Nothing.
+    ''' </summary>
+    <WebMethod(Description:="Get the configuration paths as a dataset")> _
+    Public Function GetConfigPathsDS(ByVal PortalID As Integer) As DataSet
+
+        If Me.Authenticater Then
+            Try
+                SetConnection()
+                Return objHub.Config.GetConfigPathsDS(PortalID)
+            Catch ex As Exception
+                Throw New System.Web.Services.Protocols.SoapException(ex.Message, System.Web.Services.Protocols.SoapException.ServerFaultCode)
+            End Try
+        End If
+
+    End Function
+
+    ''' <summary>
     ''' The list is narrowed by ConfigID. An unauthenticated call returns Nothing.
     ''' </summary>
     <WebMethod(Description:="Get a collection of ConfigTables as a dataset")> _

@@ -23,7 +23,7 @@ Namespace beldaVan.Services
 ''' </summary>
 <WebService(Namespace:="http://tempuri.org/services/portal")> _
 Public Class Portal
-    Inherits BrivaVan.BaseClass
+    Inherits beldaVan.Services.BaseClass
 
     ''' <summary>
     ''' Created by SetConnection on first use and reused for the rest of this service instance.

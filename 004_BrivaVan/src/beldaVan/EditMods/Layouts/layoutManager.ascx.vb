@@ -66,9 +66,9 @@ Public Class layoutManager
     ''' Depth-first search for dock zones under aControl. It does not descend into a zone it finds.
     ''' Errors are published and swallowed, leaving whatever zones were collected so far.
     ''' </summary>
-    Private Sub scanDock(ByVal aControl As Control)
+    Private Sub scanDock(ByVal aControl As System.Web.UI.Control)
         Try
-            For Each aChild As Control In aControl.Controls
+            For Each aChild As System.Web.UI.Control In aControl.Controls
                 If TypeOf aChild Is Telerik.WebControls.RadDockingZone Then
                     If _DockZones Is Nothing Then
                         ReDim _DockZones(0)

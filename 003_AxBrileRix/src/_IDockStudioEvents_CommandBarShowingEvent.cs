@@ -1,0 +1,21 @@
+namespace AxBrileRix
+{
+    /// <summary>
+    /// Arguments of the CommandBarShowing event: the values the docking suite passed with it.
+    /// </summary>
+    public class _IDockStudioEvents_CommandBarShowingEvent
+    {
+        public BrileRix.CommandBar commandBar;
+
+        public BrileRix.VisibleStateChangedConstants reason;
+
+        public BrileRix.EventBoolean cancelDefault;
+
+        public _IDockStudioEvents_CommandBarShowingEvent(BrileRix.CommandBar commandBar, BrileRix.VisibleStateChangedConstants reason, BrileRix.EventBoolean cancelDefault)
+        {
+            this.commandBar = commandBar;
+            this.reason = reason;
+            this.cancelDefault = cancelDefault;
+        }
+    }
+}

@@ -1,0 +1,51 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Reflection
+Imports System.Web
+Imports System.Web.Compilation
+Imports System.Web.Hosting
+
+''' <summary>
+''' Runs in the site's own application domain (a copy of the site folder with this assembly in its bin), where
+''' its pages are compiled from their markup. The settings object a page needs is made behind its licence check.
+''' </summary>
+Public Class SiteHost
+    Inherits MarshalByRefObject
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+
+    ''' <summary>Starts a request for the page, with what the request start would have stored.</summary>
+    Private Shared Function NewContext(ByVal page As String, ByVal query As String, ByVal output As TextWriter) As HttpContext
+        Dim context As New HttpContext(New SimpleWorkerRequest(page, query, output))
+        HttpContext.Current = context
+        context.Items("Start.Desktop") = "template.aspx"
+        context.Items("System.Address") = "http://localhost:8080/"
+        context.Items("System.CurrentRoot") = "/"
+        Dim settings As New beldaVan.Settings.PortalSettings()
+        GetType(beldaVan.Settings.PortalSettings).GetField("Context", Flags).SetValue(settings, context)
+        GetType(beldaVan.Settings.PortalSettings).GetField("Request", Flags).SetValue(settings, context.Request)
+        context.Items("PortalSettings") = settings
+        Return context
+    End Function
+
+    ''' <summary>Processes the page; returns its redirect target, its output, the exception it ended with and what it published.</summary>
+    Public Function Run(ByVal page As String, ByVal query As String) As String()
+        Dim output As New StringWriter
+        Dim published As New StringWriter
+        Dim listener As New TextWriterTraceListener(published)
+        Trace.Listeners.Add(listener)
+        Dim context As HttpContext = NewContext(page, query, output)
+        Dim handler As IHttpHandler = CType(BuildManager.CreateInstanceFromVirtualPath("~/" & page, GetType(UI.Page)), IHttpHandler)
+        Dim failure As String = ""
+        Try
+            handler.ProcessRequest(context)
+        Catch ex As Exception
+            While ex.InnerException IsNot Nothing : ex = ex.InnerException : End While
+            failure = ex.GetType.Name & ": " & ex.Message & ex.StackTrace
+        End Try
+        context.Response.Flush()
+        Trace.Listeners.Remove(listener)
+        Return New String() {context.Response.RedirectLocation, output.ToString, failure, published.ToString}
+    End Function
+
+End Class
