@@ -66,7 +66,7 @@ Public Class ItemSelect
     ''' Lists the tasks with those already in the task master disabled. Errors are published,
     ''' not thrown, and the result is True even when the fill failed.
     ''' </summary>
-    Friend Function FillTasks(ByRef taskList As TaskList, ByRef curTM As TaskMaster) As Boolean
+    Friend Function FillTasks(ByRef taskList As beldaVan.Factory.Tasklist, ByRef curTM As TaskMaster) As Boolean
 
         Dim curItem As RadioButtonNode
         Dim cTask As TaskDefinition
@@ -113,7 +113,7 @@ Public Class ItemSelect
     ''' Same as the TaskMaster overload, but existing tasks are checked against the portal
     ''' master.
     ''' </summary>
-    Friend Function FillTasks(ByRef taskList As TaskList, ByRef curPM As PortalMaster) As Boolean
+    Friend Function FillTasks(ByRef taskList As beldaVan.Factory.Tasklist, ByRef curPM As PortalMaster) As Boolean
 
         Dim curItem As RadioButtonNode
         Dim cTask As TaskDefinition
@@ -289,7 +289,7 @@ Public Class ItemSelect
         Dim iCount As Integer
         Dim curItem As CheckedListBoxItem
         Dim cConfig As Configuration
-        Dim newTable As Configuration.Table
+        Dim newTable As Factory.Configuration.Table
         Dim fillOk As Boolean = True
 
         Try
@@ -317,7 +317,7 @@ Public Class ItemSelect
                         If curItem.Enabled Then
                             ' Only enabled tables get a Table in Tag, built with these
                             ' defaults. Disabled items keep Tag as Nothing.
-                            newTable = New Configuration.Table(configList.ConnectionString)
+                            newTable = New Factory.Configuration.Table(configList.ConnectionString)
                             newTable.CanEdit = True
                             newTable.fileGroup = "[PRIMARY]"
                             newTable.Logging = False

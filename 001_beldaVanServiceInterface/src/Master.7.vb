@@ -167,7 +167,7 @@ Partial Public Class Master
                     ' counts.
                     If spath.Length Then
                         Try
-                            File.Delete(spath)
+                            IO.File.Delete(spath)
                         Catch exx As Exception
                             ExceptionManager.Publish(exx)
                         End Try

@@ -150,13 +150,13 @@ Public Class NewTask
             ' case.
             If Path.GetDirectoryName(sourceFile.fullPath).ToLower = _DefaultDirectory.ToLower Then
                 Return True
-            ElseIf File.Exists(_DefaultDirectory & "\" & sourceFile.fileName) Then
+            ElseIf IO.File.Exists(_DefaultDirectory & "\" & sourceFile.fileName) Then
                 Select Case MessageBox.Show("A file currently exists in the executable folder." & vbCr & vbCr & _
                     "File: " & sourceFile.ToString & "Yes - to copy over the existing file." & vbCr & _
                     "No - to use the existing file." & vbCr & "Cancel - to exit the operation.", "Task Manager", MessageBoxButtons.YesNoCancel, _
                     MessageBoxIcon.Warning)
                     Case DialogResult.Yes
-                        Try : File.Copy(sourceFile.fullPath, _DefaultDirectory & "\" & sourceFile.fileName, True)
+                        Try : IO.File.Copy(sourceFile.fullPath, _DefaultDirectory & "\" & sourceFile.fileName, True)
                         Catch ex As Exception : MessageBox.Show(ex.Message, "Task Manager", MessageBoxButtons.OK, MessageBoxIcon.Error) : Return False : End Try
                     Case DialogResult.No
                     ' Cancel returns False and sets CancelAll so the caller stops processing the
@@ -166,7 +166,7 @@ Public Class NewTask
             Else
                 ' The folder is created only here, when no file of that name already exists in it.
                 Try : If Not Directory.Exists(_DefaultDirectory) Then Directory.CreateDirectory(_DefaultDirectory)
-                    File.Copy(sourceFile.fullPath, _DefaultDirectory & "\" & sourceFile.fileName, True)
+                    IO.File.Copy(sourceFile.fullPath, _DefaultDirectory & "\" & sourceFile.fileName, True)
                 Catch ex As Exception : MessageBox.Show(ex.Message, "Task Manager", MessageBoxButtons.OK, MessageBoxIcon.Error) : Return False : End Try
             End If
             ' Reached after Yes or No, so the file's paths always point into the default directory
@@ -523,7 +523,7 @@ Public Class NewTask
             If txtTaskfile.Text.Length = 0 Then
                 stpStatus.Text = "Locate the task file or use Class Refresh to discover" : valid = False
             Else
-                If File.Exists(txtTaskfile.Text) Then
+                If IO.File.Exists(txtTaskfile.Text) Then
                     txtTaskfile.ForeColor = SystemColors.WindowText
                 Else
                     txtTaskfile.ForeColor = Color.Red : stpStatus.Text = "Task file does not exist" : valid = False

@@ -82,7 +82,7 @@ Friend Module SQLModule
 
             ' Sized from the first call's reply length. If iOutLen is 40, the buffer holds 42
             ' characters.
-            sConnOut = New String(Chr$(0), (iOutLen + 2))
+            sConnOut = New String(Chr(0), (iOutLen + 2))
             Retcode = SQLBrowseConnect(hdbc, sConnIn, Len(sConnIn), _
                                         sConnOut, Len(sConnOut) + 2, iOutLen)
 

@@ -48,7 +48,7 @@ Public Class ServiceView
     End Sub
 
     Public Function LoadPortals(ByRef HubList As beldaVan.Factory.HubList) As Boolean
-        Dim aHub As Hub.HubMaster
+        Dim aHub As Factory.Hub.HubMaster
         Dim aTask As Task.TaskMaster
         Dim aPortal As Portal.PortalMaster
         blnLoadingPortal = True
@@ -144,12 +144,12 @@ Public Class ServiceView
                 ' copies a handler's change back into Checked after the event returns. An
                 ' empty HubID stands for the whole hub list.
                 RaiseEvent ConfigState("", aCheckBox.Checked)
-            ElseIf aCheckBox.Tag.GetType Is GetType(Hub.HubMaster) Then
-                RaiseEvent ConfigState(DirectCast(aCheckBox.Tag, Hub.HubMaster).ID, aCheckBox.Checked)
+            ElseIf aCheckBox.Tag.GetType Is GetType(Factory.Hub.HubMaster) Then
+                RaiseEvent ConfigState(DirectCast(aCheckBox.Tag, Factory.Hub.HubMaster).ID, aCheckBox.Checked)
             ElseIf aCheckBox.Tag.GetType Is GetType(Portal.PortalMaster) Then
                 ' The hub ID comes from the parent node's Tag, so a portal node must sit
                 ' directly under a hub node when this runs.
-                RaiseEvent PipelineState(DirectCast(aCheckBox.ParentItem.Tag, Hub.HubMaster).ID, _
+                RaiseEvent PipelineState(DirectCast(aCheckBox.ParentItem.Tag, Factory.Hub.HubMaster).ID, _
                      DirectCast(aCheckBox.Tag, Portal.PortalMaster).ID, aCheckBox.Checked)
             ElseIf aCheckBox.Tag.GetType Is GetType(beldaVan.Factory.Task.TaskMaster) Then
             End If
@@ -169,8 +169,8 @@ Public Class ServiceView
         Try
             If aCheckBox.Tag.GetType Is GetType(HubList) Then
                 RaiseEvent ElementSelect(Nothing)
-            ElseIf aCheckBox.Tag.GetType Is GetType(Hub.HubMaster) Then
-                RaiseEvent ElementSelect(CType(aCheckBox.Tag, Hub.HubMaster))
+            ElseIf aCheckBox.Tag.GetType Is GetType(Factory.Hub.HubMaster) Then
+                RaiseEvent ElementSelect(CType(aCheckBox.Tag, Factory.Hub.HubMaster))
             ElseIf aCheckBox.Tag.GetType Is GetType(Portal.PortalMaster) Then
                 RaiseEvent ElementSelect(CType(aCheckBox.Tag, Portal.PortalMaster))
             ElseIf aCheckBox.Tag.GetType Is GetType(beldaVan.Factory.Task.TaskMaster) Then
@@ -432,16 +432,16 @@ Public Class ServiceView
         Parent.mnuServiceState.ToolTipText = "Service Stopped"
         ' Menus reset to stopped and the progress panels hide for every EndHub sender, but the
         ' log entry is written only for a HubMaster.
-        If TypeOf sender Is Hub.HubMaster Then
-            Dim aHub As Hub.HubMaster = DirectCast(sender, Hub.HubMaster)
+        If TypeOf sender Is Factory.Hub.HubMaster Then
+            Dim aHub As Factory.Hub.HubMaster = DirectCast(sender, Factory.Hub.HubMaster)
             Parent.objEvents.AddEvent(aHub.ID, 0, 0, "End configuration", EventLogEntryType.Information)
         End If
         Parent.sbMain.Panels("TotProgress").Visible = False
         Parent.sbMain.Panels("Progress").Visible = False
     End Sub
     Private Sub theService_StartConfig(ByVal sender As Object) Handles theService.StartHub
-        If TypeOf sender Is Hub.HubMaster Then
-            Dim aHub As Hub.HubMaster = DirectCast(sender, Hub.HubMaster)
+        If TypeOf sender Is Factory.Hub.HubMaster Then
+            Dim aHub As Factory.Hub.HubMaster = DirectCast(sender, Factory.Hub.HubMaster)
             Parent.objEvents.AddEvent(aHub.ID, 0, 0, "Start configuration", EventLogEntryType.Information)
             Parent.SetCaptionBar("Loading " & aHub.Title, EventLogEntryType.Information, False, "Application Manager", MessageBoxButtons.OK, MessageBoxIcon.None, False)
         End If

@@ -127,7 +127,7 @@ Partial Public Class pView
             RaiseEvent RequestOwner(myWnd)
             If myWnd Is Nothing Then myWnd = Me
             ' If the dialog cannot be initialized from the current list, it is never shown.
-            If myForm.Initialize(Me.curMNList) Then
+            If myForm.LoadMenuList(Me.curMNList) Then
                 If myForm.ShowDialog(myWnd) = DialogResult.OK Then
                     ' The new menu uses the connection of the current list and takes its fields
                     ' from the dialog.

@@ -21,7 +21,7 @@ Partial Public Class pView
         Catch ex As Exception
             ExceptionManager.Publish(ex)
             SetCaptionBar("The developer license is required for creation.", System.Diagnostics.EventLogEntryType.Error, _
-                Caption:="QuickPack(tm) Manager", Icon:=MessageBoxIcon.Error)
+                aCaption:="QuickPack(tm) Manager", anIcon:=MessageBoxIcon.Error)
             Return
         End Try
 
@@ -72,7 +72,7 @@ Partial Public Class pView
                     End If
                 Else
                     SetCaptionBar("Canceled creating configuration.", System.Diagnostics.EventLogEntryType.Information, _
-                        Caption:="Configuration Manager", Icon:=MessageBoxIcon.Information)
+                        aCaption:="Configuration Manager", anIcon:=MessageBoxIcon.Information)
                 End If
 
             Else
@@ -426,7 +426,7 @@ Partial Public Class pView
                 curSPList.Parent.Revision += 1
 
                 If Not curSPList.Parent.Save(True, True) Then
-                    SetCaptionBar("Failed to save configuration change.", System.Diagnostics.EventLogEntryType.Error, Caption:="Configuration Manager", Icon:=MessageBoxIcon.Exclamation)
+                    SetCaptionBar("Failed to save configuration change.", System.Diagnostics.EventLogEntryType.Error, aCaption:="Configuration Manager", anIcon:=MessageBoxIcon.Exclamation)
                 Else
                     MessageBox.Show(Me, "The stored procedure deleted successfully.", "Stored Procedure Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If

@@ -49,7 +49,7 @@ Partial Public Class pView
                         ' The task assembly is copied from the portal bin folder to the hub
                         ' service folder, overwriting any older copy. A failed copy is reported
                         ' but does not stop registration.
-                        File.Copy(Me.curTKList.Parent.Directory & "bin\" & objCF.fileName, Me.curTKList.Parent.Parent.Parent.Parent.HubDirectory & "service\" & objCF.fileName, True)
+                        IO.File.Copy(Me.curTKList.Parent.Directory & "bin\" & objCF.fileName, Me.curTKList.Parent.Parent.Parent.Parent.HubDirectory & "service\" & objCF.fileName, True)
                     Catch ex As Exception
                         ExceptionManager.Publish(ex)
                         SetCaptionBar("Error copying task to service folder under hub directory", EventLogEntryType.Error, False, "Task Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)

@@ -18,6 +18,8 @@ Imports Microsoft.ApplicationBlocks.ExceptionManagement
 Partial Public Class pView
     Inherits System.Windows.Forms.Form
 
+    Private tConfigFieldsID As Object
+
     ''' <summary>
     ''' Accepts only file drops, and only while the window shows the file list. Every other drag
     ''' shows the no-drop cursor.

@@ -61,8 +61,8 @@ Partial Public Class pView
 
                    smtMain.Items.Add(New Xceed.SmartUI.Controls.ToolBar.SeparatorTool)
 
-               ElseIf obj.GetType Is GetType(Hub.HubMaster) Then
-                   curHM = CType(obj, Hub.HubMaster)
+               ElseIf obj.GetType Is GetType(Factory.Hub.HubMaster) Then
+                   curHM = CType(obj, Factory.Hub.HubMaster)
 
                    mnuHubState.Text = "State"
                    mnuHubState.ImageIndex = 4
@@ -103,8 +103,8 @@ Partial Public Class pView
                    smtMain.Items.Add(mnuPortalAdd)
                    mnuPortalAdd.ImageIndex = 2
 
-               ElseIf obj.GetType Is GetType(Portal.PortalMaster) Then
-                   curPM = CType(obj, Portal.PortalMaster)
+               ElseIf obj.GetType Is GetType(Factory.Portal.PortalMaster) Then
+                   curPM = CType(obj, Factory.Portal.PortalMaster)
 
                    ' The caption and image differ from the hub branch's "Create Portal" and image
                    ' 2, so both are set again here.
@@ -157,10 +157,10 @@ Partial Public Class pView
                    mnuPortalCheckPack.ImageIndex = 57
                    smtMain.Items.Add(mnuPortalCheckPack)
 
-               ElseIf obj.GetType Is GetType(Portal.PortalTasks) Then
+               ElseIf obj.GetType Is GetType(Factory.Portal.PortalTasks) Then
                    ' A task list has no cur* field of its own. Its parent portal becomes curPM
                    ' and replaces any portal selected earlier.
-                   curPM = CType(obj, Portal.PortalTasks).Parent
+                   curPM = CType(obj, Factory.Portal.PortalTasks).Parent
                    mnuTaskAdd.Text = "Add"
                    mnuTaskAdd.ImageIndex = 19
                    mnuTaskRemove.Text = "Remove"

@@ -24,7 +24,7 @@ Partial Public Class pView
     ''' </summary>
     Dim aDS As DataSet
     Dim curHBList As HubList
-    Dim curHM As Hub.HubMaster
+    Dim curHM As Factory.Hub.HubMaster
 
 
 #End Region
@@ -123,7 +123,7 @@ Partial Public Class pView
     ''' Returns True only when the row was added. On an exception the function falls through with
     ''' its default False.
     ''' </summary>
-    Private Function BuildHubDS(ByRef aHub As Hub.HubMaster) As Boolean
+    Private Function BuildHubDS(ByRef aHub As Factory.Hub.HubMaster) As Boolean
         'Build the table structure
         BuildHubStructure()
 
@@ -189,7 +189,7 @@ Partial Public Class pView
         End Try
     End Function
 
-    Private Function LoadAHub(ByRef aHub As Hub.HubMaster) As Boolean
+    Private Function LoadAHub(ByRef aHub As Factory.Hub.HubMaster) As Boolean
         Dim Successful As Boolean = True
         Try
 
@@ -275,7 +275,7 @@ Partial Public Class pView
                 ' lastObject must hold a HubList here. Nothing or any other value makes this
                 ' assignment or the loop throw, which ends in the outer Catch.
                 Dim aHLstSys As HubList = lastObject
-                Dim aHub As Hub.HubMaster
+                Dim aHub As Factory.Hub.HubMaster
                 For Each aHub In aHLstSys
                     ' A hub counts as a match only when both the server name and the database name
                     ' occur as substrings of its stored connection string. One match stops

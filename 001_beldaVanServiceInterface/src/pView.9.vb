@@ -253,7 +253,7 @@ Partial Public Class pView
 
             ' NewUser fails when there is no portal to create the user in. The message below tells
             ' staff to add a portal first.
-            If NU.NewUser(curRO) Then
+            If NU.BuildPortals(curRO) Then
 
                 If NU.ShowDialog(frmCaller) = Windows.Forms.DialogResult.OK Then
 

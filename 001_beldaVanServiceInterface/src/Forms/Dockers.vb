@@ -23,7 +23,7 @@ Namespace Forms
                 _DocuHash = Value
             End Set
         End Property
-        Public ParentMaster As Forms.Master
+        Public ParentMaster As Master
         Public dsMain As AxBrileRix.AxDockStudio
 
         Sub New(ByRef aMain As AxBrileRix.AxDockStudio)

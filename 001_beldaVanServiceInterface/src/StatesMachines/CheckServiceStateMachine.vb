@@ -14,8 +14,8 @@ Public Class CheckServiceStateMachine
     'Declare your shared message passing structures here
 
     Public ServiceName As String
-    Public ServiceState As Controls.ToolBar.MixedTool
-    Public ServiceEnabled, ServiceDisabled, ServiceStatus As Controls.MenuBar.MenuItem
+    Public ServiceState As Xceed.SmartUI.Controls.ToolBar.MixedTool
+    Public ServiceEnabled, ServiceDisabled, ServiceStatus As Xceed.SmartUI.Controls.MenuBar.MenuItem
 
     Public Sub New()
         MyBase.new(StateMachineFlags.TransitionOnMessage)

@@ -70,6 +70,33 @@ Namespace Configuration
             End Try
         End Function
 
+        <Browsable(False)> Public Property CanEdit As Boolean
+
+        ''' <summary>
+        ''' Saves the entry through its list, which updates or adds its row.
+        ''' </summary>
+        Public Function Save() As Boolean
+            If Parent Is Nothing Then Return False
+            Return Parent.SaveFile(Me)
+        End Function
+
+        ''' <summary>
+        ''' Takes the size, date, version, status and MD5 of the file on disk at aPath and saves them.
+        ''' </summary>
+        Public Function Update(ByVal aPath As String) As Boolean
+            If Not IO.File.Exists(aPath) Then Return False
+            Dim onDisk As Data.ConfigFile = Data.ConfigFile.sReadFile(aPath)
+            Size = onDisk.fileSize
+            FileDate = onDisk.fileDate
+            Major = onDisk.fileMajor
+            Minor = onDisk.fileMinor
+            Revision = onDisk.fileRev
+            Build = onDisk.fileBuild
+            Status = onDisk.fileStatus
+            MD5 = onDisk.fileMD5
+            Return Save()
+        End Function
+
         Public Overrides Function ToString() As String
             Return FilenamePath
         End Function

@@ -41,10 +41,10 @@ Namespace Configuration
             End Get
         End Property
 
-        Friend Sub SetRoleCode(ByVal aRoleCode As String)
+        Public Sub SetRoleCode(ByVal aRoleCode As String)
             _RoleCode = aRoleCode
         End Sub
-        Friend Sub SetPortal(ByVal aPortalID As Integer)
+        Public Sub SetPortal(ByVal aPortalID As Integer)
             _PortalID = aPortalID
         End Sub
 
@@ -68,6 +68,15 @@ Namespace Configuration
                 Return False
             End Try
         End Function
+
+        ''' <summary>
+        ''' Reads the role again from the database, as saved by its list.
+        ''' </summary>
+        Public Sub Reload()
+            Dim aData As New Data.UsersDB(_ConnectionString)
+            Dim roles As DataTable = aData.GetSingleRolesDS(ID).Tables(0)
+            If roles.Rows.Count > 0 Then Load(roles.Rows(0))
+        End Sub
 
         Public Overrides Function ToString() As String
             Return RoleName

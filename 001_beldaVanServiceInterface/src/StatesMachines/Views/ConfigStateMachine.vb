@@ -25,7 +25,7 @@ Public Class ConfigStateMachine
   Friend WithEvents curConfigOps As beldaVan.Data.ConfigOperations
   Friend WithEvents StatusPanel As Infragistics.Win.UltraWinStatusBar.UltraStatusBar
   Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
-  Friend ConfigOperation As beldaVan.Service.[Interface].ConfigTask
+  Friend ConfigOperation As ConfigTask
   Friend Cancel As Boolean
   Friend RequireRestart As Boolean
   Friend aQP As beldaVan.NordeFen.QuickPack

@@ -45,7 +45,7 @@ Namespace StatesMachines.Views
                     Machine.SetCaptionBar("Preparing configuration structure...", EventLogEntryType.Information, False, "", MessageBoxButtons.OK, MessageBoxIcon.Information, True)
                     ' Any other ConfigOperation does nothing here, and Finished is not raised.
                     Select Case Machine.ConfigOperation
-                        Case BaseClasses.ConfigTask.Adding
+                        Case ConfigTask.Adding
                             If ConfigAdd() Then
                                 Machine.SendEnd(True, True)
                                 Machine.SetCaptionBar("Configuration successful", EventLogEntryType.SuccessAudit, False, "", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
@@ -53,7 +53,7 @@ Namespace StatesMachines.Views
                                 Machine.SendEnd(False, False)
                                 Machine.SetCaptionBar("Configuration failed", EventLogEntryType.FailureAudit, False, "", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
                             End If
-                        Case BaseClasses.ConfigTask.Unpack
+                        Case ConfigTask.Unpack
                             If ConfigUnPack() Then
                                 Machine.SendEnd(True, True)
                                 Machine.SetCaptionBar("Configuration successful", EventLogEntryType.SuccessAudit, False, "", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
@@ -80,7 +80,7 @@ Namespace StatesMachines.Views
             End Try
             ' This runs after every path, including failures and caught exceptions, so the machine
             ' always leaves this state.
-            NextState("stateEndLoadService")
+            NextState("stateEndConfigService")
         End Sub
 
         ''' <summary>

@@ -253,12 +253,12 @@ Namespace StatesMachines.Views
                                 ' on one is published and shown, and the loop goes on with the
                                 ' next.
                                 If item.Checked Then
-                                    Dim sp As NordeFen.StoredProcedure, newSP As Configuration.SP
+                                    Dim sp As NordeFen.StoredProcedure, newSP As Factory.Configuration.SP
                                     sp = item.Tag
                                     'Save the stored procedure
                                     Try
                                         TableAdded = True
-                                        newSP = New Configuration.SP(Machine.curTBList.ConnectionString)
+                                        newSP = New Factory.Configuration.SP(Machine.curTBList.ConnectionString)
                                         newSP.CanEdit = True
                                         newSP.Name = sp.Name
                                         newSP.SPType = Machine.qPack.ParseType(sp.Name)
