@@ -1,0 +1,3 @@
+<%@ Control Inherits="BrivaVan.Desktop.GroupList" %>
+<%@ Register TagPrefix="uc" TagName="GroupListControl" Src="~/Controls/GroupListControl.ascx" %>
+<uc:GroupListControl id="gListControl" runat="server" />

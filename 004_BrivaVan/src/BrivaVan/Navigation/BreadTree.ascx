@@ -1,0 +1,3 @@
+<%@ Control Inherits="BrivaVan.Navigation.BreadTree" %>
+<asp:HyperLink id="navSep" runat="server" />
+<table id="NavigationTable" runat="server"></table>

@@ -1,0 +1,1 @@
+<%@ Control Inherits="beldaVan.Denied" %>

@@ -1,0 +1,5 @@
+<%@ Control Inherits="beldaVan.Support.CssControl" %>
+<%@ Register TagPrefix="op" Namespace="Omnipotent" Assembly="Omnipotent" %>
+<op:OPStylePicker id="osp" runat="server" />
+<asp:TextBox id="theStyle" runat="server" />
+<asp:CheckBox id="IncludeCSS" runat="server" AutoPostBack="true" />

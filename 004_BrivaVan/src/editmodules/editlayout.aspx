@@ -1,0 +1,1 @@
+../EditModules/EditLayout.aspx
