@@ -127,14 +127,17 @@ Namespace Global.Microsoft.ApplicationBlocks.Updater
         End Property
     End Class
 
-    ''' <summary>Table clone/compare kinds (the numbers are those the factory part stores in a table's Clone column).</summary>
+    ''' <summary>
+    ''' Compare kinds as the callers match them against a table's Clone number (-2 Never, -1 System, 0 Ignore,
+    ''' 1 Shallow, 2 Deep, 3 Shallow/Deep): a shallow pack takes 1 and 3, a deep one 1 to 3; Remove is Never.
+    ''' </summary>
     Public Enum ComparisonTypes
-        Remove = 0
+        Remove = -2
         Mandatory = 1
         Ignore = 2
+        AddDeleteUpdate = 2
+        AddAlways = 2
         RecreateReleaseData = 3
-        AddDeleteUpdate = 4
-        AddAlways = 5
     End Enum
 
     Public Class ApplicationUpdaterManager

@@ -1,7 +1,13 @@
 Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.Serialization
 Imports System.Windows.Forms
 Imports beldaVan.Service.Interface
+Imports Ralnorix.StateCoder
 Imports Xunit
+
+' The forms of these tests are made one at a time: WinForms under Mono is not safe across threads.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' The main window as modMain starts it: splash, Master_Load, then the menus.
 Public Class MasterTests
@@ -10,6 +16,11 @@ Public Class MasterTests
     Private ReadOnly _master As Master
 
     Public Sub New()
+        ' The program's base directory ends with a separator, as the code's paths expect; the test host's does not.
+        If Not AppDomain.CurrentDomain.BaseDirectory.EndsWith(Path.DirectorySeparatorChar) Then
+            Dim setup As AppDomainSetup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
+            setup.ApplicationBase &= Path.DirectorySeparatorChar
+        End If
         _master = New Master
         _master.objSplash = New Splash
         _master.Show()
@@ -23,8 +34,115 @@ Public Class MasterTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ' Closing an unsaved configuration asks whether to save it; the tests leave it unsaved.
-        GetType(Master).GetField("_HasSaved", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(_master, True)
+        Field("_HasSaved").SetValue(_master, True)
         _master.Dispose()
+    End Sub
+
+    Private Shared Function Field(ByVal name As String) As FieldInfo
+        Return GetType(Master).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+    End Function
+
+    ''' <summary>
+    ''' Constructing a state machine runs the licence check, which refuses here: the machine is made
+    ''' without its constructor; its initial state gets the alarm message, then its final state is entered.
+    ''' </summary>
+    Friend Shared Sub RunStates(ByVal machine As StateMachine)
+        Dim states(2) As State
+        For Each a As ContainsStateAttribute In machine.GetType().GetCustomAttributes(GetType(ContainsStateAttribute), False)
+            Dim kind As Integer = 0
+            Dim s As State = a.LoadStateObject(kind, machine)
+            states(kind) = s
+        Next
+        states(1).MessageReceived(True, Nothing)
+        states(2).EnterState()
+    End Sub
+
+    ''' <summary>Answers the next modal dialog with its accept button, as a user pressing Enter.</summary>
+    Friend Shared Function AnswerDialog(ByVal fill As Action(Of Form)) As Timer
+        Dim answer As New Timer With {.Interval = 200}
+        AddHandler answer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms
+                                        If f.Modal Then
+                                            answer.Stop()
+                                            fill(f)
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        answer.Start()
+        Return answer
+    End Function
+
+    <Fact>
+    Public Sub OpenLoadsASavedConfiguration()
+        Dim file As String = Path.GetTempFileName()
+        IO.File.WriteAllText(file, "<root name=""Saved""><Sites><localhost port=""8080"" portalid=""3"" mobile=""0"" /></Sites><Hubs /></root>")
+        ' OpenService's own machine is refused by the licence check; Master gets the same machine, made behind it.
+        Assert.False(_master.OpenService(file))
+        Dim load As StatesMachines.LoadProjectStateMachine = CType(FormatterServices.GetUninitializedObject(GetType(StatesMachines.LoadProjectStateMachine)), StatesMachines.LoadProjectStateMachine)
+        load.theFactory = New beldaVan.Factory.PortalFactory
+        load.OpenFile = file
+        load.sbMain = _master.sbMain
+        load.objAppEvents = _master.objAppEvents
+        GetType(Master).GetProperty("_LoadProjectSM", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(_master, load)
+
+        RunStates(load)
+
+        Assert.Equal("Saved", _master.theFactory.Name)
+        Assert.Single(_master.objSites.grdSite.GetRows())
+        Assert.True(_master.mnuSave.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAndSaveAsWriteTheConfiguration()
+        ' File > New asks for the first hub; that dialog is closed unanswered.
+        Using AnswerDialog(Sub(f) f.Close())
+            _master.mnuNew.PerformClick()
+        End Using
+        Dim created As String = CStr(Field("_OpenFile").GetValue(_master))
+        Dim target As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".eax")
+        ' Saving a new configuration asks for its name: the dialog is answered with the target file.
+        _master.SaveFileDialog1.FileName = target
+        Using AnswerDialog(Sub(f) f.AcceptButton.PerformClick())
+            _master.mnuSave.PerformClick()
+        End Using
+
+        Assert.True(IO.File.Exists(target))
+        Assert.False(IO.File.Exists(created))
+        _master.theFactory.Name = "Renamed"
+        _master.mnuSave.PerformClick()
+        Assert.Contains("name=""Renamed""", IO.File.ReadAllText(target))
+        IO.File.Delete(target)
+    End Sub
+
+    <Fact>
+    Public Sub DynamicHelpLoadsTheShippedWebHelp()
+        _master.mnuDynaHelp.Checked = True
+        Application.DoEvents()
+        Dim help As PriteLix.Windows.Controls.DynaHelp = _master.objHelp.DynaHelp1
+        Assert.Same(_master.objHelp, _master.dsMain.DockWindows.Item("dsHelp").Form)
+
+        ' The help's load machine is refused by the licence check; it gets what LoadHelp hands it, behind the check.
+        Dim load As PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine = CType(FormatterServices.GetUninitializedObject(GetType(PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine)), PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine)
+        load.cboIndex = CType(help.Controls.Find("cboIndex", True)(0), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+        load.cboSearch = CType(help.Controls.Find("cboSearch", True)(0), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+        load.ContentRoot = help.ContentRoot
+        load.HelpDirectory = help.HelpDirectory
+        For Each table As String In New String() {"theFiles", "theList", "theResults"}
+            GetType(PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine).GetField(table).SetValue(load, GetType(PriteLix.Windows.Controls.DynaHelp).GetField(table, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(help))
+        Next
+        Dim contents As Infragistics.Win.UltraWinTree.UltraTree = CType(help.Controls.Find("trvContent", True)(0), Infragistics.Win.UltraWinTree.UltraTree)
+        load.trvContent = contents
+        load.trvIndex = CType(help.Controls.Find("trvIndex", True)(0), Infragistics.Win.UltraWinTree.UltraTree)
+        GetType(PriteLix.Windows.Controls.DynaHelp).GetProperty("_LoadHelpSM", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(help, load)
+        RunStates(load)
+
+        Assert.Equal("beldaVan Online Help", contents.Nodes(0).Text)
+        ' A topic chosen in the contents opens in the help browser.
+        contents.SelectedNode = contents.Nodes(0).Nodes(1).Nodes(0)
+        Assert.True(_master.mnuBrowser.Checked)
+        Dim history As Infragistics.Win.UltraWinTree.UltraTree = _master.objBrowser.treeHistory
+        Assert.Equal(help.HelpDirectory & "hub_explorer.htm", history.Nodes(history.Nodes.Count - 1).Tag)
     End Sub
 
     <Fact>
@@ -50,7 +168,7 @@ Public Class MasterTests
     <Fact>
     Public Sub NewConfigurationCreatesFileAndOpensWorkerView()
         Assert.True(_master.OpenService(""))
-        Dim file As String = CStr(GetType(Master).GetField("_OpenFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(_master))
+        Dim file As String = CStr(Field("_OpenFile").GetValue(_master))
         Try
             Assert.True(IO.File.Exists(file))
 
