@@ -88,8 +88,9 @@ Namespace Global.Infragistics.Win.UltraWinTree
         Public Sub New()
         End Sub
 
+        ''' <summary>A node made from its key alone shows the key as its text.</summary>
         Public Sub New(ByVal key As String)
-            MyBase.New()
+            MyBase.New(key)
             Me.Name = key
         End Sub
 
