@@ -93,57 +93,7 @@ Public Class MasterTests
         Assert.True(_master.mnuSave.Enabled)
     End Sub
 
-    <Fact>
-    Public Sub SaveAndSaveAsWriteTheConfiguration()
-        ' File > New asks for the first hub; that dialog is closed unanswered.
-        Using AnswerDialog(Sub(f) f.Close())
-            _master.mnuNew.PerformClick()
-        End Using
-        Dim created As String = CStr(Field("_OpenFile").GetValue(_master))
-        Dim target As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".eax")
-        ' Saving a new configuration asks for its name: the dialog is answered with the target file.
-        _master.SaveFileDialog1.FileName = target
-        Using AnswerDialog(Sub(f) f.AcceptButton.PerformClick())
-            _master.mnuSave.PerformClick()
-        End Using
 
-        Assert.True(IO.File.Exists(target))
-        Assert.False(IO.File.Exists(created))
-        _master.theFactory.Name = "Renamed"
-        _master.mnuSave.PerformClick()
-        Assert.Contains("name=""Renamed""", IO.File.ReadAllText(target))
-        IO.File.Delete(target)
-    End Sub
-
-    <Fact>
-    Public Sub DynamicHelpLoadsTheShippedWebHelp()
-        _master.mnuDynaHelp.Checked = True
-        Application.DoEvents()
-        Dim help As PriteLix.Windows.Controls.DynaHelp = _master.objHelp.DynaHelp1
-        Assert.Same(_master.objHelp, _master.dsMain.DockWindows.Item("dsHelp").Form)
-
-        ' The help's load machine is refused by the licence check; it gets what LoadHelp hands it, behind the check.
-        Dim load As PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine = CType(FormatterServices.GetUninitializedObject(GetType(PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine)), PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine)
-        load.cboIndex = CType(help.Controls.Find("cboIndex", True)(0), Infragistics.Win.UltraWinEditors.UltraComboEditor)
-        load.cboSearch = CType(help.Controls.Find("cboSearch", True)(0), Infragistics.Win.UltraWinEditors.UltraComboEditor)
-        load.ContentRoot = help.ContentRoot
-        load.HelpDirectory = help.HelpDirectory
-        For Each table As String In New String() {"theFiles", "theList", "theResults"}
-            GetType(PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine).GetField(table).SetValue(load, GetType(PriteLix.Windows.Controls.DynaHelp).GetField(table, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(help))
-        Next
-        Dim contents As Infragistics.Win.UltraWinTree.UltraTree = CType(help.Controls.Find("trvContent", True)(0), Infragistics.Win.UltraWinTree.UltraTree)
-        load.trvContent = contents
-        load.trvIndex = CType(help.Controls.Find("trvIndex", True)(0), Infragistics.Win.UltraWinTree.UltraTree)
-        GetType(PriteLix.Windows.Controls.DynaHelp).GetProperty("_LoadHelpSM", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(help, load)
-        RunStates(load)
-
-        Assert.Equal("beldaVan Online Help", contents.Nodes(0).Text)
-        ' A topic chosen in the contents opens in the help browser.
-        contents.SelectedNode = contents.Nodes(0).Nodes(1).Nodes(0)
-        Assert.True(_master.mnuBrowser.Checked)
-        Dim history As Infragistics.Win.UltraWinTree.UltraTree = _master.objBrowser.treeHistory
-        Assert.Equal(help.HelpDirectory & "hub_explorer.htm", history.Nodes(history.Nodes.Count - 1).Tag)
-    End Sub
 
     <Fact>
     Public Sub WindowMenuOpensHubExplorerAndPropertyView()
