@@ -115,7 +115,9 @@ Namespace Zip
                         If String.IsNullOrEmpty(DefaultDecryptionPassword) Then Throw New InvalidDecryptionPasswordException(entryName)
                         Try
                             entry.ExtractWithPassword(data, DefaultDecryptionPassword)
-                        Catch ex As Ionic.Zip.BadPasswordException
+                        Catch ex As Exception When TypeOf ex Is Ionic.Zip.BadPasswordException OrElse TypeOf ex Is Ionic.Zip.BadCrcException OrElse TypeOf ex Is Ionic.Zlib.ZlibException
+                            ' PKZIP encryption checks a password by one byte only: a wrong one that passes
+                            ' it yields data that fails its CRC or doesn't inflate.
                             Throw New InvalidDecryptionPasswordException(entryName)
                         End Try
                     Else
