@@ -11,6 +11,12 @@ Namespace Core.Support
     ''' </summary>
     Public Class DropDowns
 
+        ' The lists a Dropdown shows and its Print reads back, as "value|text".
+        Private Shared ReadOnly ReviewStatusEntries As String() = {"0|Pending", "1|Approved", "2|Rejected"}
+        Private Shared ReadOnly ReviewOpEntries As String() = {"0|System", "1|Add", "2|Edit", "3|Update", "4|Delete", "5|Flip"}
+        Private Shared ReadOnly ConfigTypeEntries As String() = {"0|Text", "1|Number", "2|True/False", "3|Date", "4|List", "5|Color", "6|Image", "7|File", "8|Folder", "9|HTML", "10|Section", "11|Page", "12|Password"}
+        Private Shared ReadOnly ManageEntries As String() = {"0|View", "1|Manage"}
+
         Protected mConnection As String = ""
         Protected mContext As HttpContext
         Protected mRequest As HttpRequest
@@ -120,22 +126,22 @@ Namespace Core.Support
         ''' The review status of an element. With SelectText, a first item of value -1 asks for a choice.
         ''' </summary>
         Public Shared Function ReviewStatusDropdown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = -1, Optional ByVal SelectText As String = "") As DropDownList
-            Return FillList(aDrop, Selected, SelectText, New String() {"0|Pending", "1|Approved", "2|Rejected"})
+            Return FillList(aDrop, Selected, SelectText, ReviewStatusEntries)
         End Function
 
         Public Shared Function ReviewStatusPrint(ByVal IsSelected As Integer) As String
-            Return PrintList(IsSelected, New String() {"0|Pending", "1|Approved", "2|Rejected"})
+            Return PrintList(IsSelected, ReviewStatusEntries)
         End Function
 
         ''' <summary>
         ''' The operations written to the reviewer log, in the order of OperationFunction. With SelectText, a first item of value -1 asks for a choice.
         ''' </summary>
         Public Shared Function ReviewOpDropdown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = -1, Optional ByVal SelectText As String = "") As DropDownList
-            Return FillList(aDrop, Selected, SelectText, New String() {"0|System", "1|Add", "2|Edit", "3|Update", "4|Delete", "5|Flip"})
+            Return FillList(aDrop, Selected, SelectText, ReviewOpEntries)
         End Function
 
         Public Shared Function ReviewOpPrint(ByVal IsSelected As Integer) As String
-            Return PrintList(IsSelected, New String() {"0|System", "1|Add", "2|Edit", "3|Update", "4|Delete", "5|Flip"})
+            Return PrintList(IsSelected, ReviewOpEntries)
         End Function
 
         ''' <summary>
@@ -163,11 +169,11 @@ Namespace Core.Support
         ''' The value type of a configuration setting; 12 is a masked password.
         ''' </summary>
         Public Shared Function ConfigTypesDropdown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = 0) As DropDownList
-            Return FillList(aDrop, Selected, "", New String() {"0|Text", "1|Number", "2|True/False", "3|Date", "4|List", "5|Color", "6|Image", "7|File", "8|Folder", "9|HTML", "10|Section", "11|Page", "12|Password"})
+            Return FillList(aDrop, Selected, "", ConfigTypeEntries)
         End Function
 
         Public Shared Function ConfigTypesPrint(ByVal IsSelected As Integer) As String
-            Return PrintList(IsSelected, New String() {"0|Text", "1|Number", "2|True/False", "3|Date", "4|List", "5|Color", "6|Image", "7|File", "8|Folder", "9|HTML", "10|Section", "11|Page", "12|Password"})
+            Return PrintList(IsSelected, ConfigTypeEntries)
         End Function
 
         ''' <summary>
@@ -248,7 +254,7 @@ Namespace Core.Support
         End Function
 
         Public Shared Function ManagePrint(ByVal IsSelected As Integer) As String
-            Return PrintList(IsSelected, New String() {"0|View", "1|Manage"})
+            Return PrintList(IsSelected, ManageEntries)
         End Function
 
         Public Shared Function AlignPrint(ByVal IsSelected As Integer) As String
@@ -346,7 +352,7 @@ Namespace Core.Support
         ''' Whether a role may only view or also manage; ManagePrint gives the text.
         ''' </summary>
         Public Shared Function ManageDropdown(Optional ByRef aDrop As DropDownList = Nothing, Optional ByVal Selected As Integer = 0) As DropDownList
-            Return FillList(aDrop, Selected, "", New String() {"0|View", "1|Manage"})
+            Return FillList(aDrop, Selected, "", ManageEntries)
         End Function
 
         ''' <summary>
