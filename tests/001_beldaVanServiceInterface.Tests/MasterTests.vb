@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Runtime.Serialization
 Imports System.Windows.Forms
+Imports beldaVan.Factory
 Imports beldaVan.Service.Interface
 Imports Ralnorix.StateCoder
 Imports Xunit
@@ -25,8 +26,13 @@ Public Class MasterTests
         _master.objSplash = New Splash
         _master.Show()
         ' As under Application.Run: messages are pumped until the start-up timer has closed the splash.
+        Pump(Function() _master.objSplash Is Nothing)
+    End Sub
+
+    ''' <summary>Pumps messages, as Application.Run does, until done holds or ten seconds have passed.</summary>
+    Friend Shared Sub Pump(ByVal done As Func(Of Boolean))
         Dim until As Date = Now.AddSeconds(10)
-        While _master.objSplash IsNot Nothing AndAlso Now < until
+        While Not done() AndAlso Now < until
             Application.DoEvents()
             Threading.Thread.Sleep(50)
         End While
@@ -57,21 +63,40 @@ Public Class MasterTests
         states(2).EnterState()
     End Sub
 
-    ''' <summary>Answers the next modal dialog with its accept button, as a user pressing Enter.</summary>
+    ''' <summary>
+    ''' Answers the next modal dialog, as a user would: fill runs once the dialog is shown, and again while it stays
+    ''' open (a busy machine may take the first answer before the dialog is ready for it).
+    ''' </summary>
     Friend Shared Function AnswerDialog(ByVal fill As Action(Of Form)) As Timer
+        ' A paint that Mono's GDI+ fails on a busy machine ends in Application.Exit when no handler takes it, which
+        ' closes the windows under test inside the dialog's loop; the test host logs it and goes on.
+        RemoveHandler Application.ThreadException, AddressOf LogThreadFault
+        AddHandler Application.ThreadException, AddressOf LogThreadFault
         Dim answer As New Timer With {.Interval = 200}
+        Dim dialog As Form = Nothing
+        Dim busy As Boolean = False
         AddHandler answer.Tick, Sub()
-                                    For Each f As Form In Application.OpenForms
-                                        If f.Modal Then
-                                            answer.Stop()
-                                            fill(f)
-                                            Exit For
-                                        End If
-                                    Next
+                                    If busy Then Return
+                                    If dialog Is Nothing Then
+                                        For Each f As Form In Application.OpenForms
+                                            If f.Modal AndAlso f.Visible Then dialog = f : Exit For
+                                        Next
+                                    ElseIf dialog.IsDisposed OrElse Not dialog.Visible Then
+                                        answer.Stop()
+                                        Return
+                                    End If
+                                    If dialog Is Nothing Then Return
+                                    busy = True
+                                    fill(dialog)
+                                    busy = False
                                 End Sub
         answer.Start()
         Return answer
     End Function
+
+    Private Shared Sub LogThreadFault(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Trace.WriteLine(e.Exception)
+    End Sub
 
     <Fact>
     Public Sub OpenLoadsASavedConfiguration()
@@ -96,12 +121,102 @@ Public Class MasterTests
 
 
     <Fact>
-    Public Sub WindowMenuOpensHubExplorerAndPropertyView()
-        _master.mnuHub.Checked = True
-        _master.mnuProperty.Checked = True
+    Public Sub SaveAndSaveAsWriteTheConfiguration()
+        ' File > New asks for the first hub; that dialog is closed unanswered.
+        Using AnswerDialog(Sub(f) f.Close())
+            _master.mnuNew.PerformClick()
+        End Using
+        Dim created As String = CStr(Field("_OpenFile").GetValue(_master))
+        Dim target As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".eax")
+        ' Saving a new configuration asks for its name: the dialog is answered with the target file.
+        _master.SaveFileDialog1.FileName = target
+        Using AnswerDialog(Sub(f) f.AcceptButton.PerformClick())
+            _master.mnuSave.PerformClick()
+        End Using
 
-        Assert.Same(_master.objHub, _master.dsMain.DockWindows.Item("dsHub").Form)
-        Assert.Same(_master.objProps, _master.dsMain.DockWindows.Item("dsProps").Form)
+        Assert.True(IO.File.Exists(target))
+        Assert.False(IO.File.Exists(created))
+        _master.theFactory.Name = "Renamed"
+        _master.mnuSave.PerformClick()
+        Assert.Contains("name=""Renamed""", IO.File.ReadAllText(target))
+        IO.File.Delete(target)
+    End Sub
+
+    <Fact>
+    Public Sub DynamicHelpLoadsTheShippedWebHelp()
+        If Not _master.mnuDynaHelp.Checked Then _master.mnuDynaHelp.PerformClick()
+        Dim help As PriteLix.Windows.Controls.DynaHelp = _master.objHelp.DynaHelp1
+        ' The help view names its folder when it loads.
+        Pump(Function() help.HelpDirectory.Length > 0)
+        Assert.Same(_master.objHelp, _master.dsMain.DockWindows.Item("dsHelp").Form)
+
+        ' The help's load machine is refused by the licence check; it gets what LoadHelp hands it, behind the check.
+        Dim load As PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine = CType(FormatterServices.GetUninitializedObject(GetType(PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine)), PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine)
+        load.cboIndex = CType(help.Controls.Find("cboIndex", True)(0), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+        load.cboSearch = CType(help.Controls.Find("cboSearch", True)(0), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+        load.ContentRoot = help.ContentRoot
+        load.HelpDirectory = help.HelpDirectory
+        For Each table As String In New String() {"theFiles", "theList", "theResults"}
+            GetType(PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine).GetField(table).SetValue(load, GetType(PriteLix.Windows.Controls.DynaHelp).GetField(table, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(help))
+        Next
+        Dim contents As Infragistics.Win.UltraWinTree.UltraTree = CType(help.Controls.Find("trvContent", True)(0), Infragistics.Win.UltraWinTree.UltraTree)
+        load.trvContent = contents
+        load.trvIndex = CType(help.Controls.Find("trvIndex", True)(0), Infragistics.Win.UltraWinTree.UltraTree)
+        GetType(PriteLix.Windows.Controls.DynaHelp).GetProperty("_LoadHelpSM", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(help, load)
+        RunStates(load)
+
+        Assert.Equal("beldaVan Online Help", contents.Nodes(0).Text)
+        ' A topic chosen in the contents opens in the help browser.
+        contents.SelectedNode = contents.Nodes(0).Nodes(1).Nodes(0)
+        Assert.True(_master.mnuBrowser.Checked)
+        Dim history As Infragistics.Win.UltraWinTree.UltraTree = _master.objBrowser.treeHistory
+        Assert.Equal(help.HelpDirectory & "hub_explorer.htm", history.Nodes(history.Nodes.Count - 1).Tag)
+    End Sub
+
+    <Fact>
+    Public Sub WindowMenuOpensEachDockView()
+        Dim docks As Object(,) = {{_master.mnuHub, "dsHub", _master.objHub}, {_master.mnuProperty, "dsProps", _master.objProps},
+            {_master.mnuSiteListing, "dsSites", _master.objSites}, {_master.mnuServiceView, "dsPortals", _master.objServiceView},
+            {_master.mnuSTasks, "dsTasks", _master.objTasks}, {_master.mnuATasks, "dsAppTasks", _master.objAppTasks},
+            {_master.mnuDynaHelp, "dsHelp", _master.objHelp}}
+        For i As Integer = 0 To docks.GetUpperBound(0)
+            If Not docks(i, 0).Checked Then docks(i, 0).PerformClick()
+            Assert.Same(docks(i, 2), _master.dsMain.DockWindows.Item(docks(i, 1)).Form)
+            Assert.True(_master.dsMain.DockWindows.Item(docks(i, 1)).Visible, CStr(docks(i, 1)))
+        Next
+        ' The event logs open as document windows.
+        _master.mnuSEvents.PerformClick()
+        _master.mnuAEvents.PerformClick()
+        Assert.Same(_master.objEvents, _master.dsMain.DocumentWindows.Item("dsEvents").Form)
+        Assert.Same(_master.objAppEvents, _master.dsMain.DocumentWindows.Item("dsAEvents").Form)
+    End Sub
+
+    <Fact>
+    Public Sub PortalPackFromTheWorkerViewReportsTheLicenceRefusal()
+        Assert.True(_master.OpenService(""))
+        IO.File.Delete(CStr(Field("_OpenFile").GetValue(_master)))
+        ' Hubs and portals are state machines, refused by the licence check: they are made behind it.
+        Dim hub As beldaVan.Factory.Hub.HubMaster = CType(FormatterServices.GetUninitializedObject(GetType(beldaVan.Factory.Hub.HubMaster)), beldaVan.Factory.Hub.HubMaster)
+        hub.ResetCollection()
+        hub.ConnectionString = "Data Source=127.0.0.1"
+        hub.Parent = _master.theFactory.HubListings
+        hub.Parent.Add(hub, "h1")
+        Dim portal As Portal.PortalMaster = CType(FormatterServices.GetUninitializedObject(GetType(Portal.PortalMaster)), Portal.PortalMaster)
+        portal.Configuration = New Configuration.ConfigurationList(hub.ConnectionString)
+        portal.Configuration.Parent = portal
+        portal.Parent = hub
+        hub.Add(portal, "5")
+        Dim worker As Container = Nothing
+        Assert.NotNull(_master.AddWorkerWindow(portal.Configuration, "Configurations", False, worker))
+
+        ' The pack first opens the portal's data, whose licence check refuses here: the program reports it and goes on.
+        worker.objView.mnuPortalPack.PerformClick()
+
+        Dim found As Boolean = False
+        For Each item As ListViewItem In _master.objAppEvents.lsvEvents.Items
+            If CStr(item.Tag) = "The developer license is required for creation." Then found = True
+        Next
+        Assert.True(found)
     End Sub
 
     <Fact>
