@@ -192,7 +192,7 @@ Public Class MasterTests
     End Sub
 
     <Fact>
-    Public Sub PortalPackFromTheWorkerViewReportsTheLicenceRefusal()
+    Public Sub PacksFromTheWorkerViewReportTheLicenceRefusal()
         Assert.True(_master.OpenService(""))
         IO.File.Delete(CStr(Field("_OpenFile").GetValue(_master)))
         ' Hubs and portals are state machines, refused by the licence check: they are made behind it.
@@ -206,17 +206,50 @@ Public Class MasterTests
         portal.Configuration.Parent = portal
         portal.Parent = hub
         hub.Add(portal, "5")
-        Dim worker As Container = Nothing
-        Assert.NotNull(_master.AddWorkerWindow(portal.Configuration, "Configurations", False, worker))
+        Dim config As New Configuration.Configuration(hub.ConnectionString)
+        ' A configuration packed before: its settings are kept under its pack GUID.
+        config.SetNewGUID()
+        config.Parent = portal.Configuration
+        portal.Configuration.Add(config, "1")
+        Dim portalView As Container = Nothing
+        Dim configView As Container = Nothing
+        Assert.NotNull(_master.AddWorkerWindow(portal.Configuration, "Configurations", False, portalView))
+        Assert.NotNull(_master.AddWorkerWindow(config, "Users", False, configView))
 
-        ' The pack first opens the portal's data, whose licence check refuses here: the program reports it and goes on.
-        worker.objView.mnuPortalPack.PerformClick()
+        ' A portal's pack first opens the portal's data, whose licence check refuses here.
+        portalView.objView.mnuPortalPack.PerformClick()
+        ' A configuration's pack asks where to write it, then builds its pack machine, which the licence check refuses.
+        configView.objView.SaveFileDialog1.FileName = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".qpk")
+        Using AnswerDialog(Sub(f) f.AcceptButton.PerformClick())
+            configView.objView.mnuConfigPack.PerformClick()
+        End Using
 
-        Dim found As Boolean = False
+        ' The program reports both and goes on.
+        Dim reported As New List(Of String)
         For Each item As ListViewItem In _master.objAppEvents.lsvEvents.Items
-            If CStr(item.Tag) = "The developer license is required for creation." Then found = True
+            reported.Add(CStr(item.Tag))
         Next
-        Assert.True(found)
+        Assert.Contains("The developer license is required for creation.", reported)
+        Assert.Contains("LicenseViolation", reported)
+    End Sub
+
+    <Fact>
+    Public Sub RunInteractiveStartsTheServiceInTheProgram()
+        Assert.True(_master.OpenService(""))
+        Dim file As String = CStr(Field("_OpenFile").GetValue(_master))
+        Try
+            _master.mnuRunInteractive.PerformClick()
+            ' A failed start says so in a message box, which is closed.
+            Using AnswerDialog(Sub(f) f.Close())
+                _master.mnuServiceEnabled.PerformClick()
+            End Using
+
+            ' The service view loaded the open configuration (no hubs yet) into its own factory and started it.
+            Assert.Equal("Service Started", _master.mnuServiceStatus.Text)
+            Assert.Equal("Hubs (0)", _master.objServiceView.trvPortals.Items(0).Text)
+        Finally
+            IO.File.Delete(file)
+        End Try
     End Sub
 
     <Fact>
