@@ -226,6 +226,8 @@ Namespace BrileRix.StandIn
                 Visible = value
                 Splitter.Visible = value
                 If value Then
+                    ' A window shown shows the form it holds, which its caller may have hidden.
+                    If TypeOf _form Is Form Then CType(_form, Form).Visible = True
                     _owner.RaiseDockWindowShow(Me)
                 Else
                     If _owner.ActiveDock Is Me Then _owner.ActiveDock = Nothing
@@ -465,6 +467,7 @@ Namespace BrileRix.StandIn
                 If value = _visible OrElse _deleted Then Return
                 _visible = value
                 If value Then
+                    If TypeOf _form Is Form Then CType(_form, Form).Visible = True
                     _owner.AddingTab = True
                     _owner.DocumentTabs.TabPages.Add(Me)
                     _owner.AddingTab = False

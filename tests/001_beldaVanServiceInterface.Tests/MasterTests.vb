@@ -183,6 +183,7 @@ Public Class MasterTests
             If Not docks(i, 0).Checked Then docks(i, 0).PerformClick()
             Assert.Same(docks(i, 2), _master.dsMain.DockWindows.Item(docks(i, 1)).Form)
             Assert.True(_master.dsMain.DockWindows.Item(docks(i, 1)).Visible, CStr(docks(i, 1)))
+            Assert.True(CType(docks(i, 2), Form).Visible, CStr(docks(i, 1)))
         Next
         ' The event logs open as document windows.
         _master.mnuSEvents.PerformClick()
