@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Runtime.Serialization
 Imports beldaVan.Factory
 Imports beldaVan.Service.Interface
 Imports Xunit
@@ -9,28 +8,24 @@ Imports Xunit
 ' the view's ConfigStateMachine installs the pack's binaries into the hub's service folder.
 Public Class ConfigUnpackTests
 
-    Private Shared Function Uninitialized(Of T)() As T
-        Return CType(FormatterServices.GetUninitializedObject(GetType(T)), T)
-    End Function
-
     <Fact>
     Public Sub UnpackedConfigurationInstallsItsBinariesIntoTheHubService()
         Dim hubDir As String = Path.Combine(Path.GetTempPath(), "hub" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(hubDir, "qp-1", "bin"))
         File.WriteAllText(Path.Combine(hubDir, "qp-1", "bin", "Users.dll"), "binary")
         ' Hubs, portals and both machines are state machines, refused by the licence check: they are made behind it.
-        Dim hub As beldaVan.Factory.Hub.HubMaster = Uninitialized(Of beldaVan.Factory.Hub.HubMaster)()
+        Dim hub As beldaVan.Factory.Hub.HubMaster = MasterTests.Uninitialized(Of beldaVan.Factory.Hub.HubMaster)()
         hub.HubDirectory = hubDir
-        Dim portal As Portal.PortalMaster = Uninitialized(Of Portal.PortalMaster)()
+        Dim portal As Portal.PortalMaster = MasterTests.Uninitialized(Of Portal.PortalMaster)()
         portal.Parent = hub
         Dim configs As New Configuration.ConfigurationList("Data Source=127.0.0.1")
         configs.Parent = portal
         Dim pack As New beldaVan.NordeFen.QuickPack
-        pack.UnPack = Uninitialized(Of beldaVan.NordeFen.UnPack.UnPackStateMachine)()
+        pack.UnPack = MasterTests.Uninitialized(Of beldaVan.NordeFen.UnPack.UnPackStateMachine)()
         pack.UnPack.Configuration = New beldaVan.NordeFen.UnPack.UnpackLibrary
         pack.UnPack.Configuration.PackInfo = New beldaVan.NordeFen.ConfigItem("", "Users", "User module", "qp-1", 2, 1, 0)
 
-        Dim m As StatesMachines.Views.ConfigStateMachine = Uninitialized(Of StatesMachines.Views.ConfigStateMachine)()
+        Dim m As StatesMachines.Views.ConfigStateMachine = MasterTests.Uninitialized(Of StatesMachines.Views.ConfigStateMachine)()
         m.curCFList = configs
         m.aQP = pack
         m.smtMain = New Xceed.SmartUI.Controls.ToolBar.SmartToolBar

@@ -63,6 +63,11 @@ Public Class MasterTests
         states(2).EnterState()
     End Sub
 
+    ''' <summary>An object made without its constructor: how the tests get state machines behind the licence check.</summary>
+    Friend Shared Function Uninitialized(Of T)() As T
+        Return CType(FormatterServices.GetUninitializedObject(GetType(T)), T)
+    End Function
+
     ''' <summary>
     ''' Answers the next modal dialog, as a user would: fill runs once the dialog is shown, and again while it stays
     ''' open (a busy machine may take the first answer before the dialog is ready for it).
@@ -104,7 +109,7 @@ Public Class MasterTests
         IO.File.WriteAllText(file, "<root name=""Saved""><Sites><localhost port=""8080"" portalid=""3"" mobile=""0"" /></Sites><Hubs /></root>")
         ' OpenService's own machine is refused by the licence check; Master gets the same machine, made behind it.
         Assert.False(_master.OpenService(file))
-        Dim load As StatesMachines.LoadProjectStateMachine = CType(FormatterServices.GetUninitializedObject(GetType(StatesMachines.LoadProjectStateMachine)), StatesMachines.LoadProjectStateMachine)
+        Dim load As StatesMachines.LoadProjectStateMachine = Uninitialized(Of StatesMachines.LoadProjectStateMachine)()
         load.theFactory = New beldaVan.Factory.PortalFactory
         load.OpenFile = file
         load.sbMain = _master.sbMain
@@ -151,7 +156,7 @@ Public Class MasterTests
         Assert.Same(_master.objHelp, _master.dsMain.DockWindows.Item("dsHelp").Form)
 
         ' The help's load machine is refused by the licence check; it gets what LoadHelp hands it, behind the check.
-        Dim load As PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine = CType(FormatterServices.GetUninitializedObject(GetType(PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine)), PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine)
+        Dim load As PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine = Uninitialized(Of PriteLix.Windows.Controls.StatesMachines.LoadHelpStateMachine)()
         load.cboIndex = CType(help.Controls.Find("cboIndex", True)(0), Infragistics.Win.UltraWinEditors.UltraComboEditor)
         load.cboSearch = CType(help.Controls.Find("cboSearch", True)(0), Infragistics.Win.UltraWinEditors.UltraComboEditor)
         load.ContentRoot = help.ContentRoot
@@ -197,12 +202,12 @@ Public Class MasterTests
         Assert.True(_master.OpenService(""))
         IO.File.Delete(CStr(Field("_OpenFile").GetValue(_master)))
         ' Hubs and portals are state machines, refused by the licence check: they are made behind it.
-        Dim hub As beldaVan.Factory.Hub.HubMaster = CType(FormatterServices.GetUninitializedObject(GetType(beldaVan.Factory.Hub.HubMaster)), beldaVan.Factory.Hub.HubMaster)
+        Dim hub As beldaVan.Factory.Hub.HubMaster = Uninitialized(Of beldaVan.Factory.Hub.HubMaster)()
         hub.ResetCollection()
         hub.ConnectionString = "Data Source=127.0.0.1"
         hub.Parent = _master.theFactory.HubListings
         hub.Parent.Add(hub, "h1")
-        Dim portal As Portal.PortalMaster = CType(FormatterServices.GetUninitializedObject(GetType(Portal.PortalMaster)), Portal.PortalMaster)
+        Dim portal As Portal.PortalMaster = Uninitialized(Of Portal.PortalMaster)()
         portal.Configuration = New Configuration.ConfigurationList(hub.ConnectionString)
         portal.Configuration.Parent = portal
         portal.Parent = hub

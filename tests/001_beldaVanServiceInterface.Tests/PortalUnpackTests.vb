@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Runtime.Serialization
 Imports beldaVan.Factory
 Imports beldaVan.Service.Interface
 Imports Xunit
@@ -22,10 +21,10 @@ Public Class PortalUnpackTests
         Assert.True(pack.ZipContents(files))
 
         ' Hubs, portals and the unpack are state machines, refused by the licence check: they are made behind it.
-        Dim hub As beldaVan.Factory.Hub.HubMaster = CType(FormatterServices.GetUninitializedObject(GetType(beldaVan.Factory.Hub.HubMaster)), beldaVan.Factory.Hub.HubMaster)
+        Dim hub As beldaVan.Factory.Hub.HubMaster = MasterTests.Uninitialized(Of beldaVan.Factory.Hub.HubMaster)()
         hub.ResetCollection()
         hub.ConnectionString = "Data Source=127.0.0.1"
-        Dim portal As Portal.PortalMaster = CType(FormatterServices.GetUninitializedObject(GetType(Portal.PortalMaster)), Portal.PortalMaster)
+        Dim portal As Portal.PortalMaster = MasterTests.Uninitialized(Of Portal.PortalMaster)()
         GetType(Portal.PortalMaster).GetField("_PortalID", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(portal, 5)
         portal.Parent = hub
         portal.WebDirectory = root
@@ -36,7 +35,7 @@ Public Class PortalUnpackTests
             form.objAppEvents = New AppEvent
             Assert.True(form.SetPortal(portal))
             form.Show()
-            Dim unpack As beldaVan.PortalPacks.UnPack.UnPackStateMachine = CType(FormatterServices.GetUninitializedObject(GetType(beldaVan.PortalPacks.UnPack.UnPackStateMachine)), beldaVan.PortalPacks.UnPack.UnPackStateMachine)
+            Dim unpack As beldaVan.PortalPacks.UnPack.UnPackStateMachine = MasterTests.Uninitialized(Of beldaVan.PortalPacks.UnPack.UnPackStateMachine)()
             unpack.Configuration = New beldaVan.PortalPacks.UnPack.UnpackLibrary
             GetType(UnPackPortal).GetProperty("uPack", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, unpack)
 

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Runtime.Serialization
 Imports System.Windows.Forms
 Imports beldaVan.Factory
 Imports beldaVan.Service.Interface
@@ -11,7 +10,7 @@ Public Class SiteViewTests
 
     ' Hubs and portals are state machines, whose constructor the licence check refuses: they are made behind it.
     Private Shared Function Machine(Of T)(ByVal idField As String, ByVal id As Object) As T
-        Dim m As Object = FormatterServices.GetUninitializedObject(GetType(T))
+        Dim m As Object = MasterTests.Uninitialized(Of T)()
         m.ResetCollection()
         GetType(T).GetField(idField, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(m, id)
         Return CType(m, T)
