@@ -23,6 +23,14 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub AServiceDescribesWhatItReturns()
+        Using client As New WebClient()
+            ' The face list goes out as the array of entries that the client proxy (part 007) reads.
+            Assert.Contains("name=""FaceDropdownResult"" type=""tns:ArrayOfSerialEntry""", client.DownloadString(_site.Url & "services/commonutils.asmx?wsdl"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AServiceRefusesARequestWithoutAToken()
         Dim body As String = "<?xml version=""1.0""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body>" &
             "<DeleteConfig xmlns=""http://tempuri.org/Services/Config""><IDConfig>1</IDConfig></DeleteConfig></soap:Body></soap:Envelope>"

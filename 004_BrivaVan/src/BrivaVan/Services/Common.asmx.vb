@@ -63,9 +63,11 @@ Public Class CommonUtils
 #End Region
 
     <WebMethod(Description:="Get Face Dropdown")> _
-    Public Function FaceDropdown(ByVal SelectedFace As Integer, ByVal portalID As Integer, ByVal NoText As String, ByVal AllText As String) As SerialHashTable
+    Public Function FaceDropdown(ByVal SelectedFace As Integer, ByVal portalID As Integer, ByVal NoText As String, ByVal AllText As String) As SerialEntry()
 
-        Dim voErrors As SerialHashTable
+        ' Sent as an array of SerialEntry, the type the client proxy reads: the XML serializer cannot
+        ' write a SerialHashTable, whose default property looks entries up by key, not by position.
+        Dim voErrors As SerialEntry()
 
         If Me.Authenticater() Then
 
@@ -75,8 +77,8 @@ Public Class CommonUtils
                 Me.SetConnection()
 
                 ' The DropDownList exists only to be filled by FaceDropDown. The caller receives
-                ' just the SerialHashTable built from the result.
-                voErrors = New SerialHashTable(objControlUtils.FaceDropDown(New System.Web.UI.WebControls.DropDownList, SelectedFace, portalID, NoText, AllText))
+                ' just the entries built from the result.
+                voErrors = New ArrayList(New SerialHashTable(objControlUtils.FaceDropDown(New System.Web.UI.WebControls.DropDownList, SelectedFace, portalID, NoText, AllText))).ToArray(GetType(SerialEntry))
             Catch ex As Exception
                 Throw New SoapException(ex.Message, SoapException.ServerFaultCode)
             End Try
