@@ -64,4 +64,13 @@ Public Class RequestTests
         Assert.Contains("No valid licence is installed for " & licensed & ".", result(2) & result(3))
     End Sub
 
+    ''' <summary>
+    ''' Once the Forms module has read the sign-in cookie, the request's settings authenticate the user; the users'
+    ''' data class they make first is refused by the data layer's licence check, which sends the request to the vendor.
+    ''' </summary>
+    <Fact>
+    Public Sub ASignedInRequestIsAuthenticatedByItsSettings()
+        Assert.Equal("http://www.portal-vendor.example/go.aspx?PAGE=UnAuthorized", _site.Host.AuthenticateRequest("default.aspx", "admin@localhost"))
+    End Sub
+
 End Class

@@ -48,4 +48,20 @@ Public Class SiteHost
         Return New String() {context.Response.RedirectLocation, output.ToString, failure, published.ToString}
     End Function
 
+    ''' <summary>
+    ''' Raises the site's AuthenticateRequest for a request to the page, signed in as the Forms module leaves it;
+    ''' returns the redirect target.
+    ''' </summary>
+    Public Function AuthenticateRequest(ByVal page As String, ByVal user As String) As String
+        Dim context As HttpContext = NewContext(page, "", New StringWriter)
+        context.User = New System.Security.Principal.GenericPrincipal(New System.Web.Security.FormsIdentity(New System.Web.Security.FormsAuthenticationTicket(user, False, 30)), New String() {})
+        Dim application As New Global.BrivaVan.GlobalApplication
+        GetType(HttpApplication).GetField("context", Flags).SetValue(application, context)
+        Dim settings As Object = context.Items("PortalSettings")
+        GetType(beldaVan.Settings.PortalSettings).GetField("Response", Flags).SetValue(settings, context.Response)
+        GetType(beldaVan.Settings.PortalSettings).GetField("Application", Flags).SetValue(settings, application)
+        GetType(Global.BrivaVan.GlobalApplication).GetMethod("Application_AuthenticateRequest", Flags).Invoke(application, New Object() {application, EventArgs.Empty})
+        Return context.Response.RedirectLocation
+    End Function
+
 End Class
