@@ -18,7 +18,7 @@ Public Class ServiceTests
         Using response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
             ' The data layer's licence check withholds the settings object, so the start page sends the request
             ' to restricted.htm under the address the settings file gives this site.
-            Assert.Equal("http://127.0.0.1:8080/restricted.htm", response.Headers("Location"))
+            Assert.Equal("http://127.0.0.1/restricted.htm", response.Headers("Location"))
         End Using
     End Sub
 
