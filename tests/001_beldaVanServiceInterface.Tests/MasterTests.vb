@@ -70,7 +70,7 @@ Public Class MasterTests
 
     ''' <summary>
     ''' Answers the next modal dialog, as a user would: fill runs once the dialog is shown, and again while it stays
-    ''' open (a busy machine may take the first answer before the dialog is ready for it).
+    ''' open (a busy machine may take the first answer before the dialog is ready for it). Any dialog after it is closed.
     ''' </summary>
     Friend Shared Function AnswerDialog(ByVal fill As Action(Of Form)) As Timer
         ' A paint that Mono's GDI+ fails on a busy machine ends in Application.Exit when no handler takes it, which
@@ -87,7 +87,9 @@ Public Class MasterTests
                                             If f.Modal AndAlso f.Visible Then dialog = f : Exit For
                                         Next
                                     ElseIf dialog.IsDisposed OrElse Not dialog.Visible Then
-                                        answer.Stop()
+                                        ' A dialog after the answered one is not expected: it is closed, so the test goes on to its checks rather than waits.
+                                        fill = Sub(f) f.Close()
+                                        dialog = Nothing
                                         Return
                                     End If
                                     If dialog Is Nothing Then Return

@@ -9,13 +9,15 @@ Public Class PortalUnpackTests
 
     <Fact>
     Public Sub ChosenPackIsPreviewedAndHandedToTheUnpack()
+        ' Laid out as the pack states do: config.xml in InstallDirectory & PackGUID, which is scanned and zipped.
         Dim root As String = Path.Combine(Path.GetTempPath(), "ppk-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Path.Combine(root, "pg"))
-        File.WriteAllText(Path.Combine(root, "pg", "config.xml"), "<Configurations><Configuration ppguid=""pg"" title=""Portal one"" /></Configurations>")
         Dim pack As New beldaVan.PortalPacks.Pack.PackLibrary
         pack.InstallDirectory = root
+        pack.PackGUID = Guid.NewGuid().ToString()
         pack.PortalPack = Path.Combine(root, "portal.ppk")
-        Assert.True(pack.ScanFiles(Path.Combine(root, "pg"), False))
+        Directory.CreateDirectory(pack.InstallDirectory & pack.PackGUID)
+        File.WriteAllText(pack.InstallDirectory & pack.PackGUID & "\config.xml", "<Configurations><Configuration ppguid=""" & pack.PackGUID & """ title=""Portal one"" /></Configurations>")
+        Assert.True(pack.ScanFiles(pack.InstallDirectory & pack.PackGUID, False))
         Dim files(pack.PackFiles.Count - 1) As String
         pack.PackFiles.Keys.CopyTo(files, 0)
         Assert.True(pack.ZipContents(files))
@@ -43,10 +45,11 @@ Public Class PortalUnpackTests
             Using MasterTests.AnswerDialog(Sub(f) f.AcceptButton.PerformClick())
                 form.cmdBrowse.PerformClick()
             End Using
-            ' The preview took config.xml out of the chosen pack; reading it starts with the data layer, whose licence check refuses here.
+            ' The preview took config.xml out of the chosen pack into its InstallDirectory (the temp folder); reading it starts
+            ' with the data layer, whose licence check refuses here. Only this pack holds its PackGUID.
             Assert.Equal(pack.PortalPack, unpack.Configuration.PortalPack)
             Assert.Equal(hub.ConnectionString, unpack.Configuration.ConnectionString)
-            Assert.Contains("Portal one", File.ReadAllText(Path.Combine(Path.GetTempPath(), "config.xml")))
+            Assert.Contains(pack.PackGUID, File.ReadAllText(unpack.Configuration.InstallDirectory & "config.xml"))
 
             form.cboPages.Text = "Replace Pages"
             GetType(UnPackPortal).GetMethod("sbPack_ButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form,
