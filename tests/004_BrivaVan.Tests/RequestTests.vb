@@ -1,3 +1,5 @@
+Imports System.Data
+Imports System.Diagnostics
 Imports System.IO
 Imports System.Web.Hosting
 Imports Xunit
@@ -16,14 +18,15 @@ Public Class HostFixture
         Host = CType(ApplicationHost.CreateApplicationHost(GetType(SiteHost), "/", _folder), SiteHost)
     End Sub
 
+    ''' <summary>
+    ''' Copies with cp: under MONO_IOMAP=all Mono writes a file into the first folder whose name differs only in case
+    ''' (Teleport/ into teleport/), where the site's pages would not be found.
+    ''' </summary>
     Private Shared Sub Copy(ByVal source As String, ByVal target As String)
-        Directory.CreateDirectory(target)
-        For Each f As String In Directory.GetFiles(source)
-            File.Copy(f, Path.Combine(target, Path.GetFileName(f)))
-        Next
-        For Each d As String In Directory.GetDirectories(source)
-            If Path.GetFileName(d) <> "obj" Then Copy(d, Path.Combine(target, Path.GetFileName(d)))
-        Next
+        Using cp As Process = Process.Start("cp", "-r """ & source & """ """ & target & """")
+            cp.WaitForExit()
+        End Using
+        If Directory.Exists(Path.Combine(target, "obj")) Then Directory.Delete(Path.Combine(target, "obj"), True)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -58,10 +61,53 @@ Public Class RequestTests
     <InlineData("rss.aspx", "", "beldaVan.Core.Support.Utilities")>
     <InlineData("teleport/cache.aspx", "", "beldaVan.Core.Support.Utilities")>
     <InlineData("Support/ImageUpload.aspx", "", "beldaVan.Core.Support.Utilities")>
+    <InlineData("restricted.aspx", "", "beldaVan.Core.Support.Utilities")>
+    <InlineData("logoff.aspx", "", "beldaVan.Data.UsersDB")>
+    <InlineData("teleport/Flash.aspx", "ID=1", "beldaVan.Core.Support.Utilities")>
+    <InlineData("Teleport/Module.aspx", "ID=1", "beldaVan.Data.ModulesDB")>
     Public Sub PageStopsAtALicenceCheck(ByVal page As String, ByVal query As String, ByVal licensed As String)
         Dim result As String() = _site.Host.Run(page, query)
         Assert.Equal("", result(1))
         Assert.Contains("No valid licence is installed for " & licensed & ".", result(2) & result(3))
+    End Sub
+
+    ''' <summary>
+    ''' The faces a new portal gets (standard.aspx, feature.aspx) are page templates, as template.aspx is; the template
+    ''' makes its menu first, and the menu's licence check refuses it.
+    ''' </summary>
+    <Theory>
+    <InlineData("standard.aspx")>
+    <InlineData("feature.aspx")>
+    Public Sub FacePageStopsAtTheMenusLicenceCheck(ByVal page As String)
+        Dim failure As String = _site.Host.Run(page, "")(2)
+        Assert.StartsWith("LicenseException: ", failure)
+        Assert.Contains("'ALSARO.WebControls.Navigation.ASPnetMenu'", failure)
+    End Sub
+
+    ''' <summary>
+    ''' The print view finds the section named in the query and shows the section's print control (here the group view,
+    ''' whose print script names print.aspx); preparing it makes the licensed page helper.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintShowsTheSectionsPrintControl()
+        Dim sections As New DataTable
+        For Each column As String In ("Title Name Code EnumValue ConfigLink EditLink OrderBy TitleField PortalField IDField UseCTabID UseCTabIndex " &
+                "UseStartDir FromField DescField AuthField ImageField DefaultIcon GlobalType RecordStats SearchField TreeField ListField DateField " &
+                "CacheData ConfigTablesID PrintSrc PanelSrc XMLSrc ReleaseVal").Split(" "c)
+            sections.Columns.Add(column).DefaultValue = "0"
+        Next
+        Dim group As DataRow = sections.Rows.Add()
+        group("Name") = "Group" : group("Code") = "GRP" : group("ConfigLink") = "Common.Group"
+        group("PrintSrc") = "BrivaVan/InfoModules/GroupInfo.ascx"
+        Dim result As String() = _site.Host.Run("print.aspx", "GRP=3", sections)
+        Assert.Contains("No valid licence is installed for beldaVan.Core.Support.Utilities.", result(2))
+    End Sub
+
+    ''' <summary>The sign-in box checks the e-mail and password through the users' data class, which the licence check refuses.</summary>
+    <Fact>
+    Public Sub SignInChecksTheUserThroughTheDataLayer()
+        Dim result As String() = _site.Host.Run("commonmodules/signin.ascx", "__EVENTTARGET=&box$email=admin@localhost&box$password=secret&box$SigninBtn=Sign+in")
+        Assert.Contains("No valid licence is installed for beldaVan.Data.UsersDB.", result(2))
     End Sub
 
     ''' <summary>

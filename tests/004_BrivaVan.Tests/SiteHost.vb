@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Diagnostics
 Imports System.IO
 Imports System.Reflection
@@ -22,20 +23,55 @@ Public Class SiteHost
         context.Items("System.Address") = "http://localhost:8080/"
         context.Items("System.CurrentRoot") = "/"
         Dim settings As New beldaVan.Settings.PortalSettings()
+        Dim application As New Global.BrivaVan.GlobalApplication
+        GetType(HttpApplication).GetField("context", Flags).SetValue(application, context)
         GetType(beldaVan.Settings.PortalSettings).GetField("Context", Flags).SetValue(settings, context)
         GetType(beldaVan.Settings.PortalSettings).GetField("Request", Flags).SetValue(settings, context.Request)
+        GetType(beldaVan.Settings.PortalSettings).GetField("Response", Flags).SetValue(settings, context.Response)
+        GetType(beldaVan.Settings.PortalSettings).GetField("Application", Flags).SetValue(settings, application)
         context.Items("PortalSettings") = settings
         Return context
     End Function
 
-    ''' <summary>Processes the page; returns its redirect target, its output, the exception it ended with and what it published.</summary>
-    Public Function Run(ByVal page As String, ByVal query As String) As String()
+    ''' <summary>A page holding one control of the site in its form, as the page template holds the sign-in box.</summary>
+    Private Class ControlPage
+        Inherits UI.Page
+
+        Private ReadOnly _path As String
+
+        Public Sub New(ByVal path As String)
+            _path = path
+            EnableEventValidation = False
+        End Sub
+
+        Protected Overrides Sub OnInit(ByVal e As EventArgs)
+            Dim form As New UI.HtmlControls.HtmlForm
+            Controls.Add(form)
+            Dim control As UI.Control = LoadControl(_path)
+            control.ID = "box"
+            form.Controls.Add(control)
+            MyBase.OnInit(e)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Processes the page (a control on a page of its own, where its controls are named box$&lt;id&gt;), with the
+    ''' sections of a sections table; returns its redirect target, its output, the exception it ended with and what
+    ''' it published.
+    ''' </summary>
+    Public Function Run(ByVal page As String, ByVal query As String, Optional ByVal sections As DataTable = Nothing) As String()
         Dim output As New StringWriter
         Dim published As New StringWriter
         Dim listener As New TextWriterTraceListener(published)
         Trace.Listeners.Add(listener)
         Dim context As HttpContext = NewContext(page, query, output)
-        Dim handler As IHttpHandler = CType(BuildManager.CreateInstanceFromVirtualPath("~/" & page, GetType(UI.Page)), IHttpHandler)
+        If sections IsNot Nothing Then GetType(beldaVan.Settings.PortalSettings).GetField("_SectionTypes", Flags).SetValue(context.Items("PortalSettings"), New beldaVan.Data.Sections("", Nothing, sections.DefaultView))
+        Dim handler As IHttpHandler
+        If page.EndsWith(".ascx") Then
+            handler = New ControlPage("~/" & page)
+        Else
+            handler = CType(BuildManager.CreateInstanceFromVirtualPath("~/" & page, GetType(UI.Page)), IHttpHandler)
+        End If
         Dim failure As String = ""
         Try
             handler.ProcessRequest(context)
@@ -55,11 +91,7 @@ Public Class SiteHost
     Public Function AuthenticateRequest(ByVal page As String, ByVal user As String) As String
         Dim context As HttpContext = NewContext(page, "", New StringWriter)
         context.User = New System.Security.Principal.GenericPrincipal(New System.Web.Security.FormsIdentity(New System.Web.Security.FormsAuthenticationTicket(user, False, 30)), New String() {})
-        Dim application As New Global.BrivaVan.GlobalApplication
-        GetType(HttpApplication).GetField("context", Flags).SetValue(application, context)
-        Dim settings As Object = context.Items("PortalSettings")
-        GetType(beldaVan.Settings.PortalSettings).GetField("Response", Flags).SetValue(settings, context.Response)
-        GetType(beldaVan.Settings.PortalSettings).GetField("Application", Flags).SetValue(settings, application)
+        Dim application As Object = GetType(beldaVan.Settings.PortalSettings).GetField("Application", Flags).GetValue(context.Items("PortalSettings"))
         GetType(Global.BrivaVan.GlobalApplication).GetMethod("Application_AuthenticateRequest", Flags).Invoke(application, New Object() {application, EventArgs.Empty})
         Return context.Response.RedirectLocation
     End Function

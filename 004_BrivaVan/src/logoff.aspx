@@ -1,0 +1,1 @@
+<%@ Page Inherits="BrivaVan.Logoff" %>
