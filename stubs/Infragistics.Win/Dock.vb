@@ -258,6 +258,10 @@ Namespace Global.Infragistics.Win.UltraWinDock
     Public Class AutoHideControl
         Inherits Panel
         Public Property Owner As UltraDockManager
+
+        Public Sub New()
+            Visible = False
+        End Sub
     End Class
 
     ''' <summary>The tabs of the unpinned panes on one side.</summary>

@@ -39,8 +39,10 @@ Public Class BaseClass
         Get
             If _connectorCache Is Nothing Then
                 ' Created on first read with the IDPortal of that moment. A later change of
-                ' IDPortal does not reach an existing manager.
+                ' IDPortal does not reach an existing manager. The settings go in as "settings",
+                ' where the transport objects given this cache read theirs.
                 Me._connectorCache = New beldaVan.Cache.CacheManager(_Settings.IDPortal, Microsoft.Practices.EnterpriseLibrary.Caching.CacheFactory.GetCacheManager)
+                Me._connectorCache.Add("settings", _Settings)
             End If
 
             Return _connectorCache
