@@ -323,9 +323,9 @@ Public Class HtmlEditor
         Return HtmlCommandInfo.ENABLED
     End Function
 
-    ''' <summary>The source laid out one block per line, indented by nesting.</summary>
+    ''' <summary>The document laid out one block per line, indented by nesting: the body's content between the lines of its HTML, HEAD and BODY tags.</summary>
     Public Function GetFormattedHtml(ByVal options As HtmlFormatterOptions) As String
-        Return HtmlLayout.Format(Html, options)
+        Return "<html>" & vbCrLf & "<head>" & vbCrLf & "</head>" & vbCrLf & "<body>" & vbCrLf & HtmlLayout.Format(InnerHtml, options).TrimEnd(ControlChars.Cr, ControlChars.Lf) & vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf
     End Function
 
     ' ---- undo ----
@@ -432,10 +432,11 @@ Public Class HtmlEditor
         ReplaceRange(SelStart, SelLength, text)
     End Sub
 
-    ''' <summary>Wraps the selection in the tags, keeping it selected; an empty selection leaves the caret between them.</summary>
+    ''' <summary>Wraps the selection in the tags, keeping it selected; an empty selection gets no element.</summary>
     Friend Sub Wrap(ByVal openTag As String, ByVal closeTag As String)
         Dim s As Integer = SelStart
         Dim l As Integer = SelLength
+        If l = 0 Then Return
         Dim sel As String = Html.Substring(s, l)
         ReplaceRange(s, l, openTag & sel & closeTag, s + openTag.Length, l)
     End Sub
@@ -552,15 +553,15 @@ Public Class HtmlEditor
         Next
         sb.Append(Regex.Replace(Net.WebUtility.HtmlDecode(source.Substring(pos)), "\s+", " "))
         MyBase.Text = sb.ToString().Replace(vbCrLf, vbLf)
-        Using linkFont As New Font(Font, FontStyle.Underline)
-            For Each l As Tuple(Of Integer, Integer, String) In links
-                If l.Item2 <= 0 Then Continue For
-                Me.Select(l.Item1, l.Item2)
-                SelectionColor = Color.Blue
-                SelectionFont = linkFont
-                m_links.Add(New KeyValuePair(Of Integer, String)(l.Item1 * 100000 + l.Item2, l.Item3))
-            Next
-        End Using
+        ' Not disposed here: the text keeps drawing with the font its links are given.
+        Dim linkFont As New Font(Font, FontStyle.Underline)
+        For Each l As Tuple(Of Integer, Integer, String) In links
+            If l.Item2 <= 0 Then Continue For
+            Me.Select(l.Item1, l.Item2)
+            SelectionColor = Color.Blue
+            SelectionFont = linkFont
+            m_links.Add(New KeyValuePair(Of Integer, String)(l.Item1 * 100000 + l.Item2, l.Item3))
+        Next
         Me.Select(0, 0)
     End Sub
 
@@ -581,6 +582,12 @@ Public Class HtmlEditor
         Next
         Return Nothing
     End Function
+
+    ' Mono's text box gives the whole text its own font and colour when its handle is made: the links are drawn again.
+    Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+        MyBase.OnHandleCreated(e)
+        If Not m_design Then ShowDocument(m_html)
+    End Sub
 
     ' ---- key and mouse operations ----
 

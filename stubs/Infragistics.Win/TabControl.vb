@@ -222,6 +222,8 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
 
         Private ReadOnly _tabs As UltraTabsCollection
         Private _syncing As Boolean
+        ' The page being left while SelectedTabChanging is raised (Mono's TabControl selects the new page before Selecting).
+        Private _leaving As TabPage
 
         Public Event SelectedTabChanging As EventHandler(Of SelectedTabChangingEventArgs)
         Public Event SelectedTabChanged As EventHandler(Of SelectedTabChangedEventArgs)
@@ -256,7 +258,7 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
 
         Public Shadows Property SelectedTab As UltraTab
             Get
-                Dim page As UltraTabPageControl = TryCast(MyBase.SelectedTab, UltraTabPageControl)
+                Dim page As UltraTabPageControl = TryCast(If(_leaving, MyBase.SelectedTab), UltraTabPageControl)
                 If page Is Nothing Then Return Nothing
                 Return page.Tab
             End Get
@@ -292,14 +294,22 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
             Return New PageCollection(Me)
         End Function
 
+        Protected Overrides Sub OnDeselecting(ByVal e As TabControlCancelEventArgs)
+            MyBase.OnDeselecting(e)
+            _leaving = e.TabPage
+        End Sub
+
         Protected Overrides Sub OnSelecting(ByVal e As TabControlCancelEventArgs)
             MyBase.OnSelecting(e)
-            If _syncing Then Return
             Dim page As UltraTabPageControl = TryCast(e.TabPage, UltraTabPageControl)
-            If page Is Nothing OrElse page.Tab Is Nothing Then Return
-            Dim args As New SelectedTabChangingEventArgs(page.Tab)
-            RaiseEvent SelectedTabChanging(Me, args)
-            If args.Cancel Then e.Cancel = True
+            Try
+                If _syncing OrElse page Is Nothing OrElse page.Tab Is Nothing Then Return
+                Dim args As New SelectedTabChangingEventArgs(page.Tab)
+                RaiseEvent SelectedTabChanging(Me, args)
+                If args.Cancel Then e.Cancel = True
+            Finally
+                _leaving = Nothing
+            End Try
         End Sub
 
         Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)

@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -55,6 +56,59 @@ Public Class EditorTests
             ed.Value = "<p>far more than ten characters</p>"
             Assert.False(ed.Valid)
             Assert.False(Find(Of Button)(ed, "cmdOK").Enabled)
+        End Using
+    End Sub
+
+    ' Shows the editor on a form, holding the given HTML.
+    Private Shared Function Shown(ByVal host As Form, ByVal html As String) As PriteLix.Controls.Editor
+        Dim ed As New PriteLix.Controls.Editor
+        ed.Dock = DockStyle.Fill
+        ed.Value = html
+        host.Controls.Add(ed)
+        host.Show()
+        Return ed
+    End Function
+
+    <Fact>
+    Public Sub LoadedHtmlReadsBackUnchanged()
+        Using host As New Form
+            Dim ed As PriteLix.Controls.Editor = Shown(host, "<p>Hello world</p>")
+            Assert.Equal("<p>Hello world</p>", ed.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CodeTabShowsTheWholeTextAndHandsItsEditBackToDesign()
+        Using host As New Form
+            Dim text As String = "<p>Hello world</p><p>A second paragraph of some length</p>"
+            Dim ed As PriteLix.Controls.Editor = Shown(host, text)
+            Dim tabs As TabControl = Find(Of TabControl)(ed, "tabMain")
+            Dim code As TextBox = Find(Of TextBox)(ed, "txtCode")
+            tabs.SelectedIndex = 1
+            Assert.Equal(text, Regex.Replace(code.Text, "\s*\n\s*", ""))
+            tabs.SelectedIndex = 0
+            Assert.Equal(text, ed.Value)
+
+            tabs.SelectedIndex = 1
+            code.AppendText("<p>Bye</p>")
+            tabs.SelectedIndex = 0
+            Assert.Equal(text & "<p>Bye</p>", Regex.Replace(ed.Value, "\s*\n\s*", ""))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PreviewPaintsALink()
+        Using host As New Form
+            Dim ed As PriteLix.Controls.Editor = Shown(host, "<p>See <a href=""http://127.0.0.1/"">here</a></p>")
+            Dim tabs As TabControl = Find(Of TabControl)(ed, "tabMain")
+            tabs.SelectedIndex = 2
+            Dim preview As RichTextBox = Find(Of RichTextBox)(ed, "htmlPreview")
+            Using bmp As New Drawing.Bitmap(preview.Width, preview.Height)
+                preview.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, bmp.Width, bmp.Height))
+            End Using
+            Assert.Equal("See here", preview.Text.Trim())
+            preview.Select(preview.Text.IndexOf("here"), 4)
+            Assert.Equal(Drawing.Color.Blue, preview.SelectionColor)
         End Using
     End Sub
 
