@@ -72,8 +72,9 @@ Public Class RequestTests
     End Sub
 
     ''' <summary>
-    ''' The faces a new portal gets (standard.aspx, feature.aspx) are page templates, as template.aspx is; the template
-    ''' makes its menu first, and the menu's licence check refuses it.
+    ''' The faces a new portal gets (standard.aspx, feature.aspx) are mapped to the page template (web.config's
+    ''' urlMappings, applied as the request pipeline does); the template makes its menu first, and the menu's licence
+    ''' check refuses it.
     ''' </summary>
     <Theory>
     <InlineData("standard.aspx")>

@@ -66,6 +66,8 @@ Public Class SiteHost
         Trace.Listeners.Add(listener)
         Dim context As HttpContext = NewContext(page, query, output)
         If sections IsNot Nothing Then GetType(beldaVan.Settings.PortalSettings).GetField("_SectionTypes", Flags).SetValue(context.Items("PortalSettings"), New beldaVan.Data.Sections("", Nothing, sections.DefaultView))
+        Dim mapping As Configuration.UrlMapping = CType(Configuration.WebConfigurationManager.GetSection("system.web/urlMappings"), Configuration.UrlMappingsSection).UrlMappings("~/" & page)
+        If mapping IsNot Nothing Then page = mapping.MappedUrl.Substring(2)
         Dim handler As IHttpHandler
         If page.EndsWith(".ascx") Then
             handler = New ControlPage("~/" & page)
