@@ -154,7 +154,7 @@ Public Class NewHub
         HubDetails.Database = cboExisting.Text
 
         HubDetails.Valid = True
-        Me.Dispose()
+        Me.Close()
     End Sub
 
 #End Region
@@ -163,7 +163,7 @@ Public Class NewHub
 
     Private Sub cmdCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         HubDetails.Valid = False
-        Me.Dispose()
+        Me.Close()
     End Sub
 
 #End Region

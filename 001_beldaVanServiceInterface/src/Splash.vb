@@ -28,7 +28,7 @@ Public Class Splash
         End Try
     End Sub
     ''' <summary>
-    ''' Clicking the splash disposes it only when this is True; otherwise clicks are ignored.
+    ''' Clicking the splash closes it only when this is True; otherwise clicks are ignored.
     ''' </summary>
     Friend ShowSafe As Boolean = False
     Private Sub Splash_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -38,7 +38,7 @@ Public Class Splash
     Private Sub Splash_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Click
         Try
             If ShowSafe Then
-                Me.Dispose()
+                Me.Close()
             End If
         Catch ex As Exception
             Err.Clear()

@@ -28,6 +28,7 @@ Namespace BrileRix.StandIn
         Friend ActiveDock As DockWindowPanel
         Friend ActiveDocument As DocumentWindowPage
         Friend AddingTab As Boolean
+        Private ReadOnly _sides As New Dictionary(Of DockStyle, DockSide)
 
         Public Sub New()
             ' Set here, so that neither is taken from the host, whose own values come from here.
@@ -55,12 +56,21 @@ Namespace BrileRix.StandIn
         End Property
 
         ''' <summary>
-        ''' Adds an edge panel so that it docks outside the document tabs.
+        ''' Puts a dock window into the side of its edge, which docks outside the document tabs.
         ''' </summary>
         Friend Sub AddEdge(ByVal panel As DockWindowPanel)
-            Controls.Add(panel.Splitter)
-            Controls.Add(panel)
-            DocumentTabs.BringToFront()
+            Dim before As DockSide = TryCast(panel.Parent, DockSide)
+            Dim side As DockSide = Nothing
+            If Not _sides.TryGetValue(panel.Edge, side) Then
+                side = New DockSide(panel.Edge)
+                _sides.Add(panel.Edge, side)
+                Controls.Add(side.Splitter)
+                Controls.Add(side)
+                DocumentTabs.BringToFront()
+            End If
+            side.Controls.Add(panel)
+            side.Arrange()
+            If before IsNot Nothing AndAlso before IsNot side Then before.Arrange()
         End Sub
 
         Private Sub DocumentTabs_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)

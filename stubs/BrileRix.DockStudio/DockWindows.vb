@@ -113,8 +113,46 @@ Namespace BrileRix.StandIn
     End Class
 
     ''' <summary>
-    ''' A window docked at one edge: a caption bar with a close button over the hosted form,
-    ''' with a splitter to size it.
+    ''' One edge of the control, sized by its splitter: the dock windows shown there share it, one
+    ''' below the other at the left and right, side by side at the top and bottom.
+    ''' </summary>
+    Public Class DockSide
+        Inherits Panel
+
+        Friend ReadOnly Splitter As New Splitter()
+
+        Friend Sub New(ByVal edge As DockStyle)
+            Dock = edge
+            Splitter.Dock = edge
+            If edge = DockStyle.Left OrElse edge = DockStyle.Right Then Width = 200 Else Height = 150
+            Visible = False
+            Splitter.Visible = False
+            AddHandler Resize, Sub() Arrange()
+        End Sub
+
+        ''' <summary>
+        ''' Shows the edge while a window of it is shown and divides the edge among those shown.
+        ''' </summary>
+        Friend Sub Arrange()
+            Dim shown As New List(Of Control)
+            For Each window As Control In Controls
+                If CType(window, BrileRix.DockWindow).Visible Then shown.Add(window)
+            Next
+            Visible = shown.Count > 0
+            Splitter.Visible = shown.Count > 0
+            Dim across As Boolean = (Dock = DockStyle.Top OrElse Dock = DockStyle.Bottom)
+            Dim length As Integer = If(across, ClientSize.Width, ClientSize.Height)
+            For i As Integer = 0 To shown.Count - 1
+                Dim first As Integer = length * i \ shown.Count
+                Dim span As Integer = length * (i + 1) \ shown.Count - first
+                shown(i).Bounds = If(across, New Rectangle(first, 0, span, ClientSize.Height), New Rectangle(0, first, ClientSize.Width, span))
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' A window docked at one edge, in that edge's DockSide: a caption bar with a close button
+    ''' over the hosted form.
     ''' </summary>
     Public Class DockWindowPanel
         Inherits Panel
@@ -123,7 +161,7 @@ Namespace BrileRix.StandIn
         Private ReadOnly _owner As DockStudioControl
         Private ReadOnly _captionBar As New Label()
         Private ReadOnly _content As New Panel()
-        Friend ReadOnly Splitter As New Splitter()
+        Friend Edge As DockStyle
         Private _position As BrileRix.DockWindowPositionConstants
         Private _visible As Boolean
         Private _form As Object
@@ -151,7 +189,6 @@ Namespace BrileRix.StandIn
             AddHandler _content.Enter, Sub() Activate()
             ' Hidden until shown, like a new document window.
             Visible = False
-            Splitter.Visible = False
         End Sub
 
         Friend ReadOnly Property WindowName() As String
@@ -177,24 +214,19 @@ Namespace BrileRix.StandIn
                     Case Else
                         edge = DockStyle.Left
                 End Select
-                Dim sizeSet As Boolean = (Dock = edge)
-                Dock = edge
-                Splitter.Dock = edge
-                If Not sizeSet Then
-                    If edge = DockStyle.Left OrElse edge = DockStyle.Right Then Width = 200 Else Height = 150
-                End If
+                Me.Edge = edge
             End Set
         End Property
 
         ''' <summary>
-        ''' Width for a window at the left or right edge, height at the top or bottom.
+        ''' Width of the window's edge at the left or right, height at the top or bottom.
         ''' </summary>
         Friend Property Extent() As Integer
             Get
-                Return If(Dock = DockStyle.Left OrElse Dock = DockStyle.Right, Width, Height)
+                Return If(Edge = DockStyle.Left OrElse Edge = DockStyle.Right, Parent.Width, Parent.Height)
             End Get
             Set(ByVal value As Integer)
-                If Dock = DockStyle.Left OrElse Dock = DockStyle.Right Then Width = value Else Height = value
+                If Edge = DockStyle.Left OrElse Edge = DockStyle.Right Then Parent.Width = value Else Parent.Height = value
             End Set
         End Property
 
@@ -224,7 +256,7 @@ Namespace BrileRix.StandIn
                 If value = _visible Then Return
                 _visible = value
                 Visible = value
-                Splitter.Visible = value
+                CType(Parent, DockSide).Arrange()
                 If value Then
                     ' A window shown shows the form it holds, which its caller may have hidden.
                     If TypeOf _form Is Form Then CType(_form, Form).Visible = True
@@ -278,8 +310,9 @@ Namespace BrileRix.StandIn
         Private Sub Delete() Implements BrileRix.DockWindow.Delete, BrileRix.IDockWindowForm.Delete
             If _owner.ActiveDock Is Me Then _owner.ActiveDock = Nothing
             _owner.DockList.Remove(Me)
-            _owner.Controls.Remove(Splitter)
-            _owner.Controls.Remove(Me)
+            Dim side As DockSide = CType(Parent, DockSide)
+            side.Controls.Remove(Me)
+            side.Arrange()
             Dispose()
         End Sub
 
@@ -467,12 +500,14 @@ Namespace BrileRix.StandIn
                 If value = _visible OrElse _deleted Then Return
                 _visible = value
                 If value Then
-                    If TypeOf _form Is Form Then CType(_form, Form).Visible = True
+                    ' The page is in the tabs and selected before its form shows, so that the form shows inside it.
                     _owner.AddingTab = True
                     _owner.DocumentTabs.TabPages.Add(Me)
+                    _owner.DocumentTabs.SelectedTab = Me
                     _owner.AddingTab = False
+                    If TypeOf _form Is Form Then CType(_form, Form).Visible = True
                     _owner.RaiseDocumentWindowShow(Me)
-                    ' The first tab is selected as it comes; it is active once it is shown.
+                    ' The selected page is active once it is shown.
                     If _owner.DocumentTabs.SelectedTab Is Me Then Activate()
                 Else
                     _owner.DocumentTabs.TabPages.Remove(Me)

@@ -49,8 +49,8 @@ namespace AxBrileRix.Tests
                 Application.DoEvents();
                 Assert.Same(tasks, dock.DockWindows["dsTasks"].Form);
                 Assert.True(tasks.Visible && help.Visible && page.Visible);
-                Assert.Equal(DockStyle.Left, tasks.Parent.Parent.Dock);
-                Assert.Equal(DockStyle.Right, help.Parent.Parent.Dock);
+                Assert.Equal(DockStyle.Left, tasks.Parent.Parent.Parent.Dock);
+                Assert.Equal(DockStyle.Right, help.Parent.Parent.Parent.Dock);
                 Assert.IsAssignableFrom<TabPage>(page.Parent);
 
                 dock.DockWindows["dsHelp"].Visible = false;
