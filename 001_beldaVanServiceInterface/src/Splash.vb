@@ -11,11 +11,13 @@ Public Class Splash
     End Sub
 
     ''' <summary>
-    ''' Refresh repaints at once, so the status shows even before the message loop runs again.
+    ''' Refresh repaints the form and Update its labels at once, so the status shows even before the message loop runs again.
     ''' </summary>
     Friend Sub SetStatus(ByVal aMessage As String)
         lblLoading.Text = "Status: " & aMessage
         Refresh()
+        lblLoading.Update()
+        lblVersion.Update()
     End Sub
     Friend Sub SetMe()
         lblLoading.Text = "designed by Jane Q. Sample"

@@ -366,7 +366,7 @@ Namespace ButtonBar
                     Dim item As ButtonBarItem = CType(hit.Value, ButtonBarItem)
                     Dim large As Boolean = item.Group.View = ButtonBarView.LargeIcons
                     If item Is m_selectedItem Then g.FillRectangle(SystemBrushes.Highlight, r)
-                    Dim textBrush As Brush = If(Not item.Enabled, SystemBrushes.GrayText, If(item Is m_selectedItem, SystemBrushes.HighlightText, SystemBrushes.ControlText))
+                    Dim textBrush As Brush = If(Not item.Enabled OrElse Not Enabled, SystemBrushes.GrayText, If(item Is m_selectedItem, SystemBrushes.HighlightText, SystemBrushes.ControlText))
                     Dim img As Image = ItemImage(item, large)
                     If large Then
                         If img IsNot Nothing Then g.DrawImage(img, (r.Width - LargeImageSize.Width) \ 2, r.Y + 2, LargeImageSize.Width, LargeImageSize.Height)

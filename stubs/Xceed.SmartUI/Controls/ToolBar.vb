@@ -3,16 +3,18 @@ Imports System.Drawing
 
 Namespace Controls.ToolBar
 
-    ''' <summary>A toolbar: its tools show as ToolStrip buttons and raise Click when pressed.</summary>
+    ''' <summary>A toolbar, docked at the top: its tools show as ToolStrip buttons and raise Click when pressed.</summary>
     Public Class SmartToolBar
         Inherits SmartControl
 
         Public Sub New()
             MyBase.New()
+            Dock = DockStyle.Top
         End Sub
 
         Public Sub New(ByVal container As IContainer)
-            MyBase.New(container)
+            Me.New()
+            If container IsNot Nothing Then container.Add(Me)
         End Sub
 
         Protected Overrides Function CreatesStrip() As Boolean
@@ -37,6 +39,10 @@ Namespace Controls.ToolBar
             MyBase.New(text)
         End Sub
 
+        Public Sub New(ByVal imageIndex As Integer)
+            MyBase.New("", imageIndex)
+        End Sub
+
         Public Sub New(ByVal text As String, ByVal imageIndex As Integer)
             MyBase.New(text, imageIndex)
         End Sub
@@ -59,6 +65,10 @@ Namespace Controls.ToolBar
 
         Public Sub New(ByVal text As String)
             MyBase.New(text)
+        End Sub
+
+        Public Sub New(ByVal imageIndex As Integer)
+            MyBase.New(imageIndex)
         End Sub
 
         Public Sub New(ByVal text As String, ByVal imageIndex As Integer)
@@ -114,6 +124,10 @@ Namespace Controls.ToolBar
             MyBase.New(text)
         End Sub
 
+        Public Sub New(ByVal imageIndex As Integer)
+            MyBase.New(imageIndex)
+        End Sub
+
         Public Sub New(ByVal text As String, ByVal imageIndex As Integer)
             MyBase.New(text, imageIndex)
         End Sub
@@ -124,6 +138,10 @@ Namespace Controls.ToolBar
             AddHandler v.ButtonClick, Sub(s, e) PerformClick()
             Return v
         End Function
+
+        ''' <summary>A press of the button part raises Click once, through ButtonClick; the arrow only opens the drop-down.</summary>
+        Friend Overrides Sub OnStripClick()
+        End Sub
     End Class
 
     ''' <summary>A line between tools.</summary>

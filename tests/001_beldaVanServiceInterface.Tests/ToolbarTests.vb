@@ -1,0 +1,122 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports beldaVan.Service.Interface
+Imports Xunit
+
+' The tools a user reaches with the mouse: the worker view's toolbar, the service tool on the menu bar, the option
+' bar of the site listings, and the blank placeholder images they show.
+Public Class ToolbarTests
+    Implements IDisposable
+
+    Private ReadOnly _master As Master
+
+    Public Sub New()
+        ' The program's base directory ends with a separator, as the code's paths expect; the test host's does not.
+        If Not AppDomain.CurrentDomain.BaseDirectory.EndsWith(Path.DirectorySeparatorChar) Then
+            Dim setup As AppDomainSetup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
+            setup.ApplicationBase &= Path.DirectorySeparatorChar
+        End If
+        _master = New Master
+        _master.objSplash = New Splash
+        _master.Show()
+        MasterTests.Pump(Function() _master.objSplash Is Nothing)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ' Closing an unsaved configuration asks whether to save it; the tests leave it unsaved.
+        GetType(Master).GetField("_HasSaved", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(_master, True)
+        _master.Dispose()
+    End Sub
+
+    ''' <summary>The strip item showing a SmartUI tool on its bar.</summary>
+    Private Shared Function StripItem(ByVal bar As Control, ByVal tool As Object) As ToolStripItem
+        For Each item As ToolStripItem In CType(bar.Controls(0), ToolStrip).Items
+            If item.Tag Is tool Then Return item
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub WorkerToolbarLiesAboveTheGridAndItsCreateAsksForTheHub()
+        Assert.True(_master.OpenService(""))
+        Dim file As String = CStr(GetType(Master).GetField("_OpenFile", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_master))
+        Try
+            Dim worker As Container = Nothing
+            _master.AddWorkerWindow(_master.theFactory.HubListings, "New Hub", False, worker)
+            Dim view As pView = worker.objView
+            MasterTests.Pump(Function() StripItem(view.smtMain, view.mnuHubCreate) IsNot Nothing AndAlso StripItem(view.smtMain, view.mnuHubCreate).Width > 0)
+            Dim create As ToolStripItem = StripItem(view.smtMain, view.mnuHubCreate)
+
+            ' The mouse over Create finds the toolbar, not the grid.
+            Dim over As New Point(view.smtMain.Left + create.Bounds.X + create.Width \ 2, view.smtMain.Top + create.Bounds.Y + create.Height \ 2)
+            Assert.Same(view.smtMain, view.GetChildAtPoint(over))
+            Assert.True(view.GridEX1.Top >= view.smtMain.Bottom)
+
+            Dim asked As Form = Nothing
+            Using MasterTests.AnswerDialog(Sub(f)
+                                               If asked Is Nothing Then asked = f
+                                               f.Close()
+                                           End Sub)
+                create.PerformClick()
+            End Using
+            Assert.IsType(Of NewHub)(asked)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ServiceToolPressStartsTheInteractiveServiceOnce()
+        ' The tool shows its image; the number it is made with is that image, not a caption.
+        Assert.Equal("", _master.mnuServiceState.Text)
+        Assert.True(_master.OpenService(""))
+        Dim file As String = CStr(GetType(Master).GetField("_OpenFile", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_master))
+        Try
+            _master.mnuRunInteractive.PerformClick()
+            ' A press of the tool's button part, as the mouse gives it to the menu bar.
+            Dim strip As ToolStrip = CType(_master.smbMain.Controls(0), ToolStrip)
+            Dim tool As ToolStripSplitButton = CType(StripItem(_master.smbMain, _master.mnuServiceState), ToolStripSplitButton)
+            Dim press As New MouseEventArgs(MouseButtons.Left, 1, tool.Bounds.X + tool.ButtonBounds.Width \ 2, tool.Bounds.Y + tool.Height \ 2, 0)
+            Using MasterTests.AnswerDialog(Sub(f) f.Close())
+                For Each name As String In New String() {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+                    GetType(ToolStrip).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(strip, New Object() {press})
+                Next
+            End Using
+
+            ' Started once; a second start would have been taken as the press that stops it.
+            Assert.Equal("Service Started", _master.mnuServiceStatus.Text)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PlaceholderImagesAreBlank()
+        For Each list As ImageList In New ImageList() {_master.ImageList1, _master.ImageList2}
+            For Each image As Image In list.Images
+                Assert.Equal(0, CInt(CType(image, Bitmap).GetPixel(8, 8).A))
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SiteOptionsDrawDisabledWithNoConfigurationOpen()
+        Dim bar As Janus.Windows.ButtonBar.ButtonBar = _master.objSites.optionBar
+        _master.objSites.Clear()
+        Assert.False(bar.Enabled)
+        Using picture As New Bitmap(bar.Width, bar.Height)
+            bar.DrawToBitmap(picture, New Rectangle(Point.Empty, bar.Size))
+            ' Below the group's header the items' text is grey, none of it in the text colour of enabled items.
+            Dim enabledText As Integer = 0
+            For y As Integer = 22 To picture.Height - 1
+                For x As Integer = 0 To picture.Width - 1
+                    If picture.GetPixel(x, y).ToArgb() = SystemColors.ControlText.ToArgb() Then enabledText += 1
+                Next
+            Next
+            Assert.Equal(0, enabledText)
+        End Using
+    End Sub
+
+End Class
