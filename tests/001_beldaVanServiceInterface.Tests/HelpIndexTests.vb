@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports beldaVan.Service.Interface
 Imports Xunit
@@ -8,23 +6,10 @@ Imports Xunit
 Public Class HelpIndexTests
     Implements IDisposable
 
-    Private ReadOnly _master As Master
-
-    Public Sub New()
-        ' The program's base directory ends with a separator, as the code's paths expect; the test host's does not.
-        If Not AppDomain.CurrentDomain.BaseDirectory.EndsWith(Path.DirectorySeparatorChar) Then
-            Dim setup As AppDomainSetup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
-            setup.ApplicationBase &= Path.DirectorySeparatorChar
-        End If
-        _master = New Master
-        _master.objSplash = New Splash
-        _master.Show()
-        MasterTests.Pump(Function() _master.objSplash Is Nothing)
-    End Sub
+    Private ReadOnly _master As Master = MasterTests.Start()
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        GetType(Master).GetField("_HasSaved", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(_master, True)
-        _master.Dispose()
+        MasterTests.Close(_master)
     End Sub
 
     <Fact>

@@ -17,16 +17,28 @@ Public Class MasterTests
     Private ReadOnly _master As Master
 
     Public Sub New()
+        _master = Start()
+    End Sub
+
+    ''' <summary>Starts the main window as modMain does: the splash, Master_Load, then the menus.</summary>
+    Friend Shared Function Start() As Master
         ' The program's base directory ends with a separator, as the code's paths expect; the test host's does not.
         If Not AppDomain.CurrentDomain.BaseDirectory.EndsWith(Path.DirectorySeparatorChar) Then
             Dim setup As AppDomainSetup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
             setup.ApplicationBase &= Path.DirectorySeparatorChar
         End If
-        _master = New Master
-        _master.objSplash = New Splash
-        _master.Show()
+        Dim master As New Master
+        master.objSplash = New Splash
+        master.Show()
         ' As under Application.Run: messages are pumped until the start-up timer has closed the splash.
-        Pump(Function() _master.objSplash Is Nothing)
+        Pump(Function() master.objSplash Is Nothing)
+        Return master
+    End Function
+
+    ''' <summary>Closes the main window. Closing an unsaved configuration asks whether to save it; the tests leave it unsaved.</summary>
+    Friend Shared Sub Close(ByVal master As Master)
+        Field("_HasSaved").SetValue(master, True)
+        master.Dispose()
     End Sub
 
     ''' <summary>Pumps messages, as Application.Run does, until done holds or ten seconds have passed.</summary>
@@ -39,12 +51,10 @@ Public Class MasterTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' Closing an unsaved configuration asks whether to save it; the tests leave it unsaved.
-        Field("_HasSaved").SetValue(_master, True)
-        _master.Dispose()
+        Close(_master)
     End Sub
 
-    Private Shared Function Field(ByVal name As String) As FieldInfo
+    Friend Shared Function Field(ByVal name As String) As FieldInfo
         Return GetType(Master).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
 

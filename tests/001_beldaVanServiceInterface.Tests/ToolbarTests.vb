@@ -1,5 +1,4 @@
 Imports System.Drawing
-Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports beldaVan.Service.Interface
@@ -10,24 +9,10 @@ Imports Xunit
 Public Class ToolbarTests
     Implements IDisposable
 
-    Private ReadOnly _master As Master
-
-    Public Sub New()
-        ' The program's base directory ends with a separator, as the code's paths expect; the test host's does not.
-        If Not AppDomain.CurrentDomain.BaseDirectory.EndsWith(Path.DirectorySeparatorChar) Then
-            Dim setup As AppDomainSetup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
-            setup.ApplicationBase &= Path.DirectorySeparatorChar
-        End If
-        _master = New Master
-        _master.objSplash = New Splash
-        _master.Show()
-        MasterTests.Pump(Function() _master.objSplash Is Nothing)
-    End Sub
+    Private ReadOnly _master As Master = MasterTests.Start()
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' Closing an unsaved configuration asks whether to save it; the tests leave it unsaved.
-        GetType(Master).GetField("_HasSaved", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(_master, True)
-        _master.Dispose()
+        MasterTests.Close(_master)
     End Sub
 
     ''' <summary>The strip item showing a SmartUI tool on its bar.</summary>
@@ -41,7 +26,7 @@ Public Class ToolbarTests
     <Fact>
     Public Sub WorkerToolbarLiesAboveTheGridAndItsCreateAsksForTheHub()
         Assert.True(_master.OpenService(""))
-        Dim file As String = CStr(GetType(Master).GetField("_OpenFile", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_master))
+        Dim file As String = CStr(MasterTests.Field("_OpenFile").GetValue(_master))
         Try
             Dim worker As Container = Nothing
             _master.AddWorkerWindow(_master.theFactory.HubListings, "New Hub", False, worker)
@@ -72,7 +57,7 @@ Public Class ToolbarTests
         ' The tool shows its image; the number it is made with is that image, not a caption.
         Assert.Equal("", _master.mnuServiceState.Text)
         Assert.True(_master.OpenService(""))
-        Dim file As String = CStr(GetType(Master).GetField("_OpenFile", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_master))
+        Dim file As String = CStr(MasterTests.Field("_OpenFile").GetValue(_master))
         Try
             _master.mnuRunInteractive.PerformClick()
             ' A press of the tool's button part, as the mouse gives it to the menu bar.

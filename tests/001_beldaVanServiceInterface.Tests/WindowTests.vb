@@ -8,29 +8,13 @@ Imports Xunit
 Public Class WindowTests
     Implements IDisposable
 
-    Private ReadOnly _master As Master
-
-    Public Sub New()
-        ' The program's base directory ends with a separator, as the code's paths expect; the test host's does not.
-        If Not AppDomain.CurrentDomain.BaseDirectory.EndsWith(Path.DirectorySeparatorChar) Then
-            Dim setup As AppDomainSetup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
-            setup.ApplicationBase &= Path.DirectorySeparatorChar
-        End If
-        _master = New Master
-        _master.objSplash = New Splash
-        _master.Show()
-        MasterTests.Pump(Function() _master.objSplash Is Nothing)
-    End Sub
+    Private ReadOnly _master As Master = MasterTests.Start()
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Dim openFile As String = CStr(OpenFileField.GetValue(_master))
+        Dim openFile As String = CStr(MasterTests.Field("_OpenFile").GetValue(_master))
         If openFile IsNot Nothing AndAlso File.Exists(openFile) Then File.Delete(openFile)
-        ' Closing an unsaved configuration asks whether to save it; the tests leave it unsaved.
-        GetType(Master).GetField("_HasSaved", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(_master, True)
-        _master.Dispose()
+        MasterTests.Close(_master)
     End Sub
-
-    Private Shared ReadOnly OpenFileField As FieldInfo = GetType(Master).GetField("_OpenFile", BindingFlags.NonPublic Or BindingFlags.Instance)
 
     <Fact>
     Public Sub NewHubCancelGivesTheMainWindowBack()
