@@ -333,7 +333,7 @@ namespace Omnipotent
       /// <returns>True if data has changed</returns>
       public bool LoadPostData(string postDataKey, NameValueCollection values)
       {
-			String postedValue = values["_"+postDataKey.Replace(":","_")];
+			String postedValue = values["_"+ClientID];
 
 			if (postedValue != "none")
 			{

@@ -158,11 +158,11 @@ namespace Omnipotent
 		#region IPostBackDataHandler Members
 		public override bool LoadPostData(string postDataKey, NameValueCollection values)
 		{
-			string submittedtext = values["_" + postDataKey.Replace(":", "_")];
+			string submittedtext = values["_" + ClientID];
 			
 			if (! (submittedtext == "~~none" || submittedtext == null))
 			{
-				int submittedindex = int.Parse(values["_*" + postDataKey.Replace(":", "_")]);
+				int submittedindex = int.Parse(values["_*" + ClientID]);
 				if (submittedtext != Text)
 				{
 					Text = submittedtext;

@@ -378,17 +378,17 @@ namespace Omnipotent
             // Reset on every postback so ItemAdded fires only for the request that actually added
             // an item.
             _new = false;
-            // The typed text arrives in a hidden field named "_" plus the UniqueID with colons
-            // turned to underscores, and the chosen row index in one named "_*" plus the same;
-            // both must match what the client script posts.
-            string submittedtext = values["_" + postDataKey.Replace(":", "_")];
+            // The typed text arrives in a hidden field named "_" plus the ClientID, and the
+            // chosen row index in one named "_*" plus the same; both must match what the client
+            // script posts.
+            string submittedtext = values["_" + ClientID];
             // "~~none" and a missing field both mean nothing was submitted, so the control reports
             // no change.
             if (! (submittedtext == "~~none" || submittedtext == null))
             {
                 // int.Parse throws if the index field is absent or not a number, so the client
                 // must always post it alongside the text.
-                int submittedindex = int.Parse(values["_*" + postDataKey.Replace(":", "_")]);
+                int submittedindex = int.Parse(values["_*" + ClientID]);
                 if (submittedtext != Text)
                 {
                     // Text is set before the index is resolved, so an unmatched entry keeps the

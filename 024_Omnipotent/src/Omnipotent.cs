@@ -444,16 +444,15 @@ namespace Omnipotent
 		//
 		public virtual bool LoadPostData(string postDataKey, NameValueCollection values)
 		{
-			// The client posts the text under "_" plus the UniqueID with colons turned to
-			// underscores, and the index under "_*" plus the same name. "~~none" or a missing
-			// field means no change.
-			string s = (values["_" + postDataKey.Replace(":", "_")]);
+			// The client posts the text under "_" plus the ClientID, and the index under "_*"
+			// plus the same name. "~~none" or a missing field means no change.
+			string s = (values["_" + ClientID]);
 			// Int32.Parse throws if the "_*" field is missing or not a number whenever the text
 			// field is present.
 			if ((s != "~~none") && (s != null))
 			{
 				// the index posted with the text is the one to re-assert
-				int idx = Int32.Parse(values["_*" + postDataKey.Replace(":", "_")]);
+				int idx = Int32.Parse(values["_*" + ClientID]);
 				// Changes are detected by comparing against Text from view state, so picking a
 				// different item with identical text reports no change and raises no event.
 				if (s != Text)
@@ -811,11 +810,11 @@ namespace Omnipotent
 		/// </summary>
 		public override bool LoadPostData(string postDataKey, NameValueCollection values)
 		{
-			string s = (values["_" + postDataKey.Replace(":", "_")]);
+			string s = (values["_" + ClientID]);
 			if ((s != "~~none") && (s != null))
 			{
 				// the index posted with the text is the one to assert
-				int idx = Int32.Parse(values["_*" + postDataKey.Replace(":", "_")]);
+				int idx = Int32.Parse(values["_*" + ClientID]);
 				if (s != Text)
 				{
 					// user interacted with the control

@@ -197,7 +197,7 @@ Namespace beldaVan
                 End If
 
                 Me.showExtras.Attributes.Add("style", "display:none;")
-                createDir.NavigateUrl = "javascript:flipDisplay(document.getElementById('" + showExtras.UniqueID.Replace(":", "_") + "'));"
+                createDir.NavigateUrl = "javascript:flipDisplay(document.getElementById('" + showExtras.ClientID + "'));"
 
                 saveDir.ImageUrl = objPageUtils.BuildImagePath("manager/foldersave.gif", False, Core.Support.NothingTypes.None, False, "")
                 createDir.ImageUrl = objPageUtils.BuildImagePath("manager/folderadd.gif", False, Core.Support.NothingTypes.None, False, "")
@@ -268,7 +268,7 @@ Namespace beldaVan
 
                 workScript = "<script LANGUAGE=""JavaScript"" TYPE=""text/javascript""> function returnSelected()" & Chr(13) & Chr(10) & _
                              "  {" & Chr(13) & Chr(10) & _
-                             "     var imagePath = document.getElementById('" + lstFiles.UniqueID.Replace(":", "_") + "').options[document.getElementById('" + lstFiles.UniqueID.Replace(":", "_") + "').selectedIndex].value;" & Chr(13) & Chr(10) & _
+                             "     var imagePath = document.getElementById('" + lstFiles.ClientID + "').options[document.getElementById('" + lstFiles.ClientID + "').selectedIndex].value;" & Chr(13) & Chr(10) & _
                              "     if (!imagePath) {" & Chr(13) & Chr(10) & _
                              "        window.close();" & Chr(13) & Chr(10) & _
                              "     }" & Chr(13) & Chr(10) & _

@@ -122,9 +122,8 @@ Public Class GroupPanel
 
 #Region "Initialization"
     ''' <summary>
-    ''' UniqueID uses ':' as a separator, but the rendered client id uses '_', so the script targets
-    ''' the ids with the colons replaced. Details and Options start open with a minus icon; Items,
-    ''' Icon and Bio start closed with a plus icon.
+    ''' Details and Options start open with a minus icon; Items, Icon and Bio start closed with a
+    ''' plus icon.
     ''' </summary>
     Private Sub flipScripts()
         ' Registered once per page, so several panels on the same page share a single flipInfo
@@ -133,23 +132,23 @@ Public Class GroupPanel
             Page.RegisterStartupScript("flipInfoScript", objPageUtils.Scripts.flipInfo)
         End If
         'Set defaults
-        switchDetails.NavigateUrl = "javascript:flipInfo('" & tblDetails.UniqueID.Replace(":", "_") & "','" & imgDetails.UniqueID.Replace(":", "_") & "');"
+        switchDetails.NavigateUrl = "javascript:flipInfo('" & tblDetails.ClientID & "','" & imgDetails.ClientID & "');"
         tblDetails.Attributes.Add("style", "display:block;")
         imgDetails.ImageUrl = objPageUtils.BuildImagePath("misc/minus.gif")
 
-        switchItems.NavigateUrl = "javascript:flipInfo('" & tblItems.UniqueID.Replace(":", "_") & "','" & imgItems.UniqueID.Replace(":", "_") & "');"
+        switchItems.NavigateUrl = "javascript:flipInfo('" & tblItems.ClientID & "','" & imgItems.ClientID & "');"
         tblItems.Attributes.Add("style", "display:none;")
         imgItems.ImageUrl = objPageUtils.BuildImagePath("misc/plus.gif")
 
-        switchImage.NavigateUrl = "javascript:flipInfo('" & tblIcon.UniqueID.Replace(":", "_") & "','" & imgImage.UniqueID.Replace(":", "_") & "');"
+        switchImage.NavigateUrl = "javascript:flipInfo('" & tblIcon.ClientID & "','" & imgImage.ClientID & "');"
         tblIcon.Attributes.Add("style", "display:none;")
         imgImage.ImageUrl = objPageUtils.BuildImagePath("misc/plus.gif")
 
-        switchBio.NavigateUrl = "javascript:flipInfo('" & tblBio.UniqueID.Replace(":", "_") & "','" & imgBio.UniqueID.Replace(":", "_") & "');"
+        switchBio.NavigateUrl = "javascript:flipInfo('" & tblBio.ClientID & "','" & imgBio.ClientID & "');"
         tblBio.Attributes.Add("style", "display:none;")
         imgBio.ImageUrl = objPageUtils.BuildImagePath("misc/plus.gif")
 
-        switchOptions.NavigateUrl = "javascript:flipInfo('" & tblOptions.UniqueID.Replace(":", "_") & "','" & imgOptions.UniqueID.Replace(":", "_") & "');"
+        switchOptions.NavigateUrl = "javascript:flipInfo('" & tblOptions.ClientID & "','" & imgOptions.ClientID & "');"
         tblOptions.Attributes.Add("style", "display:block;")
         imgOptions.ImageUrl = objPageUtils.BuildImagePath("misc/minus.gif")
     End Sub

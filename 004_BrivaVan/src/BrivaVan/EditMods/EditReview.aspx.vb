@@ -421,9 +421,7 @@ Namespace BrivaVan.EditMods
                     'test per il messaggio
                     If DataBinder.Eval(e.Item.DataItem, "Notes") <> "" Then
 
-                        ' ASP.NET 1.1 UniqueIDs use ':' where client IDs use '_', so the
-                        ' replacement yields the element IDs the script looks up.
-                        If Not MyMessageLink Is Nothing Then MyMessageLink.NavigateUrl = "javascript:flipBarnote('" & MyMessagePanel.UniqueID.Replace(":", "_") & "','" & MyMessageLink.UniqueID.Replace(":", "_") & "');"
+                        If Not MyMessageLink Is Nothing Then MyMessageLink.NavigateUrl = "javascript:flipBarnote('" & MyMessagePanel.ClientID & "','" & MyMessageLink.ClientID & "');"
                         ' Hidden with CSS rather than Visible=False so the panel is still rendered
                         ' and the script can show it.
                         If Not MyMessagePanel Is Nothing Then MyMessagePanel.Attributes.Add("style", "display:none;")

@@ -61,9 +61,7 @@ Partial Public MustInherit Class EditHTML
     ''' hDesktop and the rest.
     ''' </summary>
     Private Sub SetHTMLTab()
-        ' The client ids are built from UniqueID with ':' replaced by '_', which matches how
-        ' ASP.NET forms ClientID.
-        flipCB.NavigateUrl = "javascript:flipInfo('" & hideCB.UniqueID.Replace(":", "_") & "','" & flipCB.UniqueID.Replace(":", "_") & "');"
+        flipCB.NavigateUrl = "javascript:flipInfo('" & hideCB.ClientID & "','" & flipCB.ClientID & "');"
         flipCB.ImageUrl = objPageUtils.BuildImagePath("misc/minus.gif")
         ' The block starts expanded, which matches the minus image set above.
         hideCB.Attributes.Add("style", "display:block;")

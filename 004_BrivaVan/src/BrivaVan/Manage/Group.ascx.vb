@@ -174,18 +174,18 @@ Namespace BrivaVan.Manage
                 Page.RegisterStartupScript("flipFindScript", objPageUtils.Scripts.flipFind())
 
             'Sets Flipping buttons for Group Filter
-            switchFilter.NavigateUrl = "javascript:flipFilter('" & itemList.UniqueID.Replace(":", "_") & "','" & imgFilter.UniqueID.Replace(":", "_") & "');"
+            switchFilter.NavigateUrl = "javascript:flipFilter('" & itemList.ClientID & "','" & imgFilter.ClientID & "');"
             ' The filter list starts hidden, and flipFilter reveals it in the browser.
             itemList.Attributes.Add("style", "display:none;")
             imgFilter.ImageUrl = objPageUtils.BuildImagePath("admin/showFilter.gif", False, NothingTypes.None, False, "")
 
             'Sets Flipping buttons for Item Find
-            switchFind.NavigateUrl = "javascript:flipFind('" & groupList.UniqueID.Replace(":", "_") & "','" & imgFind.UniqueID.Replace(":", "_") & "');"
+            switchFind.NavigateUrl = "javascript:flipFind('" & groupList.ClientID & "','" & imgFind.ClientID & "');"
             groupList.Attributes.Add("style", "display:none;")
             imgFind.ImageUrl = objPageUtils.BuildImagePath("admin/showFind.gif", False, NothingTypes.None, False, "")
 
             'Set Flipping button for Group Table
-            showPanel.NavigateUrl = "javascript:flipBar('" & tablePanel.UniqueID.Replace(":", "_") & "','" & imgPanel.UniqueID.Replace(":", "_") & "');"
+            showPanel.NavigateUrl = "javascript:flipBar('" & tablePanel.ClientID & "','" & imgPanel.ClientID & "');"
             ' SetFlip runs before BindData, so on the first request curGroupID may not yet hold
             ' the query-string ID. BindData opens the panel again after a group loads. The image
             ' must match the state: colBar when shown, expBar when hidden, as passed to flipBar
@@ -199,11 +199,11 @@ Namespace BrivaVan.Manage
             End If
 
             'Set Flipping buttons for Group Element  List
-            showGroupListing.NavigateUrl = "javascript:flipList('" & tblGroupEdit.UniqueID.Replace(":", "_") & "','" & tblGroupList.UniqueID.Replace(":", "_") & "');"
+            showGroupListing.NavigateUrl = "javascript:flipList('" & tblGroupEdit.ClientID & "','" & tblGroupList.ClientID & "');"
             imgUListing.ImageUrl = objPageUtils.BuildImagePath("admin/previewList.gif", False, NothingTypes.None, False, "")
 
             'Set Flipping buttons for Item Element List
-            showItemListing.NavigateUrl = "javascript:flipList('" & tblItemEdit.UniqueID.Replace(":", "_") & "','" & tblItemList.UniqueID.Replace(":", "_") & "');"
+            showItemListing.NavigateUrl = "javascript:flipList('" & tblItemEdit.ClientID & "','" & tblItemList.ClientID & "');"
             imgIListing.ImageUrl = objPageUtils.BuildImagePath("admin/previewList.gif", False, NothingTypes.None, False, "")
 
             'New and Save Groups
@@ -213,7 +213,7 @@ Namespace BrivaVan.Manage
             imgIItem.ImageUrl = objPageUtils.BuildImagePath("admin/previewList.gif", False, NothingTypes.None, False, "")
             ' This button flips between the group list and the item list, not between an editor
             ' and a list.
-            showIItemListing.NavigateUrl = "javascript:flipList('" & tblGroupList.UniqueID.Replace(":", "_") & "','" & tblItemList.UniqueID.Replace(":", "_") & "');"
+            showIItemListing.NavigateUrl = "javascript:flipList('" & tblGroupList.ClientID & "','" & tblItemList.ClientID & "');"
 
             updateGroup.ImageUrl = objPageUtils.BuildImagePath("admin/save.gif", False, NothingTypes.None, False, "")
             cancelGroup.ImageUrl = objPageUtils.BuildImagePath("admin/cancel.gif", False, NothingTypes.None, False, "")

@@ -166,9 +166,7 @@ Namespace BrivaVan.Manage
 				Page.RegisterStartupScript("flipFindScript", objPageUtils.Scripts.flipFind())
 			End If
 
-			' UniqueID separates levels with ":". Replacing it with "_" gives the client-side ID
-			' that the flipBar script looks up.
-			showPanel.NavigateUrl = "javascript:flipBar('" & tablePanel.UniqueID.Replace(":", "_") & "','" & imgPanel.UniqueID.Replace(":", "_") & "');"
+			showPanel.NavigateUrl = "javascript:flipBar('" & tablePanel.ClientID & "','" & imgPanel.ClientID & "');"
 			' The panel opens only when a valid element is selected. It then shows the collapse
 			' image (colBar), and otherwise the expand image (expBar).
 			If IsNumeric(IDElements) AndAlso IDElements > 0 Then
@@ -179,7 +177,7 @@ Namespace BrivaVan.Manage
 				imgPanel.ImageUrl = objPageUtils.BuildImagePath("misc/expBar.gif", False, beldaVan.Core.Support.NothingTypes.None, False, "")
 			End If
 
-			showPageListing.NavigateUrl = "javascript:flipList('" & tblPageEdit.UniqueID.Replace(":", "_") & "','" & tblPageList.UniqueID.Replace(":", "_") & "');"
+			showPageListing.NavigateUrl = "javascript:flipList('" & tblPageEdit.ClientID & "','" & tblPageList.ClientID & "');"
 			imgPListing.ImageUrl = objPageUtils.BuildImagePath("admin/previewList.gif", False, beldaVan.Core.Support.NothingTypes.None, False, "")
 
 			addPage.ImageUrl = objPageUtils.BuildImagePath("admin/new.gif", False, beldaVan.Core.Support.NothingTypes.None, False, "")

@@ -80,10 +80,8 @@ Public Class PanelBar
             ' The container starts at the panel's server-side height, and client script resizes it
             ' on page load.
             cntPanel.Height = PanelBar1.Height.ToString
-            ' UniqueID uses ':' separators, so "Mod1:cntPanel" becomes "Mod1_cntPanel", the
-            ' element name the script refers to. Handlers are appended so other modules' handlers
-            ' still run.
-            portalModule.PortalSettings.ActiveElement.OnPageLoad &= PanelBar1.GeneratedPrefix & "SetHeight(" & cntPanel.UniqueID.Replace(":", "_") & ".clientHeight);" & PanelBar1.GenerateOnLoadEvent() & ";"
+            ' Handlers are appended so other modules' handlers still run.
+            portalModule.PortalSettings.ActiveElement.OnPageLoad &= PanelBar1.GeneratedPrefix & "SetHeight(" & cntPanel.ClientID & ".clientHeight);" & PanelBar1.GenerateOnLoadEvent() & ";"
 
             If PanelBar1.FollowYScroll Then
                 Dim sScript As String
@@ -91,11 +89,11 @@ Public Class PanelBar
                     "{" & vbCrLf & _
                     "              if (window.innerHeight)" & vbCrLf & _
                     " {" & vbCrLf & _
-                    vbTab & vbTab & PanelBar1.GeneratedPrefix & "SetHeight(window.innerHeight-(" & cntPanel.UniqueID.Replace(":", "_") & ".offsetTop+10));" & vbCrLf & _
+                    vbTab & vbTab & PanelBar1.GeneratedPrefix & "SetHeight(window.innerHeight-(" & cntPanel.ClientID & ".offsetTop+10));" & vbCrLf & _
                     vbTab & "}" & vbCrLf & _
                     "               else if (document.body.clientHeight)" & vbCrLf & _
                     vbTab & "{" & vbCrLf & _
-                    vbTab & vbTab & PanelBar1.GeneratedPrefix & "SetHeight(document.body.clientHeight-(" & cntPanel.UniqueID.Replace(":", "_") & ".offsetTop+10));" & vbCrLf & _
+                    vbTab & vbTab & PanelBar1.GeneratedPrefix & "SetHeight(document.body.clientHeight-(" & cntPanel.ClientID & ".offsetTop+10));" & vbCrLf & _
                     vbTab & "}" & vbCrLf & _
                     "}"
                 sScript &= "<" & "/" & "script>"
@@ -103,7 +101,7 @@ Public Class PanelBar
                 If Not Page.IsStartupScriptRegistered(PanelBar1.GeneratedPrefix & "Script") Then Page.RegisterStartupScript(PanelBar1.GeneratedPrefix & "Script", sScript)
                 portalModule.PortalSettings.ActiveElement.OnPageRefresh &= "t" & PanelBar1.GeneratedPrefix & "SetHeight();" & PanelBar1.GenerateOnResizeEvent() & ";"
             Else
-                portalModule.PortalSettings.ActiveElement.OnPageRefresh &= PanelBar1.GeneratedPrefix & "SetHeight(" & cntPanel.UniqueID.Replace(":", "_") & ".clientHeight);" & PanelBar1.GenerateOnResizeEvent() & ";"
+                portalModule.PortalSettings.ActiveElement.OnPageRefresh &= PanelBar1.GeneratedPrefix & "SetHeight(" & cntPanel.ClientID & ".clientHeight);" & PanelBar1.GenerateOnResizeEvent() & ";"
             End If
             PanelBar1.Visible = True
         Else

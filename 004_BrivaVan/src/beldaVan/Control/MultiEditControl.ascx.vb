@@ -169,9 +169,7 @@ Namespace beldaVan.Control
 
             uploadExcel.ImageUrl = objPageUtils.BuildImagePath("admin/upfile.gif", False, NothingTypes.None, False, "")
             uploadExcel.ToolTip = "Click to manual upload file"
-            ' The element id is built from UniqueID with ":" turned into "_", e.g. "ctl0:tblExcel"
-            ' becomes "ctl0_tblExcel".
-            uploadExcel.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & tblExcel.UniqueID.Replace(":", "_") & "'));"
+            uploadExcel.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & tblExcel.ClientID & "'));"
             ' The upload table starts hidden on every render. Only the client-side link shows it.
             tblExcel.Attributes.Add("style", "display:none;")
 

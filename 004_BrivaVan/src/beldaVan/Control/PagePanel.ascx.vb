@@ -110,8 +110,8 @@ Namespace beldaVan.Control
         End Sub
 
         ''' <summary>
-        ''' Each switch link calls flipInfo with client ids, built from UniqueID with ":" replaced
-        ''' by "_". Details and Options start open with a minus image. Meta and Auto start shut with
+        ''' Each switch link calls flipInfo with the client ids of its table and image. Details and
+        ''' Options start open with a minus image. Meta and Auto start shut with
         ''' a plus image. The style and the image must be changed together.
         ''' </summary>
         Private Sub flipScripts()
@@ -122,22 +122,22 @@ Namespace beldaVan.Control
             End If
 
             'set default details 
-            Me.switchDetails.NavigateUrl = "javascript:flipInfo('" & Me.tblDetails.UniqueID.Replace(":", "_") & "','" & imgDetails.UniqueID.Replace(":", "_") & "');"
+            Me.switchDetails.NavigateUrl = "javascript:flipInfo('" & Me.tblDetails.ClientID & "','" & imgDetails.ClientID & "');"
             Me.tblDetails.Attributes.Add("style", "display:block;")
             imgDetails.ImageUrl = objPageUtils.BuildImagePath("misc/minus.gif")
 
             'set default metadata section
-            Me.switchMeta.NavigateUrl = "javascript:flipInfo('" & Me.tblMeta.UniqueID.Replace(":", "_") & "','" & imgMeta.UniqueID.Replace(":", "_") & "');"
+            Me.switchMeta.NavigateUrl = "javascript:flipInfo('" & Me.tblMeta.ClientID & "','" & imgMeta.ClientID & "');"
             Me.tblMeta.Attributes.Add("style", "display:none;")
             imgMeta.ImageUrl = objPageUtils.BuildImagePath("misc/plus.gif")
 
             'set defaults for automation section
-            Me.switchAuto.NavigateUrl = "javascript:flipInfo('" & Me.tblAuto.UniqueID.Replace(":", "_") & "','" & imgAuto.UniqueID.Replace(":", "_") & "');"
+            Me.switchAuto.NavigateUrl = "javascript:flipInfo('" & Me.tblAuto.ClientID & "','" & imgAuto.ClientID & "');"
             Me.tblAuto.Attributes.Add("style", "display:none;")
             imgAuto.ImageUrl = objPageUtils.BuildImagePath("misc/plus.gif")
 
             'set defaults for Options section
-            Me.switchOptions.NavigateUrl = "javascript:flipInfo('" & Me.tblOptions.UniqueID.Replace(":", "_") & "','" & imgOptions.UniqueID.Replace(":", "_") & "');"
+            Me.switchOptions.NavigateUrl = "javascript:flipInfo('" & Me.tblOptions.ClientID & "','" & imgOptions.ClientID & "');"
             Me.tblOptions.Attributes.Add("style", "display:block;")
 
             imgOptions.ImageUrl = objPageUtils.BuildImagePath("misc/minus.gif")

@@ -123,7 +123,7 @@ Namespace beldaVan.Control
 
                 searchExpand.Text = "hide details"
                 Details.Attributes.Add("style", "display:block;")
-                searchExpand.NavigateUrl = "javascript:flipDisplaysearch(document.getElementById('" & Details.UniqueID.Replace(":", "_") & "'),document.getElementById('" & searchExpand.UniqueID.Replace(":", "_") & "'));"
+                searchExpand.NavigateUrl = "javascript:flipDisplaysearch(document.getElementById('" & Details.ClientID & "'),document.getElementById('" & searchExpand.ClientID & "'));"
 
                 If sBrief.Length = 0 Then
                     sBrief = "No description available"

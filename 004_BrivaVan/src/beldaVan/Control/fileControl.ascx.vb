@@ -303,10 +303,10 @@ Namespace beldaVan.Control
 
                 'ADD MORE LINK
                 rowAdd.Attributes.Add("style", "display:none;")
-                btnAdd.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & rowAdd.UniqueID.Replace(":", "_") & "'));"
+                btnAdd.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & rowAdd.ClientID & "'));"
 
                 rowCopy.Attributes.Add("style", "display:none;")
-                btnCopy.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & rowCopy.UniqueID.Replace(":", "_") & "'));"
+                btnCopy.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & rowCopy.ClientID & "'));"
 
                 If btnDelete.Enabled Then
                     btnDelete.ImageUrl = objPageUtils.BuildImagePath("selector/delete.gif", False, NothingTypes.None, False, "")
@@ -398,7 +398,7 @@ Namespace beldaVan.Control
                             btnOverride.Visible = True
                             rowOverride.Visible = True
                             rowOverride.Attributes.Add("style", "display:none;")
-                            btnOverride.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & rowOverride.UniqueID.Replace(":", "_") & "'));"
+                            btnOverride.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & rowOverride.ClientID & "'));"
 
                             'SET FILE CONTROL ATTRIBUTES - INHERIT FROM ABOVE AND ASSUME THE FACE LINKING IS CORRECT
 

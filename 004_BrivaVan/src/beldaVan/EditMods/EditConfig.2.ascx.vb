@@ -90,10 +90,9 @@ Namespace beldaVan.EditMods
                 cfDeleteBtn.Attributes.Add("onClick", "javascript:return confirm('Are you sure?');")
                 SettingsDeleteBtn.Attributes.Add("onClick", "javascript:return confirm('Are you sure?');")
                 PagesDeleteBtn.Attributes.Add("onClick", "javascript:return confirm('Are you sure?');")
-                ' The client ids come from UniqueID with ':' replaced by '_'. The preview URL
-                ' takes the value selected in lstPages and a tabid from lstTabs, so both lists
-                ' need a selection when the link is clicked.
-                showPage.NavigateUrl = "javascript:launchWindowPREVIEW('" & portalModule.Utilities.BuildLink("", "", False, False, False, True) & portalModule.SectionTypes.Section("Element").Code & "=' + document.getElementById('" & lstPages.UniqueID.Replace(":", "_") & "').options[document.getElementById('" & lstPages.UniqueID.Replace(":", "_") & "').selectedIndex].value + '&tabid=' + document.getElementById('" & lstTabs.UniqueID.Replace(":", "_") & "').options[document.getElementById('" & lstTabs.UniqueID.Replace(":", "_") & "').selectedIndex].value,'Preview');"
+                ' The preview URL takes the value selected in lstPages and a tabid from lstTabs,
+                ' so both lists need a selection when the link is clicked.
+                showPage.NavigateUrl = "javascript:launchWindowPREVIEW('" & portalModule.Utilities.BuildLink("", "", False, False, False, True) & portalModule.SectionTypes.Section("Element").Code & "=' + document.getElementById('" & lstPages.ClientID & "').options[document.getElementById('" & lstPages.ClientID & "').selectedIndex].value + '&tabid=' + document.getElementById('" & lstTabs.ClientID & "').options[document.getElementById('" & lstTabs.ClientID & "').selectedIndex].value,'Preview');"
                 If Not (Page.IsPostBack) Then
                     rowForSure.Visible = False
                     rowFind.Visible = False

@@ -108,7 +108,7 @@ Namespace beldaVan.Support
 
         Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
             opc_fill.Attributes.Add("onfocus", "drop()")
-            opc_fill.Attributes.Add("oncolorpick", "document.getElementById('" & theColor.UniqueID.Replace(":", "_") & "').value = document.getElementById('" & opc_fill.UniqueID.Replace(":", "_") & "').value")
+            opc_fill.Attributes.Add("oncolorpick", "document.getElementById('" & theColor.ClientID & "').value = document.getElementById('" & opc_fill.ClientID & "').value")
 
             If Page.IsPostBack = False Then
                 ' Set only on the first request. On postback the picker keeps its restored type.

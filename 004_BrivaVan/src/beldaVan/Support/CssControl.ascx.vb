@@ -90,9 +90,7 @@ Namespace beldaVan.Support
             ' The hidden box is what posts back. Client script copies the picker's value into it
             ' on each pick.
             theStyle.Attributes.Add("style", "display:none;")
-            ' Client ids are UniqueID with ":" replaced by "_", matching the ids rendered in the
-            ' page.
-            osp.Attributes.Add("onitempick", "document.getElementById('" & theStyle.UniqueID.Replace(":", "_") & "').value = document.getElementById('" & osp.UniqueID.Replace(":", "_") & "').value")
+            osp.Attributes.Add("onitempick", "document.getElementById('" & theStyle.ClientID & "').value = document.getElementById('" & osp.ClientID & "').value")
         End Sub
 
         Private Sub ReadStyles()

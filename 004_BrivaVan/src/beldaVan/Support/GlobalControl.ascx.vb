@@ -184,9 +184,7 @@ Inherits System.Web.UI.UserControl
         ' the same style key with display:block to keep the editor open.
         Me.tblDefine.Attributes.Add("style", "display:none;")
 
-        ' UniqueID uses ":" between naming containers while the rendered element id uses "_", so
-        ' the replace makes the script find the table.
-        Me.gDefine.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & Me.tblDefine.UniqueID.Replace(":", "_") & "'));"
+        Me.gDefine.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & Me.tblDefine.ClientID & "'));"
         If Not Page.IsPostBack Then
             Me.tblDefine.Attributes.Add("style", "display:none;")
             Me.rowList.Visible = True

@@ -218,11 +218,10 @@ Namespace beldaVan.Support
           Utilities.ExtractFilePath(ImageValue.Text, imgSection, "")
         End If
 
-        ' The textbox value is read in the browser at click time, not at render time. Replacing
-        ' ":" with "_" matches the client id that UniqueID renders as. varReturn names the field
-        ' the upload page writes back to.
-        btnUpload.NavigateUrl = "javascript:UploadOpen('" & Me.ResolveUrl("~/Support/ImageUpload.aspx") & "?virtualPath=" & imgSection & "~' + document.getElementById('" & ImageValue.UniqueID.Replace(":", "_") & "').value + '&varReturn=" & ImageValue.UniqueID.Replace(":", "_") & "&varSkin=" & Me.CurDirectory & "&varQuickPack=" & Me.QuickPack & "')"
-        btnView.NavigateUrl = "javascript:UploadOpen('" & Me.ResolveUrl("~/Support/ImagePreview.aspx") & "?imagePath=' + document.getElementById('" & ImageValue.UniqueID.Replace(":", "_") & "').value)"
+        ' The textbox value is read in the browser at click time, not at render time. varReturn
+        ' names the field the upload page writes back to.
+        btnUpload.NavigateUrl = "javascript:UploadOpen('" & Me.ResolveUrl("~/Support/ImageUpload.aspx") & "?virtualPath=" & imgSection & "~' + document.getElementById('" & ImageValue.ClientID & "').value + '&varReturn=" & ImageValue.ClientID & "&varSkin=" & Me.CurDirectory & "&varQuickPack=" & Me.QuickPack & "')"
+        btnView.NavigateUrl = "javascript:UploadOpen('" & Me.ResolveUrl("~/Support/ImagePreview.aspx") & "?imagePath=' + document.getElementById('" & ImageValue.ClientID & "').value)"
 
         checkControl()
 
@@ -260,7 +259,7 @@ Namespace beldaVan.Support
             ' flipDisplay can toggle it in the browser.
             rowDetails.Attributes.Add("style", "display:none;")
 
-            ImagePrefix.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & rowDetails.UniqueID.Replace(":", "_") & "'));"
+            ImagePrefix.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & rowDetails.ClientID & "'));"
             ' A failure in the nested control is logged but does not stop this control from
             ' rendering.
             Try

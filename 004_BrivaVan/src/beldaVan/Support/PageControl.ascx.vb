@@ -275,12 +275,10 @@ Namespace beldaVan.Support
 
             ' The add-page table is re-hidden on every load and shown client side by showAdd.
             tblAdd.Attributes.Add("style", "display:none;")
-            ' ASP.NET 1.1 renders ids with "_" where UniqueID has ":", so the replacement yields
-            ' the element id in the page.
-            showAdd.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & tblAdd.UniqueID.Replace(":", "_") & "'));"
+            showAdd.NavigateUrl = "javascript:flipDisplay(document.getElementById('" & tblAdd.ClientID & "'));"
             ' The preview URL is assembled in the browser from the current list selections, so it
             ' reflects choices made without a postback.
-            showPage.NavigateUrl = "javascript:launchWindowPREVIEW('" & _portalSettings.Utilities.BuildLink("", "", False, False, False, True) & _portalSettings.SectionTypes.Section("Element").Code & "=' + document.getElementById('" & lstPages.UniqueID.Replace(":", "_") & "').options[document.getElementById('" & lstPages.UniqueID.Replace(":", "_") & "').selectedIndex].value + '&tabid=' + document.getElementById('" & lstTabs.UniqueID.Replace(":", "_") & "').options[document.getElementById('" & lstTabs.UniqueID.Replace(":", "_") & "').selectedIndex].value,'Preview');"
+            showPage.NavigateUrl = "javascript:launchWindowPREVIEW('" & _portalSettings.Utilities.BuildLink("", "", False, False, False, True) & _portalSettings.SectionTypes.Section("Element").Code & "=' + document.getElementById('" & lstPages.ClientID & "').options[document.getElementById('" & lstPages.ClientID & "').selectedIndex].value + '&tabid=' + document.getElementById('" & lstTabs.ClientID & "').options[document.getElementById('" & lstTabs.ClientID & "').selectedIndex].value,'Preview');"
 
             ' Defaults apply only on the first request. The labels keep their values across
             ' postbacks, so ids set by the host before Load are kept.

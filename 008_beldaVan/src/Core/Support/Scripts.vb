@@ -135,9 +135,8 @@ Namespace Core.Support
 		Public Function postbackScript(ByRef obj As Web.UI.Control, ByRef Page As Web.UI.Page) As String
 			Dim tempScript As String
 			tempScript = "<" & "script LANGUAGE=""JavaScript"" TYPE=""text/javascript"">" & vbCrLf
-			' UniqueID may contain ':', which is not valid in a JavaScript name. Replacing it
-			' turns "ctl0:btnSave" into postbackScriptctl0_btnSave.
-			tempScript = tempScript & "function postbackScript" & obj.UniqueID.Replace(":", "_") & "()" & vbCrLf & "{" & vbCrLf
+			' The function is named after the control's ClientID, e.g. postbackScriptctl0_btnSave.
+			tempScript = tempScript & "function postbackScript" & obj.ClientID & "()" & vbCrLf & "{" & vbCrLf
 			' The event argument is always "Test", so the control's postback handler receives that
 			' string on every call.
 			tempScript = tempScript & vbTab & "  " & Page.GetPostBackEventReference(obj, "Test") & ";" & vbCrLf & vbTab & "}" & vbCrLf
