@@ -263,12 +263,9 @@ Public Class HtmlEditor
         RaiseEvent ReadyStateComplete(Me, EventArgs.Empty)
     End Sub
 
-    ''' <summary>Loads a file or web address: BeforeNavigate (which may cancel), BeforeLoad, then ReadyStateComplete.</summary>
+    ''' <summary>Loads a file or web address: BeforeLoad, then ReadyStateComplete.</summary>
     Public Sub LoadUrl(ByVal url As String)
         If String.IsNullOrEmpty(url) Then Return
-        Dim nav As New BeforeNavigateEventArgs(url)
-        RaiseEvent BeforeNavigate(Me, nav)
-        If nav.Cancel Then Return
         RaiseEvent BeforeLoad(Me, New LoadEventArgs(url))
         Dim content As String
         Dim uri As Uri = Nothing
@@ -611,7 +608,11 @@ Public Class HtmlEditor
         RaiseEvent HtmlMouseOperation(Me, New HtmlMouseEventArgs(MouseEventType.CLICK, ElementAtCaret()))
         If Not m_design AndAlso e.Button = MouseButtons.Left Then
             Dim target As String = LinkAt(GetCharIndexFromPosition(e.Location))
-            If target IsNot Nothing Then LoadUrl(target)
+            If target Is Nothing Then Return
+            ' A link followed in the page (not a load the host asks for) raises BeforeNavigate, which may cancel it.
+            Dim nav As New BeforeNavigateEventArgs(target)
+            RaiseEvent BeforeNavigate(Me, nav)
+            If Not nav.Cancel Then LoadUrl(target)
         End If
     End Sub
 End Class

@@ -13,7 +13,7 @@ Namespace Events
         CLICK
     End Enum
 
-    ''' <summary>Raised before the editor loads a URL; Cancel keeps the current document.</summary>
+    ''' <summary>Raised before the editor follows a link in the page; Cancel keeps the current document.</summary>
     Public Class BeforeNavigateEventArgs
         Inherits CancelEventArgs
 
