@@ -45,8 +45,10 @@ Public Class Browser
 
     Friend Function Clear() As Boolean
         Try
-            Me.HtmlEditor1.LoadUrl(_Home)
             Me.treeHistory.Nodes.Clear()
+            ' The home page is the history's first entry, so Back returns to it from a link.
+            Me.aNode = Nothing
+            LaunchSite("QuickLinks for beldaVan", _Home)
             Me.lblTitle.Text = "QuickLinks for beldaVan"
             Me.tBack.Enabled = False
             Me.tForward.Enabled = False

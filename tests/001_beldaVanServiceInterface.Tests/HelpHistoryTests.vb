@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports beldaVan.Service.Interface
 Imports Xunit
 
-' The help browser's history: Help > Index, Home, a link in the page, Back, Forward.
+' The help browser's history: Help > Index, a link in the page, Back, Forward.
 Public Class HelpHistoryTests
     Implements IDisposable
 
@@ -19,7 +19,6 @@ Public Class HelpHistoryTests
         Dim browser As Browser = _master.objBrowser
         Dim page As RichTextBox = browser.HtmlEditor1
         MasterTests.Pump(Function() page.Text.Contains("Hub Explorer"))
-        browser.tHome.PerformClick()
         ' The link is clicked as the mouse clicks it.
         Dim at As Drawing.Point = page.GetPositionFromCharIndex(page.Text.IndexOf("Hub Explorer") + 2)
         GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(page, {New MouseEventArgs(MouseButtons.Left, 1, at.X + 1, at.Y + 1, 0)})
