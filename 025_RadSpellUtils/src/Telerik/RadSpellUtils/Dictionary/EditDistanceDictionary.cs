@@ -152,8 +152,8 @@ namespace Telerik.RadSpellUtils.Dictionary
 			word = word.ToLower();
 			System.Collections.ArrayList suggestions = new ArrayList();
 
-			// The length window is [len-editDistance, len+editDistance+1], with the bottom clamped
-			// to 1 and the top to maxWordLength. For example, editDistance 2 and length 6 give
+			// The length window is [len-editDistance, len+editDistance+1), with the bottom clamped
+			// to 1 and the top to maxWordLength + 1. For example, editDistance 2 and length 6 give
 			// 4..9.
 			int diff = 1;
 			if( ( word.Length - this.editDistance ) > 0 )
@@ -162,14 +162,14 @@ namespace Telerik.RadSpellUtils.Dictionary
 			int endIndex;
 			
 			if( ( word.Length + this.editDistance + 1 ) > this.maxWordLength )
-				endIndex = this.maxWordLength;
+				endIndex = this.maxWordLength + 1;
 			else
 				endIndex = word.Length + this.editDistance + 1;
 			
 			if( !this.wordIndexByLength.Contains( diff ) || !this.wordIndexByLength.Contains( endIndex ) )
 				return new string[0];
 
-			AddMatchingWords( word, suggestions, (int)this.wordIndexByLength[ diff ], (int)this.wordIndexByLength[ endIndex ] );
+			AddMatchingWords( word, suggestions, (int)this.wordIndexByLength[ diff ], (int)this.wordIndexByLength[ endIndex ] - 1 );
 			// Custom words sit outside the length index, so they are always scanned in full.
 			AddMatchingWords( word, suggestions, this.customWordStart, this.words.Count - 1 );
 			
