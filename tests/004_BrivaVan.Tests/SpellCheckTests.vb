@@ -26,7 +26,11 @@ Partial Public Class SiteHost
         Dim output As New StringWriter
         Dim context As HttpContext = NewContext("default.aspx", query, output)
         context.Items("System.Utilities") = FormatterServices.GetUninitializedObject(GetType(ReadyUtilities))
-        CType(New ControlPage("~/beldaVan/Support/EditorControl.ascx"), IHttpHandler).ProcessRequest(context)
+        Try
+            CType(New ControlPage("~/beldaVan/Support/EditorControl.ascx"), IHttpHandler).ProcessRequest(context)
+        Catch ex As Exception
+            Return ex.GetBaseException.ToString
+        End Try
         context.Response.Flush()
         Return output.ToString
     End Function
