@@ -33,7 +33,10 @@ Public Class SiteHost
         Return context
     End Function
 
-    ''' <summary>A page holding one control of the site in its form, as the page template holds the sign-in box.</summary>
+    ''' <summary>
+    ''' A page holding one control of the site in its form, as the page template holds the sign-in box; a path
+    ''' ending in #&lt;id&gt; holds only the control of that id the markup declares.
+    ''' </summary>
     Private Class ControlPage
         Inherits UI.Page
 
@@ -47,9 +50,9 @@ Public Class SiteHost
         Protected Overrides Sub OnInit(ByVal e As EventArgs)
             Dim form As New UI.HtmlControls.HtmlForm
             Controls.Add(form)
-            Dim control As UI.Control = LoadControl(_path)
+            Dim control As UI.Control = LoadControl(_path.Split("#"c)(0))
             control.ID = "box"
-            form.Controls.Add(control)
+            form.Controls.Add(If(_path.Contains("#"), control.FindControl(_path.Split("#"c)(1)), control))
             MyBase.OnInit(e)
         End Sub
     End Class
@@ -69,7 +72,7 @@ Public Class SiteHost
         Dim mapping As Configuration.UrlMapping = CType(Configuration.WebConfigurationManager.GetSection("system.web/urlMappings"), Configuration.UrlMappingsSection).UrlMappings("~/" & page)
         If mapping IsNot Nothing Then page = mapping.MappedUrl.Substring(2)
         Dim handler As IHttpHandler
-        If page.EndsWith(".ascx") Then
+        If page.Contains(".ascx") Then
             handler = New ControlPage("~/" & page)
         Else
             handler = CType(BuildManager.CreateInstanceFromVirtualPath("~/" & page, GetType(UI.Page)), IHttpHandler)
