@@ -560,6 +560,8 @@ Namespace BrileRix.StandIn
                 WindowIndex.Detach(Me, _form)
             End If
             _form = Nothing
+            ' A shown window that is deleted has left the tabs: its host is told, as for one hidden.
+            If _visible Then _owner.RaiseDocumentWindowHide(Me)
             Dispose()
         End Sub
     End Class
