@@ -61,4 +61,16 @@ Public Class PortalSettingsTests
         Assert.Equal("0", CStr(other.Items("System.PortalID")))
     End Sub
 
+    ''' <summary>An object set for the request is read back by its own type, as each control asks for the page helper.</summary>
+    <Fact>
+    Public Sub ReadObjectFindsWhatSetObjectStored()
+        Dim context As New HttpContext(New HostRequest("shop"))
+        Dim settings As New PortalSettings(New HttpApplication, context, context.Request, context.Response, context.Server)
+        Dim stored As New Text.StringBuilder("helper")
+        settings.SetObject("System.Helper", stored)
+        Dim found As Object = Nothing
+        Assert.True(settings.ReadObject("System.Helper", GetType(Text.StringBuilder), found))
+        Assert.Same(stored, found)
+    End Sub
+
 End Class

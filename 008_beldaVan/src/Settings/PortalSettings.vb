@@ -491,9 +491,9 @@ Namespace Settings
 
 
         ''' <summary>
-        ''' Searches key, key1, key2 and so on for the first entry whose type is a strict subclass
-        ''' of aType; an entry of exactly aType does not match. Index returns the suffix where the
-        ''' match was found, and the search stops at the first gap.
+        ''' Searches key, key1, key2 and so on for the first entry that is an aType (or of a
+        ''' subclass of it). Index returns the suffix where the match was found, and the search stops
+        ''' at the first gap.
         ''' </summary>
         Public Function ReadObject(ByVal key As String, ByVal aType As Type, ByRef value As Object, Optional ByRef Index As Integer = 0) As Boolean
             Try
@@ -501,7 +501,7 @@ Namespace Settings
                 If Index > 0 Then tKey = key & Index
                 If Context.Items(tKey) Is Nothing Then
                     Return False
-                ElseIf Context.Items(tKey).GetType.IsSubclassOf(aType) Then
+                ElseIf aType.IsInstanceOfType(Context.Items(tKey)) Then
                     value = Context.Items(tKey)
                     Return True
                 Else
