@@ -20,7 +20,7 @@ Public Class PDF
     Private _NumPages As Integer = -1
     Private _PortraitFile As String = "pdftemplate_portrait.gif"
     Private _LandscapeFile As String = "pdftemplate_landscape.gif"
-    Private _TemplateFolder As String = ""
+    Private _TemplateFolder As String = Path.GetDirectoryName(New Uri(GetType(PDF).Assembly.CodeBase).LocalPath) & Path.DirectorySeparatorChar
     ''' <summary>
     ''' Indicates the Image Format to use when exporting the thumb-nail. We typically use PNG, JPEG or GIF
     ''' </summary>

@@ -36,8 +36,8 @@ Public Class PdfTests
         Dim thumb As String = Path.ChangeExtension(file, ".png")
         Dim folder As String = Environment.CurrentDirectory
         Try
-            ' As the web site calls it: the templates are read from the current folder.
-            Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+            ' As the web site calls it, from another folder: the templates are read beside the library.
+            Environment.CurrentDirectory = Path.GetTempPath()
             Dim doc As New PDF(file)
             doc.RaiseErrors = True
             Assert.True(doc.Open())
