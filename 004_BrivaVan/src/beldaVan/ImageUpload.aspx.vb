@@ -639,12 +639,12 @@ Namespace beldaVan
                                 image.Height = New System.Web.UI.WebControls.Unit(104)
                             End If
                             ' -- Call for the file
-                            Dim imageFile As String = Server.MapPath(CType(Context.Items("System.CurrentRoot") & aFilename, String)).ToLower
+                            Dim imageFile As String = Server.MapPath(CType(Context.Items("System.CurrentRoot") & aFilename, String))
                             Dim thumb As New LordaZo.PDF(imageFile)
                             If IO.File.Exists(imageFile) Then
                                 If thumb.Open("", Server) Then
-                                    If thumb.ExportThumbnail(imageFile.Replace(".pdf", ".gif"), 1, 76, 104, True, True) Then
-                                        image.ImageUrl = CType(CType(Context.Items("System.Address"), String) & aFilename.Replace(".pdf", ".gif"), String)
+                                    If thumb.ExportThumbnail(IO.Path.ChangeExtension(imageFile, ".gif"), 1, 76, 104, True, True) Then
+                                        image.ImageUrl = CType(CType(Context.Items("System.Address"), String) & IO.Path.ChangeExtension(aFilename, ".gif"), String)
                                         hyper.NavigateUrl = CType(CType(Context.Items("System.Address"), String) & aFilename.Replace("\", "/"), String)
                                         If urlString.Length > 0 Then Me.lnkFile.NavigateUrl = hyper.NavigateUrl
                                         hyper.Controls.Add(image)
