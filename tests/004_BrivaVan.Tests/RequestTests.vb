@@ -8,7 +8,7 @@ Imports Xunit
 Public Class HostFixture
     Implements IDisposable
 
-    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "site004-" & Guid.NewGuid.ToString("N"))
+    Friend ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "site004-" & Guid.NewGuid.ToString("N"))
     Public ReadOnly Host As SiteHost
 
     Public Sub New()
