@@ -10,7 +10,7 @@ Imports System.Web.Hosting
 ''' Runs in the site's own application domain (a copy of the site folder with this assembly in its bin), where
 ''' its pages are compiled from their markup. The settings object a page needs is made behind its licence check.
 ''' </summary>
-Public Class SiteHost
+Partial Public Class SiteHost
     Inherits MarshalByRefObject
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public

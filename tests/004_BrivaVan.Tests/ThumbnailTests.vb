@@ -1,16 +1,10 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Web
 Imports System.Web.Compilation
 Imports System.Web.Hosting
 Imports Xunit
 
-''' <summary>Runs in a domain of its own over the copy of the site, as the site's start makes it (web.config's hosting).</summary>
-Public Class ThumbnailHost
-    Inherits MarshalByRefObject
-
-    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-
+Partial Public Class SiteHost
     ''' <summary>The file page, built from its markup, shows the file as its list does with auto-load set; returns the image address.</summary>
     Public Function Show(ByVal file As String) As String
         HttpContext.Current = New HttpContext(New SimpleWorkerRequest("Support/ImageUpload.aspx", "", New StringWriter))
@@ -43,8 +37,7 @@ Public Class ThumbnailTests
         Directory.CreateDirectory(Path.Combine(_site._folder, "Files"))
         File.WriteAllText(Path.Combine(_site._folder, "Files", "Report.PDF"), "%PDF-1.4" & vbLf & "1 0 obj<</Type/Catalog/Pages 2 0 R>>endobj 2 0 obj<</Type/Pages/Kids[3 0 R]/Count 1>>endobj " &
             "3 0 obj<</Type/Page/Parent 2 0 R/MediaBox[0 0 200 300]>>endobj trailer<</Root 1 0 R>>")
-        Dim host As ThumbnailHost = CType(ApplicationHost.CreateApplicationHost(GetType(ThumbnailHost), "/", _site._folder), ThumbnailHost)
-        Assert.Equal("http://localhost/Files/Report.gif", host.Show("Files/Report.PDF"))
+        Assert.Equal("http://localhost/Files/Report.gif", _site.Host.Show("Files/Report.PDF"))
         Assert.True(File.Exists(Path.Combine(_site._folder, "Files", "Report.gif")))
     End Sub
 End Class
