@@ -17,7 +17,7 @@ Public Class HostFixture
         File.Copy(assembly, Path.Combine(_folder, "bin", Path.GetFileName(assembly)))
         ' The colour picker's tag is served by PickerBehindLicence, so its controls render behind its licence check.
         Dim config As String = Path.Combine(_folder, "web.config")
-        File.WriteAllText(config, File.ReadAllText(config).Replace("<system.web>", "<system.web><pages><tagMapping><add tagType=""Omnipotent.OPColorPicker"" mappedTagType=""" &
+        File.WriteAllText(config, File.ReadAllText(config).Replace("<pages validateRequest=""false"" />", "<pages validateRequest=""false""><tagMapping><add tagType=""Omnipotent.OPColorPicker"" mappedTagType=""" &
             GetType(PickerBehindLicence).AssemblyQualifiedName & """ /></tagMapping></pages>"))
         Host = CType(ApplicationHost.CreateApplicationHost(GetType(SiteHost), "/", _folder), SiteHost)
     End Sub

@@ -40,6 +40,6 @@ Partial Public Class RequestTests
     ''' <summary>The editor control's spell check reads its editor's text and suggests words from the site's dictionary.</summary>
     <Fact>
     Public Sub CheckSpellingSuggestsFromTheSitesDictionary()
-        Assert.Contains("<li><b>Helo</b>: hello</li>", _site.Host.CheckSpelling("Helo world"))
+        Assert.Contains("<li><b>Helo</b>: hello</li>", _site.Host.CheckSpelling("<p>Helo <b>world</b></p>"))
     End Sub
 End Class
