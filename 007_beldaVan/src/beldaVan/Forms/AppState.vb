@@ -27,7 +27,7 @@ Namespace beldaVan.Forms
         ImportStart = 3
         Begin = 4
         Processing = 5
-        Complete = 6
+        Complete = Enable
         Active = 7
         Normal = 8
         AppStarting = 9

@@ -61,7 +61,7 @@ Public Class PropertyEditor
             ' listed here leave both controls unchanged.
             Case beldaVan.Forms.AppState.Disable_Edit
                 tbMain.Enabled = False
-            Case beldaVan.Forms.AppState.Enable
+            Case beldaVan.Forms.AppState.Enable, beldaVan.Forms.AppState.Normal
                 tbMain.Enabled = True
                 propGrid.Enabled = True
         End Select
