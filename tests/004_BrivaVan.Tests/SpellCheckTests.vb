@@ -4,14 +4,6 @@ Imports System.Text.RegularExpressions
 Imports System.Web
 Imports Xunit
 
-''' <summary>The site's page helper; the editor control takes from the request's objects only a subclass of it.</summary>
-Public Class ReadyUtilities
-    Inherits beldaVan.Support.Utilities
-    Private Sub New()
-        MyBase.New(CStr(Nothing))
-    End Sub
-End Class
-
 Partial Public Class SiteHost
     ''' <summary>
     ''' Shows the editor control on a page of its own, then posts it back with the text in its editor and "Check
@@ -25,7 +17,7 @@ Partial Public Class SiteHost
     Private Function ShowEditor(ByVal query As String) As String
         Dim output As New StringWriter
         Dim context As HttpContext = NewContext("default.aspx", query, output)
-        context.Items("System.Utilities") = FormatterServices.GetUninitializedObject(GetType(ReadyUtilities))
+        context.Items("System.Utilities") = FormatterServices.GetUninitializedObject(GetType(beldaVan.Support.Utilities))
         Try
             CType(New ControlPage("~/beldaVan/Support/EditorControl.ascx"), IHttpHandler).ProcessRequest(context)
         Catch ex As Exception
