@@ -510,6 +510,8 @@ Namespace BrileRix.StandIn
                     ' The selected page is active once it is shown.
                     If _owner.DocumentTabs.SelectedTab Is Me Then Activate()
                 Else
+                    ' A page holding the focus gives it to the tabs first: Mono would move it there after, reading their old selected index.
+                    If Contains(_owner.ActiveControl) Then _owner.DocumentTabs.Select()
                     _owner.DocumentTabs.TabPages.Remove(Me)
                     If _owner.ActiveDocument Is Me Then _owner.ActiveDocument = Nothing
                     _owner.RaiseDocumentWindowHide(Me)
@@ -552,6 +554,7 @@ Namespace BrileRix.StandIn
             If _deleted Then Return
             _deleted = True
             If _owner.ActiveDocument Is Me Then _owner.ActiveDocument = Nothing
+            If Contains(_owner.ActiveControl) Then _owner.DocumentTabs.Select()
             _owner.DocumentTabs.TabPages.Remove(Me)
             _owner.DocumentList.Remove(Me)
             If _form IsNot Nothing AndAlso _owner.DocumentList.Behaviour.AutoUnloadForm Then

@@ -25,4 +25,14 @@ Public Class HelpIndexTests
         Assert.Equal(Drawing.Color.Blue, page.SelectionColor)
     End Sub
 
+    <Fact>
+    Public Sub HelpIndexAgainHidesTheBrowserHoldingTheFocusAndOnceMoreShowsIt()
+        _master.mnuBrowser.PerformClick()
+        ' The browser shown holds the focus: hiding it takes its tab away from under the focus.
+        _master.mnuBrowser.PerformClick()
+        Assert.False(_master.objBrowser.Visible)
+        _master.mnuBrowser.PerformClick()
+        Assert.True(_master.objBrowser.Visible)
+    End Sub
+
 End Class
