@@ -149,6 +149,12 @@ Partial Public Class Master
         If (bFilename Is Nothing) OrElse (bFilename.Length = 0) Then bFilename = System.AppDomain.CurrentDomain.BaseDirectory + "layout.lax"
 
         Try
+            'Disable document window closing
+            dsMain.DocumentWindows.DefaultFormBehaviour.AutoDeleteOnHide = False
+            ' Hidden document windows keep their forms, so the Check routines can reshow
+            ' the same form by setting Visible.
+            dsMain.DocumentWindows.DefaultFormBehaviour.AutoUnloadForm = False
+
             If (System.IO.File.Exists(bFilename)) Then
                 dsMain.CtlLayout.LoadFromFile(bFilename)
 
@@ -177,12 +183,6 @@ Partial Public Class Master
 
                 If (clsHelper.IsDockExist("dsSites")) Then If (dsMain.DockWindows("dsSites").Visible) Then AppOperation = True : mnuSiteListing.Checked = True : AppOperation = False
                 SiteListingCheck()
-
-                'Disable document window closing
-                dsMain.DocumentWindows.DefaultFormBehaviour.AutoDeleteOnHide = False
-                ' Hidden document windows keep their forms, so the Check routines can reshow
-                ' the same form by setting Visible.
-                dsMain.DocumentWindows.DefaultFormBehaviour.AutoUnloadForm = False
 
                 Return True
 

@@ -6,7 +6,13 @@ Imports Xunit
 Public Class HelpIndexTests
     Implements IDisposable
 
-    Private ReadOnly _master As Master = MasterTests.Start()
+    Private ReadOnly _master As Master
+
+    ' The main window as a new user first meets it: no layout saved by an earlier run.
+    Public Sub New()
+        IO.File.Delete(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "layout.lax"))
+        _master = MasterTests.Start()
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         MasterTests.Close(_master)
@@ -31,8 +37,10 @@ Public Class HelpIndexTests
         ' The browser shown holds the focus: hiding it takes its tab away from under the focus.
         _master.mnuBrowser.PerformClick()
         Assert.False(_master.objBrowser.Visible)
+        ' Hidden, the window keeps its browser to show again.
         _master.mnuBrowser.PerformClick()
         Assert.True(_master.objBrowser.Visible)
+        Assert.False(_master.objBrowser.IsDisposed)
     End Sub
 
 End Class
