@@ -628,9 +628,9 @@ Namespace beldaVan.Connector
                 aDV = New DataView(aDS.Tables(0)) 'Context
                 For Each aDRV In aDV
                     If CBool(aDRV("Release")) Then
-                        _Context.Add("System.Is" & aDRV("Name"), True)
+                        _Context.Add(CStr("System.Is" & aDRV("Name")), True)
                     Else
-                        _Context.Add("System.Is" & aDRV("Name"), False)
+                        _Context.Add(CStr("System.Is" & aDRV("Name")), False)
                     End If
                 Next
 
@@ -640,24 +640,24 @@ Namespace beldaVan.Connector
                         Select Case aDRV("cType")
                             Case beldaVan.Data.cTypes.eNumeric, beldaVan.Data.cTypes.ePercentage, beldaVan.Data.cTypes.eCurrency, beldaVan.Data.cTypes.eInteger
                                 If IsNumeric(aDRV("SettingValue")) Then
-                                    _Context.Add(aDRV("ConfigName") & "." & aDRV("SettingName"), CDec(aDRV("SettingValue")))
+                                    _Context.Add(CStr(aDRV("ConfigName") & "." & aDRV("SettingName")), CDec(aDRV("SettingValue")))
                                 Else
-                                    _Context.Add(aDRV("ConfigName") & "." & aDRV("SettingName"), -1)
+                                    _Context.Add(CStr(aDRV("ConfigName") & "." & aDRV("SettingName")), -1)
                                 End If
                             Case beldaVan.Data.cTypes.eDate
                                 If IsDate(aDRV("SettingValue")) Then
-                                    _Context.Add(aDRV("ConfigName") & "." & aDRV("SettingName"), CDate(aDRV("SettingValue")))
+                                    _Context.Add(CStr(aDRV("ConfigName") & "." & aDRV("SettingName")), CDate(aDRV("SettingValue")))
                                 Else
-                                    _Context.Add(aDRV("ConfigName") & "." & aDRV("SettingName"), CDate("1/1/1970"))
+                                    _Context.Add(CStr(aDRV("ConfigName") & "." & aDRV("SettingName")), CDate("1/1/1970"))
                                 End If
                             Case beldaVan.Data.cTypes.eBoolean
                                 Try
-                                    _Context.Add(aDRV("ConfigName") & "." & aDRV("SettingName"), CBool(aDRV("SettingValue")))
+                                    _Context.Add(CStr(aDRV("ConfigName") & "." & aDRV("SettingName")), CBool(aDRV("SettingValue")))
                                 Catch e As Exception
-                                    _Context.Add(aDRV("ConfigName") & "." & aDRV("SettingName"), False)
+                                    _Context.Add(CStr(aDRV("ConfigName") & "." & aDRV("SettingName")), False)
                                 End Try
                             Case Else
-                                _Context.Add(aDRV("ConfigName") & "." & aDRV("SettingName"), CStr(aDRV("SettingValue")))
+                                _Context.Add(CStr(aDRV("ConfigName") & "." & aDRV("SettingName")), CStr(aDRV("SettingValue")))
                         End Select
                     End If
                     If CStr(aDRV("SettingName")).ToLower.EndsWith("path") Then
@@ -683,7 +683,7 @@ Namespace beldaVan.Connector
                     Else
                         HistLink = ""
                     End If
-                    _Context.Add(aRow("ConfigName") & "." & aRow("PageName"), HistLink)
+                    _Context.Add(CStr(aRow("ConfigName") & "." & aRow("PageName")), HistLink)
                 Next
                 If Not Me._Context.ContainsKey("Common.PortalID") Then
                     Me._Context.Add("Common.PortalID", Me._IDPortal)
