@@ -140,4 +140,35 @@ Public Class SupportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DirectoryPreferencesShowAFolderPathAndUrlFromTheLoadedContext()
+        Dim hub As Hub = NewHub(Path.Combine(Temp(), "user.config"))
+        ' The portal's context as the site's GetConfigByPortalDS returns it: Context, Sections, CONFIG, History.
+        Dim ds As New DataSet()
+        ds.Tables.Add("Context").Columns.Add("Name")
+        ds.Tables(0).Columns.Add("Release", GetType(Boolean))
+        ds.Tables.Add("Sections")
+        Dim config As DataTable = ds.Tables.Add("CONFIG")
+        For Each column As String In New String() {"ConfigName", "SettingName", "SettingValue", "cType"}
+            config.Columns.Add(column)
+        Next
+        config.Rows.Add("Docs", "ImagePath", "/portal3/images", 0)
+        config.Rows.Add("Docs", "ImageURL", "http://localhost/portal3/images/", 0)
+        Dim history As DataTable = ds.Tables.Add("History")
+        For Each column As String In New String() {"ConfigName", "PageName", "IsValid", "tabid", "elid"}
+            history.Columns.Add(column)
+        Next
+        hub.Settings.LoadContext(ds)
+
+        Using logger As New AppLogger(), form As New Support.Preferences.Directory()
+            form.SetControl(hub, hub.Settings, logger)
+            ' What a folder node of the tree runs when chosen: its group's and its own lower-cased name.
+            Assert.True(form.MakeProperty("docs", "imagepath", True))
+
+            Dim bag As Core.Support.PropertyBag = DirectCast(DirectCast(form.Controls.Find("dirProps", True)(0), PropertyEditor).propGrid.SelectedObject, Core.Support.PropertyBag)
+            Assert.Equal("/portal3/images", bag.Properties("RemotePath").Value)
+            Assert.Equal("http://localhost/portal3/images/", bag.Properties("RemoteURL").Value)
+        End Using
+    End Sub
+
 End Class
