@@ -41,8 +41,8 @@ namespace Omnipotent
 			Attributes["moreenabled"] = MoreEnabled.ToString();
 			Attributes["customenabled"] = CustomEnabled.ToString();
 			Attributes["defaultcolor"] = Argb2Hex(DefaultColor);
-			if (_copout && AutoPostBack)
-				Attributes["onchange"] = "this.form.submit()";
+			if (_copout)
+				Attributes["onchange"] = Attributes["oncolorpick"] + (AutoPostBack ? ";this.form.submit()" : "");
 			Page.RegisterRequiresPostBack(this);
 		}
 
