@@ -27,6 +27,17 @@ namespace Omnipotent
 
 		private static OPLicense license = null;
 
+		/// <summary>
+		/// Sets the default entry, which is also the text until a style is picked, and the styles the list offers
+		/// </summary>
+		public OPStylePicker()
+		{
+			_defaultText = "(normal text)";
+			_blocks = new string[] {"ItemHeading", "ItemSubTitle", "ItemImage", "TabItem", "TabItemOver", "SelectedTabItem", "SubTabItem", "SubTabItemOver", "SelectedTabSubItem"};
+			ViewState["Text"] = _defaultText;
+			ViewState["SelectedIndex"] = -1;
+		}
+
 		override protected internal Type _rendertype
 		{ get { return typeof(OPStylePicker); } }
 		override protected string _myselector
@@ -134,8 +145,6 @@ namespace Omnipotent
 			get {
 				if (IncludeList && !IncludeBlockFormats && !IncludeCSSStyles)
 					return base.SelectedIndex;
-				// The unboxing cast throws until SelectedIndex has been set at least once while a
-				// non-list mode is active.
 				return (int)(ViewState["SelectedIndex"]);
 			}
 			set {

@@ -8,10 +8,15 @@ namespace Omnipotent.Tests
 {
     public class PickerTests
     {
-        // Reads the picker's licence the way the control's own code does.
-        class LicensedStylePicker : OPStylePicker
+        // Renders past the picker's licence check, which refuses every picker here.
+        internal class StylePickerBehindLicence : OPStylePicker
         {
-            public OPLicense ReadLicense() { return License; }
+            protected override void Render(HtmlTextWriter writer)
+            {
+                RenderBeginTag(writer);
+                RenderContents(writer);
+                RenderEndTag(writer);
+            }
         }
 
         // Stands for the page's server form, which the picker must render inside.
@@ -20,12 +25,12 @@ namespace Omnipotent.Tests
             public override void VerifyRenderingInServerForm(Control control) { }
         }
 
-        static LicensedStylePicker NewStylePicker()
+        static OPStylePicker NewStylePicker(OPStylePicker picker)
         {
             HttpContext.Current = null;
             var page = new FormPage();
             page.ClientIDMode = ClientIDMode.AutoID;
-            var picker = new LicensedStylePicker { ID = "osp" };
+            picker.ID = "osp";
             page.Controls.Add(picker);
             HttpContext.Current = new HttpContext(new HttpRequest("page.aspx", "http://127.0.0.1/page.aspx", ""), new HttpResponse(new StringWriter()));
             return picker;
@@ -34,7 +39,7 @@ namespace Omnipotent.Tests
         [Fact]
         public void StylePickerRendersItsStylesAsItsDropDownTable()
         {
-            var picker = NewStylePicker();
+            var picker = NewStylePicker(new StylePickerBehindLicence());
             picker.IncludeList = true;
             picker.IncludeBlockFormats = false;
             picker.IncludeCSSStyles = false;
@@ -51,12 +56,12 @@ namespace Omnipotent.Tests
         }
 
         [Fact]
-        public void LicenceCheckRefusesAPickerWithNoLicenceInstalled()
+        public void LicenceCheckRefusesToRenderAPickerWithNoLicenceInstalled()
         {
-            var picker = NewStylePicker();
+            var picker = NewStylePicker(new OPStylePicker());
 
-            var refusal = Assert.Throws<LicenseException>(() => picker.ReadLicense());
-            Assert.Contains("License Verification Failed", refusal.Message);
+            var refusal = Assert.Throws<LicenseException>(() => picker.RenderControl(new HtmlTextWriter(new StringWriter())));
+            Assert.Equal("OPStylePicker License Verification Failed", refusal.Message);
         }
     }
 }

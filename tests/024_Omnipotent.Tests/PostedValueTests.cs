@@ -21,7 +21,7 @@ namespace Omnipotent.Tests
             HttpContext.Current = null;
             var page = new FormPage { ClientIDMode = ClientIDMode.AutoID };
             var box = new UserControl { ID = "box" };
-            var picker = new OPStylePicker { ID = "osp", IncludeList = true, IncludeBlockFormats = true, IncludeCSSStyles = false };
+            var picker = new PickerTests.StylePickerBehindLicence { ID = "osp", IncludeList = true, IncludeBlockFormats = true, IncludeCSSStyles = false };
             page.Controls.Add(box);
             box.Controls.Add(picker);
             picker.Items.Add("Heading 1");
@@ -33,6 +33,26 @@ namespace Omnipotent.Tests
             var values = new NameValueCollection { { "_" + id, "Normal" }, { "_*" + id, "1" } };
             Assert.True(((IPostBackDataHandler)picker).LoadPostData(picker.UniqueID, values));
             Assert.Equal("Normal", picker.Text);
+        }
+
+        // As CssControl declares it the picker keeps its text in its list: a posted row picks that style, a typed
+        // text that is not in the list stays unselected (nothing is added to the list).
+        [Fact]
+        public void StylePickerOfAListTakesThePostedStyleOrText()
+        {
+            var picker = new OPStylePicker { ID = "osp", IncludeList = true, IncludeBlockFormats = false, IncludeCSSStyles = false };
+            new FormPage().Controls.Add(picker);
+            picker.Items.Add("(normal text)");
+            picker.Items.Add("TabItem");
+            Assert.Equal("(normal text)", picker.Text);
+
+            Assert.True(picker.LoadPostData("osp", new NameValueCollection { { "_osp", "TabItem" }, { "_*osp", "1" } }));
+            Assert.Equal("TabItem", picker.Text);
+
+            Assert.True(picker.LoadPostData("osp", new NameValueCollection { { "_osp", "Custom" }, { "_*osp", "-1" } }));
+            Assert.Equal(-1, picker.SelectedIndex);
+            Assert.Equal("Custom", picker.Text);
+            Assert.Equal(2, picker.Items.Count);
         }
     }
 }
