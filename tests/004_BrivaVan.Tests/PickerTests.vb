@@ -1,3 +1,7 @@
+Imports System.IO
+Imports System.Runtime.Serialization
+Imports System.Text.RegularExpressions
+Imports System.Web
 Imports Xunit
 
 ''' <summary>The colour picker rendered behind its licence check, which refuses every picker here.</summary>
@@ -9,6 +13,51 @@ Public Class PickerBehindLicence
         RenderContents(writer)
         RenderEndTag(writer)
     End Sub
+End Class
+
+''' <summary>The style picker rendered behind its licence check, which refuses every picker here.</summary>
+Public Class StylePickerBehindLicence
+    Inherits Omnipotent.OPStylePicker
+
+    Protected Overrides Sub Render(ByVal writer As System.Web.UI.HtmlTextWriter)
+        RenderBeginTag(writer)
+        RenderContents(writer)
+        RenderEndTag(writer)
+    End Sub
+End Class
+
+Partial Public Class SiteHost
+    ''' <summary>
+    ''' Shows the style control on a page of its own; given a style, posts it back as the browser does once the pick
+    ''' script has run (the style in the hidden box and in the picker's fields; css: with the CSS styles box ticked).
+    ''' Returns the output and the control's Text. The page helper it reads is made behind its licence check.
+    ''' </summary>
+    Public Function PickStyle(ByVal style As String, Optional ByVal css As Boolean = False) As String()
+        Dim result As String() = ShowStyle("")
+        If style Is Nothing Then Return result
+        Dim viewState As String = Regex.Match(result(0), "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value
+        Dim index As Integer = Regex.Matches(result(0), "<option value=""([^""]*)""").Cast(Of Match).ToList.FindIndex(Function(m) m.Groups(1).Value = style)
+        Return ShowStyle("__VIEWSTATE=" & HttpUtility.UrlEncode(viewState) & "&box$theStyle=" & HttpUtility.UrlEncode(style) &
+            If(css, "&box$IncludeCSS=on", "") & "&box$osp=" & HttpUtility.UrlEncode(style) & "&_box_osp=" & HttpUtility.UrlEncode(style) & "&_*box_osp=" & index)
+    End Function
+
+    Private Function ShowStyle(ByVal query As String) As String()
+        Dim output As New StringWriter
+        Dim context As HttpContext = NewContext("default.aspx", query, output)
+        Dim settings As beldaVan.Settings.PortalSettings = CType(context.Items("PortalSettings"), beldaVan.Settings.PortalSettings)
+        context.Items("System.Utilities") = FormatterServices.GetUninitializedObject(GetType(beldaVan.Support.Utilities))
+        ' The styles are read from the skins of a user and a portal with none of their own.
+        settings.CurrentUser = New beldaVan.Security.UserProfile
+        GetType(beldaVan.Settings.PortalSettings).GetField("_Utilities", Flags).SetValue(settings, context.Items("System.Utilities"))
+        Dim page As New ControlPage("~/beldaVan/Support/CssControl.ascx")
+        Try
+            CType(page, IHttpHandler).ProcessRequest(context)
+        Catch ex As Exception
+            Return New String() {ex.GetBaseException.ToString, ""}
+        End Try
+        context.Response.Flush()
+        Return New String() {output.ToString, CType(page.FindControl("box"), beldaVan.Support.CssControl).Text}
+    End Function
 End Class
 
 ''' <summary>The colour and style pickers of the site's support controls, started and rendered in a page.</summary>
@@ -36,12 +85,29 @@ Public Class PickerTests
         Assert.Contains("document.getElementById(&#39;box_theColor&#39;).value = document.getElementById(&#39;box_opc_fill&#39;).value", html)
     End Sub
 
-    ''' <summary>The style picker as CssControl.ascx declares it (the control's own start ends at the data layer's licence check).</summary>
+    ''' <summary>
+    ''' A plain browser gets the style control's list: the default entry, then the styles; a change of the list keeps the
+    ''' picker's posted fields and runs the control's pick script, which copies the picked style into the hidden box.
+    ''' </summary>
     <Fact>
-    Public Sub CssControlsStylePickerRendersItsDeclaredStyle()
-        Dim html As String = _site.Host.Run("beldaVan/Support/CssControl.ascx#osp", "")(1)
+    Public Sub CssControlOffersItsStylesWithThePickScript()
+        Dim html As String = _site.Host.PickStyle(Nothing)(0)
         Assert.Contains("displaystyle=""WYSIWYG"" includeblockformats=""False"" includecssstyles=""False"" includelist=""True"" includedefault=""True""", html)
-        Assert.Contains("<table id=""osp_content""", html)
+        Assert.Contains("onchange=""this.form[&#39;_box_osp&#39;].value=this.value;this.form[&#39;_*box_osp&#39;].value=this.selectedIndex;document.getElementById(&#39;box_theStyle&#39;).value = document.getElementById(&#39;box_osp&#39;).value""", html)
+        Assert.Matches("<option value=""\(normal text\)"">\(normal text\)</option>\s*<option value=""ItemHeading"">", html)
+        Assert.Contains("<option value=""TabItem"">TabItem</option>", html)
+        Assert.Contains("<input type=""hidden"" name=""_box_osp"" value=""(normal text)"" /><input type=""hidden"" name=""_*box_osp"" value=""-1"" />", html)
+    End Sub
+
+    ''' <summary>
+    ''' A picked style posted back is the style control's Text, also with its CSS styles box ticked (the picker then keeps its
+    ''' text and row apart from its list); the default entry means no style.
+    ''' </summary>
+    <Fact>
+    Public Sub CssControlTakesThePickedStyle()
+        Assert.Equal("TabItem", _site.Host.PickStyle("TabItem")(1))
+        Assert.Equal("TabItem", _site.Host.PickStyle("TabItem", True)(1))
+        Assert.Equal("", _site.Host.PickStyle("(normal text)")(1))
     End Sub
 
 End Class

@@ -15,10 +15,12 @@ Public Class HostFixture
         Copy(SiteFixture.SiteFolder, _folder)
         Dim assembly As String = GetType(SiteHost).Assembly.Location
         File.Copy(assembly, Path.Combine(_folder, "bin", Path.GetFileName(assembly)))
-        ' The colour picker's tag is served by PickerBehindLicence, so its controls render behind its licence check.
+        ' The pickers' tags are served by PickerBehindLicence and StylePickerBehindLicence, so their controls render behind
+        ' their licence checks.
         Dim config As String = Path.Combine(_folder, "web.config")
         File.WriteAllText(config, File.ReadAllText(config).Replace("<pages validateRequest=""false"" />", "<pages validateRequest=""false""><tagMapping><add tagType=""Omnipotent.OPColorPicker"" mappedTagType=""" &
-            GetType(PickerBehindLicence).AssemblyQualifiedName & """ /></tagMapping></pages>"))
+            GetType(PickerBehindLicence).AssemblyQualifiedName & """ /><add tagType=""Omnipotent.OPStylePicker"" mappedTagType=""" &
+            GetType(StylePickerBehindLicence).AssemblyQualifiedName & """ /></tagMapping></pages>"))
         Host = CType(ApplicationHost.CreateApplicationHost(GetType(SiteHost), "/", _folder), SiteHost)
     End Sub
 
