@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Runtime.Serialization
 Imports System.Text.RegularExpressions
 Imports System.Web
 Imports Xunit
@@ -21,10 +19,8 @@ Partial Public Class SiteHost
     ''' the browser sends them; returns the control's Text.
     ''' </summary>
     Public Function PostColorControl(ByVal fields As String) As String
-        Dim viewState As String = Regex.Match(Run("beldaVan/Support/ColorControl.ascx", "")(1), "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value
-        Dim page As New ControlPage("~/beldaVan/Support/ColorControl.ascx")
-        page.ProcessRequest(NewContext("default.aspx", "__VIEWSTATE=" & HttpUtility.UrlEncode(viewState) & "&" & fields, New StringWriter))
-        Return CType(page.FindControl("box"), beldaVan.Support.ColorControl).Text
+        Const control As String = "beldaVan/Support/ColorControl.ascx"
+        Return CType(Show(control, PostBack(Show(control, "")(0), fields))(1), beldaVan.Support.ColorControl).Text
     End Function
 End Class
 
@@ -46,30 +42,14 @@ Partial Public Class SiteHost
     ''' Returns the output and the control's Text. The page helper it reads is made behind its licence check.
     ''' </summary>
     Public Function PickStyle(ByVal style As String, Optional ByVal css As Boolean = False) As String()
-        Dim result As String() = ShowStyle("")
-        If style Is Nothing Then Return result
-        Dim viewState As String = Regex.Match(result(0), "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value
-        Dim index As Integer = Regex.Matches(result(0), "<option value=""([^""]*)""").Cast(Of Match).ToList.FindIndex(Function(m) m.Groups(1).Value = style)
-        Return ShowStyle("__VIEWSTATE=" & HttpUtility.UrlEncode(viewState) & "&box$theStyle=" & HttpUtility.UrlEncode(style) &
-            If(css, "&box$IncludeCSS=on", "") & "&box$osp=" & HttpUtility.UrlEncode(style) & "&_box_osp=" & HttpUtility.UrlEncode(style) & "&_*box_osp=" & index)
-    End Function
-
-    Private Function ShowStyle(ByVal query As String) As String()
-        Dim output As New StringWriter
-        Dim context As HttpContext = NewContext("default.aspx", query, output)
-        Dim settings As beldaVan.Settings.PortalSettings = CType(context.Items("PortalSettings"), beldaVan.Settings.PortalSettings)
-        context.Items("System.Utilities") = FormatterServices.GetUninitializedObject(GetType(beldaVan.Support.Utilities))
-        ' The styles are read from the skins of a user and a portal with none of their own.
-        settings.CurrentUser = New beldaVan.Security.UserProfile
-        GetType(beldaVan.Settings.PortalSettings).GetField("_Utilities", Flags).SetValue(settings, context.Items("System.Utilities"))
-        Dim page As New ControlPage("~/beldaVan/Support/CssControl.ascx")
-        Try
-            CType(page, IHttpHandler).ProcessRequest(context)
-        Catch ex As Exception
-            Return New String() {ex.GetBaseException.ToString, ""}
-        End Try
-        context.Response.Flush()
-        Return New String() {output.ToString, CType(page.FindControl("box"), beldaVan.Support.CssControl).Text}
+        Const control As String = "beldaVan/Support/CssControl.ascx"
+        Dim result As Object() = Show(control, "")
+        If style IsNot Nothing Then
+            Dim index As Integer = Regex.Matches(CStr(result(0)), "<option value=""([^""]*)""").Cast(Of Match).ToList.FindIndex(Function(m) m.Groups(1).Value = style)
+            result = Show(control, PostBack(result(0), "box$theStyle=" & HttpUtility.UrlEncode(style) & If(css, "&box$IncludeCSS=on", "") &
+                "&box$osp=" & HttpUtility.UrlEncode(style) & "&_box_osp=" & HttpUtility.UrlEncode(style) & "&_*box_osp=" & index))
+        End If
+        Return New String() {CStr(result(0)), If(result(1) Is Nothing, "", CType(result(1), beldaVan.Support.CssControl).Text)}
     End Function
 End Class
 

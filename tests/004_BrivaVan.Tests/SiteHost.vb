@@ -2,6 +2,8 @@ Imports System.Data
 Imports System.Diagnostics
 Imports System.IO
 Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports System.Text.RegularExpressions
 Imports System.Web
 Imports System.Web.Compilation
 Imports System.Web.Hosting
@@ -87,6 +89,32 @@ Partial Public Class SiteHost
         context.Response.Flush()
         Trace.Listeners.Remove(listener)
         Return New String() {context.Response.RedirectLocation, output.ToString, failure, published.ToString}
+    End Function
+
+    ''' <summary>
+    ''' Processes the control on a page of its own, with the page helper it reads (made behind its licence check) and a
+    ''' user and portal with no skins of their own; returns the output, or the exception it ended with, and the control.
+    ''' </summary>
+    Private Function Show(ByVal control As String, ByVal query As String) As Object()
+        Dim output As New StringWriter
+        Dim context As HttpContext = NewContext("default.aspx", query, output)
+        Dim settings As beldaVan.Settings.PortalSettings = CType(context.Items("PortalSettings"), beldaVan.Settings.PortalSettings)
+        context.Items("System.Utilities") = FormatterServices.GetUninitializedObject(GetType(beldaVan.Support.Utilities))
+        settings.CurrentUser = New beldaVan.Security.UserProfile
+        GetType(beldaVan.Settings.PortalSettings).GetField("_Utilities", Flags).SetValue(settings, context.Items("System.Utilities"))
+        Dim page As New ControlPage("~/" & control)
+        Try
+            CType(page, IHttpHandler).ProcessRequest(context)
+        Catch ex As Exception
+            Return New Object() {ex.GetBaseException.ToString, Nothing}
+        End Try
+        context.Response.Flush()
+        Return New Object() {output.ToString, page.FindControl("box")}
+    End Function
+
+    ''' <summary>The query of a postback of the output given, as the browser sends it: its view state and the fields.</summary>
+    Private Shared Function PostBack(ByVal output As Object, ByVal fields As String) As String
+        Return "__VIEWSTATE=" & HttpUtility.UrlEncode(Regex.Match(CStr(output), "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value) & "&" & fields
     End Function
 
     ''' <summary>

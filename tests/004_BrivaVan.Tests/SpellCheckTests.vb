@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Runtime.Serialization
-Imports System.Text.RegularExpressions
 Imports System.Web
 Imports Xunit
 
@@ -10,21 +7,8 @@ Partial Public Class SiteHost
     ''' spelling" pressed; returns that output. The page helper it reads is made behind its licence check.
     ''' </summary>
     Public Function CheckSpelling(ByVal text As String) As String
-        Dim viewState As String = Regex.Match(ShowEditor(""), "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value
-        Return ShowEditor("__VIEWSTATE=" & HttpUtility.UrlEncode(viewState) & "&__EVENTTARGET=box$RadSpell1&box$Editor1$text=" & HttpUtility.UrlEncode(text))
-    End Function
-
-    Private Function ShowEditor(ByVal query As String) As String
-        Dim output As New StringWriter
-        Dim context As HttpContext = NewContext("default.aspx", query, output)
-        context.Items("System.Utilities") = FormatterServices.GetUninitializedObject(GetType(beldaVan.Support.Utilities))
-        Try
-            CType(New ControlPage("~/beldaVan/Support/EditorControl.ascx"), IHttpHandler).ProcessRequest(context)
-        Catch ex As Exception
-            Return ex.GetBaseException.ToString
-        End Try
-        context.Response.Flush()
-        Return output.ToString
+        Const control As String = "beldaVan/Support/EditorControl.ascx"
+        Return CStr(Show(control, PostBack(Show(control, "")(0), "__EVENTTARGET=box$RadSpell1&box$Editor1$text=" & HttpUtility.UrlEncode(text)))(0))
     End Function
 End Class
 
