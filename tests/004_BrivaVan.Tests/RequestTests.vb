@@ -4,6 +4,10 @@ Imports System.IO
 Imports System.Web.Hosting
 Imports Xunit
 
+' The test classes each host a copy of the site or make an application domain; run side by side, Mono's first
+' AppDomain.DefaultDomain calls race (NullReferenceException in ObjRef.ServerType), so they run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>A copy of the site folder, hosted in this process with SiteHost in its bin.</summary>
 Public Class HostFixture
     Implements IDisposable
