@@ -79,6 +79,17 @@ Namespace BrileRix.StandIn
         End Sub
 
         ''' <summary>
+        ''' After a shown page has left the tabs, the page they now select is shown and active, as one clicked is:
+        ''' Mono moves the selection only when the page removed lay before it or was the last, and otherwise leaves
+        ''' the page that slid into the selected index hidden.
+        ''' </summary>
+        Friend Sub ShowSelectedTab()
+            If DocumentTabs.SelectedTab Is Nothing Then Return
+            DocumentTabs.SelectedTab.Show()
+            DocumentTabs_SelectedIndexChanged(DocumentTabs, EventArgs.Empty)
+        End Sub
+
+        ''' <summary>
         ''' A double click on a tab closes (hides) that document window.
         ''' </summary>
         Private Sub DocumentTabs_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs)

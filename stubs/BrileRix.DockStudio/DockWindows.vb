@@ -514,6 +514,7 @@ Namespace BrileRix.StandIn
                     If Contains(_owner.ActiveControl) Then _owner.DocumentTabs.Select()
                     _owner.DocumentTabs.TabPages.Remove(Me)
                     If _owner.ActiveDocument Is Me Then _owner.ActiveDocument = Nothing
+                    _owner.ShowSelectedTab()
                     _owner.RaiseDocumentWindowHide(Me)
                     If _owner.DocumentList.Behaviour.AutoDeleteOnHide Then Delete()
                 End If
@@ -556,6 +557,7 @@ Namespace BrileRix.StandIn
             If _owner.ActiveDocument Is Me Then _owner.ActiveDocument = Nothing
             If Contains(_owner.ActiveControl) Then _owner.DocumentTabs.Select()
             _owner.DocumentTabs.TabPages.Remove(Me)
+            _owner.ShowSelectedTab()
             _owner.DocumentList.Remove(Me)
             If _form IsNot Nothing AndAlso _owner.DocumentList.Behaviour.AutoUnloadForm Then
                 CType(_form, Form).Close()

@@ -43,4 +43,16 @@ Public Class HelpIndexTests
         Assert.False(_master.objBrowser.IsDisposed)
     End Sub
 
+    <Fact>
+    Public Sub HelpIndexHidingTheSelectedMiddleTabShowsThePageThatTakesItsPlace()
+        _master.mnuSEvents.Checked = True
+        _master.mnuBrowser.PerformClick()
+        _master.mnuAEvents.Checked = True
+        ' Tabs: Service Events, Help Browser, Application Events; the browser selected again, in the middle.
+        _master.dsMain.DocumentWindows.Item("dsBrowser").Activate()
+        _master.mnuBrowser.PerformClick()
+        Assert.False(_master.objBrowser.Visible)
+        Assert.True(_master.objAppEvents.Visible)
+    End Sub
+
 End Class
