@@ -510,11 +510,7 @@ Namespace BrileRix.StandIn
                     ' The selected page is active once it is shown.
                     If _owner.DocumentTabs.SelectedTab Is Me Then Activate()
                 Else
-                    ' A page holding the focus gives it to the tabs first: Mono would move it there after, reading their old selected index.
-                    If Contains(_owner.ActiveControl) Then _owner.DocumentTabs.Select()
-                    _owner.DocumentTabs.TabPages.Remove(Me)
-                    If _owner.ActiveDocument Is Me Then _owner.ActiveDocument = Nothing
-                    _owner.ShowSelectedTab()
+                    LeaveTabs()
                     _owner.RaiseDocumentWindowHide(Me)
                     If _owner.DocumentList.Behaviour.AutoDeleteOnHide Then Delete()
                 End If
@@ -551,13 +547,21 @@ Namespace BrileRix.StandIn
             _owner.RaiseDocumentWindowActivate(Me)
         End Sub
 
-        Private Sub Delete() Implements BrileRix.DocumentWindow.Delete
-            If _deleted Then Return
-            _deleted = True
+        ''' <summary>
+        ''' Takes the page out of the tabs. One holding the focus gives it to the tabs first: Mono would move it
+        ''' there after, reading their old selected index. The page the tabs then select is shown.
+        ''' </summary>
+        Private Sub LeaveTabs()
             If _owner.ActiveDocument Is Me Then _owner.ActiveDocument = Nothing
             If Contains(_owner.ActiveControl) Then _owner.DocumentTabs.Select()
             _owner.DocumentTabs.TabPages.Remove(Me)
             _owner.ShowSelectedTab()
+        End Sub
+
+        Private Sub Delete() Implements BrileRix.DocumentWindow.Delete
+            If _deleted Then Return
+            _deleted = True
+            LeaveTabs()
             _owner.DocumentList.Remove(Me)
             If _form IsNot Nothing AndAlso _owner.DocumentList.Behaviour.AutoUnloadForm Then
                 CType(_form, Form).Close()
