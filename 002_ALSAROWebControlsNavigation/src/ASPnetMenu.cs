@@ -839,12 +839,12 @@ namespace ALSARO.WebControls.Navigation
 		{
 			if (SelectedItem == null) return;
 			// This scans the selected item's own group from the first sibling and skips
-			// non-selectable items. Every child is cast to XmlElement, so comment nodes in the
-			// group would throw.
+			// non-selectable items. Children that are not menu items, such as comment nodes,
+			// are skipped.
 			for(XmlNode curItem = SelectedItem.ParentGroup.GroupNode.FirstChild; curItem != null; curItem = curItem.NextSibling)
 			{
-				MenuItem menuItem = MenuItemFromElement((XmlElement)curItem);
-				if (menuItem.IsSelectable)
+				MenuItem menuItem = MenuItemFromElement(curItem as XmlElement);
+				if (menuItem != null && menuItem.IsSelectable)
 				{
 					SelectedItem = menuItem;
 					break;
@@ -860,8 +860,8 @@ namespace ALSARO.WebControls.Navigation
 			if (SelectedItem == null) return;
 			for(XmlNode curItem = SelectedItem.ItemNode.PreviousSibling; curItem != null; curItem = curItem.PreviousSibling)
 			{
-				MenuItem menuItem = MenuItemFromElement((XmlElement)curItem);
-				if (menuItem.IsSelectable)
+				MenuItem menuItem = MenuItemFromElement(curItem as XmlElement);
+				if (menuItem != null && menuItem.IsSelectable)
 				{
 					SelectedItem = menuItem;
 					return;
@@ -881,8 +881,8 @@ namespace ALSARO.WebControls.Navigation
 			if (SelectedItem == null) return;
 			for(XmlNode curItem = SelectedItem.ItemNode.NextSibling; curItem != null; curItem = curItem.NextSibling)
 			{
-				MenuItem menuItem = MenuItemFromElement((XmlElement)curItem);
-				if (menuItem.IsSelectable)
+				MenuItem menuItem = MenuItemFromElement(curItem as XmlElement);
+				if (menuItem != null && menuItem.IsSelectable)
 				{
 					SelectedItem = menuItem;
 					return;
@@ -896,8 +896,8 @@ namespace ALSARO.WebControls.Navigation
 			if (SelectedItem == null) return;
 			for(XmlNode curItem = SelectedItem.ParentGroup.GroupNode.LastChild; curItem != null; curItem = curItem.PreviousSibling)
 			{
-				MenuItem menuItem = MenuItemFromElement((XmlElement)curItem);
-				if (menuItem.IsSelectable)
+				MenuItem menuItem = MenuItemFromElement(curItem as XmlElement);
+				if (menuItem != null && menuItem.IsSelectable)
 				{
 					SelectedItem = menuItem;
 					break;
@@ -1508,9 +1508,8 @@ namespace ALSARO.WebControls.Navigation
 				floatingCode = floatingCode.Replace("_floating_alignment","'" + floatingAlign + "'");
 				floatingCode = floatingCode.Replace("_floating_menu_","'" + this.ClientID + "'");
 				// This needs AddClientSideIDs to have run first, which RenderContents does before
-				// the scripts. TopGroupNode gets an ID only when it is the start group, or lies
-				// under it.
-				floatingCode = floatingCode.Replace("_main_group_","'" + TopGroupNode.Attributes["ClientSideID"].Value + "'");
+				// the scripts. The start group always gets an ID there.
+				floatingCode = floatingCode.Replace("_main_group_","'" + StartGroupNode.Attributes["ClientSideID"].Value + "'");
 				floatingCode += Util.ScriptEnd;
 				output.Write(floatingCode);
 				Page.RegisterClientScriptBlock("aspnm_menu_float",floatingCode);
@@ -1661,7 +1660,7 @@ namespace ALSARO.WebControls.Navigation
 				floatingCode = floatingCode.Replace("_floating_offsetY",FloatingOffsetY.ToString());
 				floatingCode = floatingCode.Replace("_floating_alignment","'" + floatingAlign + "'");
 				floatingCode = floatingCode.Replace("_floating_menu_","'" + this.ClientID + "'");
-				floatingCode = floatingCode.Replace("_main_group_","'" + TopGroupNode.Attributes["ClientSideID"].Value + "'");
+				floatingCode = floatingCode.Replace("_main_group_","'" + StartGroupNode.Attributes["ClientSideID"].Value + "'");
 				floatingCode += Util.ScriptEnd;
 				output.Write(floatingCode);
 				Page.RegisterClientScriptBlock("aspnm_menu_float",floatingCode);
