@@ -50,12 +50,14 @@ namespace ALSARO.WebControls.Navigation
 		}
 
 		/// <summary>
-		/// Wraps the text in single quotes with no escaping. A quote inside the text breaks the
-		/// generated script. Null becomes a bare null.
+		/// Wraps the text in single quotes, escaping characters that would end the literal or the
+		/// script block. Null becomes a bare null.
 		/// </summary>
 		public static string JavaScriptLiteral (string str)
 		{
-			return str == null ? "null" : "'" + str + "'";
+			return str == null ? "null" : "'" + str.Replace ("\\", "\\\\").Replace ("'", "\\'").Replace ("\"", "\\\"")
+				.Replace ("\r", "\\r").Replace ("\n", "\\n").Replace ("\u2028", "\\u2028").Replace ("\u2029", "\\u2029")
+				.Replace ("<", "\\x3C").Replace (">", "\\x3E") + "'";
 		}
 
 		/// <summary>
