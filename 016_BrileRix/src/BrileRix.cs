@@ -59,7 +59,7 @@ namespace BrileRix
 			try { 
 				// If no helper matches the handler, the list and the connection point are left
 				// unchanged.
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -120,7 +120,7 @@ namespace BrileRix
 		public void remove_GotFocus(_ICommandEditEvents_GotFocusEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -169,7 +169,7 @@ namespace BrileRix
 		public void remove_ContextClick(_ICommandEditEvents_ContextClickEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -218,7 +218,7 @@ namespace BrileRix
 		public void remove_KeyUp(_ICommandEditEvents_KeyUpEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -267,7 +267,7 @@ namespace BrileRix
 		public void remove_KeyPress(_ICommandEditEvents_KeyPressEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -316,7 +316,7 @@ namespace BrileRix
 		public void remove_KeyDown(_ICommandEditEvents_KeyDownEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -365,7 +365,7 @@ namespace BrileRix
 		public void remove_Change(_ICommandEditEvents_ChangeEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -414,7 +414,7 @@ namespace BrileRix
 		public void remove_Highlight(_ICommandEditEvents_HighlightEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -463,7 +463,7 @@ namespace BrileRix
 		public void remove_Click(_ICommandEditEvents_ClickEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -550,7 +550,7 @@ namespace BrileRix
 		public void remove_Change(_ICustomizeImageEditEvents_ChangeEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -635,7 +635,7 @@ namespace BrileRix
 		public void remove_ContextClick(_ICommandStaticEvents_ContextClickEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
@@ -684,7 +684,7 @@ namespace BrileRix
 		public void remove_Click(_ICommandStaticEvents_ClickEventHandler handler) {
 			System.Threading.Monitor.Enter(this);
 			try { 
-				int intI = m_aEventSinkHelpers.Count;
+				int intI = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				int intJ = 0;
 				if (0 < intI) {
 					do {
