@@ -55,7 +55,7 @@ namespace BrileRix
             {
                 // The count is read before RemoveAt. After a removal it is stale, which is why the
                 // loop breaks at once.
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = (this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     BrileRix._ICommandCustomPopupEvents_SinkHelper sinkHelper = (BrileRix._ICommandCustomPopupEvents_SinkHelper)this.m_aEventSinkHelpers[index];
@@ -105,7 +105,7 @@ namespace BrileRix
         {
             lock(this)
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = (this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                      BrileRix._ICommandCustomPopupEvents_SinkHelper sinkHelper = (BrileRix._ICommandCustomPopupEvents_SinkHelper)this.m_aEventSinkHelpers[index];
@@ -145,7 +145,7 @@ namespace BrileRix
         {
             lock(this)
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = (this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     BrileRix._ICommandCustomPopupEvents_SinkHelper sinkHelper = (BrileRix._ICommandCustomPopupEvents_SinkHelper)this.m_aEventSinkHelpers[index];
@@ -185,7 +185,7 @@ namespace BrileRix
         {
             lock(this)
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = (this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     BrileRix._ICommandCustomPopupEvents_SinkHelper sinkHelper = (BrileRix._ICommandCustomPopupEvents_SinkHelper)this.m_aEventSinkHelpers[index];
@@ -225,7 +225,7 @@ namespace BrileRix
         {
             lock(this)
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = (this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     BrileRix._ICommandCustomPopupEvents_SinkHelper sinkHelper = (BrileRix._ICommandCustomPopupEvents_SinkHelper)this.m_aEventSinkHelpers[index];
