@@ -98,7 +98,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			// A handler that was never added matches nothing, and the call returns without
     			// calling the component.
     			for (i = 0; i < cnt; i++) 
@@ -168,7 +168,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._IPopupWindowFormEvents_SinkHelper s = (BrileRix._IPopupWindowFormEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -226,7 +226,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._IPopupWindowFormEvents_SinkHelper s = (BrileRix._IPopupWindowFormEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -280,7 +280,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._IPopupWindowFormEvents_SinkHelper s = (BrileRix._IPopupWindowFormEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -334,7 +334,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._IPopupWindowFormEvents_SinkHelper s = (BrileRix._IPopupWindowFormEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -388,7 +388,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._IPopupWindowFormEvents_SinkHelper s = (BrileRix._IPopupWindowFormEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -442,7 +442,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._IPopupWindowFormEvents_SinkHelper s = (BrileRix._IPopupWindowFormEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -496,7 +496,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._IPopupWindowFormEvents_SinkHelper s = (BrileRix._IPopupWindowFormEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -610,7 +610,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._ICommandWindowListEvents_SinkHelper s = (BrileRix._ICommandWindowListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -667,7 +667,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._ICommandWindowListEvents_SinkHelper s = (BrileRix._ICommandWindowListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -721,7 +721,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._ICommandWindowListEvents_SinkHelper s = (BrileRix._ICommandWindowListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -831,7 +831,7 @@ namespace BrileRix
     		try
     		{
     			int i, cnt;
-    			cnt = m_aEventSinkHelpers.Count;
+    			cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
     			for (i = 0; i < cnt; i++) 
     			{
     				BrileRix._ICommandBarPopupBarEvents_SinkHelper s = (BrileRix._ICommandBarPopupBarEvents_SinkHelper)m_aEventSinkHelpers[i];
