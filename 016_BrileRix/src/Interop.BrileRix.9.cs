@@ -88,7 +88,7 @@ namespace BrileRix
                 int index = 0;
                 // This captures the count before any removal; the release check below depends on
                 // that value.
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < count)
                 {
                     // This finds the first sink whose Float delegate equals the handler. Sinks
@@ -166,7 +166,7 @@ namespace BrileRix
             try
             {
                 int index = 0;
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < count)
                 {
                     while (((_ICommandBarToolBarEvents_SinkHelper) m_aEventSinkHelpers[index]
@@ -231,7 +231,7 @@ namespace BrileRix
             try
             {
                 int index = 0;
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < count)
                 {
                     while (((_ICommandBarToolBarEvents_SinkHelper) m_aEventSinkHelpers[index]
@@ -295,7 +295,7 @@ namespace BrileRix
             try
             {
                 int index = 0;
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < count)
                 {
                     while (((_ICommandBarToolBarEvents_SinkHelper) m_aEventSinkHelpers[index]
@@ -359,7 +359,7 @@ namespace BrileRix
             try
             {
                 int index = 0;
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < count)
                 {
                     while (((_ICommandBarToolBarEvents_SinkHelper) m_aEventSinkHelpers[index]
@@ -423,7 +423,7 @@ namespace BrileRix
             try
             {
                 int index = 0;
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < count)
                 {
                     while (((_ICommandBarToolBarEvents_SinkHelper) m_aEventSinkHelpers[index]
@@ -487,7 +487,7 @@ namespace BrileRix
             try
             {
                 int index = 0;
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < count)
                 {
                     while (((_ICommandBarToolBarEvents_SinkHelper) m_aEventSinkHelpers[index]
