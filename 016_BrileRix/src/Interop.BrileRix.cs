@@ -100,7 +100,7 @@ namespace BrileRix {
             System.Threading.Monitor.Enter(this);
             try {
                 // The count covers sinks of every event type, not only Resize sinks.
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     // Delegate Equals compares target and method, so a newly created delegate for
@@ -166,7 +166,7 @@ namespace BrileRix {
         public void remove_ExitFocus(_IDocumentWindowFormEvents_ExitFocusEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_ExitFocusDelegate != null) 
@@ -215,7 +215,7 @@ namespace BrileRix {
         public void remove_EnterFocus(_IDocumentWindowFormEvents_EnterFocusEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_EnterFocusDelegate != null) 
@@ -264,7 +264,7 @@ namespace BrileRix {
         public void remove_ContextClick(_IDocumentWindowFormEvents_ContextClickEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_ContextClickDelegate != null) 
@@ -314,7 +314,7 @@ namespace BrileRix {
         public void remove_ScrollHorizontal(_IDocumentWindowFormEvents_ScrollHorizontalEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_ScrollHorizontalDelegate != null) 
@@ -363,7 +363,7 @@ namespace BrileRix {
         public void remove_ScrollVertical(_IDocumentWindowFormEvents_ScrollVerticalEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_ScrollVerticalDelegate != null) 
@@ -412,7 +412,7 @@ namespace BrileRix {
         public void remove_Show(_IDocumentWindowFormEvents_ShowEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_ShowDelegate != null) 
@@ -461,7 +461,7 @@ namespace BrileRix {
         public void remove_Showing(_IDocumentWindowFormEvents_ShowingEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_ShowingDelegate != null) 
@@ -510,7 +510,7 @@ namespace BrileRix {
         public void remove_Dtalvelor(_IDocumentWindowFormEvents_DtalvelorEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_DbeldaVanelegate != null) 
@@ -559,7 +559,7 @@ namespace BrileRix {
         public void remove_Activate(_IDocumentWindowFormEvents_ActivateEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_ActivateDelegate != null) 
@@ -608,7 +608,7 @@ namespace BrileRix {
         public void remove_Hide(_IDocumentWindowFormEvents_HideEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_HideDelegate != null) 
@@ -657,7 +657,7 @@ namespace BrileRix {
         public void remove_Hiding(_IDocumentWindowFormEvents_HidingEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tmpCount = this.m_aEventSinkHelpers.Count;
+                int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
                     if (((tmp_EventSink.m_HidingDelegate != null) 
@@ -687,10 +687,26 @@ namespace BrileRix {
         }
         
         /// <summary>
-        /// Only suppresses finalization. Advised sinks and the connection point are detached and
-        /// released only through the remove_ methods.
+        /// Detaches every advised sink and releases the connection point, then suppresses
+        /// finalization.
         /// </summary>
         public void Dispose() {
+            System.Threading.Monitor.Enter(this);
+            try {
+                if ((this.m_ConnectionPoint != null)) {
+                    int tmpCount = this.m_aEventSinkHelpers.Count;
+                    for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
+                        global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
+                        this.m_ConnectionPoint.Unadvise(tmp_EventSink.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                    this.m_aEventSinkHelpers = null;
+                }
+            }
+            finally {
+                System.Threading.Monitor.Exit(this);
+            }
             System.GC.SuppressFinalize(this);
         }
     }
