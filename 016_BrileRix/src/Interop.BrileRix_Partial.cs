@@ -61,7 +61,7 @@ namespace BrileRix {
         int i;
         // n is the count before removal, so it still reflects whether other sinks existed once
         // RemoveAt has run.
-        int n = m_aEventSinkHelpers.Count;
+        int n = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
         for (i = 0; (i < n); i = (i + 1)) {
           _ICommandToolButtonEvents_SinkHelper eventSinkHelper = ((_ICommandToolButtonEvents_SinkHelper)(m_aEventSinkHelpers[i]));
           // Sinks made for other events have a null field here and are skipped. Only the first
@@ -111,7 +111,7 @@ namespace BrileRix {
       try
       {
         int i;
-        int n = m_aEventSinkHelpers.Count;
+        int n = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
         for (i = 0; (i < n); i = (i + 1)) {
           _ICommandToolButtonEvents_SinkHelper eventSinkHelper = ((_ICommandToolButtonEvents_SinkHelper)(m_aEventSinkHelpers[i]));
           if ((((eventSinkHelper.m_ContextClickDelegate != null) 
@@ -155,7 +155,7 @@ namespace BrileRix {
       try
       {
         int i;
-        int n = m_aEventSinkHelpers.Count;
+        int n = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
         for (i = 0; (i < n); i = (i + 1)) {
           _ICommandToolButtonEvents_SinkHelper eventSinkHelper = ((_ICommandToolButtonEvents_SinkHelper)(m_aEventSinkHelpers[i]));
           if ((((eventSinkHelper.m_HighlightDelegate != null) 
@@ -199,7 +199,7 @@ namespace BrileRix {
       try
       {
         int i;
-        int n = m_aEventSinkHelpers.Count;
+        int n = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
         for (i = 0; (i < n); i = (i + 1)) {
           _ICommandToolButtonEvents_SinkHelper eventSinkHelper = ((_ICommandToolButtonEvents_SinkHelper)(m_aEventSinkHelpers[i]));
           if ((((eventSinkHelper.m_ClickDelegate != null) 
@@ -277,7 +277,7 @@ namespace BrileRix {
       try
       {
         int i;
-        int n = m_aEventSinkHelpers.Count;
+        int n = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
         for (i = 0; (i < n); i = (i + 1)) {
           _ICommandBarPopupMenuBarEvents_SinkHelper eventSinkHelper = ((_ICommandBarPopupMenuBarEvents_SinkHelper)(m_aEventSinkHelpers[i]));
           if ((((eventSinkHelper.m_ContextClickDelegate != null) 
@@ -354,7 +354,7 @@ namespace BrileRix {
       try
       {
         int i;
-        int n = m_aEventSinkHelpers.Count;
+        int n = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
         for (i = 0; (i < n); i = (i + 1)) {
           _ICustomizeCommandsListEvents_SinkHelper eventSinkHelper = ((_ICustomizeCommandsListEvents_SinkHelper)(m_aEventSinkHelpers[i]));
           if ((((eventSinkHelper.m_ClickDelegate != null) 
