@@ -354,7 +354,7 @@ namespace Infragistics.WebUI.WebControls {
         protected virtual Color GetValue(string id, Color def)
         {
             object v = ViewState[id];
-            return v is int ? (Color)v : def;
+            return v is Color ? (Color)v : def;
         }
 
         protected internal StyleRepository Styles { get { return styleRepo; } }
