@@ -13,8 +13,8 @@ namespace Infragistics.WebUI.Design
 	{		
 		private IWindowsFormsEditorService edSvc = null;
 		/// <summary>
-		/// MinValue marks that no date was picked; it is kept between edits because this editor
-		/// instance is reused.
+		/// MinValue marks that no date was picked; it is reset at the start of each drop-down
+		/// because this editor instance is reused.
 		/// </summary>
 		private DateTime selectedDate = DateTime.MinValue;
 			
@@ -72,6 +72,7 @@ namespace Infragistics.WebUI.Design
 			// A single day is selected, so SelectionStart is the whole answer.
 			mc.MaxSelectionCount = 1;
 
+			this.selectedDate = DateTime.MinValue;
 			// Blocks until DateSelected closes the drop-down or the user dismisses it.
 			edSvc.DropDownControl(mc);
 
