@@ -187,14 +187,15 @@ namespace Infragistics.WebUI.WebDropDown
                 int intHeight;
                 foreach (string s in this.rp.combo.Attributes.CssStyle.Keys)
                 {
+                    string cssValue = rp.combo.Attributes.CssStyle[s];
                     if (s.ToLower(System.Globalization.CultureInfo.InvariantCulture) == "height")
                     {
                         // a height below the default height of 22px is raised to 22px.
-                        intHeight = Int32.Parse(rp.combo.Attributes[s]);
+                        intHeight = (int)new System.Web.UI.WebControls.Unit(cssValue, System.Globalization.CultureInfo.InvariantCulture).Value;
                         if (intHeight < 22)
-                            rp.combo.Attributes[s] = "22px";
+                            cssValue = "22px";
                     }
-                    this.w(s + ":" + rp.combo.Attributes.CssStyle[s] + ";");
+                    this.w(s + ":" + cssValue + ";");
                 }
             }
             this.w(this.writeStyles(this.rp.Style));
