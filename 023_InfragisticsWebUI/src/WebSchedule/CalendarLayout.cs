@@ -1765,12 +1765,10 @@ namespace Infragistics.WebUI.WebSchedule
             // CreateStyle and the ViewState getter.
             isTrackingViewState = true;
 
-            // Without a bag, the method returns here and existing styles are not told to track.
-            // Only styles created after this point track through the flag.
-            if( null == viewState )
-                return;
-
-            ((IStateManager)viewState).TrackViewState();
+            // Without a bag, only the existing styles below are told to track. Styles created
+            // after this point track through the flag.
+            if( null != viewState )
+                ((IStateManager)viewState).TrackViewState();
 
             // Only styles that already exist are told to track. Calling the style getters here
             // would create every style.
