@@ -97,7 +97,7 @@ namespace Infragistics.WebUI.WebSchedule.Util
 					PropertyDescriptor propDesc = TypeDescriptor.GetProperties( currentObj ).Find( config.Name, ignoreCase );
 					if ( propDesc != null && propDesc.IsBrowsable )
 					{
-						ProcessXmlData ( control, config, propDesc.GetValue( currentObj ) );
+						ProcessXmlData ( control, config, propDesc.GetValue( currentObj ), ignoreCase );
 					}
 				}
 			}
