@@ -926,14 +926,13 @@ namespace Infragistics.WebUI.WebSchedule
 
 			// The postback-event path fires the events now. The post-data path only flags changes
 			// and returns true, so the page later calls RaisePostDataChangedEvent.
-			if (raise)
+			bool fire = raise;
+			if (! CalendarLayout.EqualDay(this.postValue, oldValue)) {
+				postChangeValue = PostChange.On;	raise = true;	}
+			if (! CalendarLayout.EqualMonth(this.postVisMonth, oldVisMonth)) {
+				postChangeVisibleMonth = PostChange.On;	raise = true; 	}
+			if (fire)
 				((IPostBackDataHandler) this).RaisePostDataChangedEvent();
-			else {
-				if (! CalendarLayout.EqualDay(this.postValue, oldValue)) {
-					postChangeValue = PostChange.On;	raise = true;	}
-				if (! CalendarLayout.EqualMonth(this.postVisMonth, oldVisMonth)) {
-					postChangeVisibleMonth = PostChange.On;	raise = true; 	}
-			}
 
 			return raise;
 		}
