@@ -337,13 +337,16 @@ namespace Omnipotent
 
 			if (postedValue != "none")
 			{
-				if (this.Color == System.Drawing.ColorTranslator.FromHtml(postedValue))
+				System.Drawing.Color posted;
+				try { posted = System.Drawing.ColorTranslator.FromHtml(postedValue); }
+				catch (Exception) { return false; }
+				if (this.Color == posted)
 				{
 					return false;
 				}
 				else
 				{
-               this.Color = System.Drawing.ColorTranslator.FromHtml(postedValue);
+               this.Color = posted;
 					return true;
 				}
 			}
