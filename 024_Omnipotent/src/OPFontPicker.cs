@@ -272,15 +272,15 @@ namespace Omnipotent
 			if (IncludeDefault == true)
 			{
 				writer.Write("\n\t<TR id='span' index=0><TD>(default font)</TD></TR>");
-				// Shifts the following rows by one so their index matches the position after the
-				// default entry.
+				// Shifts the installed-font rows by one so their index matches the position after the
+				// default entry; List rows keep their own Items index.
 				offset = 1;
 			}
 			if (FontSource == OPFontSource.List)
 			{
 				for (int i=0;i<Items.Count;i++)
 				{
-					writer.Write("\n\t<TR id='span' index=" + (i+offset).ToString() + " ><TD>");
+					writer.Write("\n\t<TR id='span' index=" + i.ToString() + " ><TD>");
 					writer.Write(HttpUtility.HtmlEncode(Items[i].ToString()));
 					writer.Write("</TD></TR>");
 				}
