@@ -653,6 +653,12 @@ namespace Omnipotent
 		/// </summary>
 		protected override void RenderContents(HtmlTextWriter writer)
 		{			
+			// without a rebind on this request the browser has not been detected yet
+			if (_browser == null)
+			{
+				DetectBrowser();
+				if (this._copout) InitialiseDownlevelControl();
+			}
 			if (_copout)
 			{
 				base.RenderContents(writer);
