@@ -72,7 +72,7 @@ namespace BrileRix
                 // The count is captured before any removal. With 2 sinks, removing one leaves the
                 // connection point in place. With 1 sink the test below sees 1, and the connection
                 // point is released.
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -145,7 +145,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_CollapseDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -203,7 +203,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_FloatDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -261,7 +261,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_DockDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -319,7 +319,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_ResizeDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -377,7 +377,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_ExitFocusDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -437,7 +437,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_EnterFocusDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -497,7 +497,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_ContextClickDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -557,7 +557,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_ScrollHorizontalDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -616,7 +616,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_ScrollVerticalDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -674,7 +674,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_ShowDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -732,7 +732,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_ShowingDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -792,7 +792,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_DbeldaVanelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -850,7 +850,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_ActivateDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -908,7 +908,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_HideDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -966,7 +966,7 @@ namespace BrileRix
             // Same pattern as remove_Expand, matching on m_HidingDelegate.
             lock (this)
             {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];

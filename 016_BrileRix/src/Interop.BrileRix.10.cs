@@ -106,7 +106,7 @@ namespace BrileRix
             {
                 // Captured before RemoveAt. It therefore counts the helper being removed, and
                 // still counts helpers for other events sharing this connection point.
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 // An empty list skips the loop, since the do-while would otherwise read index 0
                 // before checking the bound.
@@ -192,7 +192,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -262,7 +262,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -331,7 +331,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -400,7 +400,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -469,7 +469,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -538,7 +538,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -685,7 +685,7 @@ namespace BrileRix
             {
                 // Counts helpers for all popup events, taken before the removal. A value of 1
                 // means this removal empties the list.
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -757,7 +757,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -827,7 +827,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -897,7 +897,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {
@@ -967,7 +967,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                System.Int32 len_var = m_aEventSinkHelpers.Count;
+                System.Int32 len_var = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 System.Int32 i_var = 0;
                 if (0 < len_var)
                 {

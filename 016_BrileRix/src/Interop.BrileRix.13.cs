@@ -79,7 +79,7 @@ namespace BrileRix {
         public void remove_Click(_ICustomizeToolBarsListEvents_ClickEventHandler value) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tempEventSinkCount = this.m_aEventSinkHelpers.Count;
+                int tempEventSinkCount = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 int i = 0;
                 if ((i < tempEventSinkCount)) {
                     do  {
@@ -203,7 +203,7 @@ namespace BrileRix {
         public void remove_ContextClick(_ICommandBarStatusBarEvents_ContextClickEventHandler value) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tempEventSinkCount = this.m_aEventSinkHelpers.Count;
+                int tempEventSinkCount = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 int i = 0;
                 if ((i < tempEventSinkCount)) {
                     do  {
@@ -255,7 +255,7 @@ namespace BrileRix {
         public void remove_Show(_ICommandBarStatusBarEvents_ShowEventHandler value) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tempEventSinkCount = this.m_aEventSinkHelpers.Count;
+                int tempEventSinkCount = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 int i = 0;
                 if ((i < tempEventSinkCount)) {
                     do  {
@@ -302,7 +302,7 @@ namespace BrileRix {
         public void remove_Showing(_ICommandBarStatusBarEvents_ShowingEventHandler value) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tempEventSinkCount = this.m_aEventSinkHelpers.Count;
+                int tempEventSinkCount = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 int i = 0;
                 if ((i < tempEventSinkCount)) {
                     do  {
@@ -349,7 +349,7 @@ namespace BrileRix {
         public void remove_Hide(_ICommandBarStatusBarEvents_HideEventHandler value) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tempEventSinkCount = this.m_aEventSinkHelpers.Count;
+                int tempEventSinkCount = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 int i = 0;
                 if ((i < tempEventSinkCount)) {
                     do  {
@@ -396,7 +396,7 @@ namespace BrileRix {
         public void remove_Hiding(_ICommandBarStatusBarEvents_HidingEventHandler value) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tempEventSinkCount = this.m_aEventSinkHelpers.Count;
+                int tempEventSinkCount = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 int i = 0;
                 if ((i < tempEventSinkCount)) {
                     do  {
@@ -502,7 +502,7 @@ namespace BrileRix {
         public void remove_ContextClick(_ICommandMRUFileListEvents_ContextClickEventHandler value) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tempEventSinkCount = this.m_aEventSinkHelpers.Count;
+                int tempEventSinkCount = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 int i = 0;
                 if ((i < tempEventSinkCount)) {
                     do  {
@@ -557,7 +557,7 @@ namespace BrileRix {
         public void remove_Highlight(_ICommandMRUFileListEvents_HighlightEventHandler value) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tempEventSinkCount = this.m_aEventSinkHelpers.Count;
+                int tempEventSinkCount = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 int i = 0;
                 if ((i < tempEventSinkCount)) {
                     do  {
@@ -604,7 +604,7 @@ namespace BrileRix {
         public void remove_Click(_ICommandMRUFileListEvents_ClickEventHandler value) {
             System.Threading.Monitor.Enter(this);
             try {
-                int tempEventSinkCount = this.m_aEventSinkHelpers.Count;
+                int tempEventSinkCount = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 int i = 0;
                 if ((i < tempEventSinkCount)) {
                     do  {

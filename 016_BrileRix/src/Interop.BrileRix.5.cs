@@ -86,7 +86,7 @@ namespace BrileRix
             {
                 // This count is taken before the removal, so it includes the subscription about to
                 // be dropped.
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;
@@ -161,7 +161,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;
@@ -226,7 +226,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;
@@ -291,7 +291,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;
@@ -355,7 +355,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;
@@ -484,7 +484,7 @@ namespace BrileRix
             {
                 // This count includes the sink about to be removed. A count of 1 means this
                 // removal empties the provider.
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;
@@ -552,7 +552,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;
@@ -617,7 +617,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;
@@ -682,7 +682,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;
@@ -746,7 +746,7 @@ namespace BrileRix
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp_count = m_aEventSinkHelpers.Count;
+                int tmp_count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if (0 < tmp_count)
                 {
                     int i = 0;

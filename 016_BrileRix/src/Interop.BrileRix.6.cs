@@ -84,7 +84,7 @@ namespace BrileRix {
                 // existed. Example: with 3 helpers and a match at index 1, the list drops to 2 and
                 // the connection point stays. With 1 helper, the list empties and the connection
                 // point is released.
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 // An empty list skips the loop, so no index is ever read.
                 if ((0 < count)) {
@@ -149,7 +149,7 @@ namespace BrileRix {
         public void remove_GotFocus(_ICommandComboBoxEvents_GotFocusEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -204,7 +204,7 @@ namespace BrileRix {
         public void remove_DropDown(_ICommandComboBoxEvents_DropDownEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -259,7 +259,7 @@ namespace BrileRix {
         public void remove_ContextClick(_ICommandComboBoxEvents_ContextClickEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -313,7 +313,7 @@ namespace BrileRix {
         public void remove_KeyUp(_ICommandComboBoxEvents_KeyUpEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -367,7 +367,7 @@ namespace BrileRix {
         public void remove_KeyPress(_ICommandComboBoxEvents_KeyPressEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -421,7 +421,7 @@ namespace BrileRix {
         public void remove_KeyDown(_ICommandComboBoxEvents_KeyDownEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -475,7 +475,7 @@ namespace BrileRix {
         public void remove_Change(_ICommandComboBoxEvents_ChangeEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -529,7 +529,7 @@ namespace BrileRix {
         public void remove_Highlight(_ICommandComboBoxEvents_HighlightEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -584,7 +584,7 @@ namespace BrileRix {
         public void remove_Click(_ICommandComboBoxEvents_ClickEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -686,7 +686,7 @@ namespace BrileRix {
             System.Threading.Monitor.Enter(this);
             try {
                 // Read before RemoveAt, so a value of 1 means the list is now empty.
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -784,7 +784,7 @@ namespace BrileRix {
         public void remove_Resize(_IClientEvents_ResizeEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
@@ -882,7 +882,7 @@ namespace BrileRix {
         public void remove_Click(_ICustomizeCategoriesListEvents_ClickEventHandler h) {
             System.Threading.Monitor.Enter(this);
             try {
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int index = 0;
                 if ((0 < count)) {
                     do {
