@@ -1017,11 +1017,22 @@ namespace BrileRix
         }
 
         /// <summary>
-        /// This only suppresses finalization. Sinks stay advised and the connection point stays
-        /// held until each handler is removed through its remove_ method.
+        /// Unadvises every sink still connected and releases the connection point, then
+        /// suppresses finalization.
         /// </summary>
         public void Dispose()
         {
+            lock (this)
+            {
+                if (m_ConnectionPoint != null)
+                {
+                    foreach (_IDockWindowFormEvents_SinkHelper sink in m_aEventSinkHelpers)
+                        m_ConnectionPoint.Unadvise(sink.m_dwCookie);
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
+                    m_ConnectionPoint = null;
+                    m_aEventSinkHelpers = null;
+                }
+            }
             System.GC.SuppressFinalize(this);
         }
     }
