@@ -108,7 +108,7 @@ public class MenuItems: ICollection
 	{
 		// Only the first child with a matching ID is found, and it is compared ordinally.
 		foreach (XmlNode curChild in _parentGroup.GroupNode.ChildNodes)
-			if (curChild.Attributes [ "ID" ] != null)
+			if (curChild.Attributes != null && curChild.Attributes [ "ID" ] != null)
 				if (curChild.Attributes [ "ID" ].Value == ItemID)
 					return (XmlElement) curChild;
 		return null;
