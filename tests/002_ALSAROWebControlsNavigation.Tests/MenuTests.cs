@@ -114,5 +114,20 @@ namespace ALSARO.WebControls.Navigation.Tests
             Assert.Equal("search", selected.ItemID);
             Assert.Equal("Search", selected.Item.Label);
         }
+
+        [Fact]
+        public void FloatingMenuThatStartsAtASubGroupRendersAndFloatsThatGroup()
+        {
+            var menu = MenuBehindLicenceCheck(NewRequest());
+            menu.LoadMenuData(MenuXml.Replace("<MenuItem ID=\"tools\" Label=\"Tools\"><MenuGroup>", "<MenuItem ID=\"tools\" Label=\"Tools\"><MenuGroup ID=\"toolsGroup\">"));
+            menu.RenderStartGroupID = "toolsGroup";
+            menu.FloatingAlignment = ASPnetMenuAlignment.TopLeft;
+
+            string html = Render(menu);
+
+            Assert.Contains(">Search<", html);
+            Assert.DoesNotContain(">Home<", html);
+            Assert.Contains("aspnm_el('menu1g1')", html);
+        }
     }
 }

@@ -42,4 +42,22 @@ public class WebCalendarTests
         Assert.Contains("id=\"cal_d16\" class=\"cal1\">17", html);
         Assert.Contains("id=\"cal_d29\" class=\"cal2\">1", html);
     }
+
+    [Fact]
+    public void PostBackEventWithANewDateRaisesValueChangedAndVisibleMonthChanged()
+    {
+        WebCalendar calendar = CreateBehindLicenceCheck();
+        calendar.ID = "cal";
+        calendar.Layout.SelectedDate = new DateTime(2004, 2, 17);
+        calendar.Layout.VisibleMonth = new DateTime(2004, 2, 1);
+        bool valueChanged = false, monthChanged = false;
+        calendar.ValueChanged += delegate { valueChanged = true; };
+        calendar.VisibleMonthChanged += delegate { monthChanged = true; };
+
+        ((IPostBackEventHandler)calendar).RaisePostBackEvent("20040305");
+
+        Assert.Equal(new DateTime(2004, 3, 5), calendar.Layout.SelectedDate);
+        Assert.True(valueChanged);
+        Assert.True(monthChanged);
+    }
 }

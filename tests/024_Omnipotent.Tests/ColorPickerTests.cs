@@ -31,5 +31,16 @@ namespace Omnipotent.Tests
             Assert.Equal(Color.Blue.ToArgb(), picker.Color.ToArgb());
             Assert.True(picked);
         }
+    
+
+        [Fact]
+        public void PostedTextThatIsNoColourLeavesThePickersColour()
+        {
+            var picker = new OPColorPicker { ID = "opc", Color = Color.Red };
+
+            Assert.False(picker.LoadPostData("opc", new NameValueCollection { { "_opc", "reddish" } }));
+
+            Assert.Equal(Color.Red.ToArgb(), picker.Color.ToArgb());
+        }
     }
 }
