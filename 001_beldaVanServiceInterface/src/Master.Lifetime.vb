@@ -53,7 +53,7 @@ Partial Public Class Master
     ''' thread.
     ''' </summary>
     Private WithEvents aTimer As New System.Timers.Timer(500)
-    Private dtalveLorService As Boolean = False
+    Private serviceCallFailed As Boolean = False
 
     Private CancelExecution As Boolean = False
 

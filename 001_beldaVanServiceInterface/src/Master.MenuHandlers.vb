@@ -377,9 +377,9 @@ Partial Public Class Master
 
         Catch ex As Exception
             ExceptionManager.Publish(ex)
-            ' A failed Windows service call sets dtalveLorService, and the function then returns
+            ' A failed Windows service call sets serviceCallFailed, and the function then returns
             ' False by default.
-            If Not mnuRunInteractive.Checked Then dtalveLorService = True
+            If Not mnuRunInteractive.Checked Then serviceCallFailed = True
         End Try
     End Function
 
