@@ -80,7 +80,7 @@ namespace AxBrileRix
                             "", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 // The control hands back an OLE picture; AxHost converts it into a managed Image
                 // for callers.
-                return ((System.Drawing.Image)(System.Windows.Forms.AxHost.GetPictureFromIPicture(this.ocx.Picture)));
+                return System.Windows.Forms.AxHost.GetPictureFromIPicture(this.ocx.Picture);
             }
             set
             {
@@ -105,7 +105,7 @@ namespace AxBrileRix
                             "", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 // The mask uses the same picture conversion as Picture, so both sides stay in the
                 // same format.
-                return ((System.Drawing.Image)(System.Windows.Forms.AxHost.GetPictureFromIPicture(this.ocx.Mask)));
+                return System.Windows.Forms.AxHost.GetPictureFromIPicture(this.ocx.Mask);
             }
             set
             {

@@ -106,9 +106,9 @@ namespace AxBrileRix {
                 // Stored on the base first, so a color set before attachment is not lost.
                 base.BackColor = value;
                 if ((this.ocx != null)) {
-                    // The OLE color is cast to uint because the control's property is declared
-                    // with that type.
-                    this.ocx.BackColor = ((uint)(GetOleColorFromColor(value)));
+                    // The control's property is declared as uint, the type GetOleColorFromColor
+                    // returns.
+                    this.ocx.BackColor = GetOleColorFromColor(value);
                 }
             }
         }
