@@ -32,7 +32,7 @@ Friend Module SQLModule
     ' Connects a specific SQLHDBC to a given driver 
     ' or datasource.
     Private Declare Function SQLBrowseConnect Lib "odbc32.dll" (ByVal hdbc As Integer, ByVal szConnStrIn As String, _
-    ByVal cbConnStrIn As Short, ByVal ByValszConnStrOut As String, ByVal cbConnStrOutMax _
+    ByVal cbConnStrIn As Short, ByVal szConnStrOut As String, ByVal cbConnStrOutMax _
     As Short, ByRef pcbconnstrout As Short) As Short
 
     ' Disconnects a connection. Called when finished with 
