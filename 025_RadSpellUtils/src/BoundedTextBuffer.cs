@@ -20,8 +20,8 @@ internal BoundedTextBuffer ( int maxLength , TextBufferOwner owner )
 	this . _maxLength = maxLength ;
 	this . _owner = owner ;
 	// Both builders take their initial capacity from the owner.
-	this . _primary = new StringBuilder ( owner . x920eb9d458318ed7 ( ) ) ;
-	this . _secondary = new StringBuilder ( owner . x920eb9d458318ed7 ( ) ) ;
+	this . _primary = new StringBuilder ( owner . GetInitialCapacity ( ) ) ;
+	this . _secondary = new StringBuilder ( owner . GetInitialCapacity ( ) ) ;
 }
 
 internal void Append ( char value )

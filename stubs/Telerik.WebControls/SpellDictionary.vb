@@ -67,7 +67,7 @@ Namespace Telerik.RadSpellUtils
     Public Class TextBufferOwner
         Private Const InitialCapacity As Integer = 32
 
-        Friend Function x920eb9d458318ed7() As Integer
+        Friend Function GetInitialCapacity() As Integer
             Return InitialCapacity
         End Function
 
