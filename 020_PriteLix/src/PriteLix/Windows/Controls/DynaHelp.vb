@@ -208,7 +208,7 @@ Public Class DynaHelp
                     For theCount = 0 To UBound(SA)
                         ' Only the search word is lowercased; the key is compared as stored, by
                         ' substring.
-                        If theKey.IndexOf(LCase(CStr(SA(theCount)))) >= 0 Then
+                        If theKey.IndexOf(LCase(SA(theCount))) >= 0 Then
                             ' Values are comma-separated lists of numbers. A comma is appended
                             ' when missing so joined lists stay separated, e.g. "3,7" and "9,"
                             ' give "3,7,9,".
@@ -456,8 +456,8 @@ Public Class DynaHelp
                     ' InStr is 1-based, so subtracting 1 gives the 0-based position of "|".
                     ' Math.Max keeps an entry with no "|" from failing and gives it an empty
                     ' title. "Setup|setup.htm" yields title "Setup" and Tag "setup.htm".
-                    theNode = New Infragistics.Win.UltraWinTree.UltraTreeNode(CStr(SA(theCount)).Substring(0, Math.Max(InStr(SA(theCount), "|") - 1, 0)))
-                    theNode.Tag = CStr(SA(theCount)).Substring(CStr(SA(theCount)).IndexOf("|") + 1, CStr(SA(theCount)).Length - (CStr(SA(theCount)).IndexOf("|") + 1))
+                    theNode = New Infragistics.Win.UltraWinTree.UltraTreeNode(SA(theCount).Substring(0, Math.Max(InStr(SA(theCount), "|") - 1, 0)))
+                    theNode.Tag = SA(theCount).Substring(SA(theCount).IndexOf("|") + 1, SA(theCount).Length - (SA(theCount).IndexOf("|") + 1))
                     If theDup.ContainsKey(theNode.Text) Then
                         theDup.Item(theNode.Text) = theDup.Item(theNode.Text) + 1
                     Else
