@@ -150,7 +150,7 @@ Public Class Java
                 writer.Append(" MAYSCRIPT")
             End If
             If _Name.Length <> 0 Then
-                writer.Append(" NAME=""" & CType(_Name, String) & """")
+                writer.Append(" NAME=""" & _Name & """")
             End If
             writer.Append(" >")
 
