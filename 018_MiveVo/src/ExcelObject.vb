@@ -390,7 +390,7 @@ Public Class ExcelObject
                     fieldList.Add(cFieldName, cFieldName)
 
                     ' Get the dataype
-                    Select Case CType(schemaRow.DataType, Type).Name.ToLower
+                    Select Case schemaRow.DataType.Name.ToLower
                         Case "decimal"
                             sQuery = sQuery & cFieldName & " currency, "
                         Case "int64"
@@ -701,7 +701,7 @@ Public Class ExcelObject
 
                 ' Get the dataype and size for nvarchar
                 If schemaRow.MaxLength <= 255 Then
-                    fieldList.Add(cFieldName, CType(schemaRow.DataType, Type).Name.ToLower)
+                    fieldList.Add(cFieldName, schemaRow.DataType.Name.ToLower)
                 Else
                     fieldList.Add(cFieldName, "ntext")
                 End If
