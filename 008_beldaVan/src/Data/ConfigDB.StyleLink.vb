@@ -391,7 +391,7 @@ Partial Public Class ConfigDB
     End Function
 
     Public Function GetSingleConfigStyleAttrOBJ(ByVal IDConfigStyleAttr As Integer) As ConfigStyleAttr
-        Dim ojb As ConfigStyleAttr
+        Dim obj As ConfigStyleAttr
         Try
             Dim cn As New SqlConnection(ConnectionString)
             Dim cm As New SqlCommand("lgk_GetSingleConfigStyleAttr", cn)
@@ -411,23 +411,23 @@ Partial Public Class ConfigDB
             Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
 
             If Not dr Is Nothing Then
-                ' If no row matches, ojb stays Nothing and Nothing is returned. With ThrowErrors
+                ' If no row matches, obj stays Nothing and Nothing is returned. With ThrowErrors
                 ' off, errors also return Nothing.
                 If dr.Read Then
-                    ojb = New ConfigStyleAttr
+                    obj = New ConfigStyleAttr
                     ' Each column is read by name, so the procedure's result must include every
                     ' column listed here.
-                    ojb.IDConfigStyleAttr = dr.Item("IDConfigStyleAttr")
-                    ojb.ConfigStylesID = dr.Item("ConfigStylesID")
-                    ojb.StyleType = dr.Item("StyleType")
-                    ojb.StyleName = dr.Item("StyleName")
-                    ojb.StyleAdjust = dr.Item("StyleAdjust")
-                    ojb.StyleColor = dr.Item("StyleColor")
-                    ojb.StyleFile = dr.Item("StyleFile")
-                    ojb.StyleValue = dr.Item("StyleValue")
-                    ojb.StyleDefinition = dr.Item("StyleDefinition")
-                    ojb.Release = dr.Item("Release")
-                    ojb.LastUpdated = dr.Item("LastUpdated")
+                    obj.IDConfigStyleAttr = dr.Item("IDConfigStyleAttr")
+                    obj.ConfigStylesID = dr.Item("ConfigStylesID")
+                    obj.StyleType = dr.Item("StyleType")
+                    obj.StyleName = dr.Item("StyleName")
+                    obj.StyleAdjust = dr.Item("StyleAdjust")
+                    obj.StyleColor = dr.Item("StyleColor")
+                    obj.StyleFile = dr.Item("StyleFile")
+                    obj.StyleValue = dr.Item("StyleValue")
+                    obj.StyleDefinition = dr.Item("StyleDefinition")
+                    obj.Release = dr.Item("Release")
+                    obj.LastUpdated = dr.Item("LastUpdated")
                 End If
             End If
 
@@ -437,7 +437,7 @@ Partial Public Class ConfigDB
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
         End Try
-        Return ojb
+        Return obj
     End Function
 
     Public Function GetSingleConfigStyleAttrDS(ByVal IDConfigStyleAttr As Integer) As DataSet
