@@ -149,7 +149,7 @@ Namespace Transport
                 Dim cancel As Boolean = False
                 ' The handler receives the new and old values. If cancel comes back True, the
                 ' field, the dirty flag and validation are all left as they were.
-                PropertyChange(CType(Me, Baseface), "IDFaceLayout", Value, _IDFaceLayout, cancel)
+                PropertyChange(Me, "IDFaceLayout", Value, _IDFaceLayout, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _IDFaceLayout = Value
@@ -177,7 +177,7 @@ Namespace Transport
         Set(ByVal Value As Int32)
             If Not Value = _CreatedByUsersID Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "CreatedByUsersID", Value, _CreatedByUsersID, cancel)
+                PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _CreatedByUsersID = Value
@@ -194,7 +194,7 @@ Namespace Transport
         Set(ByVal Value As DateTime)
             If Not Value = _CreatedDate Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "CreatedDate", Value, _CreatedDate, cancel)
+                PropertyChange(Me, "CreatedDate", Value, _CreatedDate, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _CreatedDate = Value
@@ -211,7 +211,7 @@ Namespace Transport
         Set(ByVal Value As Int32)
             If Not Value = _FacesID Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "FacesID", Value, _FacesID, cancel)
+                PropertyChange(Me, "FacesID", Value, _FacesID, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _FacesID = Value
@@ -228,7 +228,7 @@ Namespace Transport
         Set(ByVal Value As Int32)
             If Not Value = _fRow Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "fRow", Value, _fRow, cancel)
+                PropertyChange(Me, "fRow", Value, _fRow, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _fRow = Value
@@ -245,7 +245,7 @@ Namespace Transport
         Set(ByVal Value As Int32)
             If Not Value = _fCol Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "fCol", Value, _fCol, cancel)
+                PropertyChange(Me, "fCol", Value, _fCol, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _fCol = Value
@@ -265,7 +265,7 @@ Namespace Transport
             ' dirty, and the field keeps "".
             If Not Value = _PaneName Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "PaneName", Value, _PaneName, cancel)
+                PropertyChange(Me, "PaneName", Value, _PaneName, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _PaneName = Value
@@ -282,7 +282,7 @@ Namespace Transport
         Set(ByVal Value As String)
             If Not Value = _fWidth Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "fWidth", Value, _fWidth, cancel)
+                PropertyChange(Me, "fWidth", Value, _fWidth, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _fWidth = Value
@@ -299,7 +299,7 @@ Namespace Transport
         Set(ByVal Value As String)
             If Not Value = _fHeight Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "fHeight", Value, _fHeight, cancel)
+                PropertyChange(Me, "fHeight", Value, _fHeight, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _fHeight = Value
@@ -316,7 +316,7 @@ Namespace Transport
         Set(ByVal Value As String)
             If Not Value = _cssClass Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "cssClass", Value, _cssClass, cancel)
+                PropertyChange(Me, "cssClass", Value, _cssClass, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _cssClass = Value
@@ -333,7 +333,7 @@ Namespace Transport
         Set(ByVal Value As Int32)
             If Not Value = _ItemCount Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "ItemCount", Value, _ItemCount, cancel)
+                PropertyChange(Me, "ItemCount", Value, _ItemCount, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _ItemCount = Value
@@ -350,7 +350,7 @@ Namespace Transport
         Set(ByVal Value As Int32)
             If Not Value = _Release Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "Release", Value, _Release, cancel)
+                PropertyChange(Me, "Release", Value, _Release, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _Release = Value
@@ -367,7 +367,7 @@ Namespace Transport
         Set(ByVal Value As DateTime)
             If Not Value = _LastUpdated Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "LastUpdated", Value, _LastUpdated, cancel)
+                PropertyChange(Me, "LastUpdated", Value, _LastUpdated, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _LastUpdated = Value
@@ -384,7 +384,7 @@ Namespace Transport
         Set(ByVal Value As Int32)
             If Not Value = _DefaultPane Then
                 Dim cancel As Boolean = False
-                PropertyChange(CType(Me, Baseface), "DefaultPane", Value, _DefaultPane, cancel)
+                PropertyChange(Me, "DefaultPane", Value, _DefaultPane, cancel)
                 If Not cancel Then
                     _IsDirty = True
                     _DefaultPane = Value

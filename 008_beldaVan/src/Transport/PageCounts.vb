@@ -107,7 +107,7 @@ Namespace Transport
 			' PropertyChange and does not mark the record dirty.
 			If Value <> _IDPageCounts Then
 				Dim Cancel As Boolean = False
-				PropertyChange(CType(Me, Baseface), "IDPageCounts", Value, _IDPageCounts, Cancel)
+				PropertyChange(Me, "IDPageCounts", Value, _IDPageCounts, Cancel)
 				' The field, dirty flag and Validate are touched only when Cancel is still False
 				' after PropertyChange returns, so a cancelled change leaves the record exactly as
 				' it was.
@@ -141,7 +141,7 @@ Namespace Transport
 		Set(ByVal Value As Integer)
 			If Value <> _ElementsID Then
 				Dim Cancel As Boolean = False
-				PropertyChange(CType(Me, Baseface), "ElementsID", Value, _ElementsID, Cancel)
+				PropertyChange(Me, "ElementsID", Value, _ElementsID, Cancel)
 				If Not Cancel Then
 					_IsDirty = True
 					_ElementsID = Value
@@ -159,7 +159,7 @@ Namespace Transport
 		Set(ByVal Value As Integer)
 			If Value <> _theCount Then
 				Dim Cancel As Boolean = False
-				PropertyChange(CType(Me, Baseface), "theCount", Value, _theCount, Cancel)
+				PropertyChange(Me, "theCount", Value, _theCount, Cancel)
 				If Not Cancel Then
 					_IsDirty = True
 					_theCount = Value
@@ -177,7 +177,7 @@ Namespace Transport
 		Set(ByVal Value As Integer)
 			If Value <> _aDay Then
 				Dim Cancel As Boolean = False
-				PropertyChange(CType(Me, Baseface), "aDay", Value, _aDay, Cancel)
+				PropertyChange(Me, "aDay", Value, _aDay, Cancel)
 				If Not Cancel Then
 					_IsDirty = True
 					_aDay = Value
@@ -195,7 +195,7 @@ Namespace Transport
 		Set(ByVal Value As Integer)
 			If Value <> _aMonth Then
 				Dim Cancel As Boolean = False
-				PropertyChange(CType(Me, Baseface), "aMonth", Value, _aMonth, Cancel)
+				PropertyChange(Me, "aMonth", Value, _aMonth, Cancel)
 				If Not Cancel Then
 					_IsDirty = True
 					_aMonth = Value
@@ -213,7 +213,7 @@ Namespace Transport
 		Set(ByVal Value As Integer)
 			If Value <> _aYear Then
 				Dim Cancel As Boolean = False
-				PropertyChange(CType(Me, Baseface), "aYear", Value, _aYear, Cancel)
+				PropertyChange(Me, "aYear", Value, _aYear, Cancel)
 				If Not Cancel Then
 					_IsDirty = True
 					_aYear = Value
@@ -231,7 +231,7 @@ Namespace Transport
 		Set(ByVal Value As DateTime)
 			If Value <> _LastUpdated Then
 				Dim Cancel As Boolean = False
-				PropertyChange(CType(Me, Baseface), "LastUpdated", Value, _LastUpdated, Cancel)
+				PropertyChange(Me, "LastUpdated", Value, _LastUpdated, Cancel)
 				If Not Cancel Then
 					_IsDirty = True
 					_LastUpdated = Value
@@ -249,7 +249,7 @@ Namespace Transport
 		Set(ByVal Value As Integer)
 			If Value <> _aWeek Then
 				Dim Cancel As Boolean = False
-				PropertyChange(CType(Me, Baseface), "aWeek", Value, _aWeek, Cancel)
+				PropertyChange(Me, "aWeek", Value, _aWeek, Cancel)
 				If Not Cancel Then
 					_IsDirty = True
 					_aWeek = Value
@@ -267,7 +267,7 @@ Namespace Transport
 		Set(ByVal Value As Integer)
 			If Value <> _aHour Then
 				Dim Cancel As Boolean = False
-				PropertyChange(CType(Me, Baseface), "aHour", Value, _aHour, Cancel)
+				PropertyChange(Me, "aHour", Value, _aHour, Cancel)
 				If Not Cancel Then
 					_IsDirty = True
 					_aHour = Value

@@ -170,7 +170,7 @@ Public Class PageHistory
             ' steps.
             If Value <> _IDPageHistory Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "IDPageHistory", Value, _IDPageHistory, Cancel)
+                Me.PropertyChange(Me, "IDPageHistory", Value, _IDPageHistory, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _IDPageHistory = Value
@@ -202,7 +202,7 @@ Public Class PageHistory
         Set(ByVal Value As Integer)
             If Value <> _CustomersID Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "CustomersID", Value, _CustomersID, Cancel)
+                Me.PropertyChange(Me, "CustomersID", Value, _CustomersID, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _CustomersID = Value
@@ -220,7 +220,7 @@ Public Class PageHistory
         Set(ByVal Value As Integer)
             If Value <> _UsersID Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "UsersID", Value, _UsersID, Cancel)
+                Me.PropertyChange(Me, "UsersID", Value, _UsersID, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _UsersID = Value
@@ -238,7 +238,7 @@ Public Class PageHistory
         Set(ByVal Value As Integer)
             If Value <> _PortalID Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "PortalID", Value, _PortalID, Cancel)
+                Me.PropertyChange(Me, "PortalID", Value, _PortalID, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _PortalID = Value
@@ -256,7 +256,7 @@ Public Class PageHistory
         Set(ByVal Value As Integer)
             If Value <> _ElementsID Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "ElementsID", Value, _ElementsID, Cancel)
+                Me.PropertyChange(Me, "ElementsID", Value, _ElementsID, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _ElementsID = Value
@@ -276,7 +276,7 @@ Public Class PageHistory
             ' Nothing to an empty field counts as no change and raises no event.
             If Value <> _PreLocation Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "PreLocation", Value, _PreLocation, Cancel)
+                Me.PropertyChange(Me, "PreLocation", Value, _PreLocation, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _PreLocation = Value
@@ -294,7 +294,7 @@ Public Class PageHistory
         Set(ByVal Value As String)
             If Value <> _Location Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "Location", Value, _Location, Cancel)
+                Me.PropertyChange(Me, "Location", Value, _Location, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _Location = Value
@@ -312,7 +312,7 @@ Public Class PageHistory
         Set(ByVal Value As String)
             If Value <> _IPAddress Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "IPAddress", Value, _IPAddress, Cancel)
+                Me.PropertyChange(Me, "IPAddress", Value, _IPAddress, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _IPAddress = Value
@@ -330,7 +330,7 @@ Public Class PageHistory
         Set(ByVal Value As Date)
             If Value <> _DateStamp Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "DateStamp", Value, _DateStamp, Cancel)
+                Me.PropertyChange(Me, "DateStamp", Value, _DateStamp, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _DateStamp = Value
@@ -348,7 +348,7 @@ Public Class PageHistory
         Set(ByVal Value As Integer)
             If Value <> _ReturnTo Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "ReturnTo", Value, _ReturnTo, Cancel)
+                Me.PropertyChange(Me, "ReturnTo", Value, _ReturnTo, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _ReturnTo = Value
@@ -366,7 +366,7 @@ Public Class PageHistory
         Set(ByVal Value As Integer)
             If Value <> _Release Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "Release", Value, _Release, Cancel)
+                Me.PropertyChange(Me, "Release", Value, _Release, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _Release = Value
@@ -384,7 +384,7 @@ Public Class PageHistory
         Set(ByVal Value As Date)
             If Value <> _LastUpdated Then
                 Dim Cancel As Boolean = False
-                Me.PropertyChange(CType(Me, Baseface), "LastUpdated", Value, _LastUpdated, Cancel)
+                Me.PropertyChange(Me, "LastUpdated", Value, _LastUpdated, Cancel)
                 If Not Cancel Then
                     _IsDirty = True
                     _LastUpdated = Value

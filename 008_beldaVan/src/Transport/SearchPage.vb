@@ -127,7 +127,7 @@ Public Class SearchPage
         ' PropertyChange can veto an edit: when it leaves ValueChanged True, the field keeps its
         ' old value, _IsDirty stays as it was and Validate is not run. Every property setter below
         ' follows this same pattern.
-        Me.PropertyChange(CType(Me, Baseface), "IDSearchPage", Value, _IDSearchPage, ValueChanged)
+        Me.PropertyChange(Me, "IDSearchPage", Value, _IDSearchPage, ValueChanged)
         If Not ValueChanged Then
 					_IsDirty = True
           _IDSearchPage = Value
@@ -156,7 +156,7 @@ Public Class SearchPage
     Set(ByVal Value As Date)
       If Value <> _CreatedDate Then
         Dim ValueChanged As Boolean = False
-        Me.PropertyChange(CType(Me, Baseface), "CreatedDate", Value, _CreatedDate, ValueChanged)
+        Me.PropertyChange(Me, "CreatedDate", Value, _CreatedDate, ValueChanged)
         If Not ValueChanged Then
 					_IsDirty = True
           _CreatedDate = Value
@@ -176,7 +176,7 @@ Public Class SearchPage
       ' value changes nothing and does not mark the record dirty.
       If Value <> _PathQuery Then
         Dim ValueChanged As Boolean = False
-        Me.PropertyChange(CType(Me, Baseface), "PathQuery", Value, _PathQuery, ValueChanged)
+        Me.PropertyChange(Me, "PathQuery", Value, _PathQuery, ValueChanged)
         If Not ValueChanged Then
 					_IsDirty = True
           _PathQuery = Value
@@ -194,7 +194,7 @@ Public Class SearchPage
     Set(ByVal Value As Integer)
       If Value <> _ElementsID Then
         Dim ValueChanged As Boolean = False
-        Me.PropertyChange(CType(Me, Baseface), "ElementsID", Value, _ElementsID, ValueChanged)
+        Me.PropertyChange(Me, "ElementsID", Value, _ElementsID, ValueChanged)
         If Not ValueChanged Then
 					_IsDirty = True
           _ElementsID = Value
@@ -212,7 +212,7 @@ Public Class SearchPage
     Set(ByVal Value As Integer)
       If Value <> _PageTime Then
         Dim ValueChanged As Boolean = False
-        Me.PropertyChange(CType(Me, Baseface), "PageTime", Value, _PageTime, ValueChanged)
+        Me.PropertyChange(Me, "PageTime", Value, _PageTime, ValueChanged)
         If Not ValueChanged Then
 					_IsDirty = True
           _PageTime = Value
@@ -230,7 +230,7 @@ Public Class SearchPage
     Set(ByVal Value As String)
       If Value <> _AuthorizedRoles Then
         Dim ValueChanged As Boolean = False
-        Me.PropertyChange(CType(Me, Baseface), "AuthorizedRoles", Value, _AuthorizedRoles, ValueChanged)
+        Me.PropertyChange(Me, "AuthorizedRoles", Value, _AuthorizedRoles, ValueChanged)
         If Not ValueChanged Then
 					_IsDirty = True
           _AuthorizedRoles = Value
@@ -248,7 +248,7 @@ Public Class SearchPage
     Set(ByVal Value As Date)
       If Value <> _LastChecked Then
         Dim ValueChanged As Boolean = False
-        Me.PropertyChange(CType(Me, Baseface), "LastChecked", Value, _LastChecked, ValueChanged)
+        Me.PropertyChange(Me, "LastChecked", Value, _LastChecked, ValueChanged)
         If Not ValueChanged Then
 					_IsDirty = True
           _LastChecked = Value
@@ -266,7 +266,7 @@ Public Class SearchPage
     Set(ByVal Value As Integer)
       If Value <> _Release Then
         Dim ValueChanged As Boolean = False
-        Me.PropertyChange(CType(Me, Baseface), "Release", Value, _Release, ValueChanged)
+        Me.PropertyChange(Me, "Release", Value, _Release, ValueChanged)
         If Not ValueChanged Then
 					_IsDirty = True
           _Release = Value
@@ -284,7 +284,7 @@ Public Class SearchPage
     Set(ByVal Value As Date)
       If Value <> _LastUpdated Then
         Dim ValueChanged As Boolean = False
-        Me.PropertyChange(CType(Me, Baseface), "LastUpdated", Value, _LastUpdated, ValueChanged)
+        Me.PropertyChange(Me, "LastUpdated", Value, _LastUpdated, ValueChanged)
         If Not ValueChanged Then
 					_IsDirty = True
           _LastUpdated = Value

@@ -112,7 +112,7 @@ Namespace Transport
                     ' PropertyChange gets the new and old values before the field changes. The
                     ' assignment, the dirty flag and Validate happen only if ev is still False
                     ' afterwards.
-                    Me.PropertyChange(CType(Me, Baseface), "IDSkinStyles", Value, _IDSkinStyles, ev)
+                    Me.PropertyChange(Me, "IDSkinStyles", Value, _IDSkinStyles, ev)
                     If Not ev Then
                         _IsDirty = True
                         _IDSkinStyles = Value
@@ -140,7 +140,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _SkinsID Then
                     Dim ev As Boolean = False
-                    Me.PropertyChange(CType(Me, Baseface), "SkinsID", Value, _SkinsID, ev)
+                    Me.PropertyChange(Me, "SkinsID", Value, _SkinsID, ev)
                     If Not ev Then
                         _IsDirty = True
                         _SkinsID = Value
@@ -157,7 +157,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _ConfigStylesID Then
                     Dim ev As Boolean = False
-                    Me.PropertyChange(CType(Me, Baseface), "ConfigStylesID", Value, _ConfigStylesID, ev)
+                    Me.PropertyChange(Me, "ConfigStylesID", Value, _ConfigStylesID, ev)
                     If Not ev Then
                         _IsDirty = True
                         _ConfigStylesID = Value
@@ -174,7 +174,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Value <> _Title Then
                     Dim ev As Boolean = False
-                    Me.PropertyChange(CType(Me, Baseface), "Title", Value, _Title, ev)
+                    Me.PropertyChange(Me, "Title", Value, _Title, ev)
                     If Not ev Then
                         _IsDirty = True
                         _Title = Value
@@ -191,7 +191,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Value <> _Name Then
                     Dim ev As Boolean = False
-                    Me.PropertyChange(CType(Me, Baseface), "Name", Value, _Name, ev)
+                    Me.PropertyChange(Me, "Name", Value, _Name, ev)
                     If Not ev Then
                         _IsDirty = True
                         _Name = Value
@@ -208,7 +208,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _Release Then
                     Dim ev As Boolean = False
-                    Me.PropertyChange(CType(Me, Baseface), "Release", Value, _Release, ev)
+                    Me.PropertyChange(Me, "Release", Value, _Release, ev)
                     If Not ev Then
                         _IsDirty = True
                         _Release = Value
@@ -225,7 +225,7 @@ Namespace Transport
             Set(ByVal Value As Date)
                 If Value <> _LastUpdated Then
                     Dim ev As Boolean = False
-                    Me.PropertyChange(CType(Me, Baseface), "LastUpdated", Value, _LastUpdated, ev)
+                    Me.PropertyChange(Me, "LastUpdated", Value, _LastUpdated, ev)
                     If Not ev Then
                         _IsDirty = True
                         _LastUpdated = Value

@@ -115,7 +115,7 @@ Namespace Transport
                 Dim cancel As Boolean
                 ' Handlers receive the new value and the still-current one. The field is assigned
                 ' only afterwards, so keep this call ahead of the assignment.
-                Me.PropertyChange(CType(Me, Baseface), "IDWorkFlow", Value, _IDWorkFlow, cancel)
+                Me.PropertyChange(Me, "IDWorkFlow", Value, _IDWorkFlow, cancel)
                 ' A handler that sets cancel vetoes the change, and the field, dirty flag and
                 ' validation all stay as they were.
                 If cancel Then Exit Property
@@ -163,7 +163,7 @@ Namespace Transport
         Set(ByVal Value As Integer)
             If Value <> _CreatedByUsersID Then
                 Dim cancel As Boolean
-                Me.PropertyChange(CType(Me, Baseface), "CreatedByUsersID", Value, _CreatedByUsersID, cancel)
+                Me.PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, cancel)
                 If cancel Then Exit Property
                 _IsDirty = True
 
@@ -184,7 +184,7 @@ Namespace Transport
         Set(ByVal Value As Date)
             If Value <> _CreatedDate Then
                 Dim cancel As Boolean
-                Me.PropertyChange(CType(Me, Baseface), "CreatedDate", Value, _CreatedDate, cancel)
+                Me.PropertyChange(Me, "CreatedDate", Value, _CreatedDate, cancel)
                 If cancel Then Exit Property
                 _IsDirty = True
 
@@ -205,7 +205,7 @@ Namespace Transport
         Set(ByVal Value As Integer)
             If Value <> _CompanyID Then
                 Dim cancel As Boolean
-                Me.PropertyChange(CType(Me, Baseface), "CompanyID", Value, _CompanyID, cancel)
+                Me.PropertyChange(Me, "CompanyID", Value, _CompanyID, cancel)
                 If cancel Then Exit Property
                 _IsDirty = True
 
@@ -226,7 +226,7 @@ Namespace Transport
         Set(ByVal Value As Integer)
             If Value <> _WorkType Then
                 Dim cancel As Boolean
-                Me.PropertyChange(CType(Me, Baseface), "WorkType", Value, _WorkType, cancel)
+                Me.PropertyChange(Me, "WorkType", Value, _WorkType, cancel)
                 If cancel Then Exit Property
                 _IsDirty = True
 
@@ -247,7 +247,7 @@ Namespace Transport
         Set(ByVal Value As Integer)
             If Value <> _WorkOrder Then
                 Dim cancel As Boolean
-                Me.PropertyChange(CType(Me, Baseface), "WorkOrder", Value, _WorkOrder, cancel)
+                Me.PropertyChange(Me, "WorkOrder", Value, _WorkOrder, cancel)
                 If cancel Then Exit Property
                 _IsDirty = True
 
@@ -268,7 +268,7 @@ Namespace Transport
         Set(ByVal Value As Integer)
             If Value <> _DisableCompleted Then
                 Dim cancel As Boolean
-                Me.PropertyChange(CType(Me, Baseface), "DisableCompleted", Value, _DisableCompleted, cancel)
+                Me.PropertyChange(Me, "DisableCompleted", Value, _DisableCompleted, cancel)
                 If cancel Then Exit Property
                 _IsDirty = True
 
@@ -291,7 +291,7 @@ Namespace Transport
             ' counts as no change and raises no notification.
             If Value <> _Title Then
                 Dim cancel As Boolean
-                Me.PropertyChange(CType(Me, Baseface), "Title", Value, _Title, cancel)
+                Me.PropertyChange(Me, "Title", Value, _Title, cancel)
                 If cancel Then Exit Property
                 _IsDirty = True
 
@@ -312,7 +312,7 @@ Namespace Transport
         Set(ByVal Value As Integer)
             If Value <> _Release Then
                 Dim cancel As Boolean
-                Me.PropertyChange(CType(Me, Baseface), "Release", Value, _Release, cancel)
+                Me.PropertyChange(Me, "Release", Value, _Release, cancel)
                 If cancel Then Exit Property
                 _IsDirty = True
 
@@ -335,7 +335,7 @@ Namespace Transport
             ' here or loaded in bulk.
             If Value <> _LastUpdated Then
                 Dim cancel As Boolean
-                Me.PropertyChange(CType(Me, Baseface), "LastUpdated", Value, _LastUpdated, cancel)
+                Me.PropertyChange(Me, "LastUpdated", Value, _LastUpdated, cancel)
                 If cancel Then Exit Property
                 _IsDirty = True
 
