@@ -3157,7 +3157,7 @@ GetResults:             If ReturnNothing Then
 
             Dim retVal As String
             ' Mobile browsers get the Start.Mobile page; all others get Start.Desktop.
-            If Not Request Is Nothing AndAlso Request.Browser("IsMobileDevice") = CStr("true") Then
+            If Not Request Is Nothing AndAlso Request.Browser("IsMobileDevice") = "true" Then
                 retVal = Context.Items("Start.Mobile")
             Else
                 retVal = Context.Items("Start.Desktop")
