@@ -7,7 +7,7 @@ Namespace Core.Support
     Public Class PropertyTable
         Inherits PropertyBag
         Private propValues As New Hashtable()
-        Default Public Property Blubber(ByVal key As String) As Object
+        Default Public Property Item(ByVal key As String) As Object
             Get
                 Return propValues((key))
             End Get
