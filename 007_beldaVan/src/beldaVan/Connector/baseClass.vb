@@ -224,10 +224,10 @@ Public Class BaseClass
 
     End Function
     Public Shared Function PreparePassword(ByVal thePassword As String) As String
-        Dim sha256 As New System.Security.Cryptography.MD5CryptoServiceProvider()
+        Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
 
         Dim utf As New UTF8Encoding()
-        Dim encrypt As Byte() = sha256.ComputeHash(utf.GetBytes(thePassword))
+        Dim encrypt As Byte() = md5.ComputeHash(utf.GetBytes(thePassword))
 
         Return utf.GetString(encrypt)
     End Function
