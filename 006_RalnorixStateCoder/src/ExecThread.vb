@@ -30,7 +30,7 @@ Partial Friend Class ExecThread
   ''' to the state machines on the stack.
   ''' </summary>
   Private Sub ThreadFunction()
-    Dim srcltmp As IMessageSource
+    Dim source As IMessageSource
     Dim linrec As Integer 'index of machine with the message
     Dim simtmp As IStateMachine
     Dim bran As Boolean 'did anyone do anything this time?
@@ -97,16 +97,16 @@ Partial Friend Class ExecThread
           For ss = 0 To simtmp.ActiveMessageSources.Length - 1
 
             'refresh in case there is a delete in a state
-            srcltmp = simtmp.ActiveMessageSources(ss)
+            source = simtmp.ActiveMessageSources(ss)
             Try
-              If srcltmp.MessageReady Then
+              If source.MessageReady Then
                 ' This source is available - take whatever action is appropriate
-                If (srcltmp.Flags And MessageSourceFlags.OneShot) <> 0 Then
+                If (source.Flags And MessageSourceFlags.OneShot) <> 0 Then
                   ' A OneShot source is disposed here only if AutoDispose is also set. Errors
                   ' from Dispose are ignored.
-                  If (srcltmp.Flags And MessageSourceFlags.AutoDispose) <> 0 Then
+                  If (source.Flags And MessageSourceFlags.AutoDispose) <> 0 Then
                     Try
-                      CType(srcltmp, IDisposable).Dispose()
+                      CType(source, IDisposable).Dispose()
                     Catch
                       'Do nothing
                     End Try
@@ -136,7 +136,7 @@ Partial Friend Class ExecThread
                 SyncLock executeStatus
                   Try
                     ' Messages and aborts are sent under the same executeStatus lock.
-                    simtmp.SendMessage(srcltmp.RetrieveMessage, srcltmp)
+                    simtmp.SendMessage(source.RetrieveMessage, source)
                   Catch ex As Exception
                     Try
                       simtmp.SendException(ex)
@@ -163,9 +163,9 @@ Partial Friend Class ExecThread
               End If
 
               ' no message available. Check if this has timed out.
-              If srcltmp.WaitExpiration > DateTime.MinValue AndAlso srcltmp.WaitExpiration < Now Then
+              If source.WaitExpiration > DateTime.MinValue AndAlso source.WaitExpiration < Now Then
                 Try
-                  simtmp.SendException(New StateTimeoutException(srcltmp))
+                  simtmp.SendException(New StateTimeoutException(source))
                 Catch
                 End Try
               End If
@@ -194,11 +194,11 @@ Partial Friend Class ExecThread
             For Each simtmp In machineStack
 
               If Not simtmp.ActiveMessageSources Is Nothing Then
-                For Each srcltmp In simtmp.ActiveMessageSources
-                  If Not srcltmp Is Nothing Then
+                For Each source In simtmp.ActiveMessageSources
+                  If Not source Is Nothing Then
                     Dim inewEle As WaitHandle
                     Try
-                      inewEle = srcltmp.MessageReadySignal
+                      inewEle = source.MessageReadySignal
 
                       ' A missing or failing signal counts as an abort. The machine being
                       ' scanned is removed, and no further handles are collected on this pass.
@@ -214,9 +214,9 @@ Partial Friend Class ExecThread
                       pcol.Add(inewEle)
                     End If
 
-                    If srcltmp.WaitExpiration > DateTime.MinValue Then
-                      If iprio > srcltmp.WaitExpiration Then
-                        iprio = srcltmp.WaitExpiration
+                    If source.WaitExpiration > DateTime.MinValue Then
+                      If iprio > source.WaitExpiration Then
+                        iprio = source.WaitExpiration
                       End If
                     End If
                   End If
