@@ -31,7 +31,7 @@ Partial Friend Class ExecThread
   ''' </summary>
   Private Sub ThreadFunction()
     Dim source As IMessageSource
-    Dim linrec As Integer 'index of machine with the message
+    Dim machineIndex As Integer 'index of machine with the message
     Dim simtmp As IStateMachine
     Dim bran As Boolean 'did anyone do anything this time?
 
@@ -40,7 +40,7 @@ Partial Friend Class ExecThread
       ' machine on its own thread.
       HandlePendingCloseList()
 
-      linrec = 0
+      machineIndex = 0
 
       If machineStack.Count = 0 Then
         ' The thread exits only when its stack is empty and it is marked for deletion. The
@@ -85,13 +85,13 @@ Partial Friend Class ExecThread
       ' in which case the thread still can access the data until the state is changed.
 
       Do
-        simtmp = CType(machineStack(linrec), StateMachine)
+        simtmp = CType(machineStack(machineIndex), StateMachine)
 
         ' A finished machine, or one without sources, is removed. The index steps back so the
         ' increment below lands on the same index again.
         If simtmp.InEndState OrElse simtmp.ActiveMessageSources Is Nothing Then
           RemoveItem(CType(simtmp, StateMachine))
-          linrec = linrec - 1
+          machineIndex = machineIndex - 1
         Else
           Dim ss As Integer
           For ss = 0 To simtmp.ActiveMessageSources.Length - 1
@@ -176,8 +176,8 @@ Partial Friend Class ExecThread
           Next
         End If
 
-        linrec += 1
-      Loop While linrec < machineStack.Count
+        machineIndex += 1
+      Loop While machineIndex < machineStack.Count
 
       HandlePendingCloseList()
 
