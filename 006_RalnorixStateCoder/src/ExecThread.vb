@@ -32,7 +32,7 @@ Partial Friend Class ExecThread
   Private Sub ThreadFunction()
     Dim source As IMessageSource
     Dim machineIndex As Integer 'index of machine with the message
-    Dim simtmp As IStateMachine
+    Dim machine As IStateMachine
     Dim bran As Boolean 'did anyone do anything this time?
 
     Do
@@ -85,19 +85,19 @@ Partial Friend Class ExecThread
       ' in which case the thread still can access the data until the state is changed.
 
       Do
-        simtmp = CType(machineStack(machineIndex), StateMachine)
+        machine = CType(machineStack(machineIndex), StateMachine)
 
         ' A finished machine, or one without sources, is removed. The index steps back so the
         ' increment below lands on the same index again.
-        If simtmp.InEndState OrElse simtmp.ActiveMessageSources Is Nothing Then
-          RemoveItem(CType(simtmp, StateMachine))
+        If machine.InEndState OrElse machine.ActiveMessageSources Is Nothing Then
+          RemoveItem(CType(machine, StateMachine))
           machineIndex = machineIndex - 1
         Else
           Dim ss As Integer
-          For ss = 0 To simtmp.ActiveMessageSources.Length - 1
+          For ss = 0 To machine.ActiveMessageSources.Length - 1
 
             'refresh in case there is a delete in a state
-            source = simtmp.ActiveMessageSources(ss)
+            source = machine.ActiveMessageSources(ss)
             Try
               If source.MessageReady Then
                 ' This source is available - take whatever action is appropriate
@@ -115,10 +115,10 @@ Partial Friend Class ExecThread
                   ' The firing source is removed before its message is delivered. Example: with
                   ' sources {A,B,C}, if B fires at index 1, C shifts down and the array becomes
                   ' {A,C}. Removing the last source leaves Nothing.
-                  If simtmp.ActiveMessageSources.Length = 1 Then
-                    simtmp.ActiveMessageSources = Nothing
+                  If machine.ActiveMessageSources.Length = 1 Then
+                    machine.ActiveMessageSources = Nothing
                   Else
-                    With simtmp
+                    With machine
                       If ss < UBound(.ActiveMessageSources) Then
                         Dim iind As Integer
                         For iind = ss + 1 To UBound(.ActiveMessageSources)
@@ -136,21 +136,21 @@ Partial Friend Class ExecThread
                 SyncLock executeStatus
                   Try
                     ' Messages and aborts are sent under the same executeStatus lock.
-                    simtmp.SendMessage(source.RetrieveMessage, source)
+                    machine.SendMessage(source.RetrieveMessage, source)
                   Catch ex As Exception
                     Try
-                      simtmp.SendException(ex)
+                      machine.SendException(ex)
                     Catch ex2 As Exception
                     End Try
                   End Try
 
                   ' A machine left with no sources outside the end state could never be woken,
                   ' so it is sent InvalidMessageSource.
-                  If simtmp.ActiveMessageSources Is Nothing Then
+                  If machine.ActiveMessageSources Is Nothing Then
 
                     Try
-                      If simtmp.InEndState = False Then
-                        simtmp.SendException(New StateException("InvalidMessageSource"))
+                      If machine.InEndState = False Then
+                        machine.SendException(New StateException("InvalidMessageSource"))
                       End If
                     Catch
                     End Try
@@ -165,7 +165,7 @@ Partial Friend Class ExecThread
               ' no message available. Check if this has timed out.
               If source.WaitExpiration > DateTime.MinValue AndAlso source.WaitExpiration < Now Then
                 Try
-                  simtmp.SendException(New StateTimeoutException(source))
+                  machine.SendException(New StateTimeoutException(source))
                 Catch
                 End Try
               End If
@@ -191,10 +191,10 @@ Partial Friend Class ExecThread
 
         SyncLock machineStack.SyncRoot
           Try
-            For Each simtmp In machineStack
+            For Each machine In machineStack
 
-              If Not simtmp.ActiveMessageSources Is Nothing Then
-                For Each source In simtmp.ActiveMessageSources
+              If Not machine.ActiveMessageSources Is Nothing Then
+                For Each source In machine.ActiveMessageSources
                   If Not source Is Nothing Then
                     Dim inewEle As WaitHandle
                     Try
@@ -242,8 +242,8 @@ Partial Friend Class ExecThread
 
 
           Catch exPostThreadAbort As StateAbortException
-            If Not simtmp Is Nothing Then
-              RemoveItem(CType(simtmp, StateMachine))
+            If Not machine Is Nothing Then
+              RemoveItem(CType(machine, StateMachine))
             End If
 
           Catch ex As Exception
@@ -283,12 +283,12 @@ Partial Friend Class ExecThread
     ' front.
     While pendingCloseList.Count > 0
       ' There is a pending close on the object
-      Dim simtmp As IStateMachine
-      simtmp = CType(pendingCloseList.Item(0), IStateMachine)
+      Dim machine As IStateMachine
+      machine = CType(pendingCloseList.Item(0), IStateMachine)
 
       SyncLock executeStatus
         Try
-          simtmp.SendException(New StateAbortException)
+          machine.SendException(New StateAbortException)
         Catch
           ' Nothing we can do
         End Try
