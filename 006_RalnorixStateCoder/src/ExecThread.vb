@@ -33,7 +33,7 @@ Partial Friend Class ExecThread
     Dim source As IMessageSource
     Dim machineIndex As Integer 'index of machine with the message
     Dim machine As IStateMachine
-    Dim bran As Boolean 'did anyone do anything this time?
+    Dim workDone As Boolean 'did anyone do anything this time?
 
     Do
       ' Pending aborts are delivered both before and after each pass, so an abort reaches the
@@ -79,7 +79,7 @@ Partial Friend Class ExecThread
 
       End If
 
-      bran = False
+      workDone = False
 
       ' The data below is owned by the thread, unless a QueueAbort occurred,
       ' in which case the thread still can access the data until the state is changed.
@@ -156,7 +156,7 @@ Partial Friend Class ExecThread
                     End Try
                   End If
                 End SyncLock
-                bran = True
+                workDone = True
                 ' At most one message per machine per pass. Its other sources are checked on the
                 ' next pass.
                 Exit For
@@ -183,7 +183,7 @@ Partial Friend Class ExecThread
 
       ' Found nobody to respond, wait for the signals of all message sources
 
-      If bran = False AndAlso machineStack.Count > 0 Then
+      If workDone = False AndAlso machineStack.Count > 0 Then
 
         ' Collects distinct handles, so sources sharing one handle are waited on once.
         Dim pcol As New ArrayList
