@@ -187,7 +187,7 @@ Partial Friend Class ExecThread
 
         ' Collects distinct handles, so sources sharing one handle are waited on once.
         Dim pcol As New ArrayList
-        Dim iprio As DateTime = DateTime.MaxValue 'priority time
+        Dim earliestExpiration As DateTime = DateTime.MaxValue 'priority time
 
         SyncLock machineStack.SyncRoot
           Try
@@ -215,8 +215,8 @@ Partial Friend Class ExecThread
                     End If
 
                     If source.WaitExpiration > DateTime.MinValue Then
-                      If iprio > source.WaitExpiration Then
-                        iprio = source.WaitExpiration
+                      If earliestExpiration > source.WaitExpiration Then
+                        earliestExpiration = source.WaitExpiration
                       End If
                     End If
                   End If
@@ -226,15 +226,15 @@ Partial Friend Class ExecThread
             Next
 
             'Last but not least, add the priority event in the signals list if it exists
-            If iprio < DateTime.MaxValue Then
+            If earliestExpiration < DateTime.MaxValue Then
 
               ' One alarm per thread is reused, set once to the earliest expiration. Example: if
               ' the earliest expiration is 3 seconds ahead, the alarm fires once after 3
               ' seconds.
               If waitForThreadTimer Is Nothing Then
-                waitForThreadTimer = New AlarmMessageSource(iprio.Subtract(Now()), TimeSpan.Zero)
+                waitForThreadTimer = New AlarmMessageSource(earliestExpiration.Subtract(Now()), TimeSpan.Zero)
               Else
-                waitForThreadTimer.Change(iprio.Subtract(Now()), TimeSpan.Zero)
+                waitForThreadTimer.Change(earliestExpiration.Subtract(Now()), TimeSpan.Zero)
               End If
 
               pcol.Add(waitForThreadTimer.MessageReadySignal)
