@@ -186,7 +186,7 @@ Partial Friend Class ExecThread
       If workDone = False AndAlso machineStack.Count > 0 Then
 
         ' Collects distinct handles, so sources sharing one handle are waited on once.
-        Dim pcol As New ArrayList
+        Dim waitHandles As New ArrayList
         Dim earliestExpiration As DateTime = DateTime.MaxValue 'priority time
 
         SyncLock machineStack.SyncRoot
@@ -210,8 +210,8 @@ Partial Friend Class ExecThread
                       Throw New StateAbortException
                     End Try
 
-                    If Not pcol.Contains(inewEle) Then
-                      pcol.Add(inewEle)
+                    If Not waitHandles.Contains(inewEle) Then
+                      waitHandles.Add(inewEle)
                     End If
 
                     If source.WaitExpiration > DateTime.MinValue Then
@@ -237,7 +237,7 @@ Partial Friend Class ExecThread
                 waitForThreadTimer.Change(earliestExpiration.Subtract(Now()), TimeSpan.Zero)
               End If
 
-              pcol.Add(waitForThreadTimer.MessageReadySignal)
+              waitHandles.Add(waitForThreadTimer.MessageReadySignal)
             End If
 
 
@@ -251,13 +251,13 @@ Partial Friend Class ExecThread
           End Try
         End SyncLock
 
-        If pcol.Count > 0 Then
+        If waitHandles.Count > 0 Then
 
           Try
-            Dim sigs(pcol.Count - 1) As WaitHandle
+            Dim sigs(waitHandles.Count - 1) As WaitHandle
             Dim i As Integer
-            For i = 0 To pcol.Count - 1
-              sigs(i) = CType(pcol.Item(i), Threading.WaitHandle)
+            For i = 0 To waitHandles.Count - 1
+              sigs(i) = CType(waitHandles.Item(i), Threading.WaitHandle)
             Next
 
             inThreadReady = True
