@@ -196,13 +196,13 @@ Partial Friend Class ExecThread
               If Not machine.ActiveMessageSources Is Nothing Then
                 For Each source In machine.ActiveMessageSources
                   If Not source Is Nothing Then
-                    Dim inewEle As WaitHandle
+                    Dim signal As WaitHandle
                     Try
-                      inewEle = source.MessageReadySignal
+                      signal = source.MessageReadySignal
 
                       ' A missing or failing signal counts as an abort. The machine being
                       ' scanned is removed, and no further handles are collected on this pass.
-                      If inewEle Is Nothing Then
+                      If signal Is Nothing Then
                         Throw New StateAbortException
                       End If
 
@@ -210,8 +210,8 @@ Partial Friend Class ExecThread
                       Throw New StateAbortException
                     End Try
 
-                    If Not waitHandles.Contains(inewEle) Then
-                      waitHandles.Add(inewEle)
+                    If Not waitHandles.Contains(signal) Then
+                      waitHandles.Add(signal)
                     End If
 
                     If source.WaitExpiration > DateTime.MinValue Then
