@@ -98,7 +98,7 @@ Public NotInheritable Class StateManager
     ' imin starts at Int32.MaxValue. Threads reporting MaxValue, which means a kill was requested,
     ' are therefore never chosen and never counted.
     Dim imin As Integer = System.Int32.MaxValue
-    Dim imint As Integer
+    Dim usage As Integer
     Dim threadCount As Integer
 
     If StateManagerSwitch.Level = TraceLevel.Verbose Then
@@ -108,15 +108,15 @@ Public NotInheritable Class StateManager
 
     SyncLock ThreadStack.SyncRoot
       For Each stmp In ThreadStack
-        imint = stmp.ThreadUsage
+        usage = stmp.ThreadUsage
 
-        If imint < System.Int32.MaxValue Then
+        If usage < System.Int32.MaxValue Then
           threadCount = threadCount + 1
         End If
 
-        If imint < imin Then
+        If usage < imin Then
           chosen = stmp
-          imin = imint
+          imin = usage
         End If
       Next
     End SyncLock
@@ -139,7 +139,7 @@ Public NotInheritable Class StateManager
       Return FindThreadToUse()
     End If
 
-    If imint = 0 Then
+    If usage = 0 Then
       ' A free thread available
       Return chosen
     End If
