@@ -95,9 +95,9 @@ Public NotInheritable Class StateManager
   Private Shared Function FindThreadToUse() As ExecThread
     Dim stmp As ExecThread
     Dim chosen As ExecThread
-    ' imin starts at Int32.MaxValue. Threads reporting MaxValue, which means a kill was requested,
+    ' leastUsage starts at Int32.MaxValue. Threads reporting MaxValue, which means a kill was requested,
     ' are therefore never chosen and never counted.
-    Dim imin As Integer = System.Int32.MaxValue
+    Dim leastUsage As Integer = System.Int32.MaxValue
     Dim usage As Integer
     Dim threadCount As Integer
 
@@ -114,9 +114,9 @@ Public NotInheritable Class StateManager
           threadCount = threadCount + 1
         End If
 
-        If usage < imin Then
+        If usage < leastUsage Then
           chosen = stmp
-          imin = usage
+          leastUsage = usage
         End If
       Next
     End SyncLock
@@ -145,7 +145,7 @@ Public NotInheritable Class StateManager
     End If
 
     ' Test if we should create a new thread
-    If threadCount < privateMaxThreadPoolSize AndAlso imin > privateMachinesPerThreadThreshold Then
+    If threadCount < privateMaxThreadPoolSize AndAlso leastUsage > privateMachinesPerThreadThreshold Then
       If StateManagerSwitch.Level = TraceLevel.Verbose Then
         Trace.WriteLine("FindThreadToUse: Requesting new thread", "StateManager")
       End If
