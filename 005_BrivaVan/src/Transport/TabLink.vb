@@ -177,7 +177,7 @@ Namespace Transport
             ' sets it keeps the old value.
             If Not Value = _IDTabLink Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me,Baseface), "IDTabLink", Value, _IDTabLink, Changing)
+                PropertyChange(Me, "IDTabLink", Value, _IDTabLink, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _IDTabLink = Value
@@ -205,7 +205,7 @@ Namespace Transport
 		Set(Value As Integer)
             If Not Value = _TabID Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "TabID", Value, _TabID, Changing)
+                PropertyChange(Me, "TabID", Value, _TabID, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _TabID = Value
@@ -222,7 +222,7 @@ Namespace Transport
 		Set(Value As Integer)
             If Not Value = _TabListID Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "TabListID", Value, _TabListID, Changing)
+                PropertyChange(Me, "TabListID", Value, _TabListID, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _TabListID = Value
@@ -241,7 +241,7 @@ Namespace Transport
             ' counts as no change and raises no notice.
             If Not Value = _AltTitle Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "AltTitle", Value, _AltTitle, Changing)
+                PropertyChange(Me, "AltTitle", Value, _AltTitle, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _AltTitle = Value
@@ -258,7 +258,7 @@ Namespace Transport
 		Set(Value As Integer)
             If Not Value = _Sort Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "Sort", Value, _Sort, Changing)
+                PropertyChange(Me, "Sort", Value, _Sort, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _Sort = Value
@@ -275,7 +275,7 @@ Namespace Transport
 		Set(Value As Integer)
             If Not Value = _Release Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "Release", Value, _Release, Changing)
+                PropertyChange(Me, "Release", Value, _Release, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _Release = Value
@@ -292,7 +292,7 @@ Namespace Transport
 		Set(Value As Date)
             If Not Value = _LastUpdated Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "LastUpdated", Value, _LastUpdated, Changing)
+                PropertyChange(Me, "LastUpdated", Value, _LastUpdated, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _LastUpdated = Value
@@ -309,7 +309,7 @@ Namespace Transport
 		Set(Value As Integer)
             If Not Value = _DividerHeight Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "DividerHeight", Value, _DividerHeight, Changing)
+                PropertyChange(Me, "DividerHeight", Value, _DividerHeight, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _DividerHeight = Value
@@ -326,7 +326,7 @@ Namespace Transport
 		Set(Value As String)
             If Not Value = _DividerColor Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "DividerColor", Value, _DividerColor, Changing)
+                PropertyChange(Me, "DividerColor", Value, _DividerColor, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _DividerColor = Value
@@ -343,7 +343,7 @@ Namespace Transport
 		Set(Value As String)
             If Not Value = _preHTML Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "preHTML", Value, _preHTML, Changing)
+                PropertyChange(Me, "preHTML", Value, _preHTML, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _preHTML = Value
@@ -360,7 +360,7 @@ Namespace Transport
 		Set(Value As String)
             If Not Value = _postHTML Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "postHTML", Value, _postHTML, Changing)
+                PropertyChange(Me, "postHTML", Value, _postHTML, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _postHTML = Value
@@ -377,7 +377,7 @@ Namespace Transport
 		Set(Value As String)
             If Not Value = _TabCssOff Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "TabCssOff", Value, _TabCssOff, Changing)
+                PropertyChange(Me, "TabCssOff", Value, _TabCssOff, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _TabCssOff = Value
@@ -394,7 +394,7 @@ Namespace Transport
 		Set(Value As String)
             If Not Value = _TabCssOn Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "TabCssOn", Value, _TabCssOn, Changing)
+                PropertyChange(Me, "TabCssOn", Value, _TabCssOn, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _TabCssOn = Value
@@ -411,7 +411,7 @@ Namespace Transport
 		Set(Value As String)
             If Not Value = _DefaultItemCssOff Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "DefaultItemCssOff", Value, _DefaultItemCssOff, Changing)
+                PropertyChange(Me, "DefaultItemCssOff", Value, _DefaultItemCssOff, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _DefaultItemCssOff = Value
@@ -428,7 +428,7 @@ Namespace Transport
 		Set(Value As String)
             If Not Value = _DefaultItemCssOn Then
                 Dim Changing As Boolean = False
-                PropertyChange(DirectCast(Me, Baseface), "DefaultItemCssOn", Value, _DefaultItemCssOn, Changing)
+                PropertyChange(Me, "DefaultItemCssOn", Value, _DefaultItemCssOn, Changing)
                 If Not Changing Then
                     _IsDirty = True
                     _DefaultItemCssOn = Value
