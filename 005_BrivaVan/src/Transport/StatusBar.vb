@@ -196,10 +196,10 @@ Namespace Transport
         If obj Is Nothing OrElse Not Me.GetType Is obj.GetType Then
             Return False
         End If
-        Dim bus As StatusBar = obj
+        Dim other As StatusBar = obj
         ' Equality rests on the ID alone, so two unsaved records that both still hold the default
         ' ID 0 compare equal whatever their other values.
-        Return bus.IDStatusBar = IDStatusBar
+        Return other.IDStatusBar = IDStatusBar
 
     End Function
 
