@@ -69,12 +69,12 @@ Public Class AsyncResultMessageSource
     Private Shared Sub DispatchAsyncCallback(ByVal ar As System.IAsyncResult)
         ' This is the static function where we have the async callback. This then forwards the
         ' information to the specific object instance.
-        Dim amsb As AsyncResultMessageSource
+        Dim source As AsyncResultMessageSource
         Dim mo As Object
         For Each mo In AsyncList
-            amsb = DirectCast(mo, AsyncResultMessageSource)
-            If amsb.MyAsyncResult Is ar Then
-                amsb.AsyncCallbackFunction(ar)
+            source = DirectCast(mo, AsyncResultMessageSource)
+            If source.MyAsyncResult Is ar Then
+                source.AsyncCallbackFunction(ar)
                 Exit Sub
             End If
         Next
