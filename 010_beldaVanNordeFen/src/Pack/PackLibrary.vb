@@ -228,7 +228,7 @@ Public Class PackLibrary
         ndeConfig.SetAttribute("revision", CStr(cRevision))
         ' A missing GUID is created once and saved so later builds reuse it. UpdateConfig gets the
         ' stored version numbers unchanged, not the raised ones.
-        If rdConfig("qpGUID") = CStr("") Then
+        If rdConfig("qpGUID") = "" Then
           GuidLocal = System.Guid.NewGuid.ToString
           objConfig.UpdateConfig(_ConfigID, rdConfig("Title"), rdConfig("Name"), rdConfig("PortalID"), rdConfig("Release"), rdConfig("Description"), rdConfig("MasterConfigID"), GuidLocal, rdConfig("cMajor"), rdConfig("cMinor"), rdConfig("cRev"))
           ndeConfig.SetAttribute("qpguid", GuidLocal)

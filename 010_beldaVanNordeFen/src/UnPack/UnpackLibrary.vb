@@ -358,7 +358,7 @@ Namespace UnPack
                             ' Select the config we are going to upgrade
                             If rs("qpGUID") = ndeConfig.GetAttribute("qpguid") Or _ConfigID = rs("IDConfig") Then
                                 If _ConfigID = rs("IDConfig") Then
-                                    objConfig.UpdateConfig(rs("IDConfig"), ndeConfig.GetAttribute("title"), ndeConfig.GetAttribute("name"), _PortalID, 1, ndeConfig.GetAttribute("description"), CInt(0), ndeConfig.GetAttribute("qpguid"), CInt(ndeConfig.GetAttribute("major")), CInt(ndeConfig.GetAttribute("minor")), CInt(ndeConfig.GetAttribute("revision")))
+                                    objConfig.UpdateConfig(rs("IDConfig"), ndeConfig.GetAttribute("title"), ndeConfig.GetAttribute("name"), _PortalID, 1, ndeConfig.GetAttribute("description"), 0, ndeConfig.GetAttribute("qpguid"), CInt(ndeConfig.GetAttribute("major")), CInt(ndeConfig.GetAttribute("minor")), CInt(ndeConfig.GetAttribute("revision")))
                                 Else
                                     objConfig.UpdateConfig(rs("IDConfig"), ndeConfig.GetAttribute("title"), ndeConfig.GetAttribute("name"), rs("PortalID"), 1, ndeConfig.GetAttribute("description"), CInt(rs("MasterConfigID")), ndeConfig.GetAttribute("qpguid"), CInt(ndeConfig.GetAttribute("major")), CInt(ndeConfig.GetAttribute("minor")), CInt(ndeConfig.GetAttribute("revision")))
                                 End If
@@ -367,7 +367,7 @@ Namespace UnPack
                     End If
                     rs.Close()
                 Else
-                    _ConfigID = objConfig.AddConfig(ndeConfig.GetAttribute("title"), ndeConfig.GetAttribute("name"), _PortalID, 1, ndeConfig.GetAttribute("description"), CInt(0), ndeConfig.GetAttribute("qpguid"), CInt(ndeConfig.GetAttribute("major")), CInt(ndeConfig.GetAttribute("minor")), CInt(ndeConfig.GetAttribute("revision")))
+                    _ConfigID = objConfig.AddConfig(ndeConfig.GetAttribute("title"), ndeConfig.GetAttribute("name"), _PortalID, 1, ndeConfig.GetAttribute("description"), 0, ndeConfig.GetAttribute("qpguid"), CInt(ndeConfig.GetAttribute("major")), CInt(ndeConfig.GetAttribute("minor")), CInt(ndeConfig.GetAttribute("revision")))
                 End If
                 If _ConfigID < 0 Then
                     SendMsgInfo(Me, New QuickPackEventArgs("Failed to create configuration id"))
@@ -522,7 +522,7 @@ Namespace UnPack
                             If ce IsNot Nothing AndAlso ce.ChildNodes.Count Then
                                 Dim cf As XmlElement
                                 For Each cf In ce.ChildNodes
-                                    objConfig.AddConfigFields(tableID, cf.GetAttribute("title"), cf.GetAttribute("name"), CInt(cf.GetAttribute("ordinal")), ReturnType(cf.GetAttribute("type")), CInt(cf.GetAttribute("size")), CInt(cf.GetAttribute("translated")), 0, CInt(cf.GetAttribute("release")), CInt(cf.GetAttribute("version")), cf.GetAttribute("description"), cf.GetAttribute("default"), CBool(cf.GetAttribute("null")), CBool(cf.GetAttribute("identity")), CInt(cf.GetAttribute("seed")), CInt(cf.GetAttribute("increment")), cf.GetAttribute("collate"), CInt(cf.GetAttribute("primary")), 0, CInt(cf.GetAttribute("clonetype")), CInt(cf.GetAttribute("packtype")), CInt(0), CInt(cf.GetAttribute("managetype")))
+                                    objConfig.AddConfigFields(tableID, cf.GetAttribute("title"), cf.GetAttribute("name"), CInt(cf.GetAttribute("ordinal")), ReturnType(cf.GetAttribute("type")), CInt(cf.GetAttribute("size")), CInt(cf.GetAttribute("translated")), 0, CInt(cf.GetAttribute("release")), CInt(cf.GetAttribute("version")), cf.GetAttribute("description"), cf.GetAttribute("default"), CBool(cf.GetAttribute("null")), CBool(cf.GetAttribute("identity")), CInt(cf.GetAttribute("seed")), CInt(cf.GetAttribute("increment")), cf.GetAttribute("collate"), CInt(cf.GetAttribute("primary")), 0, CInt(cf.GetAttribute("clonetype")), CInt(cf.GetAttribute("packtype")), 0, CInt(cf.GetAttribute("managetype")))
                                 Next
                             End If
                         End If
@@ -551,7 +551,7 @@ Namespace UnPack
                                                 " AND ConfigFields.Name='" & Replace(cf.GetAttribute("name"), "'", "''") & "')"
                                                 rsField = objConfig.GetSQLPassThroughSR(sql, Nothing)
                                                 If rsField.Read Then
-                                                    objConfig.UpdateConfigFields(rsField("IDConfigFields"), tableID, cf.GetAttribute("title"), cf.GetAttribute("name"), CInt(cf.GetAttribute("ordinal")), ReturnType(cf.GetAttribute("type")), CInt(cf.GetAttribute("size")), CInt(cf.GetAttribute("translated")), 0, CInt(cf.GetAttribute("release")), CInt(cf.GetAttribute("version")), cf.GetAttribute("description"), cf.GetAttribute("default"), CBool(cf.GetAttribute("null")), CBool(cf.GetAttribute("identity")), CInt(cf.GetAttribute("seed")), CInt(cf.GetAttribute("increment")), cf.GetAttribute("collate"), CInt(cf.GetAttribute("primary")), GetFieldData(cf.GetAttribute("configfield")), CInt(cf.GetAttribute("clonetype")), CInt(cf.GetAttribute("packtype")), CInt(0), CInt(cf.GetAttribute("managetype")))
+                                                    objConfig.UpdateConfigFields(rsField("IDConfigFields"), tableID, cf.GetAttribute("title"), cf.GetAttribute("name"), CInt(cf.GetAttribute("ordinal")), ReturnType(cf.GetAttribute("type")), CInt(cf.GetAttribute("size")), CInt(cf.GetAttribute("translated")), 0, CInt(cf.GetAttribute("release")), CInt(cf.GetAttribute("version")), cf.GetAttribute("description"), cf.GetAttribute("default"), CBool(cf.GetAttribute("null")), CBool(cf.GetAttribute("identity")), CInt(cf.GetAttribute("seed")), CInt(cf.GetAttribute("increment")), cf.GetAttribute("collate"), CInt(cf.GetAttribute("primary")), GetFieldData(cf.GetAttribute("configfield")), CInt(cf.GetAttribute("clonetype")), CInt(cf.GetAttribute("packtype")), 0, CInt(cf.GetAttribute("managetype")))
                                                 End If
                                                 rsField.Close()
 
@@ -667,13 +667,13 @@ Namespace UnPack
                                 dv.RowFilter = "Name='" & ce.GetAttribute("name") & "'"
                                 Select Case dv.Count
                                     Case 0
-                                        objConfig.AddConfigSettings(_ConfigID, ce.GetAttribute("title"), ce.GetAttribute("name"), ce.GetAttribute("description"), CInt(ce.GetAttribute("ctype")), ce.GetAttribute("avalue"), CInt(1), Math.Abs(CInt(ce.GetAttribute("required"))), CInt(1), CInt(ce.GetAttribute("sectionid")), CInt(ce.GetAttribute("sectiontype")), CInt(ce.GetAttribute("sectionportalid")))
+                                        objConfig.AddConfigSettings(_ConfigID, ce.GetAttribute("title"), ce.GetAttribute("name"), ce.GetAttribute("description"), CInt(ce.GetAttribute("ctype")), ce.GetAttribute("avalue"), 1, Math.Abs(CInt(ce.GetAttribute("required"))), 1, CInt(ce.GetAttribute("sectionid")), CInt(ce.GetAttribute("sectiontype")), CInt(ce.GetAttribute("sectionportalid")))
                                     Case Else
                                         objConfig.UpdateConfigSettings(dv(0)("IDConfigSettings"), _ConfigID, ce.GetAttribute("title"), ce.GetAttribute("name"), ce.GetAttribute("description"), CInt(ce.GetAttribute("ctype")), ce.GetAttribute("avalue"), Math.Abs(CInt(dv(0)("Release"))), Math.Abs(CInt(ce.GetAttribute("required"))), dv(0)("IsNew"), dv(0)("SectionID"), dv(0)("SectionType"), dv(0)("SectionPortalID"))
                                 End Select
                                 dv.RowFilter = ""
                             Else
-                                objConfig.AddConfigSettings(_ConfigID, ce.GetAttribute("title"), ce.GetAttribute("name"), ce.GetAttribute("description"), CInt(ce.GetAttribute("ctype")), ce.GetAttribute("avalue"), CInt(1), Math.Abs(CInt(ce.GetAttribute("required"))), CInt(1), CInt(ce.GetAttribute("sectionid")), CInt(ce.GetAttribute("sectiontype")), CInt(ce.GetAttribute("sectionportalid")))
+                                objConfig.AddConfigSettings(_ConfigID, ce.GetAttribute("title"), ce.GetAttribute("name"), ce.GetAttribute("description"), CInt(ce.GetAttribute("ctype")), ce.GetAttribute("avalue"), 1, Math.Abs(CInt(ce.GetAttribute("required"))), 1, CInt(ce.GetAttribute("sectionid")), CInt(ce.GetAttribute("sectiontype")), CInt(ce.GetAttribute("sectionportalid")))
                             End If
                         End If
                         cntr += 1
@@ -718,7 +718,7 @@ Namespace UnPack
                                 dv.RowFilter = "mdGUID='" & ce.GetAttribute("mdguid") & "'"
                                 Select Case dv.Count
                                     Case 0
-                                        mdID = ModulesDB.AddModuleDef(_PortalID, ce.GetAttribute("name"), ce.GetAttribute("desktopsrc"), ce.GetAttribute("editsrc"), ce.GetAttribute("mobilesrc"), CInt(1), Now(), ce.GetAttribute("orderby"), ce.GetAttribute("titlefield"), ce.GetAttribute("portalfield"), ce.GetAttribute("idfield"), _ConfigID, ce.GetAttribute("description"), CInt(0), ce.GetAttribute("wherefield"), ce.GetAttribute("fromfield"), False, 0, 0, -1, ce.GetAttribute("mdguid"), CInt(ce.GetAttribute("requirepack")), objConfig.GetConfigTablesID(ce.GetAttribute("configtablesid")), CInt(ce.GetAttribute("deftype")), CInt(ce.GetAttribute("releaseval")))
+                                        mdID = ModulesDB.AddModuleDef(_PortalID, ce.GetAttribute("name"), ce.GetAttribute("desktopsrc"), ce.GetAttribute("editsrc"), ce.GetAttribute("mobilesrc"), 1, Now(), ce.GetAttribute("orderby"), ce.GetAttribute("titlefield"), ce.GetAttribute("portalfield"), ce.GetAttribute("idfield"), _ConfigID, ce.GetAttribute("description"), 0, ce.GetAttribute("wherefield"), ce.GetAttribute("fromfield"), False, 0, 0, -1, ce.GetAttribute("mdguid"), CInt(ce.GetAttribute("requirepack")), objConfig.GetConfigTablesID(ce.GetAttribute("configtablesid")), CInt(ce.GetAttribute("deftype")), CInt(ce.GetAttribute("releaseval")))
                                         If CInt(ce.GetAttribute("srcid")) <> -1 AndAlso Not ModuleDefinitionCollection.ContainsKey(CInt(ce.GetAttribute("srcid"))) Then
                                             ModuleDefinitionCollection.Add(CInt(ce.GetAttribute("srcid")), mdID)
                                         Else
@@ -726,7 +726,7 @@ Namespace UnPack
                                         End If
                                     Case Else
                                         mdID = dv(0)("IDModuleDef")
-                                        ModulesDB.UpdateModuleDef(mdID, _PortalID, ce.GetAttribute("name"), ce.GetAttribute("desktopsrc"), ce.GetAttribute("editsrc"), ce.GetAttribute("mobilesrc"), CInt(1), Now(), ce.GetAttribute("orderby"), ce.GetAttribute("titlefield"), ce.GetAttribute("portalfield"), ce.GetAttribute("idfield"), _ConfigID, ce.GetAttribute("description"), CInt(0), ce.GetAttribute("wherefield"), ce.GetAttribute("fromfield"), dv(0)("defInternal"), dv(0)("defTabID"), dv(0)("defElementsID"), dv(0)("defPortalID"), ce.GetAttribute("mdguid"), CInt(ce.GetAttribute("requirepack")), objConfig.GetConfigTablesID(ce.GetAttribute("configtablesid")), CInt(ce.GetAttribute("deftype")), CInt(ce.GetAttribute("releaseval")))
+                                        ModulesDB.UpdateModuleDef(mdID, _PortalID, ce.GetAttribute("name"), ce.GetAttribute("desktopsrc"), ce.GetAttribute("editsrc"), ce.GetAttribute("mobilesrc"), 1, Now(), ce.GetAttribute("orderby"), ce.GetAttribute("titlefield"), ce.GetAttribute("portalfield"), ce.GetAttribute("idfield"), _ConfigID, ce.GetAttribute("description"), 0, ce.GetAttribute("wherefield"), ce.GetAttribute("fromfield"), dv(0)("defInternal"), dv(0)("defTabID"), dv(0)("defElementsID"), dv(0)("defPortalID"), ce.GetAttribute("mdguid"), CInt(ce.GetAttribute("requirepack")), objConfig.GetConfigTablesID(ce.GetAttribute("configtablesid")), CInt(ce.GetAttribute("deftype")), CInt(ce.GetAttribute("releaseval")))
                                         If CInt(ce.GetAttribute("srcid")) <> -1 AndAlso Not ModuleDefinitionCollection.ContainsKey(CInt(ce.GetAttribute("srcid"))) Then
                                             ModuleDefinitionCollection.Add(CInt(ce.GetAttribute("srcid")), mdID)
                                         Else
@@ -735,7 +735,7 @@ Namespace UnPack
                                 End Select
                                 dv.RowFilter = ""
                             Else
-                                mdID = ModulesDB.AddModuleDef(_PortalID, ce.GetAttribute("name"), ce.GetAttribute("desktopsrc"), ce.GetAttribute("editsrc"), ce.GetAttribute("mobilesrc"), CInt(1), Now(), ce.GetAttribute("orderby"), ce.GetAttribute("titlefield"), ce.GetAttribute("portalfield"), ce.GetAttribute("idfield"), _ConfigID, ce.GetAttribute("description"), CInt(0), ce.GetAttribute("wherefield"), ce.GetAttribute("fromfield"), False, 0, 0, -1, ce.GetAttribute("mdguid"), CInt(ce.GetAttribute("requirepack")), objConfig.GetConfigTablesID(ce.GetAttribute("configtablesid")), CInt(ce.GetAttribute("deftype")), CInt(ce.GetAttribute("releaseval")))
+                                mdID = ModulesDB.AddModuleDef(_PortalID, ce.GetAttribute("name"), ce.GetAttribute("desktopsrc"), ce.GetAttribute("editsrc"), ce.GetAttribute("mobilesrc"), 1, Now(), ce.GetAttribute("orderby"), ce.GetAttribute("titlefield"), ce.GetAttribute("portalfield"), ce.GetAttribute("idfield"), _ConfigID, ce.GetAttribute("description"), 0, ce.GetAttribute("wherefield"), ce.GetAttribute("fromfield"), False, 0, 0, -1, ce.GetAttribute("mdguid"), CInt(ce.GetAttribute("requirepack")), objConfig.GetConfigTablesID(ce.GetAttribute("configtablesid")), CInt(ce.GetAttribute("deftype")), CInt(ce.GetAttribute("releaseval")))
                                 If CInt(ce.GetAttribute("srcid")) <> -1 AndAlso Not ModuleDefinitionCollection.ContainsKey(CInt(ce.GetAttribute("srcid"))) Then
                                     ModuleDefinitionCollection.Add(CInt(ce.GetAttribute("srcid")), mdID)
                                 Else
@@ -1070,13 +1070,13 @@ Namespace UnPack
                                 dv.RowFilter = "RoleCode='" & ce.GetAttribute("rolecode") & "'"
                                 Select Case dv.Count
                                     Case 0
-                                        objConfig.AddConfigRoles(_ConfigID, ce.GetAttribute("rolecode"), ce.GetAttribute("rolename"), ce.GetAttribute("description"), CInt(1))
+                                        objConfig.AddConfigRoles(_ConfigID, ce.GetAttribute("rolecode"), ce.GetAttribute("rolename"), ce.GetAttribute("description"), 1)
                                     Case Else
-                                        objConfig.UpdateConfigRoles(dv(0)("IDConfigRoles"), _ConfigID, ce.GetAttribute("rolecode"), ce.GetAttribute("rolename"), ce.GetAttribute("description"), CInt(1))
+                                        objConfig.UpdateConfigRoles(dv(0)("IDConfigRoles"), _ConfigID, ce.GetAttribute("rolecode"), ce.GetAttribute("rolename"), ce.GetAttribute("description"), 1)
                                 End Select
                                 dv.RowFilter = ""
                             Else
-                                objConfig.AddConfigRoles(_ConfigID, ce.GetAttribute("rolecode"), ce.GetAttribute("rolename"), ce.GetAttribute("description"), CInt(1))
+                                objConfig.AddConfigRoles(_ConfigID, ce.GetAttribute("rolecode"), ce.GetAttribute("rolename"), ce.GetAttribute("description"), 1)
                             End If
                         End If
                         cntr += 1
@@ -1832,12 +1832,12 @@ Namespace UnPack
                                 End If
                                 ' Need to make sure we load all the files or else some of the security may get lost.
                                 If ce.HasAttribute("qpreplace") Then
-                                    _FileCollection.Add(strFullFile, CInt(1))
+                                    _FileCollection.Add(strFullFile, 1)
                                 Else
                                     If ce.HasAttribute("qpskip") Then
-                                        _FileCollection.Add(strFullFile, CInt(0))
+                                        _FileCollection.Add(strFullFile, 0)
                                     Else
-                                        _FileCollection.Add(strFullFile, CInt(1))
+                                        _FileCollection.Add(strFullFile, 1)
                                     End If
                                 End If
                             Next
