@@ -20,7 +20,7 @@ Public Class Updater
     ''' Download and Activation handlers in this class.
     ''' </summary>
     Private WithEvents _updater As ApplicationUpdaterManager = Nothing
-    Private manifestsToBbeldaVan As New ArrayList
+    Private manifestsToActivate As New ArrayList
     Private applicableManifests As Integer = 0
     Private manifests As Manifest()
 
@@ -174,10 +174,10 @@ Public Class Updater
     Private Sub updater_DownloadCompleted(ByVal sender As Object, ByVal e As ManifestEventArgs) Handles _updater.DownloadCompleted
         Try
             SetStatus("Download completed for update.")
-            Me.manifestsToBbeldaVan.Add(e.Manifest)
+            Me.manifestsToActivate.Add(e.Manifest)
             ' Activation runs only once the last expected download has finished. For example, with
             ' 3 manifests it runs on the third completion.
-            If manifestsToBbeldaVan.Count = applicableManifests Then
+            If manifestsToActivate.Count = applicableManifests Then
                 ' Invoke runs the activation on the form's UI thread.
                 Me.Invoke(New ActivateCallHandler(AddressOf ActivateCall))
             End If
@@ -201,9 +201,9 @@ Public Class Updater
     Private Sub ActivateCall()
         Try
             Dim updaterManager As ApplicationUpdaterManager = ApplicationUpdaterManager.GetUpdater
-            updaterManager.Activate(CType(Me.manifestsToBbeldaVan.ToArray(GetType(Manifest)), Manifest()))
+            updaterManager.Activate(CType(Me.manifestsToActivate.ToArray(GetType(Manifest)), Manifest()))
             ' The list is cleared so that a later update round counts from zero again.
-            manifestsToBbeldaVan.Clear()
+            manifestsToActivate.Clear()
         Catch ex As Exception
 
         End Try
