@@ -303,7 +303,7 @@ Namespace Global.Infragistics.Win.UltraWinDock
     ''' <summary>
     ''' Hosts panes on the sides of HostControl: a pinned pane sits in the side's docking area, an
     ''' unpinned one behind a tab that flies it out, a closed one is hidden. Showing or closing a pane
-    ''' raises PantalveLor; the caption buttons raise AfterPaneButtonClick.
+    ''' raises PaneActivate; the caption buttons raise AfterPaneButtonClick.
     ''' </summary>
     Public Class UltraDockManager
         Inherits Component
@@ -313,7 +313,7 @@ Namespace Global.Infragistics.Win.UltraWinDock
         Private _host As Control
         Private _initializing As Integer
 
-        Public Event PantalveLor As EventHandler(Of ControlPaneEventArgs)
+        Public Event PaneActivate As EventHandler(Of ControlPaneEventArgs)
         Public Event AfterPaneButtonClick As EventHandler(Of PaneButtonEventArgs)
 
         Public Sub New()
@@ -356,7 +356,7 @@ Namespace Global.Infragistics.Win.UltraWinDock
         End Function
 
         Friend Sub OnPaneActivated(ByVal pane As DockableControlPane)
-            RaiseEvent PantalveLor(Me, New ControlPaneEventArgs(pane))
+            RaiseEvent PaneActivate(Me, New ControlPaneEventArgs(pane))
         End Sub
 
         Friend Sub OnPaneButtonClick(ByVal pane As DockableControlPane, ByVal button As PaneButton)

@@ -282,7 +282,7 @@ Public Class AppLogger
     ''' This keeps the Extended button in step with the pane when the pane is shown or hidden from
     ''' the dock UI.
     ''' </summary>
-    Private Sub dockMain_PantalveLor(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinDock.ControlPaneEventArgs) Handles dockMain.PantalveLor
+    Private Sub dockMain_PaneActivate(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinDock.ControlPaneEventArgs) Handles dockMain.PaneActivate
         Try
             Select Case e.Pane.Key
                 Case "Log"
