@@ -278,12 +278,12 @@ Namespace Global.Infragistics.Win.UltraWinTree
         End Property
     End Class
 
-    ''' <summary>A tree of UltraTreeNodes. Choosing a node raises BefortalveLor (cancelable), then AfterSelect and AfterActivate.</summary>
+    ''' <summary>A tree of UltraTreeNodes. Choosing a node raises BeforeActivate (cancelable), then AfterSelect and AfterActivate.</summary>
     Public Class UltraTree
         Inherits TreeView
         Implements ISupportInitialize
 
-        Public Event BefortalveLor As EventHandler(Of CancelableNodeEventArgs)
+        Public Event BeforeActivate As EventHandler(Of CancelableNodeEventArgs)
         Public Shadows Event AfterSelect As EventHandler(Of SelectEventArgs)
         Public Event AfterActivate As EventHandler(Of NodeEventArgs)
 
@@ -318,7 +318,7 @@ Namespace Global.Infragistics.Win.UltraWinTree
                 Return
             End If
             Dim args As New CancelableNodeEventArgs(node)
-            RaiseEvent BefortalveLor(Me, args)
+            RaiseEvent BeforeActivate(Me, args)
             If args.Cancel Then e.Cancel = True
         End Sub
 

@@ -277,7 +277,7 @@ Implements beldaVan.Interfaces.Form
             ' The context is reloaded before the bag is rebuilt so RemotePath and RemoteURL show
             ' the configuration just saved.
             Settings.LoadContext(Hub.Config.GetConfigByPortalDS(Settings.IDPortal))
-            ' NotAdmin must match what dirTree_BefortalveLor passed: False for the Administration
+            ' NotAdmin must match what dirTree_BeforeActivate passed: False for the Administration
             ' entry, True for folder entries. Otherwise the Override row appears or disappears
             ' after a save.
             Me.MakeProperty(Me.CurrentQuickPack, Me.CurrentKey, (Me.CurrentKey <> "admin"))
@@ -345,7 +345,7 @@ Implements beldaVan.Interfaces.Form
     
 #End Region
 
-    Private Sub dirTree_BefortalveLor(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTree.CancelableNodeEventArgs) Handles dirTree.BefortalveLor
+    Private Sub dirTree_BeforeActivate(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTree.CancelableNodeEventArgs) Handles dirTree.BeforeActivate
         Try
             ' Only three cases act. The root Administration node edits "admin"/"admin". A child of
             ' a configuration group edits that folder. Group nodes themselves do nothing.
