@@ -609,7 +609,7 @@ Public Class HubList
                     End If
                     aHubLog.SetAttribute("LastUpdated", Now.ToString)
 
-                    Dim aTask As XmlElement = aXMLLog.CreateElement(CStr(e.TaskType.ToString))
+                    Dim aTask As XmlElement = aXMLLog.CreateElement(e.TaskType.ToString)
                     If TypeOf e Is TaskEventArgs Then
                         aTask.SetAttribute("Task", CStr(CType(e, TaskEventArgs).TaskID))
                         aTask.SetAttribute("Portal", CStr(CType(e, TaskEventArgs).PortalID))

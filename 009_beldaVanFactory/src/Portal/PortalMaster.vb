@@ -302,7 +302,7 @@ Namespace Portal
                     _Enable = False
                 End If
                 If (ndePipe.HasAttribute("webdirectory")) Then
-                    _WebDirectory = CType(ndePipe.GetAttribute("webdirectory"), String)
+                    _WebDirectory = ndePipe.GetAttribute("webdirectory")
                 Else
                     _WebDirectory = ""
                 End If
@@ -451,7 +451,7 @@ Namespace Portal
                 If aWebDirectory.Length <> 0 Then
                     _WebDirectory = aWebDirectory
                 Else
-                    If (xmlDefine.HasAttribute("webdirectory")) Then _WebDirectory = CType(xmlDefine.GetAttribute("webdirectory"), String)
+                    If (xmlDefine.HasAttribute("webdirectory")) Then _WebDirectory = xmlDefine.GetAttribute("webdirectory")
                 End If
                 If Not (IO.Directory.Exists(_WebDirectory)) Then RaiseEvent VerboseEvent(Me, New PortalEventArgs(_PortalID, EventArgType.Message, EventLogEntryType.Warning, "Web directory, " & _WebDirectory & " for the portal does not exist: " & _PortalID, ""), False)
                 xmlDefine.SetAttribute("webdirectory", _WebDirectory)
