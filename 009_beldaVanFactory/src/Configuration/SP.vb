@@ -299,7 +299,7 @@ Public Class SP
     Private _SPType As SPTypes = SPTypes.sp_Other
     <System.ComponentModel.CategoryAttribute("Configuration")> Public Property SPType() As SPTypes
         Get
-            Return CType(_SPType, SPTypes)
+            Return _SPType
         End Get
         Set(ByVal vNewValue As SPTypes)
             If _CanEdit = True Then

@@ -126,14 +126,14 @@ Public Class Site
                     "Unable to fill, xml object is nothing or IDs do not match", ""))
                 Return False
             End If
-            Me._ndeSite.SetAttribute("redirect", CStr(CBool(Me._Redirect)))
-            Me._ndeSite.SetAttribute("portalid", CStr(CInt(Me._PortalID)))
-            Me._ndeSite.SetAttribute("port", CStr(CInt(Me._Port)))
-            Me._ndeSite.SetAttribute("address", CStr(Me._Address))
-            Me._ndeSite.SetAttribute("secureaddress", CStr(Me._SecureAddress))
-            Me._ndeSite.SetAttribute("customaddress", CStr(Me._CustomAddress))
-            Me._ndeSite.SetAttribute("elementsid", CStr(CInt(Me._ElementsID)))
-            Me._ndeSite.SetAttribute("tabid", CStr(CInt(Me._TabID)))
+            Me._ndeSite.SetAttribute("redirect", CStr(Me._Redirect))
+            Me._ndeSite.SetAttribute("portalid", CStr(Me._PortalID))
+            Me._ndeSite.SetAttribute("port", CStr(Me._Port))
+            Me._ndeSite.SetAttribute("address", Me._Address)
+            Me._ndeSite.SetAttribute("secureaddress", Me._SecureAddress)
+            Me._ndeSite.SetAttribute("customaddress", Me._CustomAddress)
+            Me._ndeSite.SetAttribute("elementsid", CStr(Me._ElementsID))
+            Me._ndeSite.SetAttribute("tabid", CStr(Me._TabID))
             ' CInt(True) is -1, so Abs gives 1; False gives 0.
             Me._ndeSite.SetAttribute("mobile", CStr(Math.Abs(CInt(Me._SupportsMobile))))
             Me._ndeSite.InnerXml = _HubID
@@ -158,14 +158,14 @@ Public Class Site
                    "Unable to fill, IDs do not match", ""))
                 Return False
             End If
-            Me._ndeSite.SetAttribute("redirect", CStr(CBool(Me._Redirect)))
-            Me._ndeSite.SetAttribute("portalid", CStr(CInt(Me._PortalID)))
-            Me._ndeSite.SetAttribute("port", CStr(CInt(Me._Port)))
-            Me._ndeSite.SetAttribute("address", CStr(Me._Address).ToLower)
-            Me._ndeSite.SetAttribute("secureaddress", CStr(Me._SecureAddress).ToLower)
-            Me._ndeSite.SetAttribute("customaddress", CStr(Me._CustomAddress))
-            Me._ndeSite.SetAttribute("elementsid", CStr(CInt(Me._ElementsID)))
-            Me._ndeSite.SetAttribute("tabid", CStr(CInt(Me._TabID)))
+            Me._ndeSite.SetAttribute("redirect", CStr(Me._Redirect))
+            Me._ndeSite.SetAttribute("portalid", CStr(Me._PortalID))
+            Me._ndeSite.SetAttribute("port", CStr(Me._Port))
+            Me._ndeSite.SetAttribute("address", Me._Address.ToLower)
+            Me._ndeSite.SetAttribute("secureaddress", Me._SecureAddress.ToLower)
+            Me._ndeSite.SetAttribute("customaddress", Me._CustomAddress)
+            Me._ndeSite.SetAttribute("elementsid", CStr(Me._ElementsID))
+            Me._ndeSite.SetAttribute("tabid", CStr(Me._TabID))
             Me._ndeSite.SetAttribute("mobile", CStr(Math.Abs(CInt(Me._SupportsMobile))))
             Me._ndeSite.InnerXml = _HubID
             ' Hands the element back so a caller can append a newly created one.

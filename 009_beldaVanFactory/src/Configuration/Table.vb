@@ -328,7 +328,7 @@ Public Class Table
         For Each Field As Field In Me
             ' ID 0 never matches, so unsaved fields stay invisible to lookups by ID.
             If Field.ID = ID And ID <> 0 Then
-                retField = CType(Field, Field)
+                retField = Field
                 Return True
             End If
         Next
@@ -342,7 +342,7 @@ Public Class Table
         For Each Field As Field In Me
             ' An empty name never matches any field.
             If Field.Name = Name And Name.Length <> 0 Then
-                retField = CType(Field, Field)
+                retField = Field
                 Return True
             End If
         Next
