@@ -52,7 +52,7 @@ Public Class TableConflict
             lsvError.Items.Clear()
             IgnoreCommands = False
             Me.HasIssues = False
-            Tablename = CType(ndeTables, System.Xml.XmlElement).GetAttribute("name")
+            Tablename = ndeTables.GetAttribute("name")
             ' The table name is appended to the caption again on every call.
             Me.Text = Me.Text & " (" & Tablename & ")"
 

@@ -518,7 +518,7 @@ Namespace UnPack
                                 tableCollection.Add(ce.GetAttribute("name"), tableID)
                             End If
                             ' now delete all fields on the table
-                            objConfig.DeleteConfigFieldsByTable(CInt(tableID))
+                            objConfig.DeleteConfigFieldsByTable(tableID)
                             If ce IsNot Nothing AndAlso ce.ChildNodes.Count Then
                                 Dim cf As XmlElement
                                 For Each cf In ce.ChildNodes
