@@ -636,7 +636,7 @@ Public Class ConfigManager
         Try
             Select Case e.Key.ToLower
                 Case "section"
-                    If CType(aSection, beldaVan.Transport.ConfigSections).FromPropertyBag(SingleConfig1.propBag, Nothing, False) Then
+                    If aSection.FromPropertyBag(SingleConfig1.propBag, Nothing, False) Then
                         ' Zero or a negative return from the hub counts as a failed save.
                         If Hub.Config.SaveConfigSections(aSection) <= 0 Then
                             Logger.AddEntry("Error saving section", EventLogEntryType.Error, True, "Configuration Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False, aSection.IDConfigSections.ToString, False)
@@ -651,7 +651,7 @@ Public Class ConfigManager
                         End If
                     End If
                 Case "setting"
-                    If CType(aSetting, beldaVan.Transport.ConfigSettings).FromPropertyBag(SingleConfig1.propBag, Nothing, False) Then
+                    If aSetting.FromPropertyBag(SingleConfig1.propBag, Nothing, False) Then
                         If Hub.Config.SaveConfigSettings(aSetting) <= 0 Then
                             Logger.AddEntry("Error saving settings", EventLogEntryType.Error, True, "Configuration Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False, aSetting.IDConfigSettings.ToString, False)
                         Else
@@ -665,7 +665,7 @@ Public Class ConfigManager
                         End If
                     End If
                 Case "page"
-                    If CType(aPage, beldaVan.Transport.ConfigPages).FromPropertyBag(SingleConfig1.propBag, Nothing, False) Then
+                    If aPage.FromPropertyBag(SingleConfig1.propBag, Nothing, False) Then
                         If Hub.Config.SaveConfigPages(aPage) <= 0 Then
                             Logger.AddEntry("Error saving pages", EventLogEntryType.Error, True, "Configuration Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False, aPage.IDConfigPages.ToString, False)
                         Else
