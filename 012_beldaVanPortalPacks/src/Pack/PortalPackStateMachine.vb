@@ -238,7 +238,7 @@ Namespace Pack
                             End If
 
                             objXmlElement.AppendChild(XmlRecord)
-                            SendProgress(h, "Supporting " & currentName & " table...", CType(TableItem, Collections.Hashtable).Count, False)
+                            SendProgress(h, "Supporting " & currentName & " table...", TableItem.Count, False)
                         End If
                     Next
                     If h > 0 Then
