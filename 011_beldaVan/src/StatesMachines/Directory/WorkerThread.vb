@@ -362,7 +362,7 @@ Public Class WorkerThread
                                   ByRef xmlDoc As XmlDocument, _
                                   Optional ByVal xmlEl As XmlElement = Nothing, _
                                   Optional ByVal Recursive As Boolean = True, _
-                                  Optional ByRef Status As Core.Support.FileStatus = 0) As Boolean
+                                  Optional ByRef Status As Core.Support.FileStatus = Core.Support.FileStatus.InSync) As Boolean
         Try
             Dim aDirInfo As New DirectoryInfo(curPath)
             Dim aMD5 As New MD5CryptoServiceProvider
@@ -1247,7 +1247,7 @@ TheEnd:
                     If Not Machine.CurrentNode Is Nothing Then
                         ' Only a completed row (status 2) resets the node's status to 0. A failed
                         ' row leaves the compared status, so the item still shows as out of step.
-                        If aDR("status") = 2 Then Machine.CurrentNode.SetAttribute("status", 0)
+                        If aDR("status") = 2 Then Machine.CurrentNode.SetAttribute("status", Core.Support.FileStatus.InSync)
 
                         If Machine.AutoClear Then
                             Machine.CurrentNode.RemoveAttribute("queue")
