@@ -687,7 +687,7 @@ PAGETHEME:
 
                 objClear.ImageUrl = objPageUtils.BuildImagePath("admin/delete.gif", 0, beldaVan.Core.Support.NothingTypes.None, False, "")
 
-                objClear.CommandName = CType(0, Integer)
+                objClear.CommandName = 0
                 objClear.CommandArgument = DataBinder.Eval(e.Item.DataItem, "Key")
 
                 beldaVan.Core.Support.Utilities.FormatLabel(DataBinder.Eval(e.Item.DataItem, "Key"), lblKey, 20, "", True)
@@ -754,7 +754,7 @@ PAGETHEME:
 
                 objClear.ImageUrl = objPageUtils.BuildImagePath("admin/delete.gif", 0, beldaVan.Core.Support.NothingTypes.None, False, "")
 
-                objClear.CommandName = CType(1, Integer)
+                objClear.CommandName = 1
 
                 objClear.CommandArgument = DataBinder.Eval(e.Item.DataItem, "Key")
 

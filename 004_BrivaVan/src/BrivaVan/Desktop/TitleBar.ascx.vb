@@ -53,7 +53,7 @@ Namespace BrivaVan.Desktop
 		Private objPageUtils As beldaVan.Support.Utilities
 		Private objHub As BrivaVan.Data.Hub
 
-		Private portalModule As beldaVan.PortalModuleControl = CType(Me, beldaVan.PortalModuleControl)
+		Private portalModule As beldaVan.PortalModuleControl = Me
 
 #Region " Web Form Designer Generated Code "
 
@@ -329,7 +329,7 @@ NoTitle:
 					Else
 						' The new title starts with the ItemHeading, ItemSubTitle and ItemImage
 						' CSS classes. A returned ID of 0 or less counts as failure.
-						newTitleID = objHub.TitleBar.AddTitleBar(portalModule.CurrentUser.UserID, Now(), -1, editTitle.Text, CInt(0), "", CInt(0), "", False, False, "ItemHeading", "ItemSubTitle", "ItemImage", 0, "", 1, portalModule.PortalID, True)
+						newTitleID = objHub.TitleBar.AddTitleBar(portalModule.CurrentUser.UserID, Now(), -1, editTitle.Text, 0, "", 0, "", False, False, "ItemHeading", "ItemSubTitle", "ItemImage", 0, "", 1, portalModule.PortalID, True)
 						If newTitleID > 0 Then
 							' A single-item module stores the title on the module itself.
 							' Otherwise the title is stored on the active element.

@@ -397,9 +397,9 @@ Public Class EditJava
             ' Hover highlight. On mouse out, the row gets back the CSS class of its own row kind.
             e.Item.Attributes.Add("onmouseover", "this.className='SelectColor'")
             If e.Item.ItemType = ListItemType.Item Then
-                e.Item.Attributes.Add("onmouseout", "this.className='" & CType(CType(EnumGrid.ItemStyle, WebControls.Style).CssClass, String).ToString & "'")
+                e.Item.Attributes.Add("onmouseout", "this.className='" & EnumGrid.ItemStyle.CssClass & "'")
             Else
-                e.Item.Attributes.Add("onmouseout", "this.className='" & CType(CType(EnumGrid.AlternatingItemStyle, WebControls.Style).CssClass, String).ToString & "'")
+                e.Item.Attributes.Add("onmouseout", "this.className='" & EnumGrid.AlternatingItemStyle.CssClass & "'")
             End If
 
             ' Type names come from htmlFilter's items. An ID missing from that list shows

@@ -257,7 +257,7 @@ Public Class EditJumpPages
         jpViewRoles.Items.Clear()
         Dim entryCodeItemAll As ListItem
         entryCodeItemAll = New ListItem
-        entryCodeItemAll.Text = CStr("All Users")
+        entryCodeItemAll.Text = "All Users"
         entryCodeItemAll.Value = "ALL"
         ' New entries default to being visible to all users.
         entryCodeItemAll.Selected = True
@@ -352,7 +352,7 @@ Public Class EditJumpPages
                 jpViewRoles.Items.Clear()
                 Dim entryCodeItemAll As ListItem
                 entryCodeItemAll = New ListItem
-                entryCodeItemAll.Text = CStr("All Users")
+                entryCodeItemAll.Text = "All Users"
                 entryCodeItemAll.Value = "ALL"
 
                 ' "ALL" is ticked when it occurs anywhere in the stored roles text.

@@ -265,7 +265,7 @@ Public Class EditStatusBar
             Me.StatusControl.imagePath = CStr(Me.Context.Items("System.Address") & Me.Context.Items("Common.ImageURL"))
             ' The whole current query string is handed to the preview as the value to match
             ' against.
-            Me.StatusControl.CurrentMatch = CStr(Me.Request.QueryString.ToString())
+            Me.StatusControl.CurrentMatch = Me.Request.QueryString.ToString()
             Me.StatusControl.linkPath = CStr(Me.Context.Items("System.Address") & Me.Context.Items("Start.Desktop") & "?")
             Me.StatusControl.Visible = True
             Me.blankMessage.Visible = False
@@ -928,7 +928,7 @@ Public Class EditStatusBar
 
         ' A new bar belongs to the portal selected in the portal dropdown at the moment add mode
         ' starts.
-        Me.sbPortalID.Text = CType(Me.StatusPortals.SelectedValue, String)
+        Me.sbPortalID.Text = Me.StatusPortals.SelectedValue
         Me.sbRelease.Text = "0"
 
         Me.curStatusBarID.Text = "0"

@@ -303,10 +303,10 @@ Namespace BrivaVan.EditMods
 
         DropDowns.AlignDropdown(tbBHoverFontAlign, -1, "Select alignment")
         ' Effect, expand mode, scroll mode and icon placement all start at value 0.
-        DropDowns.EffectDropdown(tbEffect, CType(0, Integer))
-        DropDowns.ExpandDropdown(tbExpandMode, CType(0, Integer))
-        DropDowns.ScrollModeDropdown(tbScrollMode, CType(0, Integer))
-        DropDowns.IconPlacementDropdown(tbIconPlacement, CType(0, Integer))
+        DropDowns.EffectDropdown(tbEffect, 0)
+        DropDowns.ExpandDropdown(tbExpandMode, 0)
+        DropDowns.ScrollModeDropdown(tbScrollMode, 0)
+        DropDowns.IconPlacementDropdown(tbIconPlacement, 0)
         tbBHoverFontColor.Text = "59862D"
         tbBHoverFontFamily.Text = "Arial"
         tbBHoverFontPadLeft.Text = "0"

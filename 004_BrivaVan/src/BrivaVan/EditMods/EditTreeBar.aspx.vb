@@ -1020,7 +1020,7 @@ Public Class EditTreeBar
                     End If
                     tbIsMaster.Enabled = False
                     tbIsMaster.Checked = dtrTreeBar.Item("IsMaster")
-                    tbTreeType.SetType(dtrTreeBar.Item("TreeType"), CInt(-1), CInt(TreePortal.SelectedValue), "None", False, False)
+                    tbTreeType.SetType(dtrTreeBar.Item("TreeType"), -1, CInt(TreePortal.SelectedValue), "None", False, False)
                     tbFilterType.SetType(dtrTreeBar.Item("Filter"), dtrTreeBar.Item("TreeType"), CInt(TreePortal.selectedValue), "Not Applicable", False, False)
                     objControlUtils.TreeDropdown(tbStartNode, dtrTreeBar.Item("StartItemID"), -1, True, CInt(TreePortal.SelectedValue), "New Tree", "New Tree")
                     EditTreeBarPane.Visible = True

@@ -152,7 +152,7 @@ Public MustInherit Class EditFlash
         If Not itemFilter.SelectedValue Is Nothing AndAlso IsNumeric(itemFilter.SelectedValue) Then
             tFLASHs.AddServerState("ItemFilter", itemFilter.SelectedValue)
         Else
-            tFLASHs.AddServerState("ItemFilter", CInt(-1))
+            tFLASHs.AddServerState("ItemFilter", -1)
         End If
         tFLASHs.SaveServerState()
         tFLASHs.ServerMethod = "DbComboMethod"
@@ -480,7 +480,7 @@ Public MustInherit Class EditFlash
 
     Private Sub FlashReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles FlashReleaseBtn.Click
         ' IsNumeric guards the CInt below, and "0" is the no-selection value.
-        If IsNumeric(tFLASHID.Text) And Not CStr(tFLASHID.Text) = "0" Then
+        If IsNumeric(tFLASHID.Text) And Not tFLASHID.Text = "0" Then
             objHub.Flash.FlipFlashRelease(CInt(tFLASHID.Text))
             theMessage.MessageType = beldaVan.TypMessages.Emphasis
             theMessage.TextMessage = "The flash was updated."
@@ -604,7 +604,7 @@ Public MustInherit Class EditFlash
     End Function
 
     Private Sub FlashEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles FlashEditBtn.Click
-        If IsNumeric(tFLASHID.Text) And Not CStr(tFLASHID.Text) = "0" Then
+        If IsNumeric(tFLASHID.Text) And Not tFLASHID.Text = "0" Then
             theMessage.MessageType = beldaVan.TypMessages.Emphasis
             theMessage.TextMessage = "Edit-mode enabled for the flash."
             theMessage2.MessageType = beldaVan.TypMessages.Emphasis
@@ -676,7 +676,7 @@ Public MustInherit Class EditFlash
     End Sub
 
     Private Sub FlashDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles FlashDeleteBtn.Click
-        If IsNumeric(tFLASHID.Text) And Not CStr(tFLASHID.Text) = "0" Then
+        If IsNumeric(tFLASHID.Text) And Not tFLASHID.Text = "0" Then
             objHub.Flash.DeleteFlash(CInt(tFLASHID.Text))
             theMessage.MessageType = beldaVan.TypMessages.Emphasis
             theMessage.TextMessage = "The flash was deleted."

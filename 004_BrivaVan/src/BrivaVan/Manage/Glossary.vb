@@ -2212,7 +2212,7 @@ Namespace BrivaVan.Manage
                 ' The action depends on the image URL ending in linkadd.gif as set in
                 ' Grid_ItemDataBound. In that case CommandArgument is a word ID, otherwise it is a
                 ' link ID.
-                If CType(CType(sender, WebControls.ImageButton).ImageUrl, String).EndsWith("linkadd.gif") Then
+                If CType(sender, WebControls.ImageButton).ImageUrl.EndsWith("linkadd.gif") Then
                     ' adds the item if the button is set to add
                     objHub.Glossary.AddGlossaryLink(CType(sender, WebControls.ImageButton).AlternateText, 999, CType(sender, WebControls.ImageButton).CommandArgument, TreeIndex.SelectedValue, curGlossaryFocus.SelectedValue, -1, 1, 0, False)
                     ' handle system messages

@@ -308,7 +308,7 @@ Namespace BrivaVan.Manage
                 Me.pImageOff.Text = ""
                 Me.pImageOn.Text = ""
                 ' pOrder is a Label, so the user cannot edit this default order text.
-                Me.pOrder.Text = CStr("999")
+                Me.pOrder.Text = "999"
                 DropDowns.ReleaseDropdown(Me.pRelease, 0, False, "Internal Only", "")
             End If
 

@@ -174,8 +174,8 @@ Partial Public Class EditUsers
             End If
             ' This box always searches with filter 0 and type -1, whatever is chosen in itemFilter
             ' and itemType.
-            luUser.AddServerState("ItemFilter", CType(0, Integer))
-            luUser.AddServerState("ItemType", CType(-1, Integer))
+            luUser.AddServerState("ItemFilter", 0)
+            luUser.AddServerState("ItemType", -1)
             luUser.SaveServerState()
             luUser.ServerType = "beldaVan.EditMods.EditUsers.DbComboMethod"
 
@@ -192,12 +192,12 @@ Partial Public Class EditUsers
             If Not itemFilter.SelectedValue Is Nothing AndAlso IsNumeric(itemFilter.SelectedValue) Then
                 tUSERs.AddServerState("ItemFilter", itemFilter.SelectedValue)
             Else
-                tUSERs.AddServerState("ItemFilter", CType(0, Integer))
+                tUSERs.AddServerState("ItemFilter", 0)
             End If
             If Not itemType.SelectedValue Is Nothing AndAlso IsNumeric(itemType.SelectedValue) Then
                 tUSERs.AddServerState("ItemType", itemType.SelectedValue)
             Else
-                tUSERs.AddServerState("ItemType", CType(-1, Integer))
+                tUSERs.AddServerState("ItemType", -1)
             End If
             ' Saved only after every AddServerState call, so the server method receives the full
             ' set.

@@ -99,9 +99,9 @@ Partial Public Class EditUsers
                     uLastLoginDate.Text = uJoinDate.Text
                     uAttemptDate.Text = uJoinDate.Text
 
-                    curUserID.Text = objHub.User.AddUsers(CStr(uFullName.Text), CStr(uScreenName.Text), CStr(uUsername.Text), CStr(uPassword.Text), CStr(uURL.Text), CStr(uLocation.Text), CStr(uOccupation.Text), CStr(uInterests.Text), CStr(uEmail.Text), CStr(uMSNIM.Text), CStr(uYahoo.Text), CStr(uICQ.Text), CStr(uAIM.Text), CDate(uJoinDate.Text), CDate(uFirstPageDate.Text), CDate(uLastPageDate.Text), CDate(uLastLoginDate.Text), CStr(uBiography.Text), CStr(uSignature.Text), CStr(uPhotoURL.Text), ReturnInt(uApproved.SelectedValue, -1), CStr(uStyle.Text), CStr(uDateFormat.Text), CInt(uTimeZone.SelectedValue), CStr(uFakeEmail.Text), CBool(uProfileApproved.Checked), _
+                    curUserID.Text = objHub.User.AddUsers(uFullName.Text, uScreenName.Text, uUsername.Text, uPassword.Text, uURL.Text, uLocation.Text, uOccupation.Text, uInterests.Text, uEmail.Text, uMSNIM.Text, uYahoo.Text, uICQ.Text, uAIM.Text, CDate(uJoinDate.Text), CDate(uFirstPageDate.Text), CDate(uLastPageDate.Text), CDate(uLastLoginDate.Text), uBiography.Text, uSignature.Text, uPhotoURL.Text, ReturnInt(uApproved.SelectedValue, -1), uStyle.Text, uDateFormat.Text, CInt(uTimeZone.SelectedValue), uFakeEmail.Text, CBool(uProfileApproved.Checked), _
                     CInt(uPortal.SelectedValue), CInt(uLoginAttempt.Text), CDate(uAttemptDate.Text), uIsAnonymous.Checked, CInt(uPossibleMatch.SelectedValue), _
-                    CStr(upxcGUID.Text), CInt(uPreferredContact.SelectedValue), CInt(uSystemContact.SelectedValue), uRememberMe.Checked, CInt(uViewModules.SelectedValue), CInt(uStateModule.SelectedValue), "", "", uUserTypeID.IDGlobalType, CInt(uLanguageID.SelectedValue), CStr(uFirstName.Text), ReturnInt(uMessageFormat.SelectedValue, 0))
+                    upxcGUID.Text, CInt(uPreferredContact.SelectedValue), CInt(uSystemContact.SelectedValue), uRememberMe.Checked, CInt(uViewModules.SelectedValue), CInt(uStateModule.SelectedValue), "", "", uUserTypeID.IDGlobalType, CInt(uLanguageID.SelectedValue), uFirstName.Text, ReturnInt(uMessageFormat.SelectedValue, 0))
                 Else
                     theMessage.MessageType = TypMessages.tmSystem
                     theMessage.TextMessage = "The email currently exists in the system."
@@ -142,9 +142,9 @@ Partial Public Class EditUsers
                         uAttemptDate.Text = uJoinDate.Text
                     End If
 
-                    objHub.User.UpdateUsers(CInt(curUserID.Text), CStr(uFullName.Text), CStr(uScreenName.Text), CStr(uUsername.Text), CStr(uURL.Text), CStr(uLocation.Text), CStr(uOccupation.Text), CStr(uInterests.Text), CStr(uEmail.Text), CStr(uMSNIM.Text), CStr(uYahoo.Text), CStr(uICQ.Text), CStr(uAIM.Text), CDate(uJoinDate.Text), CDate(uFirstPageDate.Text), CDate(uLastPageDate.Text), CDate(uLastLoginDate.Text), CStr(uBiography.Text), CStr(uSignature.Text), CStr(uPhotoURL.Text), ReturnInt(uApproved.SelectedValue, -1), CStr(uStyle.Text), CStr(uDateFormat.Text), CInt(uTimeZone.SelectedValue), CStr(uFakeEmail.Text), CBool(uProfileApproved.Checked), _
+                    objHub.User.UpdateUsers(CInt(curUserID.Text), uFullName.Text, uScreenName.Text, uUsername.Text, uURL.Text, uLocation.Text, uOccupation.Text, uInterests.Text, uEmail.Text, uMSNIM.Text, uYahoo.Text, uICQ.Text, uAIM.Text, CDate(uJoinDate.Text), CDate(uFirstPageDate.Text), CDate(uLastPageDate.Text), CDate(uLastLoginDate.Text), uBiography.Text, uSignature.Text, uPhotoURL.Text, ReturnInt(uApproved.SelectedValue, -1), uStyle.Text, uDateFormat.Text, CInt(uTimeZone.SelectedValue), uFakeEmail.Text, CBool(uProfileApproved.Checked), _
                     CInt(uPortal.SelectedValue), CInt(uLoginAttempt.Text), CDate(uAttemptDate.Text), uIsAnonymous.Checked, CInt(uPossibleMatch.SelectedValue), _
-                    CStr(upxcGUID.Text), CInt(uPreferredContact.SelectedValue), CInt(uSystemContact.SelectedValue), uRememberMe.Checked, CInt(uViewModules.SelectedValue), CInt(uStateModule.SelectedValue), "", "", uUserTypeID.IDGlobalType, CInt(uLanguageID.SelectedValue), CStr(uFirstName.Text), ReturnInt(uMessageFormat.SelectedValue, 0))
+                    upxcGUID.Text, CInt(uPreferredContact.SelectedValue), CInt(uSystemContact.SelectedValue), uRememberMe.Checked, CInt(uViewModules.SelectedValue), CInt(uStateModule.SelectedValue), "", "", uUserTypeID.IDGlobalType, CInt(uLanguageID.SelectedValue), uFirstName.Text, ReturnInt(uMessageFormat.SelectedValue, 0))
                 Else
                     theMessage.MessageType = TypMessages.tmSystem
                     theMessage.TextMessage = "The email currently exists in the system - assigned to someone else."
@@ -260,7 +260,7 @@ Partial Public Class EditUsers
             Exit Sub
         Else
             '--- Check the Code
-            If objHub.User.IsRoleUnique(CInt(curRoleID.Text), CStr(rCode.Text), CInt(rPortalID.SelectedValue)) = 0 Then
+            If objHub.User.IsRoleUnique(CInt(curRoleID.Text), rCode.Text, CInt(rPortalID.SelectedValue)) = 0 Then
                 ' IsRoleUnique returning 0 is treated as the code already being in use for this
                 ' portal.
                 theMessage.MessageType = TypMessages.tmSystem
