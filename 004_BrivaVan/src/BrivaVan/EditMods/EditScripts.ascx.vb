@@ -13,8 +13,7 @@ Namespace BrivaVan.EditMods
         ''' </summary>
         Private itemId As Integer = 0
         ''' <summary>
-        ''' Section selectors for GetProperty and SetReturn. The handlers also pass the literal 2
-        ''' for ScriptBlock.
+        ''' Section selectors for GetProperty and SetReturn.
         ''' </summary>
         Private Const Script As Integer = 1
         Private Const ScriptBlock As Integer = 2
@@ -151,8 +150,8 @@ Namespace BrivaVan.EditMods
 
             ' Only section 2 with a numeric block ID reloads the block view. Any other case
             ' reloads the script section from curScriptID.
-            If IsNumeric(curScriptBlockID.Text) And aSection = 2 Then
-                GetProperty(CType(curScriptBlockID.Text, Integer), , 2)
+            If IsNumeric(curScriptBlockID.Text) And aSection = ScriptBlock Then
+                GetProperty(CType(curScriptBlockID.Text, Integer), , ScriptBlock)
             Else
                 ' curScriptID is set to a number on first load (0 when no item is given), and
                 ' later handlers reset it to numbers. This conversion depends on that.
@@ -294,7 +293,7 @@ Namespace BrivaVan.EditMods
             SystemMSG2.Visible = True
             ' Cancel returns to the block view when a block ID is held, since the pane was opened
             ' from there.
-            SetReturn(2)
+            SetReturn(ScriptBlock)
         End Sub
 
         Private Sub cancelScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelScript.Click
@@ -328,9 +327,9 @@ Namespace BrivaVan.EditMods
             beldaVan.Support.DropDowns.ScriptTypeDropdown(sbType, 0)
             sbBody.Text = ""
             tblTable.Visible = True
-            ' GetProperty(0, , 2) keeps the block table open for the current script while the form
+            ' GetProperty(0, , ScriptBlock) keeps the block table open for the current script while the form
             ' is in add mode.
-            SetReturn(2)
+            SetReturn(ScriptBlock)
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
         End Sub
@@ -357,7 +356,7 @@ Namespace BrivaVan.EditMods
             End If
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
-            SetReturn(2)
+            SetReturn(ScriptBlock)
         End Sub
 
         Private Sub ScriptBlockEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ScriptBlockEditBtn.Click
@@ -408,14 +407,14 @@ Namespace BrivaVan.EditMods
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
 
-            SetReturn(2)
+            SetReturn(ScriptBlock)
         End Sub
 
         Private Sub ScriptBlockReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ScriptBlockReleaseBtn.Click
             If Not (ScriptBlockList.SelectedItem Is Nothing) Then
 
                 ' Flips the stored on/off state of the selected block. The list prefix shows the
-                ' new state after SetReturn(2) reloads it.
+                ' new state after SetReturn(ScriptBlock) reloads it.
                 objHub.Script.FlipScriptBlocksRelease(CType(ScriptBlockList.SelectedValue, Integer))
                 ' Notify
                 theMessage.MessageType = TypMessages.Success
@@ -432,7 +431,7 @@ Namespace BrivaVan.EditMods
                 theMessage2.TextMessage = "Please select a item to enable/disable"
             End If
 
-            SetReturn(2)
+            SetReturn(ScriptBlock)
         End Sub
 
         Private Sub ScriptAddBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ScriptAddBtn.Click
@@ -545,7 +544,7 @@ Namespace BrivaVan.EditMods
 
             If Not (ScriptList.SelectedItem Is Nothing) Then
                 curScriptID.Text = CType(ScriptList.SelectedValue, Integer)
-                ' Setting "0" rather than -1 makes the SetReturn(2) below pass a number into the
+                ' Setting "0" rather than -1 makes the SetReturn(ScriptBlock) below pass a number into the
                 ' block section, so the blocks of the chosen script load. A -1 here would leave
                 ' the block table hidden.
                 curScriptBlockID.Text = "0"
@@ -559,7 +558,7 @@ Namespace BrivaVan.EditMods
                 theMessage.TextMessage = "View Script items."
                 theMessage2.MessageType = TypMessages.Info
                 theMessage2.TextMessage = "View Script items."
-                SetReturn(2)
+                SetReturn(ScriptBlock)
             Else
                 theMessage.MessageType = TypMessages.Failure
                 theMessage.TextMessage = "Please select a Script to view items"
@@ -595,7 +594,7 @@ Namespace BrivaVan.EditMods
                     ' switches a block on or off.
                     objHub.Script.UpdateScriptBlocks(CType(curScriptBlockID.Text, Integer), CType(curScriptID.Text, Integer), sbTitle.Text, CType(sbType.SelectedValue, Integer), sbBody.Text, CType(sbRelease.Text, Integer))
                 Else
-                    ' The new ID is stored so that SetReturn(2) below reloads the block view with
+                    ' The new ID is stored so that SetReturn(ScriptBlock) below reloads the block view with
                     ' this block as current instead of falling back to the add marker.
                     curScriptBlockID.Text = objHub.Script.AddScriptBlocks(CType(curScriptID.Text, Integer), sbTitle.Text, CType(sbType.SelectedValue, Integer), sbBody.Text, CType(sbRelease.Text, Integer))
                 End If
@@ -610,7 +609,7 @@ Namespace BrivaVan.EditMods
                 SystemMSG1.Visible = True
                 SystemMSG2.Visible = True
 
-                SetReturn(2)
+                SetReturn(ScriptBlock)
             End If ' Validation
         End Sub
 
