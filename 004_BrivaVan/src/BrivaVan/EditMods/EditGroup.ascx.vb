@@ -312,7 +312,7 @@ Namespace BrivaVan.EditMods
         'Sets return variable for nav
         Private Sub SetReturn(Optional ByVal aSection As Integer = 0)
             If IsNumeric(curGroupItemID.Text) And aSection = GroupItem Then
-                GetProperty(CType(curGroupItemID.Text, Integer), , 1)
+                GetProperty(CType(curGroupItemID.Text, Integer), , GroupItem)
             Else
                 'Get the group from the default
                 GetProperty(CType(curGroupID.Text, Integer))
@@ -322,7 +322,7 @@ Namespace BrivaVan.EditMods
         'Gets the default property for the current Group item
         Private Sub GetProperty(ByVal theID As Integer, Optional ByVal theSelectedItem As Integer = 0, Optional ByVal aSection As Integer = 0)
             Select Case aSection
-                Case 1
+                Case GroupItem
                     'Item
                     If curGroupID.Text = "" Or Not IsNumeric(curGroupID.Text) Then curGroupID.Text = objHub.Group.GetGroupIDByGroupLink(theID)
                     curGroupItemID.Text = theID
@@ -660,7 +660,7 @@ Namespace BrivaVan.EditMods
                 theMessage.TextMessage = "View Group items."
                 theMessage2.MessageType = beldaVan.TypMessages.OnLoad
                 theMessage2.TextMessage = "View Group items."
-                SetReturn(1)
+                SetReturn(GroupItem)
             Else
                 theMessage.MessageType = beldaVan.TypMessages.Information
                 theMessage.TextMessage = "Please select a Group to view items"
@@ -684,7 +684,7 @@ Namespace BrivaVan.EditMods
             SystemMSG2.Visible = True
             ' Cancelling an item edit stays in item mode; cancelling a group edit returns to group
             ' mode.
-            SetReturn(1)
+            SetReturn(GroupItem)
         End Sub
 
         Private Sub cancelGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelGroup.Click
@@ -737,7 +737,7 @@ Namespace BrivaVan.EditMods
 
             tblTable.Visible = True
 
-            SetReturn(1)
+            SetReturn(GroupItem)
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
         End Sub
@@ -762,7 +762,7 @@ Namespace BrivaVan.EditMods
             End If
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
-            SetReturn(1)
+            SetReturn(GroupItem)
         End Sub
 
         Private Sub GroupItemEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles GroupItemEditBtn.Click
@@ -820,12 +820,12 @@ Namespace BrivaVan.EditMods
             End If
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
-            SetReturn(1)
+            SetReturn(GroupItem)
         End Sub
 
         Private Sub GroupItemReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles GroupItemReleaseBtn.Click
             If Not GroupItemList.SelectedItem Is Nothing Then
-                ' The stored release state is toggled, and SetReturn(1) refreshes the ( ON )/(OFF)
+                ' The stored release state is toggled, and SetReturn(GroupItem) refreshes the ( ON )/(OFF)
                 ' label.
                 objHub.Group.FlipGroupLinkRelease(CType(GroupItemList.SelectedValue, Integer))
                 theMessage.MessageType = beldaVan.TypMessages.Confirm
@@ -841,7 +841,7 @@ Namespace BrivaVan.EditMods
                 theMessage2.MessageType = beldaVan.TypMessages.Information
                 theMessage2.TextMessage = "Please select a item to enable/disable"
             End If
-            SetReturn(1)
+            SetReturn(GroupItem)
         End Sub
 
 #Region "  Groups "
@@ -1057,7 +1057,7 @@ Namespace BrivaVan.EditMods
                 theMessage.TextMessage = "View Group items."
                 theMessage2.MessageType = beldaVan.TypMessages.OnLoad
                 theMessage2.TextMessage = "View Group items."
-                SetReturn(1)
+                SetReturn(GroupItem)
             Else
                 theMessage.MessageType = beldaVan.TypMessages.Information
                 theMessage.TextMessage = "Please select a Group to view items"
@@ -1126,7 +1126,7 @@ Namespace BrivaVan.EditMods
             'Just reset the links
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
-            SetReturn(1)
+            SetReturn(GroupItem)
         End Sub
 
         Private Sub updateGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles updateGroup.Click
@@ -1292,7 +1292,7 @@ Namespace BrivaVan.EditMods
                 theMessage2.MessageType = beldaVan.TypMessages.Information
                 theMessage2.TextMessage = "Please select an item to move"
             End If
-            SetReturn(1)
+            SetReturn(GroupItem)
         End Sub
 #End Region
 
