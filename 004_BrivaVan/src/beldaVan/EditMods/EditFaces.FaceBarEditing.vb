@@ -195,7 +195,7 @@ Namespace beldaVan.EditMods
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
             ' Module actions pass 1 to SetReturn, and face and group actions pass 0.
-            SetReturn(1)
+            SetReturn(Modules)
         End Sub
 
         ''' <summary>
@@ -376,11 +376,11 @@ Namespace beldaVan.EditMods
         End Sub
 
         Private Sub ModulesDefaultPage_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ModulesDefaultPage.CheckedChanged
-            SetReturn(1)
+            SetReturn(Modules)
         End Sub
 
         Private Sub curFaceList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles curFacePath.SelectedIndexChanged, curFaceList.SelectedIndexChanged
-            SetReturn(1)
+            SetReturn(Modules)
         End Sub
 
         ''' <summary>
@@ -391,7 +391,7 @@ Namespace beldaVan.EditMods
             If IsNumeric(mType.SelectedValue) Then SetSelect(mSingleSelect.Checked, CInt(mType.SelectedValue))
             mItemID.Text = "0"
             mItemSelect.Text = ""
-            SetReturn(1)
+            SetReturn(Modules)
         End Sub
 
         ''' <summary>
@@ -419,7 +419,7 @@ Namespace beldaVan.EditMods
             If EditModulesPane.Visible Then
                 mItemID.Text = mItemSelect.Value
                 If IsNumeric(mType.SelectedValue) Then SetSelect(mSingleSelect.Checked, CInt(mType.SelectedValue))
-                SetReturn(1)
+                SetReturn(Modules)
             End If
         End Sub
 

@@ -205,8 +205,8 @@ Namespace beldaVan.EditMods
         ''' </summary>
         Private Sub SetReturn(Optional ByVal aSection As Integer = 0)
 
-            If IsNumeric(curModulesID.Text) And aSection = 1 Then
-                GetProperty(CType(curModulesID.Text, Integer), 0, 1)
+            If IsNumeric(curModulesID.Text) And aSection = Modules Then
+                GetProperty(CType(curModulesID.Text, Integer), 0, Modules)
             Else
                 ' CType throws if curFaceBarID is empty or non-numeric.
                 GetProperty(CType(curFaceBarID.Text, Integer), 0, 0)
