@@ -153,7 +153,7 @@ Namespace BrivaVan.EditMods
 				theMessage2.TextMessage = "Please select an item to move"
 			End If
 
-			SetReturn(1)
+			SetReturn(MenuItem)
 
 		End Sub
 

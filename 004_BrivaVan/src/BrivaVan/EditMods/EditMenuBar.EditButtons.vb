@@ -257,8 +257,8 @@ Partial Public Class EditMenuBar
         ' Set system message display
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
-        ' SetReturn(1) runs on every path, including the warning path.
-        SetReturn(1)
+        ' SetReturn(MenuItem) runs on every path, including the warning path.
+        SetReturn(MenuItem)
     End Sub
 
     ''' <summary>
@@ -285,7 +285,7 @@ Partial Public Class EditMenuBar
             theMessage2.MessageType = (TypMessages.WarningMessage)
             theMessage2.TextMessage = "Please select a node to enable/disable"
         End If
-        SetReturn(1)
+        SetReturn(MenuItem)
     End Sub
 
 #End Region

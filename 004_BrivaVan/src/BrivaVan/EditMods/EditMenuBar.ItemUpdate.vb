@@ -124,7 +124,7 @@ Partial Public Class EditMenuBar
         ' instead of being stored.
         curSelect.Text = CInt(MenuIndex.SelectedValue())
 
-        SetReturn(1)
+        SetReturn(MenuItem)
     End Sub
 
 #End Region
@@ -416,7 +416,7 @@ Partial Public Class EditMenuBar
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
 
-        SetReturn(1)
+        SetReturn(MenuItem)
 
     End Sub
 

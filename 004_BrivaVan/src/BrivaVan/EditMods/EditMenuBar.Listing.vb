@@ -253,7 +253,7 @@ Partial Class EditMenuBar
         theMessage2.TextMessage = "The operation was canceled"
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
-        SetReturn(1)
+        SetReturn(MenuItem)
     End Sub
 
     Private Sub cancelMenuBar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelMenuBar.Click
@@ -423,7 +423,7 @@ Partial Class EditMenuBar
         ' three must hold numeric values, or CType throws.
         objControlUtils.MenuDropdown(miParentNode, CType(MenuIndex.SelectedValue, Integer), CType(curMenuBar.SelectedValue, Integer), False, CType(TreePortal.SelectedValue, Integer), "Empty Menu", "", -1)
 
-        SetReturn(1)
+        SetReturn(MenuItem)
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
     End Sub
@@ -449,7 +449,7 @@ Partial Class EditMenuBar
         End If
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
-        SetReturn(1)
+        SetReturn(MenuItem)
     End Sub
 #End Region
 

@@ -228,8 +228,8 @@ Partial Public Class EditMenuBar
         If Not IsNumeric(Me.curSelect.Text) Then
             Me.curSelect.Text = "0"
         End If
-        If IsNumeric(Me.curMenuItemID.Text) And aSection = 1 Then
-            GetProperty(CInt(Me.curMenuItemID.Text), CInt(Me.curSelect.Text), 1)
+        If IsNumeric(Me.curMenuItemID.Text) And aSection = MenuItem Then
+            GetProperty(CInt(Me.curMenuItemID.Text), CInt(Me.curSelect.Text), MenuItem)
         Else
             GetProperty(CInt(Me.curMenuBarID.Text), CInt(Me.curSelect.Text))
         End If
@@ -250,7 +250,7 @@ Partial Public Class EditMenuBar
         End If
 
         Select Case aSection
-            Case 1
+            Case MenuItem
                 ' The bar is looked up from the item only when no numeric bar ID is held yet.
                 ' Otherwise the existing bar ID is kept.
                 If Not IsNumeric(Me.curMenuBarID.Text) Then
