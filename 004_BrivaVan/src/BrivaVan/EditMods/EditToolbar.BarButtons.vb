@@ -189,7 +189,7 @@ Partial Public Class EditToolbar
         SystemMSG2.Visible = True
         ' Sub-item handlers pass 1 and toolbar handlers pass 0, so a new handler should use the
         ' value for its own section.
-        Me.SetReturn(1)
+        Me.SetReturn(ToolItem)
     End Sub
 
     Private Sub ToolSubItemReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolSubItemReleaseBtn.Click
@@ -211,7 +211,7 @@ Partial Public Class EditToolbar
             theMessage2.MessageType = TypMessages.Exclamation
             theMessage2.TextMessage = "Please select a item to enable/disable"
         End If
-        Me.SetReturn(1)
+        Me.SetReturn(ToolItem)
     End Sub
 #End Region
 

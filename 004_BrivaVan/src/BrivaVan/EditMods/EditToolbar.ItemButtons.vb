@@ -132,7 +132,7 @@ Partial Public Class EditToolbar
 
         'Determine return state based on available information, i.e. primary or module state
         'Return 0 -> Page, Return 1 -> Module
-        SetReturn(1)
+        SetReturn(ToolItem)
         ' Both message panels are shown so the add-mode notice is visible wherever the user is on
         ' the page.
         SystemMSG1.Visible = True
@@ -246,7 +246,7 @@ Partial Public Class EditToolbar
 
         'Determine return state based on available information, i.e. primary or module state
         'Return 0 -> Page, Return 1 -> Module
-        SetReturn(1)
+        SetReturn(ToolItem)
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
     End Sub
@@ -274,7 +274,7 @@ Partial Public Class EditToolbar
 
         'Determine return state based on available information, i.e. primary or module state
         'Return 0 -> Page, Return 1 -> Module
-        SetReturn(1)
+        SetReturn(ToolItem)
     End Sub
     ''' <summary>
     ''' This loads the selected item into the edit pane. Every control is overwritten from the
@@ -446,7 +446,7 @@ Partial Public Class EditToolbar
 
         'Determine return state based on available information, i.e. primary or module state
         'Return 0 -> Page, Return 1 -> Module
-        SetReturn(1)
+        SetReturn(ToolItem)
     End Sub
     ''' <summary>
     ''' This flips the release state of the selected item in one call. No value is read from the
@@ -471,7 +471,7 @@ Partial Public Class EditToolbar
         End If
         'Determine return state based on available information, i.e. primary or module state
         'Return 0 -> Page, Return 1 -> Module
-        SetReturn(1)
+        SetReturn(ToolItem)
     End Sub
     ''' <summary>
     ''' This deletes the selected sub-item by the value from the sub-item list, not from the item
@@ -497,7 +497,7 @@ Partial Public Class EditToolbar
 
         'Determine return state based on available information, i.e. primary or module state
         'Return 0 -> Page, Return 1 -> Module
-        SetReturn(1)
+        SetReturn(ToolItem)
     End Sub
 End Class
 End Namespace

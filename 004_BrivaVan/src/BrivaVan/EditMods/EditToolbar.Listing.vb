@@ -32,9 +32,9 @@ Partial Public Class EditToolbar
         '  Modification:   Name          Date        Reason
         ' *********************************************************************
 
-        If IsNumeric(curToolItemID.Text) And aSection = 1 Then
+        If IsNumeric(curToolItemID.Text) And aSection = ToolItem Then
             ' If it was an item, then open item and get parent bar
-            GetProperty(curToolItemID.Text, 1)
+            GetProperty(curToolItemID.Text, ToolItem)
         Else
             GetProperty(curToolBarID.Text, 0)
         End If
@@ -90,7 +90,7 @@ Partial Public Class EditToolbar
         '  Modification:   Name          Date        Reason
         ' *********************************************************************
         Select Case aSection
-            Case 1
+            Case ToolItem
                 ' For an item, the parent toolbar id is looked up only when it is not already
                 ' known as a number.
                 If curToolBarID.Text = "" Or Not IsNumeric(curToolBarID.Text) Then
@@ -535,7 +535,7 @@ Partial Public Class EditToolbar
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
         ' Cancelling an item or sub-item edit returns to the item view when an item id is set.
-        SetReturn(1)
+        SetReturn(ToolItem)
     End Sub
 
     Private Sub cancelToolSubItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cancelToolSubItem.Click
@@ -546,7 +546,7 @@ Partial Public Class EditToolbar
         theMessage2.TextMessage = "The operation was canceled"
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
-        SetReturn(1)
+        SetReturn(ToolItem)
     End Sub
 
     Private Sub cancelToolBar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cancelToolBar.Click

@@ -84,7 +84,7 @@ Namespace BrivaVan.EditMods
             End If
 
             ' Both move handlers pass 1 to SetReturn. The other handlers pass 0.
-            SetReturn(1)
+            SetReturn(ToolItem)
 
         End Sub
 
@@ -144,7 +144,7 @@ Namespace BrivaVan.EditMods
                 theMessage2.MessageType = beldaVan.TypMessages.Warning : theMessage2.TextMessage = "Please select an item to move"
             End If
 
-            SetReturn(1)
+            SetReturn(ToolItem)
 
         End Sub
         Private Sub ToolBarReleaseBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolBarReleaseBtn.Click

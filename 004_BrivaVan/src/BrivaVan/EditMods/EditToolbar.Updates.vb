@@ -218,7 +218,7 @@ Namespace BrivaVan.EditMods
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
             ' Item and sub-item saves pass 1 here, while the toolbar save passes 0.
-            SetReturn(1)
+            SetReturn(ToolItem)
         End Sub
 
         ''' <summary>
@@ -397,7 +397,7 @@ Namespace BrivaVan.EditMods
             theMessage2.TextMessage = "The item was updated"
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
-            SetReturn(1)
+            SetReturn(ToolItem)
         End Sub
 
         ''' <summary>
