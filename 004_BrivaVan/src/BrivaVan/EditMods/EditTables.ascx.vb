@@ -326,7 +326,7 @@ Namespace BrivaVan.EditMods
             If IsNumeric(Me.curRowID.Text) And aSection = TableItem Then
                 ' The row ID is used only if curTableID is not yet numeric; GetProperty then looks
                 ' the table up from it.
-                GetProperty(CInt(Me.curRowID.Text), 1)
+                GetProperty(CInt(Me.curRowID.Text), TableItem)
             Else
                 GetProperty(CInt(Me.curTableID.Text))
             End If
