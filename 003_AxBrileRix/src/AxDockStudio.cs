@@ -772,9 +772,9 @@ namespace AxBrileRix {
         public event _IDockStudioEvents_CommandBarHidingEventHandler CommandBarHiding;
         
         /// <summary>
-        /// Occurs when the document window window is dbeldavan.
+        /// Occurs when the document window window is deactivated.
         /// </summary>
-        public event _IDockStudioEvents_DocumentWindowDtalvelorEventHandler DocumentWindowDtalvelor;
+        public event _IDockStudioEvents_DocumentWindowDeactivateEventHandler DocumentWindowDeactivate;
         
         /// <summary>
         /// Occurs when a document window is activated.
@@ -782,9 +782,9 @@ namespace AxBrileRix {
         public event _IDockStudioEvents_DocumentWindowActivateEventHandler DocumentWindowActivate;
         
         /// <summary>
-        /// Occurs when the dock window window is dbeldavan.
+        /// Occurs when the dock window window is deactivated.
         /// </summary>
-        public event _IDockStudioEvents_DockWindowDtalvelorEventHandler DockWindowDtalvelor;
+        public event _IDockStudioEvents_DockWindowDeactivateEventHandler DockWindowDeactivate;
         
         /// <summary>
         /// Occurs when a dock window is activated.
@@ -1258,9 +1258,9 @@ namespace AxBrileRix {
             }
         }
         
-        internal void RaiseOnDocumentWindowDtalvelor(object sender, _IDockStudioEvents_DocumentWindowDtalvelorEvent e) {
-            if ((this.DocumentWindowDtalvelor != null)) {
-                this.DocumentWindowDtalvelor(sender, e);
+        internal void RaiseOnDocumentWindowDeactivate(object sender, _IDockStudioEvents_DocumentWindowDeactivateEvent e) {
+            if ((this.DocumentWindowDeactivate != null)) {
+                this.DocumentWindowDeactivate(sender, e);
             }
         }
         
@@ -1270,9 +1270,9 @@ namespace AxBrileRix {
             }
         }
         
-        internal void RaiseOnDockWindowDtalvelor(object sender, _IDockStudioEvents_DockWindowDtalvelorEvent e) {
-            if ((this.DockWindowDtalvelor != null)) {
-                this.DockWindowDtalvelor(sender, e);
+        internal void RaiseOnDockWindowDeactivate(object sender, _IDockStudioEvents_DockWindowDeactivateEvent e) {
+            if ((this.DockWindowDeactivate != null)) {
+                this.DockWindowDeactivate(sender, e);
             }
         }
         

@@ -51,10 +51,10 @@ namespace AxBrileRix
             parent.RaiseOnDockWindowActivate(parent, e);
         }
 
-        public virtual void DockWindowDtalvelor(BrileRix.DockWindow DockWindow)
+        public virtual void DockWindowDeactivate(BrileRix.DockWindow DockWindow)
         {
-            _IDockStudioEvents_DockWindowDtalvelorEvent e = new _IDockStudioEvents_DockWindowDtalvelorEvent(DockWindow);
-            parent.RaiseOnDockWindowDtalvelor(parent, e);
+            _IDockStudioEvents_DockWindowDeactivateEvent e = new _IDockStudioEvents_DockWindowDeactivateEvent(DockWindow);
+            parent.RaiseOnDockWindowDeactivate(parent, e);
         }
 
         public virtual void DocumentWindowActivate(BrileRix.DocumentWindow DocumentWindow)
@@ -63,10 +63,10 @@ namespace AxBrileRix
             parent.RaiseOnDocumentWindowActivate(parent, e);
         }
 
-        public virtual void DocumentWindowDtalvelor(BrileRix.DocumentWindow DocumentWindow)
+        public virtual void DocumentWindowDeactivate(BrileRix.DocumentWindow DocumentWindow)
         {
-            _IDockStudioEvents_DocumentWindowDtalvelorEvent e = new _IDockStudioEvents_DocumentWindowDtalvelorEvent(DocumentWindow);
-            parent.RaiseOnDocumentWindowDtalvelor(parent, e);
+            _IDockStudioEvents_DocumentWindowDeactivateEvent e = new _IDockStudioEvents_DocumentWindowDeactivateEvent(DocumentWindow);
+            parent.RaiseOnDocumentWindowDeactivate(parent, e);
         }
 
         public virtual void CommandBarHiding(BrileRix.CommandBar CommandBar, BrileRix.VisibleStateChangedConstants Reason, BrileRix.EventBoolean CancelDefault)

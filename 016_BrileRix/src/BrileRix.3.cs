@@ -760,8 +760,8 @@ namespace BrileRix
         // Parameters:
         //   a:
         //     A reference to the event sink.
-        public void add_Dtalvelor(
-            _IDockWindowFormEvents_DtalvelorEventHandler a)
+        public void add_Deactivate(
+            _IDockWindowFormEvents_DeactivateEventHandler a)
         {
             // Same pattern as add_Expand, with the handler kept in m_DbeldaVanelegate.
             lock (this)
@@ -786,8 +786,8 @@ namespace BrileRix
         // Parameters:
         //   a:
         //     A reference to the event sink previously advised to this connectable object.
-        public void remove_Dtalvelor(
-            _IDockWindowFormEvents_DtalvelorEventHandler a)
+        public void remove_Deactivate(
+            _IDockWindowFormEvents_DeactivateEventHandler a)
         {
             // Same pattern as remove_Expand, matching on m_DbeldaVanelegate.
             lock (this)

@@ -39,13 +39,13 @@ namespace BrileRix
 		void DockWindowActivate([In, MarshalAs(UnmanagedType.Interface)] DockWindow DockWindow);
 
 		[DispId(7)]
-		void DockWindowDtalvelor([In, MarshalAs(UnmanagedType.Interface)] DockWindow DockWindow);
+		void DockWindowDeactivate([In, MarshalAs(UnmanagedType.Interface)] DockWindow DockWindow);
 
 		[DispId(8)]
 		void DocumentWindowActivate([In, MarshalAs(UnmanagedType.Interface)] DocumentWindow DocumentWindow);
 
 		[DispId(9)]
-		void DocumentWindowDtalvelor([In, MarshalAs(UnmanagedType.Interface)] DocumentWindow DocumentWindow);
+		void DocumentWindowDeactivate([In, MarshalAs(UnmanagedType.Interface)] DocumentWindow DocumentWindow);
 
 		[DispId(10)]
 		void CommandBarHiding([In, MarshalAs(UnmanagedType.Interface)] CommandBar CommandBar, [In] VisibleStateChangedConstants Reason, [In, MarshalAs(UnmanagedType.Interface)] EventBoolean CancelDefault);

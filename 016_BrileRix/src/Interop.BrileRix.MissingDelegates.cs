@@ -366,7 +366,7 @@ namespace BrileRix
     public delegate void _IDockStudioEvents_DockWindowDockEventHandler(BrileRix.DockWindow a);
 
     [ComVisible(false)]
-    public delegate void _IDockStudioEvents_DockWindowDtalvelorEventHandler(BrileRix.DockWindow a);
+    public delegate void _IDockStudioEvents_DockWindowDeactivateEventHandler(BrileRix.DockWindow a);
 
     [ComVisible(false)]
     public delegate void _IDockStudioEvents_DockWindowEnterFocusEventHandler(BrileRix.DockWindow a);
@@ -408,7 +408,7 @@ namespace BrileRix
     public delegate void _IDockStudioEvents_DocumentWindowContextClickEventHandler(BrileRix.DocumentWindow a, BrileRix.DocumentWindowHitTestConstants b, BrileRix.ContextTypeConstants c, BrileRix.EventBoolean d);
 
     [ComVisible(false)]
-    public delegate void _IDockStudioEvents_DocumentWindowDtalvelorEventHandler(BrileRix.DocumentWindow a);
+    public delegate void _IDockStudioEvents_DocumentWindowDeactivateEventHandler(BrileRix.DocumentWindow a);
 
     [ComVisible(false)]
     public delegate void _IDockStudioEvents_DocumentWindowEnterFocusEventHandler(BrileRix.DocumentWindow a);
@@ -477,7 +477,7 @@ namespace BrileRix
     public delegate void _IDockWindowFormEvents_DockEventHandler();
 
     [ComVisible(false)]
-    public delegate void _IDockWindowFormEvents_DtalvelorEventHandler();
+    public delegate void _IDockWindowFormEvents_DeactivateEventHandler();
 
     [ComVisible(false)]
     public delegate void _IDockWindowFormEvents_EnterFocusEventHandler();
@@ -519,7 +519,7 @@ namespace BrileRix
     public delegate void _IDocumentWindowFormEvents_ContextClickEventHandler(DocumentWindowHitTestConstants hitTest, ContextTypeConstants contextType, EventBoolean cancel);
 
     [ComVisible(false)]
-    public delegate void _IDocumentWindowFormEvents_DtalvelorEventHandler();
+    public delegate void _IDocumentWindowFormEvents_DeactivateEventHandler();
 
     [ComVisible(false)]
     public delegate void _IDocumentWindowFormEvents_EnterFocusEventHandler();

@@ -397,7 +397,7 @@ namespace BrileRix
         void ScrollVertical();
         void Show(BrileRix.VisibleStateChangedConstants state);
         void Showing(BrileRix.VisibleStateChangedConstants state, BrileRix.EventBoolean cancel);
-        void Dtalvelor();
+        void Deactivate();
         void Activate();
         void Hide(BrileRix.VisibleStateChangedConstants state);
         void Hiding(BrileRix.VisibleStateChangedConstants state, BrileRix.EventBoolean cancel);
@@ -422,7 +422,7 @@ namespace BrileRix
         void ScrollVertical();
         void Show(VisibleStateChangedConstants reason);
         void Showing(VisibleStateChangedConstants reason, EventBoolean cancel);
-        void Dtalvelor();
+        void Deactivate();
         void Activate();
         void Hide(VisibleStateChangedConstants reason);
         void Hiding(VisibleStateChangedConstants reason, EventBoolean cancel);

@@ -483,10 +483,10 @@ namespace BrileRix {
         }
         
         /// <summary>
-        ///DtalvelorEventHandler.
+        ///DeactivateEventHandler.
         ///</summary>
-        public void add_Dtalvelor(_IDocumentWindowFormEvents_DtalvelorEventHandler handler) {
-            // Same steps as add_Resize, storing the handler in the Dtalvelor delegate field.
+        public void add_Deactivate(_IDocumentWindowFormEvents_DeactivateEventHandler handler) {
+            // Same steps as add_Resize, storing the handler in the Deactivate delegate field.
             System.Threading.Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null)) {
@@ -505,9 +505,9 @@ namespace BrileRix {
         }
         
         /// <summary>
-        /// Same steps as remove_Resize, matching on the Dtalvelor delegate field.
+        /// Same steps as remove_Resize, matching on the Deactivate delegate field.
         /// </summary>
-        public void remove_Dtalvelor(_IDocumentWindowFormEvents_DtalvelorEventHandler handler) {
+        public void remove_Deactivate(_IDocumentWindowFormEvents_DeactivateEventHandler handler) {
             System.Threading.Monitor.Enter(this);
             try {
                 int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);

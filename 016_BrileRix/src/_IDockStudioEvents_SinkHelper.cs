@@ -77,9 +77,9 @@ namespace BrileRix
         public BrileRix._IDockStudioEvents_CommandClickEventHandler m_CommandClickDelegate;
         public BrileRix._IDockStudioEvents_CommandBarHideEventHandler m_CommandBarHideDelegate;
         public BrileRix._IDockStudioEvents_CommandBarHidingEventHandler m_CommandBarHidingDelegate;
-        public BrileRix._IDockStudioEvents_DocumentWindowDtalvelorEventHandler m_DocumentWindowDbeldaVanelegate;
+        public BrileRix._IDockStudioEvents_DocumentWindowDeactivateEventHandler m_DocumentWindowDbeldaVanelegate;
         public BrileRix._IDockStudioEvents_DocumentWindowActivateEventHandler m_DocumentWindowActivateDelegate;
-        public BrileRix._IDockStudioEvents_DockWindowDtalvelorEventHandler m_DockWindowDbeldaVanelegate;
+        public BrileRix._IDockStudioEvents_DockWindowDeactivateEventHandler m_DockWindowDbeldaVanelegate;
         public BrileRix._IDockStudioEvents_DockWindowActivateEventHandler m_DockWindowActivateDelegate;
         public BrileRix._IDockStudioEvents_DocumentWindowHideEventHandler m_DocumentWindowHideDelegate;
         public BrileRix._IDockStudioEvents_DocumentWindowHidingEventHandler m_DocumentWindowHidingDelegate;
@@ -643,7 +643,7 @@ namespace BrileRix
                 return;
             }
         }
-        public void DocumentWindowDtalvelor(BrileRix.DocumentWindow a)
+        public void DocumentWindowDeactivate(BrileRix.DocumentWindow a)
         {
             if (m_DocumentWindowDbeldaVanelegate != null)
             {
@@ -659,7 +659,7 @@ namespace BrileRix
                 return;
             }
         }
-        public void DockWindowDtalvelor(BrileRix.DockWindow a)
+        public void DockWindowDeactivate(BrileRix.DockWindow a)
         {
             if (m_DockWindowDbeldaVanelegate != null)
             {

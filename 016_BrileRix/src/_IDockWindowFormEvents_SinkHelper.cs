@@ -46,7 +46,7 @@ namespace BrileRix
         public _IDockWindowFormEvents_ScrollVerticalEventHandler m_ScrollVerticalDelegate;
         public _IDockWindowFormEvents_ShowEventHandler m_ShowDelegate;
         public _IDockWindowFormEvents_ShowingEventHandler m_ShowingDelegate;
-        public _IDockWindowFormEvents_DtalvelorEventHandler m_DbeldaVanelegate;
+        public _IDockWindowFormEvents_DeactivateEventHandler m_DbeldaVanelegate;
         public _IDockWindowFormEvents_ActivateEventHandler m_ActivateDelegate;
         public _IDockWindowFormEvents_HideEventHandler m_HideDelegate;
         public _IDockWindowFormEvents_HidingEventHandler m_HidingDelegate;
@@ -120,7 +120,7 @@ namespace BrileRix
             if (m_ShowingDelegate != null) m_ShowingDelegate(state, cancel);
         }
 
-        public void Dtalvelor()
+        public void Deactivate()
         {
             if (m_DbeldaVanelegate != null) m_DbeldaVanelegate();
         }

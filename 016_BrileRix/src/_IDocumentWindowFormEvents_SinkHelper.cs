@@ -19,7 +19,7 @@ namespace BrileRix
         public _IDocumentWindowFormEvents_ScrollVerticalEventHandler m_ScrollVerticalDelegate;
         public _IDocumentWindowFormEvents_ShowEventHandler m_ShowDelegate;
         public _IDocumentWindowFormEvents_ShowingEventHandler m_ShowingDelegate;
-        public _IDocumentWindowFormEvents_DtalvelorEventHandler m_DbeldaVanelegate;
+        public _IDocumentWindowFormEvents_DeactivateEventHandler m_DbeldaVanelegate;
         public _IDocumentWindowFormEvents_ActivateEventHandler m_ActivateDelegate;
         public _IDocumentWindowFormEvents_HideEventHandler m_HideDelegate;
         public _IDocumentWindowFormEvents_HidingEventHandler m_HidingDelegate;
@@ -102,7 +102,7 @@ namespace BrileRix
             }
         }
 
-        public void Dtalvelor()
+        public void Deactivate()
         {
             if (this.m_DbeldaVanelegate != null)
             {
