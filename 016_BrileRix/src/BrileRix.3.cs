@@ -763,7 +763,7 @@ namespace BrileRix
         public void add_Deactivate(
             _IDockWindowFormEvents_DeactivateEventHandler a)
         {
-            // Same pattern as add_Expand, with the handler kept in m_DbeldaVanelegate.
+            // Same pattern as add_Expand, with the handler kept in m_DeactivateDelegate.
             lock (this)
             {
                 if (m_ConnectionPoint == null)
@@ -774,7 +774,7 @@ namespace BrileRix
                 int cookie = 0;
                 m_ConnectionPoint.Advise(sink, out cookie);
                 sink.m_dwCookie = cookie;
-                sink.m_DbeldaVanelegate = a;
+                sink.m_DeactivateDelegate = a;
                 m_aEventSinkHelpers.Add(sink);
             }
         }
@@ -789,14 +789,14 @@ namespace BrileRix
         public void remove_Deactivate(
             _IDockWindowFormEvents_DeactivateEventHandler a)
         {
-            // Same pattern as remove_Expand, matching on m_DbeldaVanelegate.
+            // Same pattern as remove_Expand, matching on m_DeactivateDelegate.
             lock (this)
             {
                 int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; index++)
                 {
                     _IDockWindowFormEvents_SinkHelper sink = (_IDockWindowFormEvents_SinkHelper)m_aEventSinkHelpers[index];
-                    if (sink.m_DbeldaVanelegate != null && sink.m_DbeldaVanelegate.Equals(a))
+                    if (sink.m_DeactivateDelegate != null && sink.m_DeactivateDelegate.Equals(a))
                     {
                         m_aEventSinkHelpers.RemoveAt(index);
                         m_ConnectionPoint.Unadvise(sink.m_dwCookie);

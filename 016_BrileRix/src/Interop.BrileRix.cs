@@ -496,7 +496,7 @@ namespace BrileRix {
                 int tmpCookie = default(int);
                 this.m_ConnectionPoint.Advise(tmp_EventSink, out tmpCookie);
                 tmp_EventSink.m_dwCookie = tmpCookie;
-                tmp_EventSink.m_DbeldaVanelegate = handler;
+                tmp_EventSink.m_DeactivateDelegate = handler;
                 this.m_aEventSinkHelpers.Add(tmp_EventSink);
             }
             finally {
@@ -513,8 +513,8 @@ namespace BrileRix {
                 int tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (int tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1)) {
                     global::BrileRix._IDocumentWindowFormEvents_SinkHelper tmp_EventSink = ((global::BrileRix._IDocumentWindowFormEvents_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
-                    if (((tmp_EventSink.m_DbeldaVanelegate != null) 
-                                && tmp_EventSink.m_DbeldaVanelegate.Equals(handler))) {
+                    if (((tmp_EventSink.m_DeactivateDelegate != null) 
+                                && tmp_EventSink.m_DeactivateDelegate.Equals(handler))) {
                         this.m_aEventSinkHelpers.RemoveAt(tmpIndex);
                         this.m_ConnectionPoint.Unadvise(tmp_EventSink.m_dwCookie);
                         if ((tmpCount == 1)) {

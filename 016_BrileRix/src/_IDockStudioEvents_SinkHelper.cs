@@ -77,9 +77,9 @@ namespace BrileRix
         public BrileRix._IDockStudioEvents_CommandClickEventHandler m_CommandClickDelegate;
         public BrileRix._IDockStudioEvents_CommandBarHideEventHandler m_CommandBarHideDelegate;
         public BrileRix._IDockStudioEvents_CommandBarHidingEventHandler m_CommandBarHidingDelegate;
-        public BrileRix._IDockStudioEvents_DocumentWindowDeactivateEventHandler m_DocumentWindowDbeldaVanelegate;
+        public BrileRix._IDockStudioEvents_DocumentWindowDeactivateEventHandler m_DocumentWindowDeactivateDelegate;
         public BrileRix._IDockStudioEvents_DocumentWindowActivateEventHandler m_DocumentWindowActivateDelegate;
-        public BrileRix._IDockStudioEvents_DockWindowDeactivateEventHandler m_DockWindowDbeldaVanelegate;
+        public BrileRix._IDockStudioEvents_DockWindowDeactivateEventHandler m_DockWindowDeactivateDelegate;
         public BrileRix._IDockStudioEvents_DockWindowActivateEventHandler m_DockWindowActivateDelegate;
         public BrileRix._IDockStudioEvents_DocumentWindowHideEventHandler m_DocumentWindowHideDelegate;
         public BrileRix._IDockStudioEvents_DocumentWindowHidingEventHandler m_DocumentWindowHidingDelegate;
@@ -645,9 +645,9 @@ namespace BrileRix
         }
         public void DocumentWindowDeactivate(BrileRix.DocumentWindow a)
         {
-            if (m_DocumentWindowDbeldaVanelegate != null)
+            if (m_DocumentWindowDeactivateDelegate != null)
             {
-                m_DocumentWindowDbeldaVanelegate(a);
+                m_DocumentWindowDeactivateDelegate(a);
                 return;
             }
         }
@@ -661,9 +661,9 @@ namespace BrileRix
         }
         public void DockWindowDeactivate(BrileRix.DockWindow a)
         {
-            if (m_DockWindowDbeldaVanelegate != null)
+            if (m_DockWindowDeactivateDelegate != null)
             {
-                m_DockWindowDbeldaVanelegate(a);
+                m_DockWindowDeactivateDelegate(a);
                 return;
             }
         }
@@ -792,9 +792,9 @@ namespace BrileRix
             m_CommandClickDelegate = null;
             m_CommandBarHideDelegate = null;
             m_CommandBarHidingDelegate = null;
-            m_DocumentWindowDbeldaVanelegate = null;
+            m_DocumentWindowDeactivateDelegate = null;
             m_DocumentWindowActivateDelegate = null;
-            m_DockWindowDbeldaVanelegate = null;
+            m_DockWindowDeactivateDelegate = null;
             m_DockWindowActivateDelegate = null;
             m_DocumentWindowHideDelegate = null;
             m_DocumentWindowHidingDelegate = null;

@@ -24,7 +24,7 @@ namespace BrileRix
             m_ScrollVerticalDelegate = null;
             m_ShowDelegate = null;
             m_ShowingDelegate = null;
-            m_DbeldaVanelegate = null;
+            m_DeactivateDelegate = null;
             m_ActivateDelegate = null;
             m_HideDelegate = null;
             m_HidingDelegate = null;
@@ -46,7 +46,7 @@ namespace BrileRix
         public _IDockWindowFormEvents_ScrollVerticalEventHandler m_ScrollVerticalDelegate;
         public _IDockWindowFormEvents_ShowEventHandler m_ShowDelegate;
         public _IDockWindowFormEvents_ShowingEventHandler m_ShowingDelegate;
-        public _IDockWindowFormEvents_DeactivateEventHandler m_DbeldaVanelegate;
+        public _IDockWindowFormEvents_DeactivateEventHandler m_DeactivateDelegate;
         public _IDockWindowFormEvents_ActivateEventHandler m_ActivateDelegate;
         public _IDockWindowFormEvents_HideEventHandler m_HideDelegate;
         public _IDockWindowFormEvents_HidingEventHandler m_HidingDelegate;
@@ -122,7 +122,7 @@ namespace BrileRix
 
         public void Deactivate()
         {
-            if (m_DbeldaVanelegate != null) m_DbeldaVanelegate();
+            if (m_DeactivateDelegate != null) m_DeactivateDelegate();
         }
 
         public void Activate()

@@ -19,7 +19,7 @@ namespace BrileRix
         public _IDocumentWindowFormEvents_ScrollVerticalEventHandler m_ScrollVerticalDelegate;
         public _IDocumentWindowFormEvents_ShowEventHandler m_ShowDelegate;
         public _IDocumentWindowFormEvents_ShowingEventHandler m_ShowingDelegate;
-        public _IDocumentWindowFormEvents_DeactivateEventHandler m_DbeldaVanelegate;
+        public _IDocumentWindowFormEvents_DeactivateEventHandler m_DeactivateDelegate;
         public _IDocumentWindowFormEvents_ActivateEventHandler m_ActivateDelegate;
         public _IDocumentWindowFormEvents_HideEventHandler m_HideDelegate;
         public _IDocumentWindowFormEvents_HidingEventHandler m_HidingDelegate;
@@ -104,9 +104,9 @@ namespace BrileRix
 
         public void Deactivate()
         {
-            if (this.m_DbeldaVanelegate != null)
+            if (this.m_DeactivateDelegate != null)
             {
-                this.m_DbeldaVanelegate();
+                this.m_DeactivateDelegate();
             }
         }
 
@@ -153,7 +153,7 @@ namespace BrileRix
             this.m_ScrollVerticalDelegate = null;
             this.m_ShowDelegate = null;
             this.m_ShowingDelegate = null;
-            this.m_DbeldaVanelegate = null;
+            this.m_DeactivateDelegate = null;
             this.m_ActivateDelegate = null;
             this.m_HideDelegate = null;
             this.m_HidingDelegate = null;
