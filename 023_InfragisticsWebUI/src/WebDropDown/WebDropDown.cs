@@ -28,7 +28,7 @@ namespace Infragistics.WebUI.WebDropDown
 	]
 	public class WebDropDown : WebControl, Infragistics.WebUI.Design.IGetClientSideEvents
 	{
-		internal const string DefDropDownJavaScript = "/ig_common/20053/scripts/torlalin.js";
+		internal const string DefDropDownJavaScript = "/ig_common/20053/scripts/ig_webdropdown.js";
 		internal ITemplate _panelTemplate;
         internal RenderProps rp = null;
         internal DropDownPanel _panel = null;
