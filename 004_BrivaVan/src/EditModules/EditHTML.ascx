@@ -58,7 +58,7 @@
   <asp:LinkButton id="eTitle" runat="server" />
   <asp:Label id="eSuggest" runat="server" />
   <asp:Label id="eDate" runat="server" />
-  <asp:Label id="talveLor" runat="server" />
+  <asp:Label id="eActivate" runat="server" />
   <asp:LinkButton id="eDelete" runat="server" />
  </ItemTemplate></asp:TemplateColumn></Columns>
 </asp:DataGrid>

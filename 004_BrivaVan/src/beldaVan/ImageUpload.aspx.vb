@@ -710,7 +710,7 @@ Namespace beldaVan
                     End Select
                 Else
                     Dim tempLabel As New Label
-                    tempLabel.Text = "Auto image dbeldavan."
+                    tempLabel.Text = "Auto image deactivated."
                     cellImage.Controls.Add(tempLabel)
                 End If
                 lblFile.Visible = True

@@ -271,7 +271,7 @@ Partial Public MustInherit Class EditHTML
             Dim titleLink As LinkButton = CType(e.Item.FindControl("eTitle"), LinkButton)
             Dim suggestLabel As Label = CType(e.Item.FindControl("eSuggest"), Label)
             Dim dateLabel As Label = CType(e.Item.FindControl("eDate"), Label)
-            Dim autoActivateItem As Label = CType(e.Item.FindControl("talveLor"), Label)
+            Dim autoActivateItem As Label = CType(e.Item.FindControl("eActivate"), Label)
             Dim deleteLink As LinkButton = CType(e.Item.FindControl("eDelete"), LinkButton)
             Dim dataGridItem As ListItem
 
