@@ -88,8 +88,9 @@ Public Class AppEvent
             With lsvEvents
                 .Items.Clear()
             End With
-            ' prevMessage is not reset, so if this text was the last one added it is not shown
-            ' again.
+            prevMessage = ""
+            ' prevMessage is reset, so this text is shown again even if it was the last one
+            ' added.
             AddEvent("Welcome to beldaVan Portal Administrator", EventLogEntryType.Information)
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -100,6 +101,6 @@ Public Class AppEvent
 
 
     Private Sub lsvEvents_ItemActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvEvents.ItemActivate
-        If Not lsvEvents.SelectedItems Is Nothing Then txtMessage.Text = CType(lsvEvents.SelectedItems(0).Tag, String)
+        If lsvEvents.SelectedItems.Count > 0 Then txtMessage.Text = CType(lsvEvents.SelectedItems(0).Tag, String)
     End Sub
 End Class
