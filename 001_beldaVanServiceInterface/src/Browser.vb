@@ -172,7 +172,7 @@ Public Class Browser
 
     Private Sub tHome_Click(ByVal sender As System.Object, ByVal e As Xceed.SmartUI.SmartItemClickEventArgs) Handles tHome.Click
         Try
-            LaunchSite("QuickLinks for beldaVan", System.AppDomain.CurrentDomain.BaseDirectory + "WebHelp\index.htm")
+            LaunchSite("QuickLinks for beldaVan", _Home)
         Catch ex As Exception
             Me.HtmlEditor1.NewDocument()
         End Try
