@@ -80,6 +80,7 @@ Public Class ExceptionPublisher
                         msg = New Message()
                         msg.From.Email = "demo@demo-mailer.example"
                         msg.From.Name = "beldaVan Demo"
+                        msg.To.Add(m_OpMail)
                         msg.Subject = subject
                         msg.BodyText.Text = body
                         msg.Send(m_SMTPServer)

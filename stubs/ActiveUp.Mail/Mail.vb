@@ -1,5 +1,5 @@
 ' Stand-in for ActiveUp.Mail (Common.Message, Validation.Validator), written from its callers: a message is sent
-' through the named SMTP server with System.Net.Mail, and an e-mail address's syntax is checked.
+' to its recipients through the named SMTP server with System.Net.Mail, and an e-mail address's syntax is checked.
 Imports System.Text.RegularExpressions
 
 Namespace Global.ActiveUp.Mail.Common
@@ -15,8 +15,21 @@ Namespace Global.ActiveUp.Mail.Common
         Public Text As String = ""
     End Class
 
+    ''' <summary>The recipients of a message.</summary>
+    Public Class AddressCollection
+        Inherits System.Collections.ObjectModel.Collection(Of Address)
+
+        ''' <summary>Adds a recipient by its e-mail address.</summary>
+        Public Overloads Sub Add(ByVal email As String)
+            Dim recipient As New Address
+            recipient.Email = email
+            MyBase.Add(recipient)
+        End Sub
+    End Class
+
     Public Class Message
         Public From As New Address
+        Public [To] As New AddressCollection
         Public Subject As String = ""
         Public BodyText As New MimeBody
 
@@ -31,6 +44,9 @@ Namespace Global.ActiveUp.Mail.Common
             End If
             Using mail As New System.Net.Mail.MailMessage()
                 mail.From = New System.Net.Mail.MailAddress(From.Email, From.Name)
+                For Each recipient As Address In [To]
+                    mail.To.Add(New System.Net.Mail.MailAddress(recipient.Email, recipient.Name))
+                Next
                 mail.Subject = Subject
                 mail.Body = BodyText.Text
                 Using client As New System.Net.Mail.SmtpClient(host, port)
