@@ -38,15 +38,15 @@ Public Class ExceptionXMLPublisher
                     If configSettings("fileName") <> "" Then
                         m_LogName = configSettings("fileName")
                     Else
-                        ' The default name is "admin" followed by the unpadded day, month and
-                        ' year.
-                        m_LogName = m_LogName & "\logs\admin" & Now.Day & Now.Month & Now.Year & ".xml"
+                        ' The default name is "admin" followed by the two-digit day, two-digit
+                        ' month and year.
+                        m_LogName = m_LogName & "\logs\admin" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
                     End If
                 Catch ex As Exception
-                    m_LogName = m_LogName & "\logs\admin" & Now.Day & Now.Month & Now.Year & ".xml"
+                    m_LogName = m_LogName & "\logs\admin" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
                 End Try
             Else
-                m_LogName = m_LogName & "\logs\admin" & Now.Day & Now.Month & Now.Year & ".xml"
+                m_LogName = m_LogName & "\logs\admin" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
             End If
 
             Try
