@@ -165,6 +165,7 @@ Public Class FieldSelect
         End If
 
         cboConfig.Items.Clear()
+        cboTable.Items.Clear()
         ' Only the configuration and table holding the located IDs are expanded and shown as the
         ' current text. The rest are just listed.
         For Each Config In _ConfigList
@@ -203,6 +204,7 @@ Public Class FieldSelect
         LocateGuess(_ConfigList)
 
         cboConfig.Items.Clear()
+        cboTable.Items.Clear()
         For Each Config In _ConfigList
             cboConfig.Items.Add(Config)
             If Config.ID = cfgID Then
@@ -232,8 +234,8 @@ Public Class FieldSelect
         Dim Table As Factory.Configuration.Table
 
         ' An exact name match stops the search at once. Otherwise an "ID"-prefixed field whose
-        ' remainder ends _FieldName is kept, and the search goes on. For example, "IDCustomer"
-        ' matches "OldCustomer", and the last such match wins.
+        ' non-empty remainder ends _FieldName is kept, and the search goes on. For example,
+        ' "IDCustomer" matches "OldCustomer", and the last such match wins.
         For Each Config In _ConfigList
             For Each Table In Config.Tables
                 For Each Field In Table
@@ -243,7 +245,7 @@ Public Class FieldSelect
                         cfgID = Config.ID
 
                         Return True
-                    ElseIf Field.Name.StartsWith("ID") Then
+                    ElseIf Field.Name.StartsWith("ID") AndAlso Field.Name.Length > 2 Then
                         If _FieldName.EndsWith(Field.Name.Substring(2)) Then
                             fldID = Field.ID
                             tblID = Table.ID
