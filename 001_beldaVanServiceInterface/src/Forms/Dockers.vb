@@ -92,7 +92,7 @@ Namespace Forms
                 ' The master is shown only once startup loading has finished.
                 If Not ParentMaster.LoadingApp Then ParentMaster.Show()
             Catch ex As Exception
-
+                Throw
             End Try
             Return aDockingPanel
         End Function
@@ -114,7 +114,7 @@ Namespace Forms
                 aDocuWindow.Visible = Visible
                 If Not ParentMaster.LoadingApp Then ParentMaster.Show()
             Catch ex As Exception
-
+                Throw
             End Try
             Return aDocuWindow
         End Function
@@ -153,22 +153,22 @@ Unloadex:
                     End If
                 End If
                 objForm.Visible = False
-                ' The name comes from the current time, so two calls within the same tick give the
-                ' same name and IsDocuExist then returns the existing window.
-                aDocuWindow = createDocuWindow(objForm, "Form" & Now.ToString, True, Title)
+                ' The name is unique for each call, so IsDocuExist does not return an existing
+                ' window.
+                aDocuWindow = createDocuWindow(objForm, "Form" & System.Guid.NewGuid().ToString(), True, Title)
                 aDocuWindow.Tag = objData
-                ' If OpenData throws, no handlers or hash entry are added and Nothing is returned,
-                ' even though the window already exists.
+                ' If OpenData throws, no handlers or hash entry are added and the error is passed
+                ' to the caller, even though the window already exists.
                 objForm.OpenData(objData, AppEvents)
                 RaiseEvent AddFormHandlers(objForm)
-                ' Hashtable.Add throws when objData is already a key, and the catch then returns
-                ' Nothing.
-                _DocuHash.Add(objData, aDocuWindow)
+                ' An existing entry for objData is replaced by the new window.
+                _DocuHash(objData) = aDocuWindow
                 objForm.Visible = True
 
                 If Not ParentMaster.LoadingApp Then ParentMaster.Show()
             Catch ex As Exception
                 aDocuWindow = Nothing
+                Throw
             End Try
             Return aDocuWindow
         End Function
