@@ -334,6 +334,7 @@ Public Class ItemSelect
                         ' Send progress
                         RaiseEvent ProgressEvent(iCount, myData.Tables(0).Rows.Count - 1, CancelMe)
                         If CancelMe Then Return False
+                        iCount += 1
                     Next
                 End If
                 myData = Nothing
