@@ -248,7 +248,9 @@ Partial Public Class Master
                 _HasSaved = False
                 _IsNew = True
                 '2/28/2010 Bug 2460 started
-                _OpenFile = System.AppDomain.CurrentDomain.BaseDirectory + System.IO.Path.GetFileName(System.IO.Path.GetTempFileName)
+                Dim tempName As String = System.IO.Path.GetTempFileName
+                System.IO.File.Delete(tempName)
+                _OpenFile = System.AppDomain.CurrentDomain.BaseDirectory + System.IO.Path.GetFileName(tempName)
 
                 If theFactory.Create(_OpenFile) = HubStartup.CreateSuccess Then
                     SetCaptionBar("Configuration successfully created.", EventLogEntryType.SuccessAudit, False, "Application Manager", MessageBoxButtons.OK, MessageBoxIcon.None, False)
