@@ -28,6 +28,7 @@ Partial Public Class Master
             ' 4 seconds gives 4000 ms. AutoReset False makes the timer fire once per arming.
             _Timer = New Timers.Timer(New TimeSpan(0, 0, 4).TotalMilliseconds)
             _Timer.AutoReset = False
+            _Timer.SynchronizingObject = Me
         End If
 
         ' Disabling an armed timer before re-enabling it below restarts the countdown, so each
@@ -207,7 +208,9 @@ Partial Public Class Master
             ' settings.xml in the base directory is used, and that path is preselected in the
             ' open dialog.
             bFilename = oKey.GetValue("SettingsFilePath", System.AppDomain.CurrentDomain.BaseDirectory + "settings.xml")
+            oKey.Close()
             OpenFileDialog1.FileName = bFilename
+            Return True
 
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -249,8 +252,9 @@ Partial Public Class Master
     'Save previous items
     Private Sub SavePreviousItems(Optional ByVal newItem As String = "")
 
+        Dim oKey As Microsoft.Win32.RegistryKey = Nothing
         Try
-            Dim oKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\\PriteLix\beldaVan\PrevItems")
+            oKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\\PriteLix\beldaVan\PrevItems")
             Dim arrValues() As String = oKey.GetValueNames
             Dim strValue As String = ""
 
@@ -283,6 +287,8 @@ Partial Public Class Master
 
         Catch ex As Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If Not oKey Is Nothing Then oKey.Close()
         End Try
     End Sub
 
@@ -292,8 +298,9 @@ Partial Public Class Master
         ' Rebuilds the open menu from the registry in this order: "Select a file", a
         ' separator, then the stored files and "Clear list", or a disabled placeholder when
         ' nothing is stored.
+        Dim oKey As Microsoft.Win32.RegistryKey = Nothing
         Try
-            Dim oKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\\PriteLix\beldaVan\PrevItems")
+            oKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\\PriteLix\beldaVan\PrevItems")
             Dim arrValues() As String = oKey.GetValueNames
             Dim strValue As String = ""
 
@@ -349,6 +356,8 @@ Partial Public Class Master
             End If
         Catch ex As Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If Not oKey Is Nothing Then oKey.Close()
         End Try
     End Sub
 
@@ -363,7 +372,7 @@ Partial Public Class Master
         Try
             objServiceView.Parent = Me
 
-            If (Me.CancelExecution) Then Me.Dispose()
+            If (Me.CancelExecution) Then Me.Dispose() : Exit Sub
 
             ' LoadingApp stays True for the rest of startup and is lowered at the end of the
             ' Try block.
