@@ -260,9 +260,10 @@ Partial Public Class Master
                 ' empty strNodeKey closes nothing. Because every segment ends in "|", a prefix of
                 ' " |2|" matches " |2|PM:3|" but not " |21|".
                 If Not (strNodeKey.Length = 0 OrElse CType(_hashObjects(DocObj), String).Length < strNodeKey.Length OrElse CType(_hashObjects(DocObj), String).Substring(0, strNodeKey.Length) <> strNodeKey) And Not CType(_hashObjects(DocObj), String) = strNodeKey Then
-                    clsHelper.RemoveDocuCollection(DocObj, objWorker)
-                    objWorker.Form = Nothing
-                    objWorker.Delete()
+                    If clsHelper.RemoveDocuCollection(DocObj, objWorker) Then
+                        objWorker.Form = Nothing
+                        objWorker.Delete()
+                    End If
                 ElseIf strCloseMe.Length <> 0 AndAlso CType(_hashObjects(DocObj), String).Length >= strCloseMe.Length AndAlso CType(_hashObjects(DocObj), String).Substring(0, strCloseMe.Length) = strCloseMe Then
                     objWorker = CType(clsHelper.DocuHash(DocObj), BrileRix.DocumentWindowForm)
                     CType(objWorker.Form, Container).RefreshData()
