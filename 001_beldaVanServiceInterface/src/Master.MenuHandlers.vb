@@ -142,7 +142,7 @@ Partial Public Class Master
             ' Captured before the dialog overwrites _OpenFile.
             If _IsNew Then spath = _OpenFile
 
-            Me.SaveFileDialog1.DefaultExt = "xml"
+            Me.SaveFileDialog1.DefaultExt = "eax"
             ' Starts in the last save directory stored in the registry, or else the Hubs folder
             ' beside the executable.
             Me.SaveFileDialog1.InitialDirectory = GetSetting("beldaVan", "SavePath", "ConfigFile", AppDomain.CurrentDomain.BaseDirectory & "Hubs")
@@ -334,7 +334,7 @@ Partial Public Class Master
             If SetServiceState(False) Then
                 mnuServiceDisabled.Enabled = False
                 mnuServiceStatus.Text = "Stopping service"
-                mnuServiceState.ImageIndex = 1
+                mnuServiceState.ImageIndex = 0
                 mnuServiceEnabled.Enabled = False
             Else
                 MessageBox.Show("Failed to stop service.", "beldaVan Service Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -356,7 +356,7 @@ Partial Public Class Master
                 If svrName Is Nothing OrElse svrName.Length = 0 Then
                     svrName = "beldaVan Service"
                 End If
-                Dim sc As New ServiceController(svrName)
+                Using sc As New ServiceController(svrName)
 
                 If Enable Then
                     ' ServiceController.Start and Stop only send the request and return, so True
@@ -366,6 +366,7 @@ Partial Public Class Master
                 Else
                     sc.Stop()
                 End If
+                End Using
 
                 Return True
 
@@ -432,7 +433,7 @@ Partial Public Class Master
                     End If
                 End If
 
-            Else
+            ElseIf mnuServiceDisabled.Enabled Then
                 If SetServiceState(False) Then
                     mnuServiceDisabled.Enabled = False
                     mnuServiceStatus.Text = "Stopping service"
