@@ -225,6 +225,8 @@ Public Class NewHub
                     Catch sqlEx As SqlClient.SqlException
                         MessageBox.Show(Me, sqlEx.Message, "Connection Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Err.Clear()
+                    Finally
+                        scon.Close()
                     End Try
 
                 Catch ex As Exception
@@ -234,11 +236,15 @@ Public Class NewHub
 
             Else
                 Try
-                    ' This opens whatever HubDetails.ConnectionString the last handler built.
-                    ' After a dropdown scan that string points at Master, not at
-                    ' cboExisting.Text.
+                    ' This opens cboExisting.Text with the current server and login.
+                    If rdoSpecific.Checked = True Then
+                        HubDetails.ConnectionString = "Server=" & cboServer.Text & ";UID=" & txtUsername.Text & ";PWD=" & txtPassword.Text & ";database=" & cboExisting.Text & ";"
+                    Else
+                        HubDetails.ConnectionString = "Server=" & cboServer.Text & ";Trusted_Connection=yes;database=" & cboExisting.Text & ";"
+                    End If
                     Dim myCon As New SqlClient.SqlConnection(HubDetails.ConnectionString)
                     myCon.Open()
+                    myCon.Close()
                     HubDetails.Database = cboExisting.Text
                     MessageBox.Show(Me, "Connection Successful", "Connection Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     DBaseValid = True
@@ -296,10 +302,10 @@ Public Class NewHub
         ' therefore not retried on dropdown until the server or credentials change.
         DbaseScan = True
         
+        Dim con As SqlClient.SqlConnection = Nothing
         Try
             ' Add databases
             Dim cmd As SqlClient.SqlCommand
-            Dim con As SqlClient.SqlConnection
             Dim reader As SqlClient.SqlDataReader
 
             ' Check type of connection
@@ -354,6 +360,7 @@ Public Class NewHub
             MessageBox.Show(Me, ex.Message, "Connection Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             cboServer.Focus()
             cboExisting.Enabled = False
+            If Not con Is Nothing Then con.Close()
         End Try
 
 
@@ -410,13 +417,13 @@ Public Class NewHub
 #Region " Username "
 
     Private Sub txtUsername_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtUsername.TextChanged
-        TestValidate()
-
         DbaseScan = False
         DBaseValid = False
         cboExisting.Items.Clear()
         cboExisting.Text = ""
         cboExisting.Enabled = True
+
+        TestValidate()
     End Sub
 
 #End Region
@@ -424,13 +431,13 @@ Public Class NewHub
 #Region " Password "
 
     Private Sub txtPassword_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPassword.TextChanged
-        TestValidate()
-
         DbaseScan = False
         DBaseValid = False
         cboExisting.Items.Clear()
         cboExisting.Text = ""
         cboExisting.Enabled = True
+
+        TestValidate()
     End Sub
 
 #End Region
@@ -466,8 +473,6 @@ Public Class NewHub
     End Sub
 
     Private Sub rdoSpecific_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdoSpecific.CheckedChanged
-        TestValidate()
-
         If rdoSpecific.Checked = True Then
             txtUsername.Enabled = True
             txtPassword.Enabled = True
@@ -481,6 +486,8 @@ Public Class NewHub
         cboExisting.Items.Clear()
         cboExisting.Text = ""
         cboExisting.Enabled = True
+
+        TestValidate()
     End Sub
 
 #End Region
@@ -490,6 +497,7 @@ Public Class NewHub
     Private Sub txtNewDatabase_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNewDatabase.TextChanged
         DbaseScan = False
         DBaseValid = False
+        TestValidate()
         ' Assigning Text here raises this handler once more. The second pass finds no spaces,
         ' so it stops. For example, "my hub db" becomes "my_hub_db".
         If Me.txtNewDatabase.Text.IndexOf(" ") <> -1 Then Me.txtNewDatabase.Text = txtNewDatabase.Text.Replace(" ", "_")
