@@ -169,6 +169,7 @@ Public Class NewMenu
     ''' value, so its highlight would otherwise be missing.
     ''' </summary>
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.OnLoad(e)
         Me.ValidateMenu()
     End Sub
 
