@@ -120,6 +120,7 @@ Public Class NewRole
 				End If
 			Next
 			_PortalID = aRole.PortalID
+			Return True
 		Catch ex As Exception
 			ExceptionManager.Publish(ex)
 		End Try
@@ -134,6 +135,7 @@ Public Class NewRole
 			chkBlockAccess.Visible = False
 			cboPortal.Visible = False
 			_IsSystem = True
+			Return True
 		Catch ex As Exception
 			ExceptionManager.Publish(ex)
 		End Try
