@@ -78,7 +78,7 @@ Public Class NewSite
         ' Resetting the port keeps the CInt below from failing on empty or non-numeric text, and
         ' it raises TextChanged again, so this check reruns on "80".
         Me.txtPort.Text = "80"
-        blnOK = False
+        Return Me.cmdOK.Enabled
       Else
         Me.txtPort.BackColor = SystemColors.Window
       End If
