@@ -228,6 +228,8 @@ Public Class NewTask
             ' is seen, which ends cycles between assemblies that reference each other.
             For Each r In tAssembly.GetReferencedAssemblies
                 r2 = Assembly.LoadWithPartialName(r.FullName)
+                ' A reference that cannot be located is left out, and the walk goes on with the rest.
+                If r2 Is Nothing Then Continue For
                 aFile = beldaVan.Data.ConfigFile.sReadFile(r2.Location.ToString)
                 aFile.fileMajor = r.Version.Major
                 aFile.fileMinor = r.Version.Minor
@@ -239,7 +241,8 @@ Public Class NewTask
                 If theTask.DependencyFiles.ContainsKey(aFile.fileName) Then
                     fileSearch = CType(theTask.DependencyFiles(aFile.fileName), beldaVan.Data.ConfigFile)
                     If aFile.fileMajor > fileSearch.fileMajor Or (aFile.fileMajor = fileSearch.fileMajor And aFile.fileMinor > fileSearch.fileMinor) Or _
-                    (aFile.fileMajor = fileSearch.fileMajor And aFile.fileMinor >= fileSearch.fileMinor And aFile.fileRev > fileSearch.fileRev) Then
+                    (aFile.fileMajor = fileSearch.fileMajor And aFile.fileMinor = fileSearch.fileMinor And aFile.fileBuild > fileSearch.fileBuild) Or _
+                    (aFile.fileMajor = fileSearch.fileMajor And aFile.fileMinor >= fileSearch.fileMinor And aFile.fileBuild = fileSearch.fileBuild And aFile.fileRev > fileSearch.fileRev) Then
                         ' A replaced entry is not walked again, so its own references come from
                         ' the first version seen.
                         theTask.DependencyFiles(aFile.fileName) = aFile
@@ -408,7 +411,7 @@ Public Class NewTask
             For Each aTypeBase In aBaseCol
                 ' Only classes whose direct base is the named Task type are listed. A class
                 ' deriving from a subclass of it is not.
-                If aTypeBase.BaseType.FullName = "beldaVan.Factory.Task.Task" Then
+                If Not aTypeBase.BaseType Is Nothing AndAlso aTypeBase.BaseType.FullName = "beldaVan.Factory.Task.Task" Then
                     aClass = New beldaVan.Service.Interface.Collection.TaskClass
                     aClass.Fullname = aTypeBase.FullName
                     aClass.Name = aTypeBase.Name
@@ -488,7 +491,7 @@ Public Class NewTask
     End Sub
 
     Private Sub cboClass_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboClass.SelectedIndexChanged
-        If Not cboClass Is Nothing Then
+        If Not cboClass.SelectedItem Is Nothing Then
             Dim aClass As beldaVan.Service.Interface.Collection.TaskClass
             aClass = CType(cboClass.SelectedItem, beldaVan.Service.Interface.Collection.TaskClass)
             ' Selecting a class overwrites the title, IgnoreDB and ID with the class's attribute
