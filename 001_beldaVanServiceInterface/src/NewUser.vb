@@ -181,7 +181,7 @@ Partial Public Class NewUser
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
         End Try
-        Return f
+        Return returned
     End Function
 
     Private Sub NewUser_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
