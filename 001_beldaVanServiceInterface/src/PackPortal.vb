@@ -14,6 +14,7 @@ Public Class PackPortal
         MyBase.New()
 
         InitializeComponent()
+        Me._timer.SynchronizingObject = Me
         ' This stays True until the first Activated. While it is True, the list fill in SetPortal
         ' and its Checked changes do not start the delayed refresh, because SetPortal calls
         ' setTables itself.
@@ -115,13 +116,13 @@ Public Class PackPortal
             Dim lsvItem As ListViewItem
             Dim lsvSub As ListViewItem.ListViewSubItem
             Dim pConfig As Factory.Configuration.Configuration
-            Me.lsvTables.Items.Clear()
             Dim pTable As Factory.Configuration.Table
             Dim aProgress As Integer
 
             ' Refreshes can come both from SetPortal and from the timer. The lock keeps two of
             ' them from filling lsvTables at the same time.
             SyncLock Me
+                Me.lsvTables.Items.Clear()
                 For Each lsvItem In Me.lsvConfigs.Items
                     ' The step counts every configuration, checked or not, so the last one reaches
                     ' Total. For example, with 4 configurations the bar runs 1/4 to 4/4.
@@ -207,6 +208,7 @@ Public Class PackPortal
 
         Catch ex As Exception
             ExceptionManager.Publish(ex)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             Return False
         End Try
         Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -286,7 +288,7 @@ Public Class PackPortal
         ' in this form's field.
         If Me._txtPassword.Length = 0 Then
             Me._txtPassword = InputBox("Please enter a password to provide basic security for your portalpack", "PortalPack Encryption")
-            Me.cmdPassword.Text = "Clear Password"
+            If Me._txtPassword.Length <> 0 Then Me.cmdPassword.Text = "Clear Password"
         Else
             'Remove the password
             Me._txtPassword = ""
@@ -403,8 +405,9 @@ Public Class PackPortal
 
         If Me._Ptimer Is Nothing Then
             Me._Ptimer = New System.Timers.Timer(New TimeSpan(0, 0, 4).TotalMilliseconds)
-            Me._Ptimer.AutoReset = False
         End If
+        Me._Ptimer.Interval = New TimeSpan(0, 0, 4).TotalMilliseconds
+        Me._Ptimer.AutoReset = False
         If Me._Ptimer.Enabled = True Then
             Me._Ptimer.Enabled = False
         End If
