@@ -86,7 +86,7 @@ Friend Module SQLModule
             Retcode = SQLBrowseConnect(hdbc, sConnIn, Len(sConnIn), _
                                         sConnOut, Len(sConnOut) + 2, iOutLen)
 
-            If Retcode = SQL_SUCCESS And Retcode = SQL_NEED_DATA Then
+            If Retcode <> SQL_SUCCESS And Retcode <> SQL_NEED_DATA Then
             Else
                 ' Option Compare Text lets "server=" match in any case. For "Server={A,B}", "{" is
                 ' at 8, sServer becomes "A,B}", and the result is {"A","B"}.
@@ -96,13 +96,16 @@ Friend Module SQLModule
                 StServerList = Split(Left(sServer, bserver2 - 1), ",", -1, CompareMethod.Binary)
             End If
 
-            Retcode = SQLDisconnect(hdbc)
-
-            Retcode = SQLFreeConnect(hdbc)
-
-            Retcode = SQLFreeEnv(henv)
         Catch ex As Exception
 
+        Finally
+            If hdbc <> SQL_NULL_HDBC Then
+                Retcode = SQLDisconnect(hdbc)
+
+                Retcode = SQLFreeConnect(hdbc)
+            End If
+
+            If henv <> SQL_NULL_HENV Then Retcode = SQLFreeEnv(henv)
         End Try
     End Function
 
