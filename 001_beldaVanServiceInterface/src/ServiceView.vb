@@ -43,7 +43,7 @@ Public Class ServiceView
         'Add any initialization after the InitializeComponent() call
     End Sub
     Public Sub New(ByRef xmlSettings As Xml.XmlElement)
-        MyBase.New()
+        Me.New()
         AppSettings = xmlSettings
     End Sub
 
@@ -188,16 +188,18 @@ Public Class ServiceView
         Try
             ' CreateSubKey opens the key or creates it under the local machine hive with write
             ' access. Each value name is a file path and its data is the display name.
+            If Not rkL Is Nothing Then rkL.Close()
             rkL = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\\PriteLix\beldaVan\Service")
             rkFilePath = rkL.GetValueNames
             ' aHash is cleared only after the key opens, so a registry failure leaves the
-            ' previous entries in place and the error is swallowed.
+            ' previous entries in place and the error is published.
             aHash.Clear()
             For Each aFilePath In rkFilePath
                 ' A value that cannot be read comes back as an empty string.
                 aHash.Add(aFilePath, rkL.GetValue(aFilePath, ""))
             Next
         Catch ex As System.Exception
+            ExceptionManager.Publish(ex)
         End Try
     End Sub
 
