@@ -187,9 +187,9 @@ Public Class SiteView
                     ' A PortalID of -1 removes every site of the hub; any other value removes only
                     ' that portal's sites on the hub.
                     If PortalID = -1 Then
-                        theList.RemoveSite(aDS.Tables("Sites").Rows(ctr)("Port"), aDS.Tables("Sites").Rows(ctr)("Name"), aDS.Tables("Sites").Rows(ctr)("Mobile"))
+                        theList.RemoveSite(aDS.Tables("Sites").Rows(ctr)("Port"), CType(aDS.Tables("Sites").Rows(ctr)("HiddenName"), String).Substring(0, CType(aDS.Tables("Sites").Rows(ctr)("HiddenName"), String).IndexOf(":")), aDS.Tables("Sites").Rows(ctr)("Mobile"))
                     ElseIf PortalID = aDS.Tables("Sites").Rows(ctr)("PortalID") Then
-                        theList.RemoveSite(aDS.Tables("Sites").Rows(ctr)("Port"), aDS.Tables("Sites").Rows(ctr)("Name"), aDS.Tables("Sites").Rows(ctr)("Mobile"))
+                        theList.RemoveSite(aDS.Tables("Sites").Rows(ctr)("Port"), CType(aDS.Tables("Sites").Rows(ctr)("HiddenName"), String).Substring(0, CType(aDS.Tables("Sites").Rows(ctr)("HiddenName"), String).IndexOf(":")), aDS.Tables("Sites").Rows(ctr)("Mobile"))
                     End If
                 End If
             Next
@@ -356,6 +356,8 @@ Public Class SiteView
                                         tmpaSite = aSite.Clone()
                                         tmpaSite.Port = 443
                                         If theList.AddSite(tmpaSite, False) Then
+                                        Else
+                                            MessageBox.Show("Error adding SSL site to system.", "Site Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                         End If
                                     End If
                                 End If
@@ -464,11 +466,11 @@ Public Class SiteView
                     ' portal.
                     If IsNumeric(arow.Cells("PortalID").Value) Then
                         If Not CType(theList.Parent.HubListings.Hubs(aSite.HubID.Trim), HubMaster).IsExist(arow.Cells("PortalID").Value) Then
-                            arow.Cells("HubID").Value = theList.Parent.HubListings.Hubs(0).Name
+                            arow.Cells("HubID").Value = theList.Parent.HubListings.Hubs(0).ID.ToString
                             arow.Cells("PortalID").Value = theList.Parent.HubListings.Hubs(0).Portals(0).ID
                         End If
                     Else
-                        arow.Cells("HubID").Value = theList.Parent.HubListings.Hubs(0).Name
+                        arow.Cells("HubID").Value = theList.Parent.HubListings.Hubs(0).ID.ToString
                         arow.Cells("PortalID").Value = theList.Parent.HubListings.Hubs(0).Portals(0).ID
                     End If
                     aSite.HubID = arow.Cells("HubID").Value
@@ -489,6 +491,7 @@ Public Class SiteView
                         Exit Sub
                     Else
                         MessageBox.Show("Error adding site to system.", "Site Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        e.Cancel = True
                     End If
                 End If
             End If
@@ -511,6 +514,7 @@ Public Class SiteView
             Dim arow As Janus.Windows.GridEX.GridEXRow = Me.grdSite.GetRow(grdSite.Row)
             If arow Is Nothing Then Exit Sub
             'open the page interface here...
+            If Not tPage Is Nothing Then tPage.Dispose()
             tPage = New PageSelect
             ' The page list is loaded through the connection string of the row's hub, looked up by
             ' trimmed ID.
