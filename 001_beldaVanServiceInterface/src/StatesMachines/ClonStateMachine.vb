@@ -75,15 +75,17 @@ Namespace StatesMachines
         End Property
 
         ''' <summary>
-        ''' Any exception from Clone, including one from an unset ConfigList, is only published. The
-        ''' state moves to stateEndClone either way, and nothing here raises ConfigError.
+        ''' A failed Clone, and any exception from it, including one from an unset ConfigList, is
+        ''' raised as ConfigError; an exception is published first. The state moves to
+        ''' stateEndClone either way.
         ''' </summary>
         Public Overrides Sub MessageReceived(ByVal message As Object, ByVal source As Ralnorix.StateCoder.IMessageSource)
             Try
-                Machine.ConfigList.Clone(Machine.OriginalPortalID, Machine.ClonePortalID, _
-                    Machine.IsDeepClone, Machine.RemoveExisting)
+                If Not Machine.ConfigList.Clone(Machine.OriginalPortalID, Machine.ClonePortalID, _
+                    Machine.IsDeepClone, Machine.RemoveExisting) Then Machine.SendConfigError(Me, EventArgs.Empty)
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
+                Machine.SendConfigError(Me, EventArgs.Empty)
             End Try
             NextState("stateEndClone")
         End Sub
