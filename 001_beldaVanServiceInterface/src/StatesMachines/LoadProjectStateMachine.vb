@@ -79,6 +79,7 @@ Public Class LoadProjectStateMachine
         If _Timer Is Nothing Then
             _Timer = New System.Timers.Timer(New TimeSpan(0, 0, 4).TotalMilliseconds)
             _Timer.AutoReset = False
+            _Timer.SynchronizingObject = sbMain
         End If
         ' Stopping before restarting makes every new caption get a full 4 seconds, instead of
         ' being wiped by an earlier caption's countdown.
@@ -108,7 +109,7 @@ Public Class LoadProjectStateMachine
         ' box is still up.
         If Sticky = False Then _Timer.Enabled = True
         If ShowMessageBox Then
-            System.Windows.Forms.MessageBox.Show(Me, aTitle, aCaption, aButtons, anIcon)
+            System.Windows.Forms.MessageBox.Show(aTitle, aCaption, aButtons, anIcon)
         End If
     End Sub
     Private Sub _Timer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _Timer.Elapsed
