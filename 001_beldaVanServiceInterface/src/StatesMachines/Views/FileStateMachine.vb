@@ -230,7 +230,7 @@ Namespace StatesMachines.Views
                             ' bInf becomes True only when the user answers No. The status calls
                             ' below show a message box only when bInf is False, so answering Yes
                             ' gets a dialog for each portal.
-                            Dim rslt As DialogResult = MessageBox.Show("Do you want to be informed by dialog boxes for each portal's sync status?", "Configuration Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Error)
+                            Dim rslt As DialogResult = MessageBox.Show("Do you want to be informed by dialog boxes for each portal's sync status?", "Configuration Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                             Dim bInf As Boolean = False
                             If rslt = Windows.Forms.DialogResult.No Then bInf = True
                             ' The file list is refreshed before it is read into portalList, so the
