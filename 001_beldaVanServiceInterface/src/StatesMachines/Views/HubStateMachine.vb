@@ -184,7 +184,9 @@ Namespace StatesMachines.Views
 
                 Catch ex As Exception
                     ExceptionManager.Publish(ex)
-                    Machine.setCaptionbar("Failed to delete directory: " & aPath.FullName & " - " & ex.Message, EventLogEntryType.Warning)
+                    Dim aPathName As String = ""
+                    If Not aPath Is Nothing Then aPathName = aPath.FullName
+                    Machine.setCaptionbar("Failed to delete directory: " & aPathName & " - " & ex.Message, EventLogEntryType.Warning)
                 End Try
 
 
