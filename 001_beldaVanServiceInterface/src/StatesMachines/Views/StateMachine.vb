@@ -98,7 +98,8 @@ Public Class SPStateMachine
     Friend WithEvents smtMain As Xceed.SmartUI.Controls.ToolBar.SmartToolBar
 
     Private Sub qPack_ProgressEvent(ByVal Record As Integer, ByVal aMessage As String, ByVal Total As Integer, ByRef Cancel As Boolean) Handles qPack.ProgressEvent
-        ' Cancel is relayed as the caller passed it; listeners of SetProgress may set it.
+        ' Seeds Cancel with any pending cancel request; listeners of SetProgress may set it.
+        Cancel = CancelMe
         RaiseEvent SetProgress(Record, aMessage, Total, Cancel)
     End Sub
 End Class
