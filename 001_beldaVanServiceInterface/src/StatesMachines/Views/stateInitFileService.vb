@@ -262,6 +262,7 @@ Namespace StatesMachines.Views
                             Machine.SetCaptionBar("The file(s) added successfully.", EventLogEntryType.Information, , "File Manager")
                         ElseIf intProb = cntTot Then
                             Machine.SetCaptionBar("The file(s) failed to add successfully.", EventLogEntryType.Error, , "File Manager", , MessageBoxIcon.Error)
+                            tmpBool = False
                         Else
                             Machine.SetCaptionBar("Some file(s) failed to add successfully.", EventLogEntryType.Warning, , "File Manager", , MessageBoxIcon.Warning)
                         End If
@@ -272,6 +273,7 @@ Namespace StatesMachines.Views
                     End If
                 Else
                     Machine.SetCaptionBar("Failed to load file list.", EventLogEntryType.Error, True, "File Manager", , MessageBoxIcon.Error)
+                    tmpBool = False
                 End If
             ElseIf selNodes.Count = 0 Then
                 Machine.SetCaptionBar("The project files appears to be identical.", EventLogEntryType.Information, True, "File Manager")
@@ -499,7 +501,11 @@ Namespace StatesMachines.Views
                     ' and only when something changed and Increment is set. The extension test is
                     ' case-sensitive.
                     If IO.Path.GetExtension(fldFile.Name) = ".dll" Then 'Use the Assembly structure for symplicity (conversational language - no need for version)
-                        tmpAsm = Assembly.LoadFile(strFile)
+                        Try
+                            tmpAsm = Assembly.LoadFile(strFile)
+                        Catch excErr As BadImageFormatException
+                            tmpAsm = Nothing
+                        End Try
                         If Not tmpAsm Is Nothing Then
                             tmpAsmName = tmpAsm.GetName()
                             fldFile.Major = tmpAsmName.Version.Major
