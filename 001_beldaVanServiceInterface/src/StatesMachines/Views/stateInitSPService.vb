@@ -100,6 +100,7 @@ Namespace StatesMachines.Views
     ''' </summary>
     Private Function AddSPs() As Boolean
         Dim retVal As Boolean = True
+        Dim newSPSelect As ItemSelect = Nothing
         Try
             Dim didAdd As Boolean
             Dim CurConfig As Configuration
@@ -117,8 +118,10 @@ Namespace StatesMachines.Views
             End If
             If retVal Then
 
-                ' A new dialog on each run, so earlier selections are not carried over.
-                Machine.objSPSelect = New ItemSelect
+                ' A new dialog on each run, so earlier selections are not carried over. It is
+                ' released at the end of this function, once its choices have been read.
+                newSPSelect = New ItemSelect
+                Machine.objSPSelect = newSPSelect
                 Machine.SetCaptionBar("Preparing all stored procedures for comparison", EventLogEntryType.Information, False, "Stored Procedure Manager", MessageBoxButtons.OK, MessageBoxIcon.Information, True)
                 If Not Machine.objSPSelect.FillSPs(Machine.curSPList.Parent.Parent, Machine.curSPList.Parent) Then
                     Machine.SetCaptionBar("Failed to load configuration.", EventLogEntryType.Error, False, "Stored Procedure Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
@@ -183,6 +186,8 @@ Namespace StatesMachines.Views
         Catch ex As Exception
             ' Exceptions here are not published; they only turn into False.
             retVal = False
+        Finally
+            If Not newSPSelect Is Nothing Then newSPSelect.Dispose()
         End Try
         Return retVal
     End Function
@@ -249,7 +254,7 @@ Namespace StatesMachines.Views
                     ' Rows whose name is not among the loaded procedures are left untouched.
                     If Machine.qPack.SPNames.ContainsKey(CStr(aRow.Cells("Name").Value).ToUpper()) Then
                         Try
-                            qItm = CType(Machine.qPack.SPValues(Machine.qPack.SPNames(CStr(aRow.Cells("Name").Value))), NordeFen.StoredProcedure)
+                            qItm = CType(Machine.qPack.SPValues(Machine.qPack.SPNames(CStr(aRow.Cells("Name").Value).ToUpper())), NordeFen.StoredProcedure)
                             Dim sRow As DataRow = Machine.aDS.Tables(0).Rows.Find(aRow.Cells("IDConfigSP").Value)
                             ' Only rows whose decompressed stored body differs from the database
                             ' text are rewritten.
