@@ -77,14 +77,15 @@ Namespace StatesMachines.Views
         ''' </summary>
         Public Function SaveData(Optional ByVal IsChild As Boolean = False, Optional ByRef RefreshTree As Boolean = False) As Boolean
             Dim rt As Boolean = True
-            ' In this method only the SendSave call can change cancel. A False value does not stop
-            ' the save below; it only changes the caption at the end and keeps AttemptedSave set.
+            ' In this method only the SendSave call can change cancel. A False value ends the save
+            ' before anything is written.
             Dim cancel As Boolean = True ' Set this to false if cancel button is pushed
             Dim args As beldaVan.Factory.DefineEventArgs = Nothing
             ' A child machine does not raise the save event, so for it cancel stays True.
             If IsChild = False Then
                 ' Send the save event to the form
                 Machine.SendSave(cancel, args)
+                If Not cancel Then Return False
             End If
             ' AttemptedSave is set before anything is written and cleared at the end only when rt
             ' and cancel are both True, so any failure leaves it set.
@@ -96,8 +97,8 @@ Namespace StatesMachines.Views
             If Machine.lastObject.GetType Is GetType(Factory.HubList) Then
                 ' Not sure I can imagine how you'd come up with something to do here at the moment.
             ElseIf Machine.lastObject.GetType Is GetType(Factory.Hub.HubMaster) Then
-                ' For the whole hub branch, rt comes only from this save of lastObject. The result
-                ' of curHM.Save(True) for each row below is not used. An exception anywhere in
+                ' For the hub branch, rt comes from this save of lastObject and from the result
+                ' of curHM.Save(True) for each row below. An exception anywhere in
                 ' this branch leaves SaveData and is caught in MessageReceived.
                 rt = CType(Machine.lastObject, Factory.Hub.HubMaster).Save(True)
                 Dim GEX As Janus.Windows.GridEX.GridEXRow()
@@ -129,8 +130,11 @@ Namespace StatesMachines.Views
                         Machine.curHM.logDB = CBool(R.Cells("DBLog").Value)
                         Machine.curHM.logEvent = CBool(R.Cells("EventLog").Value)
                         Machine.curHM.Verbose = CBool(R.Cells("Verbose").Value)
-                        Machine.curHM.Save(True)
-                        DR.AcceptChanges()
+                        If Machine.curHM.Save(True) Then
+                            DR.AcceptChanges()
+                        Else
+                            rt = False
+                        End If
                     End If
                 Next
                 ' RefreshTree is set only by the hub, portal, portal task, task master,
