@@ -45,7 +45,7 @@ Namespace StatesMachines
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
             End Try
-            NextState("stateEndClone")
+            NextState("stateEndPack")
         End Sub
         Public Function SetConfig(Optional ByRef installNotes As System.Text.StringBuilder = Nothing) As Boolean
             Dim blnValid As Boolean = True
@@ -114,7 +114,7 @@ Namespace StatesMachines
                                                     If fieldNode.HasAttribute("name") = False Then
                                                         installNotes.Append(Config.Name & ": " & existingTable.Name & ": field missing name attribute.")
                                                     Else
-                                                        installNotes.Append(Config.Name & ": " & existingTable.Name & ": " & existingField.Name & " not found in existing configuration.")
+                                                        installNotes.Append(Config.Name & ": " & existingTable.Name & ": " & fieldNode.GetAttribute("name") & " not found in existing configuration.")
                                                     End If
                                                     tConfig.IDConfig = Config.ID
                                                     tConfig.MasterID = Config.MasterID
@@ -125,7 +125,7 @@ Namespace StatesMachines
                                             If node.HasAttribute("name") = False Then
                                                 installNotes.Append(Config.Name & ": table missing name attribute.")
                                             Else
-                                                installNotes.Append(Config.Name & ": " & existingTable.Name & " not found in existing configuration.")
+                                                installNotes.Append(Config.Name & ": " & node.GetAttribute("name") & " not found in existing configuration.")
                                             End If
                                             tConfig.IDConfig = Config.ID
                                             tConfig.MasterID = Config.MasterID
@@ -306,6 +306,7 @@ Namespace StatesMachines
                 For Each Lview In Machine.lsvConfigs.Items
                     If Lview.Checked Then
                         tConfig = CType(Lview.Tag, beldaVan.PortalPacks.ConfigItem)
+                        counter = 0
                         For Each otable In tConfig.Tables
                             counter += 1
                             If otable.HasAttribute("name") Then
