@@ -154,6 +154,7 @@ Public Class UnPackPortal
             ' clears non-sticky captions.
             _Ptimer = New System.Timers.Timer(New TimeSpan(0, 0, 4).TotalMilliseconds)
             _Ptimer.AutoReset = False
+            _Ptimer.SynchronizingObject = Me
         End If
 
         ' Stopping the timer first restarts the countdown, so each new caption gets the full 4
@@ -300,7 +301,7 @@ Public Class UnPackPortal
         If Attempts = 0 Then
             tPassword = InputBox("The portal pack requires a password to access it.  Please enter one below", "Pack Manager", tPassword, -1, -1)
         Else
-            tPassword = InputBox("The portal pack requires a password to access it.  You have " & CStr(Attempts - 3) & " left to try.", "Pack Manager", tPassword, -1, -1)
+            tPassword = InputBox("The portal pack requires a password to access it.  You have " & CStr(3 - Attempts) & " left to try.", "Pack Manager", tPassword, -1, -1)
         End If
         ' The wait cursor is restored because the unpack continues after the password is entered.
         Cursor = Cursors.WaitCursor
