@@ -131,18 +131,20 @@ Partial Public Class UserSelect
     End Function
 
     Private Sub numRecords_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numRecords.ValueChanged
+        If theRole Is Nothing Then Return
         Me.FillUsers(theRole, theUsers)
     End Sub
 
     Private Sub UserSelect_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.cboSelectBy.Items.Clear()
-        Me.cboSelectBy.Text = "Full Name"
         Me.cboSelectBy.Items.Add("Full Name")
         Me.cboSelectBy.Items.Add("Screen Name")
         Me.cboSelectBy.Items.Add("Email Address")
+        Me.cboSelectBy.Text = "Full Name"
     End Sub
 
     Private Sub cboSelectBy_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboSelectBy.SelectedIndexChanged
+        If theRole Is Nothing Then Return
         Me.FillUsers(theRole, theUsers)
     End Sub
 
