@@ -95,6 +95,7 @@ Public Class FileBase
                     fileName = String.Concat(tmpBD, "\", Path.GetFileName(fileName))
                 Catch ex As Exception
                     ExceptionManager.Publish(ex)
+                    Return FileResult.Fail
                 End Try
             End If
 
@@ -202,12 +203,12 @@ Public Class FileBase
                                 File.Copy(strFile, String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString, "\", CType(FileHash(strFile), beldaVan.Factory.Configuration.File).FilenamePath), True)
                             Else
                                 ' File exists but we need to determine if the file is the same (compare timestamps and version info)
-                                objFileWeb = Data.ConfigFile.sReadFile(strFile)
+                                objFileWeb = Data.ConfigFile.sReadFile(String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString, "\", CType(FileHash(strFile), beldaVan.Factory.Configuration.File).FilenamePath))
                                 ' And binds tighter than Or, so this reads (fileStatus > 0 AndAlso
                                 ' MD5 differs) Or date differs. A date difference alone triggers
                                 ' the question even when fileStatus is 0 or less. The metadata
-                                ' comes from the source file strFile and is compared with its
-                                ' stored list entry. DateDiff counts minute boundaries crossed:
+                                ' comes from the hub copy and is compared with the stored list
+                                ' entry. DateDiff counts minute boundaries crossed:
                                 ' 10:00:59 against 10:01:00 gives 1, while 10:01:00 against
                                 ' 10:01:59 gives 0.
                                 If objFileWeb.fileStatus > 0 AndAlso Not objFileWeb.fileMD5 = CType(FileHash(strFile), beldaVan.Factory.Configuration.File).MD5 Or Not DateDiff(DateInterval.Minute, objFileWeb.fileDate, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).FileDate) = 0 Then
@@ -237,6 +238,7 @@ Public Class FileBase
                                             File.SetAttributes(strFile, FileAttributes.Normal)
                                             If Not Directory.Exists(Path.GetDirectoryName(String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString, "\", CType(FileHash(strFile), beldaVan.Factory.Configuration.File).FilenamePath))) Then Directory.CreateDirectory(Path.GetDirectoryName(String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString, "\", CType(FileHash(strFile), beldaVan.Factory.Configuration.File).FilenamePath)))
                                             File.Copy(strFile, String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString, "\", CType(FileHash(strFile), beldaVan.Factory.Configuration.File).FilenamePath), True)
+                                            objFileWeb = Data.ConfigFile.sReadFile(strFile)
                                             CType(FileHash(strFile), beldaVan.Factory.Configuration.File).CanEdit = True
                                             ' The stored MD5 and date take the source file's
                                             ' values, so a later sync finds no difference for this
@@ -265,10 +267,11 @@ Public Class FileBase
                                 If Not Directory.Exists(String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString)) Then Directory.CreateDirectory(String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString))
                                 If Not Directory.Exists(Path.GetDirectoryName(String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString, "\", CType(FileHash(strFile), beldaVan.Factory.Configuration.File).FilenamePath))) Then Directory.CreateDirectory(Path.GetDirectoryName(String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString, "\", CType(FileHash(strFile), beldaVan.Factory.Configuration.File).FilenamePath)))
                                 ' The target was found missing above, so the copy runs without
-                                ' overwrite. Errors in this branch are reported but do not set
+                                ' overwrite. Errors in this branch are reported and set
                                 ' PartialFail.
                                 File.Copy(strFile, String.Concat(aHub.HubDirectory, CType(FileHash(strFile), beldaVan.Factory.Configuration.File).Parent.Parent.qpGUID.ToString, "\", CType(FileHash(strFile), beldaVan.Factory.Configuration.File).FilenamePath))
                             Catch ex As Exception
+                                Result = FileResult.PartialFail
                                 RaiseEvent SetCaptionBar(ex.Message, EventLogEntryType.Error, False, "File Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                             End Try
                         End If
