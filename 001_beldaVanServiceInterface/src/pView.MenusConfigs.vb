@@ -31,7 +31,7 @@ Partial Public Class pView
         Dim objGridItem As Janus.Windows.GridEX.GridEXSelectedItem
 
         Try
-            If GridEX1.SelectedItems Is Nothing Then
+            If GridEX1.SelectedItems Is Nothing OrElse GridEX1.SelectedItems.Count = 0 Then
                 Me.SetCaptionBar("Select a role before trying to delete one.", EventLogEntryType.Information, True, "Role Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                 Me.mnuRoleDelete.Enabled = False
             Else
@@ -160,6 +160,8 @@ Partial Public Class pView
 
             ExceptionManager.Publish(myexc)
             Me.SetCaptionBar(myexc.Message, EventLogEntryType.Error, True, "Menu Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
+        Finally
+            myForm.Dispose()
         End Try
 
     End Sub
@@ -173,7 +175,7 @@ Partial Public Class pView
         Try
             If GridEX1.SelectedItems Is Nothing Then
                 Me.SetCaptionBar("Select a menu before trying to delete one.", EventLogEntryType.Information, True, "Menu Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
-                Me.mnuRoleDelete.Enabled = False
+                Me.mnuMenuDelete.Enabled = False
             Else
                 'Confirm the deletion
                 If MessageBox.Show("Are you sure you want to delete the menu?", "Menu Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then
@@ -468,7 +470,9 @@ Partial Public Class pView
                 ' This builds a unique working folder from the base name of a new temp file plus
                 ' "\quickpack". For example, "tmp1A2B.tmp" becomes <temp>\tmp1A2B\quickpack.
                 ' CreateDirectory also creates the missing parent folder.
-                Dim myDir As System.IO.DirectoryInfo = System.IO.Directory.CreateDirectory(System.IO.Path.GetTempPath() & System.IO.Path.GetFileNameWithoutExtension(System.IO.Path.GetTempFileName) & "\quickpack")
+                Dim myTempFile As String = System.IO.Path.GetTempFileName
+                Dim myDir As System.IO.DirectoryInfo = System.IO.Directory.CreateDirectory(System.IO.Path.GetTempPath() & System.IO.Path.GetFileNameWithoutExtension(myTempFile) & "\quickpack")
+                System.IO.File.Delete(myTempFile)
                 If Not myDir Is Nothing Then
                     myQP.PackOperation = NordeFen.PackOperations.PackAConfig
                     myQP.ConfigurationList = Me.curCF.Parent
@@ -489,7 +493,8 @@ Partial Public Class pView
                                 Me.SetCaptionBar(myexcep.Message, EventLogEntryType.Error, True, "Configuarion Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                                 Return
                             End Try
-                            Dim myRow As Janus.Windows.GridEX.GridEXRow = GridEX1.SelectedItems(0).GetRow()
+                            Dim myRow As Janus.Windows.GridEX.GridEXRow = Nothing
+                            If GridEX1.SelectedItems.Count > 0 Then myRow = GridEX1.SelectedItems(0).GetRow()
                             ' This writes the new GUID into the first selected grid row so the
                             ' grid shows it without reloading.
                             If Not myRow Is Nothing Then myRow.Cells("qpGUID").Value = Me.curCF.qpGUID
@@ -512,9 +517,10 @@ Partial Public Class pView
                         Me.sbMain.Visible = False
                     End If
                     Try
-                        ' The working folder is deleted recursively whatever the dialog result. A
-                        ' failed delete is only published and is not shown to the user.
-                        myDir.Delete(True)
+                        ' The working folder and the temp folder holding it are deleted
+                        ' recursively whatever the dialog result. A failed delete is only
+                        ' published and is not shown to the user.
+                        myDir.Parent.Delete(True)
                     Catch myexc As Exception
                         ExceptionManager.Publish(myexc)
 
