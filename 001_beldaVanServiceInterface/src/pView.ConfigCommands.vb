@@ -85,7 +85,7 @@ Partial Public Class pView
                     ' A cancel and a failure in the unpack dialog both end in the failure message
                     ' below.
                     If aQP.ShowDialog(OwnerWindow) = Windows.Forms.DialogResult.OK Then
-                        ' Set before Start; on this path only the outer catch resets it.
+                        ' Set before Start; the catch below resets it if this fails.
                         InStateMachine = True
                         _ConfigSM = New [Interface].StatesMachines.Views.ConfigStateMachine
                         _ConfigSM.curCFList = Me.curCFList
@@ -110,6 +110,7 @@ Partial Public Class pView
                     ' Errors after the file is chosen are reported here with a fixed message and
                     ' never reach the outer catch, which shows the raw exception text instead.
                     sbMain.Visible = False
+                    InStateMachine = False
                     ExceptionManager.Publish(ex)
                     SetCaptionBar("The configuration failed to create successfully.", EventLogEntryType.Error, False, "Configuarion Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                     sbMain.Visible = False
@@ -163,6 +164,9 @@ Partial Public Class pView
             End If
         Catch ex As Exception
             ExceptionManager.Publish(ex)
+            If Not (objReader Is Nothing) Then
+                objReader.Close()
+            End If
         End Try
         Return Success1
     End Function
@@ -389,7 +393,7 @@ Partial Public Class pView
                 For Each GridEXItem In GridEX1.SelectedItems
                     GridEXRow = GridEXItem.GetRow
                     If GridEXRow.RowType = Janus.Windows.GridEX.RowType.Record Then
-                        bSucceeded = Me.RemoveConfiguration(GridEXRow.Cells("IDConfig").Value, Me.WindowType, Me.curCF, Me.curCFList)
+                        bSucceeded = Me.RemoveConfiguration(GridEXRow.Cells("IDConfig").Value, Me.WindowType, Me.curCF, Me.curCFList) AndAlso bSucceeded
                     End If
                 Next
                 If WindowType = WindowTypes.ConfigList Then
@@ -497,6 +501,7 @@ Partial Public Class pView
                     End If
                 Catch ex As Exception
                     sbMain.Visible = False
+                    InStateMachine = False
                     ExceptionManager.Publish(ex)
                     SetCaptionBar(ex.Message, EventLogEntryType.Error, True, "Configuarion Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                     Exit Sub
