@@ -100,7 +100,7 @@ Partial Public Class pView
 
     ''' <summary>
     ''' The configuration is matched by Name in the default portal's list, three Parent levels up. A
-    ''' Yes to either prompt returns True at once, without calling Sync. A failed file-list load
+    ''' No to either prompt returns True at once, without calling Sync. A failed file-list load
     ''' returns False. Paths that reach End Function return the default False.
     ''' </summary>
     Private Function ValidateConfiguration(ByRef aCF As beldaVan.Factory.Configuration.Configuration, Optional ByRef skipAll As Boolean = False) As Boolean
@@ -110,14 +110,14 @@ Partial Public Class pView
             If aCF.Major <> aCF.Parent.Parent.Parent.DefaultPortal.Configuration.Configurations(aCF.Name).Major _
             Or aCF.Minor <> aCF.Parent.Parent.Parent.DefaultPortal.Configuration.Configurations(aCF.Name).Minor _
             Or aCF.Revision <> aCF.Parent.Parent.Parent.DefaultPortal.Configuration.Configurations(aCF.Name).Revision Then
-                If Windows.Forms.MessageBox.Show("The configurations appear to be different.  Do you want upgrade the configuration, " & aCF.Name & " to the new version?", "Configuration Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then
+                If Windows.Forms.MessageBox.Show("The configurations appear to be different.  Do you want upgrade the configuration, " & aCF.Name & " to the new version?", "Configuration Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.No Then
                     Return True
                 End If
             Else
-                ' skipAll is ByRef, so one No here makes later same-version configurations in a
+                ' skipAll is ByRef, so one Yes here makes later same-version configurations in a
                 ' batch skip this prompt and go straight to Sync.
                 If Not skipAll Then
-                    If Windows.Forms.MessageBox.Show("The configurations appear to be the same.  Do you want to scan " & aCF.Name & " for changes and update anyways?", "Configuration Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
+                    If Windows.Forms.MessageBox.Show("The configurations appear to be the same.  Do you want to scan " & aCF.Name & " for changes and update anyways?", "Configuration Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then
                         Return True
                     Else
                         skipAll = True
@@ -135,10 +135,12 @@ Partial Public Class pView
                     End If
 
                     ' Files are synced against aCF.Parent.Parent, whose Title names it in the
-                    ' messages. All three results are only reported and then fall through.
+                    ' messages. All three results are reported; only Success returns True, the
+                    ' other two fall through.
                     Select Case objFileBase.SyncFile(fileTable, aCF.Parent.Parent, False)
                         Case beldaVan.Service.BaseClasses.FileResult.Success
                             SetCaptionBar("The file(s) synced successfully for " & aCF.Parent.Parent.Title, System.Diagnostics.EventLogEntryType.Information, True, "File Manager")
+                            Return True
                         Case beldaVan.Service.BaseClasses.FileResult.PartialFail
                             SetCaptionBar("Some file(s) failed to sync successfully for " & aCF.Parent.Parent.Title, System.Diagnostics.EventLogEntryType.Warning, True, "File Manager")
                         Case beldaVan.Service.BaseClasses.FileResult.Fail
