@@ -54,7 +54,7 @@ Partial Public Class pView
             If ownerWindow Is Nothing Then ownerWindow = Me
 
             ' The answer only sets ReloadSPs for the add run. A No leaves reload at False.
-            If MessageBox.Show("Do you want to load/reload the stored procedures?", "Stored Procedures", MessageBoxButtons.YesNo, MessageBoxIcon.Error) = DialogResult.Yes Then reload = True
+            If MessageBox.Show("Do you want to load/reload the stored procedures?", "Stored Procedures", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then reload = True
 
             Me.sbMain.Visible = True
 
@@ -361,14 +361,16 @@ Partial Public Class pView
 
                 sr = objConfig.GetConfigStylesSR(aTable.ConfigID)
 
-                If Not sr Is Nothing AndAlso sr.HasRows Then
-                    Do While (sr.Read())
-                        ' Each style shows its Title, keyed by IDConfigStyles.
-                        vlfIDType.Add(New GridEXValueListItem(CInt(sr.Item("IDConfigStyles")), CStr(sr.Item("Title"))))
-                    Loop
-                End If
-
-                If Not sr Is Nothing Then sr.Close()
+                Try
+                    If Not sr Is Nothing AndAlso sr.HasRows Then
+                        Do While (sr.Read())
+                            ' Each style shows its Title, keyed by IDConfigStyles.
+                            vlfIDType.Add(New GridEXValueListItem(CInt(sr.Item("IDConfigStyles")), CStr(sr.Item("Title"))))
+                        Loop
+                    End If
+                Finally
+                    If Not sr Is Nothing Then sr.Close()
+                End Try
 
                 GridEX1.Tables("ConfigTables").Columns("Clone").EditType = EditType.DropDownList
                 GridEX1.Tables("ConfigTables").Columns("Clone").CompareTarget = ColumnCompareTarget.Text
@@ -592,7 +594,7 @@ Partial Public Class pView
 
                 If reload Then
                     'Increment the version number by one revision.
-                    curTBList.Parent.Major += 1
+                    curTBList.Parent.CanEdit = True
                     curTBList.Parent.Revision += 1
 
                     If Not curTBList.Parent.Save(True, True) Then
@@ -607,6 +609,7 @@ Partial Public Class pView
                             SetCaptionBar("The table/field failed to load successfully after delete.", EventLogEntryType.Warning, True, "Table Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                         End If
                     End If
+                    curTBList.Parent.CanEdit = False
                 End If
             End If
         Catch ex As Exception
