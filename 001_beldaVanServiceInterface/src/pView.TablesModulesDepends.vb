@@ -164,9 +164,9 @@ Partial Public Class pView
                 strErr = ""
                 If Not lID Then strErr = "Missing Identity field, "
                 If Not lPri Then
-                    If Not lPri Then strErr = "Missing Primary field, "
-                    If lCanNull Then strErr = "Pimary should not allow null"
+                    If Not lPri Then strErr = strErr & "Missing Primary field, "
                 End If
+                If lCanNull Then strErr = strErr & "Pimary should not allow null"
                 ' This strips the trailing separator, e.g. "Missing Identity field, " becomes
                 ' "Missing Identity field".
                 If strErr.EndsWith(", ") Then strErr = strErr.Remove(strErr.Length - 2, 2)
@@ -355,6 +355,7 @@ Partial Public Class pView
                 aList.Add(New Janus.Windows.GridEX.GridEXValueListItem(0, "<Not Set>"))
 
                 Dim objReader As SqlClient.SqlDataReader = objConfig.GetConfigTablesSR(-1)
+                Try
                 If Not objReader Is Nothing Then
                     If objReader.HasRows Then
                         While objReader.Read
@@ -362,7 +363,9 @@ Partial Public Class pView
                         End While
                     End If
                 End If
+                Finally
                 If objReader Is Nothing = False Then objReader.Close()
+                End Try
                 ' Binding happens after the value list is filled, so the rows display titles as
                 ' soon as they are bound.
                 GridEX1.Layouts("ModuleDef").SetDataBinding(aDS, aDS.Tables(0).TableName)
@@ -505,14 +508,15 @@ Partial Public Class pView
     End Sub
 
     Private Function UpdateDepends(ByVal IDConfig As Integer) As Boolean
-        ' The result starts True and is never set False. Failures are published and shown in the
-        ' caption bar instead of being returned.
+        ' The result starts True and is set False when an exception is caught. Failures are also
+        ' published and shown in the caption bar.
         UpdateDepends = True
         Try
             Dim objReader As SqlClient.SqlDataReader
             ' This uses the form-level objConfig, which must already be created.
             ' mnuDependUpdate_Click creates it just before calling this function.
             objReader = objConfig.GetConfigDependSR(IDConfig)
+            Try
 
             If Not objReader Is Nothing Then
                 If objReader.HasRows Then
@@ -521,6 +525,7 @@ Partial Public Class pView
                         ' The configuration each dependency points to is read from a second
                         ' reader, one per dependency row.
                         objReader2 = objConfig.GetSingleConfig(CInt(objReader("IDConfig")))
+                        Try
                         If objReader2 Is Nothing = False Then
                             If objReader2.Read Then
                                 ' The dependency keeps its own ID, config, title, name, qpGUID and
@@ -533,14 +538,19 @@ Partial Public Class pView
                             End If
 
                         End If
+                        Finally
                         ' Each inner reader is closed per row, before the outer reader advances.
                         If Not objReader2 Is Nothing Then objReader2.Close()
+                        End Try
                     End While
                 End If
             End If
+            Finally
             If Not objReader Is Nothing Then objReader.Close()
+            End Try
         Catch ex As Exception
             Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
+            UpdateDepends = False
             SetCaptionBar(ex.Message, EventLogEntryType.Error, True, "Dependency Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
         End Try
     End Function
