@@ -188,6 +188,7 @@ Partial Public Class pView
                 Dim aDR As SqlClient.SqlDataReader
                 Dim newModules As New beldaVan.Data.ModulesDB(aPage.ConnectionString)
                 aDR = newModules.GetModuleDefSR(-1, -1, True)
+                Try
                 If Not (aDR Is Nothing) AndAlso aDR.HasRows Then
                     While aDR.Read()
                         ' CInt and CStr throw on a DBNull field, which ends the whole load through
@@ -195,7 +196,9 @@ Partial Public Class pView
                         nvItem.Add(New GridEXValueListItem(CInt(aDR("IDModuleDef")), CStr(aDR("FriendlyName"))))
                     End While
                 End If
+                Finally
                 If Not (aDR Is Nothing) Then aDR.Close()
+                End Try
 
                 ' Elements?
                 Me.GridEX1.Tables("ConfigPages").Columns("elID").EditType = EditType.Combo
@@ -273,7 +276,9 @@ Partial Public Class pView
                 If aPage.RowType = RowType.Record Then
                     ' Remove the Page? first
                     If CBool(curPGList.IsExist(aPage.Cells("IDConfigPages").Value)) Then
-                        If curPGList.RemovePage(CInt(aPage.Cells("IDConfigPages").Value)) Then
+                        If Not curPGList.RemovePage(CInt(aPage.Cells("IDConfigPages").Value)) Then
+                            SetCaptionBar("Failed to delete page: " & CStr(aPage.Cells("IDConfigPages").Value), EventLogEntryType.Warning, True, "Page Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
+                            Continue For
                         End If
                     Else
                         objConfig.DeleteConfigPages(aPage.Cells("IDConfigPages").Value)
@@ -333,12 +338,15 @@ Partial Public Class pView
 
                 Dim aDR As SqlClient.SqlDataReader
                 aDR = objConfig.GetConfigTablesSR(-1)
+                Try
                 If Not (aDR Is Nothing) AndAlso aDR.HasRows Then
                     While aDR.Read()
                         nvItem.Add(New GridEXValueListItem(CInt(aDR("IDConfigTables")), CStr(aDR("Title"))))
                     End While
                 End If
+                Finally
                 If Not (aDR Is Nothing) Then aDR.Close()
+                End Try
 
 
                 Me.GridEX1.Layouts("Section").SetDataBinding(aDS, aDS.Tables(0).TableName)
@@ -387,7 +395,9 @@ Partial Public Class pView
                 If aSect.RowType = RowType.Record Then
                     ' Remove the Section? first
                     If CBool(curSCList.IsExist(aSect.Cells("IDConfigSections").Value)) Then
-                        If curSCList.RemoveSection(CInt(aSect.Cells("IDConfigSections").Value)) Then
+                        If Not curSCList.RemoveSection(CInt(aSect.Cells("IDConfigSections").Value)) Then
+                            SetCaptionBar("Failed to delete section: " & CStr(aSect.Cells("IDConfigSections").Value), EventLogEntryType.Warning, True, "Section Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
+                            Continue For
                         End If
                     Else
                         objConfig.DeleteConfigSections(aSect.Cells("IDConfigSections").Value)
@@ -478,7 +488,9 @@ Partial Public Class pView
                 If aSett.RowType = RowType.Record Then
                     ' Remove the Setting? first
                     If CBool(curSTList.IsExist(aSett.Cells("IDConfigSettings").Value)) Then
-                        If curSTList.RemoveSetting(CInt(aSett.Cells("IDConfigSettings").Value)) Then
+                        If Not curSTList.RemoveSetting(CInt(aSett.Cells("IDConfigSettings").Value)) Then
+                            SetCaptionBar("Failed to delete setting: " & CStr(aSett.Cells("IDConfigSettings").Value), EventLogEntryType.Warning, True, "Settings Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
+                            Continue For
                         End If
                     Else
                         objConfig.DeleteConfigSettings(aSett.Cells("IDConfigSettings").Value)
