@@ -241,7 +241,7 @@ Partial Public Class pView
         Dim aHub As beldaVan.Factory.Hub.HubMaster, sSelect As Janus.Windows.GridEX.GridEXSelectedItem, SiteIsDeleted As Boolean = True, DeleteID As Integer = -1, aRow As Janus.Windows.GridEX.GridEXRow
 
         Try
-            If GridEX1.SelectedItems Is Nothing Then
+            If GridEX1.SelectedItems Is Nothing OrElse GridEX1.SelectedItems.Count = 0 Then
                 MessageBox.Show(Me, "Select a portal before trying to delete one.", "Portal Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Me.mnuPortalDelete.Enabled = False
                 Exit Sub
@@ -608,7 +608,7 @@ Partial Public Class pView
             ' Nothing, and the ConfigDB line then throws.
             If WindowType = pView.WindowTypes.ConfigList Then
                 myPortal = CType(lastObject, beldaVan.Factory.Configuration.ConfigurationList).Parent
-            ElseIf WindowType = pView.WindowTypes.PortalMaster Then
+            ElseIf WindowType = pView.WindowTypes.Config Then
                 myPortal = CType(lastObject, beldaVan.Factory.Configuration.Configuration).Parent.Parent
             End If
 
