@@ -359,6 +359,8 @@ Partial Public Class pView
             End If
 
             GridEX1.Refresh()
+
+            Return True
         Catch ex As Exception
             ExceptionManager.Publish(ex)
         End Try
@@ -444,6 +446,7 @@ Partial Public Class pView
                 End If
             Else
                 Dim objReader As System.Data.SqlClient.SqlDataReader = objConfig.GetSingleConfigFile(IDConfigFile)
+                Try
 
                 If Not objReader Is Nothing AndAlso objReader.Read Then
                     ' Only FileName, FileSize, FileDate, FilePath, FileStatus, FileMD5,
@@ -455,7 +458,9 @@ Partial Public Class pView
                 Else
                     IDConfigFile = objConfig.AddConfigFile(curTKList.Parent.ID, FileTitle, FileName, FileSize, FileDate, FileMajor, FileMinor, Description, FilePath, FileStatus, FileMD5, ConfigFileID, FileRev, FileBuild, FileIgnore, Release)
                 End If
+                Finally
                 If Not objReader Is Nothing Then objReader.Close()
+                End Try
             End If
 
             Return True
