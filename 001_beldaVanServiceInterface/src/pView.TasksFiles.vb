@@ -84,11 +84,11 @@ Partial Public Class pView
                     Next
                 Finally
                 End Try
-                curTKList.Parent.Parent.Parent.Parent.Tasklist.Reload()
 
                 ' A return of zero means the task row was not created. The file records written
                 ' above remain in either case.
                 If objConfig.AddConfigTasks(curTKList.Parent.ID, aNewTask.theTask.TaskTitle, aNewTask.theTask.TaskID, aNewTask.theTask.TaskInterval, aNewTask.theTask.TaskGUID, aNewTask.theTask.TaskDescription, aNewTask.theTask.AssName, aNewTask.theTask.AssVersion, aNewTask.theTask.AssCulture, aNewTask.theTask.AssToken, aNewTask.theTask.ClassName, aNewTask.theTask.TaskType, aNewTask.theTask.IgnoreDB, 0, aNewTask.theTask.ConfigFileID) <> 0 Then
+                    curTKList.Parent.Parent.Parent.Parent.Tasklist.Reload()
                     If LoadTasklist(curTKList) Then
                         SetCaptionBar("The task created successfully.", EventLogEntryType.Information, True, "Task Manager", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
                     Else
@@ -288,8 +288,8 @@ Partial Public Class pView
                                 Next
                             End If
                             NeedToInc = True
+                            CType(nRow.DataRow, System.Data.DataRowView).Delete()
                         End If
-                        CType(nRow.DataRow, System.Data.DataRowView).Delete()
                     End If
                 End If
             Next
