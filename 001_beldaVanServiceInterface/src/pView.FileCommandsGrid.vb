@@ -286,8 +286,9 @@ operation_Canceled:
             If LoadOnce = True Then Return True
             LoadOnce = True
             If File.Exists(AppDomain.CurrentDomain.BaseDirectory & "layout.gxl") = True Then
-                Dim sw As New StreamReader(AppDomain.CurrentDomain.BaseDirectory & "layout.gxl")
-                GridEX1.LoadLayoutFile(sw.BaseStream)
+                Using sw As New StreamReader(AppDomain.CurrentDomain.BaseDirectory & "layout.gxl")
+                    GridEX1.LoadLayoutFile(sw.BaseStream)
+                End Using
                 Return True
             End If
         Catch ex As Exception
