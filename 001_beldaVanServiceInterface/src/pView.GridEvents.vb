@@ -40,8 +40,8 @@ Partial Public Class pView
                     ' Link drag-and-drop effect.
                     e.Effect = DragDropEffects.Link
                 ElseIf (e.AllowedEffect And DragDropEffects.Copy) = DragDropEffects.Copy Then
-                    ' Move drag-and-drop effect.
-                    e.Effect = DragDropEffects.Move
+                    ' Copy drag-and-drop effect.
+                    e.Effect = DragDropEffects.Copy
                 End If
             End If
         Catch exp As Exception
@@ -125,6 +125,7 @@ Partial Public Class pView
                     Else
                         e.Row.RowStyle = Me.selectStyle
                     End If
+                    Exit For
                 Else
                     e.Row.RowStyle = Nothing
                 End If
@@ -192,16 +193,18 @@ Partial Public Class pView
                                 ' Lowercased so the root check ignores case. This also means
                                 ' the stored path is lowercase.
                                 .SelectedPath = .SelectedPath.ToLower
-                                If .SelectedPath.IndexOf(curFLList.Parent.Directory.ToLower, 0) = -1 Then
+                                ' Directory ends with "\"; the root is compared without it.
+                                Dim strRoot As String = curFLList.Parent.Directory.ToLower.TrimEnd("\"c)
+                                If .SelectedPath.TrimEnd("\"c) <> strRoot AndAlso Not .SelectedPath.StartsWith(strRoot & "\") Then
                                     MessageBox.Show("File must exist under root configuration folder.", "File Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                 Else
                                     Dim strPath As String
                                     Dim objFileInfo As beldaVan.Factory.Configuration.File, objFuseFile As beldaVan.Factory.Configuration.File
                                     ' Keeps the part of the chosen folder after the root
-                                    ' directory. For example, with root "C:\site" and chosen
+                                    ' directory. For example, with root "c:\site\" and chosen
                                     ' "c:\site\images", this gives "\images". Choosing the
                                     ' root itself gives an empty string.
-                                    strPath = .SelectedPath.Substring(curFLList.Parent.Directory.Length, .SelectedPath.Length - curFLList.Parent.Directory.Length)
+                                    strPath = .SelectedPath.TrimEnd("\"c).Substring(strRoot.Length)
                                     ' A FilePath of "\" marks a file at the root, and those
                                     ' are keyed by file name alone. Other files are keyed by
                                     ' path\name. Both keys are lowercased.
@@ -215,11 +218,13 @@ Partial Public Class pView
                                     ' The source path and name for the move come from the
                                     ' database record for this ID, not from the grid cells.
                                     sdrFile = datConfig.GetSingleConfigFile(CInt(objRow.Cells("IDConfigFile").Value))
+                                    Try
                                     If sdrFile.Read Then
+                                        Dim blnSameFolder As Boolean = String.Compare((sdrFile("FilePath") & "").Trim("\"c), strPath.Trim("\"c), True) = 0
                                         ' File.Move throws if the destination already exists,
                                         ' so an existing file there is deleted once the user
                                         ' agrees.
-                                        If File.Exists(.SelectedPath & "\" & sdrFile("FileName")) Then
+                                        If Not blnSameFolder AndAlso File.Exists(.SelectedPath & "\" & sdrFile("FileName")) Then
                                             If MessageBox.Show("File currently exists - do you want to replace it and all references to it?", "File Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
                                                 If strPath.Length = 0 Then
                                                     objFuseFile = Me.curFLList.Files(CStr(objRow.Cells("FileName").Value).ToLower)
@@ -230,9 +235,8 @@ Partial Public Class pView
                                                 End If
                                                 File.Delete(.SelectedPath & "\" & sdrFile("FileName"))
                                             Else
-                                                ' Leaving here skips the Close further down, so the
-                                                ' reader is closed before exiting. Nothing is moved.
-                                                sdrFile.Close()
+                                                ' Nothing is moved; the Finally below closes the
+                                                ' reader.
                                                 Exit Sub
                                             End If
                                         End If
@@ -241,7 +245,7 @@ Partial Public Class pView
                                         ' save. The grid cell and objFileInfo.Path are updated
                                         ' only afterwards, so the disk changes even if the
                                         ' grid edit is never saved.
-                                        File.Move(curFLList.Parent.Directory & sdrFile("FilePath") & "\" & sdrFile("FileName"), .SelectedPath & "\" & sdrFile("FileName"))
+                                        If Not blnSameFolder Then File.Move(curFLList.Parent.Directory & sdrFile("FilePath") & "\" & sdrFile("FileName"), .SelectedPath & "\" & sdrFile("FileName"))
 
                                         objRow.BeginEdit()
                                         objRow.Cells(e.Column.Index).Value = strPath
@@ -251,7 +255,9 @@ Partial Public Class pView
                                     Else
                                         MessageBox.Show("Unable to locate file reference in database. Reload window to update references", "File Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
+                                    Finally
                                     sdrFile.Close()
+                                    End Try
                                 End If
                             End If
                         End With
@@ -302,6 +308,7 @@ Partial Public Class pView
                                     Dim datConfig As New ConfigDB(Me.curFLList.ConnectionString)
                                     Dim sdrFile As SqlClient.SqlDataReader
                                     sdrFile = datConfig.GetSingleConfigFile(CInt(objRow.Cells("ConfigFileID").Value))
+                                    Try
                                     If sdrFile.Read Then
                                         ' Overwrite is True, so the existing linked file is
                                         ' replaced without asking.
@@ -321,7 +328,9 @@ Partial Public Class pView
                                                 SetCaptionBar("The file failed to add.", EventLogEntryType.Error, False, "File Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                                         End Select
                                     End If
+                                    Finally
                                     sdrFile.Close()
+                                    End Try
                                 Else
                                     Select Case Me.objFileBase.AddFile(OpenFileDialog1.FileName, "", Nothing, objParent, objFile, False)
                                         Case FileResult.Success, FileResult.SkipFile, FileResult.SkipAll
@@ -366,6 +375,7 @@ Partial Public Class pView
                                     Dim datConfig As New ConfigDB(Me.curFLList.ConnectionString)
                                     Dim sdrFile As SqlClient.SqlDataReader
                                     sdrFile = datConfig.GetSingleConfigFile(CInt(objRow.Cells("IDConfigFile").Value))
+                                    Try
                                     If sdrFile.Read Then
                                         ' File.Copy throws if the target folder is missing, so
                                         ' the folder from the stored FilePath is created
@@ -393,7 +403,9 @@ Partial Public Class pView
                                                 SetCaptionBar("The file failed to add.", EventLogEntryType.Error, False, "File Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                                         End Select
                                     End If
+                                    Finally
                                     sdrFile.Close()
+                                    End Try
                                 Else
                                     Select Case Me.objFileBase.AddFile(OpenFileDialog1.FileName, "", Nothing, objParent, objFile, False)
                                         Case FileResult.Success, FileResult.SkipFile, FileResult.SkipAll
