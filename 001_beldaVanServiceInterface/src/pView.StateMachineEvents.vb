@@ -279,6 +279,10 @@ Partial Public Class pView
     ''' Fires once, four seconds after a non-sticky message, and blanks the text and image.
     ''' </summary>
     Private Sub _Timer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _Timer.Elapsed
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New System.Timers.ElapsedEventHandler(AddressOf _Timer_Elapsed), sender, e)
+            Exit Sub
+        End If
         sbMain.Panels("Content").Text = ""
         sbMain.Panels("Content").Appearance.Image = -1
     End Sub
@@ -288,6 +292,10 @@ Partial Public Class pView
     ''' of drawing here.
     ''' </summary>
     Private Sub _Status_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _Status.Elapsed
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New System.Timers.ElapsedEventHandler(AddressOf _Status_Elapsed), sender, e)
+            Exit Sub
+        End If
         sbMain.Visible = False
     End Sub
 
