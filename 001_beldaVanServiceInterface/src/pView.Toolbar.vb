@@ -77,6 +77,7 @@ Partial Public Class pView
                    mnuPortalAdd.ImageIndex = 0
                    smtMain.Items.Add(mnuHubState)
                    ' The state choices go into the State tool's own item list, not into smtMain.
+                   mnuHubState.Items.Clear()
                    mnuHubState.Items.Add(mnuHubEnable)
                    mnuHubState.Items.Add(mnuHubAuto)
                    mnuHubState.Items.Add(mnuHubOff)
