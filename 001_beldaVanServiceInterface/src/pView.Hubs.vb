@@ -386,6 +386,7 @@ Partial Public Class pView
 
                 Catch ex As Exception
                     ExceptionManager.Publish(ex)
+                    InStateMachine = False
                     sbMain.Visible = False
                     SetCaptionBar(ex.Message, EventLogEntryType.Error, False, "Application Manager", MessageBoxButtons.OK, MessageBoxIcon.None, False)
                     Exit Sub
