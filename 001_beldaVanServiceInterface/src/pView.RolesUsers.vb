@@ -223,7 +223,9 @@ Partial Public Class pView
                     dr = sai.GetRow
                     ' Only the role membership row (IDUserRoles) is deleted here. The user account
                     ' stays, unlike in mnuUserDelete.
-                    aDB.DeleteUserRoles(CType(dr.Cells("IDUserRoles").Value, Integer))
+                    If dr.RowType = Janus.Windows.GridEX.RowType.Record Then
+                        aDB.DeleteUserRoles(CType(dr.Cells("IDUserRoles").Value, Integer))
+                    End If
                 Next
                 ' The caption reflects only whether the reload worked, because the result of each
                 ' membership delete is not checked here.
