@@ -208,7 +208,11 @@ PAGETHEME:
                             Response.ContentType = "text/xml"
                             serial.Serialize(Response.OutputStream, Context.Cache(strQuery))
                             Response.End()
-                        Catch objex As Exception
+                        Catch objex As Exception When Not TypeOf objex Is System.Threading.ThreadAbortException
+                            Response.Clear()
+                            Response.ContentType = "text/html"
+                            ExceptionManager.Publish(objex, AdditionalInfo.SetInfo(Context))
+                            cacheHeader.Text = "Unable to view object"
                         End Try
                     Else
                         Try
@@ -217,7 +221,11 @@ PAGETHEME:
                             Response.ContentType = "text/xml"
                             serial.Serialize(Response.OutputStream, Context.Application(strQuery))
                             Response.End()
-                        Catch objex As Exception
+                        Catch objex As Exception When Not TypeOf objex Is System.Threading.ThreadAbortException
+                            Response.Clear()
+                            Response.ContentType = "text/html"
+                            ExceptionManager.Publish(objex, AdditionalInfo.SetInfo(Context))
+                            appHeader.Text = "Unable to view object"
                         End Try
                     End If
                 End If
@@ -228,6 +236,7 @@ PAGETHEME:
         End If
     End Sub
     Private Sub LinkDS()
+        If Not beldaVan.Security.UserProfile.IsInRole("SYS") Then Exit Sub
         Dim LookDS As DataView
         Dim ds As DataSet
         Dim TotalSize As Double
@@ -539,10 +548,11 @@ PAGETHEME:
                         Dim parseslash As Boolean = False
                         Dim section As Integer = -1
                         Dim strDescrip As String = ""
-                        If strKey.IndexOf(":") > -1 Then
-                            strID = strKey.Substring(0, strKey.IndexOf(":"))
+                        If strKey.Length > 0 Then
+                            strID = strKey
+                            If strKey.IndexOf(":") > -1 Then strID = strKey.Substring(0, strKey.IndexOf(":"))
 
-                            If IsNumeric(strID) Then
+                            If IsNumeric(strID) AndAlso strKey.IndexOf(":") > -1 Then
                                 If _portalSettings.SectionTypes.Section(strID, True).Value > 0 Then
                                     valueRow.Item("Section") = _portalSettings.SectionTypes.Section(strID, True).Title
                                 Else
@@ -555,7 +565,7 @@ PAGETHEME:
                                     valueRow.Item("Serialize") = 0
                                 End Try
                             Else
-                                If System.IO.Path.GetExtension(strKey) <> "" AndAlso System.IO.File.Exists(Server.MapPath(strKey)) Then
+                                If strKey.IndexOf(":") = -1 AndAlso System.IO.Path.GetExtension(strKey) <> "" AndAlso System.IO.File.Exists(Server.MapPath(strKey)) Then
                                     valueRow.Item("Section") = "file reference"
                                     valueRow.Item("Serialize") = -1
                                 Else
@@ -617,10 +627,11 @@ PAGETHEME:
     End Sub
     Public Function BuildContextDS(ByRef ctxDataset As DataSet, Optional ByVal Filter As String = "", Optional ByRef totalCount As Double = 0) As Boolean
         BuildContextDS = True
+        Dim objReader As SqlDataReader = Nothing
         Try
             BuildSections(ctxDataset)
             'now let our friend access this...
-            Dim objReader As SqlDataReader = CType(objHub, beldaVan.Data.Hub).Config.GetConfigByPortalSR(_portalSettings.IDPortal)
+            objReader = CType(objHub, beldaVan.Data.Hub).Config.GetConfigByPortalSR(_portalSettings.IDPortal)
             If Not objReader Is Nothing AndAlso objReader.HasRows Then
                 While objReader.Read
                     If CType(objReader("Release"), Boolean) Then AddSection(objReader("Name"), CType("System.Is" & objReader("Name"), String), True, ctxDataset) Else AddSection(objReader("Name"), CType("System.Is" & objReader("Name"), String), False, ctxDataset)
@@ -659,6 +670,8 @@ PAGETHEME:
             ExceptionManager.Publish(objException, AdditionalInfo.SetInfo(Context))
 
             BuildContextDS = False
+        Finally
+            If Not objReader Is Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
         End Try
     End Function
     Private Sub appGrid_ItemDataBound(sender As Object, e As DataGridItemEventArgs) Handles appGrid.ItemDataBound
@@ -698,7 +711,7 @@ PAGETHEME:
                 vs = DataBinder.Eval(e.Item.DataItem, "Serialize")
                 If vs = 1 Then
                     hlView.Text = "Click to view object"
-                    hlView.NavigateUrl = "/teleport/cache.aspx?Query=" & DataBinder.Eval(e.Item.DataItem, "Key") & "&Type=0"
+                    hlView.NavigateUrl = "/teleport/cache.aspx?Query=" & Server.UrlEncode(CStr(DataBinder.Eval(e.Item.DataItem, "Key"))) & "&Type=0"
                 Else
                     If vs = 0 Then
                         hlView.Text = "unable to view"
@@ -775,7 +788,7 @@ PAGETHEME:
                 lblSize.Text = DataBinder.Eval(e.Item.DataItem, "Size")
                 If DataBinder.Eval(e.Item.DataItem, "Serialize") = 1 Then
                     hlSerialize.Text = "Click to view object"
-                    hlSerialize.NavigateUrl = "/teleport/cache.aspx?Query=" & DataBinder.Eval(e.Item.DataItem, "Key") & "&Type=1"
+                    hlSerialize.NavigateUrl = "/teleport/cache.aspx?Query=" & Server.UrlEncode(CStr(DataBinder.Eval(e.Item.DataItem, "Key"))) & "&Type=1"
                 Else
                     hlSerialize.Text = "unable to view"
                     hlSerialize.Enabled = False
