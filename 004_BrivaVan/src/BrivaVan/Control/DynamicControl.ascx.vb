@@ -354,7 +354,7 @@ Public Class DynamicControl
     End Function
 
     ''' <summary>
-    ''' Returns 2 when the module was placed, 1 when building it threw (the exception is swallowed),
+    ''' Returns 2 when the module was placed, 1 when building it threw (the exception is published),
     ''' and 0 when no zone matched. Zones are matched by ToolTip, compared case-insensitively, not
     ''' by ID. The scan stops at the first match, so a module lands in one zone only.
     ''' </summary>
@@ -455,6 +455,7 @@ Public Class DynamicControl
                     rZone.Controls.Add(aDObj)
                     AddModule = 2
                 Catch ex As Exception
+                    Publish(ex, AdditionalInfo.SetInfo(Context))
                     AddModule = 1
                 End Try
                 Exit Function
@@ -464,8 +465,8 @@ Public Class DynamicControl
     End Function
 
     ''' <summary>
-    ''' Walks the control tree recursively, collecting RadDockingZone controls. It does not look
-    ''' inside a zone. Entries are appended to whatever _DockZones already holds, so callers set it
+    ''' Walks the control tree recursively, collecting RadDockingZone controls other than miscZone,
+    ''' which holds the modules not placed. It does not look inside a zone. Entries are appended to whatever _DockZones already holds, so callers set it
     ''' to Nothing first.
     ''' </summary>
     Private Sub scanDock(ByVal aControl As System.Web.UI.Control)
@@ -473,15 +474,14 @@ Public Class DynamicControl
         Try
             For Each ctr As System.Web.UI.Control In aControl.Controls
                 If TypeOf ctr Is Telerik.WebControls.RadDockingZone Then
-                    If _DockZones Is Nothing Then
-                        ReDim _DockZones(0)
-                    Else
-                        If CType(ctr, Telerik.WebControls.RadDockingZone).ID <> "miscZone" Then
+                    If CType(ctr, Telerik.WebControls.RadDockingZone).ID <> "miscZone" Then
+                        If _DockZones Is Nothing Then
+                            ReDim _DockZones(0)
+                        Else
                             ReDim Preserve _DockZones(_DockZones.Length)
                         End If
-
+                        _DockZones(_DockZones.Length - 1) = ctr
                     End If
-                    _DockZones(_DockZones.Length - 1) = ctr
 
                 Else
                     scanDock(ctr)
@@ -506,7 +506,8 @@ Public Class DynamicControl
                 ' Layout is removed from the query before it is added or omitted, so it never
                 ' appears twice. Redirect with endResponse True always raises
                 ' ThreadAbortException, which is why that exception is not published.
-                Response.Redirect(Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host & Request.Url.AbsolutePath & _portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False) & "&Layout=1", True)
+                Dim sQuery As String = CStr(_portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False))
+                Response.Redirect(Request.Url.GetLeftPart(UriPartial.Authority) & Request.Url.AbsolutePath & CStr(IIf(sQuery.Length > 1, sQuery & "&", "?")) & "Layout=1", True)
             Else
                 Response.Redirect(Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host & Request.Url.AbsolutePath & _portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False), True)
             End If
