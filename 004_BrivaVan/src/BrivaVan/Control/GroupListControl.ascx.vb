@@ -181,6 +181,7 @@ Namespace BrivaVan.Control
                         imgGroup.Visible = False
                         bolLoadGroup = False
                     End If
+                    If Not drGroup Is Nothing Then drGroup.Close()
                 End If
             Else
                 bolLoadGroup = False
@@ -327,7 +328,7 @@ Namespace BrivaVan.Control
                     Firstbutton.Visible = False
                     Prevbutton.Visible = False
                 End If
-                If dv.CurrentPageIndex < Math.Ceiling(dv.Count / dv.PageSize) - 1 Then
+                If dv.CurrentPageIndex < dv.PageCount - 1 Then
                     Nextbutton.Visible = True
                     Lastbutton.Visible = True
                     Nextbutton.CommandArgument = "next"
@@ -419,6 +420,7 @@ Namespace BrivaVan.Control
                             Else
                                 rowContainer.Attributes.Add("class", AltColor2)
                             End If
+                            FlipStyle = Not FlipStyle
                         End If
                     Catch ex As System.Exception
                         NetAspect.ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
@@ -464,11 +466,11 @@ Namespace BrivaVan.Control
                         End If
                     Else
                         If Not descLabel Is Nothing Then
-                            If DataBinder.Eval(e.Item.DataItem, "cssName") <> "" Then
-                                descLabel.CssClass = CStr(DataBinder.Eval(e.Item.DataItem, "cssName"))
-                            ElseIf Not cssName Is Nothing Then
-                                If cssName.Length > 0 Then
-                                    descLabel.CssClass = cssName
+                            If DataBinder.Eval(e.Item.DataItem, "cssDesc") <> "" Then
+                                descLabel.CssClass = CStr(DataBinder.Eval(e.Item.DataItem, "cssDesc"))
+                            ElseIf Not cssDesc Is Nothing Then
+                                If cssDesc.Length > 0 Then
+                                    descLabel.CssClass = cssDesc
                                 End If
                             End If
                         End If
