@@ -183,13 +183,17 @@ Public Class GroupPanel
                 LoadGroup = Me.LoadGroup(oData, ForceView)
             Else
                 Dim sData As SqlDataReader = objHub.Group.GetSingleGroups(IDGroup)
-                ' A null reader, or one with no rows, means the group could not be read.
-                If Not sData Is Nothing AndAlso sData.Read Then
-                    LoadGroup = Me.LoadGroup(_portalSettings.SectionTypes.Section("Group", True).StoreSingleSection(sData, False), ForceView)
-                Else
-                    retMessage = "Error reading group"
-                    LoadGroup = False
-                End If
+                Try
+                    ' A null reader, or one with no rows, means the group could not be read.
+                    If Not sData Is Nothing AndAlso sData.Read Then
+                        LoadGroup = Me.LoadGroup(_portalSettings.SectionTypes.Section("Group", True).StoreSingleSection(sData, False), ForceView)
+                    Else
+                        retMessage = "Error reading group"
+                        LoadGroup = False
+                    End If
+                Finally
+                    If Not sData Is Nothing Then sData.Close()
+                End Try
             End If
         Else
             retMessage = "No group specified"
