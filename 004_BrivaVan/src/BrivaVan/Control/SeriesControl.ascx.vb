@@ -172,8 +172,9 @@ Namespace BrivaVan.Control
                     GraphGrid.PageSize = drGraph("numElements") * beldaVan.Settings.PortalSettings.ReturnInt(ps.SelectedValue, 1)
                     ' Pulls a stored index that is past the last page back onto the last page,
                     ' e.g. after a larger page size leaves fewer pages.
-                    If Me.PageIndex >= (GraphGrid.PageCount) Then
-                        Me.PageIndex = GraphGrid.PageCount - 1
+                    Dim pageTotal As Integer = Math.Max(1, CInt(Math.Ceiling(recordCnt / GraphGrid.PageSize)))
+                    If Me.PageIndex >= pageTotal Then
+                        Me.PageIndex = pageTotal - 1
                     End If
                     GraphGrid.CurrentPageIndex = Me.PageIndex
                 End If
