@@ -129,10 +129,14 @@ Namespace BrivaVan.Control
                 Else
                     Dim dr As SqlClient.SqlDataReader = objHub.Flash.GetSingleFlash(FlashID)
                     If Not dr Is Nothing Then
-                        If dr.Read Then
-                            cSections = _portalSettings.SectionTypes.Section("Flash").StoreSingleSection(dr)
-                            Return LoadFlash(cSections)
-                        End If
+                        Try
+                            If dr.Read Then
+                                cSections = _portalSettings.SectionTypes.Section("Flash").StoreSingleSection(dr)
+                                Return LoadFlash(cSections)
+                            End If
+                        Finally
+                            dr.Close()
+                        End Try
                     End If
                     Return False
                 End If
