@@ -121,13 +121,19 @@ Public Class User
                 Dim drSingleUser As SqlDataReader
                 drSingleUser = objHub.User.GetSingleUsers(IDUsers)
                 If Not drSingleUser Is Nothing Then
-                    If drSingleUser.Read = True Then
-                        ' StoreSingleSection caches the row just read, so a later load of this
-                        ' user can be served from the cache.
-                        ReturnValue = LoadCompany(CType( _
-                            _portalSettings, PortalSettings).SectionTypes("User").StoreSingleSection( _
-                            drSingleUser))
-                    End If
+                    Try
+                        If drSingleUser.Read = True Then
+                            ' StoreSingleSection caches the row just read, so a later load of this
+                            ' user can be served from the cache.
+                            ReturnValue = LoadCompany(CType( _
+                                _portalSettings, PortalSettings).SectionTypes("User").StoreSingleSection( _
+                                drSingleUser))
+                        Else
+                            ReturnValue = False
+                        End If
+                    Finally
+                        drSingleUser.Close()
+                    End Try
                 Else
                     ' A missing reader counts as a failed load.
                     ReturnValue = False
