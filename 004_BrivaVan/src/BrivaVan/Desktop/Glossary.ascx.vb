@@ -166,6 +166,7 @@ Namespace BrivaVan.Desktop
                     End If
 
                 Else
+                    If IsNumeric(Request(portalModule.SectionTypes.section("Word").Code)) Then mvarIID = Request(portalModule.SectionTypes.section("Word").Code)
                     ' curFilter is set only on the first load and persists across postbacks. A
                     ' non-numeric value means no type filter (-1).
                     If IsNumeric(curFilter.Text) Then
@@ -199,9 +200,9 @@ Namespace BrivaVan.Desktop
                         ' When the letter variable is already in the URL it is stripped, so the
                         ' alphabet control can add its own value without a duplicate.
                         If Request.Url.AbsoluteUri.LastIndexOf(varChar.Text) = -1 Then
-                            AlphaControl.linkPath = Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host & Request.Url.AbsolutePath & Element
+                            AlphaControl.linkPath = Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Authority & Request.Url.AbsolutePath & Element
                         Else
-                            AlphaControl.linkPath = Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host & Request.Url.AbsolutePath & objPageUtils.removeVar(Element, varChar.Text, True)
+                            AlphaControl.linkPath = Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Authority & Request.Url.AbsolutePath & objPageUtils.removeVar(Element, varChar.Text, True)
                         End If
                         If Not Request(varChar.Text) Is Nothing Then
                             AlphaControl.CurrentChar = Request(varChar.Text)
@@ -345,7 +346,7 @@ Namespace BrivaVan.Desktop
                             If Request.Url.AbsoluteUri.LastIndexOf(varChar.Text) = -1 Then
                                 AlphaControl.linkPath = Request.Url.AbsoluteUri
                             Else
-                                AlphaControl.linkPath = Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host & Request.Url.AbsolutePath & objPageUtils.removeVar(Request.Url.Query, varChar.Text)
+                                AlphaControl.linkPath = Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Authority & Request.Url.AbsolutePath & objPageUtils.removeVar(Request.Url.Query, varChar.Text)
                                 If Not Request(varChar.Text) Is Nothing Then
                                     AlphaControl.CurrentChar = Request(varChar.Text)
                                 End If
@@ -373,10 +374,12 @@ Namespace BrivaVan.Desktop
                             End If
                         Else
                             ii = theList("Filter")
+                            ListItem = wordFilter.Items.FindByValue(CStr(ii))
+                            If ListItem Is Nothing Then ListItem = wordFilter.SelectedItem
                             If AlphaControl.CurrentChar = "" Then
-                                lblNoRecords_1.Text = "There currently are no """ & wordFilter.SelectedItem.Text & """ words in this section."
+                                lblNoRecords_1.Text = "There currently are no """ & ListItem.Text & """ words in this section."
                             Else
-                                lblNoRecords_1.Text = "There currently are no """ & wordFilter.SelectedItem.Text & """ words that begin with " & HttpUtility.HtmlEncode(AlphaControl.CurrentChar) & " in this section."
+                                lblNoRecords_1.Text = "There currently are no """ & ListItem.Text & """ words that begin with " & HttpUtility.HtmlEncode(AlphaControl.CurrentChar) & " in this section."
                             End If
                             lblNoRecords_2.Text = "<br><br>Try performing an advanced search if you are unable to locate what you are looking for."
                             lblNoRecords_2.NavigateUrl = objPageUtils.BuildLink(Context.Items("Common.Search"))
@@ -396,7 +399,7 @@ Namespace BrivaVan.Desktop
                         End If
 
                         ' The "remove filter" link is the current URL without the iid variable.
-                        lblUnFilter.NavigateUrl = Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host & Request.Url.AbsolutePath & objPageUtils.removeVar(Request.Url.Query, "iid")
+                        lblUnFilter.NavigateUrl = Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Authority & Request.Url.AbsolutePath & objPageUtils.removeVar(Request.Url.Query, "iid")
 
                         ' The list's KeyValue column names a request variable. When that variable
                         ' holds a number, it replaces StartItemID as the tree item the terms are
@@ -553,9 +556,11 @@ Namespace BrivaVan.Desktop
                 Return
 
             Catch ex As Exception
+                ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
                 wordGrid.CurrentPageIndex = 0
             Finally
                 If Not theList Is Nothing Then
+                    theList.Close()
                     theList = Nothing
                 End If
 
@@ -600,6 +605,7 @@ Namespace BrivaVan.Desktop
         ''' </summary>
         Sub Repage(ByVal sender As Object, ByVal e As EventArgs)
             wordGrid.CurrentPageIndex = 0
+            PageIndex = 0
             BindGlossaryData(wordFilter.SelectedValue)
 
         End Sub
