@@ -108,6 +108,7 @@ Public MustInherit Class HtmlModule
                 Else
                     LoadHTML = False
                 End If
+                If Not objRDR Is Nothing Then objRDR.Close()
             End If
         Else
             ' With no text, everything is hidden. Only editors get the create form and its hint.
@@ -134,6 +135,7 @@ Public MustInherit Class HtmlModule
             If Not dr Is Nothing Then
                 ' The ID is taken from the row itself, which also covers rows passed in directly.
                 Me.IDHTMLText = dr("IDHTMLText")
+                LoadHTML = True
                 If EditMode() Then
                     Me.HtmlHolder.Visible = False
                     Me.editHTML.Visible = True
@@ -178,7 +180,7 @@ Public MustInherit Class HtmlModule
                                     End If
                                 End While
                             End If
-                            objRDR.Close()
+                            If Not objRDR Is Nothing Then objRDR.Close()
                         End If
                         If dr("cssContainer") <> "" Then
                             Me.HtmlHolder.CssClass = dr("cssContainer")
