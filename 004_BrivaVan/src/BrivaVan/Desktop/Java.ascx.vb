@@ -87,6 +87,7 @@ Public Class Java
                 dtrAppletInfo = objHub.Java.GetSingleApplet(theID)
         End Select
 
+        Try
         If Not IsNothing(dtrAppletInfo) AndAlso dtrAppletInfo.HasRows Then
             'Populate Controls
             If dtrAppletInfo.Read Then
@@ -126,6 +127,14 @@ Public Class Java
         Else
             aJava.Visible = False
         End If
+        Finally
+            If Not dtrParam Is Nothing Then
+                dtrParam.Close()
+            End If
+            If Not dtrAppletInfo Is Nothing Then
+                dtrAppletInfo.Close()
+            End If
+        End Try
     End Sub
 
 End Class
