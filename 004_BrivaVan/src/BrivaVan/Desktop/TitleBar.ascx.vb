@@ -110,9 +110,9 @@ Namespace BrivaVan.Desktop
 		End Sub
 
 		Private Sub GetTitle(ByVal theID As Integer)
+			Dim dr As SqlClient.SqlDataReader = Nothing
 			Try
 				If theID > 0 Then
-					Dim dr As SqlClient.SqlDataReader
 					dr = objHub.TitleBar.GetSingleTitleBar(theID)
 					If Not dr Is Nothing AndAlso dr.Read Then
 						' And binds tighter than Or, so this reads as (SYS role and StateModule <>
@@ -300,6 +300,7 @@ NoTitle:
 
 				If Not tblComplete Is Nothing Then tblComplete.Visible = True
 			Catch ex As Exception
+				If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
 				' Response.Redirect ends the request with a ThreadAbortException, so that
 				' exception is not published as an error.
 				If ex.GetType IsNot GetType(System.Threading.ThreadAbortException) Then ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
@@ -338,6 +339,8 @@ NoTitle:
 							Else
 								objHub.Element.UpdateElementsTitleBarID(portalModule.PortalSettings.ActiveElement.ElementID, newTitleID)
 							End If
+							objPageUtils.RemoveCache("Config:" & PortalSettings.ActiveElement.ElementID)
+							If PortalSettings.ActiveElement.IsStart Then objPageUtils.RemoveCache("Config:" & 0)
 							' Reloading with the new ID shows the new title in the editor panel,
 							' because the current user has edit rights.
 							GetTitle(newTitleID)
