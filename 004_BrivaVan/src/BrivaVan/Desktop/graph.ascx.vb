@@ -122,6 +122,7 @@ Namespace BrivaVan.Desktop
                             Else
                                 result = False
                             End If
+                            objDR.Close()
                         Else
                             result = False
                         End If
@@ -154,10 +155,10 @@ Namespace BrivaVan.Desktop
 
                 ' Whether to swap rows and columns or not depends on the chart type
 
-                If objLayerAppearance.ChartType <> ChartType.PieChart AndAlso _
-                    objLayerAppearance.ChartType <> ChartType.DoughnutChart AndAlso _
-                    objLayerAppearance.ChartType <> ChartType.RadarChart AndAlso _
-                    objLayerAppearance.ChartType <> ChartType.PolarChart Then
+                If UltraChart1.ChartType <> ChartType.PieChart AndAlso _
+                    UltraChart1.ChartType <> ChartType.DoughnutChart AndAlso _
+                    UltraChart1.ChartType <> ChartType.RadarChart AndAlso _
+                    UltraChart1.ChartType <> ChartType.PolarChart Then
                     UltraChart1.Data.SwapRowsAndColumns = True
                 End If
 
