@@ -265,6 +265,7 @@ Public Class EditCalendarBar
 
             If Not portalModule.ModuleConfiguration Is Nothing AndAlso portalModule.ModuleConfiguration.SingleItem Then
                 ' get calendar ID to load from module settings "Item"
+                IDCalendar = portalModule.ModuleConfiguration.ItemID
                 GetProperty(portalModule.ModuleConfiguration.ItemID)
             Else
                 ' show all calendar with avaliable groups and calendar definitions
@@ -380,7 +381,7 @@ Public Class EditCalendarBar
         ' A new calendar starts one year back, with no end date.
         cStartDate.Value = Now.AddYears(-1)
         ' 1/1/1970 is the "no end date" marker, and the edit handler tests for exactly this day.
-        ' Both places must change together. Day and month are both 1, so the string parses the
+        ' All places using it must change together. Day and month are both 1, so the string parses the
         ' same under any culture order.
         cEndDate.Value = CDate("1/1/1970")
         cEndDate.Visible = False
@@ -418,7 +419,7 @@ Public Class EditCalendarBar
     End Sub
     Private Sub CalendarDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles CalendarDeleteBtn.Click
 
-        If Not CalendarList.SelectedItem Is Nothing Then
+        If Not CalendarList.SelectedItem Is Nothing AndAlso IsNumeric(CalendarList.SelectedValue) Then
             ' Deletes the calendar selected in the list, which may differ from IDCalendar.
             ' IDCalendar is then reset to 0 in either case.
             objHub.CalendarBar.DeleteCalendarBar(CInt(CalendarList.SelectedValue))
@@ -440,7 +441,7 @@ Public Class EditCalendarBar
         SetReturn(0)
     End Sub
     Private Sub CalendarEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles CalendarEditBtn.Click
-        If Not CalendarList.SelectedItem Is Nothing Then
+        If Not CalendarList.SelectedItem Is Nothing AndAlso IsNumeric(CalendarList.SelectedValue) Then
             Dim dr As SqlClient.SqlDataReader = objHub.CalendarBar.GetSingleCalendarBar(CType(CalendarList.SelectedValue, Integer))
             If Not dr Is Nothing AndAlso dr.Read Then
                 ' Taking IDCalendar from the record makes Edit also switch the series list to this
@@ -544,7 +545,7 @@ Public Class EditCalendarBar
     End Sub
 
     Private Sub CalendarReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles CalendarReleaseBtn.Click
-        If Not CalendarList.SelectedItem Is Nothing Then
+        If Not CalendarList.SelectedItem Is Nothing AndAlso IsNumeric(CalendarList.SelectedValue) Then
             ' The flip happens in the database, with no confirmation. The list shows the new state
             ' after SetReturn.
             objHub.CalendarBar.FlipCalendarBarRelease(CInt(CalendarList.SelectedValue))
@@ -661,7 +662,7 @@ Public Class EditCalendarBar
                     pFilter.Enabled = False
                 Else
                     pFilter.Enabled = True
-                    pFilter.SetType(dr("CalendarType"), dr("Filter"), ReturnInt(Context.Items("Common.PortalID"), -1), "No Filter")
+                    pFilter.SetType(dr("Filter"), dr("CalendarType"), ReturnInt(Context.Items("Common.PortalID"), -1), "No Filter")
                 End If
 
                 ' IDCalendar comes from the series row. Saving therefore keeps the series on its
@@ -766,12 +767,13 @@ Public Class EditCalendarBar
             cEndDate.Visible = True
         Else
             cSetDate.Text = "Set Date"
+            cEndDate.Value = CDate("1/1/1970")
             cEndDate.Visible = False
         End If
     End Sub
 
     Private Sub CalendarGroupBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles CalendarGroupBtn.Click
-        If Not CalendarList.SelectedItem Is Nothing Then
+        If Not CalendarList.SelectedItem Is Nothing AndAlso IsNumeric(CalendarList.SelectedValue) Then
             ' Only changes which calendar's series are listed and where new series are attached.
             ' Nothing is saved.
             IDCalendar = CType(CalendarList.SelectedValue, Integer)
