@@ -93,6 +93,7 @@ Partial Public Class EditGlossary
                 Else
                     listGlossaryList.Items.Add("No Lists")
                 End If
+                If Not dbRead Is Nothing Then dbRead.Close()
             Else
                 listGlossaryList.Items.Add("No Lists")
             End If
@@ -237,6 +238,8 @@ Partial Public Class EditGlossary
             ' Any failure is published and swallowed, so the page renders with whatever state was
             ' set before the error.
             ExceptionManager.Publish(exc, AdditionalInfo.SetInfo(Context))
+        Finally
+            If Not dbRead Is Nothing Then dbRead.Close()
         End Try
     End Sub
 
@@ -307,6 +310,9 @@ Partial Public Class EditGlossary
         End If
         ' PageSize must be set before DataBind so PageCount reflects it. CurrentPageIndex must
         ' also be below the resulting PageCount when binding.
+        If EnumGrid.CurrentPageIndex > 0 AndAlso EnumGrid.CurrentPageIndex * EnumGrid.PageSize >= ItemCount Then
+            EnumGrid.CurrentPageIndex = Math.Max(0, (ItemCount - 1) \ EnumGrid.PageSize)
+        End If
         EnumGrid.DataBind()
 
         If EnumGrid.CurrentPageIndex <> 0 Then
