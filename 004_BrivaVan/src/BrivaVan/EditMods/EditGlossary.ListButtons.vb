@@ -64,6 +64,8 @@ Namespace BrivaVan.EditMods
                     theMessage.TextMessage = "Please select a word to enable/disable"
                     theMessage2.MessageType = TypMessages.Failed
                     theMessage2.TextMessage = "Please select a word to enable/disable"
+                    SystemMSG1.Visible = True
+                    SystemMSG2.Visible = True
                 End If
 
                 ' This runs on success and on failure, so the Word section is returned to either
@@ -99,6 +101,7 @@ Namespace BrivaVan.EditMods
                 ' New lists default their key value to "cNode".
                 glKeyValue.Text = "cNode"
                 glDescription.Text = ""
+                glAppendVars.Text = ""
                 glCSSHighlight.Text = ""
 
                 ccPageType.URL = ""
@@ -166,6 +169,7 @@ Namespace BrivaVan.EditMods
 
                     ' get the data...only one row
                     Dim dr As SqlDataReader = objHub.Glossary.GetSingleglossaryList(CInt(listGlossaryList.SelectedValue))
+                    Try
 
                     ' AndAlso keeps Read from being called on a null reader.
                     If Not dr Is Nothing AndAlso dr.Read Then
@@ -220,8 +224,10 @@ Namespace BrivaVan.EditMods
                         EditlistGlossaryPane.Visible = False
                     End If
 
-                    ' The reader is closed on both the found and the not-found paths.
-                    If Not dr Is Nothing Then dr.Close()
+                    Finally
+                        ' The reader is closed on both the found and the not-found paths.
+                        If Not dr Is Nothing Then dr.Close()
+                    End Try
 
                 Else
                     theMessage.MessageType = TypMessages.Failed
