@@ -26,7 +26,9 @@ Namespace BrivaVan.EditMods
                     Dim oReader As SqlDataReader = objHub.Glossary.GetSingleGlossaryLink(GlossaryList.SelectedValue)
 
                     If oReader Is Nothing = False AndAlso oReader.Read Then
-                        oReader = objHub.Glossary.GetSingleGlossary(oReader("GlossaryID"))
+                        Dim linkGlossaryID As Object = oReader("GlossaryID")
+                        oReader.Close()
+                        oReader = objHub.Glossary.GetSingleGlossary(linkGlossaryID)
                         If oReader Is Nothing = False Then
                             If oReader.Read Then
                                 SetGlossaryPreview(CType(oReader("IDGlossary"), Integer))
