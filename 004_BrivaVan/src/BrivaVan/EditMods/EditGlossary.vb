@@ -114,9 +114,10 @@ Namespace BrivaVan.EditMods
 					' A value of "-1" is the list's no-selection entry, so only real sections are
 					' linked.
 					If Not linkList.SelectedItem Is Nothing AndAlso Not linkList.SelectedItem.Value = "-1" Then	'An item is selected
-						Dim theSection As SqlDataReader
-						Dim rstLink As SqlDataReader
+						Dim theSection As SqlDataReader = Nothing
+						Dim rstLink As SqlDataReader = Nothing
 
+						Try
 						theSection = Me.objHub.Glossary.GetSingleGlossary(CInt(tGlossaryID.Text))
 
 						If theSection.Read Then
@@ -126,21 +127,24 @@ Namespace BrivaVan.EditMods
 									If Not rstLink Is Nothing AndAlso rstLink.Read Then
 										'Link has already been made up
 										If rstLink("Release") = -1 Then
-											Me.objHub.Glossary.UpdateGlossaryLink(CInt(rstLink("IDGlossaryLink")), CInt(Me.tGlossaryID.Text), CInt(rstLink("AltTitle")), CInt(Me.linkGlossaryFocus.SelectedValue), CInt(rstLink("GlossaryTypeID")), CInt(theItem.Value), CInt(rstLink("Sort")), 1, CInt(rstLink("IsHome")))
+											Me.objHub.Glossary.UpdateGlossaryLink(CInt(rstLink("IDGlossaryLink")), rstLink("AltTitle").ToString(), CInt(rstLink("Sort")), CInt(Me.tGlossaryID.Text), CInt(theItem.Value), CInt(Me.linkGlossaryFocus.SelectedValue), CInt(rstLink("GlossaryTypeID")), 1, CInt(rstLink("IsHome")))
 										Else
-											Me.objHub.Glossary.UpdateGlossaryLink(CInt(rstLink("IDGlossaryLink")), CInt(Me.tGlossaryID.Text), CInt(rstLink("AltTitle")), CInt(Me.linkGlossaryFocus.SelectedValue), CInt(rstLink("GlossaryTypeID")), CInt(theItem.Value), CInt(rstLink("Sort")), 0, CInt(rstLink("IsHome")))
+											Me.objHub.Glossary.UpdateGlossaryLink(CInt(rstLink("IDGlossaryLink")), rstLink("AltTitle").ToString(), CInt(rstLink("Sort")), CInt(Me.tGlossaryID.Text), CInt(theItem.Value), CInt(Me.linkGlossaryFocus.SelectedValue), CInt(rstLink("GlossaryTypeID")), 0, CInt(rstLink("IsHome")))
 										End If
 									Else
 										'Link has not been made yet: Add
-										objHub.Glossary.AddGlossaryLink(CInt(Me.tGlossaryID.Text), CInt(theSection("Title")), CInt(Me.linkGlossaryFocus.SelectedValue), CInt(theSection("GlossaryTypeID")), CInt(theItem.Value), 999, 1, CInt(rstLink("IsHome")), False)
+										objHub.Glossary.AddGlossaryLink(theSection("Title").ToString(), 999, CInt(Me.tGlossaryID.Text), CInt(theItem.Value), CInt(Me.linkGlossaryFocus.SelectedValue), CInt(theSection("GlossaryTypeID")), 1, 0, False)
 									End If
 
-									rstLink.Close()
+									If Not rstLink Is Nothing Then rstLink.Close()
 								End If
 							Next
 						Else
 						End If
-						theSection.Close()
+						Finally
+							If Not rstLink Is Nothing AndAlso Not rstLink.IsClosed Then rstLink.Close()
+							If Not theSection Is Nothing AndAlso Not theSection.IsClosed Then theSection.Close()
+						End Try
 
 					End If
 					objHub.Glossary.DeleteGlossaryLinks(CInt(Me.linkGlossaryFocus.SelectedValue), CInt(tGlossaryID.Text), CInt(Me.PortalList.SelectedValue))
@@ -206,7 +210,8 @@ Namespace BrivaVan.EditMods
 				' until OK or Cancel is pressed.
 				If curlistGlossaryID.Text = "" Or curlistGlossaryID.Text = "0" Then
 					glGlossaryType.SetType(Me.glGlossaryType.IDGlobalType, -1, CInt(Me.PortalList.SelectedValue), "", False, False)
-					Me.glFilterType.SetType(Me.glGlossaryType.IDGlobalType, -1, CInt(Me.PortalList.SelectedValue), "", False, False)
+					Me.glGlossaryTypeID.Text = glGlossaryType.IDGlobalType
+					Me.glFilterType.SetType(-1, Me.glGlossaryType.IDGlobalType, CInt(Me.PortalList.SelectedValue), "No Filter", False, False)
 				Else
 					'If they're already set, mark it for reset
 					Me.glGlossaryType.SetType(Me.glGlossaryType.IDGlobalType, -1, CInt(Me.PortalList.SelectedValue), "", False, False)
@@ -318,7 +323,7 @@ Namespace BrivaVan.EditMods
 					Me.tGlossaryRelease.Text = "Unknown"
 				End If
 
-				theSection.Close()
+				If Not theSection Is Nothing Then theSection.Close()
 
 			Catch ex As Exception
 				Dim theCurContext As HttpContext = Context
@@ -353,7 +358,7 @@ Namespace BrivaVan.EditMods
 							End If
 						End If
 					End If
-					theSection.Close()
+					If Not theSection Is Nothing Then theSection.Close()
 
 					EditGlossaryPane.Visible = True
 				End If
