@@ -271,6 +271,7 @@ Namespace BrivaVan.EditMods
                 If Me.portalModule.ModuleConfiguration Is Nothing = False AndAlso _
                         Me.portalModule.ModuleConfiguration.SingleItem Then
                     'Normal Module
+                    Me.IDGraph = Me.portalModule.ModuleConfiguration.ItemID
                     Me.GetProperty(Me.portalModule.ModuleConfiguration.ItemID)
                 Else
                     'Edit-Button Module
@@ -417,7 +418,7 @@ Namespace BrivaVan.EditMods
         End Sub
 
         Private Sub StatsDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatsDeleteBtn.Click
-            If Not Me.StatsList.SelectedItem Is Nothing Then
+            If Not Me.StatsList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatsList.SelectedValue) Then
                 ' This deletes the item selected in the list, which may differ from IDGraph.
                 Me.objHub.Graph.DeleteGraph(CType(Me.StatsList.SelectedValue(), Integer))
                 Me.theMessage.MessageType = beldaVan.TypMessages.None
@@ -444,8 +445,9 @@ Namespace BrivaVan.EditMods
         ''' </summary>
         Private Sub StatsEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatsEditBtn.Click
             Dim objDR As SqlClient.SqlDataReader
-            If Not Me.StatsList.SelectedItem Is Nothing Then
+            If Not Me.StatsList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatsList.SelectedValue) Then
                 objDR = Me.objHub.Graph.GetSingleGraph(CType(Me.StatsList.SelectedValue(), Integer))
+                Try
                 If Not objDR Is Nothing AndAlso objDR.Read() Then
                     ' The record's ID becomes the current graph, so the next save updates this
                     ' record instead of adding one.
@@ -487,9 +489,11 @@ Namespace BrivaVan.EditMods
                     Me.theMessage2.TextMessage = "Error reading the Graph."
                     Me.EditStatsPane.Visible = False
                 End If
+                Finally
                 If Not objDR Is Nothing Then
                     objDR.Close()
                 End If
+                End Try
             Else
                 Me.theMessage.MessageType = beldaVan.TypMessages.Warning
                 Me.theMessage.TextMessage = "Please select a Graph to edit first"
@@ -502,10 +506,16 @@ Namespace BrivaVan.EditMods
             Me.SetReturn()
         End Sub
         Private Sub updateStats_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles updateStats.Click
-            ' A non-numeric count is replaced by 10 before saving. Width and height get no such
-            ' fallback: CType throws InvalidCastException on blank or non-numeric text.
+            ' A non-numeric count is replaced by 10 before saving. Width and height fall back to
+            ' the add-mode sizes of 400 and 300 when not numeric.
             If Not IsNumeric(Me.sNumOfElements.Text) Then
                 Me.sNumOfElements.Text = 10
+            End If
+            If Not IsNumeric(Me.sGraphWidth.Text) Then
+                Me.sGraphWidth.Text = "400"
+            End If
+            If Not IsNumeric(Me.sGraphHeight.Text) Then
+                Me.sGraphHeight.Text = "300"
             End If
             If Not Me.IDGraph = 0 Then
                 ' Math.Abs turns a Boolean into 0 or 1: True converts to -1 in VB, and Abs(-1) is
@@ -530,7 +540,7 @@ Namespace BrivaVan.EditMods
         ''' when SetReturn reloads the list.
         ''' </summary>
         Private Sub StatsReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatsReleaseBtn.Click
-            If Not Me.StatsList.SelectedItem Is Nothing Then
+            If Not Me.StatsList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatsList.SelectedValue) Then
                 Me.objHub.Graph.FlipGraphRelease(CType(Me.StatsList.SelectedValue(), Integer))
                 Me.theMessage.MessageType = beldaVan.TypMessages.None
                 Me.theMessage.TextMessage = "The Graph was updated"
@@ -639,7 +649,7 @@ Namespace BrivaVan.EditMods
             Me.SetReturn()
         End Sub
         Private Sub SeriesDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles SeriesDeleteBtn.Click
-            If Not Me.SeriesList.SelectedItem Is Nothing Then
+            If Not Me.SeriesList.SelectedItem Is Nothing AndAlso IsNumeric(Me.SeriesList.SelectedValue) Then
                 Me.objHub.Graph.DeleteGraphSeries(CType(Me.SeriesList.SelectedValue(), Integer))
                 Me.theMessage.MessageType = beldaVan.TypMessages.None
                 Me.theMessage.TextMessage = "Series deleted"
@@ -666,8 +676,9 @@ Namespace BrivaVan.EditMods
         Private Sub SeriesEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles SeriesEditBtn.Click
             'now load the proper values into the form on controls
             Dim objDR As SqlClient.SqlDataReader
-            If Not Me.SeriesList.SelectedItem Is Nothing Then
+            If Not Me.SeriesList.SelectedItem Is Nothing AndAlso IsNumeric(Me.SeriesList.SelectedValue) Then
                 objDR = Me.objHub.Graph.GetSingleGraphSeries(CType(Me.SeriesList.SelectedValue(), Integer))
+                Try
                 If Not objDR Is Nothing AndAlso objDR.Read() Then
                     Me.IDSeries = objDR.Item("IDGraphSeries")
                     ' The series' own GraphID becomes the current graph, so saving and the reload
@@ -759,9 +770,11 @@ Namespace BrivaVan.EditMods
                     Me.theMessage2.TextMessage = "Error reading the Series."
                     Me.EditSeriesPane.Visible = False
                 End If
+                Finally
                 If Not objDR Is Nothing Then
                     objDR.Close()
                 End If
+                End Try
             Else
                 Me.theMessage.MessageType = beldaVan.TypMessages.Warning
                 Me.theMessage.TextMessage = "Please select a Series to edit first"
@@ -797,7 +810,7 @@ Namespace BrivaVan.EditMods
         ''' the list reloads.
         ''' </summary>
         Private Sub SeriesReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles SeriesReleaseBtn.Click
-            If Not Me.SeriesList.SelectedItem Is Nothing Then
+            If Not Me.SeriesList.SelectedItem Is Nothing AndAlso IsNumeric(Me.SeriesList.SelectedValue) Then
                 Me.objHub.Graph.FlipGraphSeriesRelease(CType(Me.SeriesList.SelectedValue(), Integer))
                 Me.theMessage.MessageType = beldaVan.TypMessages.None
                 Me.theMessage.TextMessage = "The Series was updated"
@@ -844,7 +857,7 @@ Namespace BrivaVan.EditMods
         ''' Chooses which graph's series are listed without opening the graph editor.
         ''' </summary>
         Private Sub StatsGroupBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatsGroupBtn.Click
-            If Not Me.StatsList.SelectedItem Is Nothing Then
+            If Not Me.StatsList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatsList.SelectedValue) Then
                 ' SelectedValue is a string and is converted implicitly to the Integer ID.
                 Me.IDGraph = Me.StatsList.SelectedValue
                 Me.SetReturn()
