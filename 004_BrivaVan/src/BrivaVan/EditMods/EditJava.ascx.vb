@@ -452,7 +452,9 @@ Public Class EditJava
             ' as no selection.
             SetJavaPreview(0)
 
-            ' Rebinds so the deleted row leaves the grid.
+            ' Rebinds so the deleted row leaves the grid. The current page may no longer exist,
+            ' so paging restarts at 0.
+            EnumGrid.CurrentPageIndex = 0
             LoadData()
         Else
             theMessage.MessageType = beldaVan.TypMessages.Warning
@@ -521,9 +523,9 @@ Public Class EditJava
                 'previewID
                 curJavaTextID.Text = IDApplet
                 'previewTitle
-                tJavaTitle.Text = srSingle("Title")
+                tJavaTitle.Text = DBConvertNulls.CDBNull(srSingle("Title"), DBConvertNulls.DBDataTypes.DbEmptyString)
                 'txtParameterName
-                curParameterName.Text = srSingle("Title")
+                curParameterName.Text = DBConvertNulls.CDBNull(srSingle("Title"), DBConvertNulls.DBDataTypes.DbEmptyString)
                 'lblType
                 tJavaType.Text = srSingle("TypeTitle")
 
@@ -769,12 +771,12 @@ Public Class EditJava
             ' curJavaTextID, and its returned ID makes the next save an update.
             If curParameterID.Text = "0" Or curParameterID.Text = "" Then
                 'add parameter content
-                curParameterID.Text = objHub.Java.AddAppParam(curJavaTextID.Text, pName.Text, pValue.Text, pRelease.Text)
+                curParameterID.Text = objHub.Java.AddAppParam(curJavaTextID.Text, pName.Text, pValue.Text, IIf(pRelease.Checked, "1", "0"))
                 theMessage.TextMessage = "The parameter was added."
                 theMessage2.TextMessage = "The parameter was added."
             Else
                 '***update content***
-                objHub.Java.UpdateAppParam(curParameterID.Text, curJavaTextID.Text, pName.Text, pValue.Text, pRelease.Text)
+                objHub.Java.UpdateAppParam(curParameterID.Text, curJavaTextID.Text, pName.Text, pValue.Text, IIf(pRelease.Checked, "1", "0"))
                 theMessage.TextMessage = "The parameter was updated."
                 theMessage2.TextMessage = "The parameter was updated."
             End If
@@ -831,12 +833,13 @@ Public Class EditJava
                 jSuggestedFlag.Text = CType(myReader("SuggestedFlag"), String)
                 LoadJava = True
             End If
-            If Not myReader Is Nothing Then
-                myReader.Close()
-            End If
 
         Catch ex As Exception
             Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+        Finally
+            If Not myReader Is Nothing Then
+                myReader.Close()
+            End If
         End Try
 
     End Function
@@ -890,7 +893,7 @@ Public Class EditJava
                 curParameterID.Text = myReader("IDAppParam")
                 pName.Text = myReader("pName")
                 pValue.Text = myReader("pValue")
-                pRelease.Text = myReader("Release")
+                pRelease.Checked = CBool(myReader("Release"))
             End If
             If Not myReader Is Nothing Then
                 myReader.Close()
@@ -969,7 +972,7 @@ Public Class EditJava
         curParameterID.Text = "0"
         pName.Text = ""
         pValue.Text = ""
-        pRelease.Text = "0"
+        pRelease.Checked = False
     End Sub
 #End Region
 
