@@ -209,6 +209,9 @@ Public Class EditJumpPages
             Else
                 jPageList.Items.Add("No jump pages")
             End If
+            If Not dr Is Nothing Then
+                dr.Close()
+            End If
         ElseIf curjPageID.Text <> "" Then
             jPageList.Items.Add("Error reading jump pages")
         Else
@@ -368,10 +371,10 @@ Public Class EditJumpPages
                     entryCodeItem.Value = CStr(drRole("RoleCode").ToString)
                     jpViewRoles.Items.Add(entryCodeItem)
 
-                    ' A role is ticked when its code appears anywhere in the stored
+                    ' A role is ticked when its code appears as a whole entry in the stored
                     ' AuthorizedRoles text. The save step writes that text as each selected value
                     ' followed by ";", for example "ALL;ADM;".
-                    If CType(dr("AuthorizedRoles"), String).LastIndexOf(entryCodeItem.Value) > -1 Then
+                    If (";" & CType(dr("AuthorizedRoles"), String) & ";").IndexOf(";" & entryCodeItem.Value & ";") > -1 Then
                         entryCodeItem.Selected = True
                     End If
 
@@ -546,6 +549,7 @@ Public Class EditJumpPages
                 theMessage.TextMessage = "The jump page was updated"
                 theMessage2.MessageType = TypMessages.Information
                 theMessage2.TextMessage = "The jump page was updated"
+                syncEnums()
             Else
                 theMessage.MessageType = TypMessages.Notification
                 theMessage.TextMessage = "The jump page can not be updated if master is disabled."
@@ -656,6 +660,7 @@ Public Class EditJumpPages
 
         End If
 
+        UniqueVal = New KeyedList
         EnumGrid.DataBind()
 
         ' First and Prev appear on every page but the first; Next and Last appear on every page
@@ -711,6 +716,7 @@ Public Class EditJumpPages
                 EnumGrid.CurrentPageIndex = 0
 
         End Select
+        syncEnums()
     End Sub 'PagerButtonClick
 
     Private Sub Repage(ByVal sender As Object, ByVal e As EventArgs) Handles updatebutton.Click
@@ -718,6 +724,7 @@ Public Class EditJumpPages
         ' page.
         EnumGrid.CurrentPageIndex = 0
         SetReturn()
+        syncEnums()
     End Sub
 
     Private Sub Sort_Grid(Sender As Object, E As DataGridSortCommandEventArgs) Handles EnumGrid.SortCommand
@@ -725,6 +732,7 @@ Public Class EditJumpPages
 
         curSort.Text = E.SortExpression
         SetReturn()
+        syncEnums()
 
     End Sub
 
@@ -752,7 +760,7 @@ Public Class EditJumpPages
             ePortal = CType(e.Item.FindControl("ePortal"), Label)
             lb = CType(e.Item.FindControl("eDelete"), LinkButton)
 
-            If DataBinder.Eval(e.Item.DataItem, "AuthorizedRoles") = "" Or CType(DataBinder.Eval(e.Item.DataItem, "AuthorizedRoles"), String).IndexOfAny(CType("ALL", Char())) > 0 Then
+            If DataBinder.Eval(e.Item.DataItem, "AuthorizedRoles") = "" Or (";" & CType(DataBinder.Eval(e.Item.DataItem, "AuthorizedRoles"), String) & ";").IndexOf(";ALL;") > -1 Then
                 eSecure.Text = "false"
             Else
                 eSecure.Text = "true"
@@ -783,8 +791,8 @@ Public Class EditJumpPages
 
             ' Rows are compared by JumpKey as they bind. The first row with a key is stored in
             ' UniqueVal; every later row with the same key turns both its own key label and the
-            ' stored first row's key label red. UniqueVal lives as long as this control instance,
-            ' so keys from an earlier bind in the same request are still present.
+            ' stored first row's key label red. syncEnums gives UniqueVal a fresh list before each
+            ' bind, so only keys from the current bind are compared.
             If Not (UniqueVal.ContainsKey(CType(DataBinder.Eval(e.Item.DataItem, "JumpKey"), String))) Then
                 UniqueVal.Add(CType(DataBinder.Eval(e.Item.DataItem, "JumpKey"), String), e.Item)
             Else
@@ -834,6 +842,9 @@ Public Class EditJumpPages
             ' Resetting to "0" keeps the reload from pointing at the deleted entry.
             curjPageID.Text = "0"
             SetReturn()
+            ' The current page may no longer exist, so paging restarts at 0.
+            EnumGrid.CurrentPageIndex = 0
+            syncEnums()
 
         Else
             theMessage.MessageType = TypMessages.Failure
