@@ -294,6 +294,8 @@ Public Class EditLayout
         Catch ex As Exception
             Dim objException As Exception = ex
             ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+        Finally
+            If Not objRead Is Nothing AndAlso Not objRead.IsClosed Then objRead.Close()
         End Try
     End Sub
     ''' <summary>
@@ -391,7 +393,7 @@ Public Class EditLayout
     Private Sub cloneMods_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cloneMods.Click
         Try
             Dim iPageID As Integer = beldaVan.Settings.PortalSettings.ReturnInt(currentPage.SelectedValue, -1)
-            If iPageID > 0 Then
+            If iPageID > 0 AndAlso beldaVan.Settings.PortalSettings.ReturnInt(clonePage.SelectedValue, -1) > 0 Then
                 If objHub.Modules.CopyModules(CInt(clonePage.SelectedValue), CInt(currentPage.SelectedValue), -1) Then
                     'Record Change
                     _portalSettings.RecordOperation(beldaVan.Core.Support.OperationFunction.Add, CInt(currentPage.SelectedValue), "Modules cloned from " & clonePage.SelectedItem.Text, -1)
@@ -422,7 +424,7 @@ Public Class EditLayout
 
     ''' <summary>
     ''' Creates a copy titled "Copy of " plus the current title, then copies its modules. The new
-    ''' page is loaded into the form even when the module copy fails, and no redirect follows.
+    ''' page is loaded even when the module copy fails, and the editor then reloads for the new page.
     ''' </summary>
     Private Sub copyPage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles copyPage.Click
         Try
@@ -438,6 +440,8 @@ Public Class EditLayout
                 End If
                 'Load Element
                 LoadElements(ElementID)
+                Me.IDElements = ElementID
+                Response.Redirect(objPageUtils.BuildLink("/editmodules/editlayout.aspx", "ID=" & ElementID, True, False, False, False))
             Else
                 theMessage2.MessageType = beldaVan.TypMessages.Exclamation
                 theMessage2.TextMessage = "Error copying page."
@@ -468,14 +472,17 @@ Public Class EditLayout
     ''' </summary>
     Private Sub SetModuleBtn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SetModuleBtn.Click
         Dim objDataReader As System.Data.SqlClient.SqlDataReader
-        objDataReader = objHub.Modules.GetSingleModuleDef(CInt(moduleType.SelectedValue))
-        If Not objDataReader Is Nothing Then
-            If objDataReader.Read Then
-                modLabel.Text = CStr(objDataReader("FriendlyName"))
-                aboutText.Text = CStr(objDataReader("Description"))
+        Try
+            objDataReader = objHub.Modules.GetSingleModuleDef(CInt(moduleType.SelectedValue))
+            If Not objDataReader Is Nothing Then
+                If objDataReader.Read Then
+                    modLabel.Text = CStr(objDataReader("FriendlyName"))
+                    aboutText.Text = CStr(objDataReader("Description"))
+                End If
             End If
-        End If
-        If Not objDataReader Is Nothing Then objDataReader.Close()
+        Finally
+            If Not objDataReader Is Nothing Then objDataReader.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' The current module edits are saved before the new module is added, so pending changes
