@@ -40,6 +40,7 @@ Partial Public Class EditMenuBar
 
             ' Bind a datareader to the sproc
             dr = objHub.MenuBar.GetSingleMenuItem(MenuItemList.SelectedValue)
+            Try
 
             ' ***** Read the datareader *************************************
             If dr Is Nothing = False AndAlso dr.Read() Then
@@ -160,6 +161,7 @@ Partial Public Class EditMenuBar
                 ' Authorized Roles
                 Dim dr2 As SqlDataReader
                 dr2 = objHub.User.GetRolesSR(TreePortal.SelectedValue)
+                Try
                 ' The role list is rebuilt on every edit. Clearing it first stops roles from an
                 ' earlier item from piling up or staying selected.
                 mViewRoles.Items.Clear()
@@ -188,10 +190,12 @@ Partial Public Class EditMenuBar
                         ib.Selected = True
                     End If
                 Loop
-                ' dr2 is closed here only on the success path, before dr is closed further down.
+                Finally
+                ' dr2 is closed here on every path, before dr is closed further down.
                 If dr2 Is Nothing = False Then
                     dr2.Close()
                 End If
+                End Try
 
                 ' Set type extenders *****************************************
                 miPageType.URL = CStr(dr("iURL"))
@@ -238,12 +242,14 @@ Partial Public Class EditMenuBar
                 ' being shown for editing.
                 EditMenuItemPane.Visible = False
             End If
+            Finally
             ' ***** Manage the datareader ***********************************
             If dr Is Nothing = False Then
                 ' The reader is closed whether or not a row was read. The Nothing check covers the
                 ' case where GetSingleMenuItem returned no reader.
                 dr.Close()
             End If
+            End Try
         Else
             ' If no tab was selected kill the form
             theMessage.MessageType = (TypMessages.WarningMessage)
