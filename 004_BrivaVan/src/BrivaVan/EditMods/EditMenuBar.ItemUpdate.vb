@@ -25,6 +25,7 @@ Partial Public Class EditMenuBar
         If MenuBarList.SelectedItem IsNot Nothing Then
             Dim reader As SqlDataReader
             reader = objHub.MenuBar.GetSingleMenuBar(MenuBarList.SelectedValue)
+            Try
             ' A missing reader and a query that returns no row are handled alike: the pane is
             ' hidden and a warning is shown.
             If reader IsNot Nothing AndAlso reader.Read Then
@@ -97,7 +98,9 @@ Partial Public Class EditMenuBar
 
             ' Runs on both the found and the not-found path, so the reader is closed whether or
             ' not a row was read.
-            If reader IsNot Nothing Then reader.Close()
+            Finally
+                If reader IsNot Nothing Then reader.Close()
+            End Try
         Else
             theMessage.MessageType = beldaVan.TypMessages.Hint
             theMessage.TextMessage = "Please select a Menu to edit first"
@@ -191,6 +194,8 @@ Partial Public Class EditMenuBar
             theMessage.TextMessage = "You must enter an internal name"
             theMessage2.MessageType = beldaVan.TypMessages.Hint
             theMessage2.TextMessage = "You must enter an internal name"
+            SystemMSG1.Visible = True
+            SystemMSG2.Visible = True
             Exit Sub
         End If
 
