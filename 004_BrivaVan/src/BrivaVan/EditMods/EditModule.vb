@@ -304,8 +304,8 @@ Public Class EditModule
   ''' rebuilt.
   ''' </summary>
   Private Sub SetDropdown()
+    Dim drItem As SqlClient.SqlDataReader = Nothing
     Try
-      Dim drItem As SqlClient.SqlDataReader
       drItem = objHub.Modules.GetSingleModuleDef(IDModuleDef)
       If Not drItem Is Nothing Then
         If drItem.Read Then
@@ -324,6 +324,8 @@ Public Class EditModule
       End If
     Catch exc As Exception    ' catch any errors
       Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(exc, AdditionalInfo.SetInfo(Context))
+    Finally
+      If Not drItem Is Nothing Then drItem.Close()
     End Try
   End Sub
   Private Sub SectionPortal_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -338,7 +340,8 @@ Public Class EditModule
 
 #Region "Load The Selected Module"
   Private Sub LoadModule(ByVal TheID As Integer)
-    Dim drItem As SqlClient.SqlDataReader
+    Dim drItem As SqlClient.SqlDataReader = Nothing
+    Dim crChecks As SqlClient.SqlDataReader = Nothing 'Collection of tab dependencies
     Dim nRows As Integer = -1
     Try
       drItem = objHub.Modules.GetSingleModules(TheID)
@@ -365,7 +368,7 @@ Public Class EditModule
           beldaVan.Support.DropDowns.AlignDropdown(mTitleAlign, CInt(drItem("ModuleAlign")), "Select alignment")
           beldaVan.Support.DropDowns.VAlignDropdown(mTitleVAlign, CInt(drItem("ModuleVAlign")), "Select verticle alignment")
           IDFaces = CInt(drItem("FacesID"))
-          PageDefs = "<TITLE>Edit Module: " & drItem("ModuleTitle") & " (" & TheID & ")</TITLE>"
+          PageDefs = "<TITLE>Edit Module: " & HttpUtility.HtmlEncode(drItem("ModuleTitle").ToString()) & " (" & TheID & ")</TITLE>"
 
           mTitle.Text() = CStr(drItem("ModuleTitle"))
           mCache.Text() = CStr(drItem("CacheTime"))
@@ -439,7 +442,6 @@ Public Class EditModule
           mImgTitle.Text = drItem("ModuleImgTitle")
           mImage.Text = drItem("ModuleImage")
 
-          Dim crChecks As SqlClient.SqlDataReader 'Collection of tab dependencies
           Dim wCheck As ListItem
 
 
@@ -448,9 +450,9 @@ Public Class EditModule
           wCheck = New ListItem
           wCheck.Text = "All Users"
           wCheck.Value = "ALL"
-          ' A role is ticked when its code occurs anywhere in the stored string.
+          ' A role is ticked when its code occurs as a whole entry in the stored string.
           ' updateModules_Click writes that string as codes each followed by ";", e.g. "ALL;ADM;".
-          If CStr(drItem("AuthorizedEditRoles")).LastIndexOf("ALL") > -1 Then
+          If (";" & CStr(drItem("AuthorizedEditRoles")) & ";").IndexOf(";ALL;") > -1 Then
             wCheck.Selected = True
           End If
           Me.mEditRoles.Items.Add(wCheck)
@@ -459,7 +461,7 @@ Public Class EditModule
             wCheck.Text = CStr(crChecks("RoleName"))
             wCheck.Value = crChecks("RoleCode").ToString
             Me.mEditRoles.Items.Add(wCheck)
-            If CStr(drItem("AuthorizedEditRoles")).LastIndexOf(wCheck.Value) > -1 Then
+            If (";" & CStr(drItem("AuthorizedEditRoles")) & ";").IndexOf(";" & wCheck.Value & ";") > -1 Then
               wCheck.Selected = True
             End If
           Loop
@@ -473,7 +475,7 @@ Public Class EditModule
           wCheck = New ListItem
           wCheck.Text = "All Users"
           wCheck.Value = "ALL"
-          If CStr(drItem("AuthorizedViewRoles")).LastIndexOf("ALL") > -1 Then
+          If (";" & CStr(drItem("AuthorizedViewRoles")) & ";").IndexOf(";ALL;") > -1 Then
             wCheck.Selected = True
           End If
           Me.mViewRoles.Items.Add(wCheck)
@@ -482,7 +484,7 @@ Public Class EditModule
             wCheck.Text = CStr(crChecks("RoleName"))
             wCheck.Value = crChecks("RoleCode").ToString
             Me.mViewRoles.Items.Add(wCheck)
-            If CStr(drItem("AuthorizedViewRoles")).LastIndexOf(wCheck.Value) > -1 Then
+            If (";" & CStr(drItem("AuthorizedViewRoles")) & ";").IndexOf(";" & wCheck.Value & ";") > -1 Then
               wCheck.Selected = True
             End If
           Loop
@@ -522,6 +524,9 @@ Public Class EditModule
       End If
     Catch ex As Exception    ' catch any errors
       Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+    Finally
+      If Not crChecks Is Nothing Then crChecks.Close()
+      If Not drItem Is Nothing Then drItem.Close()
     End Try
   End Sub
 
@@ -560,9 +565,9 @@ Public Class EditModule
             tabModule.Tabs.FromKey("Dependencies").Visible = False
           End If
 
-          mItemSelect.SetSectionData(-1, CStr(drItem("IDField")), CStr(drItem("FromField")), -1, "", "", CStr(drItem("PortalField")), _
+          mItemSelect.SetSectionData(-1, CStr(drItem("IDField")), drItem("FromField").ToString(), -1, "", "", CStr(drItem("PortalField")), _
           CStr(drItem("OrderBy")), CStr(drItem("WhereField")), CInt(SectionPortal.SelectedValue), CStr(drItem("TitleField")), -1, True, True, 3, "SuggestedFlag", CInt(drItem("ReleaseVal")))
-          If drItem("FromField") = "" Or drItem("TitleField") = "" Or drItem("IDField") = "" Then
+          If drItem("FromField").ToString() = "" Or drItem("TitleField") = "" Or drItem("IDField") = "" Then
             rowSingleMessage.Visible = True
             singleMessage.TextMessage = "The Definition must include the necessary SQL fields to allow for listing of the items in the dropdown below."
             singleMessage.MessageType = beldaVan.TypMessages.Warning
@@ -596,6 +601,21 @@ Public Class EditModule
   ''' "ALL;ADM;"; with nothing ticked it gives "".
   ''' </summary>
   Private Sub updateModules_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles updateModules.Click
+    Dim bCanEdit As Boolean = False
+    Dim drCheck As SqlClient.SqlDataReader = objHub.Modules.GetSingleModules(IDModules)
+    If Not drCheck Is Nothing Then
+      Try
+        If drCheck.Read Then
+          bCanEdit = beldaVan.Security.UserProfile.IsInRoles(CStr(drCheck("AuthorizedEditRoles"))) Or beldaVan.Security.UserProfile.IsInRole("SYS")
+        End If
+      Finally
+        drCheck.Close()
+      End Try
+    End If
+    If Not bCanEdit Then
+      theMessage2.setMessage("Access denied to the module for editing.", beldaVan.TypMessages.Error)
+      Exit Sub
+    End If
     Dim sModuleEdit As String = ""
     Dim wItem As ListItem
     For Each wItem In Me.mEditRoles.Items
@@ -609,8 +629,8 @@ Public Class EditModule
         sModuleView = sModuleView & wItem.Value & ";"
       End If
     Next
-    ' Non-numeric item, order and cache values are saved as 0 rather than failing the CInt calls
-    ' below.
+    ' Non-numeric item, order, cache and separator values are saved as 0 rather than failing the
+    ' CInt calls below.
     If Not IsNumeric(mItemID.Text) Then
       mItemID.Text = "0"
     End If
@@ -619,6 +639,9 @@ Public Class EditModule
     End If
     If Not IsNumeric(mCache.Text) Then
       mCache.Text = "0"
+    End If
+    If Not IsNumeric(mHRvalue.Text) Then
+      mHRvalue.Text = "0"
     End If
     ' With an empty title nothing is saved and no cache is cleared.
     If mTitle.Text.Length = 0 Then
@@ -746,18 +769,20 @@ Public Class EditModule
   ''' GUID.
   ''' </summary>
   Private Sub sourceFile_FileCopy(ByVal FileName As String, ByVal Ext As String, ByVal Recursive As Boolean) Handles sourceFile.FileCopy
+    Dim drItem As SqlClient.SqlDataReader = Nothing
+    Dim drConfig As SqlClient.SqlDataReader = Nothing
     Try
       Dim nDefID As Integer = 0
       ' A result of 0 or less means the copy failed, and only the error message is set.
       Dim nModID As Integer = objHub.Modules.CopyModuleDef(Me.IDModuleDef, "")
       If nModID > 0 Then
-        Dim drItem As SqlClient.SqlDataReader = objHub.Modules.GetSingleModuleDef(nModID)
+        drItem = objHub.Modules.GetSingleModuleDef(nModID)
         If Not drItem Is Nothing Then
           If drItem.Read Then
             Dim sGUID As String = Guid.NewGuid.ToString()
             ' drItem stays open while drConfig is read, so both readers are in use at the same
             ' time.
-            Dim drConfig As SqlClient.SqlDataReader = objHub.Config.GetConfigByMasterSR(CInt(drItem("ConfigID")))
+            drConfig = objHub.Config.GetConfigByMasterSR(CInt(drItem("ConfigID")))
             If Not drConfig Is Nothing AndAlso drConfig.HasRows Then
               Do While drConfig.Read
                 ' Only the row for the current portal keeps its new ID in nDefID. If no row
@@ -838,6 +863,9 @@ Public Class EditModule
       End If
     Catch exc As Exception    ' catch any errors
       Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(exc, AdditionalInfo.SetInfo(Context))
+    Finally
+      If Not drConfig Is Nothing Then drConfig.Close()
+      If Not drItem Is Nothing Then drItem.Close()
     End Try
   End Sub
 End Class
