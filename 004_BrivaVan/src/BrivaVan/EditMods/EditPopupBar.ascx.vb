@@ -327,8 +327,10 @@ Namespace BrivaVan.EditMods
     ' Loaded the record information - setup to update an existing record.
     '-----------------------------------------------------------------------------------------------------
     Private Function EditPopup(ByVal TheID As Integer) As Boolean
+      Dim dr As SqlClient.SqlDataReader = Nothing
+      Dim drRoles As SqlClient.SqlDataReader = Nothing
       Try
-        Dim dr As SqlClient.SqlDataReader = objHub.PopupBar.GetSinglePopupBar(TheID)
+        dr = objHub.PopupBar.GetSinglePopupBar(TheID)
         ' When no row matches, the pane is left as it was and the function returns its default of
         ' False.
         If dr.Read() Then
@@ -357,7 +359,7 @@ Namespace BrivaVan.EditMods
           pWindowSizeY.Text = dr("WindowSizeY")
           pAppendVars.Text = dr("AppendVars")
 
-          Dim drRoles As SqlClient.SqlDataReader = objHub.User.GetRolesSR(ReturnInt(Context.Items.Item("Common.PortalID"), -1))
+          drRoles = objHub.User.GetRolesSR(ReturnInt(Context.Items.Item("Common.PortalID"), -1))
           Dim customRoles As ListItem
           pViewRoles.Items.Clear()
           customRoles = New ListItem
@@ -371,8 +373,8 @@ Namespace BrivaVan.EditMods
             customRoles.Text = drRoles("RoleName")
             customRoles.Value = drRoles("RoleCode").ToString
             pViewRoles.Items.Add(customRoles)
-            ' A role is ticked when its code occurs anywhere in the stored AuthorizedRoles string.
-            If CStr(dr("AuthorizedRoles")).LastIndexOf(customRoles.Value) > -1 Then customRoles.Selected = True
+            ' A role is ticked when its code occurs as a whole entry in the stored AuthorizedRoles string.
+            If (";" & CStr(dr("AuthorizedRoles")) & ";").IndexOf(";" & customRoles.Value & ";") > -1 Then customRoles.Selected = True
           Loop
           If Not drRoles Is Nothing Then drRoles.Close() 'by definition datareader should always have a value since neither attachment code can be empty.
 
@@ -400,6 +402,9 @@ Namespace BrivaVan.EditMods
         If Not dr Is Nothing Then dr.Close()
       Catch ex As Exception
         ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+      Finally
+        If Not drRoles Is Nothing AndAlso Not drRoles.IsClosed Then drRoles.Close()
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
       End Try
     End Function
     '-----------------------------------------------------------------------------------------------------
@@ -577,8 +582,7 @@ Namespace BrivaVan.EditMods
     End Sub
     Public Sub Title_Click(ByVal sender As Object, ByVal e As EventArgs)
       Dim editVal As String = sender.CommandArgument
-      If IsNumeric(editVal) Then
-        EditPopup(editVal)
+      If IsNumeric(editVal) AndAlso EditPopup(editVal) Then
         theMessage.MessageType = beldaVan.TypMessages.Success
         theMessage.TextMessage = "Edit-mode enabled for the Popupbar."
         theMessage2.MessageType = beldaVan.TypMessages.Success
@@ -627,7 +631,7 @@ Namespace BrivaVan.EditMods
       Dim chosenRoles As String = ""
       For Each listPopupRoles In pViewRoles.Items
         ' Roles are stored as codes each followed by a semicolon: All Users plus role code 3 gives
-        ' "ALL;3;". EditPopup reads this back with a substring search, so keep both sides in step.
+        ' "ALL;3;". EditPopup reads this back entry by entry, so keep both sides in step.
         If listPopupRoles.Selected Then chosenRoles &= listPopupRoles.Value & ";"
       Next
       If pIName.Text.Length = 0 Then
