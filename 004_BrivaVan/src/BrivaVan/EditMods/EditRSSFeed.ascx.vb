@@ -325,10 +325,12 @@ Partial Public Class EditRSSFeed
         ' is shown.
         If IsNumeric(strDelete) Then
             objHub.RSS.DeleteRSSFeeds(CType(strDelete, Integer))
+            If curRSSID.Text = strDelete Then Me.curRSSID.Text = "0"
             Me.theMessage.MessageType = TypMessages.System
             Me.theMessage.TextMessage = "The feed was deleted."
             Me.theMessage2.MessageType = TypMessages.System
             Me.theMessage2.TextMessage = "The feed was deleted."
+            EnumGrid.CurrentPageIndex = 0
             LoadData()
         Else
             Me.theMessage.MessageType = TypMessages.Warning
@@ -403,7 +405,7 @@ Partial Public Class EditRSSFeed
     End Sub
 
     Private Sub RSSDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles RSSDeleteBtn.Click
-        If Not Me.RSSList.SelectedItem Is Nothing Then
+        If Not Me.RSSList.SelectedItem Is Nothing AndAlso IsNumeric(RSSList.SelectedValue) Then
             objHub.RSS.DeleteRSSFeeds(CType(RSSList.SelectedValue, Integer))
             Me.theMessage.MessageType = TypMessages.System
             Me.theMessage.TextMessage = "RSS Feeds deleted"
@@ -554,6 +556,7 @@ Partial Public Class EditRSSFeed
         ' The open feed belongs to the previous portal, so the pane is closed before the list is
         ' rebuilt for the new one.
         Me.EditRSSPane.Visible = False
+        EnumGrid.CurrentPageIndex = 0
         LoadData()
     End Sub
 
