@@ -445,17 +445,23 @@ Namespace BrivaVan.EditMods
 
 
         Private Sub buttonEditSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonEditSet.Click
+            ' Users without either role get the access denied view and nothing is recorded.
+            If Not (beldaVan.Security.UserProfile.IsInRole("REV") Or beldaVan.Security.UserProfile.IsInRole("SYS")) Then
+                LoadReview(IDElements)
+                Exit Sub
+            End If
             ' A status of 0 is stored when ElStatus has no value, and -1 when no module is
             ' selected.
-            If objHub.Reviewer.AddReviewer(Now, IDElements, _portalSettings.CurrentUser.UserID, -1, beldaVan.Settings.PortalSettings.ReturnInt(ElStatus, 0), EditorNotes.Text, 1, beldaVan.Settings.PortalSettings.ReturnInt(ModulesID.SelectedValue, -1)) Then
+            Dim recorded As Boolean = objHub.Reviewer.AddReviewer(Now, IDElements, _portalSettings.CurrentUser.UserID, -1, beldaVan.Settings.PortalSettings.ReturnInt(ElStatus, 0), EditorNotes.Text, 1, beldaVan.Settings.PortalSettings.ReturnInt(ModulesID.SelectedValue, -1))
+            ' Rebinds so the new entry shows in the history, and clears the form.
+            LoadReview(IDElements)
+            If recorded Then
                 theMessage2.MessageType = beldaVan.TypMessages.Success
                 theMessage2.TextMessage = "Status set and notes recorded."
             Else
                 theMessage2.MessageType = beldaVan.TypMessages.Error
                 theMessage2.TextMessage = "Error recording notes."
             End If
-            ' Rebinds so the new entry shows in the history, and clears the form.
-            LoadReview(IDElements)
         End Sub
 
         Private Sub refreshScreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles refreshScreen.Click
