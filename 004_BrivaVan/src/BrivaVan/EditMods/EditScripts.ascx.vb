@@ -222,8 +222,8 @@ Namespace BrivaVan.EditMods
 
                     End While
                 Else
-                    ' This placeholder's value is its own text, not a script ID.
-                    ScriptList.Items.Add("No Scripts")
+                    ' This placeholder carries the value 0, which matches no script.
+                    ScriptList.Items.Add(New ListItem("No Scripts", "0"))
                 End If
                 ' Close the list
                 If Not ScriptDR Is Nothing Then
@@ -352,7 +352,7 @@ Namespace BrivaVan.EditMods
                 theMessage.TextMessage = "Please select a item to delete first"
                 theMessage2.MessageType = TypMessages.Failure
                 theMessage2.TextMessage = "Please select a item to delete first"
-                EditScriptPane.Visible = False
+                EditScriptBlockPane.Visible = False
             End If
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
@@ -429,6 +429,8 @@ Namespace BrivaVan.EditMods
                 theMessage.TextMessage = "Please select a item to enable/disable"
                 theMessage2.MessageType = TypMessages.Failure
                 theMessage2.TextMessage = "Please select a item to enable/disable"
+                SystemMSG1.Visible = True
+                SystemMSG2.Visible = True
             End If
 
             SetReturn(ScriptBlock)
