@@ -814,8 +814,8 @@ Public Class EditStatusBar
                 li.Text = "All Users"
                 li.Value = "ALL"
 
-                ' A role is ticked when its code appears anywhere in the stored AuthorizedRoles
-                ' text.
+                ' All Users is ticked when ALL appears in the stored AuthorizedRoles text; a role
+                ' is ticked when its code is one of the ";"-separated entries of that text.
                 If CStr(dr("AuthorizedRoles")).LastIndexOf("ALL") > -1 Then li.Selected = True
 
                 Me.mViewRoles.Items.Add(li)
@@ -827,7 +827,7 @@ Public Class EditStatusBar
 
                     Me.mViewRoles.Items.Add(li)
 
-                    If CStr(dr("AuthorizedRoles")).LastIndexOf(li.Value) > -1 Then li.Selected = True
+                    If Array.IndexOf(CStr(dr("AuthorizedRoles")).Split(";"c), li.Value) > -1 Then li.Selected = True
 
                 End While
 
@@ -1026,6 +1026,9 @@ Public Class EditStatusBar
         If Not Me.StatusBarList.SelectedItem Is Nothing Then
             ' Converting through Int32 and back stores the selected value in plain integer form.
             Me.curStatusBarID.Text = CStr(CType(Me.StatusBarList.SelectedValue, Int32))
+            Me.curStatusBar.ClearSelection()
+            Dim theItem As System.Web.UI.WebControls.ListItem = curStatusBar.Items.FindByValue(Me.curStatusBarID.Text)
+            If Not theItem Is Nothing Then theItem.Selected = True
             Me.curStatusItemID.Text = "0"
             Me.EditStatusBarPane.Visible = False
             Me.EditStatusItemPane.Visible = False
