@@ -171,6 +171,7 @@ Namespace BrivaVan.EditMods
             Else
                 TabListList.Items.Add("No Tab Lists")
             End If
+            If Not dr Is Nothing Then dr.Close()
 
             ' With no selection yet, -1 is passed, which puts the list into tab mode.
             If TabIndex.SelectedItem Is Nothing Then
@@ -223,6 +224,7 @@ Namespace BrivaVan.EditMods
                 Else
                     TabList.Items.Add("No links")
                 End If
+                If Not dr Is Nothing Then dr.Close()
             Else
                 TabDownBtn.Visible = False
                 TabUpBtn.Visible = False
@@ -242,6 +244,7 @@ Namespace BrivaVan.EditMods
                 Else
                     TabList.Items.Add("No panels")
                 End If
+                If Not dr Is Nothing Then dr.Close()
             End If
 
             If TabItemIndex.SelectedItem Is Nothing Then
@@ -267,6 +270,7 @@ Namespace BrivaVan.EditMods
                 Else
                     TabItemList.Items.Add("No panel items")
                 End If
+                If Not dr Is Nothing Then dr.Close()
                 TabItemList.Enabled = True
                 TabItemUpBtn.Enabled = True
                 TabItemDownBtn.Enabled = True
@@ -416,7 +420,7 @@ Namespace BrivaVan.EditMods
 
             ' The link-add flag is cleared whether or not anything gets deleted.
             ltState.Text = ""
-            If Not TabList.SelectedItem Is Nothing Then
+            If Not TabList.SelectedItem Is Nothing AndAlso IsNumeric(TabList.SelectedValue) Then
                 ' This test must match the one in LoadData. TabList holds IDTabLink values when a
                 ' tab list is selected and IDTab values when TabIndex is -1.
                 If CInt(TabIndex.SelectedValue) <> -1 Then
