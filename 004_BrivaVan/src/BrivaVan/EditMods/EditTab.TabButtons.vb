@@ -41,6 +41,7 @@ Namespace BrivaVan.EditMods
                 tblTable.Visible = False
                 Dim dr As SqlDataReader
                 dr = objHub.Tab.GetSingleTabLink(CType(TabList.SelectedValue, Integer))
+                Try
                 ' A null reader and a reader with no row are handled alike. Both lead to the error
                 ' message and all three panes hidden.
                 If Not (dr Is Nothing) AndAlso dr.Read Then
@@ -79,20 +80,23 @@ Namespace BrivaVan.EditMods
                     EditTabListPane.Visible = False
                     EditTabItemPane.Visible = False
                 End If
+                Finally
                 ' The reader is closed after either outcome, but only if it was returned at all.
                 If Not (dr Is Nothing) Then
                     dr.Close()
                 End If
+                End Try
             Else
                 tblTable.Visible = True
                 tblLink.Visible = False
                 Dim dr As SqlDataReader
-                Dim drrole As SqlDataReader
+                Dim drrole As SqlDataReader = Nothing
                 Dim tit As ListItem
                 Dim titrole As ListItem
                 ' The tab record uses its own ID column, IDTab, while the link record uses
                 ' IDTabLink. Both end up in curTabID.
                 dr = objHub.Tab.GetSingleTab(CType(TabList.SelectedValue, Integer))
+                Try
                 If Not (dr Is Nothing) AndAlso dr.Read Then
                     EditTabPane.Visible = True
                     curTabID.Text = dr.Item("IDTab")
@@ -160,9 +164,14 @@ Namespace BrivaVan.EditMods
                     EditTabListPane.Visible = False
                     EditTabItemPane.Visible = False
                 End If
+                Finally
+                If Not (drrole Is Nothing) Then
+                    drrole.Close()
+                End If
                 If Not (dr Is Nothing) Then
                     dr.Close()
                 End If
+                End Try
             End If
         Else
             theMessage.MessageType = TypMessages.Warning
