@@ -303,8 +303,9 @@ Partial Public Class EditTab
                 Dim newItem As New ListItem
                 newItem.Text = "All Users"
                 newItem.Value = "ALL"
-                ' Matching is by substring, not by separated token. With AuthorizedRoles "12", a
-                ' role whose code is "1" is also selected.
+                ' The "ALL" check matches by substring. Role codes below must match a whole ';'-
+                ' separated entry, so with AuthorizedRoles "12" a role whose code is "1" is not
+                ' selected.
                 If CStr(myData("AuthorizedRoles")).LastIndexOf("ALL") > -1 Then newItem.Selected = True
                 tiViewRoles.Items.Add(newItem)
                 While myRoles.Read
@@ -312,9 +313,9 @@ Partial Public Class EditTab
                     newItem.Text = myRoles("RoleName")
                     newItem.Value = myRoles("RoleCode").ToString
                     tiViewRoles.Items.Add(newItem)
-                    ' Selected is set after Add, and it uses the same substring rule as the "ALL"
-                    ' check.
-                    If CStr(myData("AuthorizedRoles")).LastIndexOf(newItem.Value) > -1 Then newItem.Selected = True
+                    ' Selected is set after Add, and only when the code is one of the ';'-separated
+                    ' entries.
+                    If Array.IndexOf(CStr(myData("AuthorizedRoles")).Split(";"c), newItem.Value) > -1 Then newItem.Selected = True
                 End While
                 If Not myRoles Is Nothing Then myRoles.Close()
 
