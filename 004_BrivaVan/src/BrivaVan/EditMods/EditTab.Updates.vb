@@ -50,7 +50,7 @@ Namespace BrivaVan.EditMods
             ' A blank or "0" id means the record has not been saved yet, so it is added. Any other
             ' id is converted and updated.
             If curTabItemID.Text = "" Or curTabItemID.Text = "0" Then
-                curTabID.Text = objHub.Tab.AddTabItem(TabItemIndex.SelectedValue, tiTitle.Text, tiSort.Text, tiSelectType.SectionType, tiSelectType.SectionID, tiIcon.Text, tiIconOn.Text, tiImage.Text, tiImageOn.Text, tiPageType.URL, roles, tiPageType.Internal, tiPageType.TabID, tiPageType.ElementsID, tiPageType.PortalID, tiAppendVars.Text, tiRelease.SelectedValue, tiRequireLogin.SelectedValue, tiItemCssOff.Text, tiItemCssOn.Text, tiURLTarget.Text)
+                curTabItemID.Text = objHub.Tab.AddTabItem(TabItemIndex.SelectedValue, tiTitle.Text, tiSort.Text, tiSelectType.SectionType, tiSelectType.SectionID, tiIcon.Text, tiIconOn.Text, tiImage.Text, tiImageOn.Text, tiPageType.URL, roles, tiPageType.Internal, tiPageType.TabID, tiPageType.ElementsID, tiPageType.PortalID, tiAppendVars.Text, tiRelease.SelectedValue, tiRequireLogin.SelectedValue, tiItemCssOff.Text, tiItemCssOn.Text, tiURLTarget.Text)
             Else
                 objHub.Tab.UpdateTabItem(CInt(curTabItemID.Text), TabItemIndex.SelectedValue, tiTitle.Text, tiSort.Text, tiSelectType.SectionType, tiSelectType.SectionID, tiIcon.Text, tiIconOn.Text, tiImage.Text, tiImageOn.Text, tiPageType.URL, roles, tiPageType.Internal, tiPageType.TabID, tiPageType.ElementsID, tiPageType.PortalID, tiAppendVars.Text, tiRelease.SelectedValue, tiRequireLogin.SelectedValue, tiItemCssOff.Text, tiItemCssOn.Text, tiURLTarget.Text)
             End If
