@@ -157,8 +157,8 @@ Namespace BrivaVan.EditMods
                             ' The tab's own name becomes the default alternative title.
                             ltAltTitle.Text = CType(dr("TabName"), String)
                         End If
+                        dr.Close()
                     End If
-                    dr.Close()
                 End If
             End If
         End Sub
@@ -192,9 +192,9 @@ Namespace BrivaVan.EditMods
                 ' This toggles the item's release state rather than setting it, so a repeated
                 ' submit switches it back.
                 objHub.Tab.FlipTabItemRelease(CInt(TabItemList.SelectedValue))
-                theMessage.MessageType = TypMessages.Bug
+                theMessage.MessageType = TypMessages.Resultat
                 theMessage.TextMessage = "The item was updated"
-                theMessage2.MessageType = TypMessages.Bug
+                theMessage2.MessageType = TypMessages.Resultat
                 theMessage2.TextMessage = "The item was updated"
             Else
                 theMessage.MessageType = TypMessages.Errormessage
