@@ -288,7 +288,7 @@ Namespace BrivaVan.EditMods
             End If
             Me.TableList.SaveServerState()
             Me.TableList.ServerMethod = "DbComboMethod"
-            Me.TableList.ServerType = "BrivaVan.EditMods.EditTable.DbComboMethod"
+            Me.TableList.ServerType = "BrivaVan.EditMods.EditTables.DbComboMethod"
 
         End Sub
 
@@ -451,6 +451,9 @@ Namespace BrivaVan.EditMods
                     Me.CellAddBtn.Visible = False
 
                 End If
+                If Not drRows Is Nothing Then
+                    drRows.Close()
+                End If
 
             End If
 
@@ -488,6 +491,9 @@ Namespace BrivaVan.EditMods
 
                 Else
                     Me.CellList.Items.Add("No cells")
+                End If
+                If Not drCells Is Nothing Then
+                    drCells.Close()
                 End If
             End If
 
@@ -734,7 +740,7 @@ Namespace BrivaVan.EditMods
                     newitem = New System.Web.UI.WebControls.ListItem
                     newitem.Text = "All Users"
                     newitem.Value = "ALL"
-                    ' A role is pre-checked when its value occurs anywhere in the stored
+                    ' A role is pre-checked when its value is one of the entries in the stored
                     ' AuthorizedRoles text, which is the ";"-joined list built on save.
                     If CStr(dr.Item("AuthorizedRoles")).LastIndexOf("ALL") > -1 Then
                         newitem.Selected = True
@@ -745,7 +751,7 @@ Namespace BrivaVan.EditMods
                         newitem.Text = dr2.Item("RoleName")
                         newitem.Value = dr2.Item("RoleCode").ToString
                         Me.crViewRoles.Items.Add(newitem)
-                        If CStr(dr.Item("AuthorizedRoles")).LastIndexOf(newitem.Value) > -1 Then
+                        If Array.IndexOf(CStr(dr.Item("AuthorizedRoles")).Split(";"c), newitem.Value) > -1 Then
                             newitem.Selected = True
                         End If
                     Loop
@@ -842,8 +848,8 @@ Namespace BrivaVan.EditMods
                     Me.ccSelectType.PortalSelect = PortalModuleControl.ReturnInt(Me.Context.Items.Item("Common.PortalID"), -1)
                     ' Connection and portal are given before the stored section values, as in add
                     ' mode.
-                    Me.ccSelectType.SectionID = dr.Item("cellType")
-                    Me.ccSelectType.SectionType = dr.Item("cellItemID")
+                    Me.ccSelectType.SectionID = dr.Item("cellItemID")
+                    Me.ccSelectType.SectionType = dr.Item("cellType")
 
                     Me.EditCellPane.Visible = True
 
@@ -1020,8 +1026,8 @@ Namespace BrivaVan.EditMods
                     newitem = New System.Web.UI.WebControls.ListItem
                     newitem.Text = "All Users"
                     newitem.Value = "ALL"
-                    ' Same pre-check rule as for rows: a role is checked when its value occurs
-                    ' anywhere in the stored AuthorizedRoles string.
+                    ' Same pre-check rule as for rows: a role is checked when its value is one
+                    ' of the entries in the stored AuthorizedRoles string.
                     If CStr(dr.Item("AuthorizedRoles")).LastIndexOf("ALL") > -1 Then
                         newitem.Selected = True
                     End If
@@ -1031,7 +1037,7 @@ Namespace BrivaVan.EditMods
                         newitem.Text = dr2.Item("RoleName")
                         newitem.Value = dr2.Item("RoleCode").ToString
                         Me.ctViewRoles.Items.Add(newitem)
-                        If CStr(dr.Item("AuthorizedRoles")).LastIndexOf(newitem.Value) > -1 Then
+                        If Array.IndexOf(CStr(dr.Item("AuthorizedRoles")).Split(";"c), newitem.Value) > -1 Then
                             newitem.Selected = True
                         End If
                     Loop
