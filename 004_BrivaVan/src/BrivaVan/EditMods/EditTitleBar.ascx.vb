@@ -298,6 +298,8 @@ Public Class EditTitleBar
             TitlebarListings()
         Catch objException As Exception
             ExceptionManager.Publish(objException, AdditionalInfo.SetInfo(Me.Context))
+        Finally
+            If Not drTitleBar Is Nothing AndAlso Not drTitleBar.IsClosed Then drTitleBar.Close()
         End Try
     End Sub
 
@@ -743,6 +745,7 @@ Public Class EditTitleBar
     ''' is selected.
     ''' </summary>
     Private Sub PortalList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PortalList.SelectedIndexChanged
+        Me.EnumGrid.CurrentPageIndex = 0
         Me.EditTitlePane.Visible = False
         Me.theMessage.MessageType = TypMessages.Alert
         Me.theMessage.TextMessage = "Portal switched"
@@ -772,6 +775,7 @@ Public Class EditTitleBar
     ''' htmlFilter affects only the grid, so the list box and the edit pane are left as they are.
     ''' </summary>
     Private Sub htmlFilter_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles htmlFilter.SelectedIndexChanged
+        Me.EnumGrid.CurrentPageIndex = 0
         TitlebarListings()
     End Sub
 End Class
