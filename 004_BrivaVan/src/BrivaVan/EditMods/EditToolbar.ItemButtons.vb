@@ -284,6 +284,7 @@ Partial Public Class EditToolbar
         If Not (ToolItemList.SelectedItem Is Nothing) Then
             Dim dr As SqlClient.SqlDataReader
             dr = objHub.ToolBar.GetSingleToolItem(Integer.Parse(ToolItemList.SelectedValue))
+            Try
             ' A reader that is Nothing and a reader with no row both lead to the error branch.
             ' Only the first row is used.
             If Not dr Is Nothing AndAlso dr.Read Then
@@ -364,6 +365,7 @@ Partial Public Class EditToolbar
                 miiSRIconOver.Text = dr("iSRIconOver")
 
                 Dim dropRoles As SqlClient.SqlDataReader = objHub.User.GetRolesSR(PortalList.SelectedValue)
+                Try
                 ' The role list is rebuilt on every edit, so checks from a previous item are
                 ' cleared first.
                 mViewRoles.Items.Clear()
@@ -391,9 +393,11 @@ Partial Public Class EditToolbar
                         li2.Selected = True
                     End If
                 Loop
+                Finally
                 If Not dropRoles Is Nothing Then
                     dropRoles.Close()
                 End If
+                End Try
 
                 ' The page selector is set from the stored URL, tab, portal and element values
                 ' before SetState, so it shows the saved target.
@@ -412,8 +416,8 @@ Partial Public Class EditToolbar
                 miSelectType.PortalSelect = ReturnInt(Context.Items("Common.PortalID"), -1)
                 ' The section fields are taken from the row's tabType and tabItemID to restore the
                 ' saved node.
-                miSelectType.SectionID = dr("tabType")
-                miSelectType.SectionType = dr("tabItemID")
+                miSelectType.SectionID = dr("tabItemID")
+                miSelectType.SectionType = dr("tabType")
                 mispCountType.Text = dr("spCountType")
                 beldaVan.Core.Support.DropDowns.ItemCountDropdown(miEnableCount, dr("EnableCounts"), "Select display style")
                 ' The edit pane is shown only after every field has loaded without error.
@@ -429,11 +433,13 @@ Partial Public Class EditToolbar
                 theMessage2.TextMessage = "Error reading the item."
                 EditToolItemPane.Visible = False
             End If
+            Finally
             ' The reader is closed on both the success and the error path, because an open
             ' SqlDataReader keeps its connection busy.
             If Not dr Is Nothing Then
                 dr.Close()
             End If
+            End Try
         Else
             theMessage.MessageType = TypMessages.Warning
             theMessage.TextMessage = "Please select a item to edit first"
@@ -459,8 +465,7 @@ Partial Public Class EditToolbar
             theMessage.TextMessage = "The item was updated"
             theMessage2.MessageType = TypMessages.Confirmation
             theMessage2.TextMessage = "The item was updated"
-            ' The message panels are made visible only on success. The warning branch sets its
-            ' text but leaves their visibility as it was.
+            ' The message panels are made visible on both the success and the warning branch.
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
         Else
@@ -468,6 +473,8 @@ Partial Public Class EditToolbar
             theMessage.TextMessage = "Please select a item to enable/disable"
             theMessage2.MessageType = TypMessages.Warning
             theMessage2.TextMessage = "Please select a item to enable/disable"
+            SystemMSG1.Visible = True
+            SystemMSG2.Visible = True
         End If
         'Determine return state based on available information, i.e. primary or module state
         'Return 0 -> Page, Return 1 -> Module
@@ -484,7 +491,7 @@ Partial Public Class EditToolbar
             theMessage.TextMessage = "Item deleted"
             theMessage2.MessageType = TypMessages.Confirmation
             theMessage2.TextMessage = "Item deleted"
-            curToolItemID.Text = "0"
+            curToolSubItemID.Text = "0"
         Else
             theMessage.MessageType = TypMessages.Warning
             theMessage.TextMessage = "Please select a item to delete first"
