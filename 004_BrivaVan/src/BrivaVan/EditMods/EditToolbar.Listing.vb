@@ -121,6 +121,7 @@ Partial Public Class EditToolbar
         ToolBarList.Items.Clear()
 
         Dim tmpSR As SqlClient.SqlDataReader = objHub.ToolBar.GetToolBarSR(PortalList.SelectedValue)
+        Try
         If Not tmpSR Is Nothing AndAlso tmpSR.HasRows Then
             Do While tmpSR.Read
                 ' A Release value of 1 or more is listed as ON, and anything lower as OFF.
@@ -133,17 +134,19 @@ Partial Public Class EditToolbar
                 ' The preview caption takes the title of the row matching the current toolbar id.
                 ' If no row matches, the caption is left unchanged.
                 If tmpSR("IDToolBar") = CInt(curToolBarID.Text) Then
-                    previewName.Text = tmpSR("Title")
+                    previewName.Text = tmpSR("Title").ToString()
                 End If
             Loop
         Else
             ' The placeholder entry takes its text as its value, so it has no numeric id.
             ToolBarList.Items.Add("No ToolBars")
         End If
+        Finally
         ' The reader is closed whether or not it returned rows.
         If Not tmpSR Is Nothing Then
             tmpSR.Close()
         End If
+        End Try
 
 
         ' When the toolbar dropdown has no selection yet, it is filled with the current toolbar id
@@ -279,6 +282,9 @@ Partial Public Class EditToolbar
             Else
                 EnumGrid.PageSize = 10
             End If
+        End If
+        If EnumGrid.CurrentPageIndex > 0 And EnumGrid.CurrentPageIndex * EnumGrid.PageSize >= RecordNo Then
+            EnumGrid.CurrentPageIndex = Math.Max(0, (RecordNo - 1) \ EnumGrid.PageSize)
         End If
         ' Binding must come after PageSize and CurrentPageIndex are set. PageCount, which drives
         ' the pager buttons below, is only correct after the bind.
