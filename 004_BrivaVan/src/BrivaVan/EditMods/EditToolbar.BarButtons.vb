@@ -24,6 +24,7 @@ Partial Public Class EditToolbar
     Private Sub ToolSubItemEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolSubItemEditBtn.Click
         If Not ToolSubItemList.SelectedItem Is Nothing Then
             Dim dr As SqlDataReader = objHub.ToolBar.GetSingleToolSubItem(ToolSubItemList.SelectedValue)
+            Try
 
             If Not dr Is Nothing AndAlso dr.Read() Then
 
@@ -101,6 +102,7 @@ Partial Public Class EditToolbar
                 ' The roles come from the portal chosen in PortalList, not from the sub-item row,
                 ' so the portal selection must match the item being edited.
                 dr2 = objHub.User.GetRolesSR(PortalList.SelectedValue)
+                Try
 
                 ' The list is rebuilt on every edit, so ticks from a previously loaded item never
                 ' remain. All Users always comes first, ahead of the portal's roles.
@@ -132,7 +134,9 @@ Partial Public Class EditToolbar
                     End If
                 End While
                 ' dr2 is closed here, while dr stays open for the link and selector fields below.
+                Finally
                 If Not dr2 Is Nothing Then dr2.Close()
+                End Try
 
                 msPageType.URL = dr("iURL")
                 msPageType.TabID = dr("tabid")
@@ -150,8 +154,8 @@ Partial Public Class EditToolbar
                 msSelectType.Connection = Context.Items("connectionString")
                 msSelectType.PortalID = PortalList.SelectedValue
                 msSelectType.PortalSelect = ReturnInt(Context.Items("Common.PortalID"), -1)
-                msSelectType.SectionID = dr("tabType")
-                msSelectType.SectionType = dr("tabItemID")
+                msSelectType.SectionID = dr("tabItemID")
+                msSelectType.SectionType = dr("tabType")
 
                 msspCountType.Text = dr("spCountType")
                 beldaVan.Core.Support.DropDowns.ItemCountDropdown(msEnableCount, CType(dr("EnableCounts"), Integer), "Select display style")
@@ -172,18 +176,20 @@ Partial Public Class EditToolbar
                 theMessage.TextMessage = "Error reading the item."
                 theMessage2.MessageType = TypMessages.Critical
                 theMessage2.TextMessage = "Error reading the item."
-                EditToolItemPane.Visible = False
+                EditToolSubItemPane.Visible = False
             End If
 
             ' The reader is closed whether or not a row was read, so a failed lookup does not
             ' leave it open.
+            Finally
             If Not dr Is Nothing Then dr.Close()
+            End Try
         Else
             theMessage.MessageType = TypMessages.Exclamation
             theMessage.TextMessage = "Please select a item to edit first"
             theMessage2.MessageType = TypMessages.Exclamation
             theMessage2.TextMessage = "Please select a item to edit first"
-            EditToolItemPane.Visible = False
+            EditToolSubItemPane.Visible = False
         End If
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
