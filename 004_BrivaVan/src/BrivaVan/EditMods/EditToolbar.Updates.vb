@@ -327,7 +327,7 @@ Namespace BrivaVan.EditMods
                 CType(msiTextAlign.SelectedValue, Integer), _
                 msiWidth.Text)
             Else
-                curToolItemID.Text = objHub.ToolBar.AddToolSubItem( _
+                curToolSubItemID.Text = objHub.ToolBar.AddToolSubItem( _
                 CType(curToolSubItem.SelectedValue, Integer), _
                 msiName.Text, _
                 mState, _
