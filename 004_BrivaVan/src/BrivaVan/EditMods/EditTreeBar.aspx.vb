@@ -613,10 +613,11 @@ Public Class EditTreeBar
             theMessage.textMessage = "The treebar was deleted."
             theMessage2.MessageType = beldaVan.TypMessages.Success
             theMessage2.textMessage = "The treebar was deleted."
-            ' Both ids are cleared so the page no longer points at the deleted tree. GetProperty
+            ' The ids are cleared so the page no longer points at the deleted tree. GetProperty
             ' then picks whatever tree the dropdown selects by default.
             IDTreeBar = 0
             IDTreeItem = 0
+            theSelectedItem = 0
             GetProperty()
         Else
             theMessage.MessageType = beldaVan.TypMessages.Error
@@ -765,7 +766,7 @@ Public Class EditTreeBar
             theMessage.TextMessage = "Please select a node to delete first"
             theMessage2.MessageType = beldaVan.TypMessages.Warning
             theMessage2.TextMessage = "Please select a node to delete first"
-            EditTreeBarPane.Visible = False
+            EditTreeItemPane.Visible = False
         End If
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
@@ -776,9 +777,10 @@ Public Class EditTreeBar
     ''' Loads the chosen node into the pane and keeps its id in IDTreeItem, so a save updates it.
     ''' </summary>
     Private Sub TreeItemEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles TreeItemEditBtn.Click
+        Dim dtrTreeBar As SqlClient.SqlDataReader = Nothing
+        Dim dtrRoles As SqlClient.SqlDataReader = Nothing
         Try
             If Not TreeItemList.SelectedItem Is Nothing Then
-                Dim dtrTreeBar As SqlClient.SqlDataReader
                 dtrTreeBar = objHub.TreeBar.GetSingleTreeItem(CInt(TreeItemList.SelectedValue))
                 If Not dtrTreeBar Is Nothing AndAlso dtrTreeBar.Read Then
                     IDTreeItem = dtrTreeBar.Item("IDTreeItem")
@@ -798,7 +800,6 @@ Public Class EditTreeBar
                     beldaVan.Support.DropDowns.SelectedDropdown(tiSelected, dtrTreeBar.Item("Selected"), "Select a method")
                     beldaVan.Support.DropDowns.CountOptionsDropdown(tiEnableCount, dtrTreeBar.Item("EnableCounts"), "Select a method")
 
-                    Dim dtrRoles As SqlClient.SqlDataReader
                     Dim liAllUsers As ListItem
                     Dim liTreeItem As ListItem
                     dtrRoles = objHub.User.GetRolesSR(CInt(TreePortal.SelectedValue))
@@ -806,7 +807,7 @@ Public Class EditTreeBar
                     liAllUsers = New ListItem
                     liAllUsers.Text = "All Users"
                     liAllUsers.Value = "ALL"
-                    ' Roles are matched as substrings of the stored AuthorizedRoles string, which
+                    ' Roles are matched against the stored AuthorizedRoles string, which
                     ' is the ';'-joined list built in updateTreeItem_Click.
                     If CStr(dtrTreeBar.Item("AuthorizedRoles")).LastIndexOf("ALL") > -1 Then
                         liAllUsers.Selected = True
@@ -817,7 +818,7 @@ Public Class EditTreeBar
                         liTreeItem.Text = dtrRoles.Item("RoleName")
                         liTreeItem.Value = dtrRoles.Item("RoleCode").ToString
                         mViewRoles.Items.Add(liTreeItem)
-                        If CStr(dtrTreeBar.Item("AuthorizedRoles")).LastIndexOf(liTreeItem.Value) > -1 Then
+                        If Array.IndexOf(CStr(dtrTreeBar.Item("AuthorizedRoles")).Split(";"c), liTreeItem.Value) > -1 Then
                             liTreeItem.Selected = True
                         End If
                     End While
@@ -867,6 +868,8 @@ Public Class EditTreeBar
             SystemMSG2.Visible = True
             GetProperty()
         Catch e3 As Exception
+            If Not dtrRoles Is Nothing Then dtrRoles.Close()
+            If Not dtrTreeBar Is Nothing Then dtrTreeBar.Close()
             Exceptionmanager.Publish(e3, AdditionalInfo.SetInfo(Context))
         End Try
     End Sub
@@ -1157,9 +1160,9 @@ Public Class EditTreeBar
                 ' A new master tree must get a new start item, so an existing start node is
                 ' refused here.
                 If tbIsMaster.Checked = True And Not CInt(tbStartNode.SelectedValue) = -1 Then
-                    theMessage.MessageType = beldaVan.TypMessages.Success
+                    theMessage.MessageType = beldaVan.TypMessages.Warning
                     theMessage.TextMessage = "A master tree must begin as a new tree for the start item."
-                    theMessage2.MessageType = beldaVan.TypMessages.Success
+                    theMessage2.MessageType = beldaVan.TypMessages.Warning
                     theMessage2.TextMessage = "A master tree must begin as a new tree for the start item."
                     SystemMSG1.Visible = True
                     SystemMSG2.Visible = True
@@ -1233,10 +1236,10 @@ Public Class EditTreeBar
 
             Dim ti As New BrivaVan.Data.TreeItem
             ' tiList must hold the same items in the same order as TreeItemList, because the list
-            ' box index is used to pick from it. The list is loaded by the TreeIndex node and
-            ' Common.PortalID, while the list box is loaded by theSelectedItem and TreePortal.
-            Dim tiList As ArrayList = ti.GetTreeItems(CStr(Me.Context.Items("connectionString")), CInt(TreeIndex.SelectedValue), _
-                Me.Context.Items("Common.PortalID"))
+            ' box index is used to pick from it. Both are loaded by theSelectedItem and
+            ' TreePortal.
+            Dim tiList As ArrayList = ti.GetTreeItems(CStr(Me.Context.Items("connectionString")), theSelectedItem, _
+                CInt(TreePortal.SelectedValue))
 
             targetItem = CType(tiList.Item(TreeItemList.SelectedIndex), BrivaVan.Data.TreeItem)
             targetItem.Order += increment
