@@ -266,7 +266,7 @@ Partial Public Class Master
                     End If
                 ElseIf strCloseMe.Length <> 0 AndAlso CType(_hashObjects(DocObj), String).Length >= strCloseMe.Length AndAlso CType(_hashObjects(DocObj), String).Substring(0, strCloseMe.Length) = strCloseMe Then
                     objWorker = CType(clsHelper.DocuHash(DocObj), BrileRix.DocumentWindowForm)
-                    CType(objWorker.Form, Container).RefreshData()
+                    If Not objWorker Is Nothing Then CType(objWorker.Form, Container).RefreshData()
                 End If
             Next
             ' The tree is refreshed and the property grid is cleared once, after every window has
