@@ -299,4 +299,23 @@ Public Class MasterTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TwoObjectsOpenedInTheSameSecondGetAWindowEach()
+        Assert.True(_master.OpenService(""))
+        Dim file As String = CStr(Field("_OpenFile").GetValue(_master))
+        Try
+            Dim other As New HubList(New Xml.XmlDocument, "")
+            Dim firstWorker As Container = Nothing
+            Dim secondWorker As Container = Nothing
+            Dim first As BrileRix.DocumentWindowForm = _master.AddWorkerWindow(_master.theFactory.HubListings, "New Hub", False, firstWorker)
+            Dim second As BrileRix.DocumentWindowForm = _master.AddWorkerWindow(other, "Other Hub", False, secondWorker)
+
+            Assert.NotSame(first, second)
+            Assert.Same(secondWorker, second.Form)
+            Assert.Same(_master.theFactory.HubListings, first.Tag)
+        Finally
+            If IO.File.Exists(file) Then IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class
