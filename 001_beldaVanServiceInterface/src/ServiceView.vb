@@ -535,6 +535,7 @@ Public Class ServiceView
             Me.OpenFileDialog1.FilterIndex = 1
             Me.OpenFileDialog1.Title = "Select a configuration to open"
             If Me.OpenFileDialog1.ShowDialog = DialogResult.OK Then
+                If Not rkL Is Nothing Then rkL.Close()
                 rkL = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\\PriteLix\beldaVan\Service")
                 ' The file path is the value name and the display name starts empty, so the
                 ' list shows the file name until it is renamed. Adding a path already listed
@@ -552,6 +553,7 @@ Public Class ServiceView
     Private Sub btnDelete_Click(ByVal sender As Object, ByVal e As Xceed.SmartUI.SmartItemClickEventArgs) Handles btnDelete.Click
         Dim aElement As Janus.Windows.GridEX.GridEXSelectedItem, I As Integer, aSelected As Janus.Windows.GridEX.GridEXSelectedItemCollection, aRow As Janus.Windows.GridEX.GridEXRow
         Try
+            If Not rkL Is Nothing Then rkL.Close()
             rkL = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\\PriteLix\beldaVan\Service")
             aSelected = grdConfig.SelectedItems
             ' Any nonzero count converts to True.
