@@ -408,6 +408,7 @@ Public Class PackPortal
         End If
         Me._Ptimer.Interval = New TimeSpan(0, 0, 4).TotalMilliseconds
         Me._Ptimer.AutoReset = False
+        Me._Ptimer.SynchronizingObject = Me
         If Me._Ptimer.Enabled = True Then
             Me._Ptimer.Enabled = False
         End If
