@@ -70,4 +70,30 @@ Public Class SiteViewTests
         IO.File.Delete(file)
     End Sub
 
+    <Fact>
+    Public Sub RemovingAHubRemovesItsSites()
+        ' Sites are stored under their raw IDs: an address starting with a digit carries "ip", a slash is kept as "_".
+        Dim file As String = Path.GetTempFileName()
+        IO.File.WriteAllText(file, "<root name=""Saved""><Sites>" &
+            "<ip10.0.0.1 port=""80"" portalid=""5"" mobile=""0"">h1</ip10.0.0.1>" &
+            "<www.example.org_shop port=""80"" portalid=""5"" mobile=""0"">h1</www.example.org_shop>" &
+            "<www.example.net port=""80"" portalid=""6"" mobile=""0"">h2</www.example.net>" &
+            "</Sites><Hubs /></root>")
+        Dim factory As New PortalFactory
+        factory.Load(file)
+
+        Using view As New SiteView
+            view.Show()
+            Assert.True(view.LoadSites(factory.SiteListings))
+            ' Deleting hub h1 removes the sites of that hub.
+            Assert.True(view.DeleteSites("h1", -1))
+        End Using
+
+        Dim saved As New PortalFactory
+        saved.Load(file)
+        Assert.Single(saved.SiteListings)
+        Assert.Equal("h2", CType(saved.SiteListings("www.example.net:80:False"), Configuration.Site).HubID)
+        IO.File.Delete(file)
+    End Sub
+
 End Class
