@@ -187,9 +187,7 @@ Partial Public Class pView
         Dim bSucceeded As Data.ConfigCopyProgress = -1
 
         Try
-            ' An empty selection passes this check. The loop then does nothing, and the success
-            ' message still shows after the reload.
-            If GridEX1.SelectedItems Is Nothing Then
+            If GridEX1.SelectedItems Is Nothing OrElse GridEX1.SelectedItems.Count = 0 Then
                 SetCaptionBar("Select a configuration before trying to remove one.", EventLogEntryType.Information, True, "Configuarion Manager", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                 mnuConfigDelete.Enabled = False
             Else
@@ -382,7 +380,7 @@ Partial Public Class pView
         Dim aConfig As Factory.Configuration.Configuration
 
         Try
-            If GridEX1.SelectedItems Is Nothing Then
+            If GridEX1.SelectedItems Is Nothing OrElse GridEX1.SelectedItems.Count = 0 Then
                 SetCaptionBar("Select a configuration before trying to remove one.", EventLogEntryType.Information, True, "Configuarion Manager", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                 mnuConfigRemove.Enabled = False
             Else

@@ -173,7 +173,7 @@ Partial Public Class pView
         Dim objGridItem As Janus.Windows.GridEX.GridEXSelectedItem
 
         Try
-            If GridEX1.SelectedItems Is Nothing Then
+            If GridEX1.SelectedItems Is Nothing OrElse GridEX1.SelectedItems.Count = 0 Then
                 Me.SetCaptionBar("Select a menu before trying to delete one.", EventLogEntryType.Information, True, "Menu Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                 Me.mnuMenuDelete.Enabled = False
             Else
