@@ -33,7 +33,7 @@ Partial Public Class pView
         Try
             If GridEX1.SelectedItems Is Nothing OrElse GridEX1.SelectedItems.Count = 0 Then
                 Me.SetCaptionBar("Select a role before trying to delete one.", EventLogEntryType.Information, True, "Role Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
-                Me.mnuRoleDelete.Enabled = False
+                Me.mnuSysRoleDelete.Enabled = False
             Else
                 'Confirm the deletion
                 If MessageBox.Show("Are you sure you want to delete the role?", "Role Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then
