@@ -416,7 +416,7 @@ Partial Public Class pView
         Try
 
             'Verify we have an item selected
-            If GridEX1.SelectedItems Is Nothing Then
+            If GridEX1.SelectedItems Is Nothing OrElse GridEX1.SelectedItems.Count = 0 Then
                 MessageBox.Show(Me, "Select a hub before trying to delete one.", "Hub Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 mnuHubDelete.Enabled = False
                 Exit Try

@@ -85,9 +85,8 @@ Partial Public Class pView
     Dim aDP As GridEXRow
 
     Try
-      ' Only a Nothing collection stops here. An empty selection goes on to the confirmation, and
-      ' the loop then removes nothing.
-      If GridEX1.SelectedItems Is Nothing Then
+      ' A Nothing or empty selection stops here, before the confirmation.
+      If GridEX1.SelectedItems Is Nothing OrElse GridEX1.SelectedItems.Count = 0 Then
         SetCaptionBar("Select a dependency before trying to delete one.", EventLogEntryType.Information, True, "Dependency Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
         ' The tool stays disabled; this handler never turns it back on.
         mnuDependDelete.Enabled = False

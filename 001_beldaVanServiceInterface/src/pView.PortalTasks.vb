@@ -258,7 +258,7 @@ Partial Public Class pView
         Try
             Dim boolSuccess As Boolean = True
 
-            If GridEX1.SelectedItems Is Nothing Then
+            If GridEX1.SelectedItems Is Nothing OrElse GridEX1.SelectedItems.Count = 0 Then
                 SetCaptionBar("Select a task before trying to remove one.", EventLogEntryType.Information, True, "Task Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                 mnuTaskProperty.Enabled = False
 

@@ -90,7 +90,7 @@ Partial Public Class pView
         Dim dr As Janus.Windows.GridEX.GridEXRow
         Try
             ' With no selection, the delete command is disabled and a warning is shown instead.
-            If Me.GridEX1.SelectedItems Is Nothing Then
+            If Me.GridEX1.SelectedItems Is Nothing OrElse Me.GridEX1.SelectedItems.Count = 0 Then
                 Me.SetCaptionBar("Select a role before trying to delete one.", EventLogEntryType.Information, True, "Role Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                 mnuRoleDelete.Enabled() = False
             Else

@@ -111,7 +111,7 @@ Partial Public Class pView
         Dim nRow As GridEXRow
 
         Try
-            If Me.GridEX1.SelectedItems Is Nothing Then
+            If Me.GridEX1.SelectedItems Is Nothing OrElse Me.GridEX1.SelectedItems.Count = 0 Then
                 SetCaptionBar("Select a task before trying to delete one.", EventLogEntryType.Information, True, "Task Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                 Me.mnuTaskDelete.Enabled = False
                 Exit Sub
