@@ -212,12 +212,15 @@ Partial Public Class pView
 
                 Dim newElements As New beldaVan.Data.ElementsDB(aPage.ConnectionString)
                 aDR = newElements.GetElementsSR(-1, -1, True, False)
+                Try
                 If Not (aDR Is Nothing) AndAlso aDR.HasRows Then
                     While aDR.Read()
                         nvItem.Add(New GridEXValueListItem(CInt(aDR("IDElements")), CStr(aDR("ElName"))))
                     End While
                 End If
+                Finally
                 If Not (aDR Is Nothing) Then aDR.Close()
+                End Try
 
 
                 Me.GridEX1.Layouts("Page").SetDataBinding(aDS, aDS.Tables(0).TableName)
