@@ -503,6 +503,7 @@ Partial Public Class pView
 
         Catch ex As Exception
             Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
+            InStateMachine = False
             SetCaptionBar(ex.Message, EventLogEntryType.Error, True, "Dependency Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
         End Try
     End Sub
