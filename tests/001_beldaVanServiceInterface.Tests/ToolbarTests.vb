@@ -53,6 +53,33 @@ Public Class ToolbarTests
     End Sub
 
     <Fact>
+    Public Sub HubDeleteWithNoRowSelectedKeepsTheHubWindow()
+        Assert.True(_master.OpenService(""))
+        IO.File.Delete(CStr(MasterTests.Field("_OpenFile").GetValue(_master)))
+        ' A hub is a state machine, refused by the licence check: it is made behind it.
+        Dim hub As beldaVan.Factory.Hub.HubMaster = MasterTests.Uninitialized(Of beldaVan.Factory.Hub.HubMaster)()
+        hub.ResetCollection()
+        GetType(beldaVan.Factory.Hub.HubMaster).GetField("_ID", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(hub, "h1")
+        hub.Parent = _master.theFactory.HubListings
+        hub.Parent.Add(hub, "h1")
+        Dim worker As Container = Nothing
+        Assert.NotNull(_master.AddWorkerWindow(hub, "Hub", False, worker))
+        ' The first load finds no saved layout and shows no card; a refresh, as the tree gives it, shows the hub's card.
+        worker.RefreshData()
+        Dim view As pView = worker.objView
+        ' The user selects the hub's card, then unselects it, and presses Delete, answering Yes.
+        view.GridEX1.Rows(0).Selected = True
+        view.GridEX1.ClearSelection()
+        Using MasterTests.AnswerDialog(Sub(f) f.AcceptButton.PerformClick())
+            view.mnuHubDelete.PerformClick()
+        End Using
+
+        ' Nothing was deleted, so the hub's window stays open and Delete waits for a selection.
+        Assert.False(view.IsDisposed)
+        Assert.False(view.mnuHubDelete.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub ServiceToolPressStartsTheInteractiveServiceOnce()
         ' The tool shows its image; the number it is made with is that image, not a caption.
         Assert.Equal("", _master.mnuServiceState.Text)
