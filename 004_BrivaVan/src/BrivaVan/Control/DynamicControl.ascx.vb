@@ -509,7 +509,7 @@ Public Class DynamicControl
                 Dim sQuery As String = CStr(_portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False))
                 Response.Redirect(Request.Url.GetLeftPart(UriPartial.Authority) & Request.Url.AbsolutePath & CStr(IIf(sQuery.Length > 1, sQuery & "&", "?")) & "Layout=1", True)
             Else
-                Response.Redirect(Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host & Request.Url.AbsolutePath & _portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False), True)
+                Response.Redirect(Request.Url.GetLeftPart(UriPartial.Authority) & Request.Url.AbsolutePath & _portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False), True)
             End If
         Catch ex As Exception
             If ex.GetType IsNot GetType(System.Threading.ThreadAbortException) Then
@@ -640,7 +640,7 @@ SkipAhead:
         Try
 
             ' Dropping Layout leaves customize mode. This redirect runs even when the save failed.
-            Response.Redirect(Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host & Request.Url.AbsolutePath & _portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False), True)
+            Response.Redirect(Request.Url.GetLeftPart(UriPartial.Authority) & Request.Url.AbsolutePath & _portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False), True)
 
         Catch ex As Exception
             If ex.GetType IsNot GetType(System.Threading.ThreadAbortException) Then
@@ -657,7 +657,8 @@ SkipAhead:
             If CType(objHub, beldaVan.Data.Hub).Element.DeletePageStateByUser(_portalSettings.CurrentUser.UserID, IDElements) Then
                 _portalSettings.SectionTypes.Section("PageState", True).ClearCache(IDElements & "_" & _portalSettings.CurrentUser.UserID)
             End If
-            Response.Redirect(Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host & Request.Url.AbsolutePath & _portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False) & "&Layout=1", True)
+            Dim sQuery As String = CStr(_portalSettings.Utilities.removeVar(Request.Url.Query, "Layout", True, False, False))
+            Response.Redirect(Request.Url.GetLeftPart(UriPartial.Authority) & Request.Url.AbsolutePath & CStr(IIf(sQuery.Length > 1, sQuery & "&", "?")) & "Layout=1", True)
         Catch ex As Exception
             If ex.GetType IsNot GetType(System.Threading.ThreadAbortException) Then
                 Publish(ex)
