@@ -627,7 +627,7 @@ Public Class EditCalendarBar
         SetReturn(0)
     End Sub
     Private Sub SeriesDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles SeriesDeleteBtn.Click
-        If Not SeriesList.SelectedItem Is Nothing Then
+        If Not SeriesList.SelectedItem Is Nothing AndAlso IsNumeric(SeriesList.SelectedValue) Then
             objHub.CalendarBar.DeleteCalendarSeries(CType(SeriesList.SelectedValue, Integer))
             theMessage.MessageType = beldaVan.TypMessages.Normal
             theMessage.TextMessage = "Series deleted"
@@ -647,7 +647,7 @@ Public Class EditCalendarBar
         SetReturn(0)
     End Sub
     Private Sub SeriesEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles SeriesEditBtn.Click
-        If Not SeriesList.SelectedItem Is Nothing Then
+        If Not SeriesList.SelectedItem Is Nothing AndAlso IsNumeric(SeriesList.SelectedValue) Then
             Dim dr As SqlClient.SqlDataReader = objHub.CalendarBar.GetSingleCalendarSeries(CType(SeriesList.SelectedValue, Integer))
             If Not dr Is Nothing AndAlso dr.Read Then
                 IDSeries = dr("IDCalendarSeries")
@@ -742,7 +742,7 @@ Public Class EditCalendarBar
         SetReturn(0)
     End Sub
     Private Sub SeriesReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles SeriesReleaseBtn.Click
-        If Not SeriesList.SelectedItem Is Nothing Then
+        If Not SeriesList.SelectedItem Is Nothing AndAlso IsNumeric(SeriesList.SelectedValue) Then
             objHub.CalendarBar.FlipCalendarSeriesRelease(CType(SeriesList.SelectedValue, Integer))
             theMessage.MessageType = beldaVan.TypMessages.Normal
             theMessage.TextMessage = "The Series was updated"
