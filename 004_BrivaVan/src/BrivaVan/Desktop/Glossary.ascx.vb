@@ -506,7 +506,8 @@ Namespace BrivaVan.Desktop
                             If CInt(curFilter.Text) <> ii Then
                                 PageIndex = 0
                             Else
-                                If PageIndex >= wordGrid.PageCount Then PageIndex = wordGrid.PageCount - 1
+                                Dim pageTotal As Integer = Math.Max(1, CInt(Math.Ceiling(ResultCount / wordGrid.PageSize)))
+                                If PageIndex >= pageTotal Then PageIndex = pageTotal - 1
                             End If
 
                             wordGrid.CurrentPageIndex = PageIndex
