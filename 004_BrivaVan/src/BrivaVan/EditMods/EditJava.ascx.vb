@@ -688,7 +688,7 @@ Public Class EditJava
     End Sub
 
     Private Sub ParameterReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ParameterReleaseBtn.Click
-        If Not IsNothing(ParameterList.SelectedItem) Then
+        If Not IsNothing(ParameterList.SelectedItem) AndAlso IsNumeric(ParameterList.SelectedValue) Then
             objHub.Java.FlipAppParamRelease(ParameterList.SelectedValue)
 
             theMessage.MessageType = beldaVan.TypMessages.Success
@@ -877,7 +877,7 @@ Public Class EditJava
 
     Private Sub ParameterEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ParameterEditBtn.Click
         Dim myReader As SqlDataReader
-        If Not IsNothing(ParameterList.SelectedItem) Then
+        If Not IsNothing(ParameterList.SelectedItem) AndAlso IsNumeric(ParameterList.SelectedValue) Then
 
             theMessage.MessageType = beldaVan.TypMessages.Success
             theMessage.TextMessage = "Edit-mode enabled for the parameter."
@@ -989,7 +989,7 @@ Public Class EditJava
     End Sub
 
     Private Sub ParameterDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ParameterDeleteBtn.Click
-        If Not IsNothing(ParameterList.SelectedItem) Then
+        If Not IsNothing(ParameterList.SelectedItem) AndAlso IsNumeric(ParameterList.SelectedValue) Then
             objHub.Java.DeleteAppParam(ParameterList.SelectedValue)
             theMessage.MessageType = beldaVan.TypMessages.Success
             theMessage.TextMessage = "The parameter was deleted."

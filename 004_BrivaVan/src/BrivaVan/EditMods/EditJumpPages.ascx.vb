@@ -309,7 +309,7 @@ Public Class EditJumpPages
     Private Sub jPageDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles jPageDeleteBtn.Click
 
         ' With no list selection nothing is deleted, and the edit pane is closed.
-        If Not jPageList.SelectedItem Is Nothing Then
+        If Not jPageList.SelectedItem Is Nothing AndAlso IsNumeric(jPageList.SelectedValue) Then
 
             objHub.JumpPages.DeleteJumpPages(CType(jPageList.SelectedValue, Integer))
             theMessage.MessageType = TypMessages.Notification
@@ -338,7 +338,7 @@ Public Class EditJumpPages
 
     Private Sub jPageEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles jPageEditBtn.Click
 
-        If Not jPageList.SelectedItem Is Nothing Then
+        If Not jPageList.SelectedItem Is Nothing AndAlso IsNumeric(jPageList.SelectedValue) Then
 
             Dim dr As SqlDataReader = CType(objHub.JumpPages.GetSingleJumpPages(CType(jPageList.SelectedValue, Integer)), SqlDataReader)
 
@@ -540,7 +540,7 @@ Public Class EditJumpPages
 
     Private Sub jPageReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles jPageReleaseBtn.Click
 
-        If Not jPageList.SelectedItem Is Nothing Then
+        If Not jPageList.SelectedItem Is Nothing AndAlso IsNumeric(jPageList.SelectedValue) Then
 
             ' A False result is reported to the user as the master entry being disabled.
             If objHub.JumpPages.FlipJumpPagesRelease(CType(jPageList.SelectedValue, Integer)) Then

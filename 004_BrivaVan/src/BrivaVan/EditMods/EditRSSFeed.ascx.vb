@@ -473,7 +473,7 @@ Partial Public Class EditRSSFeed
     End Sub
 
     Private Sub RSSEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles RSSEditBtn.Click
-        If Not Me.RSSList.SelectedItem Is Nothing Then
+        If Not Me.RSSList.SelectedItem Is Nothing AndAlso IsNumeric(RSSList.SelectedValue) Then
             ' LoadData afterwards refreshes the list and grid without touching the edit pane.
             LoadFeed(CInt(RSSList.SelectedValue))
         Else
@@ -528,7 +528,7 @@ Partial Public Class EditRSSFeed
 #End Region
 
     Private Sub RSSReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles RSSReleaseBtn.Click
-        If Not Me.RSSList.SelectedItem Is Nothing Then
+        If Not Me.RSSList.SelectedItem Is Nothing AndAlso IsNumeric(RSSList.SelectedValue) Then
             ' The selected value is passed on as the feed ID for the release switch.
             objHub.RSS.FlipRSSFeedsRelease(Me.RSSList.SelectedValue)
             Me.theMessage.MessageType = TypMessages.System

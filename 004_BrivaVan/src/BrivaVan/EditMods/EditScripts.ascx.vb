@@ -234,7 +234,7 @@ Namespace BrivaVan.EditMods
                 ' A non-empty non-numeric ID is shown as a read error inside the list. An empty ID
                 ' hides the script table instead.
                 If (curScriptID.Text <> "") Then
-                    ScriptList.Items.Add("Error reading Scripts")
+                    ScriptList.Items.Add(New ListItem("Error reading Scripts", "0"))
                 Else
                     tblScript.Visible = False
                 End If
@@ -261,7 +261,7 @@ Namespace BrivaVan.EditMods
                         End If
                     End While
                 Else
-                    ScriptBlockList.Items.Add("No items")
+                    ScriptBlockList.Items.Add(New ListItem("No items", "0"))
                 End If
                 ' Close the list
                 If Not ScriptBlocksDR Is Nothing Then
@@ -271,7 +271,7 @@ Namespace BrivaVan.EditMods
                 ' Reached when the block ID is -1 or not numeric. Only -1 silently hides the block
                 ' table.
                 If curScriptBlockID.Text <> -1 Then
-                    ScriptBlockList.Items.Add("Error reading items")
+                    ScriptBlockList.Items.Add(New ListItem("Error reading items", "0"))
                     Return
                 Else
                     tblScriptBlock.Visible = False

@@ -749,7 +749,7 @@ Public Class EditStatusBar
     End Sub
 
     Private Sub StatusItemDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatusItemDeleteBtn.Click
-        If Not Me.StatusItemList.SelectedItem Is Nothing Then
+        If Not Me.StatusItemList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatusItemList.SelectedValue) Then
             Me.objHub.StatusBar.DeleteStatusItem(CType(Me.StatusItemList.SelectedValue, Int32))
             Me.theMessage.MessageType = beldaVan.TypMessages.Success
             Me.theMessage.TextMessage = "Item deleted"
@@ -772,7 +772,7 @@ Public Class EditStatusBar
     End Sub
 
     Private Sub StatusItemEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatusItemEditBtn.Click
-        If Not Me.StatusItemList.SelectedItem Is Nothing Then
+        If Not Me.StatusItemList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatusItemList.SelectedValue) Then
             Dim dr As System.Data.SqlClient.SqlDataReader = Me.objHub.StatusBar.GetSingleStatusItem(CType(Me.StatusItemList.SelectedValue, Int32))
             If Not dr Is Nothing AndAlso dr.Read Then
 
@@ -896,7 +896,7 @@ Public Class EditStatusBar
     End Sub
 
     Private Sub StatusItemReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatusItemReleaseBtn.Click
-        If Not Me.StatusItemList.SelectedItem Is Nothing Then
+        If Not Me.StatusItemList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatusItemList.SelectedValue) Then
 
             ' Enable or disable is done by the data layer flipping the stored value. The new state
             ' shows once the list is rebuilt below.
@@ -951,7 +951,7 @@ Public Class EditStatusBar
     End Sub
 
     Private Sub StatusBarDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatusBarDeleteBtn.Click
-        If Not Me.StatusBarList.SelectedItem Is Nothing Then
+        If Not Me.StatusBarList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatusBarList.SelectedValue) Then
             Me.objHub.StatusBar.DeleteStatusBar(CType(Me.StatusBarList.SelectedValue, Int32))
             Me.theMessage.MessageType = beldaVan.TypMessages.Success
             Me.theMessage.TextMessage = "StatusItem List deleted"
@@ -975,7 +975,7 @@ Public Class EditStatusBar
     End Sub
 
     Private Sub StatusBarEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatusBarEditBtn.Click
-        If Not Me.StatusBarList.SelectedItem Is Nothing Then
+        If Not Me.StatusBarList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatusBarList.SelectedValue) Then
             Dim dr As SqlClient.SqlDataReader = Me.objHub.StatusBar.GetSingleStatusBar(CType(Me.StatusBarList.SelectedValue, Int32))
             If Not dr Is Nothing AndAlso dr.Read Then
 
@@ -1023,7 +1023,7 @@ Public Class EditStatusBar
     End Sub
 
     Private Sub StatusBarGroupBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatusBarGroupBtn.Click
-        If Not Me.StatusBarList.SelectedItem Is Nothing Then
+        If Not Me.StatusBarList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatusBarList.SelectedValue) Then
             ' Converting through Int32 and back stores the selected value in plain integer form.
             Me.curStatusBarID.Text = CStr(CType(Me.StatusBarList.SelectedValue, Int32))
             Me.curStatusBar.ClearSelection()
@@ -1283,7 +1283,7 @@ Public Class EditStatusBar
     End Sub
 
     Private Sub StatusBarReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles StatusBarReleaseBtn.Click
-        If Not Me.StatusBarList.SelectedItem Is Nothing Then
+        If Not Me.StatusBarList.SelectedItem Is Nothing AndAlso IsNumeric(Me.StatusBarList.SelectedValue) Then
             ' The bar's release value is flipped by the data layer, and the ON or OFF marker is
             ' refreshed by the rebuild below.
             Me.objHub.StatusBar.FlipStatusBarRelease(CType(Me.StatusBarList.SelectedValue, Int32))
