@@ -186,7 +186,7 @@ Partial Public Class EditMenuBar
                     ' same ListItem object, setting Selected afterwards still takes effect.
                     mViewRoles.Items.Add(ib)
 
-                    If CStr(dr("AuthorizedRoles")).LastIndexOf(ib.Value) > -1 Then
+                    If (";" & CStr(dr("AuthorizedRoles")) & ";").IndexOf(";" & ib.Value & ";") > -1 Then
                         ib.Selected = True
                     End If
                 Loop
