@@ -1023,6 +1023,7 @@ Public Class EditJava
             theMessage2.TextMessage = "The Applet was deleted."
             ' Clears the preview and resets tJavaID to 0.
             SetJavaPreview(0)
+            EnumGrid.CurrentPageIndex = 0
         Else
             theMessage.MessageType = beldaVan.TypMessages.Error
             theMessage.TextMessage = "Please select a Applet to delete."
@@ -1045,6 +1046,7 @@ Public Class EditJava
     Private Sub PortalList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PortalList.SelectedIndexChanged
         EditJavaPane.Visible = False
 
+        EnumGrid.CurrentPageIndex = 0
         LoadData(0)
 
         SystemMSG1.Visible = True

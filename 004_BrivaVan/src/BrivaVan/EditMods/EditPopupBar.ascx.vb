@@ -569,6 +569,7 @@ Namespace BrivaVan.EditMods
         theMessage.TextMessage = "The Popupbar was deleted."
         theMessage2.MessageType = beldaVan.TypMessages.Success
         theMessage2.TextMessage = "The Popupbar was deleted."
+        EnumGrid.CurrentPageIndex = 0
         ' Zero clears the current record after the delete.
         LoadData(0)
       Else
@@ -738,6 +739,7 @@ Namespace BrivaVan.EditMods
 			SystemMSG2.Visible = True
 			' Rebuilds the list and grid for the newly chosen portal and drops the current record
 			' ID.
+			EnumGrid.CurrentPageIndex = 0
 			LoadData(0)
 		End Sub
 	End Class

@@ -414,6 +414,7 @@ Partial Public Class EditRSSFeed
             ' Clears the current ID so a later save adds a new feed instead of updating the one
             ' just deleted.
             Me.curRSSID.Text = "0"
+            EnumGrid.CurrentPageIndex = 0
         Else
             Me.theMessage.MessageType = TypMessages.Normal
             Me.theMessage.TextMessage = "Please select a RSS Feeds to delete first"

@@ -591,6 +591,7 @@ Public Class EditStatusBar
             ' the bar level.
             Me.curStatusBarID.Text = "0"
             Me.curStatusItemID.Text = ""
+            EnumGrid.CurrentPageIndex = 0
             Call SetReturn(0)
         Else
             Me.theMessage.MessageType = beldaVan.TypMessages.[Error]
@@ -960,6 +961,7 @@ Public Class EditStatusBar
             ' After deleting a bar the ID is set to 0, which also hides the preview on the next
             ' load.
             Me.curStatusBarID.Text = "0"
+            EnumGrid.CurrentPageIndex = 0
         Else
             Me.theMessage.MessageType = beldaVan.TypMessages.Failure
             Me.theMessage.TextMessage = "Please select a StatusBar list to delete first"
@@ -1316,6 +1318,7 @@ Public Class EditStatusBar
         Me.theMessage.TextMessage = "Switched Portals"
         Me.theMessage2.MessageType = beldaVan.TypMessages.Warning
         Me.theMessage2.TextMessage = "Switched Portals"
+        EnumGrid.CurrentPageIndex = 0
         Call SetReturn(0)
     End Sub
 
