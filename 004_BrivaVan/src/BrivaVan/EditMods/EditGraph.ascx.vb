@@ -553,6 +553,8 @@ Namespace BrivaVan.EditMods
                 Me.theMessage.TextMessage = "Please select a Graph to enable/disable"
                 Me.theMessage2.MessageType = beldaVan.TypMessages.Warning
                 Me.theMessage2.TextMessage = "Please select a Graph to enable/disable"
+                Me.SystemMSG1.Visible = True
+                Me.SystemMSG2.Visible = True
             End If
             Me.SetReturn()
         End Sub
@@ -823,6 +825,8 @@ Namespace BrivaVan.EditMods
                 Me.theMessage.TextMessage = "Please select a Series to enable/disable"
                 Me.theMessage2.MessageType = beldaVan.TypMessages.Warning
                 Me.theMessage2.TextMessage = "Please select a Series to enable/disable"
+                Me.SystemMSG1.Visible = True
+                Me.SystemMSG2.Visible = True
             End If
             Me.SetReturn()
         End Sub

@@ -566,6 +566,8 @@ Public Class EditJumpPages
             theMessage.TextMessage = "Please select a jump page to enable/disable"
             theMessage2.MessageType = TypMessages.Information
             theMessage2.TextMessage = "Please select a jump page to enable/disable"
+            SystemMSG1.Visible = True
+            SystemMSG2.Visible = True
 
         End If
         SetReturn()

@@ -284,12 +284,12 @@ Partial Public Class EditMenuBar
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
         Else
-            ' On this path the message text is set, but SystemMSG1 and SystemMSG2 are not made
-            ' visible here.
             theMessage.MessageType = (TypMessages.WarningMessage)
             theMessage.TextMessage = "Please select a node to enable/disable"
             theMessage2.MessageType = (TypMessages.WarningMessage)
             theMessage2.TextMessage = "Please select a node to enable/disable"
+            SystemMSG1.Visible = True
+            SystemMSG2.Visible = True
         End If
         SetReturn(MenuItem)
     End Sub

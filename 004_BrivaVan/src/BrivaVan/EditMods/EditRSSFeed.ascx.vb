@@ -543,6 +543,8 @@ Partial Public Class EditRSSFeed
             Me.theMessage.TextMessage = "Please select a RSS Feeds to enable/disable"
             Me.theMessage2.MessageType = TypMessages.Normal
             Me.theMessage2.TextMessage = "Please select a RSS Feeds to enable/disable"
+            Me.SystemMSG1.Visible = True
+            Me.SystemMSG2.Visible = True
         End If
         ' The pane is hidden whether or not a feed was selected.
         Me.EditRSSPane.Visible = False

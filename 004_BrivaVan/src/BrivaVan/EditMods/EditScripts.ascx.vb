@@ -673,6 +673,8 @@ Namespace BrivaVan.EditMods
                 theMessage.TextMessage = "Please select a Script to enable/disable"
                 theMessage2.MessageType = TypMessages.Failure
                 theMessage2.TextMessage = "Please select a Script to enable/disable"
+                SystemMSG1.Visible = True
+                SystemMSG2.Visible = True
             End If
             SetReturn()
         End Sub

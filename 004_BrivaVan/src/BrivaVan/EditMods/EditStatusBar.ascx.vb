@@ -915,6 +915,8 @@ Public Class EditStatusBar
             Me.theMessage.TextMessage = "Please select a item to enable/disable"
             Me.theMessage2.MessageType = beldaVan.TypMessages.Failure
             Me.theMessage2.TextMessage = "Please select a item to enable/disable"
+            Me.SystemMSG1.Visible = True
+            Me.SystemMSG2.Visible = True
         End If
         Call SetReturn(StatusItem)
     End Sub
@@ -1301,6 +1303,8 @@ Public Class EditStatusBar
             Me.theMessage.TextMessage = "Please select a StatusBar to enable/disable"
             Me.theMessage2.MessageType = beldaVan.TypMessages.Failure
             Me.theMessage2.TextMessage = "Please select a StatusBar to enable/disable"
+            Me.SystemMSG1.Visible = True
+            Me.SystemMSG2.Visible = True
         End If
         Call SetReturn(0)
     End Sub
