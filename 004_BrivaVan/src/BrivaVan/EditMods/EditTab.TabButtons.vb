@@ -127,9 +127,9 @@ Namespace BrivaVan.EditMods
                     ' the database.
                     tit.Text = "All Users"
                     tit.Value = "ALL"
-                    ' Selection is by substring search. An entry is ticked whenever its code
-                    ' appears anywhere in AuthorizedRoles. For example, a stored value containing
-                    ' "ALL" ticks "All Users" wherever the text occurs.
+                    ' "All Users" is ticked by substring search: a stored value containing "ALL"
+                    ' ticks it wherever the text occurs. A role is ticked only when its code is
+                    ' one of the ';'-separated entries of AuthorizedRoles.
                     If CStr(dr.Item("AuthorizedRoles")).LastIndexOf("ALL") > -1 Then tit.Selected = True
                     mViewRoles.Items.Add(tit)
                     ' Each role is added before its Selected flag is set. The flag is still
@@ -140,7 +140,7 @@ Namespace BrivaVan.EditMods
                         titrole.Text = CStr(drrole.Item("RoleName"))
                         titrole.Value = drrole.Item("RoleCode").ToString
                         mViewRoles.Items.Add(titrole)
-                        If CStr(dr.Item("AuthorizedRoles")).LastIndexOf(titrole.Value) > -1 Then titrole.Selected = True
+                        If Array.IndexOf(CStr(dr.Item("AuthorizedRoles")).Split(";"c), titrole.Value) > -1 Then titrole.Selected = True
                     Loop
                     If Not (drrole Is Nothing) Then
                         drrole.Close()

@@ -111,9 +111,8 @@ Partial Public Class EditToolbar
                 itemx = New ListItem
                 itemx.Text = "All Users"
                 itemx.Value = "ALL"
-                ' A role counts as granted whenever its code appears anywhere in the stored
-                ' AuthorizedRoles text, because this is a substring search rather than a split on
-                ' separators. "ALL" anywhere ticks the All Users box.
+                ' "ALL" anywhere in the stored AuthorizedRoles text ticks the All Users box. A
+                ' role counts as granted only when its code is one of the ';'-separated entries.
                 If (CStr(dr("AuthorizedRoles")).LastIndexOf("ALL") > -1) Then
                     itemx.Selected = True
                 End If
@@ -127,9 +126,9 @@ Partial Public Class EditToolbar
                     item2.Text = dr2.Item("RoleName")
                     item2.Value = dr2.Item("RoleCode").ToString
                     Checkboxlist1.Items.Add(item2)
-                    ' The same substring rule applies to every role code, so each code's text
-                    ' decides which boxes come up ticked for this item.
-                    If (CStr(dr("AuthorizedRoles")).LastIndexOf(item2.Value) > -1) Then
+                    ' Each role code is looked up among the ';'-separated entries, so a code
+                    ' inside a longer one does not tick its box.
+                    If Array.IndexOf(CStr(dr("AuthorizedRoles")).Split(";"c), item2.Value) > -1 Then
                         item2.Selected = True
                     End If
                 End While

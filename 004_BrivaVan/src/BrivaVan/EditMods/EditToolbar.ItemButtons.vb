@@ -375,8 +375,8 @@ Partial Public Class EditToolbar
                 ' CStr raises an exception if AuthorizedRoles is DBNull, so the column must always
                 ' hold a string, even an empty one.
                 Dim al As String = CStr(dr("AuthorizedRoles"))
-                ' "ALL" marks the item as visible to every user. The same substring search
-                ' applies, so "ALL" anywhere in the string checks "All Users".
+                ' "ALL" marks the item as visible to every user. This is a substring search, so
+                ' "ALL" anywhere in the string checks "All Users".
                 If al.LastIndexOf("ALL") > -1 Then
                     li.Selected = True
                 End If
@@ -386,10 +386,9 @@ Partial Public Class EditToolbar
                     li2.Text = dropRoles("RoleName")
                     li2.Value = dropRoles("RoleCode").ToString
                     mViewRoles.Items.Add(li2)
-                    ' Matching is by substring, not by separate tokens. A role code that appears
-                    ' anywhere inside AuthorizedRoles, including inside a longer code, gets its
-                    ' box checked.
-                    If al.LastIndexOf(li2.Value) > -1 Then
+                    ' A role's box is checked only when its code is one of the ';'-separated
+                    ' entries of AuthorizedRoles, not when it stands inside a longer code.
+                    If Array.IndexOf(al.Split(";"c), li2.Value) > -1 Then
                         li2.Selected = True
                     End If
                 Loop
