@@ -836,8 +836,8 @@ Public Class EditTreeBar
                     ccSelectType.Connection = CStr(Me.Context.Items("connectionString"))
                     ccSelectType.PortalID = CInt(TreePortal.SelectedValue)
                     ccSelectType.PortalSelect = CInt(ReturnInt(Me.Context.Items("Common.PortalID"), -1))
-                    ccSelectType.SectionID = dtrTreeBar.Item("NodeType")
-                    ccSelectType.SectionType = dtrTreeBar.Item("NodeItemID")
+                    ccSelectType.SectionID = dtrTreeBar.Item("NodeItemID")
+                    ccSelectType.SectionType = dtrTreeBar.Item("NodeType")
                     tispCountType.Text = dtrTreeBar.Item("spCountType")
                     tiFilterType.SetType( _
                         dtrTreeBar.Item("Filter"), CInt(curTreeType.Text), CInt(TreePortal.SelectedValue), "Not Applicable", False, False)
