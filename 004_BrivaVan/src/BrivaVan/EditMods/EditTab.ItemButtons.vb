@@ -257,7 +257,7 @@ Partial Public Class EditTab
     ''' handler.
     ''' </summary>
     Private Sub TabItemDeleteBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles TabItemDeleteBtn.Click
-        If Not TabItemList.SelectedItem Is Nothing Then
+        If Not TabItemList.SelectedItem Is Nothing AndAlso IsNumeric(TabItemList.SelectedValue) Then
             objHub.Tab.DeleteTabItem(CInt(TabItemList.SelectedValue))
             theMessage.MessageType = TypMessages.Completed
             theMessage.TextMessage = "Tab Item deleted"

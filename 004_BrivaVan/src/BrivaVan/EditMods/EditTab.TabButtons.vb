@@ -349,8 +349,7 @@ Namespace BrivaVan.EditMods
     ''' anything was selected.
     ''' </summary>
     Private Sub TabListDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles TabListDeleteBtn.Click
-        If Not (TabListList.SelectedItem Is Nothing) Then
-            ' CType throws InvalidCastException if the selected value is not numeric.
+        If Not (TabListList.SelectedItem Is Nothing) AndAlso IsNumeric(TabListList.SelectedValue) Then
             objHub.Tab.DeleteTabList(CType(TabListList.SelectedValue, Integer))
             theMessage.MessageType = TypMessages.Confirm
             theMessage.TextMessage = "Tab List deleted"

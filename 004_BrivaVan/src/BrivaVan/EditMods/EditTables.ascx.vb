@@ -658,7 +658,7 @@ Namespace BrivaVan.EditMods
 
         Private Sub CellDeleteBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles CellDeleteBtn.Click
 
-            If Not Me.CellList.SelectedItem Is Nothing Then
+            If Not Me.CellList.SelectedItem Is Nothing AndAlso IsNumeric(Me.CellList.SelectedValue) Then
                 ' delete cell
                 Me.objHub.CustomTable.DeleteCustomCells(CInt(Me.CellList.SelectedValue))
                 Me.theMessage.MessageType = TypMessages.Success
@@ -686,7 +686,7 @@ Namespace BrivaVan.EditMods
 
         Private Sub RowDeleteBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles RowDeleteBtn.Click
 
-            If Not Me.RowList.SelectedItem Is Nothing Then
+            If Not Me.RowList.SelectedItem Is Nothing AndAlso IsNumeric(Me.RowList.SelectedValue) Then
                 ' delete Row
                 Me.objHub.CustomTable.DeleteCustomRows(CInt(Me.RowList.SelectedValue))
                 Me.theMessage.MessageType = TypMessages.Success

@@ -285,7 +285,7 @@ Partial Public Class EditToolbar
     End Sub
 
     Private Sub ToolBarDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolBarDeleteBtn.Click
-        If Not ToolBarList.SelectedItem Is Nothing Then
+        If Not ToolBarList.SelectedItem Is Nothing AndAlso IsNumeric(ToolBarList.SelectedValue) Then
             objHub.ToolBar.DeleteToolBar(ToolBarList.SelectedValue)
             theMessage.MessageType = TypMessages.Success
             theMessage.TextMessage = "ToolItem List deleted"

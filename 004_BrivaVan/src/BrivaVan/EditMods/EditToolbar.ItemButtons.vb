@@ -255,7 +255,7 @@ Partial Public Class EditToolbar
     ''' is removed.
     ''' </summary>
     Private Sub ToolItemDeleteBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolItemDeleteBtn.Click
-        If Not (ToolItemList.SelectedItem Is Nothing) Then
+        If Not (ToolItemList.SelectedItem Is Nothing) AndAlso IsNumeric(ToolItemList.SelectedValue) Then
             objHub.ToolBar.DeleteToolItem(Integer.Parse(ToolItemList.SelectedValue))
             theMessage.MessageType = TypMessages.Confirmation
             theMessage.TextMessage = "Item deleted"
@@ -484,7 +484,7 @@ Partial Public Class EditToolbar
     ''' list.
     ''' </summary>
     Private Sub ToolSubItemDeleteBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolSubItemDeleteBtn.Click
-        If Not (ToolSubItemList.SelectedItem Is Nothing) Then
+        If Not (ToolSubItemList.SelectedItem Is Nothing) AndAlso IsNumeric(ToolSubItemList.SelectedValue) Then
             objHub.ToolBar.DeleteToolSubItem(Integer.Parse(ToolSubItemList.SelectedValue))
             theMessage.MessageType = TypMessages.Confirmation
             theMessage.TextMessage = "Item deleted"

@@ -956,7 +956,7 @@ Public Class EditTreeBar
     ''' Deletes the tree chosen in TreeBarList and then rebuilds the lists.
     ''' </summary>
     Private Sub TreeBarDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles TreeBarDeleteBtn.Click
-        If Not TreeBarList.SelectedItem Is Nothing Then
+        If Not TreeBarList.SelectedItem Is Nothing AndAlso IsNumeric(TreeBarList.SelectedValue) Then
             objHub.TreeBar.DeleteTreeBar(CInt(TreeBarList.SelectedValue))
             theMessage.MessageType = beldaVan.TypMessages.Success
             theMessage.TextMessage = "Tree deleted"
