@@ -267,7 +267,7 @@ Partial Public Class EditToolbar
             theMessage.TextMessage = "Please select a item to delete first"
             theMessage2.MessageType = TypMessages.Warning
             theMessage2.TextMessage = "Please select a item to delete first"
-            EditToolBarPane.Visible = False
+            EditToolItemPane.Visible = False
         End If
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
@@ -496,7 +496,7 @@ Partial Public Class EditToolbar
             theMessage.TextMessage = "Please select a item to delete first"
             theMessage2.MessageType = TypMessages.Warning
             theMessage2.TextMessage = "Please select a item to delete first"
-            EditToolBarPane.Visible = False
+            EditToolSubItemPane.Visible = False
         End If
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
