@@ -1438,6 +1438,8 @@ Namespace BrivaVan.EditMods
                 Me.theMessage.TextMessage = "Please select a row to enable/disable"
                 Me.theMessage2.MessageType = TypMessages.Failure
                 Me.theMessage2.TextMessage = "Please select a row to enable/disable"
+                Me.SystemMSG1.Visible = True
+                Me.SystemMSG2.Visible = True
             End If
 
             SetReturn(TableItem)
@@ -1460,6 +1462,8 @@ Namespace BrivaVan.EditMods
                 Me.theMessage.TextMessage = "Please select a Table to enable/disable"
                 Me.theMessage2.MessageType = TypMessages.Failure
                 Me.theMessage2.TextMessage = "Please select a Table to enable/disable"
+                Me.SystemMSG1.Visible = True
+                Me.SystemMSG2.Visible = True
             End If
 
             SetReturn()

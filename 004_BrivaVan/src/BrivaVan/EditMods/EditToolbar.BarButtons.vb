@@ -215,6 +215,8 @@ Partial Public Class EditToolbar
             theMessage.TextMessage = "Please select a item to enable/disable"
             theMessage2.MessageType = TypMessages.Exclamation
             theMessage2.TextMessage = "Please select a item to enable/disable"
+            SystemMSG1.Visible = True
+            SystemMSG2.Visible = True
         End If
         Me.SetReturn(ToolItem)
     End Sub

@@ -891,6 +891,8 @@ Public Class EditTreeBar
             theMessage.TextMessage = "Please select a node to enable/disable"
             theMessage2.MessageType = beldaVan.TypMessages.Warning
             theMessage2.TextMessage = "Please select a node to enable/disable"
+            SystemMSG1.Visible = True
+            SystemMSG2.Visible = True
         End If
         GetProperty()
     End Sub
@@ -1279,6 +1281,8 @@ Public Class EditTreeBar
             theMessage.TextMessage = "Please select a tree to enable/disable"
             theMessage2.MessageType = beldaVan.TypMessages.Warning
             theMessage2.TextMessage = "Please select a tree to enable/disable"
+            SystemMSG1.Visible = True
+            SystemMSG2.Visible = True
         End If
         GetProperty()
     End Sub
