@@ -17,6 +17,7 @@ Partial Public Class EditTab
     Private Sub TabListEditBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles TabListEditBtn.Click
         If Not TabListList.SelectedItem Is Nothing Then
             Dim myData As SqlDataReader = objHub.Tab.GetSingleTabList(CInt(TabListList.SelectedValue))
+            Try
             ' A missing reader and an empty result are handled alike: an error is shown and all
             ' three edit panes are hidden.
             If Not myData Is Nothing AndAlso myData.Read Then
@@ -126,9 +127,11 @@ Partial Public Class EditTab
                 EditTabListPane.Visible = False
                 EditTabItemPane.Visible = False
             End If
+            Finally
             ' The reader is closed on both the found and not-found paths, so every field read has
             ' to happen above this line.
             If Not myData Is Nothing Then myData.Close()
+            End Try
         Else
             theMessage.MessageType = TypMessages.Alert
             theMessage.TextMessage = "Please select a TabList to edit first"
@@ -286,6 +289,7 @@ Partial Public Class EditTab
     Private Sub TabItemEditBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles TabItemEditBtn.Click
         If Not TabItemList.SelectedItem Is Nothing Then
             Dim myData As SqlDataReader = objHub.Tab.GetSingleTabItem(CInt(TabItemList.SelectedValue))
+            Try
             If Not myData Is Nothing AndAlso myData.Read Then
                 curTabItemID.Text = myData("IDTabItem")
                 tiTitle.Text = myData("Title")
@@ -299,6 +303,7 @@ Partial Public Class EditTab
 
                 ' Roles again come from PortalList's portal, not the item's tPortalID.
                 Dim myRoles As SqlDataReader = objHub.User.GetRolesSR(CInt(PortalList.SelectedValue))
+                Try
                 tiViewRoles.Items.Clear()
                 Dim newItem As New ListItem
                 newItem.Text = "All Users"
@@ -317,7 +322,9 @@ Partial Public Class EditTab
                     ' entries.
                     If Array.IndexOf(CStr(myData("AuthorizedRoles")).Split(";"c), newItem.Value) > -1 Then newItem.Selected = True
                 End While
+                Finally
                 If Not myRoles Is Nothing Then myRoles.Close()
+                End Try
 
                 ' URL, tab, internal flag and element come from the row, but PortalID comes from
                 ' the request.
@@ -359,9 +366,11 @@ Partial Public Class EditTab
                 EditTabListPane.Visible = False
                 EditTabItemPane.Visible = False
             End If
+            Finally
             ' The roles reader is already closed. The item reader stays open until here, so all of
             ' its fields must be read before this line.
             If Not myData Is Nothing Then myData.Close()
+            End Try
         Else
             theMessage.MessageType = TypMessages.Alert
             theMessage.TextMessage = "Please select a TabList to edit first"

@@ -719,6 +719,7 @@ Namespace BrivaVan.EditMods
             If Not Me.RowList.SelectedItem Is Nothing Then
                 ' Edit Row
                 dr = Me.objHub.CustomTable.GetSingleCustomRows(CType(Me.RowList.SelectedValue, Integer))
+                Try
 
                 If Not dr Is Nothing AndAlso dr.Read Then
                     Me.curRowID.Text = dr.Item("IDCustomRows")
@@ -735,6 +736,7 @@ Namespace BrivaVan.EditMods
                     ' View auths
                     Dim dr2 As SqlClient.SqlDataReader
                     dr2 = Me.objHub.User.GetRolesSR(CType(Me.PortalList.SelectedValue, Integer))
+                    Try
                     Dim newitem As System.Web.UI.WebControls.ListItem
                     Me.crViewRoles.Items.Clear()
                     newitem = New System.Web.UI.WebControls.ListItem
@@ -755,9 +757,11 @@ Namespace BrivaVan.EditMods
                             newitem.Selected = True
                         End If
                     Loop
+                    Finally
                     If Not dr2 Is Nothing Then
                         dr2.Close()
                     End If
+                    End Try
 
                     Me.EditRowPane.Visible = True
 
@@ -773,9 +777,11 @@ Namespace BrivaVan.EditMods
                     Me.EditRowPane.Visible = False
                 End If
 
+                Finally
                 If Not dr Is Nothing Then
                     dr.Close()
                 End If
+                End Try
 
 
             Else
@@ -801,6 +807,7 @@ Namespace BrivaVan.EditMods
                 ' Edit PageLink
                 ' set values for editing
                 dr = Me.objHub.CustomTable.GetSingleCustomCells(CInt(Me.CellList.SelectedValue))
+                Try
 
                 If Not dr Is Nothing AndAlso dr.Read Then
                     ' Taking curCellID from the record makes a following save update this cell.
@@ -865,9 +872,11 @@ Namespace BrivaVan.EditMods
                     Me.EditCellPane.Visible = False
                 End If
 
+                Finally
                 If Not dr Is Nothing Then
                     dr.Close()
                 End If
+                End Try
 
 
             Else
@@ -986,6 +995,7 @@ Namespace BrivaVan.EditMods
             If IsNumeric(tTableID.Text) Then
                 ' Edit Table
                 dr = Me.objHub.CustomTable.GetSingleCustomTables(CInt(tTableID.Text))
+                Try
 
                 If Not dr Is Nothing AndAlso dr.Read Then
                     ' Copying tTableID into curTableID makes a following save update this table
@@ -1021,6 +1031,7 @@ Namespace BrivaVan.EditMods
                     ' View auths
                     Dim dr2 As SqlClient.SqlDataReader
                     dr2 = Me.objHub.User.GetRolesSR(CType(Me.PortalList.SelectedValue, Integer))
+                    Try
                     Dim newitem As System.Web.UI.WebControls.ListItem
                     Me.ctViewRoles.Items.Clear()
                     newitem = New System.Web.UI.WebControls.ListItem
@@ -1041,9 +1052,11 @@ Namespace BrivaVan.EditMods
                             newitem.Selected = True
                         End If
                     Loop
+                    Finally
                     If Not dr2 Is Nothing Then
                         dr2.Close()
                     End If
+                    End Try
 
                     Me.EditTablePane.Visible = True
 
@@ -1059,9 +1072,11 @@ Namespace BrivaVan.EditMods
                     Me.EditTablePane.Visible = False
                 End If
 
+                Finally
                 If Not dr Is Nothing Then
                     dr.Close()
                 End If
+                End Try
 
 
             Else

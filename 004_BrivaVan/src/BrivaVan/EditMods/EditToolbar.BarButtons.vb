@@ -311,6 +311,7 @@ Partial Public Class EditToolbar
     Private Sub ToolBarEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolBarEditBtn.Click
         If Not ToolBarList.SelectedItem Is Nothing Then
             Dim dr As SqlDataReader = objHub.ToolBar.GetSingleToolBar(ToolBarList.SelectedValue)
+            Try
 
             If Not dr Is Nothing AndAlso dr.Read Then
 
@@ -371,8 +372,10 @@ Partial Public Class EditToolbar
                 EditToolBarPane.Visible = False
             End If
 
+            Finally
             ' The reader is closed on both the success path and the failure path.
             If Not dr Is Nothing Then dr.Close()
+            End Try
         Else
             theMessage.MessageType = TypMessages.Exclamation
             theMessage.TextMessage = "Please select a ToolBar to edit first"

@@ -980,9 +980,9 @@ Public Class EditTreeBar
     ''' Loads the chosen tree into the pane and makes it current.
     ''' </summary>
     Private Sub TreeBarEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles TreeBarEditBtn.Click
+        Dim dtrTreeBar As SqlClient.SqlDataReader = Nothing
         Try
             If Not TreeBarList.SelectedItem Is Nothing Then
-                Dim dtrTreeBar As SqlClient.SqlDataReader
                 dtrTreeBar = objHub.TreeBar.GetSingleTreeBarSR(CInt(TreeBarList.SelectedValue))
                 If Not dtrTreeBar Is Nothing AndAlso dtrTreeBar.Read Then
                     IDTreeBar = dtrTreeBar.Item("IDTreeBar")
@@ -1053,6 +1053,7 @@ Public Class EditTreeBar
             SystemMSG2.Visible = True
             GetProperty()
         Catch e3 As Exception
+            If Not dtrTreeBar Is Nothing Then dtrTreeBar.Close()
             Exceptionmanager.Publish(e3, AdditionalInfo.SetInfo(Context))
         End Try
     End Sub
