@@ -367,6 +367,9 @@ Public Class EditTitleBar
                 Me.EnumGrid.PageSize = 10
             End If
         End If
+        If Me.EnumGrid.CurrentPageIndex > 0 And Me.EnumGrid.CurrentPageIndex * Me.EnumGrid.PageSize >= intCount Then
+            Me.EnumGrid.CurrentPageIndex = Math.Max(0, (intCount - 1) \ Me.EnumGrid.PageSize)
+        End If
         ' Bind only after PageSize and CurrentPageIndex are set. The PageCount read by the pager
         ' checks below comes from this bind.
         Me.EnumGrid.DataBind()

@@ -493,6 +493,9 @@ Public Class EditTreeBar
                 EnumGrid.PageSize = 10
             End If
         End If
+        If EnumGrid.CurrentPageIndex > 0 And EnumGrid.CurrentPageIndex * EnumGrid.PageSize >= totItems Then
+            EnumGrid.CurrentPageIndex = Math.Max(0, (totItems - 1) \ EnumGrid.PageSize)
+        End If
         ' CurrentPageIndex and PageSize must be set before DataBind, and PageCount is only valid
         ' after it.
         EnumGrid.DataBind()
