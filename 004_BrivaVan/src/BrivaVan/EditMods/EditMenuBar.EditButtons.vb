@@ -212,8 +212,8 @@ Partial Public Class EditMenuBar
                 miSelectType.Connection = Context.Items("connectionString")
                 miSelectType.PortalID = CInt(TreePortal.SelectedValue)
                 miSelectType.PortalSelect = ReturnInt(Context.Items("Common.PortalID"), -1)
-                miSelectType.SectionID = CInt(dr("tabType"))
-                miSelectType.SectionType = CInt(dr("tabItemID"))
+                miSelectType.SectionID = CInt(dr("tabItemID"))
+                miSelectType.SectionType = CInt(dr("tabType"))
 
                 ' ***** Set span count *************************************
                 mispCountType.Text = CStr(dr("spCountType"))

@@ -860,8 +860,8 @@ Public Class EditStatusBar
                 Me.siSelectType.Connection = CStr(Me.Context.Items("connectionString"))
                 Me.siSelectType.PortalID = CType(Me.StatusPortals.SelectedValue, Int32)
                 Me.siSelectType.PortalSelect = ReturnInt(Me.Context.Items("Common.PortalID"), -1)
-                Me.siSelectType.SectionID = CType(dr("StatusType"), Int32)
-                Me.siSelectType.SectionType = CType(dr("StatusItemID"), Int32)
+                Me.siSelectType.SectionID = CType(dr("StatusItemID"), Int32)
+                Me.siSelectType.SectionType = CType(dr("StatusType"), Int32)
 
                 Me.EditStatusItemPane.Visible = True
                 Me.theMessage.MessageType = beldaVan.TypMessages.Warning
