@@ -163,16 +163,16 @@ Namespace Settings
                                 If configSettings("fileName") <> "" Then
                                     dPath = configSettings("fileName")
                                 Else
-                                    ' Day, month and year are joined with no padding or
-                                    ' separators, e.g. day 5 of month 3 gives "53" followed by the
-                                    ' four-digit year, then ".xml".
-                                    dPath &= "\logs\" & Now.Day & Now.Month & Now.Year & ".xml"
+                                    ' Two-digit day, two-digit month and the four-digit year are
+                                    ' joined with no separators, e.g. day 5 of month 3 gives "0503"
+                                    ' followed by the year, then ".xml".
+                                    dPath &= "\logs\" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
                                 End If
                             Catch ex As Exception
-                                dPath &= "\logs\" & Now.Day & Now.Month & Now.Year & ".xml"
+                                dPath &= "\logs\" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
                             End Try
                         Else
-                            dPath &= "\logs\" & Now.Day & Now.Month & Now.Year & ".xml"
+                            dPath &= "\logs\" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
                         End If
 
                         Try
