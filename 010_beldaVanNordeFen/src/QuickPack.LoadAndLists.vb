@@ -58,9 +58,9 @@ Partial Public Class QuickPack
                 Dim xmlLog As XmlDocument = New XmlDocument
                 Dim elemlog As XmlElement, elemroot As XmlElement, elemItem As XmlElement
                 If Not Directory.Exists(AppPath & "\logs") Then Directory.CreateDirectory(AppPath & "\logs")
-                ' The file name joins day, month and year without padding, so 5 March 2024 gives
-                ' "532024.xml". Every save on the same day appends to that one file.
-                AppPath &= "\logs\" & Now.Day & Now.Month & Now.Year & ".xml"
+                ' The file name joins two-digit day, two-digit month and year, so 5 March 2024
+                ' gives "05032024.xml". Every save on the same day appends to that one file.
+                AppPath &= "\logs\" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
                 If File.Exists(AppPath) Then
                     Try
                         ' An existing file that fails to load is left out. The document stays
