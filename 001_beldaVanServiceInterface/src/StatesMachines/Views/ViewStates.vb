@@ -203,7 +203,7 @@ Namespace StatesMachines.Views
                 Machine.qPack.ConnectionString = Machine.curTBList.ConnectionString
                 '1) Create a (phone book) table of all table names in the database
                 If Not Machine.curTBList.Reload("Reloading table references...") Then
-                    MessageBox.Show(Me, "Unable to load tables into memory.", _
+                    MessageBox.Show(Machine.ownerWindow, "Unable to load tables into memory.", _
                         "Table Manager", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If
