@@ -40,8 +40,8 @@ End Class
 
     Public Overrides Sub MessageReceived(ByVal message As Object, ByVal source As IMessageSource)
 
+        Dim objService As ServiceProcess.ServiceController = Nothing
         Try
-            Dim objService As ServiceProcess.ServiceController = Nothing
             If objService Is Nothing Then
                 ' A missing or empty name falls back to the default service name.
                 If (Machine.ServiceName Is Nothing) OrElse Machine.ServiceName.Length = 0 Then
@@ -86,6 +86,8 @@ End Class
             Machine.ServiceState.ToolTipText = Machine.ServiceStatus.Text
             ' A failed check leaves this state and does not come back to it.
             NextState("stateEndCheckService")
+        Finally
+            If Not objService Is Nothing Then objService.Dispose()
         End Try
     End Sub
 
