@@ -115,14 +115,16 @@ Namespace StatesMachines.Views
 
 
         ''' <summary>
-        ''' Cancel goes to SetProgress handlers as received, without being seeded from CancelMe, so
-        ''' only a handler can stop this calculation.
+        ''' Cancel is seeded from CancelMe before it goes to SetProgress handlers, so the status bar
+        ''' Cancel also stops this calculation; a handler may set it too.
         ''' </summary>
         Private Sub objSPSelect_ProgressEvent(ByVal Record As Integer, ByVal Total As Integer, ByRef Cancel As Boolean) Handles objSPSelect.ProgressEvent
+            Cancel = CancelMe
             RaiseEvent SetProgress(Record, "Calculating SP conflicts amoung configurations", Total, Cancel)
         End Sub
 
         Private Sub objTableSelect_ProgressEvent(ByVal Record As Integer, ByVal Total As Integer, ByRef Cancel As Boolean) Handles objTableSelect.ProgressEvent
+            Cancel = CancelMe
             RaiseEvent SetProgress(Record, "Calculating Table conflicts amoung configurations", Total, Cancel)
         End Sub
 
