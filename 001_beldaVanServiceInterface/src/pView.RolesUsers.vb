@@ -207,12 +207,15 @@ Partial Public Class pView
         Try
 
             ' With no selection, both remove and delete commands are disabled, since both need a
-            ' selected user.
+            ' selected user. An empty selection only gets the message, because nothing turns
+            ' these commands back on.
             If Me.GridEX1.SelectedItems Is Nothing Then
                 MessageBox.Show(Me, "Select a user before trying to remove one.", "User Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 mnuUserRemove.Enabled() = False
                 mnuUserDelete.Enabled() = False
 
+            ElseIf Me.GridEX1.SelectedItems.Count = 0 Then
+                MessageBox.Show(Me, "Select a user before trying to remove one.", "User Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 ' Confirmation comes before any membership row is removed.
                 If MessageBox.Show("Are you sure you want to remove the user?", "User Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then Exit Sub
@@ -324,6 +327,8 @@ Partial Public Class pView
                 MessageBox.Show(Me, "Select a user before trying to delete one.", "User Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 mnuUserRemove.Enabled = False
                 mnuUserDelete.Enabled = False
+            ElseIf Me.GridEX1.SelectedItems.Count = 0 Then
+                MessageBox.Show(Me, "Select a user before trying to delete one.", "User Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 ' Confirmation comes before any account is deleted.
                 If MessageBox.Show("Are you sure you want to delete the user?", "User Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then Exit Sub
@@ -365,6 +370,8 @@ Partial Public Class pView
                 MessageBox.Show(Me, "Select a user before trying to set password.", "User Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 mnuUserRemove.Enabled() = False
                 mnuUserDelete.Enabled() = False
+            ElseIf Me.GridEX1.SelectedItems.Count = 0 Then
+                MessageBox.Show(Me, "Select a user before trying to set password.", "User Manager", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 ' The password is reset for a single user only. With more than one selection
                 ' nothing is changed.
