@@ -1000,9 +1000,9 @@ Namespace BrivaVan.EditMods
                     li = New System.Web.UI.WebControls.ListItem
                     li.Text = "All Users"
                     li.Value = "ALL"
-                    ' AuthorizedViewRoles is the semicolon list built in updateGroup_Click. An
-                    ' entry is ticked when its value occurs anywhere in that string, so "ALL;ADM;"
-                    ' ticks All Users and ADM.
+                    ' AuthorizedViewRoles is the semicolon list built in updateGroup_Click. All
+                    ' Users is ticked when "ALL" occurs anywhere in that string, a role when its
+                    ' value is one of its entries, so "ALL;ADM;" ticks All Users and ADM.
                     If CType(theReader("AuthorizedViewRoles"), String).LastIndexOf("ALL") > -1 Then
                         li.Selected = True
                     End If
@@ -1012,7 +1012,7 @@ Namespace BrivaVan.EditMods
                         vspace.Text = CType(theReader2("RoleName"), String)
                         vspace.Value = theReader2("RoleCode").ToString
                         gViewRoles.Items.Add(vspace)
-                        If CType(theReader("AuthorizedViewRoles"), String).LastIndexOf(vspace.Value) > -1 Then
+                        If Array.IndexOf(CType(theReader("AuthorizedViewRoles"), String).Split(";"c), vspace.Value) > -1 Then
                             vspace.Selected = True
                         End If
                     End While

@@ -183,8 +183,8 @@ Namespace BrivaVan.Manage
                     newItem.Text = "All Users"
                     newItem.Value = "ALL"
                     ' The stored list is the semicolon-terminated string built in
-                    ' updateGroup_Click, for example "ALL;3;". An entry is ticked when its value
-                    ' appears anywhere in that string, because the match is by substring.
+                    ' updateGroup_Click, for example "ALL;3;". All Users is ticked when "ALL"
+                    ' appears anywhere in that string, a role when its value is one of its entries.
                     If CStr(objReader.Item("AuthorizedViewRoles")).LastIndexOf("ALL") > -1 Then
                         newItem.Selected = True
                     End If
@@ -196,7 +196,7 @@ Namespace BrivaVan.Manage
                         objRoleItem.Value = objReaderRoles("RoleCode").ToString
                         gViewRoles.Items.Add(objRoleItem)
 
-                        If CStr(objReader.Item("AuthorizedViewRoles")).LastIndexOf(objRoleItem.Value) > -1 Then
+                        If Array.IndexOf(CStr(objReader.Item("AuthorizedViewRoles")).Split(";"c), objRoleItem.Value) > -1 Then
                             objRoleItem.Selected = True
                         End If
                     Loop

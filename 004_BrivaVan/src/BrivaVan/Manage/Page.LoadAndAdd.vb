@@ -75,10 +75,9 @@ Namespace BrivaVan.Manage
                         ' AuthorizedRoles string.
                         objRole.Value = CStr(TheRoles.Item("RoleCode").ToString)
                         Me.pViewRoles.Items.Add(objRole)
-                        ' A role is ticked when its code occurs anywhere inside the stored
-                        ' AuthorizedRoles text. This is the same substring test as for ALL, with
-                        ' no delimiter check.
-                        If CStr(dr.Item("AuthorizedRoles")).LastIndexOf(objRole.Value) > -1 Then
+                        ' A role is ticked only when its code is one of the ';'-separated
+                        ' entries of the stored AuthorizedRoles text.
+                        If Array.IndexOf(CStr(dr.Item("AuthorizedRoles")).Split(";"c), objRole.Value) > -1 Then
                             objRole.Selected = True
                         End If
                     End While

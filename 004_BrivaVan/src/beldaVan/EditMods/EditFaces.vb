@@ -319,9 +319,9 @@ Namespace beldaVan.EditMods
                 mListItem = New ListItem
                 mListItem.Text = "All Users"
                 mListItem.Value = "ALL"
-                ' Roles are matched by substring, so a code found anywhere in the stored string
-                ' counts. With stored roles "12", the roles coded "1" and "2" are also ticked. The
-                ' view roles below are matched the same way.
+                ' "ALL" is matched by substring. A role is ticked only when its code is one of the
+                ' ';'-separated entries, so with stored roles "12;" the roles coded "1" and "2" are
+                ' not. The view roles below are matched the same way.
                 If CStr(dbModules("AuthorizedEditRoles")).LastIndexOf("ALL") > -1 Then mListItem.Selected = True
                 mEditRoles.Items.Add(mListItem)
                 While dbPortData.Read
@@ -329,7 +329,7 @@ Namespace beldaVan.EditMods
                     mListItem.Text = dbPortData("RoleName")
                     mListItem.Value = dbPortData("RoleCode").ToString
                     mEditRoles.Items.Add(mListItem)
-                    If CStr(dbModules("AuthorizedEditRoles")).LastIndexOf(mListItem.Value) > -1 Then mListItem.Selected = True
+                    If Array.IndexOf(CStr(dbModules("AuthorizedEditRoles")).Split(";"c), mListItem.Value) > -1 Then mListItem.Selected = True
                 End While
                 If dbPortData IsNot Nothing Then dbPortData.Close()
                 Dim dbOtherFaceData As SqlDataReader = objHub.User.GetRolesSR(CInt(FacePortals.SelectedValue))
@@ -346,7 +346,7 @@ Namespace beldaVan.EditMods
                     mOtherListItem.Text = dbOtherFaceData("RoleName")
                     mOtherListItem.Value = dbOtherFaceData("RoleCode").ToString
                     mViewRoles.Items.Add(mOtherListItem)
-                    If CStr(dbModules("AuthorizedViewRoles")).LastIndexOf(mOtherListItem.Value) > -1 Then mOtherListItem.Selected = True
+                    If Array.IndexOf(CStr(dbModules("AuthorizedViewRoles")).Split(";"c), mOtherListItem.Value) > -1 Then mOtherListItem.Selected = True
                 End While
                 If dbOtherFaceData IsNot Nothing Then dbOtherFaceData.Close()
 

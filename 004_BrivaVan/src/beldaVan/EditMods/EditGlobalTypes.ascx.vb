@@ -471,9 +471,8 @@ Namespace beldaVan.EditMods
                         li = New ListItem
                         li.Text = "All Users"
                         li.Value = "ALL"
-                        ' Role matching is a substring search of the stored string. Any code whose
-                        ' text occurs anywhere in AuthorizedRoles is ticked, including as part of
-                        ' a longer code.
+                        ' "ALL" is found by a substring search of the stored string. A role code is
+                        ' ticked only when it is one of the ';'-separated entries of AuthorizedRoles.
                         If CStr(dr("AuthorizedRoles")).LastIndexOf("ALL") > -1 Then li.Selected = True
                         igViewRoles.Items.Add(li)
 
@@ -482,7 +481,7 @@ Namespace beldaVan.EditMods
                             ListRoles2.Text = dr2("RoleName")
                             ListRoles2.Value = dr2("RoleCode").ToString
                             igViewRoles.Items.Add(ListRoles2)
-                            If CStr(dr("AuthorizedRoles")).LastIndexOf(ListRoles2.Value) > -1 Then ListRoles2.Selected = True
+                            If Array.IndexOf(CStr(dr("AuthorizedRoles")).Split(";"c), ListRoles2.Value) > -1 Then ListRoles2.Selected = True
                         End While
                         If Not dr2 Is Nothing Then dr2.Close()
 
@@ -721,7 +720,7 @@ Namespace beldaVan.EditMods
                         ListRoles2.Text = dr2("RoleName")
                         ListRoles2.Value = dr2("RoleCode").ToString
                         mgViewRoles.Items.Add(ListRoles2)
-                        If CStr(dr("AuthorizedRoles")).LastIndexOf(ListRoles2.Value) > -1 Then ListRoles2.Selected = True
+                        If Array.IndexOf(CStr(dr("AuthorizedRoles")).Split(";"c), ListRoles2.Value) > -1 Then ListRoles2.Selected = True
                     End While
                     If Not dr2 Is Nothing Then dr2.Close()
 

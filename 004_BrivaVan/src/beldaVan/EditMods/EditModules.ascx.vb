@@ -948,10 +948,10 @@ Namespace beldaVan.EditMods
                         pointer = New ListItem
                         pointer.Text = "All Users"
                         pointer.Value = "ALL"
-                        ' A role counts as selected when its code appears anywhere in the stored
-                        ' list, which updateModules writes as codes joined with trailing
-                        ' semicolons, such as "ALL;EDIT;". The view-role list below follows the
-                        ' same rule.
+                        ' "ALL" counts when it appears anywhere in the stored list, a role when
+                        ' its code is one of the list's entries; updateModules writes the list as
+                        ' codes joined with trailing semicolons, such as "ALL;EDIT;". The view-role
+                        ' list below follows the same rule.
                         If CStr(DR.Item("AuthorizedEditRoles")).LastIndexOf("ALL") > -1 Then pointer.Selected = True
                         mEditRoles.Items.Add(pointer)
                         While DR2.Read
@@ -959,7 +959,7 @@ Namespace beldaVan.EditMods
                             pointer2.Text = DR2.Item("RoleName")
                             pointer2.Value = DR2.Item("RoleCode").ToString
                             mEditRoles.Items.Add(pointer2)
-                            If CStr(DR.Item("AuthorizedEditRoles")).LastIndexOf(pointer2.Value) > -1 Then pointer2.Selected = True
+                            If Array.IndexOf(CStr(DR.Item("AuthorizedEditRoles")).Split(";"c), pointer2.Value) > -1 Then pointer2.Selected = True
                         End While
                         If Not DR2 Is Nothing Then DR2.Close()
 
@@ -975,7 +975,7 @@ Namespace beldaVan.EditMods
                             pointer4.Text = DR3.Item("RoleName")
                             pointer4.Value = DR3.Item("RoleCode").ToString
                             mViewRoles.Items.Add(pointer4)
-                            If CStr(DR.Item("AuthorizedViewRoles")).LastIndexOf(pointer4.Value) > -1 Then pointer4.Selected = True
+                            If Array.IndexOf(CStr(DR.Item("AuthorizedViewRoles")).Split(";"c), pointer4.Value) > -1 Then pointer4.Selected = True
                         End While
                         If Not DR3 Is Nothing Then DR3.Close()
 

@@ -37,8 +37,8 @@ Namespace beldaVan.EditMods
                         CanView = New ListItem
                         CanView.Text = "All Users"
                         CanView.Value = "ALL"
-                        ' "ALL" in AuthorizedRoles stands for every user and is matched the same
-                        ' substring way as the role codes.
+                        ' "ALL" in AuthorizedRoles stands for every user and is matched by
+                        ' substring search.
                         If CStr(thePage("AuthorizedRoles")).LastIndexOf("ALL") > -1 Then CanView.Selected = True
                         pViewRoles.Items.Add(CanView)
                         While TheRoles.Read()
@@ -46,10 +46,9 @@ Namespace beldaVan.EditMods
                             User.Text = TheRoles("RoleName")
                             User.Value = TheRoles("RoleCode").ToString
                             pViewRoles.Items.Add(User)
-                            ' A role is ticked when its code appears anywhere inside the
-                            ' AuthorizedRoles text, by substring search and not by splitting the
-                            ' list.
-                            If CStr(thePage("AuthorizedRoles")).LastIndexOf(User.Value) > -1 Then User.Selected = True
+                            ' A role is ticked only when its code is one of the ';'-separated
+                            ' entries of the AuthorizedRoles text.
+                            If Array.IndexOf(CStr(thePage("AuthorizedRoles")).Split(";"c), User.Value) > -1 Then User.Selected = True
                         End While
                         If Not TheRoles Is Nothing Then TheRoles.Close()
 

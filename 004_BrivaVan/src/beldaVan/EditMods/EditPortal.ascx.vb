@@ -316,8 +316,8 @@ Public Class EditPortal
                     ' portal's own roles.
                     chk.Text = "All Users"
                     chk.Value = "ALL"
-                    ' A role is pre-checked when its code occurs anywhere in the stored
-                    ' AuthorizedViewRoles string.
+                    ' All Users is pre-checked when "ALL" occurs anywhere in the stored
+                    ' AuthorizedViewRoles string, a role when its code is one of its entries.
                     If CStr(objread.Item("AuthorizedViewRoles")).LastIndexOf("ALL") > -1 Then chk.Selected = True
                     Me.pViewRoles.Items.Add(chk)
 
@@ -326,7 +326,7 @@ Public Class EditPortal
                         chk.Text = CStr(objread4.Item("RoleName"))
                         chk.Value = objread4.Item("RoleCode").ToString()
                         Me.pViewRoles.Items.Add(chk)
-                        If CStr(objread.Item("AuthorizedViewRoles")).LastIndexOf(chk.Value) > -1 Then chk.Selected = True
+                        If Array.IndexOf(CStr(objread.Item("AuthorizedViewRoles")).Split(";"c), chk.Value) > -1 Then chk.Selected = True
                     End While
                     ' The role reader is closed before the dropdowns are filled, while the portal
                     ' reader stays open for the fields below.

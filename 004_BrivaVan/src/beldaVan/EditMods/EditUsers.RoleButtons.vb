@@ -360,9 +360,8 @@ Namespace beldaVan.EditMods
                     [global] = New ListItem
                     [global].Text = "All Users"
                     [global].Value = "ALL"
-                    ' A role counts as authorized when its code appears anywhere in the
-                    ' AuthorizedRoles text. For example, text holding "ALL" pre-selects the "All
-                    ' Users" entry.
+                    ' "ALL" anywhere in the AuthorizedRoles text pre-selects the "All Users"
+                    ' entry.
                     If CType(dr.Item("AuthorizedRoles"), String).LastIndexOf("ALL") > -1 Then
                         [global].Selected = True
                     End If
@@ -372,9 +371,9 @@ Namespace beldaVan.EditMods
                         itm.Text = newdr.Item("RoleName")
                         itm.Value = newdr.Item("RoleCode").ToString
                         mViewRoles.Items.Add(itm)
-                        ' Same substring match as for "ALL", applied to each role code of the
-                        ' portal.
-                        If CType(dr.Item("AuthorizedRoles"), String).LastIndexOf(itm.Value) > -1 Then
+                        ' Each role code of the portal counts only as one of the ';'-separated
+                        ' entries of AuthorizedRoles.
+                        If Array.IndexOf(CType(dr.Item("AuthorizedRoles"), String).Split(";"c), itm.Value) > -1 Then
                             itm.Selected = True
                         End If
                     End While
