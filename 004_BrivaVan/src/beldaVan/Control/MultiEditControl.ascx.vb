@@ -231,9 +231,8 @@ Namespace beldaVan.Control
                     If Not Me.FileUpload.PostedFile Is Nothing Then
 
                         ' The setting is joined to the file name with no separator, so it must end
-                        ' with one, e.g. "C:\Temp\" & "tmp1A.tmp". GetTempFileName also creates an
-                        ' empty file in the system temp folder; only its name is used here.
-                        tFilename = CType(Me.Context.Items("Common.TempDirectory"), String) & Path.GetFileName(Path.GetTempFileName)
+                        ' with one, e.g. "C:\Temp\" & "tmp1A.tmp".
+                        tFilename = CType(Me.Context.Items("Common.TempDirectory"), String) & Path.GetFileName(TempFileName)
 
                         Try
 
@@ -285,6 +284,14 @@ Namespace beldaVan.Control
             End If
         End Sub
 
+        Private Function TempFileName() As String
+            ' GetTempFileName also creates an empty file in the system temp folder; only its
+            ' name is used, so that file is deleted at once.
+            Dim tempName As String = Path.GetTempFileName
+            File.Delete(tempName)
+            Return tempName
+        End Function
+
         Private Function CopyExcelFile(ByVal tFilename As String) As Boolean
             Try
                 ' Overwrites the target with the blank template. Any failure returns False instead
@@ -301,13 +308,13 @@ Namespace beldaVan.Control
             Dim tCancel As Boolean
             ' The spreadsheet path, pre-filled with the blank workbook when Common.CopyExcel is
             ' True.
-            tZip = CType(Me.Context.Items("Common.TempDirectory"), String) & Path.GetFileName(Path.GetTempFileName)
+            tZip = CType(Me.Context.Items("Common.TempDirectory"), String) & Path.GetFileName(TempFileName)
 
             If CType(Me.Context.Items("Common.CopyExcel"), Boolean) Then
                 CopyExcelFile(tZip)
             End If
 
-            tFolder = CType(Me.Context.Items("Common.TempDirectory"), String) & Path.GetFileName(Path.GetTempFileName)
+            tFolder = CType(Me.Context.Items("Common.TempDirectory"), String) & Path.GetFileName(TempFileName)
             ' The handler gets the spreadsheet path, the zip path, the download name and the
             ' cancel flag, in that order.
             RaiseEvent RequestExcelDoc(tZip, tFolder, tExcel, tCancel)
@@ -321,7 +328,7 @@ Namespace beldaVan.Control
                 End If
 
                 ' An emptied zip path is replaced by a fresh temp name.
-                If tFolder.Length = 0 Then tFolder = CType(Me.Context.Items("Common.TempDirectory"), String) & Path.GetFileName(Path.GetTempFileName)
+                If tFolder.Length = 0 Then tFolder = CType(Me.Context.Items("Common.TempDirectory"), String) & Path.GetFileName(TempFileName)
                 ' Example: "Report.ZIP" becomes "Report", so the zip entry is "Report.xls" and the
                 ' download is "Report.zip". With no name, "excel" is used.
                 If tExcel Is Nothing OrElse tExcel.Length = 0 Then

@@ -596,7 +596,9 @@ Namespace beldaVan.Control
                     theMessage.TextMessage = "Can not use path modifiers."
                 ElseIf File.Exists(Server.MapPath(objFileName)) Then
                     Dim objFileLocation As String = Server.MapPath(objFileName)
-                    Dim objTemp As String = Context.Items("Common.TempDirectory") & Path.GetFileName(Path.GetTempFileName())
+                    Dim tempName As String = Path.GetTempFileName()
+                    File.Delete(tempName)
+                    Dim objTemp As String = Context.Items("Common.TempDirectory") & Path.GetFileName(tempName)
                     If objPageUtils.ZipFile(objFileLocation, objTemp, "", False) Then
                         Dim objFInfo As System.IO.FileInfo
                         objFInfo = New System.IO.FileInfo(objTemp)
