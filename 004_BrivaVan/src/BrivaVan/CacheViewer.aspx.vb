@@ -265,6 +265,9 @@ PAGETHEME:
                 cacheSize.Text = beldaVan.Core.Support.Utilities.ReturnFileSize(TotalSize)
                 If LookDS.Count > 0 Then
                     cacheGrid.Visible = True
+                    If cacheGrid.CurrentPageIndex > 0 And cacheGrid.CurrentPageIndex * cacheGrid.PageSize >= LookDS.Count Then
+                        cacheGrid.CurrentPageIndex = (LookDS.Count - 1) \ cacheGrid.PageSize
+                    End If
                     cacheGrid.DataSource = LookDS
                     cacheGrid.DataBind()
                 Else
@@ -304,6 +307,9 @@ PAGETHEME:
                 appSize.Text = beldaVan.Core.Support.Utilities.ReturnFileSize(TotalSize)
                 If LookDS.Count > 0 Then
                     appGrid.Visible = True
+                    If appGrid.CurrentPageIndex > 0 And appGrid.CurrentPageIndex * appGrid.PageSize >= LookDS.Count Then
+                        appGrid.CurrentPageIndex = (LookDS.Count - 1) \ appGrid.PageSize
+                    End If
                     appGrid.DataSource = LookDS
                     appGrid.DataBind()
                 Else
