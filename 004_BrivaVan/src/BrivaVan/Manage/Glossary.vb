@@ -467,6 +467,7 @@ Namespace BrivaVan.Manage
                 Else
                     GlossaryList.Items.Add(New ListItem("No Glossary links", "0"))
                 End If
+                If Not myData Is Nothing Then myData.Close()
                 ' Counts the link rows read for this tree item, not the words of the portal.
                 GlossaryCount.Text = ii
             End If
@@ -1006,6 +1007,8 @@ Namespace BrivaVan.Manage
                     theMessage.TextMessage = "Please select a word to enable/disable"
                     theMessage2.MessageType = TypMessages.Err
                     theMessage2.TextMessage = "Please select a word to enable/disable"
+                    SystemMSG1.Visible = True
+                    SystemMSG2.Visible = True
                 End If
 
                 SetReturn()
@@ -1150,7 +1153,7 @@ Namespace BrivaVan.Manage
                     End If
                 ElseIf tblItem.Visible Then
 
-                    Dim myData As SqlDataReader
+                    Dim myData As SqlDataReader = Nothing
                     ' Runs before the loop, and DeleteGlossaryLinks runs after it, for the same
                     ' list, word and portal. The loop in between only adds or updates links for
                     ' the tree items selected in linkList, so keep the three steps in this order.
@@ -1160,6 +1163,7 @@ Namespace BrivaVan.Manage
                     If Not linkList.SelectedItem Is Nothing AndAlso linkList.SelectedItem.Value <> "-1" Then
 
                         ' sets temporary data reader with data item from database
+                        Try
                         myData = objHub.Glossary.GetSingleGlossary(tGlossaryID.Text)
 
                         If myData.Read Then
@@ -1193,7 +1197,10 @@ Namespace BrivaVan.Manage
                                 End If
                             Next
                         End If
-                        myData.Close()
+                        Finally
+                            If Not myLinkData Is Nothing Then myLinkData.Close()
+                            If Not myData Is Nothing Then myData.Close()
+                        End Try
                     End If
 
                     objHub.Glossary.DeleteGlossaryLinks(linkGlossaryFocus.SelectedValue, tGlossaryID.Text, PortalList.SelectedValue)
@@ -2020,6 +2027,9 @@ Namespace BrivaVan.Manage
                     End If
                 End If
 
+                If displayGrid.CurrentPageIndex > 0 And displayGrid.CurrentPageIndex * displayGrid.PageSize >= ResultCount Then
+                    displayGrid.CurrentPageIndex = Math.Max(0, (ResultCount - 1) \ displayGrid.PageSize)
+                End If
                 ' binds data to the display grid object for this function
                 displayGrid.DataBind()
 
@@ -2055,6 +2065,7 @@ Namespace BrivaVan.Manage
                 ' if the find type dropdowns become not active then all values should be showing up until 
                 ' one is selected
                 ' at the least reset the page of this grid back to 0
+                ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Me.Context))
                 displayGrid.CurrentPageIndex = 0
             End Try
 
