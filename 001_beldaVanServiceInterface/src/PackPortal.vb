@@ -15,6 +15,7 @@ Public Class PackPortal
 
         InitializeComponent()
         Me._timer.SynchronizingObject = Me
+        Me._Ptimer.SynchronizingObject = Me
         ' This stays True until the first Activated. While it is True, the list fill in SetPortal
         ' and its Checked changes do not start the delayed refresh, because SetPortal calls
         ' setTables itself.
@@ -408,7 +409,6 @@ Public Class PackPortal
         End If
         Me._Ptimer.Interval = New TimeSpan(0, 0, 4).TotalMilliseconds
         Me._Ptimer.AutoReset = False
-        Me._Ptimer.SynchronizingObject = Me
         If Me._Ptimer.Enabled = True Then
             Me._Ptimer.Enabled = False
         End If
