@@ -121,7 +121,7 @@ Public MustInherit Class EditFlash
 
         ' Determine if this is the first time through
         If Not Page.IsPostBack Then
-            SetFlashPreview(-1)
+            SetFlashPreview(0)
             If Not Request("ItemID") Is Nothing Then
                 ' Integer.Parse throws when ItemID is not an integer.
                 ItemID = Integer.Parse(Request.Params("ItemID"))
@@ -464,7 +464,7 @@ Public MustInherit Class EditFlash
             tFLASHType.Text = "Unknown"
             tFLASHRelease.Text = "Unknown"
         End If
-        dr.Close()
+        If Not dr Is Nothing Then dr.Close()
     End Sub
 
     Private Sub cancelFlash_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelFlash.Click
@@ -555,8 +555,9 @@ Public MustInherit Class EditFlash
     ''' exception is published instead of thrown.
     ''' </summary>
     Private Function LoadFlash(ByVal TheID As Integer) As Boolean
+        Dim dr As SqlClient.SqlDataReader = Nothing
         Try
-            Dim dr As SqlClient.SqlDataReader = objHub.Flash.GetSingleFlash(TheID)
+            dr = objHub.Flash.GetSingleFlash(TheID)
 
             If dr.Read Then
 
@@ -596,10 +597,10 @@ Public MustInherit Class EditFlash
                 LoadFlash = True
             End If
 
-            If Not dr Is Nothing Then dr.Close()
-
         Catch exc As Exception
             ExceptionManager.Publish(exc, AdditionalInfo.SetInfo(Me.Context))
+        Finally
+            If Not dr Is Nothing Then dr.Close()
         End Try
     End Function
 
@@ -611,7 +612,12 @@ Public MustInherit Class EditFlash
             theMessage2.TextMessage = "Edit-mode enabled for the flash."
             ' The pane is hidden first. LoadFlash shows it again only when the entry is found.
             EditFlashPane.Visible = False
-            LoadFlash(CInt(tFLASHID.Text))
+            If Not LoadFlash(CInt(tFLASHID.Text)) Then
+                theMessage.MessageType = beldaVan.TypMessages.Notice
+                theMessage.TextMessage = "Flash failed to load."
+                theMessage2.MessageType = beldaVan.TypMessages.Notice
+                theMessage2.TextMessage = "Flash failed to load."
+            End If
         Else
             theMessage.MessageType = beldaVan.TypMessages.Notice
             theMessage.TextMessage = "Please select a flash to edit."
@@ -678,6 +684,7 @@ Public MustInherit Class EditFlash
     Private Sub FlashDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles FlashDeleteBtn.Click
         If IsNumeric(tFLASHID.Text) And Not tFLASHID.Text = "0" Then
             objHub.Flash.DeleteFlash(CInt(tFLASHID.Text))
+            SetFlashPreview(0)
             theMessage.MessageType = beldaVan.TypMessages.Emphasis
             theMessage.TextMessage = "The flash was deleted."
             theMessage2.MessageType = beldaVan.TypMessages.Emphasis
