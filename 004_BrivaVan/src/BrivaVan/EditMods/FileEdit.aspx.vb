@@ -69,7 +69,7 @@ Namespace BrivaVan.EditMods
                     If _portalSettings.CurrentUser.Skin.Enable And _portalSettings.ActiveElement.SkinsID = -1 And _portalSettings.IsSkinable <> False Then
                         sCssPath = CType(Context.Items("System.CurrentRoot"), String) & _portalSettings.CurrentUser.Skin.CSSPath
                         If _portalSettings.ValidateFile(sCssPath) Then
-                            pdCSS.Attributes("HREF") = _portalSettings.CurrentUser.Skin.CSSPath
+                            pdCSS.Attributes("HREF") = (CType(Context.Items("System.CurrentRoot"), String) & _portalSettings.CurrentUser.Skin.CSSPath).Replace("//", "/")
                         Else
                             sCssPath = CType(Context.Items("System.CurrentRoot"), String) & _portalSettings.ActiveElement.ActiveSkin.CSSPath
                             If _portalSettings.ValidateFile(sCssPath) = False Then
@@ -107,6 +107,10 @@ Namespace BrivaVan.EditMods
         End Function
 
         Private Sub updateModules_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles updateModules.Click
+            If Not Security.UserProfile.IsInRole("SYS") Then
+                theMessage2.setMessage("Access denied - Only System Administrators may edit files directly.", TypMessages.Failure)
+                Exit Sub
+            End If
             If _portalSettings.Utilities.SaveFile(Server.MapPath(SourceFile), sEditor.Text) Then
                 theMessage2.setMessage("File saved.", TypMessages.Success)
             Else
