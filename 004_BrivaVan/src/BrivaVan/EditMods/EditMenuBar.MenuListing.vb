@@ -395,6 +395,9 @@ Partial Public Class EditMenuBar
             Else
                 Me.EnumGrid.PageSize = 10
             End If
+            If Me.EnumGrid.CurrentPageIndex * Me.EnumGrid.PageSize >= numrows Then
+                Me.EnumGrid.CurrentPageIndex = Math.Max(0, (numrows - 1) \ Me.EnumGrid.PageSize)
+            End If
         End If
         EnumGrid.DataBind()
 
