@@ -338,12 +338,19 @@ Partial Public MustInherit Class EditHTML
 
         ' The argument is the row ID set in EnumGrid_ItemDataBound.
         If IsNumeric(sArgument) Then
-            objHub.HTML.DeleteHtmlText(CType(sArgument, Integer))
-            theMessage.MessageType = TypMessages.Updated
-            theMessage.TextMessage = "The html text was deleted."
-            theMessage2.MessageType = TypMessages.Updated
-            theMessage2.TextMessage = "The html text was deleted."
-            aList.Refetch(-1)
+            If objHub.HTML.DeleteHtmlText(CType(sArgument, Integer)) Then
+                theMessage.MessageType = TypMessages.Updated
+                theMessage.TextMessage = "The html text was deleted."
+                theMessage2.MessageType = TypMessages.Updated
+                theMessage2.TextMessage = "The html text was deleted."
+                aList.Refetch(-1)
+                LoadData()
+            Else
+                theMessage.MessageType = TypMessages.Failed
+                theMessage.TextMessage = "The html text could not be deleted."
+                theMessage2.MessageType = TypMessages.Failed
+                theMessage2.TextMessage = "The html text could not be deleted."
+            End If
         Else
             theMessage.MessageType = TypMessages.Warning
             theMessage.TextMessage = "Unknown item to delete."
@@ -474,14 +481,14 @@ Partial Public MustInherit Class EditHTML
                 hHTMLType.SetType(CType(hReader("HTMLTypeID"), Integer), "HTML", CType(PortalList.SelectedValue, Integer))
 
                 bSuccess = True
-            Else
-                If Not hReader Is Nothing Then
-                    hReader.Close()
-                End If
             End If
         Catch ex As Exception
             ' Errors are published and swallowed, so the caller only sees False.
             ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+        Finally
+            If Not hReader Is Nothing Then
+                hReader.Close()
+            End If
         End Try
 
         Return bSuccess
@@ -505,6 +512,8 @@ Partial Public MustInherit Class EditHTML
     ''' </summary>
     Private Sub PortalList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PortalList.SelectedIndexChanged
         EditHTMLPane.Visible = False
+        EnumGrid.CurrentPageIndex = 0
+        LoadData()
         aList.Refetch(-1)
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
