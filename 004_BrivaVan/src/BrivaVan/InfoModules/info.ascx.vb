@@ -163,6 +163,7 @@ Public Class GroupInfo
                             If Not (justPassed) And IDGroup > 0 Then
 
                                 prevNext = True
+                                Me.prevItem.Enabled = True
                                 Me.prevItem.ImageUrl = Me.objPageUtils.BuildImagePath("misc/prevItem.gif", False)
                                 Me.prevItem.CommandArgument = Row("IDGroups")
                                 ' CommandName carries the section and CommandArgument the
@@ -172,6 +173,7 @@ Public Class GroupInfo
                             ElseIf (justPassed) Or IDGroup <= 0 Then
 
                                 scanNext = True
+                                Me.nextItem.Enabled = True
                                 Me.nextItem.ImageUrl = Me.objPageUtils.BuildImagePath("misc/nextItem.gif", False)
                                 Me.nextItem.CommandArgument = Row("IDGroups")
                                 Me.nextItem.CommandName = (PageType)
@@ -206,6 +208,17 @@ Public Class GroupInfo
         Dim PageType As String = CType(sender, System.Web.UI.WebControls.ImageButton).CommandName
         Dim IDGroup As String = CType(sender, System.Web.UI.WebControls.ImageButton).CommandArgument
 
+        If Not prevItem Is Nothing Then
+            Me.prevItem.ImageUrl = Me.objPageUtils.BuildImagePath("misc/prevOff.gif", False)
+            Me.prevItem.Enabled = False
+        End If
+
+        If Not nextItem Is Nothing Then
+            Me.nextItem.ImageUrl = Me.objPageUtils.BuildImagePath("misc/nextOff.gif", False)
+            Me.nextItem.Enabled = False
+        End If
+
+        Me.gGroupID.Text = CStr(CInt(IDGroup))
         LoadGroup(CInt(IDGroup), CInt(PageType))
     End Sub
 
