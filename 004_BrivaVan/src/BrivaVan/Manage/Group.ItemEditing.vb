@@ -105,6 +105,7 @@ Namespace BrivaVan.Manage
 
         Private Sub RRepage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles updateIbutton.Click
             ItemGrid.CurrentPageIndex = 0
+            pageIndex.Text = "0"
             Call ItemListings()
 
             tblGroupEdit.Attributes.Add("style", "display:none;")
