@@ -325,6 +325,7 @@ Namespace BrivaVan.Manage
                         ' Edit mode is shown only when LoadGroup returns True. On False, IsInfo
                         ' and NoInfo keep their earlier visibility.
                         tablePanel.Attributes.Add("style", "display:block;")
+                        imgPanel.ImageUrl = objPageUtils.BuildImagePath("misc/colBar.gif", False, NothingTypes.None, False, "")
                         IsInfo.Visible = True : NoInfo.Visible = False     'Shows Group Panel if in Edit Mode.
                     End If
                 Else
