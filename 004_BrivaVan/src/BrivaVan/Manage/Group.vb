@@ -69,27 +69,27 @@ Partial Public Class Group
 
         ' A non-numeric stored page index falls back to the first page.
         If Not IsNumeric(pageIndex.Text) Then pageIndex.Text = "0"
-        ' The first load always uses 10 rows and page 0. Postbacks read the size from ps and the
-        ' index from pageIndex.
+        ' The first load always uses 10 rows and page 0. Postbacks read the size from psItem and
+        ' the index from pageIndex.
         If Not Page.IsPostBack Then
             ItemGrid.PageSize = 10
             ItemGrid.CurrentPageIndex = 0
         Else
-            If IsNumeric(ps.SelectedValue) Then
+            If IsNumeric(psItem.SelectedValue) Then
                 ' The size is a multiple of 10, so a selected value of 2 gives 20 rows per page.
-                ItemGrid.PageSize = ReturnInt(ps.SelectedValue, 1) * 10
+                ItemGrid.PageSize = ReturnInt(psItem.SelectedValue, 1) * 10
             Else
                 ItemGrid.PageSize = 10
             End If
             'check pageindex
             If ReturnInt(pageIndex.Text) >= ItemGrid.PageCount Then
-                pageIndex.Text = ItemGrid.PageCount - 1
+                pageIndex.Text = Math.Max(ItemGrid.PageCount - 1, 0)
             End If
             ItemGrid.CurrentPageIndex = ReturnInt(pageIndex.Text)
         End If
 
         'listing per page switch list
-        beldaVan.Core.Support.DropDowns.PerPageDropdown(psItem, ItemGrid.CurrentPageIndex, 10, 20, " pages/page")
+        beldaVan.Core.Support.DropDowns.PerPageDropdown(psItem, ReturnInt(psItem.SelectedValue, 0), 10, 20, " pages/page")
 
         If GroupsCount > 0 Then
             ItemGrid.Visible = True
@@ -102,9 +102,9 @@ Partial Public Class Group
                 FirstIbutton.Visible = False
                 PrevIbutton.Visible = False
             End If
-            ' CInt rounds the quotient half to even. So 25 rows at 10 per page give 2, and
+            ' The quotient is rounded up to the page count. So 25 rows at 10 per page give 3, and
             ' Next/Last show on page indexes 0 and 1.
-            If ItemGrid.CurrentPageIndex <= CInt(dvItem.Count / ItemGrid.PageSize) - 1 Then
+            If ItemGrid.CurrentPageIndex < CInt(Math.Ceiling(dvItem.Count / ItemGrid.PageSize)) - 1 Then
                 NextIbutton.Visible = True
                 LastIbutton.Visible = True
                 NextIbutton.CommandArgument = "next"
@@ -115,9 +115,10 @@ Partial Public Class Group
             End If
             pageItem.Visible = True
             psItem.Visible = True
-            lblNoRecords_1.Visible = False
+            lblNoItem_1.Visible = False
             ItemGrid.DataSource = dvItem
 
+            CurrentGroups = ItemGrid.CurrentPageIndex * ItemGrid.PageSize
             ItemGrid.DataBind()
         Else
             pageItem.Visible = True
@@ -236,7 +237,7 @@ Partial Public Class Group
                 ' A match means the item is already linked to this group. It then gets the remove
                 ' icon with CommandName 0; otherwise it gets the add icon with 1. LinkItem_Click
                 ' branches on these values.
-                dvList.RowFilter = "GroupItemID=" & intID
+                dvList.RowFilter = "GroupItemID=" & intID & " AND GroupType=" & CType(itemLink.SelectedValue, Integer)
                 If dvList.Count > 0 Then
                     iLink.ImageUrl = objPageUtils.BuildImagePath("admin/linkdelete.gif")
                     iLink.CommandName = 0
