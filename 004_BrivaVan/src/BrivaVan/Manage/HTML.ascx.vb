@@ -129,13 +129,19 @@ Namespace BrivaVan.Manage
                 End If
                 ' Response.Redirect ends the request by throwing ThreadAbortException, so that
                 ' exception is expected here and is not published. Any other failure, such as a
-                ' non-numeric portal id or release value, is published and the page stays as it
-                ' was.
+                ' non-numeric portal id or release value, is published and shown as a failure
+                ' message, and the page stays as it was.
                 Response.Redirect(objPageUtils.ReturnToPage(portalModule.CurrentUser.UserID, CType(Context.Items("System.PortalID"), Integer)))
             Catch ex As Exception
 
                 If ex.GetType Is GetType(System.Threading.ThreadAbortException) = False Then
                     ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+                    theMessage.TextMessage = "The html text could not be saved."
+                    theMessage2.TextMessage = "The html text could not be saved."
+                    theMessage.MessageType = TypMessages.Failure
+                    theMessage2.MessageType = TypMessages.Failure
+                    SystemMSG1.Visible = True
+                    SystemMSG2.Visible = True
                 End If
             End Try
 
@@ -152,8 +158,8 @@ Namespace BrivaVan.Manage
             Dim dReader As SqlDataReader = objHub.HTML.GetSingleHtmlText(TheID)
             Dim blnReturn As Boolean
             Try
-                ' CStr and CInt throw on a DBNull column; that path goes to the Catch, skips
-                ' showing the message panels and returns False.
+                ' CStr and CInt throw on a DBNull column; that path goes to the Catch, hides the
+                ' Update button, shows a failure message and returns False.
                 If Not dReader Is Nothing AndAlso dReader.Read() AndAlso TheID > 0 Then
                     curHTMLTextID.Text = CStr(dReader("IDHTMLText"))
                     hTitle.Text = CStr(dReader("Title"))
@@ -186,6 +192,14 @@ Namespace BrivaVan.Manage
             Catch ex As Exception
 
                 ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+                blnReturn = False
+                updateHTML.Visible = False
+                theMessage.TextMessage = "The html text could not be loaded."
+                theMessage2.TextMessage = "The html text could not be loaded."
+                theMessage.MessageType = TypMessages.Failure
+                theMessage2.MessageType = TypMessages.Failure
+                SystemMSG1.Visible = True
+                SystemMSG2.Visible = True
             Finally
                 If Not dReader Is Nothing Then dReader.Close()
                 dReader = Nothing
