@@ -45,11 +45,13 @@ Namespace BrivaVan.Manage
                 'Populate the form with data
 
                 Dim dr As SqlDataReader = objHub.Element.GetSingleElements(TheID)
+                Try
                 ' When the element is missing, the form keeps its previous values and IDElements
                 ' is not set. The reader is still closed below.
                 If dr.Read Then
                     Me.IDElements = dr.Item("IDElements")
                     Dim TheRoles As SqlDataReader = objHub.User.GetRolesSR(CInt(Me.PortalList.SelectedValue))
+                    Try
                     Dim TheProperty As ListItem
                     Dim objRole As ListItem
 
@@ -81,9 +83,11 @@ Namespace BrivaVan.Manage
                             objRole.Selected = True
                         End If
                     End While
+                    Finally
                     ' The roles reader is closed before the dropdown helpers run. The element
                     ' reader stays open until the end of this branch.
                     If Not TheRoles Is Nothing Then TheRoles.Close()
+                    End Try
 
                     pPageTypeID.SetType(CInt(dr.Item("PageTypeID")), "Element", CInt(Me.PortalList.SelectedValue), "Select a page type", False, False)
 
@@ -100,11 +104,10 @@ Namespace BrivaVan.Manage
                     ' Here the panel list is keyed by the stored TabID, with an empty all-panels
                     ' label. The new-page branch keys it by the tab list selection instead.
                     objControlUtils.TabDropdown(Me.pTabs, CInt(dr.Item("TabID")), CInt(Me.PortalList.SelectedValue), "No Panels", "", True)
-                    ' Faces and skins are listed for portalModule.PortalID here. The other
-                    ' dropdowns in this branch, and the new-page branch, use the PortalList
-                    ' selection.
-                    objControlUtils.FaceDropdown(Me.pFacesID, CInt(dr.Item("FacesID")), portalModule.PortalID, "No Faces", "Defaults to Portal")
-                    objControlUtils.SkinDropdown(Me.pSkinsID, CInt(dr.Item("SkinsID")), portalModule.PortalID, "No Skins", "Defaults to Portal")
+                    ' Faces and skins are listed for the PortalList selection, like the other
+                    ' dropdowns in this branch and the new-page branch.
+                    objControlUtils.FaceDropdown(Me.pFacesID, CInt(dr.Item("FacesID")), CInt(Me.PortalList.SelectedValue), "No Faces", "Defaults to Portal")
+                    objControlUtils.SkinDropdown(Me.pSkinsID, CInt(dr.Item("SkinsID")), CInt(Me.PortalList.SelectedValue), "No Skins", "Defaults to Portal")
 
                     Dim myItem As ListItem = Me.pTabList.Items.FindByValue(CStr(dr.Item("TabID")))
                     If Not myItem Is Nothing Then myItem.Selected = True
@@ -184,8 +187,10 @@ Namespace BrivaVan.Manage
                     Me.pOrder.Text = CStr(dr.Item("ElOrder"))
                     DropDowns.ReleaseDropdown(Me.pRelease, CInt(dr.Item("Release")), False, "Internal Only", "")
                 End If
+                Finally
                 ' Runs whether or not a row was read, so the reader is closed in both cases.
                 If Not dr Is Nothing Then dr.Close() 'Close the datareader
+                End Try
 
             Else
                 'New page
