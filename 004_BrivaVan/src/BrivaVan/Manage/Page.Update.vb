@@ -49,8 +49,8 @@ Namespace BrivaVan.Manage
 
                 ' Non-numeric entries get defaults so the CInt calls in the save do not throw.
                 ' IsNumeric still accepts values such as "2.7" or "1e12". CInt rounds the first to
-                ' 3, and the second overflows Integer and falls into the catch block with no
-                ' message shown.
+                ' 3, and the second overflows Integer and falls into the catch block, which shows
+                ' an error message.
                 If Not (IsNumeric(pPageTop.Text)) Then
                     pPageTop.Text = "0"
                 End If
@@ -128,6 +128,12 @@ Namespace BrivaVan.Manage
                 'Alert the admin of the error
                 If Not TypeOf (exc) Is Threading.ThreadAbortException Then
                     ExceptionManager.Publish(exc, AdditionalInfo.SetInfo(Context))
+                    theMessage.MessageType = TypMessages.MSGError
+                    theMessage.TextMessage = "The page could not be saved. Please check the values entered."
+                    theMessage2.MessageType = TypMessages.MSGError
+                    theMessage2.TextMessage = "The page could not be saved. Please check the values entered."
+                    SystemMSG1.Visible = True
+                    SystemMSG2.Visible = True
                 End If
 
             End Try
