@@ -57,7 +57,7 @@ Namespace BrivaVan.Manage
                             End If
                         End If
                     Catch ex As Exception
-
+                        intProblems += 1
                         ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
                     End Try
                 Next dgiItem
@@ -132,10 +132,11 @@ Namespace BrivaVan.Manage
 #Region "Mobile Edit Events"
 #Region "Excel Document Retrieve Overrides"
         ''' <summary>
-        ''' Errors are reported through setMessage, and the no-data, export-failure and exception
-        ''' paths also set Cancel to True.
+        ''' Errors are reported through setMessage, and every error path also sets Cancel to
+        ''' True. The reader is closed on every path.
         ''' </summary>
         Private Sub mMultiEdit_RequestExcelDoc(ByRef excelDoc As String, ByRef zipFilename As String, ByRef zipName As String, ByRef Cancel As Boolean) Handles mMultiEdit.RequestExcelDoc
+            Dim dReader As SqlDataReader = Nothing
             Try
                 ' Create the appropriate Excel sheet
                 Dim objExcel As New ExcelObject(excelDoc, True)
@@ -143,13 +144,14 @@ Namespace BrivaVan.Manage
                 If objExcel.Open(excelDoc, True, Nothing, True) = False Then
                     setMessage("Excel document failed to create", _
                      TypMessages.Failure)
+                    Cancel = True
                     Return
                 End If
                 ' Put the appropriate file name onto the zipFilename variable
                 zipName = "Page"
 
                 ' Append the appropriate data
-                Dim dReader As SqlDataReader = objHub.Element.GetElementsSR(-1, CType(PortalList.SelectedValue, Integer), True, False)
+                dReader = objHub.Element.GetElementsSR(-1, CType(PortalList.SelectedValue, Integer), True, False)
                 ' An empty result cancels the export instead of producing a workbook with no rows.
                 If dReader Is Nothing = False AndAlso dReader.HasRows = True Then
                     If objExcel.AppendReader("Elements", dReader, True) = False Then
@@ -171,6 +173,10 @@ Namespace BrivaVan.Manage
                 setMessage("Unknown error: " & ex.Message, _
                  TypMessages.Failure)
                 Cancel = True
+            Finally
+                If dReader IsNot Nothing Then
+                    dReader.Close()
+                End If
             End Try
         End Sub
 #End Region
