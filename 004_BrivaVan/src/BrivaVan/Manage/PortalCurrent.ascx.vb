@@ -93,6 +93,7 @@ Namespace BrivaVan.Manage
                     NoPortal()
                     retValue = False
                 End If
+                If Not (srPortal Is Nothing) Then srPortal.Close()
             End If
             Return retValue
         End Function
@@ -121,6 +122,7 @@ Namespace BrivaVan.Manage
                     imgPortal.ImageUrl = objPageUtils.BuildImagePath("admin/noportalaccess.gif", imgPortal.Visible)
                     imgPortal.NavigateUrl = objPageUtils.BuildLink(Me.Context.Items("Common.EditPortal"))
                 End If
+                Return True
             Catch ex As Exception
                 NoPortal()
                 Return False
