@@ -267,6 +267,7 @@ Namespace BrivaVan.Manage
 					' ID or a failed load forces IDElements to -1 and shows NoInfo.
 					If gPanel.LoadElement(IDElements, "", False) Then
 						tablePanel.Attributes.Add("style", "display:block;")
+						imgPanel.ImageUrl = objPageUtils.BuildImagePath("misc/colBar.gif", False, beldaVan.Core.Support.NothingTypes.None, False, "")
 						IsInfo.Visible = True
 						NoInfo.Visible = False
 						GoTo nextStep
@@ -360,9 +361,9 @@ nextStep:
 					Prevbutton.Visible = False
 				End If
 
-				' CInt rounds halves to even. For example, 25 rows at 10 per page gives 2, so Next
+				' Ceiling gives the page count. For example, 25 rows at 10 per page gives 3, so Next
 				' and Last show on pages 0 and 1.
-				If EnumGrid.CurrentPageIndex <= CInt(PageView.Count / EnumGrid.PageSize) - 1 Then
+				If EnumGrid.CurrentPageIndex < CInt(Math.Ceiling(PageView.Count / EnumGrid.PageSize)) - 1 Then
 					Nextbutton.Visible = True
 					Lastbutton.Visible = True
 					Nextbutton.CommandArgument = "next"
