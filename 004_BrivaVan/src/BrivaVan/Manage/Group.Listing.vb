@@ -94,7 +94,7 @@ Partial Public Class Group
             If IsNumeric(ps.SelectedValue) Then EnumGrid.PageSize = ReturnInt(ps.SelectedValue, 1) * 10 Else EnumGrid.PageSize = 10
             ' Clamps the stored page to the last existing page, so a smaller result or a larger
             ' page size does not leave the grid past its end.
-            If ReturnInt(pageIndex.Text, 0) >= EnumGrid.PageCount Then pageIndex.Text = EnumGrid.PageCount - 1
+            If ReturnInt(pageIndex.Text, 0) > Math.Max(0, (rowCount - 1) \ EnumGrid.PageSize) Then pageIndex.Text = Math.Max(0, (rowCount - 1) \ EnumGrid.PageSize)
             EnumGrid.CurrentPageIndex = ReturnInt(pageIndex.Text, 0)
         End If
 
@@ -109,9 +109,9 @@ Partial Public Class Group
                 Prevbutton.Visible = False
             End If
 
-            ' Next and Last stay visible up to page CInt(count / pageSize) - 1. With 25 rows at 10
-            ' per page, CInt(2.5) is 2, so they show on pages 0 and 1.
-            If EnumGrid.CurrentPageIndex <= CInt(mySource.Count / EnumGrid.PageSize) - 1 Then
+            ' Next and Last stay visible while a later page exists. With 25 rows at 10
+            ' per page, (25 - 1) \ 10 is 2, so they show on pages 0 and 1.
+            If EnumGrid.CurrentPageIndex < (mySource.Count - 1) \ EnumGrid.PageSize Then
                 Nextbutton.Visible = True
                 Lastbutton.Visible = True
                 Nextbutton.CommandArgument = "next"
@@ -167,6 +167,7 @@ Partial Public Class Group
 
     Private Sub Repage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles updatebutton.Click
         EnumGrid.CurrentPageIndex = 0
+        pageIndex.Text = "0"
         GroupListings()
         tblGroupEdit.Attributes.Add("style", "display:none;")
         tblGroupList.Attributes.Add("style", "display:block;")
