@@ -117,12 +117,13 @@ Namespace BrivaVan
                     ' dependency on the same physical file. Editing the .css evicts the entry, and
                     ' the next request parses it again. On a hit, the cached object replaces
                     ' _portalSettings.CSS.
-                    If Context.Cache.Get("CSS:" & currentCSS) Is Nothing Then
+                    Dim cachedCSS As PriteLix.cssBELDANIA.CSS = CType(Context.Cache.Get("CSS:" & currentCSS), PriteLix.cssBELDANIA.CSS)
+                    If cachedCSS Is Nothing Then
                         _portalSettings.CSS.Open(Server.MapPath(currentCSS))
                         Dim dp As New System.Web.Caching.CacheDependency(Server.MapPath(currentCSS))
                         Context.Cache.Insert("CSS:" & currentCSS, _portalSettings.CSS, dp)
                     Else
-                        _portalSettings.CSS = CType(Context.Cache.Get("CSS:" & currentCSS), PriteLix.cssBELDANIA.CSS)
+                        _portalSettings.CSS = cachedCSS
                     End If
                 End If
 
