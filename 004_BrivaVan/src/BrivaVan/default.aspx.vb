@@ -162,9 +162,9 @@ Namespace BrivaVan
                         Try
                             ' Falls back to restricted.htm when settings are missing, no error
                             ' page is set, or the URL already contains the error page, so a
-                            ' failing error page never redirects to itself. The URL is lowered but
-                            ' the setting is not.
-                            If _portalSettings Is Nothing Or (Context.Items("Common.Error") Is Nothing OrElse Context.Items("Common.Error") = "" OrElse Request.Url.AbsoluteUri.ToLower.IndexOf(Context.Items("Common.Error")) > -1) Then
+                            ' failing error page never redirects to itself. The URL and the setting
+                            ' are both lowered.
+                            If _portalSettings Is Nothing Or (Context.Items("Common.Error") Is Nothing OrElse Context.Items("Common.Error") = "" OrElse Request.Url.AbsoluteUri.ToLower.IndexOf(CStr(Context.Items("Common.Error")).ToLower) > -1) Then
                                 Response.Redirect((Context.Items("Return.Address") & "restricted.htm"))
                             Else
                                 Response.Redirect(_portalSettings.Utilities.BuildLink(Context.Items("Common.Error"), "", False, False))
