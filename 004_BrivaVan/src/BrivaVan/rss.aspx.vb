@@ -274,6 +274,7 @@ Public Class RSS
             End If
         Catch ex As Exception
 
+            channelNode.RemoveAll()
             BuildChannel(xmlDoc, channelNode, "Feed not found", CStr(Context.Items("System.Address")), "This feed is no longer available - please update your link", CStr("Copyright " & Now.Year & ", " & _
                   Context.Items("Common.PortalTitle")), 0)
             BuildItem(xmlDoc, channelNode, "No feeds found", CStr(Context.Items("System.Address")), CStr("No feeds have been released by this website.  Please check back later for posted updates or refer to " & Context.Items("System.Address")), "", "", Now)
@@ -340,12 +341,11 @@ Public Class RSS
             Else
                 BuildItem(xmlDoc, channelNode, "No feeds found", CStr(Context.Items("System.Address")), CStr("No feeds have been released by this website.  Please check back later for posted updates or refer to " & Context.Items("System.Address")), "", "", Now)
             End If
-
-            If Not dReader Is Nothing Then
-                dReader.Close()
-            End If
         Catch exc As Exception
             ex = exc
+            ExceptionManager.Publish(exc, AdditionalInfo.SetInfo(Context))
+        Finally
+            If Not dReader Is Nothing Then dReader.Close()
         End Try
 
         Return xmlDoc
@@ -427,7 +427,15 @@ Public Class RSS
         'channel.image
         If feedImage.Length > 0 Then
             xmlElem = xmlDoc.CreateElement("image")
-            xmlElem.InnerText = feedImage
+            Dim imgElem As XmlElement = xmlDoc.CreateElement("url")
+            imgElem.InnerText = feedImage
+            xmlElem.AppendChild(imgElem)
+            imgElem = xmlDoc.CreateElement("title")
+            imgElem.InnerText = Title
+            xmlElem.AppendChild(imgElem)
+            imgElem = xmlDoc.CreateElement("link")
+            imgElem.InnerText = Link
+            xmlElem.AppendChild(imgElem)
             channelNode.AppendChild(xmlElem)
         End If
 
@@ -488,8 +496,8 @@ Public Class RSS
 
         xmlElem = xmlDoc.CreateElement("pubDate")
         ' ToUniversalTime treats a date whose Kind is Unspecified, as database values usually are,
-        ' as server local time; CStr then formats the UTC value with the thread's current culture.
-        xmlElem.InnerText = CStr(pubDate.ToUniversalTime)
+        ' as server local time; the UTC value is then written in the invariant RFC 1123 pattern.
+        xmlElem.InnerText = pubDate.ToUniversalTime.ToString("r", System.Globalization.CultureInfo.InvariantCulture)
         itemNode.AppendChild(xmlElem)
 
         channelNode.AppendChild(itemNode)
