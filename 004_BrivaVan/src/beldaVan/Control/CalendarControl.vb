@@ -397,6 +397,7 @@ Namespace beldaVan.Control
                ' Every node that passes the role check costs one query for children and one for
                ' parent IDs, plus one for counts when enabled.
                Dim blnChild As Boolean = hasChildren(dataRow("IDTreeItem"))
+               strParentIDs = ""
                Dim parentNode As String = getParentNodeIDs(dataRow("IDTreeItem"))
                Dim tVars As String = ""
                mNode = New Node()
@@ -500,7 +501,7 @@ Namespace beldaVan.Control
                ' the start node is also current, when Selected is 1, or, with UseMatch on, for an
                ' internal node with Selected -1 whose lowercased URL contains CurrentMatch.
                ' Selected 2 is never highlighted.
-               If ((dataRow("IDTreeItem") = _curNode) Or (_startNode = dataRow("IDTreeItem") And _startNode = _curNode) Or ((_UseMatch And strURL.Length <> 0 And (strURL.IndexOf(_CurrentMatch) >= 0 Or _CurrentMatch = strURL.ToLower)) And dataRow("Selected") = -1 And dataRow("Internal")) Or dataRow("Selected") = 1) And Not (dataRow("Selected") = 2) Then
+               If ((dataRow("IDTreeItem") = _curNode) Or (_startNode = dataRow("IDTreeItem") And _startNode = _curNode) Or ((_UseMatch And strURL.Length <> 0 And _CurrentMatch.Length <> 0 And (strURL.IndexOf(_CurrentMatch) >= 0 Or _CurrentMatch = strURL.ToLower)) And dataRow("Selected") = -1 And dataRow("Internal")) Or dataRow("Selected") = 1) And Not (dataRow("Selected") = 2) Then
                   mNode.CssClass = "treelink_selected"
                Else
                   mNode.CssClass = "treelink"
@@ -601,10 +602,13 @@ Namespace beldaVan.Control
             .Parameters.Add(New SqlParameter("@strResult", SqlDbType.Bit, 1)).Direction = ParameterDirection.Output
          End With
          myConnection.Open()
-         Dim intNoRecs As Integer = myCommand.ExecuteNonQuery
-         intNoRecs.ToString()
-         strHasChild = myCommand.Parameters("@strResult").Value
-         myConnection.Close()
+         Try
+            Dim intNoRecs As Integer = myCommand.ExecuteNonQuery
+            intNoRecs.ToString()
+            strHasChild = myCommand.Parameters("@strResult").Value
+         Finally
+            myConnection.Close()
+         End Try
          Return CBool(strHasChild)
       End Function
 
@@ -633,7 +637,7 @@ Namespace beldaVan.Control
          Dim strName, strValue As String
          objVars = Variables.Split("|")
          ' Entries are sorted by their "name=value" text, so parameters are added in that order,
-         ' each under the name @varName.
+         ' each under its own name with "@" in front.
          System.Array.Sort(objVars)
          For intCounter = objVars.GetLowerBound(0) To objVars.GetUpperBound(0)
             objLine = objVars(intCounter).Split("=")
@@ -642,12 +646,12 @@ Namespace beldaVan.Control
             If strValue.StartsWith("<") And strValue.EndsWith(">") Then
                If Not Page.Request.Item(strValue.Substring(1, strValue.Length - 2)) Is Nothing Then
                   strValue = Page.Request.Item(strValue.Substring(1, strValue.Length - 2))
-                  aCommand.Parameters.Add(New SqlParameter("@varName", SqlDbType.NVarChar, 100))
-                  aCommand.Parameters("@varName").Value = strValue
+                  aCommand.Parameters.Add(New SqlParameter("@" & strName, SqlDbType.NVarChar, 100))
+                  aCommand.Parameters("@" & strName).Value = strValue
                End If
             Else
-               aCommand.Parameters.Add(New SqlParameter("@varName", SqlDbType.NVarChar, 100))
-               aCommand.Parameters("@varName").Value = strValue
+               aCommand.Parameters.Add(New SqlParameter("@" & strName, SqlDbType.NVarChar, 100))
+               aCommand.Parameters("@" & strName).Value = strValue
             End If
          Next
       End Sub
@@ -696,6 +700,7 @@ Namespace beldaVan.Control
                   theToolTip = ""
                End If
             Catch ex As Exception
+               myConnection.Close()
                theToolTip = ex.Message
                ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
                bln = False
