@@ -72,7 +72,7 @@ Namespace beldaVan.Control
                         Dim dtrData As SqlClient.SqlDataReader = objData.GetSQLPassThroughSR(theSQL, Nothing)
 
                         If Not dtrData Is Nothing AndAlso dtrData.Read Then
-                            theTitle = CType(dtrData(myFldTitle), String)
+                            theTitle = Convert.ToString(dtrData(myFldTitle))
                         Else
                             theTitle = ""
                         End If
@@ -302,7 +302,11 @@ MySkip2:
                     myWhere &= "(" & fromField & "." & fldTitle & " LIKE N'" & myQuery.Replace("'", "''") & "%') "
                 Else
                     If myWhere.EndsWith(" WHERE ") Then
-                        myWhere = Left(myWhere, myWhere.Length - 6)
+                        If myListType >= 1 And myListType <= 3 Then
+                            myWhere = Left(myWhere, myWhere.Length - 6)
+                        Else
+                            myWhere &= "(1 = 1)"
+                        End If
                     Else
                         myWhere = Left(myWhere, myWhere.Length - 4)
                     End If
@@ -334,6 +338,7 @@ MySkip2:
                 End If
 
             Catch ex As Exception
+                ExceptionManager.Publish(ex)
                 Dim ds As New DataSet
                 ds.Tables.Add(New DataTable("blank"))
                 myReturn = ds
