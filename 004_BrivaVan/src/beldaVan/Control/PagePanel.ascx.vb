@@ -181,9 +181,13 @@ Namespace beldaVan.Control
                     If Not srElement Is Nothing Then
                         ' A reader with no row falls through to the "Error reading Element"
                         ' failure.
-                        If srElement.Read Then
-                            Return LoadElement(_portalSettings.SectionTypes.Section("Element", True).StoreSingleSection(srElement), ForceView)
-                        End If
+                        Try
+                            If srElement.Read Then
+                                Return LoadElement(_portalSettings.SectionTypes.Section("Element", True).StoreSingleSection(srElement), ForceView)
+                            End If
+                        Finally
+                            srElement.Close()
+                        End Try
                     End If
                     retMessage = "Error reading Element"
                     Return False
