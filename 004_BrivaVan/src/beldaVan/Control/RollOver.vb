@@ -145,7 +145,7 @@ Namespace beldaVan.Control
                                 nHTML &= "onMouseDown=""Image_" & _Name.ToString & ".src='" & _ImageDown.ToString & "'; return true;"" "
                             End If
                             If _Name.Length Then
-                                nHTML &= "ID=""Image_" & _Name.ToString & """ Name=""Image_" & _Name.ToString & """>"
+                                nHTML &= "ID=""Link_" & _Name.ToString & """ Name=""Link_" & _Name.ToString & """>"
                             Else
                                 nHTML &= ">"
                             End If
