@@ -127,10 +127,10 @@ Public Class SectionPopularControl
     Public Function LoadTable(ByVal TheID As Integer, Optional ByRef DefineDS As DataSet = Nothing, Optional ByRef Title As String = "", Optional ByVal ObeyIgnore As Boolean = True) As Boolean
         'this function will also return the title of the thing being displayed
         Dim tmpBool As Boolean = False
+        Dim objDR As SqlDataReader = Nothing
 
         Try
             'grab the ID of the thing we want to display, and the enum value as well
-            Dim objDR As SqlDataReader
 
             'set the current ID to the article passed into the control
             currentID = TheID
@@ -193,6 +193,9 @@ Public Class SectionPopularControl
         Catch ex As Exception
             'Pass the current page instance to use when adding additional information
             ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
+            If Not objDR Is Nothing AndAlso Not objDR.IsClosed Then
+                objDR.Close()
+            End If
         End Try
         Return tmpBool
     End Function
