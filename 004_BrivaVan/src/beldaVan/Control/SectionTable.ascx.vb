@@ -109,8 +109,8 @@ Namespace beldaVan.Control
 
             Dim retBol As Boolean = False
 
+            Dim qResults As System.Data.SqlClient.SqlDataReader = Nothing
             Try
-                Dim qResults As System.Data.SqlClient.SqlDataReader
                 HasLoaded = True
                 Me.CurItem = TheID
                 Me.bObeyIgnore = ObeyIgnore
@@ -160,6 +160,8 @@ Namespace beldaVan.Control
                 End If
             Catch ex As Exception
                 ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
+            Finally
+                If Not qResults Is Nothing AndAlso Not qResults.IsClosed Then qResults.Close()
             End Try
 
             Return retBol
@@ -306,9 +308,9 @@ Namespace beldaVan.Control
 
             Dim retBol As Boolean = False
 
+            Dim qResults As System.Data.SqlClient.SqlDataReader = Nothing
             Try
 
-                Dim qResults As System.Data.SqlClient.SqlDataReader
                 Dim DefineDS As DataSet
                 HasLoaded = True
                 If Not TheID = 0 Then
@@ -345,6 +347,8 @@ Namespace beldaVan.Control
                 End If
             Catch ex As Exception
                 ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
+            Finally
+                If Not qResults Is Nothing AndAlso Not qResults.IsClosed Then qResults.Close()
             End Try
 
             Return retBol
@@ -441,9 +445,9 @@ Namespace beldaVan.Control
 
             Dim retBol As Boolean = False
 
+            Dim qResults As System.Data.SqlClient.SqlDataReader = Nothing
             Try
 
-                Dim qResults As System.Data.SqlClient.SqlDataReader
                 Dim DefineDS As DataSet
                 HasLoaded = True
                 If Not TheID = 0 Then
@@ -478,6 +482,8 @@ Namespace beldaVan.Control
                 End If
             Catch ex As Exception
                 ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
+            Finally
+                If Not qResults Is Nothing AndAlso Not qResults.IsClosed Then qResults.Close()
             End Try
 
             Return retBol
