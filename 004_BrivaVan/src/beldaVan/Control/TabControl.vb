@@ -267,7 +267,7 @@ Public Class TabControl
             ' so their columns stay lined up with this row.
             myRow.Cells.Add(TabSpacer("3"))
             Dim RtnImg, RtnImgOn As RollOver
-            Dim intSelectedItem As Integer
+            Dim intSelectedItem As Integer = -1
             h = 0
 
             For j = 0 To dbcount
@@ -282,7 +282,7 @@ Public Class TabControl
                     ' value equal to 1 makes the tab active on its own, whatever the URL.
                     If (Not (dt("URL") = "") And (_CurrentMatch.IndexOf(CType(dt("URL"), String).ToLower) >= 0 Or _CurrentMatch = CType(dt("URL"), String).ToLower) And dt("Selected") = True) Or dt("Selected") = 1 Then
                         ' Holds the index in all rows, not the visible count. The last active tab
-                        ' wins, and it stays 0 when nothing matches. The line row below reads it.
+                        ' wins, and it stays -1 when nothing matches. The line row below reads it.
                         intSelectedItem = j
                         RtnImgOn = buildImage(dt, True)
                         If dt("ShowImage") And Not RtnImgOn Is Nothing Then
@@ -336,7 +336,6 @@ Public Class TabControl
                 myTable.Rows.Add(myRow)
             End If
         Else
-            myRow.Cells.Add(TabSpacer("3"))
             If Not _IsTop Then
                 myRow.Cells.Add(AddLineSep(_ForeColor))
                 myRow.Cells.Add(AddLineSep(_BGColor))
@@ -344,6 +343,7 @@ Public Class TabControl
                 myTable.Rows.Add(myRow)
                 myRow = New HtmlTableRow
             End If
+            myRow.Cells.Add(TabSpacer("3"))
             myRow.Cells.Add(AddTab(False, "", "", "Blank", 0, "", 0, 0, 0, "", "", Nothing))
             myRow.Cells.Add(TabSpacer("*"))
             myTable.Rows.Add(myRow)
@@ -615,6 +615,7 @@ Public Class TabControl
                         hlLink.NavigateUrl = CType(Context.Items("System.Sections"), beldaVan.Data.Sections).Section(DataRow("TabType")).PrintLink(DataRow("TabItemID"), -1, -1, False)
                     Else
                         hlLink.NavigateUrl = Context.Items("System.Address") & Context.Items("Start.Desktop") & "?" & strVars & "tabid=" & DataRow("tabid") & "&elid=" & DataRow("elid")
+                        strVars = ""
                     End If
                     If Not _AppendPath.Length = 0 Then
                         If hlLink.NavigateUrl.ToString.IndexOf("?") > 0 Then
