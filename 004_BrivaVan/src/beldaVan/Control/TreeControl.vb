@@ -365,6 +365,8 @@ Namespace beldaVan.Control
                                 GetNodes(Nothing, _startNode)
                             End If
 
+                            If Not SelectedNode Is Nothing Then SelectParent(SelectedNode)
+
                             ' A nonzero ExpandAll opens every node. Otherwise only the selected
                             ' node's parent is opened, or the node itself when it is top level.
                             If Not _ExpandType = 0 Then
@@ -714,25 +716,26 @@ Namespace beldaVan.Control
                 tmp = Variables.Split("|")
                 Array.Sort(tmp)
                 For i = tmp.GetLowerBound(0) To tmp.GetUpperBound(0)
-                    ' An entry without "=" throws here. The exception is published, and any
-                    ' parameters added so far stay on the command.
+                    ' An entry without "=" throws here. The exception is published and passed on
+                    ' to the caller, so the count is not run.
                     tmpArray = tmp(i).split("=")
                     name = tmpArray(0)
                     Value = tmpArray(1)
                     If Value.StartsWith("<") And Value.EndsWith(">") Then
                         If Not Me.Page.Request(Value.Substring(1, Value.Length - 2)) Is Nothing Then
                             Value = Me.Page.Request(Value.Substring(1, Value.Length - 2))
-                            aCommand.Parameters.Add(New SqlClient.SqlParameter("@varName", SqlDbType.VarChar, 100))
-                            aCommand.Parameters("@varName").Value = Value
+                            aCommand.Parameters.Add(New SqlClient.SqlParameter("@" & name, SqlDbType.VarChar, 100))
+                            aCommand.Parameters("@" & name).Value = Value
                         End If
                     Else
-                        aCommand.Parameters.Add(New SqlClient.SqlParameter("@varName", SqlDbType.VarChar, 100))
-                        aCommand.Parameters("@varName").Value = Value
+                        aCommand.Parameters.Add(New SqlClient.SqlParameter("@" & name, SqlDbType.VarChar, 100))
+                        aCommand.Parameters("@" & name).Value = Value
                     End If
                 Next
 
             Catch ex As Exception
                 ExceptionManagement.ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Me.Context))
+                Throw
             End Try
         End Sub
 
@@ -781,6 +784,8 @@ Namespace beldaVan.Control
                     theToolTip = ex.Message
                     ExceptionManagement.ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Me.Context))
                     success = False
+                Finally
+                    dbAccess.Dispose()
                 End Try
             End If
             Return success
