@@ -166,7 +166,7 @@ Public MustInherit Class DesktopModule
             ' 1-pixel-wide spacer image, so 10 gives a 1x10 gif.
             Select Case ModuleConfiguration.hrSep
                 Case 0 : theSep.Visible = False
-                Case Is < 0 : theSep.Text = "<img src=""" & _portalSettings.Utilities.BuildImagePath("1x1.gif", False, CType(0, NothingTypes), False, "") & """ width=""" & CType(ModuleConfiguration.hrSep, String) & """ height=""1"">"
+                Case Is < 0 : theSep.Text = "<img src=""" & _portalSettings.Utilities.BuildImagePath("1x1.gif", False, CType(0, NothingTypes), False, "") & """ width=""" & CType(Math.Abs(ModuleConfiguration.hrSep), String) & """ height=""1"">"
                 Case Is > 0 : theSep.Text = "<img src=""" & _portalSettings.Utilities.BuildImagePath("1x1.gif", False, CType(0, NothingTypes), False, "") & """ height=""" & CType(ModuleConfiguration.hrSep, String) & """ width=""1"">"
             End Select
             ModuleType.text = ModuleConfiguration.FriendlyName
