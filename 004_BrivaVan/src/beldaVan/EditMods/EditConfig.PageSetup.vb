@@ -84,7 +84,7 @@ Namespace beldaVan.EditMods
                 End If
                 ' This registers the preview window (500 by 350) that showPage opens through
                 ' launchWindowPREVIEW.
-                If Not (Page.IsStartupScriptRegistered("launchScriptMOD")) Then Page.RegisterStartupScript("launchScriptPREVIEW", portalModule.Utilities.Scripts.launchWindow("PREVIEW", True, 500, 350))
+                If Not (Page.IsStartupScriptRegistered("launchScriptPREVIEW")) Then Page.RegisterStartupScript("launchScriptPREVIEW", portalModule.Utilities.Scripts.launchWindow("PREVIEW", True, 500, 350))
                 ' Returning false from confirm cancels the postback, so the delete handler runs
                 ' only when the user agrees.
                 cfDeleteBtn.Attributes.Add("onClick", "javascript:return confirm('Are you sure?');")
@@ -186,7 +186,7 @@ Namespace beldaVan.EditMods
                 Else
                     dvCurrent = New DataView(rsConfig.Tables(1))
                     For I As Integer = 0 To rsMaster.Tables(1).Rows.Count - 1
-                        dvCurrent.RowFilter = "Name='" & rsMaster.Tables(1).Rows(I)("Name") & "'"
+                        dvCurrent.RowFilter = "Name='" & rsMaster.Tables(1).Rows(I)("Name").ToString().Replace("'", "''") & "'"
                         If dvCurrent.Count = 0 Then
                             'Add New Setting.
                             objHub.Config.AddConfigSettings(IDConfig, rsMaster.Tables(1).Rows(I)("Title"), rsMaster.Tables(1).Rows(I)("Name"), rsMaster.Tables(1).Rows(I)("Description"), rsMaster.Tables(1).Rows(I)("cType"), rsMaster.Tables(1).Rows(I)("aValue"), rsMaster.Tables(1).Rows(I)("Release"), rsMaster.Tables(1).Rows(I)("Required"), 1, rsMaster.Tables(1).Rows(I)("SectionID"), rsMaster.Tables(1).Rows(I)("SectionType"), rsMaster.Tables(1).Rows(I)("SectionPortalID"))
@@ -229,7 +229,7 @@ Namespace beldaVan.EditMods
                     ' above are not rechecked. Any name the master lacks is deleted, whatever its
                     ' Required flag.
                     For I As Integer = 0 To rsConfig.Tables(1).Rows.Count - 1
-                        dvMaster.RowFilter = "Name='" & rsConfig.Tables(1).Rows(I)("Name") & "'"
+                        dvMaster.RowFilter = "Name='" & rsConfig.Tables(1).Rows(I)("Name").ToString().Replace("'", "''") & "'"
                         If dvMaster.Count = 0 Then objHub.Config.DeleteConfigSettings(rsConfig.Tables(1).Rows(I)("IDConfigSettings"))
                     Next
                 End If
@@ -257,7 +257,7 @@ Namespace beldaVan.EditMods
                 Else
                     dvCurrent = New DataView(rsConfig.Tables(2))
                     For I As Integer = 0 To rsMaster.Tables(2).Rows.Count - 1
-                        dvCurrent.RowFilter = "Name='" & rsMaster.Tables(2).Rows(I)("Name") & "'"
+                        dvCurrent.RowFilter = "Name='" & rsMaster.Tables(2).Rows(I)("Name").ToString().Replace("'", "''") & "'"
                         If dvCurrent.Count = 0 Then
                             objHub.Config.AddConfigPages(IDConfig, rsMaster.Tables(2).Rows(I)("Title"), rsMaster.Tables(2).Rows(I)("Name"), rsMaster.Tables(2).Rows(I)("Description"), 0, 0, 0, rsMaster.Tables(2).Rows(I)("ModuleDefID"), rsMaster.Tables(2).Rows(I)("Release"), 0)
                             If rsMaster.Tables(2).Rows(I)("Release") <> CType(0, Short) Then errPage += 1
@@ -290,7 +290,7 @@ Namespace beldaVan.EditMods
                     ' Pages whose Name is not in the master are removed, checked against the rows
                     ' as loaded before the additions above.
                     For I As Integer = 0 To rsConfig.Tables(2).Rows.Count - 1
-                        dvMaster.RowFilter = "Name='" & rsConfig.Tables(2).Rows(I)("Name") & "'"
+                        dvMaster.RowFilter = "Name='" & rsConfig.Tables(2).Rows(I)("Name").ToString().Replace("'", "''") & "'"
                         If dvMaster.Count = 0 Then objHub.Config.DeleteConfigPages(rsConfig.Tables(2).Rows(I)("IDConfigPages"))
                     Next
                 End If
