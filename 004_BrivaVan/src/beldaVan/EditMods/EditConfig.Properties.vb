@@ -26,7 +26,7 @@ Namespace beldaVan.EditMods
         ''' </summary>
         Private Sub GetProperty(Optional ByVal theSelectedItem As Integer = -1, Optional ByVal aSection As Integer = 0)
 
-            Dim dr As SqlDataReader
+            Dim dr As SqlDataReader = Nothing
             Dim hasRelease As Object 'This is for the pages.
             Dim hasRelease1 As Object 'This is for the settings.
             Dim hasRelease2 As Object 'This is for the sections.
@@ -368,6 +368,12 @@ Namespace beldaVan.EditMods
                 ' Errors are published with the request context and not rethrown, so the control
                 ' renders whatever state it reached before the failure.
                 ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
+
+            Finally
+
+                If Not dr Is Nothing AndAlso Not dr.IsClosed Then
+                    dr.Close()
+                End If
 
             End Try
 
