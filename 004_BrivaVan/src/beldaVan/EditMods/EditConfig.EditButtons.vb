@@ -33,8 +33,9 @@ Namespace beldaVan.EditMods
         ''' </summary>
         Private Function LoadSettings(ByVal TheID As Integer) As Boolean
 
+            Dim editDR As SqlClient.SqlDataReader = Nothing
             Try
-                Dim editDR As SqlClient.SqlDataReader = objHub.Config.GetSingleConfigSettings(TheID)
+                editDR = objHub.Config.GetSingleConfigSettings(TheID)
 
 
                 If Not editDR Is Nothing AndAlso editDR.Read() Then
@@ -141,7 +142,7 @@ Namespace beldaVan.EditMods
 
                                 ' A positive MasterType locks the selector to that section type.
                                 ' Zero or less leaves the type free to change.
-                                If editDR("MasterType") > 0 Then
+                                If Not IsDBNull(editDR("MasterType")) AndAlso editDR("MasterType") > 0 Then
                                     sSelectType.EnableTypeChange = False
                                 Else
                                     sSelectType.EnableTypeChange = True
@@ -194,16 +195,23 @@ Namespace beldaVan.EditMods
                     theMessage2.TextMessage = "Error reading the setting."
                     EditSettingsPane.Visible = False
                 End If
-                ' The reader is closed only on the normal path. An exception thrown earlier goes
-                ' straight to the Catch.
+                ' The reader is closed here on the normal path. An exception thrown earlier goes
+                ' to the Catch, and the Finally closes the reader.
                 If Not (editDR Is Nothing) Then
                     editDR.Close()
                 End If
             Catch ex As Exception
-                ' Errors are published and not rethrown. The panel keeps whatever fields and
-                ' messages had been set before the failure.
+                ' Errors are published and not rethrown. The panel is hidden and an error
+                ' message is shown.
                 Dim objError As Exception = ex
                 ExceptionManager.Publish(objError, BrivaVan.AdditionalInfo.SetInfo(Context))
+                theMessage.MessageType = TypMessages.Err
+                theMessage.TextMessage = "Error reading the setting."
+                theMessage2.MessageType = TypMessages.Err
+                theMessage2.TextMessage = "Error reading the setting."
+                EditSettingsPane.Visible = False
+            Finally
+                If Not (editDR Is Nothing) Then editDR.Close()
             End Try
         End Function
 
@@ -234,8 +242,9 @@ Namespace beldaVan.EditMods
         ''' </summary>
         Private Sub LoadSections(ByVal TheID As Integer)
 
+            Dim editDR As SqlClient.SqlDataReader = Nothing
             Try
-                Dim editDR As SqlClient.SqlDataReader = objHub.Config.GetSingleConfigSections(TheID)
+                editDR = objHub.Config.GetSingleConfigSections(TheID)
 
 
                 If Not editDR Is Nothing AndAlso editDR.Read() Then
@@ -293,6 +302,8 @@ Namespace beldaVan.EditMods
             Catch ex As Exception
                 Dim objError As Exception = ex
                 ExceptionManager.Publish(objError, BrivaVan.AdditionalInfo.SetInfo(Context))
+            Finally
+                If Not (editDR Is Nothing) Then editDR.Close()
             End Try
         End Sub
 
@@ -318,10 +329,11 @@ Namespace beldaVan.EditMods
         ''' </summary>
         Private Function LoadPages(ByVal TheID As Integer) As Boolean
 
+            Dim editDR As SqlClient.SqlDataReader = Nothing
             Try
                 Dim tempInt1 As Integer = -1
 
-                Dim editDR As SqlClient.SqlDataReader = objHub.Config.GetSingleConfigPages(TheID)
+                editDR = objHub.Config.GetSingleConfigPages(TheID)
 
 
                 ' A null reader is reported as a read error. A reader with no row sets neither
@@ -426,6 +438,8 @@ Namespace beldaVan.EditMods
             Catch ex As Exception
                 Dim objError As Exception = ex
                 ExceptionManager.Publish(objError, BrivaVan.AdditionalInfo.SetInfo(Context))
+            Finally
+                If Not (editDR Is Nothing) Then editDR.Close()
             End Try
 
         End Function
