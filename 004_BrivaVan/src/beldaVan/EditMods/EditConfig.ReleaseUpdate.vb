@@ -20,6 +20,7 @@ Namespace beldaVan.EditMods
                 Dim dr As SqlClient.SqlDataReader
                 dr = objHub.Config.GetSingleConfig(CType(cfList.SelectedValue, Integer))
 
+                Try
                 If dr IsNot Nothing AndAlso dr.Read Then
                     curcfID.Text = dr.Item("IDConfig")
                     cfTitle.Text = CType(dr.Item("Title"), String)
@@ -63,8 +64,10 @@ Namespace beldaVan.EditMods
                     theMessage2.TextMessage = "Error reading the Config."
                     Me.EditcfPane.Visible = False
                 End If
+                Finally
                 ' The reader is closed whether or not a row was read.
                 If dr IsNot Nothing Then dr.Close()
+                End Try
 
             Else
                 theMessage.MessageType = TypMessages.Warning
@@ -325,9 +328,16 @@ Namespace beldaVan.EditMods
                 SystemMSG2.Visible = True
                 SetReturn(1, -1)
             Catch ex As Exception
-                ' The exception is published with request context and not rethrown, so the handler
-                ' ends without setting the final message text.
+                ' The exception is published with request context and not rethrown, and a failure
+                ' message is shown instead.
                 ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
+                theMessage.MessageType = TypMessages.Failure
+                theMessage.TextMessage = "The page could not be saved."
+                theMessage2.MessageType = TypMessages.Failure
+                theMessage2.TextMessage = "The page could not be saved."
+                SystemMSG1.Visible = True
+                SystemMSG2.Visible = True
+                SetReturn(1, -1)
             End Try
         End Sub
 
@@ -444,6 +454,7 @@ Namespace beldaVan.EditMods
                     theMessage2.TextMessage = "The value must be of the same type requested: " & sType.SelectedItem.Text
                     SystemMSG1.Visible = True
                     SystemMSG2.Visible = True
+                    SetReturn(1, -1)
                     Exit Sub
                 End If
 
