@@ -28,7 +28,7 @@ Partial Class EditConfig
     Private Sub PagesCreateBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles PagesCreateBtn.Click
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
-        Dim objPages As SqlClient.SqlDataReader
+        Dim objPages As SqlClient.SqlDataReader = Nothing
         Dim success As Integer = 0
         Dim errors As Integer = 0
         Dim counter As Integer = 0
@@ -132,7 +132,9 @@ Partial Class EditConfig
                                     errors += 1
                                 End If
                             End If
-                            ObjElementsByModuleDefID.Close()
+                            If Not ObjElementsByModuleDefID Is Nothing Then
+                                ObjElementsByModuleDefID.Close()
+                            End If
                         End If
                     End If
                 Loop
@@ -152,6 +154,10 @@ Partial Class EditConfig
         Catch ex As Exception
             ' The exception is published, and the messages keep whatever they held before.
             ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
+        Finally
+            If Not objPages Is Nothing Then
+                objPages.Close()
+            End If
         End Try
 
         ' Runs on every path, including after a caught exception.
