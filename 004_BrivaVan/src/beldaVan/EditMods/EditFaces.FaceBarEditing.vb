@@ -174,6 +174,7 @@ Namespace beldaVan.EditMods
             ' These defaults keep the CInt and CDate conversions in the calls below from throwing
             ' on blank or non-numeric text. A missing creator falls back to the current user.
             If Not IsNumeric(mItemID.Text) Then mItemID.Text = "0"
+            If Not IsNumeric(mHRvalue.Text) Then mHRvalue.Text = "0"
             If Not IsNumeric(mOrder.Text) Then mOrder.Text = "0"
             If Not IsNumeric(mCache.Text) Then mCache.Text = "0"
             If Not IsNumeric(mCreateByUser.Text) Then mCreateByUser.Text = CurrentUser.UserID
@@ -362,7 +363,7 @@ Namespace beldaVan.EditMods
         End Sub
 
         ''' <summary>
-        ''' Open face and module editors are closed because their data belongs to the previous
+        ''' Open face, face group and module editors are closed because their data belongs to the previous
         ''' portal.
         ''' </summary>
         Private Sub FacePortals_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FacePortals.SelectedIndexChanged
@@ -371,6 +372,7 @@ Namespace beldaVan.EditMods
             theMessage2.MessageType = TypMessages.Information
             theMessage2.TextMessage = "Switched Portals"
             EditFaceBarPane.Visible = False
+            EditFaceGroupPane.Visible = False
             EditModulesPane.Visible = False
             SetReturn(0)
         End Sub
