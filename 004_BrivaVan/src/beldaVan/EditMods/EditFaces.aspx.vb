@@ -49,8 +49,8 @@ Partial Class EditFaces
 		' Get the control file
 		Dim srC As StreamReader
 
-		' Any read or parse error is swallowed, so the caller gets whatever was collected; that is
-		' an empty list if the file cannot be opened.
+		' Any read or parse error is passed on to the caller rather than returning a partial or
+		' empty list.
 		Try
 			' Read in the design file
 			srC = File.OpenText(aFilename)
@@ -81,6 +81,7 @@ Partial Class EditFaces
 				Next
 			End If
 		Catch e As Exception
+			Throw
 		Finally
 			srC = Nothing
 		End Try
