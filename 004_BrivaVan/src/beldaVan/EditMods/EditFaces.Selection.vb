@@ -23,6 +23,7 @@ Partial Public Class EditFaces
                 Else
                     dbResults = objHub.Modules.GetSingleModuleDef(ModuleDefID)
                 End If
+                Try
                 If Not (dbResults Is Nothing) AndAlso dbResults.Read Then
                     SectionFilter.Enabled = True
                     mItemID.Enabled = True
@@ -44,7 +45,9 @@ Partial Public Class EditFaces
 
 
                 End If
+                Finally
                 If Not (dbResults Is Nothing) Then dbResults.Close()
+                End Try
             End If
 
 
@@ -119,7 +122,7 @@ Partial Public Class EditFaces
                 End If
 
                 'Save new file
-                Dim strPath As String = Server.MapPath(btnUpload.CommandArgument)
+                Dim strPath As String = Server.MapPath(strVirtualPath)
 
                 Try
                     FileUpload.PostedFile.SaveAs(strPath)
@@ -234,6 +237,7 @@ Partial Public Class EditFaces
         Catch ex As System.Exception
             ExceptionManager.Publish(ex, SetInfo(Context))
         Finally
+            If Not (dbArgs Is Nothing) Then dbArgs.Close()
             If Not (dbArgs Is Nothing) Then dbArgs = Nothing
         End Try
     End Sub
