@@ -187,12 +187,11 @@ Partial Class EditPage
             ' Returning false from the confirm dialog cancels the delete postback.
             PageDeleteBtn.Attributes.Add("onClick", "javascript:return confirm('Are you sure?');")
 
-            ' Pit is read only on the first request. A missing or non-numeric Pit gives -1, which
+            ' Pit is read only on the first request. A missing or non-integer Pit gives -1, which
             ' loads the lists without opening a page.
             If Not Page.IsPostBack Then
                 'Current Page
-                If Not Request("Pit") Is Nothing AndAlso IsNumeric(Request("Pit")) Then
-                    mvarPit = Integer.Parse(Request("Pit"))
+                If Not Request("Pit") Is Nothing AndAlso Integer.TryParse(Request("Pit"), mvarPit) Then
                 Else
                     mvarPit = -1
                 End If
