@@ -64,6 +64,7 @@ Namespace beldaVan.EditMods
                 Dim ps As SqlDataReader = objHub.Element.GetElementsSR(CInt(TabList.SelectedValue), CInt(PortalList.SelectedValue), True, False)
                 Dim item As PageItem
 
+                Try
                 While ps.Read
                     item = New PageItem
                     ' CBool treats any non-zero Release as ON, so a hidden page (Release 1) is
@@ -82,8 +83,10 @@ Namespace beldaVan.EditMods
 
                     intOrder += 2
                 End While
-
+                Finally
                 ps.Close()
+                End Try
+
                 Return theList
             Catch exc As Exception
                 ' On failure nothing is returned, so callers get Nothing instead of a list.
@@ -182,7 +185,7 @@ Namespace beldaVan.EditMods
                             eVisible.Text = "VIS"
                     End Select
 
-                    Dim theTitle As String = CStr(DataBinder.Eval(e.Item.DataItem, "ElName"))
+                    Dim theTitle As String = DBConvertNulls.CDBNull(DataBinder.Eval(e.Item.DataItem, "ElName"), DBConvertNulls.DBDataTypes.DBNullString)
                     Dim theTabTitle As String = DBConvertNulls.CDBNull(DataBinder.Eval(e.Item.DataItem, "TabName"), DBConvertNulls.DBDataTypes.DBNullString)
                     If IsNothing(theTitle) OrElse theTitle.Length = 0 Then
                         ' Escaped so the angle brackets render as text inside the link.
@@ -203,7 +206,7 @@ Namespace beldaVan.EditMods
                     ' LinkInternal 0 with a URL is an external link, 0 without a URL links to the
                     ' page by tab and element id, and any other value is a content link.
                     If DataBinder.Eval(e.Item.DataItem, "LinkInternal") = 0 Then
-                        If DataBinder.Eval(e.Item.DataItem, "ElURL") <> "" Then
+                        If DBConvertNulls.CDBNull(DataBinder.Eval(e.Item.DataItem, "ElURL"), DBConvertNulls.DBDataTypes.DBNullString) <> "" Then
                             eType.NavigateUrl = DataBinder.Eval(e.Item.DataItem, "ElURL")
                             eType.Text = "External URL"
                         Else
@@ -211,7 +214,7 @@ Namespace beldaVan.EditMods
                             eType.Text = "Page Link"
                         End If
                     Else
-                        eType.NavigateUrl = objPageUtils.BuildLink(CBool(DataBinder.Eval(e.Item.DataItem, "LinkInternal")), CInt(DataBinder.Eval(e.Item.DataItem, "ElType")), CInt(DataBinder.Eval(e.Item.DataItem, "ElItemID")), CInt(DataBinder.Eval(e.Item.DataItem, "LinkelID")), CInt(DataBinder.Eval(e.Item.DataItem, "LinkTabID")), CStr(DataBinder.Eval(e.Item.DataItem, "ElURL")), CInt(DataBinder.Eval(e.Item.DataItem, "LinkPortalID")), "", False)
+                        eType.NavigateUrl = objPageUtils.BuildLink(CBool(DataBinder.Eval(e.Item.DataItem, "LinkInternal")), CInt(DataBinder.Eval(e.Item.DataItem, "ElType")), CInt(DataBinder.Eval(e.Item.DataItem, "ElItemID")), CInt(DataBinder.Eval(e.Item.DataItem, "LinkelID")), CInt(DataBinder.Eval(e.Item.DataItem, "LinkTabID")), DBConvertNulls.CDBNull(DataBinder.Eval(e.Item.DataItem, "ElURL"), DBConvertNulls.DBDataTypes.DBNullString), CInt(DataBinder.Eval(e.Item.DataItem, "LinkPortalID")), "", False)
                         eType.Text = "Content Link"
                     End If
 
