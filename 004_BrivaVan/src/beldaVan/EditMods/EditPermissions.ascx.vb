@@ -429,7 +429,7 @@ Namespace beldaVan.EditMods
                 ExpireTime = CDate("1/1/1970")
             End If
 
-            If IsNumeric(tPermID.Text) And Not tPermID.Text = "0" Then
+            If IsNumeric(curPermID.Text) And Not curPermID.Text = "0" Then
 
                 objHub.User.UpdateUserPermission(CInt(curPermID.Text), portalModule.CurrentUser.UserID, Now, eUsers.IDUsers, pSelectType.SectionType, pSelectType.SectionID, ExpireTime, pMessage.Text, CInt(pRequestCount.Text), CInt(pAttemptCount.Text), CInt(pNumRequests.Text), pBlock.Checked, CInt(pRelease.SelectedValue), CInt(pManage.SelectedValue))
 
