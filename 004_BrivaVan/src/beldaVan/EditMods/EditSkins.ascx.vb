@@ -367,6 +367,7 @@ Public Class EditSkins
         ' of deleting.
         If IsNumeric(arg) Then
             objHub.Element.DeleteSkins(CInt(arg))
+            If curSkinsID.Text = arg Then curSkinsID.Text = "0"
             ' Both message controls always receive the same type and text.
             theMessage.MessageType = TypMessages.Update
             theMessage.TextMessage = "The skin was deleted."
@@ -443,7 +444,7 @@ Public Class EditSkins
     End Sub
 
     Private Sub SkinsDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles SkinsDeleteBtn.Click
-        If Not SkinsList.SelectedItem Is Nothing Then
+        If Not SkinsList.SelectedItem Is Nothing AndAlso IsNumeric(SkinsList.SelectedValue) Then
             objHub.Element.DeleteSkins(CInt(SkinsList.SelectedValue))
             theMessage.MessageType = TypMessages.Update
             theMessage.TextMessage = "StatusItem List deleted"
@@ -468,7 +469,7 @@ Public Class EditSkins
     ''' read-error message and hides the pane; an exception leaves the result False.
     ''' </summary>
     Private Function LoadSkin(ByVal TheID As Integer) As Boolean
-        Dim SelectedSkins As SqlDataReader
+        Dim SelectedSkins As SqlDataReader = Nothing
         Dim res As Boolean
         Try
             SelectedSkins = objHub.Element.GetSingleSkins(TheID)
@@ -500,15 +501,21 @@ Public Class EditSkins
                 theMessage2.TextMessage = "Error reading the Skins."
                 EditSkinsPane.Visible = False
             End If
-            If Not SelectedSkins Is Nothing Then SelectedSkins.Close()
         Catch ex As Exception
-
+            ExceptionManager.Publish(ex, SetInfo(Me.Context))
+            theMessage.MessageType = TypMessages.ErrorMessage
+            theMessage.TextMessage = "Error reading the Skins."
+            theMessage2.MessageType = TypMessages.ErrorMessage
+            theMessage2.TextMessage = "Error reading the Skins."
+            EditSkinsPane.Visible = False
+        Finally
+            If Not SelectedSkins Is Nothing Then SelectedSkins.Close()
         End Try
         Return res
     End Function
 
     Private Sub SkinsEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles SkinsEditBtn.Click
-        If Not SkinsList.SelectedItem Is Nothing Then
+        If Not SkinsList.SelectedItem Is Nothing AndAlso IsNumeric(SkinsList.SelectedValue) Then
             LoadSkin(CInt(SkinsList.SelectedValue))
         Else
             theMessage.MessageType = TypMessages.Warning
@@ -558,7 +565,7 @@ Public Class EditSkins
 
 
     Private Sub SkinsReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles SkinsReleaseBtn.Click
-        If Not SkinsList.SelectedItem Is Nothing Then
+        If Not SkinsList.SelectedItem Is Nothing AndAlso IsNumeric(SkinsList.SelectedValue) Then
             objHub.Element.FlipSkinsRelease(CInt(SkinsList.SelectedValue))
             theMessage.MessageType = TypMessages.Update
             theMessage.TextMessage = "The Skins was updated"
