@@ -138,7 +138,7 @@ Partial Public Class EditUsers
             ' The item is read from the query string only on the first load. On postback the
             ' fields keep the values already shown.
             If Not Page.IsPostBack Then
-                If Not Me.Request(portalModule.SectionTypes.Section("User").Code) Is Nothing Then
+                If Not Me.Request(portalModule.SectionTypes.Section("User").Code) Is Nothing AndAlso IsNumeric(Me.Request(portalModule.SectionTypes.Section("User").Code)) Then
                     ItemID = CType(Me.Request(portalModule.SectionTypes.Section("User").Code), Integer)
                 End If
                 If Not Me.Request("Mid") Is Nothing Then
