@@ -205,10 +205,10 @@ Namespace beldaVan.EditMods
 
                     If Not selUserRoles Is Nothing Then selUserRoles.Close()
                 End If
-            ElseIf CDbl(curUserID.Text) <> -1 Then
+            ElseIf Not IsNumeric(curUserID.Text) AndAlso curUserID.Text <> "" Then
                 UserList.Items.Add(New ListItem("Error reading users", "-2"))
             Else
-                tblUser.Visible = True
+                tblUser.Visible = (curUserID.Text <> "")
             End If
 
             IndexUserList()
