@@ -28,8 +28,9 @@ Namespace beldaVan.EditMods
         ''' message is shown instead.
         ''' </summary>
         Private Sub LoadUser(ByVal UsersID As Integer)
+            Dim dr As SqlDataReader = Nothing
             Try
-                Dim dr As SqlDataReader = objHub.User.GetSingleUsers(UsersID)
+                dr = objHub.User.GetSingleUsers(UsersID)
                 ' A null reader and an empty result both take the error branch.
                 If Not dr Is Nothing AndAlso dr.Read Then
                     curUserID.Text = dr.Item("IDUsers")
@@ -138,9 +139,18 @@ Namespace beldaVan.EditMods
                     udr.Close()
                 End If
             Catch ex As Exception
-                ' Errors are published and not rethrown, so the page keeps whatever state was set
-                ' before the failure.
+                ' Errors are published and not rethrown; the pane is hidden and an error message
+                ' is shown instead.
                 ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
+                theMessage.MessageType = TypMessages.BadCondition
+                theMessage.TextMessage = "Error reading the User."
+                theMessage2.MessageType = TypMessages.BadCondition
+                theMessage2.TextMessage = "Error reading the User."
+                EditUserPane.Visible = False
+            Finally
+                If Not dr Is Nothing AndAlso Not dr.IsClosed Then
+                    dr.Close()
+                End If
             End Try
         End Sub
 
