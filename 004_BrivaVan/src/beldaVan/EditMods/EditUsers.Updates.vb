@@ -22,12 +22,15 @@ Partial Public Class EditUsers
         If tblLink.Visible = True Then
             ' - Save LINK information
             If luUser.Value Is Nothing OrElse luUser.Value = "0" Then
-                ' There is no Exit Sub here, so the panes are still hidden and the preview is
-                ' refreshed below.
+                ' The sub exits here, so the panes stay open and the preview is not refreshed.
                 theMessage.MessageType = TypMessages.tmSystem
                 theMessage.TextMessage = "A User must be selected to link to"
                 theMessage2.MessageType = TypMessages.tmSystem
                 theMessage2.TextMessage = "A User must be selected to link to"
+                SystemMSG1.Visible = True
+                SystemMSG2.Visible = True
+                SetReturn(SectionTypes.Section("User", True).Value, -2)
+                Exit Sub
 
             Else
                 ' An empty or "0" ID means the user-role link is new, and the ID returned by Add
@@ -107,6 +110,10 @@ Partial Public Class EditUsers
                     theMessage.TextMessage = "The email currently exists in the system."
                     theMessage2.MessageType = TypMessages.tmSystem
                     theMessage2.TextMessage = "The email currently exists in the system."
+                    SystemMSG1.Visible = True
+                    SystemMSG2.Visible = True
+                    SetReturn(SectionTypes.Section("User", True).Value, -2)
+                    Exit Sub
                 End If
                 SystemMSG1.Visible = True
                 SystemMSG2.Visible = True
@@ -306,7 +313,7 @@ Partial Public Class EditUsers
                     luUser.Text = theSR.Item("FullName")
                 End If
             End If
-            theSR.Close()
+            If Not theSR Is Nothing Then theSR.Close()
 
             EditUserPane.Visible = True
 
@@ -348,7 +355,7 @@ Partial Public Class EditUsers
                 Else
                     tUserType.Text = "No roles"
                 End If
-                theURSR.Close()
+                If Not theURSR Is Nothing Then theURSR.Close()
 
                 ' An Approved value of -1 means Restricted and 0 means Not Approved. Any other
                 ' value counts as Approved.
@@ -366,7 +373,7 @@ Partial Public Class EditUsers
                 tUserType.Text = "Unknown"
                 tUserRelease.Text = "Unknown"
             End If
-            theSR.Close()
+            If Not theSR Is Nothing Then theSR.Close()
         Else
             ' --- Get the defaults
             tUserID.Text = CStr(0)
