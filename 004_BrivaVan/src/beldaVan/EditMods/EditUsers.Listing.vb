@@ -14,10 +14,13 @@ Partial Public Class EditUsers
 
         If Not UserList.SelectedItem Is Nothing Then 'We have a User selected
             objSQL = objHub.User.GetSingleUserRoles(CInt(UserList.SelectedValue))
+            Try
             If Not objSQL Is Nothing AndAlso objSQL.Read() Then
                 ' UserList holds the id of a user-role link, not a user. The real user id comes
                 ' from that row's UsersID column and feeds a second lookup, which reuses objSQL.
-                objSQL = objHub.User.GetSingleUsers(CInt(objSQL.Item("UsersID")))
+                Dim linkUserID As Integer = CInt(objSQL.Item("UsersID"))
+                objSQL.Close()
+                objSQL = objHub.User.GetSingleUsers(linkUserID)
                 If Not objSQL Is Nothing AndAlso objSQL.Read() Then
                     SetUserPreview(CInt(objSQL.Item("IDUsers")))
 
@@ -129,6 +132,9 @@ Partial Public Class EditUsers
                 theMessage2.TextMessage = "Error locating actual User."
                 SetReturn(portalModule.SectionTypes.Section("User", True).Value, TabTypes.Cancel)
             End If
+            Finally
+                If Not objSQL Is Nothing Then objSQL.Close()
+            End Try
             ' The message areas are shown whether or not the lookups succeeded. They are not shown
             ' when nothing is selected.
             SystemMSG1.Visible = True
