@@ -157,8 +157,8 @@ Partial Public Class EditUsers
                         End If
                     End While
                 End If
+                WebUserSR.Close()
             End If
-            WebUserSR.Close()
 
             theMessage.MessageType = beldaVan.TypMessages.HighLite
             theMessage.TextMessage = "Link-mode enabled"
