@@ -109,6 +109,7 @@ Public Class layoutManager
         Next
         miscZone.Controls.Clear()
         MyReader = objHub.Modules.GetModulesByElementIDSR(IDElements, -1)
+        Try
         If MyReader.HasRows Then
             tZones = ""
             For Each objDockZone In _DockZones
@@ -119,7 +120,7 @@ Public Class layoutManager
             While MyReader.Read
                 ' AddModule returns 2 when placed, 1 when adding failed, which is skipped, and 0
                 ' when no zone matched, which sends it to miscZone.
-                Select Case AddModule(CStr(MyReader("PaneName")), CInt(MyReader("IDModules")), CStr(MyReader("ModuleTitle")), CInt(MyReader("Release")), CInt(MyReader("Release")), CStr(MyReader("FriendlyName")))
+                Select Case AddModule(CStr(MyReader("PaneName")), CInt(MyReader("IDModules")), CStr(MyReader("ModuleTitle")), CInt(MyReader("Release")), CInt(MyReader("ModuleOrder")), CStr(MyReader("FriendlyName")))
                     Case 1
                     Case 0
                         newPane = New Telerik.WebControls.RadDockableObject
@@ -152,7 +153,9 @@ Public Class layoutManager
                 End Select
             End While
         End If
+        Finally
         MyReader.Close()
+        End Try
     End Function
 
     ''' <summary>
@@ -207,8 +210,7 @@ Public Class layoutManager
     Private _pageHash As New Hashtable
 
     ''' <summary>
-    ''' Any exception is published and not rethrown. The result then only reflects delete failures
-    ''' recorded before it.
+    ''' Any exception is published and not rethrown. The result is then False.
     ''' </summary>
     Public Function SaveModules(ByVal IDElements As Integer) As Boolean
         Dim anRS As SqlClient.SqlDataReader
@@ -247,7 +249,7 @@ Public Class layoutManager
                 Next
             Next
             ' Only modules not already handled in a zone are processed. They keep their stored
-            ' Sort and take the object's ToolTip as pane name.
+            ' Sort and pane name.
             For Each objModule As Telerik.WebControls.RadDockableObject In miscZone.DockableObjects
                 Dim mContent As MyContentTemplate = CType(objModule.ContentTemplate, MyContentTemplate)
                 If _pageHash.Contains(mContent.IDModules) Then
@@ -255,7 +257,7 @@ Public Class layoutManager
                     If objModule.Closed Then
                         If Not objHub.Modules.DeleteModules(mContent.IDModules) Then returnStatus = False Else _portalSettings.RecordOperation(Core.Support.OperationFunction.DeleteExisting, IDElements, mContent.ModuleDef, mContent.IDModules)
                     Else
-                        objHub.Modules.UpdateModuleOrder(mContent.IDModules, mContent.Sort, objModule.ToolTip.ToLower)
+                        objHub.Modules.UpdateModuleOrder(mContent.IDModules, mContent.Sort, mContent.paneName.ToLower)
                         objHub.Modules.FlipModulesRelease(mContent.IDModules, mContent.readRelease)
                     End If
                 End If
@@ -267,6 +269,8 @@ Public Class layoutManager
 
         Catch ex As Exception
             ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+            If anRS IsNot Nothing AndAlso Not anRS.IsClosed Then anRS.Close()
+            returnStatus = False
         End Try
         Return returnStatus
     End Function
