@@ -156,12 +156,15 @@ Namespace beldaVan.EditMods
               ' copied column goes through CStr, CInt or CBool, so a DBNull field throws, and the
               ' Catch publishes it after the config and any earlier rows are already saved.
               Dim SR As System.Data.SqlClient.SqlDataReader = objHub.Modules.GetModuleDefByConfigSR(CInt(Me.cfMaster.SelectedValue), True)
+              Try
               If SR IsNot Nothing AndAlso SR.HasRows = True Then
                 While SR.Read
                   objHub.Modules.AddModuleDef(CInt(Me.cfPortals.SelectedValue), CStr(SR.Item("FriendlyName")), CStr(SR.Item("DesktopSrc")), CStr(SR.Item("EditSrc")), CStr(SR.Item("MobileSrc")), CInt(SR.Item("Release")), Now, CStr(SR.Item("OrderBy")), CStr(SR.Item("TitleField")), CStr(SR.Item("PortalField")), CStr(SR.Item("IDField")), CInt(Me.curcfID.Text), CStr(SR.Item("Description")), CInt(SR.Item("ModuleDefID")), CStr(SR.Item("WhereField")), CStr(SR.Item("FromField")), CBool(SR.Item("defInternal")), CInt(SR.Item("defTabID")), CInt(SR.Item("defElementsID")), CInt(SR.Item("defPortalID")), CStr(SR.Item("mdGUID")), CInt(SR.Item("RequirePack")), CInt(SR.Item("ConfigTablesID")), CInt(SR.Item("defType")), CInt(SR.Item("ReleaseVal")))
                 End While
               End If
-              SR.Close()
+              Finally
+                If SR IsNot Nothing Then SR.Close()
+              End Try
             End If
           End If
 
@@ -287,7 +290,7 @@ Namespace beldaVan.EditMods
         Me.cfName.Text = "Error"
         Me.cfRelease.Text = "0"
       End If
-      SR.Close()
+      If SR IsNot Nothing Then SR.Close()
     End Sub
 
 #End Region
@@ -345,7 +348,7 @@ Namespace beldaVan.EditMods
           Me.findMessage.MessageType = TypMessages.PublicErrorMessage
           Me.findMessage.TextMessage = "No pages were found with the required module on them.  Be sure to add the appropriate module for the section to function properly."
         End If
-        SR.Close()
+        If SR IsNot Nothing Then SR.Close()
       End If
     End Sub
 
