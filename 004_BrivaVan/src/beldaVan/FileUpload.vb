@@ -51,6 +51,9 @@ Namespace beldaVan
                         file = Request.Files("SourceFile_" & CStr(x))
 
                         Dim sFileName As String = System.IO.Path.GetFileName(file.FileName)
+                        If IsServerScript(sFileName) AndAlso Not beldaVan.Security.UserProfile.IsInRole("SYS") Then
+                            Throw New InvalidOperationException("File type not allowed: " & sFileName)
+                        End If
 
                         Dim CpCount As Integer = 1
                         sSaveFileName = sFileName
@@ -63,13 +66,26 @@ Namespace beldaVan
                         Try
                             file.SaveAs(TargetFolder & sFileName)
                         Catch ex As Exception
+                            Throw
                         End Try
                     Next x
                 End If
             Catch ex As Exception
-
+                Response.StatusCode = 500
             End Try
         End Sub
+
+        Private Function IsServerScript(ByVal fileName As String) As Boolean
+            Dim sExt As String = System.IO.Path.GetExtension(fileName.TrimEnd("."c, " "c)).ToLower
+            Select Case sExt
+                Case ".aspx", ".asp", ".asa", ".asax", ".ascx", ".ashx", ".asmx", ".axd", ".cdx", ".cer", _
+                     ".config", ".cs", ".vb", ".cshtml", ".vbhtml", ".master", ".rem", ".soap", ".svc", _
+                     ".shtml", ".shtm", ".stm", ".php", ".pl", ".cgi", ".exe", ".dll", ".bat", ".cmd", _
+                     ".idc", ".htr", ".printer", ".xamlx", ".licx", ".resx"
+                    Return True
+            End Select
+            Return False
+        End Function
 
         Private Function IsInsideFolder(ByVal target As String, ByVal baseFolder As String) As Boolean
             If baseFolder Is Nothing Then Return False
