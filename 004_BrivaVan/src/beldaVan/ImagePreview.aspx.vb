@@ -113,7 +113,10 @@ Namespace beldaVan
 
                                 Dim pathToFile As String = Server.MapPath("/" & imagePath)
 
-                                If File.Exists(pathToFile) Then
+                                Dim textExt As String = Path.GetExtension(imagePath).ToLowerInvariant()
+                                If Array.IndexOf(New String() {".txt", ".css", ".js", ".htm", ".html"}, textExt) < 0 Then
+                                    SetTheMessage("Preview is not available for this file type.", TypMessages.Information)
+                                ElseIf File.Exists(pathToFile) Then
                                     Try
                                         Using fs As StreamReader = File.OpenText(pathToFile)
                                             Dim text As String = fs.ReadToEnd()
