@@ -233,7 +233,7 @@ Namespace beldaVan
                     If (virtualPath.LastIndexOf("~") <> -1) Then
                         virtualFile = virtualPath.Substring(virtualPath.LastIndexOf("~") + 1)
                         virtualPath = virtualPath.Substring(0, virtualPath.LastIndexOf("~"))
-                        If (virtualFile.IndexOf("://") <> -1) Then
+                        If virtualFile.ToLower.StartsWith("http://") OrElse virtualFile.ToLower.StartsWith("https://") Then
                             lblFile.Visible = True
                             lblFile.Text = "Click here to save file first."
                             Me.lnkFile.NavigateUrl = virtualFile
@@ -260,6 +260,7 @@ Namespace beldaVan
                         Me.lblFile.Visible = False
                         Me.lnkFile.Visible = False
                     End If
+                    If virtualPath.IndexOf("..") > -1 Then virtualPath = ""
                     fillImages(virtualPath)
                 Else
                     setImageLocation()
@@ -671,6 +672,7 @@ Namespace beldaVan
                                 flash.Background = "FFFFFF"
                                 flash.Quality = FlashQuality.Best
                                 flash.LoopingIsEnabled = True
+                                Me.cellImage.Controls.Add(flash)
                             End If
 
                             If urlString.Length > 0 Then Me.lnkFile.NavigateUrl = CType(CType(Context.Items("System.Address"), String) & aFilename.Replace("\", "/"), String)
@@ -690,7 +692,12 @@ Namespace beldaVan
                                     If IO.Path.GetExtension(aFilename) = ".zip" Then
                                         theText.Text = objPageUtils.ReadZip(imageFile)
                                     Else
-                                        theText.Text = IO.File.OpenText(imageFile).ReadToEnd
+                                        Dim reader As IO.StreamReader = IO.File.OpenText(imageFile)
+                                        Try
+                                            theText.Text = reader.ReadToEnd
+                                        Finally
+                                            reader.Close()
+                                        End Try
                                     End If
 
                                 Catch ex As Exception
@@ -746,7 +753,9 @@ Namespace beldaVan
                     virtualPath = ddFolders.SelectedItem.Value
 
                     If lstFiles.SelectedItem Is Nothing Then
-                        If validateImage(virtualPath) Then
+                        Dim existingFile As String = urlString & theFilename
+                        If virtualPath.Length > 0 Then existingFile = urlString & virtualPath & "/" & theFilename
+                        If validateImage(existingFile) Then
                             SetTheMessage("A duplicate file exists.  Please change the file name before uploading it. Virtual Path:" + virtualPath, TypMessages.ErrorMessage)
                             Exit Sub
                         End If
@@ -835,6 +844,10 @@ Namespace beldaVan
                     theString = localString & "\" & folderName.Text
                 End If
 
+                If folderName.Text.IndexOf("..") > -1 Then
+                    SetTheMessage("The folder name is not valid", TypMessages.ErrorMessage)
+                    Exit Sub
+                End If
                 If folderName.Text.Length >= 3 Then
                     If IO.Directory.Exists(theString) Then
                         SetTheMessage("Folder already exists", TypMessages.WarningMessage)
