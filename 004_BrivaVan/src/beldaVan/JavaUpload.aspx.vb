@@ -61,10 +61,14 @@ Partial Public Class JavaUpload
                         fileName = nameCheck
                         Try
                             If fileCol(i).ContentLength > 0 Then
+                                If IsBlockedExtension(fileName) AndAlso Not UserProfile.IsInRole("SYS") Then
+                                    Throw New InvalidOperationException("Tipo di file non consentito: " & fileName)
+                                End If
                                 fileCol(i).SaveAs(localPath & fileName)
                             End If
                         Catch ex As Exception
                             ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+                            Response.StatusCode = 500
                         End Try
                     Next i
                 End If
@@ -73,6 +77,12 @@ Partial Public Class JavaUpload
             ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
         End Try
     End Sub
+
+    Private Shared Function IsBlockedExtension(ByVal name As String) As Boolean
+        Dim ext As String = Path.GetExtension(name.TrimEnd("."c, " "c)).ToLower()
+        Dim blocked As String() = New String() {".asp", ".aspx", ".ascx", ".ashx", ".asmx", ".asa", ".asax", ".axd", ".cer", ".cdx", ".config", ".cs", ".vb", ".cshtml", ".vbhtml", ".svc", ".shtml", ".shtm", ".stm", ".soap", ".rem", ".master", ".skin", ".browser", ".compiled", ".resx", ".sitemap", ".licx", ".xamlx", ".xoml", ".htr", ".idc", ".idq", ".exe", ".dll", ".bat", ".cmd", ".com", ".ps1", ".php", ".pl", ".cgi", ".jsp"}
+        Return Array.IndexOf(blocked, ext) >= 0
+    End Function
 
 End Class
 End Namespace
