@@ -131,10 +131,12 @@ Namespace beldaVan.Manage
 					' Without a single configured item the whole module is hidden.
 					Visible = False
 				End If
+			ElseIf portalModule.ModuleConfiguration.SingleItem Then
+				SetSectionTab()
 			End If
 		End Sub
 		''' <summary>
-		''' SetSectionTab is called again because postback loads skip it. The field references would
+		''' SetSectionTab is called again before the reload. The field references would
 		''' otherwise not point at the tab's controls.
 		''' </summary>
 		Private Sub sectionIgnore_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sectionIgnore.CheckedChanged
