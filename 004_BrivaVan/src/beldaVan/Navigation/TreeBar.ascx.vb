@@ -149,15 +149,17 @@ Namespace beldaVan.Navigation
             Dim rst As System.Data.DataRow
             Dim ds As DataSet
 
-            ' The cache key holds only TheID. The same ID under a different TreeType or filter
-            ' shares one entry.
-            If Not objPageUtils.ReadCache("TreeBar:" & TheID, ds) Then
+            ' The cache key holds TheID, plus TreeType when it is not 0. The same ID and TreeType
+            ' under a different filter shares one entry.
+            Dim cacheKey As String = "TreeBar:" & TheID
+            If TreeType <> 0 Then cacheKey &= ":" & TreeType
+            If Not objPageUtils.ReadCache(cacheKey, ds) Then
                 If TreeType = 0 Then
                     ds = objHub.TreeBar.GetSingleTreeBarDS(TheID)
                 Else
                     ds = objHub.TreeBar.GetSingleTreeBarDS(portalModule.SectionTypes.Section(TreeType, True).GetSectionTree(TheID))
                 End If
-                objPageUtils.StoreCache("TreeBar:" & TheID, ds)
+                objPageUtils.StoreCache(cacheKey, ds)
             End If
 
 
