@@ -1167,9 +1167,9 @@ Public Class Portal
     ''' characters, propagates to the caller.
     ''' </summary>
     Private Function IsWithinDirectory(ByVal baseDirectory As String, ByVal targetPath As String) As Boolean
-        ' An empty base becomes the root of the current drive. This keeps GetFullPath from being
-        ' handed an empty string when the key was empty or unknown.
-        If baseDirectory.Length = 0 Then baseDirectory = "\"
+        ' An empty base names no directory, so no target is accepted. This keeps GetFullPath from
+        ' being handed an empty string when the key was empty or unknown.
+        If baseDirectory.Length = 0 Then Return False
         Dim baseFull As String = System.IO.Path.GetFullPath(baseDirectory)
         ' The trailing backslash makes the prefix test stop at a directory boundary. Without it,
         ' base "D:\site" would also match "D:\site2\a". With it, "D:\site\" against "D:\site2\a\"
