@@ -285,8 +285,8 @@ Inherits System.Web.UI.UserControl
     End Function
 
     ''' <summary>
-    ''' The section name path fills lGlobalType, while a dotted key replaces aGroupType. Whichever
-    ''' was resolved is passed to the integer overload.
+    ''' The section name path and a dotted key both fill lGlobalType, which is passed with
+    ''' aGroupType to the integer overload.
     ''' </summary>
     Public Function SetType(ByVal aGlobalValue As String, ByVal aGroupType As Integer, Optional ByVal aPortalID As Integer = -1, Optional ByVal aFirstElement As String = "", Optional ByVal aUseValue As Boolean = False, Optional ByVal aUseID As Boolean = False) As Boolean
         Dim lGlobalType As Integer = -2
@@ -298,11 +298,11 @@ Inherits System.Web.UI.UserControl
         Else
             If Me.Context.Items(aGlobalValue) Is Nothing Then
             ElseIf IsNumeric(Me.Context.Items(aGlobalValue)) Then
-                aGroupType = CInt(Me.Context.Items(aGlobalValue))
+                lGlobalType = CInt(Me.Context.Items(aGlobalValue))
             End If
         End If
 
-        If aGroupType > -2 Then
+        If lGlobalType > -2 Then
             If aGlobalValue.IndexOf(".") = -1 Then
                 Me.gSet.NavigateUrl = objPageUtils.BuildLink("EditDefault.aspx?EditOps=EditConfig", "Value=" & aGlobalValue, True, False, False, False)
             Else
@@ -354,10 +354,10 @@ Inherits System.Web.UI.UserControl
             Return SetType(lGlobalType, aGroupValue, aPortalID, aFirstElement, aUseValue, aUseID)
         Else
             Me.GroupTypeID.Text = CStr(-1)
-            If aGroupValue.Indexof(".") = -1 Then
-                objControlUtils.NoAccessDropdown(gTypes, "Config Section " & aGroupValue & " does not exist", -1)
+            If aGlobalType.Indexof(".") = -1 Then
+                objControlUtils.NoAccessDropdown(gTypes, "Config Section " & aGlobalType & " does not exist", -1)
             Else
-                objControlUtils.NoAccessDropdown(gTypes, "You must first set " & aGroupValue, -1)
+                objControlUtils.NoAccessDropdown(gTypes, "You must first set " & aGlobalType, -1)
             End If
 
             If aGlobalType.IndexOf(".") = -1 Then
@@ -419,6 +419,7 @@ Inherits System.Web.UI.UserControl
             EnumGrid.PageSize = 10
             EnumGrid.CurrentPageIndex = 0
         End If
+        If EnumGrid.CurrentPageIndex * EnumGrid.PageSize >= ResultCount Then EnumGrid.CurrentPageIndex = Math.Max(0, (ResultCount - 1) \ EnumGrid.PageSize)
         EnumGrid.DataBind()
 
         If Not (EnumGrid.CurrentPageIndex = 0) Then
@@ -646,6 +647,7 @@ Inherits System.Web.UI.UserControl
             lResult = False
             ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
         Finally
+            If Not dto Is Nothing Then dto.Close()
             dto = Nothing
         End Try
         Return lResult
@@ -701,20 +703,22 @@ Inherits System.Web.UI.UserControl
                 theMessage.TextMessage = "Type has been added."
             Else
                 Dim sqdr As SqlDataReader = objHub.GlobalType.GetSingleGlobalType(CInt(GlobalTypeID.Text))
-
-                If Not sqdr Is Nothing AndAlso sqdr.Read Then
-                    ' Entries numbered -1 are always saved with release 2 whatever the dropdown
-                    ' says.
-                    If sqdr("aNumber") = -1 Then lRelease = 2
-                    ' Roles, sort, stats, extended and master ID are copied from the stored row,
-                    ' so an update keeps fields the form does not show.
-                    objHub.GlobalType.UpdateGlobalTypes(CInt(GlobalTypeID.Text), gTitle.Text, CStr(sqdr("AuthorizedRoles")), CInt(sqdr("Sort")), lRelease, gValue.Text, CInt(gNumber.Text), CInt(PortalID), gDescription.Text, CInt(sqdr("DisplayStats")), GroupType, CStr(gImgIcon.Text), CInt(sqdr("Extended")), CInt(sqdr("MasterTypeID")), CStr(gImgMedIcon.Text), CInt(Me.igRatingType.SelectedValue), CInt(Me.igSubGlobalType.SelectedValue), CDec(igBaseValue.Text))
-                    theMessage.TextMessage = "Type has been updated."
-                Else
-                    theMessage.TextMessage = "Unable to locate type in database - please try again."
-                    theMessage.MessageType = TypMessages.Warning
-                End If
-                If Not sqdr Is Nothing Then sqdr.Close()
+                Try
+                    If Not sqdr Is Nothing AndAlso sqdr.Read Then
+                        ' Entries numbered -1 are always saved with release 2 whatever the dropdown
+                        ' says.
+                        If sqdr("aNumber") = -1 Then lRelease = 2
+                        ' Roles, sort, stats, extended and master ID are copied from the stored row,
+                        ' so an update keeps fields the form does not show.
+                        objHub.GlobalType.UpdateGlobalTypes(CInt(GlobalTypeID.Text), gTitle.Text, CStr(sqdr("AuthorizedRoles")), CInt(sqdr("Sort")), lRelease, gValue.Text, CInt(gNumber.Text), CInt(PortalID), gDescription.Text, CInt(sqdr("DisplayStats")), GroupType, CStr(gImgIcon.Text), CInt(sqdr("Extended")), CInt(sqdr("MasterTypeID")), CStr(gImgMedIcon.Text), CInt(Me.igRatingType.SelectedValue), CInt(Me.igSubGlobalType.SelectedValue), CDec(igBaseValue.Text))
+                        theMessage.TextMessage = "Type has been updated."
+                    Else
+                        theMessage.TextMessage = "Unable to locate type in database - please try again."
+                        theMessage.MessageType = TypMessages.Warning
+                    End If
+                Finally
+                    If Not sqdr Is Nothing Then sqdr.Close()
+                End Try
             End If
 
             ' When the portal selection is -1, the saved number is also used as a group. A "Not
