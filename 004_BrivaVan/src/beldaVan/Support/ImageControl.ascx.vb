@@ -296,9 +296,11 @@ Namespace beldaVan.Support
         Else
           ImagePrefix.Visible = False
           rowDetails.Visible = False
-          btnClone.ImageUrl = objPageUtils.BuildImagePath("admin/clone.gif", False, beldaVan.Core.Support.NothingTypes.None, False, "")
-          btnClone.Visible = True
-          btnClone.CommandArgument = objPageUtils.SmartImage(ImageValue.Text, "", False, CType(Context.Items(QuickPack & ".ImageURL"), String))
+          If File.Exists(Server.MapPath(objPageUtils.SmartImage(ImageValue.Text, "", True, CType(Context.Items(QuickPack & ".ImageURL"), String)))) Then
+            btnClone.ImageUrl = objPageUtils.BuildImagePath("admin/clone.gif", False, beldaVan.Core.Support.NothingTypes.None, False, "")
+            btnClone.Visible = True
+            btnClone.CommandArgument = objPageUtils.SmartImage(ImageValue.Text, "", False, CType(Context.Items(QuickPack & ".ImageURL"), String))
+          End If
         End If
       Else
         ' An empty value shows the "not present" marker with the link disabled.
