@@ -121,11 +121,11 @@ Namespace beldaVan.Support
                             myRetVal = "tabid=" & lstTabs.SelectedValue
                         End If
                     End If
-                    If Not myRetVal = "" Then
-                        myRetVal &= "&"
-                    End If
                     If Not IsNothing(lstPages.SelectedItem) Then
                         If CInt(lstPages.SelectedValue) > 0 Then
+                            If Not myRetVal = "" Then
+                                myRetVal &= "&"
+                            End If
                             myRetVal &= "elid=" & lstPages.SelectedValue
                         End If
                     End If
@@ -296,7 +296,7 @@ Namespace beldaVan.Support
                 If IsNothing(pTypes.SelectedItem) Then
                     objControlUtils.GlobalTypeDropdown(_portalSettings.SectionTypes.Section("Element").GlobalType, -1, pTypes, CInt(aPortalID.Text), "All Types", False, False)
                 Else
-                    objControlUtils.GlobalTypeDropdown(_portalSettings.SectionTypes.Section("Element").GlobalType, pTypes.SelectedValue, PageTypes, CInt(aPortalID.Text), "All Types", False, False)
+                    objControlUtils.GlobalTypeDropdown(_portalSettings.SectionTypes.Section("Element").GlobalType, pTypes.SelectedValue, pTypes, CInt(aPortalID.Text), "All Types", False, False)
 
                 End If
             End If
@@ -475,7 +475,7 @@ Namespace beldaVan.Support
             If pTitle.Text.Length > 0 Then  'Add page
                 ' The page is created under the selected tab with the type from pTypes. The portal
                 ' comes from the context item, not from PortalList.
-                Dim i As Integer = objHub.Element.AddElements(0, CInt(lstTabs.SelectedValue), pTitle.Text, pTitle.Text, "ALL;", True, Me.Context.Items("System.PortalID"), 2, 0, CInt(pTypes.SelectedValue), False)
+                Dim i As Integer = objHub.Element.AddElements(0, Me.TabID, pTitle.Text, pTitle.Text, "ALL;", True, Me.Context.Items("System.PortalID"), 2, 0, CInt(pTypes.SelectedValue), False)
                 ' Cleared even when creation fails.
                 _portalSettings.Utilities.ClearCache("Elements", True)
                 ' A positive result is the new page id. Rebinding with it selects the new page in
@@ -484,7 +484,7 @@ Namespace beldaVan.Support
                     theMessage.TextMessage = "Page successfully created"
                     theMessage.MessageType = TypMessages.Success
                     'set the control
-                    setPageBind(CInt(PortalList.SelectedItem.Value), CInt(lstTabs.SelectedValue), i)
+                    setPageBind(CInt(PortalList.SelectedItem.Value), Me.TabID, i)
                 Else
                     theMessage.TextMessage = "Unable to create page"
                     theMessage.MessageType = TypMessages.Critical
