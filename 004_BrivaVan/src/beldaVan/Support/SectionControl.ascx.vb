@@ -170,7 +170,7 @@ Public Class SectionControl
 					Return -1
 				End If
 			Else
-				Return m_SectionType
+				Return m_SectionID
 			End If
 		End Get
 		Set(ByVal Val As Integer)
