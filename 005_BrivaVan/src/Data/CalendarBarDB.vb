@@ -81,10 +81,12 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            ' The affected-row count from ExecuteNonQuery is not used.
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                ' The affected-row count from ExecuteNonQuery is not used.
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
         Catch ex As Exception
             ' ThrowErrors picks the path. When it is set, the exception goes to RaiseError;
@@ -166,6 +168,8 @@ Public Class CalendarBarDB
             ' closes the connection.
             reader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
+            Try
+
             If Not reader Is Nothing Then
                 ' Only the first row is used. No matching row leaves the result as Nothing.
                 If reader.Read() Then
@@ -215,10 +219,12 @@ Public Class CalendarBarDB
                 End If
             End If
 
+            Finally
             If Not reader Is Nothing Then
                 ' Closing the reader here also closes the connection, because of CloseConnection.
                 reader.Close()
             End If
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -626,9 +632,11 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' The key is read only after the command has run. If the procedure left it DBNull, the
             ' cast throws and the result becomes 0.
@@ -863,9 +871,11 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -904,9 +914,11 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' The value comes from the procedure's output parameter, so the caller gets what was
             ' stored, not a value computed here.
@@ -980,7 +992,7 @@ Public Class CalendarBarDB
         'modification history
         '4/22/2005  Created
 
-        Dim objConnection As SqlConnection
+        Dim objConnection As SqlConnection = Nothing
         Dim objCommand As SqlCommand
         Dim objparamPortalID As SqlParameter
 
@@ -1005,6 +1017,9 @@ Public Class CalendarBarDB
             Return reader
 
         Catch ex As Exception
+            If Not objConnection Is Nothing Then
+                objConnection.Close()
+            End If
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
@@ -1118,9 +1133,11 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -1194,6 +1211,8 @@ Public Class CalendarBarDB
             ' Closing this reader also closes its connection, through CloseConnection.
             reader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
+            Try
+
             If Not reader Is Nothing Then
                 ' Only the first row is read. No matching row leaves the result as Nothing.
                 If reader.Read() Then
@@ -1230,9 +1249,11 @@ Public Class CalendarBarDB
                 End If
             End If
 
+            Finally
             If Not reader Is Nothing Then
                 reader.Close()
             End If
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -1542,9 +1563,11 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' A DBNull key makes the cast throw, which yields 0.
             intNewCalendarSeriesID = CType(prmID.Value, Integer)
@@ -1707,9 +1730,11 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
