@@ -66,10 +66,13 @@ Namespace Data
             cmd.Parameters.Add(New_IDCustomTablesParam)
 
             conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
-            ' Nothing here is wrapped in a Try. Failures to connect, to run the procedure or to
+            ' No error is caught here. Failures to connect, to run the procedure or to
             ' cast the output all reach the caller. A DBNull output makes CType throw
             ' InvalidCastException.
             Return CType(New_IDCustomTablesParam.Value, Integer)
@@ -249,6 +252,8 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+            Finally
+                If Not sr Is Nothing Then sr.Close()
             End Try
 
             Return objCustomTables
@@ -612,8 +617,11 @@ Namespace Data
                 cmd.Parameters.Add(inameParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
                 ' If the procedure leaves the output unset, the DBNull value makes CType throw.
                 ' The catch below then reports 0.
@@ -776,8 +784,11 @@ Namespace Data
                 cmd.Parameters.Add(inameParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -1079,6 +1090,8 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+            Finally
+                If Not sr Is Nothing Then sr.Close()
             End Try
 
             Return objCustomRows
@@ -1700,6 +1713,8 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+            Finally
+                If Not sr Is Nothing Then sr.Close()
             End Try
 
             Return objCustomCells
@@ -2086,8 +2101,11 @@ Namespace Data
                 cmd.Parameters.Add(AutoActivateParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
                 ' A DBNull output makes CType throw, and the catch reports 0.
                 Results = CType(IDCustomCellsParam.Value, Integer)
