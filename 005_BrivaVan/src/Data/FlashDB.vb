@@ -15,7 +15,7 @@ Public Class FlashDB
     ''' <summary>
     ''' Each method opens its own connection from mConnection. Methods with a Try block route errors
     ''' to RaiseError or ExceptionManager.Publish depending on ThrowErrors, then return a fallback
-    ''' value. The reader and DataSet getters without a Try let exceptions reach the caller.
+    ''' value. The reader and DataSet getters let exceptions reach the caller.
     ''' </summary>
     Private _license As License = Nothing
     Protected Overloads Sub Dispose(ByVal disposing As Boolean)
@@ -53,8 +53,11 @@ Public Class FlashDB
             comm.Parameters.Add(paramIDFlash)
 
             conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -110,6 +113,7 @@ Public Class FlashDB
 
             conn.Open()
             Dim recFlash As SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
             ' The result stays Nothing when no row matches or an error occurs.
             If (Not recFlash Is Nothing) AndAlso recFlash.Read Then
                 result = New Flash
@@ -134,17 +138,20 @@ Public Class FlashDB
                 result.Release = recFlash("Release")
                 result.LastUpdated = recFlash("LastUpdated")
             End If
-            ' Because the reader was opened with CloseConnection, closing it also closes the
-            ' connection.
-            If Not recFlash Is Nothing Then
-                recFlash.Close()
-            End If
+            Finally
+                ' Because the reader was opened with CloseConnection, closing it also closes the
+                ' connection.
+                If Not recFlash Is Nothing Then
+                    recFlash.Close()
+                End If
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
                 ExceptionManager.Publish(ex)
             End If
+            result = Nothing
         End Try
         Return result
     End Function
@@ -314,8 +321,11 @@ Public Class FlashDB
             comm.Parameters.Add(paramLastUpdated)
 
             conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             ' The new key comes back through the output parameter that the procedure sets. The
             ' Catch branch returns 0 instead.
             Return paramIDFlash.Value
@@ -397,8 +407,11 @@ Public Class FlashDB
             comm.Parameters.Add(paramLastUpdated)
 
             conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -428,8 +441,11 @@ Public Class FlashDB
             comm.Parameters.Add(paramRelease)
 
             conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             Return paramRelease.Value
         Catch ex As Exception
             If ThrowErrors Then
@@ -455,7 +471,13 @@ Public Class FlashDB
         comm.Parameters.Add(paramPortalID)
 
         conn.Open()
-        Dim results As SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim results As SqlDataReader
+        Try
+            results = comm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
         Return results
 
     End Function
