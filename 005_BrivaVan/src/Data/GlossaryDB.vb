@@ -492,6 +492,7 @@ Namespace Data
         ''' </summary>
         Public Function GetSingleglossaryListOBJ(ByVal IDglossaryList As Integer) As BrivaVan.Transport.glossaryList
             Dim objglossaryList As BrivaVan.Transport.glossaryList
+            Dim dr As SqlDataReader = Nothing
             Try
                 Dim connectionGlossary As New SqlConnection(mConnection)
                 Dim cmdGlossary As New SqlCommand("lgk_GetSingleglossaryList", connectionGlossary)
@@ -502,7 +503,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(param1)
 
                 connectionGlossary.Open()
-                Dim dr As SqlDataReader = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
                 If Not (dr Is Nothing) Then
                     If dr.Read Then
 
@@ -538,6 +539,7 @@ Namespace Data
                 If Not (dr Is Nothing) Then dr.Close()
 
             Catch ex As Exception
+                If Not (dr Is Nothing) Then dr.Close()
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
                 Else
@@ -1099,7 +1101,7 @@ Namespace Data
             Dim cmdGlossary As New SqlCommand("lgk_GetSingleGlossary", connectionGlossary)
             cmdGlossary.CommandType = CommandType.StoredProcedure
 
-            Dim param1 As New SqlParameter("@ItemId", SqlDbType.Int, 4)
+            Dim param1 As New SqlParameter("@IDGlossary", SqlDbType.Int, 4)
             param1.Value = itemId
             cmdGlossary.Parameters.Add(param1)
 
@@ -1198,6 +1200,7 @@ Namespace Data
         ''' </summary>
         Public Function GetSingleGlossaryLinkOBJ(ByVal IDGlossaryLink As Integer) As BrivaVan.Transport.GlossaryLink
             Dim objGlossaryLink As BrivaVan.Transport.GlossaryLink
+            Dim dr As SqlDataReader = Nothing
             Try
                 Dim connectionGlossaryLink As New SqlConnection(mConnection)
                 Dim cmdGlossaryLink As New SqlCommand("lgk_GetSingleGlossaryLink", connectionGlossaryLink)
@@ -1208,7 +1211,7 @@ Namespace Data
                 cmdGlossaryLink.Parameters.Add(param1)
 
                 connectionGlossaryLink.Open()
-                Dim dr As SqlDataReader = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
+                dr = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
                 If Not (dr Is Nothing) Then
                     If dr.Read Then
 
@@ -1229,6 +1232,7 @@ Namespace Data
                 If Not (dr Is Nothing) Then dr.Close()
 
             Catch ex As Exception
+                If Not (dr Is Nothing) Then dr.Close()
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
                 Else
@@ -1668,7 +1672,7 @@ Namespace Data
             Dim cmdGlossaryLink As New SqlCommand("lgk_GetSingleGlossaryLink", connectionGlossaryLink)
             cmdGlossaryLink.CommandType = CommandType.StoredProcedure
 
-            Dim param1 As New SqlParameter("@ItemId", SqlDbType.Int, 4)
+            Dim param1 As New SqlParameter("@IDGlossaryLink", SqlDbType.Int, 4)
             param1.Value = itemId
             cmdGlossaryLink.Parameters.Add(param1)
 
@@ -1724,6 +1728,7 @@ Namespace Data
                     ExceptionManager.Publish(ex)
                 End If
             Finally
+                If Not (dr Is Nothing) Then dr.Close()
                 dr = Nothing
             End Try
         End Function
@@ -1774,7 +1779,7 @@ Namespace Data
             Dim daQuest As New SqlDataAdapter("lgk_GetSingleGlossary", Connx)
             daQuest.SelectCommand.CommandType = CommandType.StoredProcedure
 
-            Dim param1 As New SqlParameter("@ItemId", SqlDbType.Int, 4)
+            Dim param1 As New SqlParameter("@IDGlossary", SqlDbType.Int, 4)
             param1.Value = itemId
             daQuest.SelectCommand.Parameters.Add(param1)
 
@@ -2011,6 +2016,7 @@ Namespace Data
                 For Counter = SearchText.GetLowerBound(0) To SearchText.GetUpperBound(0)
                     ' With IsNumber set, a numeric word also matches a term by its ID, added as an
                     ' extra OR inside the same group.
+                    strNumber = ""
                     If IsNumber And IsNumeric(SearchText(Counter).Trim(" ")) Then
                         strNumber = " OR Glossary.IDGlossary=" & NumericLiteral(SearchText(Counter).Trim(" ")) & " "
                     End If
