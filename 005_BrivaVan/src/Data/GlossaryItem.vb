@@ -13,6 +13,7 @@ Public Class GlossaryItem
         Dim sr As SqlClient.SqlDataReader
         Dim db As New GlossaryDB(mConnection)
         sr = db.GetGlossaryLinkSR(GlossaryListID, TreeItemID)
+        Try
         If Not sr Is Nothing Then
             If sr.HasRows Then
                 While sr.Read()
@@ -32,9 +33,11 @@ Public Class GlossaryItem
                 End While
             End If
         End If
+        Finally
         If Not sr Is Nothing Then
             sr.Close()
         End If
+        End Try
         Return Words
     End Function
 
