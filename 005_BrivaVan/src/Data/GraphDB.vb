@@ -60,8 +60,11 @@ Namespace Data
                 myCommand.Parameters.Add(parGraph)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 ' With ThrowErrors off the error is only published, and the False result is the
@@ -120,6 +123,7 @@ Namespace Data
                 If dr Is Nothing Then Return GetSingleGraphOBJ
                 ' Only the first row is read. When the procedure returns no row, the result stays
                 ' Nothing and the caller must test for it.
+                Try
                 If dr.Read Then
                     GetSingleGraphOBJ = New Transport.Graph
                     GetSingleGraphOBJ.IDGraph = CType(dr("IDGraph"), Integer)
@@ -146,10 +150,13 @@ Namespace Data
                     GetSingleGraphOBJ.OutputType = CType(dr("OutputType"), Integer)
                     GetSingleGraphOBJ.Footer = CType(dr("Footer"), String)
                 End If
-                If Not dr Is Nothing Then dr.Close()
+                Finally
+                    If Not dr Is Nothing Then dr.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
+                GetSingleGraphOBJ = Nothing
             End Try
         End Function
 
@@ -358,8 +365,11 @@ Namespace Data
                 myCommand.Parameters.Add(parFooter)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' SqlClient fills the output value only once ExecuteNonQuery has finished, so it
                 ' must be read after that call. It is converted to Integer on return. If the
@@ -476,8 +486,11 @@ Namespace Data
                 myCommand.Parameters.Add(parFooter)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
@@ -499,8 +512,11 @@ Namespace Data
             myCommand.Parameters.Add(parRelease)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             ' The output parameter is only set after execution, so it is read last and converted
             ' to Integer on return.
@@ -520,8 +536,11 @@ Namespace Data
             myCommand.Parameters.Add(parNewGraphID)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             ' The new ID is read only after ExecuteNonQuery, once the output value has been filled
             ' in.
@@ -540,9 +559,15 @@ Namespace Data
 
             myConnection.Open()
             ' The caller owns the returned reader and must close it; because of CloseConnection,
-            ' that also closes the connection opened here. There is no Try, so any error reaches
-            ' the caller whatever ThrowErrors is set to.
-            Dim result As SqlClient.SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            ' that also closes the connection opened here. Any error still reaches the caller
+            ' whatever ThrowErrors is set to.
+            Dim result As SqlClient.SqlDataReader = Nothing
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return result
         End Function
@@ -596,8 +621,11 @@ Namespace Data
                 myCommand.Parameters.Add(parGraphSeries)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 DeleteGraphSeries = False
@@ -643,6 +671,7 @@ Namespace Data
                 Dim dr As SqlClient.SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
                 If dr Is Nothing Then Return GetSingleGraphSeriesOBJ
                 ' Only the first row is used. With no row the function returns Nothing.
+                Try
                 If dr.Read Then
                     GetSingleGraphSeriesOBJ = New Transport.GraphSeries
                     GetSingleGraphSeriesOBJ.IDGraphSeries = CType(dr("IDGraphSeries"), Integer)
@@ -672,9 +701,12 @@ Namespace Data
                     GetSingleGraphSeriesOBJ.DataFormat = CType(dr("DataFormat"), Integer)
                     GetSingleGraphSeriesOBJ.Sort = CType(dr("Sort"), Integer)
                 End If
-                If Not dr Is Nothing Then dr.Close()
+                Finally
+                    If Not dr Is Nothing Then dr.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
+                GetSingleGraphSeriesOBJ = Nothing
             End Try
         End Function
         ' Get a single GraphSeries dataset
@@ -874,8 +906,11 @@ Namespace Data
                 myCommand.Parameters.Add(parSort)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' Read only after ExecuteNonQuery. A NULL output value fails the Integer
                 ' conversion, and the catch returns 0.
@@ -1001,8 +1036,11 @@ Namespace Data
                 myCommand.Parameters.Add(parSort)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 UpdateGraphSeries = False
@@ -1024,8 +1062,11 @@ Namespace Data
                 myCommand.Parameters.Add(parRelease)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' The new Release value is only available once ExecuteNonQuery has returned.
                 Return parRelease.Value
@@ -1051,8 +1092,11 @@ Namespace Data
                 myCommand.Parameters.Add(parNewGraphSeriesID)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' The new series ID from @New_IDGraphSeries is returned; on failure the catch
                 ' returns 0.
