@@ -101,8 +101,11 @@ Namespace Data
                 ' Execute the command
                 myConnection.Open()
                 ' The row count returned by ExecuteNonQuery is ignored here.
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -168,6 +171,7 @@ Namespace Data
                 ' CloseConnection ties the connection to the reader, so closing the reader below
                 ' also closes the connection.
                 Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
                 ' If there are Groups...
                 If Not dr Is Nothing Then
                     ' Return the OBJ
@@ -217,9 +221,11 @@ Namespace Data
                         result.ShowImage = CType(dr("ShowImage"), Boolean)
                     End If
                 End If
+                Finally
                 ' Closing the reader also closes the connection, because it was opened with
                 ' CloseConnection.
                 If Not dr Is Nothing Then dr.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1031,7 +1037,7 @@ Namespace Data
                 End If
                 Return False
             End Try
-            Return Nothing
+            Return True
         End Function
 
         ''' <summary>
@@ -1276,6 +1282,7 @@ Namespace Data
                 myConnection.Open()
                 ' Closing this reader closes the connection as well.
                 Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
                 ' If there are GroupLinks...
                 If Not dr Is Nothing Then
                     ' Return the OBJ
@@ -1306,8 +1313,10 @@ Namespace Data
                         result.AppendVars = CType(dr("AppendVars"), String)
                     End If
                 End If
+                Finally
                 ' Releases both the reader and, through CloseConnection, the connection.
                 If Not dr Is Nothing Then dr.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
