@@ -20,12 +20,13 @@ Implements IComparable
 
         mGDB = New GroupDB(mConnection)
         reader = mGDB.GetGroupLinkSR(GroupID, True)
+        Try
         If Not reader Is Nothing Then
             If reader.HasRows Then
                 Do While reader.Read()
                     item = New GroupItem()
                     item.Id = reader("IDGroupLink")
-                    If reader("ShortTitle") <> "" Then
+                    If Not IsDBNull(reader("ShortTitle")) AndAlso reader("ShortTitle") <> "" Then
                         item.Title = reader("ShortTitle")
                     Else
                         item.Title = " <unknown>"
@@ -38,10 +39,11 @@ Implements IComparable
                 Loop
             End If
         End If
-
+        Finally
         If Not reader Is Nothing Then
             reader.Close()
         End If
+        End Try
 
         Return list
     End Function
