@@ -52,9 +52,11 @@ Namespace Data
                 prmIDHtmlText.Value = IDHtmlText
                 mComm.Parameters.Add(prmIDHtmlText)
 
-                mConn.Open()
-                mComm.ExecuteNonQuery()
-                mConn.Close()
+                Using mConn
+                    mConn.Open()
+                    mComm.ExecuteNonQuery()
+                    mConn.Close()
+                End Using
 
             Catch ex As System.Exception
                 If ThrowErrors Then
@@ -112,6 +114,7 @@ Namespace Data
                 ' With CloseConnection, closing the reader also closes the connection, so the
                 ' Close below releases both.
                 mRet = mComm.ExecuteReader(CommandBehavior.CloseConnection)
+                Using mRet
 
                 If Not mRet Is Nothing AndAlso mRet.Read() Then
                     mHtmlText = New BrivaVan.Transport.HtmlText
@@ -133,12 +136,14 @@ Namespace Data
                     mHtmlText.cssContainer = mRet("cssContainer")
                 End If
                 If Not mRet Is Nothing Then mRet.Close()
+                End Using
             Catch ex As System.Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
                     Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
                 End If
+                mHtmlText = Nothing
             End Try
             Return mHtmlText
         End Function
@@ -306,9 +311,11 @@ Namespace Data
                 prmcssContainer.Value = cssContainer
                 mComm.Parameters.Add(prmcssContainer)
 
-                mConn.Open()
-                mComm.ExecuteNonQuery()
-                mConn.Close()
+                Using mConn
+                    mConn.Open()
+                    mComm.ExecuteNonQuery()
+                    mConn.Close()
+                End Using
                 ' The new key comes back only through the output parameter. If it is not set, the
                 ' conversion throws, the error is handled below and the result is 0.
                 Return CType(prmIDHtmlText.Value, Integer)
@@ -394,9 +401,11 @@ Namespace Data
                 prmcssContainer.Value = cssContainer
                 mComm.Parameters.Add(prmcssContainer)
 
-                mConn.Open()
-                mComm.ExecuteNonQuery()
-                mConn.Close()
+                Using mConn
+                    mConn.Open()
+                    mComm.ExecuteNonQuery()
+                    mConn.Close()
+                End Using
 
             Catch ex As System.Exception
                 If ThrowErrors Then
@@ -444,9 +453,11 @@ Namespace Data
                 prmLastUpdated.Value = Now
                 mComm.Parameters.Add(prmLastUpdated)
 
-                mConn.Open()
-                mComm.ExecuteNonQuery()
-                mConn.Close()
+                Using mConn
+                    mConn.Open()
+                    mComm.ExecuteNonQuery()
+                    mConn.Close()
+                End Using
 
             Catch ex As System.Exception
                 If ThrowErrors Then
@@ -478,9 +489,11 @@ Namespace Data
                 prmRelease.Direction = ParameterDirection.Output
                 mComm.Parameters.Add(prmRelease)
 
-                mConn.Open()
-                mComm.ExecuteNonQuery()
-                mConn.Close()
+                Using mConn
+                    mConn.Open()
+                    mComm.ExecuteNonQuery()
+                    mConn.Close()
+                End Using
 
                 Return CType(prmRelease.Value, Integer)
             Catch ex As System.Exception
@@ -511,9 +524,11 @@ Namespace Data
                 prmNew_IDHtmlText.Direction = ParameterDirection.Output
                 mComm.Parameters.Add(prmNew_IDHtmlText)
 
-                mConn.Open()
-                mComm.ExecuteNonQuery()
-                mConn.Close()
+                Using mConn
+                    mConn.Open()
+                    mComm.ExecuteNonQuery()
+                    mConn.Close()
+                End Using
 
                 Return CType(prmNew_IDHtmlText.Value, Integer)
             Catch ex As System.Exception
