@@ -64,8 +64,11 @@ Public Function DeleteApplet(ByVal IDApplet As Integer) As Boolean
         objCommand.Parameters.Add(idParamId)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
     Catch ex As Exception
         ' When ThrowErrors is set, the error goes to RaiseError. Otherwise it is published. Either
@@ -120,6 +123,7 @@ Public Function GetSingleAppletOBJ(ByVal IDApplet As Integer) As BrivaVan.Transp
         objConnection.Open()
         ' With CloseConnection, closing dr also closes objConnection.
         Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
         If Not dr Is Nothing Then
             ' Only the first row is read. With no row, Nothing is returned.
             If dr.Read Then
@@ -148,7 +152,9 @@ Public Function GetSingleAppletOBJ(ByVal IDApplet As Integer) As BrivaVan.Transp
                 objApplet.SuggestedFlag = CInt(dr("SuggestedFlag"))
             End If
         End If
+        Finally
         If Not dr Is Nothing Then dr.Close()
+        End Try
     Catch ex As Exception
         If Me.ThrowErrors Then
             RaiseError(Me, ex)
@@ -348,8 +354,11 @@ Public Function AddApplet(ByVal CreatedByUsersID As Integer, ByVal CreatedDate A
         objCommand.Parameters.Add(parmSuggestedFlag)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
         ' If the procedure leaves the output NULL, CInt throws and the catch returns 0. Callers
         ' treat 0 as "not added".
@@ -458,8 +467,11 @@ Public Function UpdateApplet(ByVal IDApplet As Integer, ByVal CreatedByUsersID A
         objCommand.Parameters.Add(parmSuggestedFlag)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
     Catch ex As Exception
         If Me.ThrowErrors Then
@@ -489,8 +501,11 @@ Public Function FlipAppletRelease(ByVal IDApplet As Integer) As Integer
         objCommand.Parameters.Add(parmRelease)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
         ' The new Release value comes back through the output parameter. 0 is also the failure
         ' value, and it matches the Off state shown in GetAllApplet labels.
@@ -523,8 +538,11 @@ Public Function CopyApplet(ByVal IDApplet As Integer) As Integer
         objCommand.Parameters.Add(parmNewIDApplet)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
         ' The id of the new copy comes back through @New_IDApplet. 0 means the copy failed.
         retval = CInt(parmNewIDApplet.Value)
@@ -615,8 +633,11 @@ Public Function DeleteAppParam(ByVal IDAppParam As Integer) As Boolean
         objCommand.Parameters.Add(idParamId)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
     Catch ex As Exception
         If Me.ThrowErrors Then
@@ -666,6 +687,7 @@ Public Function GetSingleAppParamOBJ(ByVal IDAppParam As Integer) As BrivaVan.Tr
 
         objConnection.Open()
         Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
         If Not dr Is Nothing Then
             If dr.Read Then
                 ' With no row, or on error before this line, the method returns Nothing.
@@ -678,7 +700,9 @@ Public Function GetSingleAppParamOBJ(ByVal IDAppParam As Integer) As BrivaVan.Tr
                 objAppParam.LastUpdated = CDate(dr("LastUpdated"))
             End If
         End If
+        Finally
         If Not dr Is Nothing Then dr.Close()
+        End Try
     Catch ex As Exception
         If Me.ThrowErrors Then
             RaiseError(Me, ex)
@@ -809,8 +833,11 @@ Public Function AddAppParam(ByVal AppletID As Integer, ByVal pName As String, By
         objCommand.Parameters.Add(parmLastUpdated)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
         ' Same rule as AddApplet: a NULL or failed output ends as 0.
         objParamId = CInt(idParamId.Value)
@@ -861,8 +888,11 @@ Public Function UpdateAppParam(ByVal IDAppParam As Integer, ByVal AppletID As In
         objCommand.Parameters.Add(parmLastUpdated)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
     Catch ex As Exception
         If Me.ThrowErrors Then
@@ -892,8 +922,11 @@ Public Function FlipAppParamRelease(ByVal IDAppParam As Integer) As Integer
         objCommand.Parameters.Add(parmRelease)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
         ' Returns the toggled Release, or 0 on failure.
         retval = CInt(parmRelease.Value)
@@ -925,8 +958,11 @@ Public Function CopyAppParam(ByVal IDAppParam As Integer) As Integer
         objCommand.Parameters.Add(parmNewIDAppParam)
 
         objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Try
+            objCommand.ExecuteNonQuery()
+        Finally
+            objConnection.Close()
+        End Try
 
         ' The id of the copied parameter, or 0 on failure.
         retval = CInt(parmNewIDAppParam.Value)
