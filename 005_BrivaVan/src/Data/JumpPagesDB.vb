@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 Namespace Data
 ''' <summary>
 ''' Data access for jump pages. Every call opens its own connection from mConnection and runs one
-''' stored procedure. Methods with a Try block report failures through RaiseError or the exception
+''' stored procedure. Methods with a Catch block report failures through RaiseError or the exception
 ''' publisher and then return a failure value. Methods without one let exceptions reach the caller
 ''' whatever ThrowErrors says.
 ''' </summary>
@@ -45,8 +45,11 @@ Namespace Data
             conn.Open()
             ' The affected-row count is ignored, so True means the procedure ran without an
             ' exception, not that a row with this ID existed.
-            cmdDelete.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmdDelete.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         Catch ex As Exception
             ' With ThrowErrors off the exception is only published, and execution falls through to
             ' the failure value below.
@@ -114,6 +117,7 @@ Namespace Data
             ' CloseConnection makes rdr.Close also close conn, so the later conn.Close has nothing
             ' left to do.
             Dim rdr As SqlDataReader = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
             If Not rdr Is Nothing Then
                 ' When no row matches, objJumpPages stays Nothing and Nothing is returned.
                 If rdr.Read() Then
@@ -141,11 +145,14 @@ Namespace Data
                     objJumpPages.AuthorizedRoles = CType(rdr("AuthorizedRoles"), String)
                 End If
             End If
+            Finally
             If Not rdr Is Nothing Then
                 rdr.Close()
             End If
+            End Try
             conn.Close()
         Catch ex As Exception
+            objJumpPages = Nothing
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
@@ -420,8 +427,11 @@ Namespace Data
             cmdAdd.Parameters.Add(paramAuthorizedRoles)
 
             conn.Open()
-            cmdAdd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmdAdd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
             ' A NULL output value fails CInt and is caught, giving 0, the failure result
             ' SaveJumpPages relies on.
@@ -530,8 +540,11 @@ Namespace Data
             conn.Open()
             ' As with delete, True only means no exception occurred; the number of rows changed is
             ' not checked.
-            cmdUpdate.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmdUpdate.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -546,7 +559,7 @@ Namespace Data
 
 #Region " Flip Release Method "
     ''' <summary>
-    ''' No Try block: connection and procedure errors reach the caller even with ThrowErrors off.
+    ''' No Catch block: connection and procedure errors reach the caller even with ThrowErrors off.
     ''' </summary>
     Public Function FlipJumpPagesRelease(ByVal IDJumpPages As Integer) As Integer
 
@@ -563,8 +576,11 @@ Namespace Data
         cmdFlip.Parameters.Add(paramRelease)
 
         conn.Open()
-        cmdFlip.ExecuteNonQuery()
-        conn.Close()
+        Try
+            cmdFlip.ExecuteNonQuery()
+        Finally
+            conn.Close()
+        End Try
         ' The procedure alone decides the new release state; its @Release output is converted from
         ' Object to Integer on return.
         Return paramRelease.Value
@@ -573,7 +589,7 @@ Namespace Data
 
 #Region "  Get Jump Page Matches Function "
     ''' <summary>
-    ''' No Try block, so errors reach the caller. A PortalID of -1 is sent as given when none is
+    ''' No Catch block, so errors reach the caller. A PortalID of -1 is sent as given when none is
     ''' supplied.
     ''' </summary>
     Public Function GetJumpPageMatches(ByVal IDJumpPages As Integer, ByVal JumpKey As String, Optional ByVal PortalID As Integer = -1) As Boolean
@@ -594,8 +610,11 @@ Namespace Data
         cmdGetJumpPageMatches.Parameters.Add(paramIsMatch)
 
         conn.Open()
-        cmdGetJumpPageMatches.ExecuteNonQuery()
-        conn.Close()
+        Try
+            cmdGetJumpPageMatches.ExecuteNonQuery()
+        Finally
+            conn.Close()
+        End Try
 
         ' The procedure's @IsMatch bit is converted from Object to Boolean on return.
         Return paramIsMatch.Value
@@ -618,8 +637,11 @@ Namespace Data
         cmdCopy.Parameters.Add(paramNewIDJumpPages)
 
         conn.Open()
-        cmdCopy.ExecuteNonQuery()
-        conn.Close()
+        Try
+            cmdCopy.ExecuteNonQuery()
+        Finally
+            conn.Close()
+        End Try
         Return paramNewIDJumpPages.Value
     End Function
 
