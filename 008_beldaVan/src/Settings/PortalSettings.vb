@@ -885,7 +885,7 @@ Namespace Settings
                                     ' already is that page. The second case stops a redirect loop
                                     ' on the missing page itself.
                                     If Context.Items("Common.MissingPage") Is Nothing OrElse Context.Items("Common.MissingPage") = "" Then
-                                    ElseIf Request.Url.AbsoluteUri.ToLower.IndexOf(Context.Items("Common.MissingPage")) > -1 Then
+                                    ElseIf Request.Url.AbsoluteUri.ToLower.IndexOf(CStr(Context.Items("Common.MissingPage")).ToLower) > -1 Then
                                     Else
                                         Dim theSendPage As String = ""
                                         If Not (Request.UrlReferrer Is Nothing) Then theSendPage = Request.UrlReferrer.Query
@@ -907,7 +907,7 @@ Namespace Settings
                                 ' Without a configured error page, or when already on it, the
                                 ' request falls through to restricted.htm.
                                 If Context.Items("Common.Error") Is Nothing OrElse Context.Items("Common.Error") = "" Then
-                                ElseIf Request.Url.AbsoluteUri.ToLower.IndexOf(Context.Items("Common.Error")) > -1 Then
+                                ElseIf Request.Url.AbsoluteUri.ToLower.IndexOf(CStr(Context.Items("Common.Error")).ToLower) > -1 Then
                                 Else
                                     Response.Redirect(Utilities.BuildLink(Context.Items("Common.Error"), "", False, False))
                                     Exit Sub
