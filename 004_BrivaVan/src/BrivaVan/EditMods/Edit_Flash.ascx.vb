@@ -254,6 +254,9 @@ Public MustInherit Class EditFlash
         Else
             EnumGrid.PageSize = 10
         End If
+        If EnumGrid.CurrentPageIndex * EnumGrid.PageSize >= ResultCount Then
+            EnumGrid.CurrentPageIndex = Math.Max(0, (ResultCount - 1) \ EnumGrid.PageSize)
+        End If
 
         ' PageSize and CurrentPageIndex must be set before binding. The PageCount used by the
         ' navigation buttons below is taken after the bind.

@@ -199,6 +199,9 @@ Partial Public MustInherit Class EditHTML
             Else
                 EnumGrid.PageSize = 10
             End If
+            If EnumGrid.CurrentPageIndex * EnumGrid.PageSize >= iTotalResults Then
+                EnumGrid.CurrentPageIndex = Math.Max(0, (iTotalResults - 1) \ EnumGrid.PageSize)
+            End If
         End If
 
         ' PageSize and CurrentPageIndex must be set before binding, because the button visibility
