@@ -392,15 +392,21 @@ Public MustInherit Class EditFlash
         Dim arg As String = sender.CommandArgument
 
         If IsNumeric(arg) Then
-            objHub.Flash.DeleteFlash(arg)
-            theMessage.MessageType = beldaVan.TypMessages.Emphasis
-            theMessage.TextMessage = "The flash was deleted."
-            theMessage2.MessageType = beldaVan.TypMessages.Emphasis
-            theMessage2.TextMessage = "The flash was deleted."
+            If objHub.Flash.DeleteFlash(arg) Then
+                theMessage.MessageType = beldaVan.TypMessages.Emphasis
+                theMessage.TextMessage = "The flash was deleted."
+                theMessage2.MessageType = beldaVan.TypMessages.Emphasis
+                theMessage2.TextMessage = "The flash was deleted."
 
-            ' Passing 0 leaves tFLASHID at "0", which the release, edit and delete buttons reject.
-            ' They cannot act on the entry just deleted.
-            SetFlashPreview(0)
+                ' Passing 0 leaves tFLASHID at "0", which the release, edit and delete buttons reject.
+                ' They cannot act on the entry just deleted.
+                SetFlashPreview(0)
+            Else
+                theMessage.MessageType = beldaVan.TypMessages.Notice
+                theMessage.TextMessage = "The flash could not be deleted."
+                theMessage2.MessageType = beldaVan.TypMessages.Notice
+                theMessage2.TextMessage = "The flash could not be deleted."
+            End If
 
             LoadData()
         Else
