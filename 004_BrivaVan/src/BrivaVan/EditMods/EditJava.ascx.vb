@@ -156,10 +156,10 @@ Public Class EditJava
             End If
         End If
 
-        ' The first request starts with an empty preview. SetJavaPreview(-1) skips the parameter
+        ' The first request starts with an empty preview. SetJavaPreview(0) skips the parameter
         ' query and shows "None Selected" and "No parameters".
         If Not Page.IsPostBack Then
-            SetJavaPreview(-1)
+            SetJavaPreview(0)
 
             If Not Request.Params("ItemId") Is Nothing Then
                 ' ItemId must be an integer string; Integer.Parse raises an exception for anything
