@@ -489,7 +489,7 @@ Namespace BrivaVan.Manage
                 If IsNumeric(CurGlossaryListID.Text) Then
                     If SelectedItem <> -2 Then
 
-                        BindData(CurGlossaryListID.Text)
+                        BindData(CurGlossaryListID.Text, SelectedItem)
                     Else
                         If TreeIndex.SelectedValue <> "" Then
                             BindData(CurGlossaryListID.Text, TreeIndex.SelectedValue)
@@ -1255,11 +1255,14 @@ Namespace BrivaVan.Manage
 
                     Dim objItems As New GlossaryItem
 
-                    ' GetWords must return the links in the same order as GlossaryList, because
-                    ' the selected list index is used directly as the index into arlItems. An
-                    ' index past its end throws and is published by the catch.
+                    ' The selected link is found in arlItems by its ID, because GlossaryList may
+                    ' be narrowed by the type filter. A link not found there throws and is
+                    ' published by the catch.
                     arlItems = objItems.GetWords(Me.Context.Items("connectionString"), TreeIndex.SelectedValue, curGlossaryFocus.SelectedValue)
-                    TempMover = CType(arlItems(GlossaryList.SelectedIndex), GlossaryItem)
+                    TempMover = Nothing
+                    For Each objFind As GlossaryItem In arlItems
+                        If CStr(objFind.Id) = GlossaryList.SelectedValue Then TempMover = objFind
+                    Next
 
                     ' The selected item's Order moves by 3, e.g. Order 20 becomes 23 going down or
                     ' 17 going up, before OrderItems is run on the whole list. Every item's Order
@@ -1333,7 +1336,7 @@ Namespace BrivaVan.Manage
                     tGlossaryRelease.Text = "Unknown"
 
                 End If
-                myData.Close()
+                If Not myData Is Nothing Then myData.Close()
             Catch ex As Exception
                 ' catches errors and writes them to the Event log, adds additional info to the page if needed. 
                 '  Additonal Info can be info that can help with debugging or addtional information for a user on how to fix the problem
@@ -1376,7 +1379,7 @@ Namespace BrivaVan.Manage
                         End If
                     End If
 
-                    dr.Close()
+                    If Not dr Is Nothing Then dr.Close()
                     ' Keeps the link form showing after the combo's postback.
                     EditGlossaryPane.Visible = True
                     ViewGlossaryPane.Visible = False
@@ -1603,7 +1606,7 @@ Namespace BrivaVan.Manage
                 If TreeIndex.SelectedValue <> "-1" Then
                     ' syncs the lists so that items within the tree 
                     dsSource = objHub.Glossary.GetGlossaryDS(0, PortalList.SelectedValue, -1, False)
-                    dsData = objHub.Glossary.GetGlossaryByTreeItemDS(curGlossaryFocus.SelectedValue, TreeIndex.SelectedValue, itemFilter.SelectedValue, True)
+                    dsData = objHub.Glossary.GetGlossaryByTreeItemDS(curGlossaryFocus.SelectedValue, TreeIndex.SelectedValue, -1, True)
 
 
                     tmpDV = New DataView(dsData.Tables(0))
