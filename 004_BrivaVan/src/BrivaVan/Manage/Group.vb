@@ -82,8 +82,8 @@ Partial Public Class Group
                 ItemGrid.PageSize = 10
             End If
             'check pageindex
-            If ReturnInt(pageIndex.Text) >= ItemGrid.PageCount Then
-                pageIndex.Text = Math.Max(ItemGrid.PageCount - 1, 0)
+            If ReturnInt(pageIndex.Text) > Math.Max(0, (GroupsCount - 1) \ ItemGrid.PageSize) Then
+                pageIndex.Text = Math.Max(0, (GroupsCount - 1) \ ItemGrid.PageSize)
             End If
             ItemGrid.CurrentPageIndex = ReturnInt(pageIndex.Text)
         End If
