@@ -19,6 +19,7 @@ Namespace BrivaVan.Manage
             ' Go back to the first page so the grid is never left on a page index beyond the
             ' rebound list.
             EnumGrid.CurrentPageIndex = 0
+            PageIndex = 0
             PageListings()
             ' The edit table is hidden with CSS rather than Visible, so it is still rendered and
             ' can be shown on the client.
