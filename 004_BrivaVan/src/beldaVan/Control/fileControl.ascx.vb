@@ -62,6 +62,7 @@ Namespace beldaVan.Control
         Private objPageUtils As Utilities
         Private _portalSettings As PortalSettings = CType(HttpContext.Current.Items("PortalSettings"), PortalSettings)
         Private _IsLoaded As Boolean = False
+        Private _CopyError As String = ""
 #End Region
 
 #Region " Properties "
@@ -607,6 +608,8 @@ Namespace beldaVan.Control
                             Response.AddHeader("Content-Disposition", "attachment; filename=" & Path.GetFileNameWithoutExtension(objFileLocation) & ".zip")
                             Response.AddHeader("Content-Length", objFInfo.Length.ToString)
                             Response.WriteFile(objFInfo.FullName)
+                            Response.Flush()
+                            objFInfo.Delete()
                             Response.End()
                         Else
                             theMessage.MessageType = TypMessages.Error_Processing
@@ -632,6 +635,7 @@ Namespace beldaVan.Control
                 File.Copy(source, destination, False)
                 Return True
             Catch ex As Exception
+                _CopyError = ex.Message
                 Return False
             End Try
         End Function
@@ -647,6 +651,7 @@ Namespace beldaVan.Control
                 Dim objFail As Boolean
                 Dim objChild As Integer
                 Dim objFile As FileReplace
+                Dim objOriginal As String = FileValue.Text
 
                 If FileValue.Text.IndexOf("..") > -1 OrElse txtAppend.Text.IndexOf("..") > -1 Then
                     theMessage.setMessage("Can not use path modifiers.", TypMessages.Warning)
@@ -677,6 +682,8 @@ Namespace beldaVan.Control
                                         objFile.Original = objKey
                                         objFile.Replace = objKey.Replace(Path.GetFileNameWithoutExtension(objFileLocation), Path.GetFileNameWithoutExtension(objFileLocation) & txtAppend.Text)
                                         If Not CopyFile(objFileLocation, objTested) Then
+                                            objFail = True
+                                            Exit For
                                         End If
                                         objCounter += 1
                                         If Not objRef.ContainsKey(objTested) Then objRef.Add(objTested, objFile)
@@ -684,22 +691,24 @@ Namespace beldaVan.Control
                                     End If
                                 Next
                                 'Should copy master file into each child file
-                                objFail = False
-                                For objChild = objOut.Keys.Count - 1 To 0 Step -1
-                                    For Each objMove In objRef.Keys
-                                        objFile = CType(objRef(objMove), FileReplace)
-                                        If Not objPageUtils.SaveFile(CType(objOut(objChild), String), objPageUtils.ReadFile(CType(objOut(objChild), String)).Replace(objFile.Original, objFile.Replace)) Then
-                                            objFail = True
-                                            Exit For
-                                        End If
+                                If Not objFail Then
+                                    For objChild = objOut.Keys.Count - 1 To 0 Step -1
+                                        For Each objMove In objRef.Keys
+                                            objFile = CType(objRef(objMove), FileReplace)
+                                            If Not objPageUtils.SaveFile(CType(objOut(objChild), String), objPageUtils.ReadFile(CType(objOut(objChild), String)).Replace(objFile.Original, objFile.Replace)) Then
+                                                objFail = True
+                                                Exit For
+                                            End If
+                                        Next
                                     Next
-                                Next
+                                End If
                                 If objFail Then
                                     For Each objMove In objRef.Keys
                                         File.Delete(objMove)
                                     Next
                                     File.Delete(objRevert)
-                                    theMessage.setMessage("File copied but a child failed - operation rolled back", TypMessages.Success)
+                                    FileValue.Text = objOriginal
+                                    theMessage.setMessage("File copied but a child failed - operation rolled back", TypMessages.Error_Processing)
                                 Else
                                     For Each objMove In objRef.Keys
                                         objFile = CType(objRef(objMove), FileReplace)
@@ -713,9 +722,10 @@ Namespace beldaVan.Control
                                             File.Delete(objMove)
                                         Next
                                         File.Delete(objRevert)
-                                        theMessage.setMessage("File re-references failed.", TypMessages.Success)
+                                        FileValue.Text = objOriginal
+                                        theMessage.setMessage("File re-references failed.", TypMessages.Error_Processing)
                                     Else
-                                        theMessage.setMessage("File copied AND " & objOut.Keys.Count & " children", TypMessages.Success)
+                                        theMessage.setMessage("File copied AND " & objCounter & " children", TypMessages.Success)
                                         RaiseEvent FileCopy(FileValue.Text, txtAppend.Text, True)
                                     End If
                                 End If
@@ -724,7 +734,7 @@ Namespace beldaVan.Control
                                 RaiseEvent FileCopy(FileValue.Text, txtAppend.Text, False)
                             End If
                         Else
-                            theMessage.setMessage("File already exists with that name: " & objTested, TypMessages.Error_Processing)
+                            theMessage.setMessage("Unable to copy file to " & objTested & ": " & _CopyError, TypMessages.Error_Processing)
                         End If
                     Else
                         objTested = Path.GetDirectoryName(objFileLocation) & "\" & txtAppend.Text & Path.GetExtension(objFileLocation)
@@ -732,7 +742,7 @@ Namespace beldaVan.Control
                             FileValue.Text = FileValue.Text.Replace(Path.GetFileNameWithoutExtension(objFileLocation), txtAppend.Text)
                             theMessage.setMessage("File copied", TypMessages.Success)
                         Else
-                            theMessage.setMessage("File already exists with that name: " & objTested, TypMessages.Error_Processing)
+                            theMessage.setMessage("Unable to copy file to " & objTested & ": " & _CopyError, TypMessages.Error_Processing)
                         End If
                     End If
                 Else
