@@ -348,6 +348,8 @@ Namespace beldaVan.Control
                         Response.AddHeader("Content-Disposition", "attachment; filename=" & tExcel & ".zip")
                         Response.AddHeader("Content-Length", myFile.Length.ToString())
                         Response.WriteFile(myFile.FullName)
+                        Response.Flush()
+                        myFile.Delete()
                         Response.End()
                     Else
                         SetTheMessage("Error zipping file for delivery.", TypMessages.Critical)
