@@ -137,13 +137,14 @@ Namespace beldaVan.Control
 
 				If TheID <> 0 Then
 					Dim drConfig As SqlDataReader = objHub.Config.GetSingleConfigSections(TheID)
+					Try
 					If Not drConfig Is Nothing AndAlso drConfig.Read Then
 						currentEnum = CInt(drConfig("EnumValue"))
 
 						Title = _portalSettings.SectionTypes.Section(currentEnum).Title
 						If Not _portalSettings.SectionTypes.Section(currentEnum).RecordStats Then
 							If _portalSettings.EditMode(Me, False) Then Title = Title & "(not recorded)"
-							' Closed here because the early return skips the Close further down.
+							' Closed here before the early return; the Finally below also closes it.
 							drConfig.Close()
 							Return False
 						End If
@@ -167,7 +168,9 @@ Namespace beldaVan.Control
 						sectionGrid.Visible = False
 						LoadTable = False
 					End If
+					Finally
 					If Not drConfig Is Nothing Then drConfig.Close()
+					End Try
 				Else
 					sectionGrid.Visible = False
 					LoadTable = False
