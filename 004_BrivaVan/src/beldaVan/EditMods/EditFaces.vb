@@ -216,10 +216,11 @@ Namespace beldaVan.EditMods
 
 
         ''' <summary>
-        ''' The selected value is expected to be a module ID, since it goes through CInt.
+        ''' Only a module ID is deleted. A pane-name entry, which is not numeric, gets the same
+        ''' message as no selection.
         ''' </summary>
         Private Sub ModulesDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ModulesDeleteBtn.Click
-            If Not ModulesList.SelectedItem Is Nothing Then
+            If Not ModulesList.SelectedItem Is Nothing AndAlso IsNumeric(ModulesList.SelectedValue) Then
                 objHub.Modules.DeleteModules(CInt(ModulesList.SelectedValue))
                 theMessage.MessageType = TypMessages.Saved
                 theMessage.TextMessage = "Module deleted"
@@ -247,6 +248,7 @@ Namespace beldaVan.EditMods
             Dim dbModules As SqlDataReader
             Dim RetPort As Integer = -1
             dbModules = objHub.Modules.GetSingleModules(TheID)
+            Try
             If dbModules IsNot Nothing AndAlso dbModules.Read Then
 
                 ' A non-zero ID here means the form is editing this existing module.
@@ -290,6 +292,7 @@ Namespace beldaVan.EditMods
                     Else
                         rowSingleMessage.Visible = False
                     End If
+                    SectionPortal.Enabled = True
                     SectionFilter.Enabled = True
                     mItemID.Enabled = True
                     mItemSelect.Enabled = True
@@ -363,8 +366,10 @@ Namespace beldaVan.EditMods
                 theMessage2.TextMessage = "Error reading the module."
                 EditModulesPane.Visible = False
             End If
-            ' Closed after both branches, so a failed read also releases the reader.
-            If dbModules IsNot Nothing Then dbModules.Close()
+            Finally
+                ' Closed after both branches, and after an exception, so the reader is always released.
+                If dbModules IsNot Nothing Then dbModules.Close()
+            End Try
         End Sub
 
         Private Sub ModulesEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ModulesEditBtn.Click
@@ -389,7 +394,7 @@ Namespace beldaVan.EditMods
         End Sub
 
         Private Sub ModulesReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ModulesReleaseBtn.Click
-            If Not ModulesList.SelectedItem Is Nothing Then
+            If Not ModulesList.SelectedItem Is Nothing AndAlso IsNumeric(ModulesList.SelectedValue) Then
                 objHub.Modules.FlipModulesRelease(CInt(ModulesList.SelectedValue), -1)
                 theMessage.MessageType = TypMessages.Saved
                 theMessage.TextMessage = "The item was updated"
