@@ -208,7 +208,7 @@ Namespace beldaVan.EditMods
                     End If
                 Loop
             Else
-                mainGlobalList.Items.Add("No types")
+                mainGlobalList.Items.Add(New ListItem("No types", "0"))
             End If
             If Not dr Is Nothing Then dr.Close()
 
@@ -456,7 +456,7 @@ Namespace beldaVan.EditMods
                         igPortalID.Text = dr("PortalID")
 
                         'fill the title back
-                        igTitle.Text = dr("Title")
+                        igTitle.Text = DBConvertNulls.CDBNull(dr("Title"), DBConvertNulls.DBDataTypes.DBString)
 
                         beldaVan.Core.Support.DropDowns.ReleaseDropdown(igRelease, dr("Release"), True, "Internal Only", "")
                         igSort.Text = dr("Sort")
@@ -882,7 +882,7 @@ Namespace beldaVan.EditMods
                 'this code checks to ensure the user is not updating a record with an existing key
                 Dim dr As SqlClient.SqlDataReader = objHub.GlobalType.GetGlobalTypesSR(CInt(mgGroupType.Text), CInt(mgPortalID.Text), True, False)
                 Dim errMsg As String = ""
-                If Not dr Is Nothing And dr.HasRows Then
+                If Not dr Is Nothing AndAlso dr.HasRows Then
                     Do While dr.Read
                         errMsg = errMsg & dr("aNumber") & " = " & dr("Title") & "<br>"
                     Loop
@@ -975,17 +975,16 @@ Namespace beldaVan.EditMods
                 Dim dbItem As New beldaVan.Data.GlobalTypeItem
 
                 'Selects original dataset in database -> itemID is ObjID which will be changed
-                Dim aList As ArrayList = dbItem.GetGlobalTypes(CType(Context.Items("connectionString"), String), CInt(mGlobalList.SelectedValue), Context.Items("Common.PortalID"))
-                Dim objXList As beldaVan.Data.GlobalTypeItem
+                Dim aList As ArrayList = dbItem.GetGlobalTypes(CType(Context.Items("connectionString"), String), CInt(mGlobalList.SelectedValue), CInt(PortalList.SelectedValue))
                 Dim objY As beldaVan.Data.GlobalTypeItem
-                ' The item is looked up in aList by its position in itemGlobalList. Both lists
-                ' must therefore hold the same entries in the same order. An entry that appears in
-                ' one list but not the other shifts every later index.
-                objXList = aList(itemGlobalList.SelectedIndex)
+                ' The item is looked up in aList by its ID, the value of the selected
+                ' itemGlobalList entry, and is fetched for the portal that list shows.
                 ' Order moves by 3 for "down" and by -3 for any other CommandName. OrderItems then
                 ' reorders the whole list, and every entry's Order is written back, not just the
                 ' moved one.
-                objXList.Order = objXList.Order + (order)
+                For Each objY In aList
+                    If objY.Id = CInt(itemGlobalList.SelectedValue) Then objY.Order = objY.Order + (order)
+                Next
                 dbItem.OrderItems(aList)
 
                 'put the full list back in the database back
