@@ -998,6 +998,10 @@ Namespace beldaVan.EditMods
                 If Not DR Is Nothing Then DR.Close()
             Catch ex As Exception
                 ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+            Finally
+                If Not DR Is Nothing Then DR.Close()
+                If Not DR2 Is Nothing Then DR2.Close()
+                If Not DR3 Is Nothing Then DR3.Close()
             End Try
 
         End Sub
@@ -1127,6 +1131,7 @@ Namespace beldaVan.EditMods
             If Not IsNumeric(mItemID.Text) Then mItemID.Text = "0"
             If Not IsNumeric(mOrder.Text) Then mOrder.Text = "0"
             If Not IsNumeric(mCache.Text) Then mCache.Text = "0"
+            If Not IsNumeric(mHRvalue.Text) Then mHRvalue.Text = "0"
 
             ' If the creator or creation date was lost, the current user and time are used
             ' instead.
@@ -1354,6 +1359,7 @@ Namespace beldaVan.EditMods
                             End If
                         End Try
                     End If
+                    dr.Close()
                 End If
             Else
                 theMessage.MessageType = TypMessages.Warning
@@ -1406,6 +1412,8 @@ Namespace beldaVan.EditMods
 
                 IDModuleDef = 0
                 aList.Refetch(-1)
+                EditmdPane.Visible = False
+                EditModulesPane.Visible = False
 
                 theMessage.MessageType = TypMessages.Success
                 theMessage.TextMessage = "Definition deleted"
@@ -1422,6 +1430,7 @@ Namespace beldaVan.EditMods
             rowForSure.Visible = False
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
+            GetProperty()
         End Sub
 
         Private Sub mdCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mdCancel.Click
@@ -1510,6 +1519,8 @@ Namespace beldaVan.EditMods
                 If Not DR Is Nothing Then DR.Close()
             Catch ex As Exception
                 ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
+            Finally
+                If Not DR Is Nothing Then DR.Close()
             End Try
         End Function
 
