@@ -25,6 +25,7 @@ Partial Public Class EditFaces
                 End If
                 Try
                 If Not (dbResults Is Nothing) AndAlso dbResults.Read Then
+                    SectionPortal.Enabled = True
                     SectionFilter.Enabled = True
                     mItemID.Enabled = True
                     mItemSelect.Enabled = True
