@@ -664,7 +664,7 @@ Namespace UnPack
                         End If
                         If Not ce.HasAttribute("qpignore") Then
                             If Not dv Is Nothing And _Upgrade Then
-                                dv.RowFilter = "Name='" & ce.GetAttribute("name") & "'"
+                                dv.RowFilter = "Name='" & ce.GetAttribute("name").Replace("'", "''") & "'"
                                 Select Case dv.Count
                                     Case 0
                                         objConfig.AddConfigSettings(_ConfigID, ce.GetAttribute("title"), ce.GetAttribute("name"), ce.GetAttribute("description"), CInt(ce.GetAttribute("ctype")), ce.GetAttribute("avalue"), 1, Math.Abs(CInt(ce.GetAttribute("required"))), 1, CInt(ce.GetAttribute("sectionid")), CInt(ce.GetAttribute("sectiontype")), CInt(ce.GetAttribute("sectionportalid")))
@@ -790,7 +790,7 @@ Namespace UnPack
                                 End If
                             End If
                             If Not dv Is Nothing And _Upgrade Then
-                                dv.RowFilter = "Name='" & ce.GetAttribute("name") & "'"
+                                dv.RowFilter = "Name='" & ce.GetAttribute("name").Replace("'", "''") & "'"
                                 Select Case dv.Count
                                     Case 0
                                         objConfig.AddConfigPages(_ConfigID, ce.GetAttribute("title"), ce.GetAttribute("name"), ce.GetAttribute("description"), CInt(ce.GetAttribute("tabindex")), CInt(ce.GetAttribute("tabid")), CInt(ce.GetAttribute("elid")), modDefID, 1, 0)
