@@ -16,12 +16,14 @@ Namespace beldaVan.EditMods
         ''' message; a missing or empty row only sets the warning text.
         ''' </summary>
         Private Sub LoadPage(ByVal TheID As Integer)
+            Dim thePage As SqlDataReader = Nothing
+            Dim TheRoles As SqlDataReader = Nothing
             Try
                 If TheID <> 0 Then
                     ' The id kept here is what SetReturn later tests with IsNumeric to decide
                     ' between a single reload and a full one.
                     curPageBarID.Text = TheID
-                    Dim thePage As SqlDataReader = objHub.Element.GetSingleElements(TheID)
+                    thePage = objHub.Element.GetSingleElements(TheID)
                     If Not thePage Is Nothing AndAlso thePage.Read() Then
                         ' Each load opens on the first tab, whatever tab was showing before.
                         tabPage.SelectedTab = 0
@@ -29,7 +31,7 @@ Namespace beldaVan.EditMods
                         ' Fill the roles
                         Dim CanView As ListItem
                         Dim User As ListItem
-                        Dim TheRoles As SqlDataReader = objHub.User.GetRolesSR(CInt(PortalList.SelectedValue))
+                        TheRoles = objHub.User.GetRolesSR(CInt(PortalList.SelectedValue))
                         ' Cleared first so loading another page does not append a second copy of
                         ' every role.
                         pViewRoles.Items.Clear()
@@ -159,14 +161,20 @@ Namespace beldaVan.EditMods
                         theMessage2.MessageType = beldaVan.TypMessages.WarningMessage
                         theMessage2.TextMessage = "Error reading page."
                     End If
-                    ' The reader is closed only on this path; both the found and not-found
-                    ' branches reach it.
-                    If Not thePage Is Nothing Then thePage.Close()
                 End If
             Catch ex As Exception
-                ' Errors are published and swallowed, so the form can stay partly filled with
-                ' whatever was set before the failure.
+                ' Errors are published; the partly filled form is hidden, so it cannot be saved,
+                ' and the warning is shown instead.
                 Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
+                EditPagePane.Visible = False
+                theMessage.MessageType = beldaVan.TypMessages.WarningMessage
+                theMessage.TextMessage = "Error reading page."
+                theMessage2.MessageType = beldaVan.TypMessages.WarningMessage
+                theMessage2.TextMessage = "Error reading page."
+            Finally
+                ' Both readers are closed on every path, also after an error.
+                If Not TheRoles Is Nothing Then TheRoles.Close()
+                If Not thePage Is Nothing Then thePage.Close()
             End Try
 
         End Sub
