@@ -155,10 +155,9 @@ Public Class EditPortal
     End Sub
 
     Private Sub LoadData()
+        Dim objread As SqlDataReader = Nothing
         Try
             Me.PortalList.Items.Clear()
-
-            Dim objread As SqlDataReader
 
             ' A Common.PortalID of -1 lists every portal and allows adding. Any other id lists
             ' only that portal and hides the Add button.
@@ -189,6 +188,8 @@ Public Class EditPortal
             End If
         Catch ex As Exception
             ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
+        Finally
+            If Not objread Is Nothing Then objread.Close()
         End Try
     End Sub
     ''' <summary>
@@ -292,6 +293,8 @@ Public Class EditPortal
         End Try
     End Sub
     Private Sub PortalEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles PortalEditBtn.Click
+        Dim objread As SqlDataReader = Nothing
+        Dim objread4 As SqlDataReader = Nothing
         Try
             ' Without a selection, only a warning is shown and the list is rebuilt.
             If Not Me.PortalList.SelectedItem Is Nothing Then
@@ -301,14 +304,14 @@ Public Class EditPortal
                 theMessage2.MessageType = TypMessages.MessageOK
                 theMessage2.TextMessage = "Edit-mode enabled for the portal."
 
-                Dim objread As SqlDataReader = objHub.Portal.GetSinglePortal(CInt(PortalList.SelectedValue))
+                objread = objHub.Portal.GetSinglePortal(CInt(PortalList.SelectedValue))
                 ' No row for the selected id shows an error and keeps the pane closed.
                 If objread.Read Then
 
                     Me.EditPortalPane.Visible = True
                     curPortalID.Text = CStr(objread.Item("IDPortal"))
 
-                    Dim objread4 As SqlDataReader = objHub.User.GetRolesSR(CInt(objread.Item("IDPortal")))
+                    objread4 = objHub.User.GetRolesSR(CInt(objread.Item("IDPortal")))
                     Me.pViewRoles.Items.Clear()
                     Dim chk As New ListItem
 
@@ -360,7 +363,6 @@ Public Class EditPortal
                     theMessage2.TextMessage = "Error reading portal."
                     Me.EditPortalPane.Visible = False
                 End If
-                If Not objread Is Nothing Then objread.Close()
 
             Else
                 theMessage.MessageType = TypMessages.MessageWarning
@@ -377,6 +379,9 @@ Public Class EditPortal
 
         Catch ex As Exception
             ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
+        Finally
+            If Not objread4 Is Nothing Then objread4.Close()
+            If Not objread Is Nothing Then objread.Close()
         End Try
     End Sub
 
@@ -394,7 +399,8 @@ Public Class EditPortal
             Me.EditPortalPane.Visible = True
 
             ' Roles are read for the portal selected in the list, not for a new one.
-            Dim objread4 As SqlDataReader = objHub.User.GetRolesSR(CInt(PortalList.SelectedValue))
+            Dim objread4 As SqlDataReader = Nothing
+            If Not Me.PortalList.SelectedItem Is Nothing Then objread4 = objHub.User.GetRolesSR(CInt(PortalList.SelectedValue))
 
             Me.pViewRoles.Items.Clear()
             Dim chk As New ListItem
@@ -404,7 +410,7 @@ Public Class EditPortal
             chk.Selected = True
             Me.pViewRoles.Items.Add(chk)
 
-            While objread4.Read
+            While Not objread4 Is Nothing AndAlso objread4.Read
                 chk = New ListItem
                 chk.Text = CStr(objread4.Item("RoleName"))
                 chk.Value = objread4.Item("RoleCode").ToString()
