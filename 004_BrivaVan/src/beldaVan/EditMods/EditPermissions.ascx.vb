@@ -238,7 +238,7 @@ Namespace beldaVan.EditMods
                     tPermType.Text = "N/A"
                     tPermRelease.Text = "N/A"
                 End If
-                perm.Close()
+                If Not perm Is Nothing Then perm.Close()
             Else
                 tPermID.Text = "Unknown"
                 tPermType.Text = "N/A"

@@ -135,8 +135,8 @@ Namespace beldaVan.EditMods
                                 End If
                             End While
                         End If
+                        udr.Close()
                     End If
-                    udr.Close()
                 End If
             Catch ex As Exception
                 ' Errors are published and not rethrown; the pane is hidden and an error message
