@@ -333,7 +333,7 @@ Namespace beldaVan.EditMods
 
             If IsNumeric(tPermID.Text) And Not tPermID.Text = "0" Then
                 Dim perm As SqlClient.SqlDataReader = objHub.User.GetSingleUserPermission(tPermID.Text)
-
+                Try
                 If Not perm Is Nothing AndAlso perm.Read Then
 
 
@@ -388,7 +388,9 @@ Namespace beldaVan.EditMods
 
                     EditPermissionPane.Visible = False
                 End If
+                Finally
                 If Not perm Is Nothing Then perm.Close()
+                End Try
             Else
 
                 theMessage.MessageType = beldaVan.TypMessages.Err

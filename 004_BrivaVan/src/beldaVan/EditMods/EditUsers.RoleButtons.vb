@@ -166,6 +166,7 @@ Namespace beldaVan.EditMods
             If (Not UserList.SelectedItem Is Nothing And RoleIndex.SelectedValue <> "-1") Or (IsNumeric(tUserID.Text) And tUserID.Text <> "0" And RoleIndex.SelectedValue = "-1") Then
                 If RoleIndex.SelectedValue <> "-1" Then
                     Dim dr As SqlDataReader = objHub.User.GetSingleUserRoles(UserList.SelectedValue)
+                    Try
                     If Not dr Is Nothing AndAlso dr.Read Then
                         ' In link mode curUserID holds the user-role link ID, not a user ID. Code
                         ' reading curUserID must know which mode loaded it.
@@ -200,9 +201,11 @@ Namespace beldaVan.EditMods
                         tabList.Visible = False
                         EditUserPane.Visible = False
                     End If
+                    Finally
                     If Not dr Is Nothing Then
                         dr.Close()
                     End If
+                    End Try
                 Else
                     If tUserID.Text = "Unknown" Then
                         theMessage.MessageType = TypMessages.BadCondition
@@ -336,6 +339,8 @@ Namespace beldaVan.EditMods
             Dim itm As ListItem
             If Not RoleList.SelectedItem Is Nothing Then
                 Dim dr As SqlDataReader = objHub.User.GetSingleRoles(RoleList.SelectedValue, -1)
+                Dim newdr As SqlDataReader = Nothing
+                Try
                 If Not dr Is Nothing AndAlso dr.Read Then
                     curRoleID.Text = dr.Item("IDRoles")
                     ' The dropdown is filled before the global-role check, but on the early exit
@@ -356,15 +361,13 @@ Namespace beldaVan.EditMods
                             SystemMSG1.Visible = True
                             SystemMSG2.Visible = True
                             SetReturn(0, -2)
-                            ' Closed here because the Exit Sub skips the close at the end of the
-                            ' handler.
-                            dr.Close()
+                            ' The Exit Sub closes the reader in Finally below.
                             Exit Sub
                         End If
                     End If
                     ' This second reader is opened while dr is still open. The loop below reads
                     ' AuthorizedRoles from dr, so dr must not be closed until the loop ends.
-                    Dim newdr As SqlDataReader = objHub.User.GetRolesSR(dr.Item("PortalID"))
+                    newdr = objHub.User.GetRolesSR(dr.Item("PortalID"))
                     Dim [global] As ListItem
                     mViewRoles.Items.Clear()
                     [global] = New ListItem
@@ -408,9 +411,12 @@ Namespace beldaVan.EditMods
                     theMessage2.TextMessage = "Error reading the Role."
                     EditRolePane.Visible = False
                 End If
+                Finally
+                If Not newdr Is Nothing Then newdr.Close()
                 If Not dr Is Nothing Then
                     dr.Close()
                 End If
+                End Try
             Else
                 theMessage.MessageType = TypMessages.WarningCondition
                 theMessage.TextMessage = "Please select a Role to edit first"
