@@ -772,6 +772,10 @@ Namespace beldaVan
                         SetTheMessage("Please click on the 'Browse' button to select a file to upload.", TypMessages.WarningMessage)
                         Exit Sub
                     End If
+                    If Global.beldaVan.JavaUpload.IsBlockedExtension(theFilename) AndAlso Not Security.UserProfile.IsInRole("SYS") Then
+                        SetTheMessage("File type not allowed: " & theFilename, TypMessages.ErrorMessage)
+                        Exit Sub
+                    End If
 
                     filePath = Server.MapPath(virtualPath)
 
