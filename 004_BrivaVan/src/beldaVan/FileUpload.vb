@@ -89,7 +89,7 @@ Namespace beldaVan
 
         Private Function IsInsideFolder(ByVal target As String, ByVal baseFolder As String) As Boolean
             If baseFolder Is Nothing Then Return False
-            If baseFolder.Length = 0 Then Return True
+            If baseFolder.Length = 0 Then Return False
             Dim sBase As String = System.IO.Path.GetFullPath(baseFolder)
             If Not sBase.EndsWith("\") Then sBase &= "\"
             Dim sTarget As String = System.IO.Path.GetFullPath(target)
