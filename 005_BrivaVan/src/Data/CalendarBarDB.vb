@@ -966,9 +966,11 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             intNewIDCalendarBar = CType(prmNewIDCalendarBar.Value, Integer)
 
@@ -1773,9 +1775,11 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' The result is what the procedure stored, read after the command has run.
             intRelease = CType(prmRelease.Value, Integer)
@@ -1821,9 +1825,11 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             intNewIDCalendarSeries = CType(prmNewIDCalendarSeries.Value, Integer)
 

@@ -94,8 +94,11 @@ Namespace Data
             cmd.Parameters.Add(TheCountParam)
 
             conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
             Return CType(TheCountParam.Value, Integer)
 
@@ -116,8 +119,11 @@ Namespace Data
             cmd.Parameters.Add(CustomRowsIDParam)
 
             conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
             Return CType(CustomRowsIDParam.Value, Integer)
 
@@ -140,8 +146,11 @@ Namespace Data
                 cmd.Parameters.Add(IDCustomTablesParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
             Catch ex As Exception
                 ' When ThrowErrors is set, the exception is handed to RaiseError. Otherwise it is
@@ -823,8 +832,11 @@ Namespace Data
                 cmd.Parameters.Add(ReleaseParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
                 Results = CType(ReleaseParam.Value, Integer)
 
@@ -953,8 +965,11 @@ Namespace Data
             cmd.Parameters.Add(New_IDCustomRowsParam)
 
             conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
             Return CType(New_IDCustomRowsParam.Value, Integer)
 
@@ -962,7 +977,7 @@ Namespace Data
 
         ''' <summary>
         ''' Sends one row's Sort value. Only this row is touched here: any renumbering of other rows
-        ''' is left to the procedure or the caller. There is no Try, so errors reach the caller.
+        ''' is left to the procedure or the caller. There is no Catch, so errors reach the caller.
         ''' </summary>
         Public Sub UpdateRowOrder(ByVal IDCustomRows As Integer, ByVal Sort As Integer)
             Dim conn As New SqlConnection(mConnection)
@@ -979,8 +994,11 @@ Namespace Data
             cmd.Parameters.Add(SortParam)
 
             conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -1000,8 +1018,11 @@ Namespace Data
                 cmd.Parameters.Add(IDCustomRowsParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -1319,8 +1340,11 @@ Namespace Data
                 cmd.Parameters.Add(LastUpdatedParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
                 ' A DBNull output makes CType throw here, and the catch turns it into 0.
                 Results = CType(IDCustomRowsParam.Value, Integer)
@@ -1411,8 +1435,11 @@ Namespace Data
                 cmd.Parameters.Add(LastUpdatedParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -1447,8 +1474,11 @@ Namespace Data
                 cmd.Parameters.Add(ReleaseParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
                 Results = CType(ReleaseParam.Value, Integer)
 
@@ -1557,8 +1587,11 @@ Namespace Data
             cmd.Parameters.Add(New_IDCustomCellsParam)
 
             conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
             Return CType(New_IDCustomCellsParam.Value, Integer)
 
@@ -1583,8 +1616,11 @@ Namespace Data
             cmd.Parameters.Add(SortParam)
 
             conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -1603,8 +1639,11 @@ Namespace Data
                 cmd.Parameters.Add(IDCustomCellsParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -2297,8 +2336,11 @@ Namespace Data
                 cmd.Parameters.Add(AutoActivateParam)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors = True Then

@@ -61,9 +61,11 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pNewKeyGlossary)
 
                 connectionGlossary.Open()
-                cmdGlossary.ExecuteNonQuery()
-
-                connectionGlossary.Close()
+                Try
+                    cmdGlossary.ExecuteNonQuery()
+                Finally
+                    connectionGlossary.Close()
+                End Try
 
                 ' A NULL output value makes CType throw, which ends in the Catch and returns 0.
                 Return CType(pNewKeyGlossary.Value, Integer)
@@ -285,9 +287,11 @@ Namespace Data
                 cmdGlossary.Parameters.Add(piNameGlossary)
 
                 connectionGlossary.Open()
-                cmdGlossary.ExecuteNonQuery()
-
-                connectionGlossary.Close()
+                Try
+                    cmdGlossary.ExecuteNonQuery()
+                Finally
+                    connectionGlossary.Close()
+                End Try
 
                 Return CInt(pKeyGlossary.Value)
             Catch ex As Exception
@@ -413,9 +417,11 @@ Namespace Data
                 cmdGlossary.Parameters.Add(piNameGlossary)
 
                 connectionGlossary.Open()
-                cmdGlossary.ExecuteNonQuery()
-
-                connectionGlossary.Close()
+                Try
+                    cmdGlossary.ExecuteNonQuery()
+                Finally
+                    connectionGlossary.Close()
+                End Try
 
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -445,9 +451,11 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pKeyGlossary)
 
                 connectionGlossary.Open()
-                cmdGlossary.ExecuteNonQuery()
-
-                connectionGlossary.Close()
+                Try
+                    cmdGlossary.ExecuteNonQuery()
+                Finally
+                    connectionGlossary.Close()
+                End Try
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -656,9 +664,11 @@ Namespace Data
             cmdGlossary.Parameters.Add(pNewKeyGlossary)
 
             connectionGlossary.Open()
-            cmdGlossary.ExecuteNonQuery()
-
-            connectionGlossary.Close()
+            Try
+                cmdGlossary.ExecuteNonQuery()
+            Finally
+                connectionGlossary.Close()
+            End Try
 
             Return CType(pNewKeyGlossary.Value, Integer)
 
@@ -683,8 +693,11 @@ Namespace Data
             cmdGlossary.Parameters.Add(pTheCount)
 
             connectionGlossary.Open()
-            cmdGlossary.ExecuteNonQuery()
-            connectionGlossary.Close()
+            Try
+                cmdGlossary.ExecuteNonQuery()
+            Finally
+                connectionGlossary.Close()
+            End Try
 
             Return CType(pTheCount.Value, Integer)
 
@@ -703,9 +716,11 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pKeyGlossary)
 
                 connectionGlossary.Open()
-                cmdGlossary.ExecuteNonQuery()
-
-                connectionGlossary.Close()
+                Try
+                    cmdGlossary.ExecuteNonQuery()
+                Finally
+                    connectionGlossary.Close()
+                End Try
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -941,9 +956,11 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pSuggestedFlagGlossary)
 
                 connectionGlossary.Open()
-                cmdGlossary.ExecuteNonQuery()
-
-                connectionGlossary.Close()
+                Try
+                    cmdGlossary.ExecuteNonQuery()
+                Finally
+                    connectionGlossary.Close()
+                End Try
 
                 Return CInt(pKeyGlossary.Value)
             Catch ex As Exception
@@ -1018,9 +1035,11 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pSuggestedFlagGlossary)
 
                 connectionGlossary.Open()
-                cmdGlossary.ExecuteNonQuery()
-
-                connectionGlossary.Close()
+                Try
+                    cmdGlossary.ExecuteNonQuery()
+                Finally
+                    connectionGlossary.Close()
+                End Try
 
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -1053,9 +1072,11 @@ Namespace Data
             cmdGlossary.Parameters.Add(pRelease)
 
             connectionGlossary.Open()
-            cmdGlossary.ExecuteNonQuery()
-
-            connectionGlossary.Close()
+            Try
+                cmdGlossary.ExecuteNonQuery()
+            Finally
+                connectionGlossary.Close()
+            End Try
 
             Return CInt(pRelease.Value)
 
@@ -1130,8 +1151,11 @@ Namespace Data
             cmdGlossary.Parameters.Add(pSortGlossaryLink)
 
             connectionGlossary.Open()
-            cmdGlossary.ExecuteNonQuery()
-            connectionGlossary.Close()
+            Try
+                cmdGlossary.ExecuteNonQuery()
+            Finally
+                connectionGlossary.Close()
+            End Try
 
         End Sub
 
@@ -1155,9 +1179,11 @@ Namespace Data
                 cmdGlossaryLink.Parameters.Add(pRecursive)
 
                 connectionGlossaryLink.Open()
-                cmdGlossaryLink.ExecuteNonQuery()
-
-                connectionGlossaryLink.Close()
+                Try
+                    cmdGlossaryLink.ExecuteNonQuery()
+                Finally
+                    connectionGlossaryLink.Close()
+                End Try
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -1382,9 +1408,11 @@ Namespace Data
                 cmdGlossaryLink.Parameters.Add(pRecursive)
 
                 connectionGlossaryLink.Open()
-                cmdGlossaryLink.ExecuteNonQuery()
-
-                connectionGlossaryLink.Close()
+                Try
+                    cmdGlossaryLink.ExecuteNonQuery()
+                Finally
+                    connectionGlossaryLink.Close()
+                End Try
 
                 Return CInt(pKeyGlossaryLink.Value)
             Catch ex As Exception
@@ -1450,9 +1478,11 @@ Namespace Data
 
 
                 connectionGlossaryLink.Open()
-                cmdGlossaryLink.ExecuteNonQuery()
-
-                connectionGlossaryLink.Close()
+                Try
+                    cmdGlossaryLink.ExecuteNonQuery()
+                Finally
+                    connectionGlossaryLink.Close()
+                End Try
 
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -1485,9 +1515,11 @@ Namespace Data
                 cmdGlossaryLink.Parameters.Add(pRelease)
 
                 connectionGlossaryLink.Open()
-                cmdGlossaryLink.ExecuteNonQuery()
-
-                connectionGlossaryLink.Close()
+                Try
+                    cmdGlossaryLink.ExecuteNonQuery()
+                Finally
+                    connectionGlossaryLink.Close()
+                End Try
 
                 Return CInt(pRelease.Value)
             Catch ex As Exception
@@ -1524,9 +1556,11 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pPortalID)
 
             connectionGlossaryLink.Open()
-            cmdGlossaryLink.ExecuteNonQuery()
-
-            connectionGlossaryLink.Close()
+            Try
+                cmdGlossaryLink.ExecuteNonQuery()
+            Finally
+                connectionGlossaryLink.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -1551,9 +1585,11 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pPortalID)
 
             connectionGlossaryLink.Open()
-            cmdGlossaryLink.ExecuteNonQuery()
-
-            connectionGlossaryLink.Close()
+            Try
+                cmdGlossaryLink.ExecuteNonQuery()
+            Finally
+                connectionGlossaryLink.Close()
+            End Try
 
         End Sub
 
@@ -2222,9 +2258,12 @@ Namespace Data
 
             'Execute query
             connectionObject.Open()
-            Dim IDGlossaryTypeValue As Integer = commandObject.ExecuteNonQuery
-            IDGlossaryTypeValue.ToString()
-            connectionObject.Close()
+            Try
+                Dim IDGlossaryTypeValue As Integer = commandObject.ExecuteNonQuery
+                IDGlossaryTypeValue.ToString()
+            Finally
+                connectionObject.Close()
+            End Try
             ' Output parameter values are set once ExecuteNonQuery returns and are still held
             ' after Close.
             If Not commandObject.Parameters("@GlossaryTypeID").Value Is Nothing And Not commandObject.Parameters("@GlossaryTypeID").Value Is DBNull.Value Then
@@ -2316,9 +2355,12 @@ Namespace Data
 
             'Execute query
             connectionObject.Open()
-            Dim StartItemValue As Integer = commandObject.ExecuteNonQuery
-            StartItemValue.ToString()
-            connectionObject.Close()
+            Try
+                Dim StartItemValue As Integer = commandObject.ExecuteNonQuery
+                StartItemValue.ToString()
+            Finally
+                connectionObject.Close()
+            End Try
             If Not commandObject.Parameters("@StartItemID").Value Is Nothing And Not commandObject.Parameters("@StartItemID").Value Is DBNull.Value Then
                 Return CInt(commandObject.Parameters("@StartItemID").Value)
             Else
@@ -2341,9 +2383,12 @@ Namespace Data
 
             'Execute query
             connectionObject.Open()
-            Dim GlossaryListValue As Integer = commandObject.ExecuteNonQuery
-            GlossaryListValue.ToString()
-            connectionObject.Close()
+            Try
+                Dim GlossaryListValue As Integer = commandObject.ExecuteNonQuery
+                GlossaryListValue.ToString()
+            Finally
+                connectionObject.Close()
+            End Try
             If Not commandObject.Parameters("@IDGlossaryList").Value Is Nothing And Not commandObject.Parameters("@IDGlossaryList").Value Is DBNull.Value Then
                 Return CInt(commandObject.Parameters("@IDGlossaryList").Value)
             Else
@@ -2379,8 +2424,11 @@ Namespace Data
             cmdGlossary.Parameters.Add(pRelease)
 
             connectionGlossary.Open()
-            cmdGlossary.ExecuteNonQuery().ToString()
-            connectionGlossary.Close()
+            Try
+                cmdGlossary.ExecuteNonQuery().ToString()
+            Finally
+                connectionGlossary.Close()
+            End Try
 
         End Sub
 

@@ -17,7 +17,7 @@ Namespace Data
     ''' exception: it builds its query text here. Members that catch errors follow one rule. When
     ''' ThrowErrors is set they call RaiseError; otherwise they publish through ExceptionManager.
     ''' Either way they then return a fixed value: 0, False, Nothing or a DataSet with one empty
-    ''' table. Members without a Try block let exceptions reach the caller unpublished.
+    ''' table. Members without a Catch block let exceptions reach the caller unpublished.
     ''' </summary>
     <LicenseProvider(GetType(Xheo.Licensing.ExtendedLicenseProvider))> Public Class GroupDB
         Inherits beldaVan.Data.Base
@@ -55,7 +55,7 @@ Namespace Data
 #Region "GroupTable"
 
         ''' <summary>
-        ''' Returns the GroupSection of one group through an output parameter. This call has no Try
+        ''' Returns the GroupSection of one group through an output parameter. This call has no Catch
         ''' block, so connection and execution errors reach the caller directly and are not
         ''' published.
         ''' </summary>
@@ -74,8 +74,11 @@ Namespace Data
             myCommand.Parameters.Add(parameterGroupSection)
             ' Execute the command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             ' If the procedure leaves @GroupSection null, for example for an unknown ID, this
             ' CType throws an InvalidCastException rather than returning 0.
             Return CType(parameterGroupSection.Value, Integer)
@@ -523,8 +526,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterPortalID)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 ' A null output makes this CType throw. That error is caught, and the method
                 ' returns 0.
                 Return CType(parameterIDGroups.Value, Integer)
@@ -700,8 +706,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterShowImage)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 ' If the procedure does not set @IDGroups, the value is DBNull and this CType
                 ' throws. The Catch then makes the method return 0.
                 Return CType( _
@@ -876,8 +885,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterShowImage)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -911,8 +923,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterRelease)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 ' A null @Release, for example for an unknown ID, makes this CType throw. The
                 ' Catch then returns 0.
                 Return CType(parameterRelease.Value, Integer)
@@ -949,8 +964,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameter_IDGroups)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 Return CType(parameter_IDGroups.Value, Integer)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1026,8 +1044,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterAuthorizedViewRoles)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1160,8 +1181,11 @@ Namespace Data
             myCommand.Parameters.Add(parameterGroupID)
             ' Execute the command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(parameterGroupID.Value, Integer)
         End Function
 
@@ -1183,8 +1207,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroupLink)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1224,8 +1251,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterGroupItemID)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1594,8 +1624,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterAppendVars)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 Return CType( _
                     parameterIDGroupLink.Value, Integer)
             Catch myException As Exception
@@ -1648,8 +1681,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterLastUpdated)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 Return CType( _
                     parameterIDGroupLink.Value, Integer)
             Catch myException As Exception
@@ -1757,8 +1793,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterAppendVars)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1791,8 +1830,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterRelease)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 ' A null @Release throws here, and the Catch returns 0.
                 Return CType(parameterRelease.Value, Integer)
             Catch myException As Exception
@@ -1824,8 +1866,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameter_IDGroupLink)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 Return CType(parameter_IDGroupLink.Value, Integer)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1943,7 +1988,7 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' Sets only the Sort value of one link. There is no Try block, so failures reach the
+        ''' Sets only the Sort value of one link. There is no Catch block, so failures reach the
         ''' caller unpublished.
         ''' </summary>
         Public Sub UpdateGroupLinkOrder(ByVal IDGroupLink As Integer, ByVal Sort As Integer)
@@ -1961,12 +2006,15 @@ Namespace Data
             myCommand.Parameters.Add(parameterSort)
             ' Execute the command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         End Sub
         ''' <summary>
         ''' Returns the file group ID for a product, or 0 when the procedure leaves the output null.
-        ''' There is no Try block, so connection and execution errors reach the caller.
+        ''' There is no Catch block, so connection and execution errors reach the caller.
         ''' </summary>
         Public Function GetProductFileGroup(ByVal ProductID As Integer) As Integer
             Dim myConnection As New SqlConnection(mConnection)
@@ -1983,10 +2031,13 @@ Namespace Data
             myCommand.Parameters.Add(parameterFileGroupID)
             ' Execute the command
             myConnection.Open()
-            ' The row count is converted to a string and then discarded. Only the output parameter
-            ' is used.
-            myCommand.ExecuteNonQuery().ToString()
-            myConnection.Close()
+            Try
+                ' The row count is converted to a string and then discarded. Only the output parameter
+                ' is used.
+                myCommand.ExecuteNonQuery().ToString()
+            Finally
+                myConnection.Close()
+            End Try
             ' Return the FileGroupID returned from the SPROC
             If Not parameterFileGroupID.Value Is Nothing And Not parameterFileGroupID.Value Is DBNull.Value Then Return CType(parameterFileGroupID.Value, Integer)
             ' Reached when @FileGroupID came back as DBNull. The test above uses And, so both
@@ -2163,8 +2214,11 @@ Namespace Data
             myCommand.Parameters.Add(parameterIDGroups)
             ' Execute the command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(parameterIDGroups.Value, Integer)
         End Function
 
@@ -2186,8 +2240,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroups)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -2218,8 +2275,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroups)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -2252,8 +2312,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterRelease)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -2290,8 +2353,11 @@ Namespace Data
             myCommand.Parameters.Add(parameterTheCount)
             ' Execute the command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(parameterTheCount.Value, Integer)
         End Function
 
