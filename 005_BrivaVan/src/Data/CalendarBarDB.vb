@@ -1084,7 +1084,7 @@ Public Class CalendarBarDB
         'modification history
         '4/22/2005  Created
 
-        Dim objConnection As SqlConnection
+        Dim objConnection As SqlConnection = Nothing
         Dim objCommand As SqlCommand
         Dim objparamIDCalendarBar As SqlParameter
 
@@ -1106,6 +1106,9 @@ Public Class CalendarBarDB
             Return reader
 
         Catch ex As Exception
+            If Not objConnection Is Nothing Then
+                objConnection.Close()
+            End If
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
@@ -1853,7 +1856,7 @@ Public Class CalendarBarDB
         'modification history
         '4/22/2005  Created
 
-        Dim objConnection As SqlConnection
+        Dim objConnection As SqlConnection = Nothing
         Dim objCommand As SqlCommand
         Dim objparamCalendarBarID As SqlParameter
         Dim objparamShowAll As SqlParameter
@@ -1882,6 +1885,9 @@ Public Class CalendarBarDB
             Return reader
 
         Catch ex As Exception
+            If Not objConnection Is Nothing Then
+                objConnection.Close()
+            End If
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
@@ -1949,7 +1955,7 @@ Public Class CalendarBarDB
         'modification history
         '4/22/2005  Created
 
-        Dim objConnection As SqlConnection
+        Dim objConnection As SqlConnection = Nothing
         Dim objCommand As SqlCommand
         Dim objparamIDCalendarSeries As SqlParameter
 
@@ -1971,6 +1977,9 @@ Public Class CalendarBarDB
             Return reader
 
         Catch ex As Exception
+            If Not objConnection Is Nothing Then
+                objConnection.Close()
+            End If
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else

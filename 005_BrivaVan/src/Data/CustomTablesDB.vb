@@ -872,7 +872,12 @@ Namespace Data
             ' The reader is returned open. CloseConnection ties the connection to it, so the
             ' caller owns the reader and closing it is what closes the connection. A reader left
             ' open keeps its connection open.
-            results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return results
         End Function
 
@@ -911,7 +916,12 @@ Namespace Data
             conn.Open()
             Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return results
         End Function
 
@@ -1515,7 +1525,12 @@ Namespace Data
             Dim results As SqlDataReader
             ' Same ownership as the other readers: the caller must close it to release the
             ' connection.
-            results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return results
         End Function
 
@@ -1556,7 +1571,12 @@ Namespace Data
             conn.Open()
             Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return results
         End Function
 
@@ -2368,7 +2388,12 @@ Namespace Data
             conn.Open()
             Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return results
         End Function
 
@@ -2407,7 +2432,12 @@ Namespace Data
             conn.Open()
             Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return results
         End Function
 

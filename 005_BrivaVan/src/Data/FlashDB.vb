@@ -512,7 +512,13 @@ Public Class FlashDB
         comm.Parameters.Add(paramIDFlash)
 
         conn.Open()
-        Dim results As SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim results As SqlDataReader
+        Try
+            results = comm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
         Return results
 
     End Function
@@ -534,7 +540,13 @@ Public Class FlashDB
         comm.Parameters.Add(paramGroupType)
 
         conn.Open()
-        Dim results As SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim results As SqlDataReader
+        Try
+            results = comm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
         Return results
 
     End Function

@@ -98,7 +98,13 @@ Namespace Data
                 cmdGlossary.Parameters.Add(param1)
 
                 connectionGlossary.Open()
-                Dim dr As SqlDataReader = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
+                Try
+                    dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    connectionGlossary.Close()
+                    Throw
+                End Try
                 Return dr
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -160,7 +166,13 @@ Namespace Data
                 cmdGlossary.Parameters.Add(param1)
 
                 connectionGlossary.Open()
-                Dim dr As SqlDataReader = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
+                Try
+                    dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    connectionGlossary.Close()
+                    Throw
+                End Try
                 Return dr
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -1127,7 +1139,13 @@ Namespace Data
             cmdGlossary.Parameters.Add(param1)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connectionGlossary.Close()
+                Throw
+            End Try
             Return dr
 
 
@@ -1611,7 +1629,13 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pTreeItemID)
 
             connectionGlossaryLink.Open()
-            Dim dr As SqlDataReader = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connectionGlossaryLink.Close()
+                Throw
+            End Try
             Return dr
 
         End Function
@@ -1669,7 +1693,13 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pPortalID)
 
             connectionGlossaryLink.Open()
-            Dim dr As SqlDataReader = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connectionGlossaryLink.Close()
+                Throw
+            End Try
             Return dr
 
         End Function
@@ -1697,7 +1727,13 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pTreeItemID)
 
             connectionGlossaryLink.Open()
-            Dim dr As SqlDataReader = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connectionGlossaryLink.Close()
+                Throw
+            End Try
             Return dr
 
         End Function
@@ -1713,7 +1749,13 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(param1)
 
             connectionGlossaryLink.Open()
-            Dim dr As SqlDataReader = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connectionGlossaryLink.Close()
+                Throw
+            End Try
             Return dr
 
         End Function
@@ -2336,7 +2378,13 @@ Namespace Data
             cmdGlossary.Parameters.Add(pGroupType)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connectionGlossary.Close()
+                Throw
+            End Try
             Return dr
 
         End Function
@@ -2490,7 +2538,13 @@ Namespace Data
             cmdGlossary.Parameters.Add(pShowAll)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connectionGlossary.Close()
+                Throw
+            End Try
             Return dr
 
         End Function
@@ -2510,7 +2564,13 @@ Namespace Data
             cmdGlossary.Parameters.Add(pPortalID)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connectionGlossary.Close()
+                Throw
+            End Try
             Return dr
 
         End Function
@@ -2529,7 +2589,13 @@ Namespace Data
             cmdGlossary.Parameters.Add(pPortalID)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connectionGlossary.Close()
+                Throw
+            End Try
             Return dr
 
         End Function

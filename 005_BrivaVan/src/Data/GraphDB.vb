@@ -600,9 +600,15 @@ Namespace Data
             myCommand.Parameters.Add(parIDGraph)
 
             myConnection.Open()
-            ' The returned reader holds the connection open until the caller closes it. There is
-            ' no Try, so errors always reach the caller.
-            Dim result As SqlClient.SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            ' The returned reader holds the connection open until the caller closes it. Errors
+            ' always reach the caller.
+            Dim result As SqlClient.SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return result
         End Function
@@ -1126,7 +1132,13 @@ Namespace Data
                 myConnection.Open()
                 ' The caller must close this reader, which also closes the connection because of
                 ' CloseConnection.
-                Dim result As SqlClient.SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim result As SqlClient.SqlDataReader
+                Try
+                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
 
                 Return result
             Catch ex As Exception
@@ -1177,7 +1189,13 @@ Namespace Data
                 myConnection.Open()
                 ' Closing the returned reader also closes the connection, so the caller is
                 ' responsible for closing it.
-                Dim result As SqlClient.SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim result As SqlClient.SqlDataReader
+                Try
+                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
 
                 Return result
             Catch ex As Exception

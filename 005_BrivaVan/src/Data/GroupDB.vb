@@ -1080,7 +1080,13 @@ Namespace Data
                 myConnection.Open()
                 ' The connection stays open after this method returns. It is released only when
                 ' the reader is closed.
-                Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim result As SqlDataReader
+                Try
+                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
                 Return result
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1149,7 +1155,13 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroups)
                 ' Execute the command
                 myConnection.Open()
-                Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim result As SqlDataReader
+                Try
+                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
                 Return result
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1909,7 +1921,13 @@ Namespace Data
                 ' Execute the query, returning the DataReader
                 myConnection.Open()
                 ' CloseConnection keeps the connection open until the caller closes the reader.
-                Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim result As SqlDataReader
+                Try
+                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
                 Return result
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1974,7 +1992,13 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroupLink)
                 ' Execute the command
                 myConnection.Open()
-                Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim result As SqlDataReader
+                Try
+                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
                 Return result
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -2363,7 +2387,7 @@ Namespace Data
 
         ''' <summary>
         ''' Returns an open reader for one item, identified by type and ID. The caller must close
-        ''' it, which also closes the connection. There is no Try block.
+        ''' it, which also closes the connection. Errors reach the caller.
         ''' </summary>
         Public Function GetSingleGroupItem(ByVal GroupType As Integer, ByVal GroupItemID As Integer) As SqlDataReader
             Dim myConnection As New SqlConnection(mConnection)
@@ -2380,7 +2404,13 @@ Namespace Data
             myCommand.Parameters.Add(parameterGroupItemID)
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return result
         End Function
 
@@ -2423,7 +2453,13 @@ Namespace Data
             myCommand.Parameters.Add(parameterGroupItems)
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return result
         End Function
 

@@ -555,7 +555,12 @@ Namespace Data
             mComm.Parameters.Add(prmPortalID)
 
             mConn.Open()
-            Return mComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return mComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                mConn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -591,7 +596,12 @@ Namespace Data
             mComm.Parameters.Add(prmIDHtmlText)
 
             mConn.Open()
-            Return mComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return mComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                mConn.Close()
+                Throw
+            End Try
 
         End Function
 
@@ -612,7 +622,12 @@ Namespace Data
             mComm.Parameters.Add(prmGroupType)
 
             mConn.Open()
-            Return mComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return mComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                mConn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>

@@ -573,7 +573,13 @@ Public Function GetAppletSR(Optional ByVal PortalID As Integer = -1) As SqlDataR
     objConnection.Open()
     ' The caller owns this reader and must close it. Because of CloseConnection, that also closes
     ' the connection, which otherwise stays open.
-    Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+    Dim dr As SqlDataReader
+    Try
+        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+        objConnection.Close()
+        Throw
+    End Try
 
     Return dr
 End Function
@@ -608,7 +614,13 @@ Public Function GetSingleApplet(ByVal IDApplet As Integer) As SqlDataReader
 
     objConnection.Open()
     ' The caller must close the reader, and that also closes the connection.
-    Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+    Dim dr As SqlDataReader
+    Try
+        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+        objConnection.Close()
+        Throw
+    End Try
 
     Return dr
 End Function
@@ -989,7 +1001,13 @@ Public Function GetAppParamSR(ByVal AppletID As Integer) As SqlDataReader
 
     objConnection.Open()
     ' The caller closes this reader, and the connection closes with it.
-    Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+    Dim dr As SqlDataReader
+    Try
+        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+        objConnection.Close()
+        Throw
+    End Try
 
     Return dr
 End Function
@@ -1024,7 +1042,13 @@ Public Function GetSingleAppParam(ByVal IDAppParam As Integer) As SqlDataReader
 
     objConnection.Open()
     ' Closing the returned reader also closes its connection.
-    Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+    Dim dr As SqlDataReader
+    Try
+        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+        objConnection.Close()
+        Throw
+    End Try
 
     Return dr
 End Function
@@ -1049,7 +1073,13 @@ End Function
 
         objConnection.Open()
         ' Closing the returned reader also closes its connection.
-        Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+            dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            objConnection.Close()
+            Throw
+        End Try
 
         Return dr
     End Function

@@ -665,7 +665,12 @@ Namespace Data
         cmdSelect.Parameters.Add(paramShowAll)
         conn.Open()
         Dim dr As SqlDataReader
-        dr = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            dr = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
         Return dr
     End Function
 #End Region
@@ -705,7 +710,12 @@ Namespace Data
         cmdSelect.Parameters.Add(paramIDJumpPages)
         conn.Open()
         Dim dr As SqlDataReader
-        dr = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            dr = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
         Return dr
     End Function
 #End Region
@@ -730,7 +740,12 @@ Namespace Data
         cmdSelect.Parameters.Add(paramPortalID)
         conn.Open()
         Dim dr As SqlDataReader
-        dr = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            dr = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
         Return dr
     End Function
 
