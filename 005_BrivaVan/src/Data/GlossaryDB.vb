@@ -775,6 +775,7 @@ Namespace Data
         ''' </summary>
         Public Function GetSingleGlossaryOBJ(ByVal IDGlossary As Integer) As BrivaVan.Transport.Glossary
             Dim objGlossary As BrivaVan.Transport.Glossary
+            Dim dr As SqlDataReader = Nothing
             Try
                 Dim connectionGlossary As New SqlConnection(mConnection)
                 Dim cmdGlossary As New SqlCommand("lgk_GetSingleGlossary", connectionGlossary)
@@ -785,7 +786,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(param1)
 
                 connectionGlossary.Open()
-                Dim dr As SqlDataReader = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
+                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
                 If Not (dr Is Nothing) Then
                     If dr.Read Then
 
@@ -809,6 +810,7 @@ Namespace Data
                 If Not (dr Is Nothing) Then dr.Close()
 
             Catch ex As Exception
+                If Not (dr Is Nothing) Then dr.Close()
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
                 Else
@@ -2204,6 +2206,7 @@ Namespace Data
                             connectionObject.Open()
                             Dim drObject As SqlDataReader = commandObject.ExecuteReader(CommandBehavior.CloseConnection)
 
+                            Try
                             If Not (drObject Is Nothing) Then
                                 If drObject.HasRows Then
                                     While drObject.Read
@@ -2215,7 +2218,9 @@ Namespace Data
                                     End While
                                 End If
                             End If
-                            drObject.Close()
+                            Finally
+                                drObject.Close()
+                            End Try
                         Next
                     End If
 
@@ -2235,6 +2240,7 @@ Namespace Data
                             connectionObject.Open()
                             Dim drObject As SqlDataReader = commandObject.ExecuteReader(CommandBehavior.CloseConnection)
 
+                            Try
                             If Not (drObject Is Nothing) Then
                                 If drObject.HasRows Then
                                     While drObject.Read
@@ -2242,7 +2248,9 @@ Namespace Data
                                     End While
                                 End If
                             End If
-                            drObject.Close()
+                            Finally
+                                drObject.Close()
+                            End Try
                         Next
                     End If
 
