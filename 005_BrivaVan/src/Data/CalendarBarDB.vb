@@ -227,6 +227,7 @@ Public Class CalendarBarDB
             End Try
 
         Catch ex As Exception
+            objNewCalendarBar = Nothing
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
@@ -1261,6 +1262,7 @@ Public Class CalendarBarDB
             End Try
 
         Catch ex As Exception
+            objNewCalendarSeries = Nothing
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else

@@ -256,6 +256,7 @@ Namespace Data
                 If Not sr Is Nothing Then sr.Close()
 
             Catch ex As Exception
+                objCustomTables = Nothing
                 If ThrowErrors = True Then
                     RaiseError(Me, ex)
                 Else
@@ -1116,6 +1117,7 @@ Namespace Data
                 If Not sr Is Nothing Then sr.Close()
 
             Catch ex As Exception
+                objCustomRows = Nothing
                 If ThrowErrors = True Then
                     RaiseError(Me, ex)
                 Else
@@ -1767,6 +1769,7 @@ Namespace Data
                 If Not sr Is Nothing Then sr.Close()
 
             Catch ex As Exception
+                objCustomCells = Nothing
                 If ThrowErrors = True Then
                     RaiseError(Me, ex)
                 Else

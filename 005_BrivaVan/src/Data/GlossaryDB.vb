@@ -559,6 +559,7 @@ Namespace Data
                 If Not (dr Is Nothing) Then dr.Close()
 
             Catch ex As Exception
+                objglossaryList = Nothing
                 If Not (dr Is Nothing) Then dr.Close()
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -810,6 +811,7 @@ Namespace Data
                 If Not (dr Is Nothing) Then dr.Close()
 
             Catch ex As Exception
+                objGlossary = Nothing
                 If Not (dr Is Nothing) Then dr.Close()
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -1278,6 +1280,7 @@ Namespace Data
                 If Not (dr Is Nothing) Then dr.Close()
 
             Catch ex As Exception
+                objGlossaryLink = Nothing
                 If Not (dr Is Nothing) Then dr.Close()
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)

@@ -230,6 +230,7 @@ Namespace Data
                 If Not dr Is Nothing Then dr.Close()
                 End Try
             Catch myException As Exception
+                result = Nothing
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
                     RaiseError(Me, myException)
@@ -1360,6 +1361,7 @@ Namespace Data
                 If Not dr Is Nothing Then dr.Close()
                 End Try
             Catch myException As Exception
+                result = Nothing
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
                     RaiseError(Me, myException)

@@ -156,6 +156,7 @@ Public Function GetSingleAppletOBJ(ByVal IDApplet As Integer) As BrivaVan.Transp
         If Not dr Is Nothing Then dr.Close()
         End Try
     Catch ex As Exception
+        objApplet = Nothing
         If Me.ThrowErrors Then
             RaiseError(Me, ex)
         Else
@@ -716,6 +717,7 @@ Public Function GetSingleAppParamOBJ(ByVal IDAppParam As Integer) As BrivaVan.Tr
         If Not dr Is Nothing Then dr.Close()
         End Try
     Catch ex As Exception
+        objAppParam = Nothing
         If Me.ThrowErrors Then
             RaiseError(Me, ex)
         Else
