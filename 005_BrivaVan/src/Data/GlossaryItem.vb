@@ -19,7 +19,7 @@ Public Class GlossaryItem
                 While sr.Read()
                     Dim myGlossaryItem As New GlossaryItem()
                     myGlossaryItem.Id = CType(sr("IDGlossaryLink"), Integer)
-                    If sr("AltTitle") <> "" Then
+                    If Not IsDBNull(sr("AltTitle")) AndAlso sr("AltTitle") <> "" Then
                         ' With AltTitle "Foo" and Title "Bar" this gives "Foo - (Bar)". Without an
                         ' alternate title it gives "Bar - (Bar)".
                         myGlossaryItem.Title = sr("AltTitle") & " - (" & sr("Title") & ")"

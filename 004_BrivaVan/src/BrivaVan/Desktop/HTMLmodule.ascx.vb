@@ -182,7 +182,7 @@ Public MustInherit Class HtmlModule
                             End If
                             If Not objRDR Is Nothing Then objRDR.Close()
                         End If
-                        If dr("cssContainer") <> "" Then
+                        If Not IsDBNull(dr("cssContainer")) AndAlso dr("cssContainer") <> "" Then
                             Me.HtmlHolder.CssClass = dr("cssContainer")
                         End If
                         ' The Label writes this HTML into the page as it is.
