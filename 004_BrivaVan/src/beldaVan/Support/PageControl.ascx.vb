@@ -268,7 +268,7 @@ Namespace beldaVan.Support
                 ' Keyed registration, so several instances on one page emit the script once.
                 Page.RegisterStartupScript("flipDisplayScript", _portalSettings.Utilities.Scripts.flipDisplay())
             End If
-            If Not Page.IsStartupScriptRegistered("launchScriptMOD") Then
+            If Not Page.IsStartupScriptRegistered("launchScriptPREVIEW") Then
                 Page.RegisterStartupScript("launchScriptPREVIEW", _portalSettings.Utilities.Scripts.launchWindow("PREVIEW", True, 500, 350))
             End If
             SystemMSG1.Visible = True
