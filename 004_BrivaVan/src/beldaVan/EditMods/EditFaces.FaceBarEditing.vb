@@ -23,7 +23,7 @@ Namespace beldaVan.EditMods
         ''' Deletes the selected face group or face, depending on the FaceGroups selection.
         ''' </summary>
         Private Sub FaceBarDeleteBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles FaceBarDeleteBtn.Click
-            If Not FaceBarList.SelectedItem Is Nothing Then
+            If Not FaceBarList.SelectedItem Is Nothing AndAlso IsNumeric(FaceBarList.SelectedValue) Then
                 ' A FaceGroups value of 0 means FaceBarList is listing face groups, so the
                 ' selected value is a group ID. Any other value means it lists the faces of that
                 ' group. Edit and release follow the same rule.
@@ -104,7 +104,7 @@ Namespace beldaVan.EditMods
         ''' through EditFace.
         ''' </summary>
         Private Sub FaceBarEditBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles FaceBarEditBtn.Click
-            If Not FaceBarList.SelectedItem Is Nothing Then
+            If Not FaceBarList.SelectedItem Is Nothing AndAlso IsNumeric(FaceBarList.SelectedValue) Then
                 If CInt(FaceGroups.SelectedValue) = 0 Then
                     EditFaceBarPane.Visible = False
                     EditFaceGroupPane.Visible = True
@@ -335,7 +335,7 @@ Namespace beldaVan.EditMods
         ''' rule as delete applies.
         ''' </summary>
         Private Sub FaceBarReleaseBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles FaceBarReleaseBtn.Click
-            If Not FaceBarList.SelectedItem Is Nothing Then
+            If Not FaceBarList.SelectedItem Is Nothing AndAlso IsNumeric(FaceBarList.SelectedValue) Then
                 If CInt(FaceGroups.SelectedValue) = 0 Then
                     objHub.Element.FlipFaceGroupsRelease(CInt(FaceBarList.SelectedValue))
                     theMessage.MessageType = TypMessages.Success
