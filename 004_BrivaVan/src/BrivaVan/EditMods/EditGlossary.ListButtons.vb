@@ -135,7 +135,7 @@ Namespace BrivaVan.EditMods
 
         Private Sub listGlossaryDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles listGlossaryDeleteBtn.Click
             Try
-                If Not (listGlossaryList.SelectedItem Is Nothing) Then
+                If Not (listGlossaryList.SelectedItem Is Nothing) AndAlso IsNumeric(listGlossaryList.SelectedValue) Then
                     ' The delete runs as soon as a list is selected; no confirmation step is taken
                     ' here.
                     objHub.Glossary.DeleteglossaryList(CInt(listGlossaryList.SelectedValue))
@@ -165,7 +165,7 @@ Namespace BrivaVan.EditMods
 
         Private Sub listGlossaryEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles listGlossaryEditBtn.Click
             Try
-                If Not (listGlossaryList.SelectedItem Is Nothing) Then
+                If Not (listGlossaryList.SelectedItem Is Nothing) AndAlso IsNumeric(listGlossaryList.SelectedValue) Then
 
                     ' get the data...only one row
                     Dim dr As SqlDataReader = objHub.Glossary.GetSingleglossaryList(CInt(listGlossaryList.SelectedValue))

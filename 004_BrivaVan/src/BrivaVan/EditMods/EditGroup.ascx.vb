@@ -744,7 +744,7 @@ Namespace BrivaVan.EditMods
 
         Private Sub GroupItemDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles GroupItemDeleteBtn.Click
             'Resets the link to it's default, it can only work if the link has been selected and is in edit mode 
-            If Not GroupItemList.SelectedItem Is Nothing Then
+            If Not GroupItemList.SelectedItem Is Nothing AndAlso IsNumeric(GroupItemList.SelectedValue) Then
                 'Delete the link
                 objHub.Group.DeleteGroupLink(CType(GroupItemList.SelectedValue, Integer))
                 theMessage.MessageType = beldaVan.TypMessages.Confirm
@@ -766,7 +766,7 @@ Namespace BrivaVan.EditMods
         End Sub
 
         Private Sub GroupItemEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles GroupItemEditBtn.Click
-            If Not GroupItemList.SelectedItem Is Nothing Then
+            If Not GroupItemList.SelectedItem Is Nothing AndAlso IsNumeric(GroupItemList.SelectedValue) Then
                 Dim theReader As SqlClient.SqlDataReader = objHub.Group.GetSingleGroupLink(CType(GroupItemList.SelectedValue, Integer))
                 If Not theReader Is Nothing AndAlso theReader.Read() Then
                     ' Setting curGroupItemID to the link's own ID makes the next save update this
@@ -824,7 +824,7 @@ Namespace BrivaVan.EditMods
         End Sub
 
         Private Sub GroupItemReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles GroupItemReleaseBtn.Click
-            If Not GroupItemList.SelectedItem Is Nothing Then
+            If Not GroupItemList.SelectedItem Is Nothing AndAlso IsNumeric(GroupItemList.SelectedValue) Then
                 ' The stored release state is toggled, and SetReturn(GroupItem) refreshes the ( ON )/(OFF)
                 ' label.
                 objHub.Group.FlipGroupLinkRelease(CType(GroupItemList.SelectedValue, Integer))

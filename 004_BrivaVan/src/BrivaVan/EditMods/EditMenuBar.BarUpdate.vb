@@ -159,7 +159,7 @@ Namespace BrivaVan.EditMods
 
 		Private Sub MenuBarReleaseBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles MenuBarReleaseBtn.Click
 			' Without a selected bar there is no id to pass, so only a warning is shown.
-			If MenuBarList.SelectedItem IsNot Nothing Then
+			If MenuBarList.SelectedItem IsNot Nothing AndAlso IsNumeric(MenuBarList.SelectedValue) Then
 
 				objHub.MenuBar.FlipMenuBarRelease(CInt(MenuBarList.SelectedValue))
 				theMessage.MessageType = TypMessages.Confirmation

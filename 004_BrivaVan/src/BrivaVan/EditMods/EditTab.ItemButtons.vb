@@ -15,7 +15,7 @@ Partial Public Class EditTab
     ''' so each one read here must be non-null in the row.
     ''' </summary>
     Private Sub TabListEditBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles TabListEditBtn.Click
-        If Not TabListList.SelectedItem Is Nothing Then
+        If Not TabListList.SelectedItem Is Nothing AndAlso IsNumeric(TabListList.SelectedValue) Then
             Dim myData As SqlDataReader = objHub.Tab.GetSingleTabList(CInt(TabListList.SelectedValue))
             Try
             ' A missing reader and an empty result are handled alike: an error is shown and all
@@ -148,7 +148,7 @@ Partial Public Class EditTab
         LoadData(-1)
     End Sub
     Private Sub TabListGroupBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles TabListGroupBtn.Click
-        If Not TabListList.SelectedItem Is Nothing Then
+        If Not TabListList.SelectedItem Is Nothing AndAlso IsNumeric(TabListList.SelectedValue) Then
             ' CInt throws on a non-numeric value before any pane or message changes.
             curTabListID.Text = CInt(TabListList.SelectedValue)
             ' Clearing first means only the entry matching the tab list is selected. If TabIndex
@@ -287,7 +287,7 @@ Partial Public Class EditTab
     ''' non-null.
     ''' </summary>
     Private Sub TabItemEditBtn_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles TabItemEditBtn.Click
-        If Not TabItemList.SelectedItem Is Nothing Then
+        If Not TabItemList.SelectedItem Is Nothing AndAlso IsNumeric(TabItemList.SelectedValue) Then
             Dim myData As SqlDataReader = objHub.Tab.GetSingleTabItem(CInt(TabItemList.SelectedValue))
             Try
             If Not myData Is Nothing AndAlso myData.Read Then

@@ -188,7 +188,7 @@ Namespace BrivaVan.EditMods
             ' Both message panels are made visible here so the result shows whichever branch runs.
             SystemMSG1.Visible = True
             SystemMSG2.Visible = True
-            If Not (TabItemList.SelectedItem Is Nothing) Then
+            If Not (TabItemList.SelectedItem Is Nothing) AndAlso IsNumeric(TabItemList.SelectedValue) Then
                 ' This toggles the item's release state rather than setting it, so a repeated
                 ' submit switches it back.
                 objHub.Tab.FlipTabItemRelease(CInt(TabItemList.SelectedValue))

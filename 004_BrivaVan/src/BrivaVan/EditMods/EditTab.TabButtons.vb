@@ -196,7 +196,7 @@ Namespace BrivaVan.EditMods
     Private Sub TabReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles TabReleaseBtn.Click
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
-        If Not (TabList.SelectedItem Is Nothing) Then
+        If Not (TabList.SelectedItem Is Nothing) AndAlso IsNumeric(TabList.SelectedValue) Then
             ' Clearing the marker drops any link edit state before the change, and all panes are
             ' hidden afterwards, so no stale form stays open over the changed record.
             ltState.Text = ""

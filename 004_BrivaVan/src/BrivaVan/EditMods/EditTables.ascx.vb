@@ -716,7 +716,7 @@ Namespace BrivaVan.EditMods
 
             Dim dr As SqlClient.SqlDataReader
 
-            If Not Me.RowList.SelectedItem Is Nothing Then
+            If Not Me.RowList.SelectedItem Is Nothing AndAlso IsNumeric(Me.RowList.SelectedValue) Then
                 ' Edit Row
                 dr = Me.objHub.CustomTable.GetSingleCustomRows(CType(Me.RowList.SelectedValue, Integer))
                 Try
@@ -803,7 +803,7 @@ Namespace BrivaVan.EditMods
 
             Dim dr As SqlClient.SqlDataReader
 
-            If Not Me.CellList.SelectedItem Is Nothing Then
+            If Not Me.CellList.SelectedItem Is Nothing AndAlso IsNumeric(Me.CellList.SelectedValue) Then
                 ' Edit PageLink
                 ' set values for editing
                 dr = Me.objHub.CustomTable.GetSingleCustomCells(CInt(Me.CellList.SelectedValue))
@@ -1439,7 +1439,7 @@ Namespace BrivaVan.EditMods
 
         Private Sub RowReleaseBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles RowReleaseBtn.Click
 
-            If Not Me.RowList.SelectedItem Is Nothing Then
+            If Not Me.RowList.SelectedItem Is Nothing AndAlso IsNumeric(Me.RowList.SelectedValue) Then
                 ' flip row release
                 Me.objHub.CustomTable.FlipCustomRowsRelease(CInt(Me.RowList.SelectedValue))
                 Me.theMessage.MessageType = TypMessages.Success
@@ -1571,7 +1571,7 @@ Namespace BrivaVan.EditMods
 
         Private Sub CellCopyBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles CellCopyBtn.Click
 
-            If Not Me.CellList.SelectedItem Is Nothing Then
+            If Not Me.CellList.SelectedItem Is Nothing AndAlso IsNumeric(Me.CellList.SelectedValue) Then
                 ' copy cell
                 Me.curCellID.Text = CStr(Me.objHub.CustomTable.CopyCustomCells(CInt(Me.CellList.SelectedValue), CInt(Me.CellRowList.SelectedValue), CInt(Me.tTableID.Text)))
                 Me.theMessage.MessageType = TypMessages.Success
@@ -1596,7 +1596,7 @@ Namespace BrivaVan.EditMods
 
         Private Sub RowCopyBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles RowCopyBtn.Click
 
-            If Not Me.RowList.SelectedItem Is Nothing Then
+            If Not Me.RowList.SelectedItem Is Nothing AndAlso IsNumeric(Me.RowList.SelectedValue) Then
                 ' copy Row
                 Me.curRowID.Text = CStr(Me.objHub.CustomTable.CopyCustomRows(CInt(Me.RowList.SelectedValue), CInt(Me.tTableID.Text)))
 

@@ -149,7 +149,7 @@ Namespace BrivaVan.EditMods
         End Sub
         Private Sub ToolBarReleaseBtn_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolBarReleaseBtn.Click
 
-            If ToolBarList.SelectedItem IsNot Nothing Then
+            If ToolBarList.SelectedItem IsNot Nothing AndAlso IsNumeric(ToolBarList.SelectedValue) Then
                 ' One call both enables and disables, so the message does not say which state the
                 ' toolbar ends up in.
                 objHub.ToolBar.FlipToolBarRelease(CInt(ToolBarList.SelectedValue))
@@ -234,7 +234,7 @@ Namespace BrivaVan.EditMods
         End Sub
         Private Sub ToolBarCopyBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolBarCopyBtn.Click
 
-            If ToolBarList.SelectedItem IsNot Nothing Then
+            If ToolBarList.SelectedItem IsNot Nothing AndAlso IsNumeric(ToolBarList.SelectedValue) Then
                 ' CopyToolBar returns an integer. Only a value above zero counts as success. Zero
                 ' or a negative value is reported as an Information message, not a Warning.
                 If objHub.ToolBar.CopyToolBar(CInt(ToolBarList.SelectedValue)) > 0 Then
@@ -258,7 +258,7 @@ Namespace BrivaVan.EditMods
         End Sub
         Private Sub ToolItemStylesBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolItemStylesBtn.Click
 
-            If ToolItemList.SelectedItem IsNot Nothing Then
+            If ToolItemList.SelectedItem IsNot Nothing AndAlso IsNumeric(ToolItemList.SelectedValue) Then
                 ' CloneToolItemStyles returns a Boolean. False is reported as an Information
                 ' message, the same way a failed copy is.
                 If objHub.ToolBar.CloneToolItemStyles(CInt(ToolItemList.SelectedValue)) Then
@@ -282,7 +282,7 @@ Namespace BrivaVan.EditMods
         End Sub
         Private Sub ToolSubItemStylesBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ToolSubItemStylesBtn.Click
 
-            If ToolSubItemList.SelectedItem IsNot Nothing Then
+            If ToolSubItemList.SelectedItem IsNot Nothing AndAlso IsNumeric(ToolSubItemList.SelectedValue) Then
                 ' The sub-item style copy follows the same steps as the item handler, using
                 ' CloneToolSubItemStyles.
                 If objHub.ToolBar.CloneToolSubItemStyles(CInt(ToolSubItemList.SelectedValue)) Then

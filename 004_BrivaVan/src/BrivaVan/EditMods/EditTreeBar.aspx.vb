@@ -985,7 +985,7 @@ Public Class EditTreeBar
     Private Sub TreeBarEditBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles TreeBarEditBtn.Click
         Dim dtrTreeBar As SqlClient.SqlDataReader = Nothing
         Try
-            If Not TreeBarList.SelectedItem Is Nothing Then
+            If Not TreeBarList.SelectedItem Is Nothing AndAlso IsNumeric(TreeBarList.SelectedValue) Then
                 dtrTreeBar = objHub.TreeBar.GetSingleTreeBarSR(CInt(TreeBarList.SelectedValue))
                 If Not dtrTreeBar Is Nothing AndAlso dtrTreeBar.Read Then
                     IDTreeBar = dtrTreeBar.Item("IDTreeBar")
@@ -1272,7 +1272,7 @@ Public Class EditTreeBar
     ''' Flips the release state of the chosen tree.
     ''' </summary>
     Private Sub TreeBarReleaseBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles TreeBarReleaseBtn.Click
-        If Not TreeBarList.SelectedItem Is Nothing Then
+        If Not TreeBarList.SelectedItem Is Nothing AndAlso IsNumeric(TreeBarList.SelectedValue) Then
             objHub.TreeBar.FlipTreeBarRelease(CInt(TreeBarList.SelectedValue))
             theMessage.MessageType = beldaVan.TypMessages.Success
             theMessage.TextMessage = "The tree was updated"
@@ -1325,7 +1325,7 @@ Public Class EditTreeBar
     Private Sub TreeBarCopyBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles TreeBarCopyBtn.Click
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
-        If Not TreeBarList.SelectedItem Is Nothing Then
+        If Not TreeBarList.SelectedItem Is Nothing AndAlso IsNumeric(TreeBarList.SelectedValue) Then
             Dim copied As Integer = objHub.TreeBar.CopyTreeBar(CInt(TreeBarList.SelectedValue))
             Dim treeControl As New TreeControl
             If copied > 0 Then
@@ -1355,7 +1355,7 @@ Public Class EditTreeBar
     Private Sub TreeItemClearBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles TreeItemClearBtn.Click
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
-        If Not TreeBarList.SelectedItem Is Nothing Then
+        If Not TreeBarList.SelectedItem Is Nothing AndAlso IsNumeric(TreeBarList.SelectedValue) Then
             If objHub.TreeBar.ClearTreeBarNodes(CInt(TreeBarList.SelectedValue)) Then
                 theMessage2.MessageType = beldaVan.TypMessages.Success
                 theMessage.MessageType = beldaVan.TypMessages.Success
