@@ -68,11 +68,7 @@ Public Class GroupInfo
 
     End Sub
 
-    Private Sub BindData(ByVal IDGroup As Int32, Optional ByVal PageType As Integer = 0)
-        Dim New_Group As Boolean = True
-
-        ' Both buttons start in the off state. LoadGroup only swaps the image when a neighbour is
-        ' found.
+    Private Sub ResetItemButtons()
         If Not prevItem Is Nothing Then
             Me.prevItem.ImageUrl = Me.objPageUtils.BuildImagePath("misc/prevOff.gif", False)
             Me.prevItem.Enabled = False
@@ -82,6 +78,14 @@ Public Class GroupInfo
             Me.nextItem.ImageUrl = Me.objPageUtils.BuildImagePath("misc/nextOff.gif", False)
             Me.nextItem.Enabled = False
         End If
+    End Sub
+
+    Private Sub BindData(ByVal IDGroup As Int32, Optional ByVal PageType As Integer = 0)
+        Dim New_Group As Boolean = True
+
+        ' Both buttons start in the off state. LoadGroup only swaps the image when a neighbour is
+        ' found.
+        ResetItemButtons()
 
 
         'retrieve item details from the database
@@ -208,15 +212,7 @@ Public Class GroupInfo
         Dim PageType As String = CType(sender, System.Web.UI.WebControls.ImageButton).CommandName
         Dim IDGroup As String = CType(sender, System.Web.UI.WebControls.ImageButton).CommandArgument
 
-        If Not prevItem Is Nothing Then
-            Me.prevItem.ImageUrl = Me.objPageUtils.BuildImagePath("misc/prevOff.gif", False)
-            Me.prevItem.Enabled = False
-        End If
-
-        If Not nextItem Is Nothing Then
-            Me.nextItem.ImageUrl = Me.objPageUtils.BuildImagePath("misc/nextOff.gif", False)
-            Me.nextItem.Enabled = False
-        End If
+        ResetItemButtons()
 
         Me.gGroupID.Text = CStr(CInt(IDGroup))
         LoadGroup(CInt(IDGroup), CInt(PageType))
