@@ -668,7 +668,6 @@ PAGETHEME:
                     End While
                 End If
             End If
-            If Not objReader Is Nothing Then objReader.Close()
 
 
         Catch objException As Exception
@@ -677,7 +676,7 @@ PAGETHEME:
 
             BuildContextDS = False
         Finally
-            If Not objReader Is Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If Not objReader Is Nothing Then objReader.Close()
         End Try
     End Function
     Private Sub appGrid_ItemDataBound(sender As Object, e As DataGridItemEventArgs) Handles appGrid.ItemDataBound

@@ -252,9 +252,6 @@ Namespace Data
                     objCustomTables.iName = CType(sr.Item("iName"), String)
                 End If
 
-                ' Closing the reader also closes the connection, because of CloseConnection.
-                If Not sr Is Nothing Then sr.Close()
-
             Catch ex As Exception
                 objCustomTables = Nothing
                 If ThrowErrors = True Then
@@ -263,6 +260,7 @@ Namespace Data
                     ExceptionManager.Publish(ex)
                 End If
             Finally
+                ' Closing the reader also closes the connection, because of CloseConnection.
                 If Not sr Is Nothing Then sr.Close()
             End Try
 
@@ -1113,9 +1111,6 @@ Namespace Data
                     objCustomRows.LastUpdated = CType(sr.Item("LastUpdated"), Date)
                 End If
 
-                ' Closing the reader closes the connection too.
-                If Not sr Is Nothing Then sr.Close()
-
             Catch ex As Exception
                 objCustomRows = Nothing
                 If ThrowErrors = True Then
@@ -1124,6 +1119,7 @@ Namespace Data
                     ExceptionManager.Publish(ex)
                 End If
             Finally
+                ' Closing the reader closes the connection too.
                 If Not sr Is Nothing Then sr.Close()
             End Try
 
@@ -1765,9 +1761,6 @@ Namespace Data
                     objCustomCells.AutoActivate = CType(sr.Item("AutoActivate"), Boolean)
                 End If
 
-                ' Closing the reader closes the connection as well.
-                If Not sr Is Nothing Then sr.Close()
-
             Catch ex As Exception
                 objCustomCells = Nothing
                 If ThrowErrors = True Then
@@ -1776,6 +1769,7 @@ Namespace Data
                     ExceptionManager.Publish(ex)
                 End If
             Finally
+                ' Closing the reader closes the connection as well.
                 If Not sr Is Nothing Then sr.Close()
             End Try
 

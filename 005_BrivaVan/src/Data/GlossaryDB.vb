@@ -1802,7 +1802,6 @@ Namespace Data
                         End While
                     End If
                 End If
-                If Not (dr Is Nothing) Then dr.Close()
                 AutoActivateText = True
             Catch ex As Exception
                 If Me.ThrowErrors Then

@@ -289,13 +289,12 @@ Public Class EditLayout
 
                 End If
             End If
-            If Not objRead Is Nothing Then objRead.Close()
 
         Catch ex As Exception
             Dim objException As Exception = ex
             ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
         Finally
-            If Not objRead Is Nothing AndAlso Not objRead.IsClosed Then objRead.Close()
+            If Not objRead Is Nothing Then objRead.Close()
         End Try
     End Sub
     ''' <summary>

@@ -320,7 +320,6 @@ Public Class EditModule
           CStr(drItem("TitleField")), -1, True, True, 3, _
           "SuggestedFlag", CInt(drItem("ReleaseVal")))
         End If
-        drItem.Close()
       End If
     Catch exc As Exception    ' catch any errors
       Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(exc, AdditionalInfo.SetInfo(Context))

@@ -195,11 +195,6 @@ Namespace beldaVan.EditMods
                     theMessage2.TextMessage = "Error reading the setting."
                     EditSettingsPane.Visible = False
                 End If
-                ' The reader is closed here on the normal path. An exception thrown earlier goes
-                ' to the Catch, and the Finally closes the reader.
-                If Not (editDR Is Nothing) Then
-                    editDR.Close()
-                End If
             Catch ex As Exception
                 ' Errors are published and not rethrown. The panel is hidden and an error
                 ' message is shown.
@@ -297,7 +292,6 @@ Namespace beldaVan.EditMods
                     theMessage2.TextMessage = "Error reading the section."
                     EditSectionsPane.Visible = False
                 End If
-                If Not (editDR Is Nothing) Then editDR.Close()
 
             Catch ex As Exception
                 Dim objError As Exception = ex
@@ -434,7 +428,6 @@ Namespace beldaVan.EditMods
                     theMessage2.TextMessage = "Error reading the page."
                     EditPagesPane.Visible = False
                 End If
-                If Not (editDR Is Nothing) Then editDR.Close()
             Catch ex As Exception
                 Dim objError As Exception = ex
                 ExceptionManager.Publish(objError, BrivaVan.AdditionalInfo.SetInfo(Context))

@@ -233,8 +233,6 @@ Partial Public Class EditFaces
                 theMessage2.setMessage("can not locate file on server", TypMessages.Notification)
             End If
 
-            If Not (dbArgs Is Nothing) Then dbArgs.Close()
-
         Catch ex As System.Exception
             ExceptionManager.Publish(ex, SetInfo(Context))
         Finally

@@ -995,7 +995,6 @@ Namespace beldaVan.EditMods
                         EditModulesPane.Visible = False
                     End If
                 End If
-                If Not DR Is Nothing Then DR.Close()
             Catch ex As Exception
                 ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
             Finally
@@ -1516,7 +1515,6 @@ Namespace beldaVan.EditMods
                         EditmdPane.Visible = False
                     End If
                 End If
-                If Not DR Is Nothing Then DR.Close()
             Catch ex As Exception
                 ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Context))
             Finally

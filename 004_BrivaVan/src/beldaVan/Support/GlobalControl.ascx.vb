@@ -640,7 +640,6 @@ Inherits System.Web.UI.UserControl
 
             End If
 
-            dto.Close()
             ' The list is hidden only when loading succeeded.
             rowList.Visible = False
         Catch ex As Exception
