@@ -236,8 +236,11 @@ Namespace Data
                 ' Output parameters are filled only once ExecuteNonQuery has returned, so the ID
                 ' can only be read after this call.
                 cn.Open()
-                cm.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cm.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
                 ' CInt on a DBNull output throws, which ends in the catch block and the 0 result.
                 Return CInt(paramIDMenuBar.Value)
@@ -474,8 +477,11 @@ Namespace Data
                 cm.Parameters.Add(paramCssClass)
 
                 cn.Open()
-                cm.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cm.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
                 ' True only means the procedure ran without an exception. The rows affected are
                 ' not checked, so an ID that matches no bar still returns True.
@@ -515,8 +521,11 @@ Namespace Data
                 cm.Parameters.Add(paramRelease)
 
                 cn.Open()
-                cm.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cm.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
                 ' A DBNull here throws into the catch block, so the method returns 0.
                 Return CInt(paramRelease.Value)
@@ -560,8 +569,11 @@ Namespace Data
 
 
                 cn.Open()
-                cm.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cm.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
                 Return CInt(paramNewIDMenuBar.Value)
 
             Catch ex As Exception
@@ -581,7 +593,7 @@ Namespace Data
 
         ''' <summary>
         ''' Returns the ID of the bar that holds the given menu item, or 0 when the procedure
-        ''' reports none. This member has no Try block. Connection and SQL errors reach the caller
+        ''' reports none. This member has no Catch block. Connection and SQL errors reach the caller
         ''' directly and are neither published nor routed through ThrowErrors.
         ''' </summary>
         Public Function GetMenuBarByMenuItem(ByVal MenuItemID As Int32) As Integer
@@ -602,9 +614,12 @@ Namespace Data
             End With
 
             cn.Open()
-            RowsAffected = cm.ExecuteNonQuery()
-            RowsAffected.ToString()
-            cn.Close()
+            Try
+                RowsAffected = cm.ExecuteNonQuery()
+                RowsAffected.ToString()
+            Finally
+                cn.Close()
+            End Try
 
             ' The value is checked for both Nothing and DBNull because an output the procedure
             ' never sets comes back as DBNull, and CInt would throw on it. Both sides of And are
@@ -640,8 +655,13 @@ Namespace Data
                 cn.Open()
                 ' CloseConnection ties the connection's life to the reader. The caller must close
                 ' or dispose the reader, or the connection stays in use.
-                Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
+                Try
+                    Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+                    Return dr
+                Catch
+                    cn.Close()
+                    Throw
+                End Try
 
             Catch ex As Exception
                 If Me.ThrowErrors Then
