@@ -28,7 +28,13 @@ Partial Public Class MenuBarDB : Inherits beldaVan.Data.Base
         ' The connection stays open after this method returns and is closed only when the caller
         ' closes the returned reader, because of CommandBehavior.CloseConnection. A caller that
         ' drops the reader unclosed holds a pooled connection.
-        Dim objDataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim objDataReader As SqlDataReader
+        Try
+            objDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            objConnection.Close()
+            Throw
+        End Try
 
 
         Return objDataReader
@@ -87,9 +93,11 @@ Partial Public Class MenuBarDB : Inherits beldaVan.Data.Base
             objConnection.Open()
             ' The number of affected rows is ignored. Deleting an ID that does not exist still
             ' returns True, and only an exception gives False.
-            objCommand.ExecuteNonQuery()
-
-            objConnection.Close()
+            Try
+                objCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
 
         Catch ex As Exception
@@ -159,6 +167,7 @@ Partial Public Class MenuBarDB : Inherits beldaVan.Data.Base
 
             objConnection.Open()
             Dim objDataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
 
             ' Only the first row is read. If the procedure returns no row, objMenuItem is never
             ' assigned, and the caller gets it unassigned rather than an empty item.
@@ -262,14 +271,17 @@ Partial Public Class MenuBarDB : Inherits beldaVan.Data.Base
                 objMenuItem.iURLTarget = CType(objDataReader("iURLTarget"), String)
                 objMenuItem.iWidth = CType(objDataReader("iWidth"), String)
             End If
+            Finally
             ' With CommandBehavior.CloseConnection, closing the reader also closes objConnection.
             If Not objDataReader Is Nothing Then objDataReader.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
                 ExceptionManager.Publish(ex)
             End If
+            objMenuItem = Nothing
         End Try
         Return objMenuItem
     End Function
