@@ -456,10 +456,13 @@ Namespace Data
 
                 'Run the Command
                 iDB.Open()
-                ' Nothing is read back except the @IDMenuItem output, so the row count returned by
-                ' ExecuteNonQuery is ignored.
-                iCmd.ExecuteNonQuery()
-                iDB.Close()
+                Try
+                    ' Nothing is read back except the @IDMenuItem output, so the row count returned by
+                    ' ExecuteNonQuery is ignored.
+                    iCmd.ExecuteNonQuery()
+                Finally
+                    iDB.Close()
+                End Try
 
                 'Return the Values
                 AddMenuItem = CInt(prmID.Value)
