@@ -136,7 +136,7 @@ Namespace Data
                         ' are kept rather than cleared.
                         If dRowView.Item("DefaultGroupSelectedCss") <> "" Then .DefaultGroupChildSelectedCssClass = dRowView.Item("DefaultGroupSelectedCss")
                         If dRowView.Item("DefaultGroupCss") <> "" Then .DefaultGroupCssClass = dRowView.Item("DefaultGroupCss")
-                        If dRowView.Item("DefaultIChildExpandedCss") <> "" Then .DefaultGroupSelectedCssClass = dRowView.Item("DefaultIChildExpandedCss")
+                        If dRowView.Item("DefaultGroupSelectedCss") <> "" Then .DefaultGroupSelectedCssClass = dRowView.Item("DefaultGroupSelectedCss")
                         If dRowView.Item("DefaultIChildExpandedCss") <> "" Then .DefaultItemChildExpandedCssClass = dRowView.Item("DefaultIChildExpandedCss")
                         If dRowView.Item("DefaultIChildSelectedCss") <> "" Then .DefaultItemChildSelectedCssClass = dRowView.Item("DefaultIChildSelectedCss")
                         If dRowView.Item("DefaultISelectedCssDown") <> "" Then .DefaultItemChildSelectedCssClassDown = dRowView.Item("DefaultISelectedCssDown")
