@@ -179,6 +179,7 @@ Namespace Data
             Dim sdr As SqlDataReader
 
             sdr = aMenuBarDB.GetMenuItemSR(ParentItemID, PortalID, True)
+            Try
 
             If Not sdr Is Nothing Then
                 If sdr.HasRows Then
@@ -198,7 +199,9 @@ Namespace Data
                 End If
             End If
 
-            If Not sdr Is Nothing Then sdr.Close()
+            Finally
+                If Not sdr Is Nothing Then sdr.Close()
+            End Try
 
             Return mList
         End Function
