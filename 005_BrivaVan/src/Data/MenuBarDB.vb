@@ -68,8 +68,11 @@ Partial Public Class MenuBarDB
             oCmd.Parameters.Add(pIDMenuBar)
 
             oConn.Open()
-            oCmd.ExecuteNonQuery()
-            oConn.Close()
+            Try
+                oCmd.ExecuteNonQuery()
+            Finally
+                oConn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -143,6 +146,7 @@ Partial Public Class MenuBarDB
             ' CloseConnection ties the connection to the reader, so closing the reader below also
             ' closes the connection.
             Dim ord As SqlDataReader = oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
 
             ' Only the first row is read. With no row, objReturn stays Nothing and Nothing is
             ' returned, the same as after a logged error.
@@ -203,9 +207,11 @@ Partial Public Class MenuBarDB
 
             End If
 
-            If Not ord Is Nothing Then
-                ord.Close()
-            End If
+            Finally
+                If Not ord Is Nothing Then
+                    ord.Close()
+                End If
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
