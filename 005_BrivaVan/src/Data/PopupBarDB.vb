@@ -73,8 +73,11 @@ Public Class PopupBarDB
             paramIDPopupBar.Value = IDPopupBar
             myCommand.Parameters.Add(paramIDPopupBar)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
         Catch Ex As Exception
             ' With ThrowErrors set, RaiseError handles the error. Otherwise it is only published.
@@ -183,6 +186,7 @@ Public Class PopupBarDB
             ' With CloseConnection, closing the reader also closes the connection, so the reader
             ' close below is what releases it.
             Dim dtrResult As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
 
             ' When no row comes back, objPopupBar is never assigned and Nothing is returned.
             ' Nothing is also returned when an error is only published.
@@ -234,9 +238,11 @@ Public Class PopupBarDB
                 End If
             End If
 
-            If Not dtrResult Is Nothing Then
-                dtrResult.Close()
-            End If
+            Finally
+                If Not dtrResult Is Nothing Then
+                    dtrResult.Close()
+                End If
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -570,8 +576,11 @@ Public Class PopupBarDB
             myCommand.Parameters.Add(paramurlTarget)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             ' The new ID comes from the output parameter. If the procedure leaves it unset,
             ' converting DBNull throws and 0 is returned.
@@ -790,8 +799,11 @@ Public Class PopupBarDB
             myCommand.Parameters.Add(paramurlTarget)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
         Catch Ex As Exception
             If ThrowErrors Then
@@ -886,8 +898,13 @@ Public Class PopupBarDB
             myCommand.Parameters.Add(paramPortalID)
 
             myConnection.Open()
-            Dim dtrResult As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Return dtrResult
+            Try
+                Dim dtrResult As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Return dtrResult
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -1040,6 +1057,7 @@ Public Class PopupBarDB
 
             myConnection.Open()
             Dim dtrResult As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
 
             If Not dtrResult Is Nothing Then
                 ' A missing row leaves objPopupState as Nothing, and that is what the method
@@ -1057,9 +1075,11 @@ Public Class PopupBarDB
                 End If
             End If
 
-            If Not dtrResult Is Nothing Then
-                dtrResult.Close()
-            End If
+            Finally
+                If Not dtrResult Is Nothing Then
+                    dtrResult.Close()
+                End If
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
