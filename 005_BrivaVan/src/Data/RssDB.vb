@@ -45,10 +45,13 @@ Namespace Data
             IDRSSFeedsParam.Value = IDRSSFeeds
             theCMD.Parameters.Add(IDRSSFeedsParam)
             theConn.Open()
-            theCMD.ExecuteNonQuery()
-            ' True only means the procedure ran without an exception. The number of rows affected
-            ' is not checked, so an ID with no row still returns True.
-            theConn.Close()
+            Try
+                theCMD.ExecuteNonQuery()
+                ' True only means the procedure ran without an exception. The number of rows affected
+                ' is not checked, so an ID with no row still returns True.
+            Finally
+                theConn.Close()
+            End Try
         Catch ex As Exception
             ' When ThrowErrors is set, the error goes to RaiseError. Otherwise it is published
             ' through the Exception Management Application Block and the method carries on to its
@@ -99,6 +102,7 @@ Namespace Data
             ' With CloseConnection, closing the reader also closes theConn, so the reader's Close
             ' below is what releases the connection.
             Dim objReader As SqlClient.SqlDataReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
             If Not objReader Is Nothing Then
                 ' Only the first row is read. With no row the method returns Nothing, the same as
                 ' when an error is published.
@@ -129,9 +133,12 @@ Namespace Data
                     theResultRSSFeeds.SuggestedFlag = CStr(objReader("SuggestedFlag"))
                 End If
             End If
-            ' Closing the reader also closes the connection because of CloseConnection.
-            If Not objReader Is Nothing Then objReader.Close()
+            Finally
+                ' Closing the reader also closes the connection because of CloseConnection.
+                If Not objReader Is Nothing Then objReader.Close()
+            End Try
         Catch ex As Exception
+            theResultRSSFeeds = Nothing
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
@@ -331,8 +338,11 @@ Namespace Data
             SuggestedFlagParam.Value = SuggestedFlag
             theCMD.Parameters.Add(SuggestedFlagParam)
             theConn.Open()
-            theCMD.ExecuteNonQuery()
-            theConn.Close()
+            Try
+                theCMD.ExecuteNonQuery()
+            Finally
+                theConn.Close()
+            End Try
             ' The output value is read only after the command finishes. On any error the result is
             ' 0, which SaveRSSFeeds treats as "not saved".
             theResult = CInt(theResultParam.Value)
@@ -418,10 +428,13 @@ Namespace Data
             SuggestedFlagParam.Value = SuggestedFlag
             theCMD.Parameters.Add(SuggestedFlagParam)
             theConn.Open()
-            theCMD.ExecuteNonQuery()
-            ' True means the procedure ran without an exception. It does not confirm that a row
-            ' with this ID existed.
-            theConn.Close()
+            Try
+                theCMD.ExecuteNonQuery()
+                ' True means the procedure ran without an exception. It does not confirm that a row
+                ' with this ID existed.
+            Finally
+                theConn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -449,8 +462,11 @@ Namespace Data
             ReleaseParam.Direction = ParameterDirection.Output
             theCMD.Parameters.Add(ReleaseParam)
             theConn.Open()
-            theCMD.ExecuteNonQuery()
-            theConn.Close()
+            Try
+                theCMD.ExecuteNonQuery()
+            Finally
+                theConn.Close()
+            End Try
             ' The returned value is the Release value reported by the procedure. 0 is also the
             ' failure result, so a 0 return does not tell a failure apart from a Release of 0.
             theResult = CInt(ReleaseParam.Value)
@@ -481,8 +497,11 @@ Namespace Data
             NewRSSFeeds.Direction = ParameterDirection.Output
             theCMD.Parameters.Add(NewRSSFeeds)
             theConn.Open()
-            theCMD.ExecuteNonQuery()
-            theConn.Close()
+            Try
+                theCMD.ExecuteNonQuery()
+            Finally
+                theConn.Close()
+            End Try
             theResult = CInt(NewRSSFeeds.Value)
         Catch ex As Exception
             If ThrowErrors Then
@@ -513,7 +532,13 @@ Namespace Data
             ' The reader is returned open and owns the connection through CloseConnection, so the
             ' caller must close the reader to release the connection. Nothing is returned when the
             ' call fails and the error is published.
-            Dim objReader As SqlClient.SqlDataReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objReader As SqlClient.SqlDataReader = Nothing
+            Try
+                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                theConn.Close()
+                Throw
+            End Try
             Return objReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -564,7 +589,13 @@ Namespace Data
             theConn.Open()
             ' The reader is returned open and the caller must close it, which also closes the
             ' connection. Nothing is returned when the error is published.
-            Dim objReader As SqlClient.SqlDataReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objReader As SqlClient.SqlDataReader = Nothing
+            Try
+                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                theConn.Close()
+                Throw
+            End Try
             Return objReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -588,9 +619,12 @@ Namespace Data
             IDRSSGUIDParam.Value = IDRSSGUID
             theCMD.Parameters.Add(IDRSSGUIDParam)
             theConn.Open()
-            theCMD.ExecuteNonQuery()
-            ' True means the call completed. The number of rows deleted is not checked.
-            theConn.Close()
+            Try
+                theCMD.ExecuteNonQuery()
+                ' True means the call completed. The number of rows deleted is not checked.
+            Finally
+                theConn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -632,6 +666,7 @@ Namespace Data
             theCMD.Parameters.Add(IDRSSGUIDParam)
             theConn.Open()
             Dim objReader As SqlClient.SqlDataReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
             If Not objReader Is Nothing Then
                 If objReader.Read Then
                     theResultRSSGUID = New BrivaVan.Transport.RSSGUID
@@ -644,9 +679,12 @@ Namespace Data
                     theResultRSSGUID.LastUpdated = CDate(objReader("LastUpdated"))
                 End If
             End If
-            ' Closing the reader closes the connection opened above.
-            If Not objReader Is Nothing Then objReader.Close()
+            Finally
+                ' Closing the reader closes the connection opened above.
+                If Not objReader Is Nothing Then objReader.Close()
+            End Try
         Catch ex As Exception
+            theResultRSSGUID = Nothing
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
@@ -765,8 +803,11 @@ Namespace Data
             LastUpdatedParam.Value = Now
             theCMD.Parameters.Add(LastUpdatedParam)
             theConn.Open()
-            theCMD.ExecuteNonQuery()
-            theConn.Close()
+            Try
+                theCMD.ExecuteNonQuery()
+            Finally
+                theConn.Close()
+            End Try
             ' The new row's ID from the output parameter. 0 on failure, which SaveRSSGUID reports
             ' as not saved.
             theResult = CInt(IDRSSGUIDParam.Value)
@@ -803,8 +844,11 @@ Namespace Data
             LastUpdatedParam.Value = Now
             theCMD.Parameters.Add(LastUpdatedParam)
             theConn.Open()
-            theCMD.ExecuteNonQuery()
-            theConn.Close()
+            Try
+                theCMD.ExecuteNonQuery()
+            Finally
+                theConn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -831,8 +875,11 @@ Namespace Data
             NewRSSGUID.Direction = ParameterDirection.Output
             theCMD.Parameters.Add(NewRSSGUID)
             theConn.Open()
-            theCMD.ExecuteNonQuery()
-            theConn.Close()
+            Try
+                theCMD.ExecuteNonQuery()
+            Finally
+                theConn.Close()
+            End Try
             theResult = CInt(NewRSSGUID.Value)
         Catch ex As Exception
             If ThrowErrors Then
