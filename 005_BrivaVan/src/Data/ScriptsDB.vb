@@ -76,8 +76,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramIDScriptBlocks)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
         Catch ex As Exception
             ' This is the error rule used throughout the class. With ThrowErrors set, the
             ' exception is handed to RaiseError. Otherwise ExceptionManager.Publish records it,
@@ -147,14 +150,15 @@ Public Class ScriptsDB
             ' CloseConnection binds the connection to the reader, so closing dr below also closes
             ' the connection.
             Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
             If Not dr Is Nothing Then
                 ' Only the first row is read. Any further rows from the procedure are ignored.
                 If dr.Read() Then
                     objScriptBlocks = New ScriptBlocks
 
                     ' CType cannot convert DBNull, so every column read here must be non-NULL. On
-                    ' a NULL the catch runs, and the object created above is returned holding only
-                    ' the fields set before that column.
+                    ' a NULL the catch runs, and Nothing is returned instead of the partly filled
+                    ' object.
                     objScriptBlocks.IDScriptBlocks = CType(dr("IDScriptBlocks"), Integer)
                     objScriptBlocks.ScriptsID = CType(dr("ScriptsID"), Integer)
                     objScriptBlocks.Title = CType(dr("Title"), String)
@@ -166,16 +170,18 @@ Public Class ScriptsDB
 
                 End If
             End If
-
+            Finally
             If Not dr Is Nothing Then
                 dr.Close()
             End If
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
                 ExceptionManager.Publish(ex)
             End If
+            objScriptBlocks = Nothing
         End Try
         Return objScriptBlocks
     End Function
@@ -338,9 +344,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             ' If the procedure leaves the output NULL, CType throws and the catch returns 0.
             Return CType(paramIDScriptBlocks.Value, Integer)
@@ -397,9 +405,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -434,8 +444,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramRelease)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             Return CType(paramRelease.Value, Integer)
         Catch ex As Exception
@@ -492,9 +505,9 @@ Public Class ScriptsDB
     ' Gets an array of ScriptBlocksSr
     ' </summary>
     Public Function GetScriptBlocksSR(Optional ByVal ScriptsID As Integer = -1) As SqlDataReader
-        ' This method has no handler, so errors reach the caller directly. The reader it returns
-        ' owns an open connection through CloseConnection. The caller must close the reader, or
-        ' the connection stays open.
+        ' Errors reach the caller directly; if no reader is made, the connection is closed first.
+        ' The reader it returns owns an open connection through CloseConnection. The caller must
+        ' close the reader, or the connection stays open.
         Dim sqlconn As New SqlConnection(mConnection)
         Dim sqlComm As New SqlCommand("lgk_GetScriptBlocks", sqlconn)
         sqlComm.CommandType = CommandType.StoredProcedure
@@ -505,7 +518,13 @@ Public Class ScriptsDB
         sqlComm.Parameters.Add(paramScriptsID)
 
         sqlconn.Open()
-        Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlconn.Close()
+            Throw
+        End Try
 
 
         Return dr
@@ -640,6 +659,7 @@ Public Class ScriptsDB
 
             ' Closing dr below also closes the connection, because of CloseConnection.
             Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
                     objScriptEvents = New ScriptEvents
@@ -659,10 +679,11 @@ Public Class ScriptsDB
 
                 End If
             End If
-
+            Finally
             If Not dr Is Nothing Then
                 dr.Close()
             End If
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -825,9 +846,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
             ' A NULL output makes CType throw, and the catch returns 0.
             Return CType(paramIDScriptEvents.Value, Integer)
         Catch ex As Exception
@@ -1122,6 +1145,7 @@ Public Class ScriptsDB
 
             ' CloseConnection lets the dr.Close below release the connection as well.
             Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
                     objScripts = New Scripts
@@ -1143,10 +1167,11 @@ Public Class ScriptsDB
 
                 End If
             End If
-
+            Finally
             If Not dr Is Nothing Then
                 dr.Close()
             End If
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1306,9 +1331,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
             ' A NULL output makes CType throw, and the method returns 0.
             Return CType(paramIDScripts.Value, Integer)
         Catch ex As Exception
@@ -1601,6 +1628,7 @@ Public Class ScriptsDB
 
             ' Closing dr below also closes the connection.
             Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
                     objScriptLinks = New ScriptLinks
@@ -1615,10 +1643,11 @@ Public Class ScriptsDB
 
                 End If
             End If
-
+            Finally
             If Not dr Is Nothing Then
                 dr.Close()
             End If
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
