@@ -140,6 +140,7 @@ Namespace Data
         ''' </summary>
         ''' <param name="IDStatusBar">Primary Key</param>
         Public Function GetSingleStatusBarOBJ(ByVal IDStatusBar As Integer) As BrivaVan.Transport.StatusBar
+            Dim dr As SqlDataReader = Nothing
             Try
                 Dim myConnection As New SqlConnection(mConnection)
                 Dim myCommand As New SqlCommand("lgk_GetSingleStatusBar", myConnection)
@@ -152,7 +153,7 @@ Namespace Data
                 myConnection.Open()
                 ' CommandBehavior.CloseConnection ties the connection to the reader, so closing
                 ' the reader below also closes the connection.
-                Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                dr = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
                 If Not dr Is Nothing Then
                     If dr.Read() Then
@@ -194,6 +195,7 @@ Namespace Data
                 End If
 
             Catch ex As Exception
+                If Not dr Is Nothing Then dr.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -421,8 +423,11 @@ Namespace Data
                 myCommand.Parameters.Add(ParamBorder)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' If the procedure leaves @IDStatusBar null, it comes back as DBNull and this
                 ' CType fails. That lands in the Catch, so callers see 0. Any result above 0 is a
@@ -518,8 +523,11 @@ Namespace Data
                 myCommand.Parameters.Add(ParamBorder)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -847,6 +855,7 @@ Namespace Data
         ''' </summary>
         ''' <param name="IDStatusItem">Primary Key</param>
         Public Function GetSingleStatusItemOBJ(ByVal IDStatusItem As Integer) As BrivaVan.Transport.StatusItem
+            Dim dr As SqlDataReader = Nothing
             Try
                 Dim myConnection As New SqlConnection(mConnection)
                 Dim myCommand As New SqlCommand("lgk_GetSingleStatusItem", myConnection)
@@ -858,7 +867,7 @@ Namespace Data
 
                 myConnection.Open()
                 ' The reader owns the connection, so dr.Close below releases both.
-                Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                dr = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
                 If Not dr Is Nothing Then
                     If dr.Read() Then
@@ -916,6 +925,7 @@ Namespace Data
                 End If
 
             Catch ex As Exception
+                If Not dr Is Nothing Then dr.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -1211,8 +1221,11 @@ Namespace Data
                 myCommand.Parameters.Add(ParamShowTitle)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 Return CType(ParamIDStatusItem.Value, Integer)
 
@@ -1384,8 +1397,11 @@ Namespace Data
                 myCommand.Parameters.Add(ParamShowTitle)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1470,7 +1486,7 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' This method has no Try block, so connection and SQL errors reach the caller directly
+        ''' This method has no Catch block, so connection and SQL errors reach the caller directly
         ''' instead of going through ThrowErrors or publishing. It returns 0 when the item has no
         ''' bar.
         ''' </summary>
@@ -1497,9 +1513,12 @@ Namespace Data
             myConnection.Open()
             ' ExecuteNonQuery returns a row count, not the bar key. The key comes only from the
             ' @StatusBarID output parameter.
-            result = myCommand.ExecuteNonQuery
-            result.ToString()
-            myConnection.Close()
+            Try
+                result = myCommand.ExecuteNonQuery
+                result.ToString()
+            Finally
+                myConnection.Close()
+            End Try
             ' This treats both Nothing and DBNull in the output as "no bar found" and returns 0.
             ' Both sides of And are evaluated, which is harmless here because neither comparison
             ' can throw. The output value is already filled in once ExecuteNonQuery returns, so
@@ -1512,7 +1531,7 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' No return value and no Try, so a failed reorder throws to the caller.
+        ''' No return value and no Catch, so a failed reorder throws to the caller.
         ''' </summary>
         Public Sub UpdateItemOrder(ByVal IDStatusItem As Integer, ByVal SortOrder As Integer)
             '
@@ -1542,8 +1561,11 @@ Namespace Data
             ' Execute the command
             '
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         End Sub
 
         ''' <summary>
