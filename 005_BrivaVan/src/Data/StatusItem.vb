@@ -24,6 +24,8 @@ Namespace Data
             ' -1 passes True.
             sr = db.GetStatusItemSR(StatusBarID, PortalID <> 0)
 
+            Try
+
             If Not sr Is Nothing Then
                 If sr.HasRows Then
                     Dim item As StatusItem
@@ -44,9 +46,11 @@ Namespace Data
                 End If
             End If
 
+            Finally
             If Not sr Is Nothing Then
                 sr.Close()
             End If
+            End Try
 
             'Return resulting ArrayList
             Return result
