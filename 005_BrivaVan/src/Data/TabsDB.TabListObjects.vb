@@ -159,7 +159,7 @@ Partial Public Class TabsDB
     Public Function AddTabList(ByVal CreatedByUser As Integer, ByVal CreatedDate As Date, ByVal Title As String, ByVal PortalID As Integer) As Integer
 
         Try
-            Dim conn As SqlConnection = New SqlConnection(mConnection)
+            Using conn As SqlConnection = New SqlConnection(mConnection)
             Dim cmd As SqlCommand = New SqlCommand("lgk_AddTabListShort", conn)
             cmd.CommandType = CommandType.StoredProcedure
 
@@ -194,6 +194,7 @@ Partial Public Class TabsDB
             ' If the procedure leaves @IDTabList unset, its Value is DBNull, the cast throws, and
             ' the Catch returns 0.
             Return CType(paramIDTabList.Value, Integer)
+            End Using
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
