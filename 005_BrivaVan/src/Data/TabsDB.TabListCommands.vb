@@ -366,10 +366,12 @@ Inherits beldaVan.Data.Base
 
             ' Execute the Command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-
-            ' Close the Connection
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                ' Close the Connection
+                myConnection.Close()
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -407,10 +409,12 @@ Inherits beldaVan.Data.Base
 
             ' Execute the Command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-
-            ' Close the Connection
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                ' Close the Connection
+                myConnection.Close()
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -447,10 +451,12 @@ Inherits beldaVan.Data.Base
 
             ' Execute the Command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-
-            ' Close the Connection
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                ' Close the Connection
+                myConnection.Close()
+            End Try
 
             retVal = CInt(parameterNew_IDTabList.Value)
 
@@ -485,7 +491,13 @@ Inherits beldaVan.Data.Base
 
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
 
             ' Return to caller
@@ -561,7 +573,13 @@ Inherits beldaVan.Data.Base
 
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             ' Return to caller
             Return result
