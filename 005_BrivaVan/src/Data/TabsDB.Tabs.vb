@@ -15,7 +15,7 @@ Partial Public Class TabsDB
     'FlipTabsVisible(ByVal TabID as Integer) as Integer
 
     Function FlipTabsVisible(ByVal TabID As Integer) As Integer
-        ' This method has no Try block, so any database or cast error reaches the caller whatever
+        ' This method has no Catch block, so any database or cast error reaches the caller whatever
         ' ThrowErrors is set to.
         Dim myCommand As SqlCommand
         Dim myConn As New SqlConnection(mConnection)
@@ -27,9 +27,12 @@ Partial Public Class TabsDB
         Dim paramVisNew As SqlParameter = New SqlParameter("@Visible", SqlDbType.Int, 4)
         paramVisNew.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(paramVisNew)
-        myConn.Open()
-        myCommand.ExecuteNonQuery()
-        myConn.Close()
+        Try
+            myConn.Open()
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
 
         ' The procedure reports the tab's new visibility through the output parameter. If it
         ' leaves that value null, this cast throws.
@@ -54,9 +57,12 @@ Partial Public Class TabsDB
             paramIDTab.Value = IDTab
             myCommand.Parameters.Add(paramIDTab)
             'run query
-            myConn.Open()
-            myCommand.ExecuteNonQuery()
-            myConn.Close()
+            Try
+                myConn.Open()
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConn.Close()
+            End Try
         Catch ex As Exception
             ' When ThrowErrors is off, the exception is published through the Exception Management
             ' Application Block and the method reports failure through its return value.
@@ -112,6 +118,7 @@ Partial Public Class TabsDB
 
             myConn.Open()
             Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
             ' Only the first row is read, and any further rows are ignored. With no row, objReturn
             ' stays Nothing and that is what the caller gets.
             If dr IsNot Nothing AndAlso dr.Read() Then
@@ -142,12 +149,14 @@ Partial Public Class TabsDB
                 objReturn.RequireLogin = CType(dr("RequireLogin"), Integer)
 
             End If
+            Finally
             ' Closing the reader also closes the connection because of
             ' CommandBehavior.CloseConnection.
             If dr IsNot Nothing Then dr.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
-
+            objReturn = Nothing
         End Try
         ' The result is Nothing both when no row matched and when an error was handled.
         Return objReturn
@@ -342,9 +351,12 @@ Partial Public Class TabsDB
             paramRequireLogin.Value = RequireLogin
             myCommand.Parameters.Add(paramRequireLogin)
             'run query
-            myConn.Open()
-            myCommand.ExecuteNonQuery()
-            myConn.Close()
+            Try
+                myConn.Open()
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConn.Close()
+            End Try
             ' If the procedure leaves @IDTab null, this cast throws and the method returns 0, the
             ' same failure value SaveTab checks for.
             iReturn = CType(paramIDTab.Value, Integer)
@@ -439,9 +451,12 @@ ByVal RequireLogin As Integer) As Boolean
             myCommand.Parameters.Add(paramRequireLogin)
 
             'run query
-            myConn.Open()
-            myCommand.ExecuteNonQuery()
-            myConn.Close()
+            Try
+                myConn.Open()
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             blnReturn = False
@@ -471,9 +486,12 @@ ByVal RequireLogin As Integer) As Boolean
             paramnewIDTab.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(paramnewIDTab)
             'run query
-            myConn.Open()
-            myCommand.ExecuteNonQuery()
-            myConn.Close()
+            Try
+                myConn.Open()
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConn.Close()
+            End Try
             ' If the procedure returns no new ID, this cast throws and the caller gets 0.
             iReturn = CType(paramnewIDTab.Value, Integer)
         Catch ex As Exception
@@ -597,9 +615,12 @@ ByVal RequireLogin As Integer) As Boolean
             paramIDTabLink.Value = IDTabLink
             myCommand.Parameters.Add(paramIDTabLink)
             'run query
-            myConn.Open()
-            myCommand.ExecuteNonQuery()
-            myConn.Close()
+            Try
+                myConn.Open()
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             blnReturn = False
