@@ -62,6 +62,7 @@ Namespace Data
                 ' With CloseConnection, closing this reader also closes the connection, so the
                 ' Close below is what releases it.
                 Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
 
                 ' Read first row
                 If Not result Is Nothing AndAlso result.Read Then
@@ -69,9 +70,9 @@ Namespace Data
                     ' Get basic details
                     data = New Transport.TabLink
 
-                    ' Each CInt, CStr and CDate throws on a NULL column. The catch then runs after
-                    ' data was created, so when errors are only published a partly filled link is
-                    ' returned instead of Nothing.
+                    ' Each CInt, CStr and CDate throws on a NULL column. The catch then resets
+                    ' data, so when errors are only published Nothing is returned instead of a
+                    ' partly filled link.
                     data.IDTabLink = CInt(result("IDTabLink"))
                     data.TabID = CInt(result("TabID"))
                     data.TabListID = CInt(result("TabListID"))
@@ -90,11 +91,14 @@ Namespace Data
 
                 End If
 
-                If Not result Is Nothing Then
-                    result.Close()
-                End If
+                Finally
+                    If Not result Is Nothing Then
+                        result.Close()
+                    End If
+                End Try
 
             Catch ex As Exception
+                data = Nothing
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -312,9 +316,11 @@ Namespace Data
 
                 objConnection.Open()
 
-                myCommand.ExecuteNonQuery()
-
-                objConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
 
                 ' If the procedure leaves the ID unset, CInt fails on DBNull and the catch returns
                 ' 0, the same as any other failure.
@@ -408,9 +414,11 @@ Namespace Data
 
                 ' The affected row count is not checked, so an ID that matches no row still
                 ' returns True.
-                myCommand.ExecuteNonQuery()
-
-                objConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -443,9 +451,11 @@ Namespace Data
 
                 objConnection.Open()
 
-                myCommand.ExecuteNonQuery()
-
-                objConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
 
                 ' This is the Release value the procedure reports after the flip. An error also
                 ' returns 0, so a 0 result alone does not tell success from failure.
@@ -480,9 +490,11 @@ Namespace Data
 
                 objConnection.Open()
 
-                myCommand.ExecuteNonQuery()
-
-                objConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
 
                 ' This is the ID of the new copy from the procedure. The catch below returns 0
                 ' when the copy fails.
@@ -519,9 +531,11 @@ Namespace Data
 
             objConnection.Open()
 
-            myCommand.ExecuteNonQuery()
-
-            objConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -630,7 +644,13 @@ Namespace Data
 
                 ' This returns an open reader that the caller must close to release the
                 ' connection. If an error is only published, Nothing comes back instead.
-                Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim result As SqlDataReader
+                Try
+                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
 
                 Return result
 
@@ -664,9 +684,11 @@ Namespace Data
 
             objConnection.Open()
 
-            myCommand.ExecuteNonQuery()
-
-            objConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -690,9 +712,11 @@ Namespace Data
 
                 ' The row count is not checked, so deleting an ID that does not exist still
                 ' returns True.
-                myCommand.ExecuteNonQuery()
-
-                objConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
