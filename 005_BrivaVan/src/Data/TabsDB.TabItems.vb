@@ -14,6 +14,7 @@ Namespace Data
         ''' </summary>
         Public Function GetSingleTabItemOBJ(ByVal IDTabItem As Integer) As BrivaVan.Transport.TabItem
             Dim retItem As BrivaVan.Transport.TabItem
+            Dim myR As SqlDataReader = Nothing
 
             Try
                 Dim cnTemp As New SqlConnection(mConnection)
@@ -29,7 +30,7 @@ Namespace Data
                 cnTemp.Open()
                 ' With CloseConnection, closing the reader also closes cnTemp. No separate
                 ' connection Close is needed.
-                Dim myR As SqlDataReader = cmdTemp.ExecuteReader(CommandBehavior.CloseConnection)
+                myR = cmdTemp.ExecuteReader(CommandBehavior.CloseConnection)
                 If Not myR Is Nothing Then
 
                     If myR.Read Then
@@ -67,6 +68,9 @@ Namespace Data
                 End If
 
             Catch ex As Exception
+                If Not myR Is Nothing Then
+                    myR.Close()
+                End If
                 ExceptionManager.Publish(ex)
             End Try
 
@@ -344,11 +348,13 @@ Namespace Data
                 'Open connection.
                 cn.Open()
 
-                'Execute query.
-                cmdToExecute.ExecuteNonQuery()
-
-                'Close connection.
-                cn.Close()
+                Try
+                    'Execute query.
+                    cmdToExecute.ExecuteNonQuery()
+                Finally
+                    'Close connection.
+                    cn.Close()
+                End Try
 
                 ' The output value is readable only after ExecuteNonQuery has run. If the
                 ' procedure leaves it NULL, CInt fails, the Catch publishes the error and 0 is
@@ -511,10 +517,13 @@ Namespace Data
                 'Open connection.
                 cn.Open()
 
-                'Execute query.
-                cmdToExecute.ExecuteNonQuery()
-                'Close connection.
-                cn.Close()
+                Try
+                    'Execute query.
+                    cmdToExecute.ExecuteNonQuery()
+                Finally
+                    'Close connection.
+                    cn.Close()
+                End Try
 
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
@@ -558,11 +567,13 @@ Namespace Data
                 'Open connection.
                 cn.Open()
 
-                'Execute query.
-                cmdToExecute.ExecuteNonQuery()
-
-                'Close connection.
-                cn.Close()
+                Try
+                    'Execute query.
+                    cmdToExecute.ExecuteNonQuery()
+                Finally
+                    'Close connection.
+                    cn.Close()
+                End Try
 
                 ' The Object is converted to Integer inside the Try, so a NULL output also ends in
                 ' the Catch. A result of 0 can mean either failure or a real Release value of 0.
@@ -608,11 +619,13 @@ Namespace Data
                 'Open connection.
                 cn.Open()
 
-                'Execute query.
-                cmdToExecute.ExecuteNonQuery()
-
-                'Close connection.
-                cn.Close()
+                Try
+                    'Execute query.
+                    cmdToExecute.ExecuteNonQuery()
+                Finally
+                    'Close connection.
+                    cn.Close()
+                End Try
 
                 ' The Object is converted to Integer inside the Try, so a NULL output is caught
                 ' and turned into 0.
