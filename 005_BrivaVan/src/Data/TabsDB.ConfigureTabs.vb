@@ -22,8 +22,9 @@ Namespace Data
 
 #Region " Methods "
         Public Function GetTabItemByTabListSR(ByVal TabListID As Integer, Optional ByVal ShowAll As Boolean = False) As SqlDataReader
+            Dim cn As SqlConnection = Nothing
             Try
-                Dim cn As New SqlConnection(mConnection)
+                cn = New SqlConnection(mConnection)
                 Dim cmd As New SqlCommand("lgk_GetTabItemByTabList", cn)
                 cmd.CommandType = CommandType.StoredProcedure
 
@@ -44,6 +45,7 @@ Namespace Data
 
                 Return results
             Catch ex As Exception
+                If Not cn Is Nothing Then cn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
