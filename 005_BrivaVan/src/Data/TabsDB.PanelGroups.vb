@@ -80,8 +80,9 @@ CheckOffImage:
                         Dim s As String = DirectCast(objPageUtils.Context.Items("System.Sections"), Sections).Section("Element").Code & "=" & CStr(elID)
 
                         If Not dr("LinkInternal") Then
-                            If dr("ElURL") <> "" And InStr(curURL, dr("ElURL")) > -1 Then
-                                UseURL = True
+                            ' An external page keeps its own URL; only the page on it opens the tab.
+                            If dr("ElURL") <> "" Then
+                                If InStr(curURL, dr("ElURL")) > 0 Then UseURL = True
                             Else
                                 Item.URL = DirectCast(objPageUtils.Context.Items("System.Sections"), Sections).Section("Element").PrintLink(dr("IDElements"), dr("TabID"), dr("PortalID"))
                             End If
@@ -153,7 +154,7 @@ CheckOffImage:
                         ' this text.
                         Dim s As String = DirectCast(objPageUtils.Context.Items("System.Sections"), Sections).Section("Element").Code & "=" & CStr(elID)
                         If dr("tInternal") = 0 Then
-                            If dr("tURL") <> "" And InStr(curURL, dr("tURL")) > -1 Then
+                            If dr("tURL") <> "" And InStr(curURL, dr("tURL")) > 0 Then
                                 UseURL = True
                                 UsedItem = True
                             End If
@@ -257,8 +258,18 @@ CheckOffImage:
                 For Each dr In viewTab
                     Item = Group.Items.Add
                     Item.Caption = dr(s.Section(drTab("SectionID"), True).TitleField)
+                    usedItem = False
+
+                    ' -1 is passed on when the section has no portal field. PrintLink and ReadType
+                    ' then receive -1 as the portal.
+                    Dim PortalID As Integer = -1
+                    If s.Section(drTab("SectionID"), True).PortalField.Length > 0 Then
+                        PortalID = dr(s.Section(drTab("SectionID"), True).PortalField)
+                    End If
+                    Item.URL = s.Section(drTab("SectionID"), True).PrintLink(dr(s.Section(drTab("SectionID"), True).IDField), , PortalID)
+
                     Dim ss As String = s.Section("Element").Code & "=" & CStr(elID)
-                    If Item.URL.IndexOf(ss) >= 0 Then
+                    If Item.URL IsNot Nothing AndAlso Item.URL.IndexOf(ss) >= 0 Then
                         usedItem = True
                     End If
 
@@ -268,14 +279,6 @@ CheckOffImage:
                     Else
                         Item.CaptionCssClass = dIcssOff
                     End If
-
-                    ' -1 is passed on when the section has no portal field. PrintLink and ReadType
-                    ' then receive -1 as the portal.
-                    Dim PortalID As Integer = -1
-                    If s.Section(drTab("SectionID"), True).PortalField.Length > 0 Then
-                        PortalID = dr(s.Section(drTab("SectionID"), True).PortalField)
-                    End If
-                    Item.URL = s.Section(drTab("SectionID"), True).PrintLink(dr(s.Section(drTab("SectionID"), True).IDField), , PortalID)
 
                     ''load image webpath for image
                     Dim Icon As String
