@@ -44,7 +44,7 @@ Namespace Data
 
 #Region " Used by BD for Editing "
     ''' <summary>
-    ''' This method has no Try block, so ThrowErrors has no effect here. Any SQL or conversion error
+    ''' This method has no Catch block, so ThrowErrors has no effect here. Any SQL or conversion error
     ''' reaches the caller.
     ''' </summary>
     Public Function GetEditTabList(ByVal PortalID As Integer) As Integer
@@ -65,8 +65,11 @@ Namespace Data
       myCommand.Parameters.Add(paramReturnOut)
 
       cn.Open()
-      myCommand.ExecuteNonQuery()
-      cn.Close()
+      Try
+        myCommand.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
       ' Output parameters hold their value once ExecuteNonQuery returns, so reading it after Close
       ' is fine. If the procedure leaves @IDTabList unset, the value is DBNull and this conversion
       ' throws.
@@ -82,7 +85,7 @@ Namespace Data
       ' DEFAULT RETURN VALUE TO PASSED
       Dim DeleteTabListSuccess As Boolean = True
       Try
-        Dim cn As New SqlConnection(mConnection)
+        Using cn As New SqlConnection(mConnection)
         Dim myCommand As New SqlCommand("lgk_DeleteTabList", cn)
         myCommand.CommandType = CommandType.StoredProcedure
 
@@ -94,6 +97,7 @@ Namespace Data
         cn.Open()
         myCommand.ExecuteNonQuery()
         cn.Close()
+        End Using
       Catch ex As Exception
         ' ThrowErrors selects between handing the exception to RaiseError and publishing it
         ' through the Exception Management Application Block. In both cases the method goes on to
@@ -144,8 +148,8 @@ Namespace Data
 
 #Region " GET OBJECT "
     ''' <summary>
-    ''' Returns Nothing when IDTabList matches no row, or when the error handler runs before any row
-    ''' is read. Callers must check for Nothing before using the result.
+    ''' Returns Nothing when IDTabList matches no row, or when the error handler runs. Callers must
+    ''' check for Nothing before using the result.
     ''' </summary>
     Public Function GetSingleTabListOBJ(ByVal IDTabList As Integer) As BrivaVan.Transport.TabList
       ' DECLARE OUT PUT OBJECT
@@ -170,12 +174,13 @@ Namespace Data
         ' CloseConnection ties the connection to the reader. The dr.Close below is what releases
         ' the connection.
         Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
         If Not dr Is Nothing Then
           If dr.Read Then
             ' Only the first row is read, and any further rows are ignored. Every column goes
             ' through a plain CType with no DBNull check. A NULL in any column fails the cast and
-            ' goes to the handler below. The object is then returned with only the fields set
-            ' before that column.
+            ' goes to the handler below. The partly filled object is then discarded and Nothing
+            ' is returned.
             mObj = New BrivaVan.Transport.TabList
             mObj.IDTabList = CType(dr.Item("IDTabList"), Integer)
             mObj.CreatedByUsersID = CType(dr.Item("CreatedByUsersID"), Integer)
@@ -264,15 +269,18 @@ Namespace Data
             mObj.ScrollMode = CType(dr.Item("ScrollMode"), Integer)
           End If
         End If
+        Finally
         If Not dr Is Nothing Then dr.Close()
+        End Try
       Catch ex As Exception
         ' Publishing only logs the error. Execution continues to the Return, so mObj comes back as
-        ' Nothing or partly filled.
+        ' Nothing.
         If ThrowErrors Then
           RaiseError(Me, ex)
         Else
           Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
         End If
+        mObj = Nothing
       End Try
       ' RETURN OBJECT
       Return mObj
