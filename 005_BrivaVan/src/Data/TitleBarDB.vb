@@ -45,8 +45,11 @@ Namespace Data
             paramIDTitleBar.Value = IDTitleBar
             myCommand.Parameters.Add(paramIDTitleBar)
             conn.Open()
-            myCommand.ExecuteNonQuery()
-            conn.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
         Catch ex As Exception
             ' When ThrowErrors is False the exception is published and the method falls through to
@@ -100,6 +103,7 @@ Namespace Data
             ' With CloseConnection, closing the reader also closes the connection, so the reader
             ' is the only thing that has to be closed.
             Dim myReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
 
             If Not myReader Is Nothing Then
                 If myReader.Read() Then
@@ -131,9 +135,11 @@ Namespace Data
                 End If
 
             End If
+            Finally
             If Not myReader Is Nothing Then
                 myReader.Close()
             End If
+            End Try
 
         Catch ex As Exception
             If ThrowErrors = True Then
@@ -346,8 +352,11 @@ Namespace Data
             myCommand.Parameters.Add(paramShowTitle)
 
             conn.Open()
-            myCommand.ExecuteNonQuery()
-            conn.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             ' The procedure fills @IDTitleBar with the new key. If it leaves it as DBNull, the
             ' conversion to Integer throws inside the Try and the method returns 0.
             Return paramIDTitleBar.Value
@@ -458,8 +467,11 @@ Namespace Data
             myCommand.Parameters.Add(paramShowTitle)
 
             conn.Open()
-            myCommand.ExecuteNonQuery()
-            conn.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors = True Then
                 RaiseError(Me, ex)
@@ -510,8 +522,11 @@ Namespace Data
 
 
             conn.Open()
-            myCommand.ExecuteNonQuery()
-            conn.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors = True Then
                 RaiseError(Me, ex)
@@ -542,8 +557,11 @@ Namespace Data
             myCommand.Parameters.Add(paramRelease)
 
             conn.Open()
-            myCommand.ExecuteNonQuery()
-            conn.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             Return paramRelease.Value
 
         Catch ex As Exception
@@ -571,8 +589,11 @@ Namespace Data
             myCommand.Parameters.Add(paramNew_IDTitleBar)
 
             conn.Open()
-            myCommand.ExecuteNonQuery()
-            conn.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             ' @New_IDTitleBar carries the ID of the copy that the procedure creates.
             Return paramNew_IDTitleBar.Value
 
