@@ -204,8 +204,11 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramCssClass)
             
             Con.Open()
-            Cmd.ExecuteNonQuery()
-            Con.Close()
+            Try
+                Cmd.ExecuteNonQuery()
+            Finally
+                Con.Close()
+            End Try
             
             ' Output values are filled in only after ExecuteNonQuery completes, so this read must
             ' stay after the call. If the procedure leaves @IDToolBar as NULL, CInt throws on
@@ -402,8 +405,11 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramCssClass)
             
             Con.Open()
-            Cmd.ExecuteNonQuery()
-            Con.Close()
+            Try
+                Cmd.ExecuteNonQuery()
+            Finally
+                Con.Close()
+            End Try
                 
         Catch ex As Exception
             If ThrowErrors Then
@@ -434,8 +440,11 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramRelease)
             
             Con.Open()
-            Cmd.ExecuteNonQuery()
-            Con.Close()
+            Try
+                Cmd.ExecuteNonQuery()
+            Finally
+                Con.Close()
+            End Try
             
             Return CInt(paramRelease.Value)
                 
@@ -468,8 +477,11 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramNew_IDToolBar)
             
             Con.Open()
-            Cmd.ExecuteNonQuery()
-            Con.Close()
+            Try
+                Cmd.ExecuteNonQuery()
+            Finally
+                Con.Close()
+            End Try
             
             ' This read must stay after execution, because SqlClient fills the output parameter
             ' only then.
@@ -505,8 +517,13 @@ Inherits beldaVan.Data.Base
             ' open after this method returns and closes only when the caller closes the reader, so
             ' callers must close or dispose it. On the failure path they receive Nothing instead
             ' of a reader.
-            Dim Reader As SqlDataReader = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Return Reader
+            Try
+                Dim Reader As SqlDataReader = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Return Reader
+            Catch
+                Con.Close()
+                Throw
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -570,8 +587,13 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramIDToolBar)
                 
             Con.Open()
-            Dim Reader As SqlDataReader = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Return Reader
+            Try
+                Dim Reader As SqlDataReader = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Return Reader
+            Catch
+                Con.Close()
+                Throw
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -630,8 +652,11 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramIDToolItem)
             
             Con.Open()
-            Cmd.ExecuteNonQuery()
-            Con.Close()
+            Try
+                Cmd.ExecuteNonQuery()
+            Finally
+                Con.Close()
+            End Try
             
             Return True                
         Catch ex As Exception            
