@@ -270,8 +270,11 @@ Namespace Data
 
                 'execute the command
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
 
             Catch ex As Exception
 
@@ -319,8 +322,11 @@ Namespace Data
 
                 'execute the command
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
 
                 ' The output value is only filled in after ExecuteNonQuery. If the procedure
                 ' leaves @Release null, CInt of DBNull throws and the Catch path below is taken.
@@ -366,8 +372,11 @@ Namespace Data
 
                 'execute the command
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
 
                 ' If the procedure leaves @New_IDToolItem null, CInt of DBNull throws and the
                 ' method ends in the Catch path with 0.
@@ -412,8 +421,13 @@ Namespace Data
                 ' connection stays open after this method returns and is closed only when the
                 ' caller closes the reader, so every caller must close it, even when reading
                 ' fails.
-                Dim sr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Return sr
+                Try
+                    Dim sr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                    Return sr
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
 
             Catch ex As Exception
 
@@ -498,8 +512,13 @@ Namespace Data
                 objConnection.Open()
                 ' The connection stays open until the caller closes this reader, as in
                 ' GetToolItemSR.
-                Dim sr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Return sr
+                Try
+                    Dim sr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                    Return sr
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
 
             Catch ex As Exception
 
@@ -538,8 +557,11 @@ Namespace Data
 
                 'execute the command
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
 
             Catch ex As Exception
 
