@@ -21,8 +21,10 @@ Namespace Data
         ''' -----------------------------------------------------------------------------
         Public Function GetSingleToolSubItemOBJ(ByVal IDToolSubItem As Integer) As BrivaVan.Transport.ToolSubItem
             Dim objToolSubItem As BrivaVan.Transport.ToolSubItem
+            Dim sqlConnection1 As SqlConnection = Nothing
+            Dim dr As SqlDataReader = Nothing
             Try
-                Dim sqlConnection1 As New SqlConnection(mConnection)
+                sqlConnection1 = New SqlConnection(mConnection)
                 Dim SqlCommand As New SqlCommand("lgk_GetSingleToolSubItem", sqlConnection1)
 
                 SqlCommand.CommandType = CommandType.StoredProcedure
@@ -35,7 +37,6 @@ Namespace Data
 
                 sqlConnection1.Open()
 
-                Dim dr As SqlDataReader
                 ' SingleRow asks for one row, and only the first row is read below. If the
                 ' procedure returned several rows for one ID, the rest would be ignored.
                 dr = SqlCommand.ExecuteReader(CommandBehavior.SingleRow)
@@ -43,8 +44,8 @@ Namespace Data
                 ' Read in first row. This contains the tool sub item information
                 If Not dr Is Nothing Then
                     If dr.Read Then
-                        ' The object is created before any column is read, so if a later cast
-                        ' throws, the catch path returns this partly filled instance instead of
+                        ' The object is created before any column is read. If a later cast
+                        ' throws, the catch path discards this partly filled instance and returns
                         ' Nothing.
                         objToolSubItem = New BrivaVan.Transport.ToolSubItem()
                         ' Every column named here must be present in the procedure's result and
@@ -115,11 +116,13 @@ Namespace Data
                         objToolSubItem.iWidth = CType(dr.Item("iWidth"), String)
                     End If
                 End If
-                ' The reader is closed before its connection. This happens only on the normal
-                ' path; the catch block does not close either one.
+                ' The reader is closed before its connection. The catch block closes both as well.
                 If Not dr Is Nothing Then dr.Close()
                 sqlConnection1.Close()
             Catch exc As Exception
+                If Not dr Is Nothing Then dr.Close()
+                If Not sqlConnection1 Is Nothing Then sqlConnection1.Close()
+                objToolSubItem = Nothing
                 ' With ThrowErrors set, the error is handed to RaiseError. Otherwise it is
                 ' published through the Exception Management Application Block, and the method
                 ' goes on to return objToolSubItem.
@@ -129,8 +132,7 @@ Namespace Data
                     ExceptionManager.Publish(exc)
                 End If
             End Try
-            ' Nothing when no row matched the ID, or when an error was published before the object
-            ' was created.
+            ' Nothing when no row matched the ID, or when an error was published.
             Return objToolSubItem
         End Function
 
