@@ -22,7 +22,7 @@ Namespace Data
 			Try
 				' A new connection is built on each call from the mConnection string and is opened
 				' only after all parameters are in place.
-				Dim myConnection As New SqlConnection(mConnection)
+				Using myConnection As New SqlConnection(mConnection)
 				Dim myCommand As New SqlCommand("lgk_AddToolSubItem", myConnection)
 				' With CommandType.StoredProcedure, SqlClient binds parameters by name. The order
 				' of the Add calls below does not matter, but each name must match the procedure's
@@ -309,6 +309,7 @@ Namespace Data
 				' converting DBNull to the Integer result throws here, inside the Try, and control
 				' passes to the Catch.
 				AddToolSubItem = paramIDToolSubItem.Value
+				End Using
 
 			Catch Ex As Exception
 				' ThrowErrors chooses the error path: either hand the exception to RaiseError, or
@@ -337,7 +338,7 @@ Namespace Data
 			' no row still returns True.
 			UpdateToolSubItem = True
 			Try
-				Dim myConnection As New SqlConnection(mConnection)
+				Using myConnection As New SqlConnection(mConnection)
 				' This must stay in step with lgk_AddToolSubItem. A parameter added to only one of
 				' the two procedures leaves inserts and updates writing different columns.
 				Dim myCommand As New SqlCommand("lgk_UpdateToolSubItem", myConnection)
@@ -601,10 +602,11 @@ Namespace Data
 				myCommand.Parameters.Add(paramiWidth)
 
 				' If Open or ExecuteNonQuery throws, execution jumps straight to the Catch and
-				' Close is not reached.
+				' Close is not reached; End Using still closes the connection on the way out.
 				myConnection.Open()
 				myCommand.ExecuteNonQuery()
 				myConnection.Close()
+				End Using
 
 
 			Catch Ex As Exception
@@ -629,7 +631,7 @@ Namespace Data
 		''' </summary>
 		Public Function FlipToolSubItemRelease(ByVal IDToolSubItem As Integer) As Integer
 			Try
-				Dim myConnection As New SqlConnection(mConnection)
+				Using myConnection As New SqlConnection(mConnection)
 				Dim myCommand As New SqlCommand("lgk_FlipToolSubItemRelease", myConnection)
 				myCommand.CommandType = CommandType.StoredProcedure
 
@@ -650,6 +652,7 @@ Namespace Data
 				' As in AddToolSubItem, a NULL output throws when converted to Integer and ends in
 				' the Catch.
 				FlipToolSubItemRelease = paramRelease.Value
+				End Using
 
 			Catch Ex As Exception
 				If ThrowErrors Then
