@@ -19,7 +19,7 @@ Partial Public Class ToolBarDB
     ''' </summary>
     Public Function CopyToolSubItem(ByVal IDToolSubItem As Integer) As Integer
         Try
-            Dim cn2 As New SqlConnection(mConnection)
+            Using cn2 As New SqlConnection(mConnection)
             Dim cmd2 As New SqlCommand("lgk_CopyToolSubItem", cn2)
             cmd2.CommandType = CommandType.StoredProcedure
             Dim param3 As New SqlParameter("@IDToolSubItem", SqlDbType.Int, 4)
@@ -32,6 +32,7 @@ Partial Public Class ToolBarDB
             cmd2.ExecuteNonQuery()
             cn2.Close()
             Return CInt(paramR3.Value)
+            End Using
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             Return 0
@@ -52,8 +53,13 @@ Partial Public Class ToolBarDB
             param7.Value = ToolItemID
             cmd.Parameters.Add(param7)
             cn.Open()
-            Dim dr As SqlClient.SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Return dr
+            Try
+                Dim dr As SqlClient.SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Return dr
+            Catch
+                cn.Close()
+                Throw
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             Return Nothing
@@ -100,8 +106,13 @@ Partial Public Class ToolBarDB
             param7.Value = IDToolSubItem
             cmd.Parameters.Add(param7)
             cn.Open()
-            Dim dr As SqlClient.SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Return dr
+            Try
+                Dim dr As SqlClient.SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Return dr
+            Catch
+                cn.Close()
+                Throw
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             Return Nothing
@@ -125,8 +136,11 @@ Partial Public Class ToolBarDB
         param7.Value = SortOrder
         cmd2.Parameters.Add(param7)
         cn2.Open()
-        cmd2.ExecuteNonQuery()
-        cn2.Close()
+        Try
+            cmd2.ExecuteNonQuery()
+        Finally
+            cn2.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -143,8 +157,11 @@ Partial Public Class ToolBarDB
         param7.Value = SortOrder
         cmd2.Parameters.Add(param7)
         cn2.Open()
-        cmd2.ExecuteNonQuery()
-        cn2.Close()
+        Try
+            cmd2.ExecuteNonQuery()
+        Finally
+            cn2.Close()
+        End Try
     End Sub
 
     Public Function ConfigureToolbar(ByVal IsParent As Boolean, ByRef TheMenu As ASPnetMenu, ByVal TheID As Integer, ByRef objPageUtils As beldaVan.Support.Utilities, Optional ByRef aDataset As DataSet = Nothing, Optional ByRef overrideCSS As String = Nothing) As Boolean
