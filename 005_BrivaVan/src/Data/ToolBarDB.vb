@@ -45,8 +45,9 @@ Namespace Data
         End Sub
 
         Public Function GetToolBarDetailsSR(ByVal IDToolbar As Integer) As SqlDataReader
+            Dim DDLCon As SqlConnection = Nothing
             Try
-                Dim DDLCon As New SqlConnection(mConnection)
+                DDLCon = New SqlConnection(mConnection)
                 Dim DDLCmd As New SqlCommand("lgk_GetToolBarDetails", DDLCon)
                 DDLCmd.CommandType = CommandType.StoredProcedure
                 Dim param1 As New SqlParameter("@IDToolbar", SqlDbType.Int, 4)
@@ -60,6 +61,7 @@ Namespace Data
                 myReader = DDLCmd.ExecuteReader(CommandBehavior.CloseConnection)
                 Return myReader
             Catch ex As Exception
+                If Not (DDLCon Is Nothing) Then DDLCon.Close()
                 If Me.ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -102,7 +104,7 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' This method has no Try block, so connection and procedure errors reach the caller
+        ''' This method catches no errors, so connection and procedure errors reach the caller
         ''' directly, whatever ThrowErrors is set to. A result of 0 means the procedure returned no
         ''' toolbar ID.
         ''' </summary>
@@ -122,9 +124,12 @@ Namespace Data
             End With
             Dim rowCount As Integer
             conn.Open()
-            rowCount = cmd.ExecuteNonQuery()
-            rowCount.ToString()
-            conn.Close()
+            Try
+                rowCount = cmd.ExecuteNonQuery()
+                rowCount.ToString()
+            Finally
+                conn.Close()
+            End Try
             ' Output parameter values are available once ExecuteNonQuery has run, so reading them
             ' after the connection is closed still works. A NULL from the procedure arrives as
             ' DBNull and maps to 0.
@@ -142,8 +147,9 @@ Namespace Data
         ''' </summary>
         Public Function DeleteToolBar(ByVal IDToolBar As Integer) As Boolean
             Dim success As Boolean = True
+            Dim DDLCon As SqlConnection = Nothing
             Try
-                Dim DDLCon As New SqlConnection(mConnection)
+                DDLCon = New SqlConnection(mConnection)
                 Dim DDLCmd As New SqlCommand("lgk_DeleteToolBar", DDLCon)
                 DDLCmd.CommandType = CommandType.StoredProcedure
 
@@ -154,6 +160,7 @@ Namespace Data
                 DDLCmd.ExecuteNonQuery()
                 DDLCon.Close()
             Catch ex As Exception
+                If Not (DDLCon Is Nothing) Then DDLCon.Close()
                 If Me.ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -200,6 +207,7 @@ Namespace Data
         ''' </summary>
         Public Function GetSingleToolBarOBJ(ByVal IDToolBar As Integer) As ToolBar
             Dim returnToolBar As ToolBar = Nothing
+            Dim myReader As SqlDataReader = Nothing
             Try
                 Dim DDLCon As New SqlConnection(mConnection)
                 Dim DDLCmd As New SqlCommand("lgk_GetSingleToolBar", DDLCon)
@@ -208,7 +216,6 @@ Namespace Data
                 param0.Value = IDToolBar
                 DDLCmd.Parameters.Add(param0)
                 DDLCon.Open()
-                Dim myReader As SqlDataReader
                 myReader = DDLCmd.ExecuteReader(CommandBehavior.CloseConnection)
                 ' Each column is assigned without a DBNull check, so a NULL in the row raises a
                 ' conversion error, which is handled by the Catch below.
@@ -260,6 +267,8 @@ Namespace Data
                 If Not (myReader Is Nothing) Then myReader.Close()
 
             Catch ex As Exception
+                If Not (myReader Is Nothing) Then myReader.Close()
+                returnToolBar = Nothing
                 If Me.ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
