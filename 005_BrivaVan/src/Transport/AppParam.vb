@@ -446,7 +446,7 @@ Namespace Transport
         ''' Like ToPropertyBag, but the bag comes from CreatePreviewBag with IsReadOnly set to True.
         ''' </summary>
         Public Function ToPreviewBag(ByRef dsAppParam As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
-            If (dsAppParam Is Nothing) Then Return CreatePropertyBag(ToPreviewBag)
+            If (dsAppParam Is Nothing) Then Return CreatePreviewBag(ToPreviewBag, True)
             Dim lretVal As Boolean = True
             Try
                 If CreatePreviewBag(ToPreviewBag, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
