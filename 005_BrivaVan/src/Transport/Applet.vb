@@ -130,7 +130,7 @@ Public Class Applet
     ' No single Many-to-one DSMs declared 
     ' No single Round Trip DSMs declared 
     ' No single Single lookup DSMs declared 
-    Public Function ToString() As String
+    Public Overrides Function ToString() As String
         ' Returns only the key, so ID 42 prints as "42" whatever the title.
         Return Me._IDApplet.ToString
     End Function
@@ -1214,7 +1214,7 @@ Public Class Applet
     Public Function ToSingle(ByVal provider As System.IFormatProvider) As Single Implements System.IConvertible.ToSingle
         Return System.Convert.ToSingle(Me._IDApplet)
     End Function
-    Public Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
+    Public Overloads Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
         Return System.Convert.ToString(Me._IDApplet)
     End Function
     Public Function ToType(ByVal conversionType As System.Type, ByVal provider As System.IFormatProvider) As Object Implements System.IConvertible.ToType
