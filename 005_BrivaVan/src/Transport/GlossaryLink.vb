@@ -106,9 +106,9 @@ Public Class GlossaryLink
     End Sub
 
     ' ToString()
-    Public Overloads Function ToString() As String
-        ' Declared Overloads rather than Overrides, so it is chosen only when the static type is
-        ' GlossaryLink. It returns the id as text, for example 42 gives "42".
+    Public Overrides Function ToString() As String
+        ' Declared Overrides, so it is chosen whatever the static type of the reference. It
+        ' returns the id as text, for example 42 gives "42".
         Return _IDGlossaryLink.ToString
     End Function
 
