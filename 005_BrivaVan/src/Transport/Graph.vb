@@ -183,7 +183,7 @@ Namespace Transport
 		''' <summary>
 		''' Returns only the ID as text, so a record with IDGraph 42 gives "42".
 		''' </summary>
-		Public Function ToString() As String
+		Public Overrides Function ToString() As String
 			Return _IDGraph.ToString
 		End Function
 
@@ -1477,7 +1477,7 @@ Namespace Transport
 			return Convert.ToSingle(_IDGraph)
 		End Function
 
-		Function ToString(ByVal provider As IFormatProvider) As String Implements IConvertible.ToString
+		Overloads Function ToString(ByVal provider As IFormatProvider) As String Implements IConvertible.ToString
 			' Gives the same text as ToString, the ID alone.
 			return Convert.ToString(_IDGraph)
 		End Function
