@@ -1101,7 +1101,7 @@ Namespace Transport
 
             If dsJumpPages Is _
                 Nothing Then Return _
-                CreatePropertyBag(ToPreviewBag)
+                CreatePreviewBag(ToPreviewBag)
 
 
             Dim bSuccess = True
