@@ -1717,7 +1717,7 @@ tmpMenuBar("CssClass"))
     ''' </summary>
     Public Function ToPreviewBag(ByRef dsMenuBar As DataSet, Optional RowIndex As Integer = 0, Optional TableIndex As Integer = 0, Optional DefaultProperty As String = Nothing, Optional DisplayProperty As String = Nothing) As beldaVan.Core.Support.PropertyBag
         If dsMenuBar Is Nothing = True Then
-            Return CreatePropertyBag(ToPreviewBag, Nothing, Nothing)
+            Return CreatePreviewBag(ToPreviewBag, True, Nothing, Nothing)
         End If
 
         Dim IsSuccessful As Boolean = True
