@@ -824,7 +824,7 @@ Namespace Transport
 
 
         Public Shadows Function ToPreviewBag(ByRef dsTab As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As beldaVan.Core.Support.PropertyBag
-            If dsTab Is Nothing Then Return CreatePropertyBag(Nothing)
+            If dsTab Is Nothing Then Return CreatePreviewBag(Nothing, True, DefaultProperty, DisplayProperty)
 
             Dim ret As Boolean = True
 
