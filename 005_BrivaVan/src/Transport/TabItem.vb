@@ -151,7 +151,7 @@ Namespace Transport
     ''' Returns the record id as text, e.g. "42" for id 42. This is the same text as the
     ''' IConvertible ToString.
     ''' </summary>
-    Public Function ToString() As String
+    Public Overrides Function ToString() As String
         Return _IDTabItem.ToString
     End Function
 
@@ -1398,7 +1398,7 @@ Namespace Transport
     ''' <summary>
     ''' The provider is ignored.
     ''' </summary>
-    Public Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
+    Public Overloads Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
         Return Convert.ToString(_IDTabItem)
     End Function
 
