@@ -135,7 +135,7 @@ Namespace Transport
         ''' Returns only the ID as text; for example, ID 42 gives "42", and an unsaved record gives
         ''' "0".
         ''' </summary>
-        Public Function ToString() As String
+        Public Overrides Function ToString() As String
             Return _IDTabLink.ToString
         End Function
     #End Region
@@ -1182,7 +1182,7 @@ Namespace Transport
             ToSingle = System.Convert.ToSingle(_IDTabLink)
         end function
 
-        public function ToString(Byval provider as System.IFormatProvider) As String implements System.IConvertible.ToString
+        public Overloads function ToString(Byval provider as System.IFormatProvider) As String implements System.IConvertible.ToString
             ToString = System.Convert.ToString(_IDTabLink)
         end function
 
