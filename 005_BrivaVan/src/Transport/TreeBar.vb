@@ -1262,7 +1262,7 @@ Namespace Transport
 		''' </summary>
 		Public Function ToPreviewBag(ByRef dsTreeBar As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As Core.Support.PropertyBag
 			If dsTreeBar Is Nothing Then
-			    CreatePropertyBag(ToPreviewBag, Nothing, Nothing)
+			    CreatePreviewBag(ToPreviewBag, True, Nothing, Nothing)
 			    Exit Function
 			End If
 
