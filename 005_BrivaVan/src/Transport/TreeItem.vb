@@ -156,7 +156,7 @@ Public Class TreeItem
     ''' <summary>
     ''' Returns only the ID as text, so ID 42 gives "42".
     ''' </summary>
-    Public Function ToString() As String
+    Public Overrides Function ToString() As String
 
         Return _IDTreeItem.ToString
 
@@ -1834,7 +1834,7 @@ Public Class TreeItem
         Return Convert.ToSingle(Me._IDTreeItem)
     End Function
 
-    Public Function ToString(ByVal provider As IFormatProvider) As String Implements IConvertible.ToString
+    Public Overloads Function ToString(ByVal provider As IFormatProvider) As String Implements IConvertible.ToString
         '
         ' Returns the System.String value for this instance of TreeItem.
         '
