@@ -236,7 +236,7 @@ Namespace Global.beldaVan.Support
                     Return ("Pie Chart")
                 Case 5
                     Return ("Bubble Chart")
-                Case 6
+                Case 20
                     Return ("Doughnut Chart")
 
                 Case 19
@@ -499,11 +499,13 @@ Namespace Global.beldaVan.Support
         Public Shared Function MenuStylePrint(ByVal IsSelected As Integer) As String
             Select Case (IsSelected)
                 Case 0
-                    Return ("Horizontal")
+                    Return ("Classic Horizontal")
                 Case 1
-                    Return ("Verticle")
+                    Return ("Classic Vertical")
                 Case 2
-                    Return ("FreeStyle")
+                    Return ("Definable - Horizontal")
+                Case 3
+                    Return ("Definable - Vertical")
             End Select
         End Function
         ''' <summary>
@@ -1084,9 +1086,9 @@ Namespace Global.beldaVan.Support
         Public Shared Function ScrollModePrint(ByVal IsSelected As Integer) As String
             Select Case (IsSelected)
                 Case 0
-                    Return ("Custom Images")
+                    Return ("Custom Images, OnClick")
                 Case 1
-                    Return ("Custom Images,")
+                    Return ("Custom Images, OnMouseOver")
                 Case 2
                     Return ("Browser ScrollBars")
             End Select
@@ -1119,7 +1121,7 @@ Namespace Global.beldaVan.Support
                 Case 0
                     Return ("Single Calculated Height")
                 Case 1
-                    Return ("Single Content Height,")
+                    Return ("Single Content Height")
                 Case 2
                     Return ("Multi Content Height")
             End Select
@@ -1261,7 +1263,7 @@ Namespace Global.beldaVan.Support
                 Case 0
                     Return ("No Selection")
                 Case 1
-                    Return ("Local Selection,")
+                    Return ("Local Selection")
                 Case 2
                     Return ("Global Selection")
             End Select
@@ -1374,7 +1376,7 @@ Namespace Global.beldaVan.Support
                 Case 0
                     Return ("Day")
                 Case 1
-                    Return ("Week,")
+                    Return ("Week")
                 Case -1
                     Return ("Hour")
                 Case 2
@@ -1945,7 +1947,7 @@ Namespace Global.beldaVan.Support
             Dim iSel As ListItem = iCur
             aDrop.Items.Add(iCur)
             iNew = New ListItem("Current User", 0)
-            If (SelectedRelease = 1) Then iSel = iNew
+            If (SelectedRelease = 0) Then iSel = iNew
             aDrop.Items.Add(iNew)
             If Not iSel Is Nothing Then iSel.Selected = True
             Return aDrop
