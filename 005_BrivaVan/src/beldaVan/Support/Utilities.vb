@@ -225,7 +225,8 @@ Namespace Global.beldaVan.Support
 			Try
 				binFormat.Serialize(memStream, objectToSerialize)
 			Catch ex As Exception
-
+				ExceptionManager.Publish(ex)
+				Return Nothing
 			End Try
 
 			Return memStream
@@ -372,7 +373,7 @@ Namespace Global.beldaVan.Support
 				If physicalPath Is Nothing Then physicalPath = ""
 				If physicalPath.EndsWith("\") Then physicalPath = physicalPath.Remove(physicalPath.Length - 1, 1)
 				' check if we want to overwrite the zipfilename
-				If ZipFilename.Length = 0 OrElse Not Directory.Exists(IO.Path.GetDirectoryName(ZipFilename)) Then ZipFilename = physicalPath & "\" & IO.Path.GetFileNameWithoutExtension(physicalPath) & ".zip"
+				If ZipFilename.Length = 0 OrElse Not Directory.Exists(IO.Path.GetDirectoryName(ZipFilename)) Then ZipFilename = IO.Path.GetDirectoryName(physicalPath) & "\" & IO.Path.GetFileNameWithoutExtension(physicalPath) & ".zip"
 				theContent = New Xceed.FileSystem.DiskFile(physicalPath)
 
 				' if renaming
@@ -745,6 +746,7 @@ Namespace Global.beldaVan.Support
 					Next
 					If Not fItem Is Nothing Then fItem.Selected = True
 					aDrop.Enabled = True
+					Return True
 				Else
 					' no items found
 					aDrop.Items.Add("Image directory not set.")
@@ -824,6 +826,7 @@ Namespace Global.beldaVan.Support
 				If AddLinks Then
 					dbHub = New BrivaVan.Data.Hub(Me.Connection)
 					thisData = dbHub.JumpPages.GetJumpPagesSR(PortalID, False)
+					Try
 					If thisData Is Nothing OrElse Not thisData.HasRows Then
 						anEditor.Links.Add("No jump pages", "")
 					Else
@@ -835,7 +838,9 @@ Namespace Global.beldaVan.Support
 							End If
 						End While
 					End If
+					Finally
 					If Not thisData Is Nothing Then thisData.Close()
+					End Try
 				End If
 
 				anEditor.Editable = True
