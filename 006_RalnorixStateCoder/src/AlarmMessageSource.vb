@@ -9,6 +9,7 @@ Public NotInheritable Class AlarmMessageSource
 
     Private Alarm As System.Threading.Timer
     Private AlarmWasSignaled As Boolean
+    Private ReadOnly AlarmLock As New Object()
 
     Public Sub New(ByVal AlarmTimer As TimeSpan, ByVal IntervalTimer As TimeSpan)
         MyBase.New()
@@ -38,17 +39,21 @@ Public NotInheritable Class AlarmMessageSource
 
     Private Sub AlarmCallback(ByVal State As Object)
         ' Set the message to signaled
-        AlarmWasSignaled = True
-        SetExistingWaitHandle(True)
+        SyncLock AlarmLock
+            AlarmWasSignaled = True
+            SetExistingWaitHandle(True)
+        End SyncLock
     End Sub
 
     Public Overrides Function RetrieveMessage() As Object
         ' Returns true when the alarm had occurred.
         Dim FlagState As Boolean
 
-        FlagState = AlarmWasSignaled
-        AlarmWasSignaled = False
-        SetExistingWaitHandle(False)
+        SyncLock AlarmLock
+            FlagState = AlarmWasSignaled
+            AlarmWasSignaled = False
+            SetExistingWaitHandle(False)
+        End SyncLock
 
         Return FlagState
     End Function
