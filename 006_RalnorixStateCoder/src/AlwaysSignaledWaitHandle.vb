@@ -2,7 +2,7 @@ Public Class AlwaysSignaledWaitHandle
 
     ' This class is used internally as a result from certain interface functions
 
-    Private Shared WaitObj As System.Threading.ManualResetEvent
+    Private Shared WaitObj As System.Threading.ManualResetEvent = New System.Threading.ManualResetEvent(True)
 
     Public Shared ReadOnly Property Handle() As System.Threading.WaitHandle
         Get
