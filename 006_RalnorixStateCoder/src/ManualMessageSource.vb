@@ -29,7 +29,9 @@ Public NotInheritable Class ManualMessageSource
     End Property
 
     Public Overrides Function RetrieveMessage() As Object
-        If MyMessageQueue.Count > 0 Then Return MyMessageQueue.Dequeue()
+        SyncLock MyMessageQueue.SyncRoot
+            If MyMessageQueue.Count > 0 Then Return MyMessageQueue.Dequeue()
+        End SyncLock
         Return Nothing
     End Function
 
