@@ -30,6 +30,7 @@ Public NotInheritable Class ParsingStreamReader
     Private queuesoverflowing As Boolean
     Private bytesinbuffer As Integer
     Private buftimer As Threading.Timer
+    Private myDec As System.Text.Decoder
     ''' <summary>
     ''' One-byte read target used only in ReadSingleChars mode.
     ''' </summary>
@@ -55,6 +56,7 @@ Public NotInheritable Class ParsingStreamReader
         myStream = BaseStream
         If UseEncoder Is Nothing Then UseEncoder = New System.Text.UTF8Encoding
         myenc = UseEncoder
+        myDec = myenc.GetDecoder
         myParser = Parser
         readflags = flags
 
@@ -86,7 +88,7 @@ Public NotInheritable Class ParsingStreamReader
     Private Sub ProcessBufRead(ByVal Amount As Integer)
         Dim CharLen As Integer
         Dim TmpBuf() As Char
-        Dim Dec As System.Text.Decoder = myenc.GetDecoder
+        Dim Dec As System.Text.Decoder = myDec
         Dim SaveOffset As Integer
 
         ' An Amount of 0 means end of stream. Leftover characters are queued only with
@@ -176,8 +178,15 @@ Public NotInheritable Class ParsingStreamReader
     End Sub
 
     Public Sub StopRead()
-        ProcessBufRead(0)
-        myStream = Nothing
+        SyncLock myqueue
+            If Not buftimer Is Nothing Then buftimer.Dispose()
+            If bytesinbuffer > 0 Then
+                ProcessBufRead(bytesinbuffer)
+                bytesinbuffer = 0
+            End If
+            ProcessBufRead(0)
+            myStream = Nothing
+        End SyncLock
     End Sub
 
     Private Sub BeginStreamRead()
