@@ -54,10 +54,10 @@ Public NotInheritable Class ProcessMessageSource
         myRetrieved = False
         myproc.EnableRaisingEvents = True
 
-        AddHandler myproc.Exited, AddressOf ProcessExited
-        ' sinkexited is True only while the Exited handler is attached; Dispose relies on it
+        ' sinkexited is set before the Exited handler is attached and cleared when it runs; Dispose relies on it
         ' to decide whether to detach and dispose myproc.
         sinkexited = True
+        AddHandler myproc.Exited, AddressOf ProcessExited
 
         Try
             ' If ToString fails with InvalidOperationException after the Exited handler has
@@ -106,8 +106,8 @@ Public NotInheritable Class ProcessMessageSource
             Exit Sub
         Else
             myproc.EnableRaisingEvents = True
-            AddHandler myproc.Exited, AddressOf ProcessExited
             sinkexited = True
+            AddHandler myproc.Exited, AddressOf ProcessExited
         End If
 
         Try
@@ -141,7 +141,7 @@ Public NotInheritable Class ProcessMessageSource
     ''' </summary>
     Private Sub ProcessExited(ByVal sender As Object, ByVal e As System.EventArgs)
         myhasexited = True
-        RemoveHandler myproc.Exited, AddressOf ProcessExited
+        RemoveHandler DirectCast(sender, System.Diagnostics.Process).Exited, AddressOf ProcessExited
         sinkexited = False
         SetExistingWaitHandle(True)
     End Sub
