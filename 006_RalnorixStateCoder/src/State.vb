@@ -76,8 +76,11 @@ Public MustInherit Class State
                 If StateMachineBase.TraceSwitch.OnExceptionReceived Then
                     Trace.WriteLine(New StateCoderTraceEvent(SCTraceSwitch.TraceOptions.ExceptionReceived, mymachine, Nothing, Nothing, ex), "StateCoder")
                 End If
-                ExceptionReceived(ex)
-                inunhandled = False
+                Try
+                    ExceptionReceived(ex)
+                Finally
+                    inunhandled = False
+                End Try
             End If
         Catch ex As Exception
             ' Other exceptions are ignored.
