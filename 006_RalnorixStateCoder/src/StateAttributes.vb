@@ -77,15 +77,17 @@ Public Class ContainsStateAttribute
         End If
 
         ' StateType is ByRef and is not reset, so with neither attribute present it keeps the
-        ' caller's value. Having both attributes throws InitialAndEndMatch when Initial is
-        ' seen first.
+        ' caller's value. Having both attributes throws InitialAndEndMatch in either order.
+        Dim seenfinal As Boolean = False
         attributes = foundtype.GetCustomAttributes(False)
         For Each attr In attributes
             If TypeOf attr Is InitialStateAttribute Then
+                If seenfinal Then Throw New StateException("InitialAndEndMatch")
                 StateType = 1
             End If
             If TypeOf attr Is FinalStateAttribute Then
                 If StateType = 1 Then Throw New StateException("InitialAndEndMatch")
+                seenfinal = True
                 StateType = 2
             End If
         Next
