@@ -243,11 +243,17 @@ Public MustInherit Class StateMachine
       Dim msi As IMessageSource
       Dim ITmp As IDisposable
 
+      ' Message sources and hasMessageReady are exclusive. A hasMessageReady machine may not be
+      ' given a source list.
+      If hasMessageReady AndAlso Not Value Is Nothing Then
+        Throw New StateException("InvalidMessageSource")
+      End If
+
       ' Old sources flagged AutoDispose are disposed before the new array replaces them, even when
       ' the new value is Nothing.
       If Not wrActiveMessageSource Is Nothing Then
         For Each msi In wrActiveMessageSource
-          If (msi.Flags And MessageSourceFlags.AutoDispose) <> 0 Then
+          If Not msi Is Nothing AndAlso (msi.Flags And MessageSourceFlags.AutoDispose) <> 0 Then
             Try
               ITmp = CType(msi, IDisposable)
             Catch
@@ -261,11 +267,6 @@ Public MustInherit Class StateMachine
 
       If Value Is Nothing Then
         Exit Property
-      End If
-      ' Message sources and hasMessageReady are exclusive. A hasMessageReady machine may not be
-      ' given a source list.
-      If hasMessageReady AndAlso Not Value Is Nothing Then
-        Throw New StateException("InvalidMessageSource")
       End If
     End Set
 
