@@ -307,22 +307,26 @@ Public NotInheritable Class StateManager
     sb.Append(vbCrLf)
     Dim tmp As ExecThread
 
+    SyncLock ThreadStack.SyncRoot
     For Each tmp In ThreadStack
       sb.Append("  Index: " & ThreadStack.IndexOf(tmp))
       sb.Append(vbCrLf)
       sb.Append(tmp.ThreadStatus())
       sb.Append(vbCrLf)
     Next
+    End SyncLock
 
     sb.Append("Exclusive threads:")
     sb.Append(vbCrLf)
 
+    SyncLock ThreadStackExclusive.SyncRoot
     For Each tmp In ThreadStackExclusive
       sb.Append("Index: " & ThreadStackExclusive.IndexOf(tmp))
       sb.Append(vbCrLf)
       sb.Append(tmp.ThreadStatus())
       sb.Append(vbCrLf)
     Next
+    End SyncLock
 
     Trace.WriteLine(sb.ToString, "StateManager")
   End Sub
