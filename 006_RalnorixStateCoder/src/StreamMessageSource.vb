@@ -11,13 +11,14 @@ Public Class StreamMessageSource
 
   Private wrappedStream As Stream
   ''' <summary>
-  ''' Nothing means no operation is pending. Both callbacks set it back to Nothing, and a second
+  ''' Nothing means no operation is pending. It is set back to Nothing once the operation completes, and a second
   ''' Begin call throws while it is set.
   ''' </summary>
   Private asyncResult As IAsyncResult
   Private privateWait As WaitHandle
   Private recentException As Exception
   Private privateBytesRead As Integer
+  Private ReadOnly syncRoot As New Object()
 
   Public Sub New(ByVal WrapsStream As Stream)
     Me.wrappedStream = WrapsStream
@@ -34,7 +35,11 @@ Public Class StreamMessageSource
       recentException = ex
     End Try
 
-    asyncResult = Nothing
+    SyncLock syncRoot
+      If asyncResult Is ar Then
+        asyncResult = Nothing
+      End If
+    End SyncLock
   End Sub
 
   ''' <summary>
@@ -48,7 +53,11 @@ Public Class StreamMessageSource
       recentException = ex
     End Try
 
-    asyncResult = Nothing
+    SyncLock syncRoot
+      If asyncResult Is ar Then
+        asyncResult = Nothing
+      End If
+    End SyncLock
   End Sub
 
   ReadOnly Property BytesRead() As Integer
@@ -78,11 +87,14 @@ Public Class StreamMessageSource
       Throw New StateException("AsyncInProgress")
     End If
 
-    asyncResult = wrappedStream.BeginRead(Buffer, Offset, Count, AddressOf ReceiveCallback, Nothing)
+    SyncLock syncRoot
+      asyncResult = wrappedStream.BeginRead(Buffer, Offset, Count, AddressOf ReceiveCallback, Nothing)
 
-    If asyncResult.CompletedSynchronously Then
-      ReceiveCallback(asyncResult)
-    End If
+      ' The stream has already run the callback when the read completes synchronously.
+      If asyncResult.CompletedSynchronously Then
+        asyncResult = Nothing
+      End If
+    End SyncLock
 
   End Sub
 
@@ -100,11 +112,14 @@ Public Class StreamMessageSource
       Throw New StateException("AsyncInProgress")
     End If
 
-    asyncResult = wrappedStream.BeginWrite(Buffer, Offset, Count, AddressOf SendCallback, Nothing)
+    SyncLock syncRoot
+      asyncResult = wrappedStream.BeginWrite(Buffer, Offset, Count, AddressOf SendCallback, Nothing)
 
-    If asyncResult.CompletedSynchronously Then
-      SendCallback(asyncResult)
-    End If
+      ' The stream has already run the callback when the write completes synchronously.
+      If asyncResult.CompletedSynchronously Then
+        asyncResult = Nothing
+      End If
+    End SyncLock
 
   End Sub
 
@@ -124,7 +139,9 @@ Public Class StreamMessageSource
     Get
       If asyncResult Is Nothing Then
         ' A signalled event makes a wait return at once while no operation is pending.
-        privateWait = New ManualResetEvent(True)
+        If privateWait Is Nothing Then
+          privateWait = New ManualResetEvent(True)
+        End If
         Return privateWait
       Else
         If Not privateWait Is Nothing Then
