@@ -156,12 +156,12 @@ Public MustInherit Class StateMachineBase
         End If
 
         'now set signal or event that state machine has ended
-        If Not mEndSignal Is Nothing Then
-            Dim l As StringBuilder = mSignalLock
-            SyncLock l
+        Dim l As StringBuilder = mSignalLock
+        SyncLock l
+            If Not mEndSignal Is Nothing Then
                 mEndSignal.Set()
-            End SyncLock
-        End If
+            End If
+        End SyncLock
 
         'Make sure it fires once
         If bSignalled = False Then
@@ -347,7 +347,9 @@ Public MustInherit Class StateMachineBase
             Trace.WriteLine(New StateCoderTraceEvent(SCTraceSwitch.TraceOptions.ExceptionReceived, Me, Nothing, Nothing, ex), "StateCoder")
         End If
 
-        mCurrentState.ExceptionReceived(ex)
+        If Not mCurrentState Is Nothing Then
+            mCurrentState.ExceptionReceived(ex)
+        End If
         If TypeOf ex Is StateAbortException Then
             If (mFlags And StateMachineFlags.ForceEndStateOnAbort) <> 0 Then
                 SetState(mEndState)
@@ -372,7 +374,7 @@ Public MustInherit Class StateMachineBase
 
     Public Overridable Sub Dispose() Implements System.IDisposable.Dispose
 
-        SyncLock Me
+        SyncLock mSignalLock
             If Not mEndSignal Is Nothing Then
                 mEndSignal.Close()
                 mEndSignal = Nothing
@@ -569,7 +571,7 @@ Public MustInherit Class UnmanagedStateMachine
     ''' StateMachineBase reference skip this.
     ''' </summary>
     Public Shadows Sub SendMessage(ByVal msg As Object, ByVal source As IMessageSource)
-        If isFirstcall = False AndAlso mCurrentState Is Nothing Then
+        If mCurrentState Is Nothing Then
             Me.SetState(mStartupState)
             isFirstcall = True
         End If
