@@ -289,6 +289,7 @@ Public Class SCTraceListener
                         ' Commas become spaces so each field stays one column, e.g. "a,b" is
                         ' written as "a b".
                         s = s.Replace(","c, " "c)
+                        s = s.Replace("""", """""")
                         output.Write("""" & s & """")
                     Else
                         output.Write("""""")
