@@ -271,7 +271,7 @@ Namespace beldaVan.Connector
                 Next
                 Return appsets
             Catch e As Exception
-
+                ExceptionManager.Publish(e)
             End Try
         End Function
 
@@ -302,7 +302,7 @@ Namespace beldaVan.Connector
                     Case Core.Support.ConfigFileTypes.App
                         aConfigFile.Append(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData))
                     Case Core.Support.ConfigFileTypes.Temp
-                        aConfigFile.Append(System.Environment.GetFolderPath(System.Environment.SpecialFolder.System))
+                        aConfigFile.Append(Path.GetTempPath().TrimEnd("\"c))
                 End Select
                 aConfigFile.Append("\")
                 If UseApp Then
@@ -422,10 +422,10 @@ Namespace beldaVan.Connector
             End If
 
             xmlDoc.Load(Me._configFileName)
-            parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings" + subKey)
+            parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings" + CStr(IIf(subKey.Length > 0, "/" + subKey, "")))
             If Not parent Is Nothing Then
                 'found node, append at that location
-                parent.AppendChild(node)
+                If Not node Is Nothing Then parent.AppendChild(node)
             Else
                 'need to build dependencies
                 Try
@@ -478,7 +478,7 @@ Namespace beldaVan.Connector
                     Else
                         node.SetAttribute("value", valueHash(key))
                     End If
-                    parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings/" + subKey)
+                    parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings" + CStr(IIf(subKey.Length > 0, "/" + subKey, "")))
                     parent.AppendChild(node)
                 End If
             Next
@@ -538,7 +538,7 @@ Namespace beldaVan.Connector
                     End If
                     parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings" + newString)
                     If subKeysArr.Length > 0 Then parent.AppendChild(xmlDoc.CreateElement(subKeysArr))
-                    parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings/" + subKey)
+                    parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings/" + subKey.TrimEnd("/"c))
                 Else
                     parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings")
                 End If
@@ -712,7 +712,7 @@ Namespace beldaVan.Connector
 
         Public Function IsInRole(ByVal role As String) As Boolean
             Try
-                If Not role Is Nothing AndAlso Not role = "" And (role.ToLower.IndexOf("all") > -1 Or Me.Roles.ToLower.IndexOf(role.ToLower) > -1) Then Return True
+                If Not role Is Nothing AndAlso Not role = "" AndAlso (role.ToLower = "all" OrElse Array.IndexOf(Me.Roles.ToLower.Split(";"c), role.ToLower) > -1) Then Return True
             Catch e As Exception
                 Return False
             End Try
@@ -768,7 +768,8 @@ Namespace beldaVan.Connector
 
                 fileStream.Close()
             Catch e As Exception
-                ' Do nothing
+                ' Let the caller handle the error
+                Throw
             Finally
                 If Not fileStream Is Nothing Then
                     fileStream.Close()
