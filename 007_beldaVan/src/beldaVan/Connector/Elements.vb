@@ -639,7 +639,7 @@ Public Class Elements
                 Case "LAN"
                     Dim db As New beldaVan.Data.ElementsDB(Me.Settings.LANLocation)
                     db.ThrowErrors = True
-                    Return db.GetSkinsDS(-1, True)
+                    Return db.GetSkinsDS(PortalID, ShowAll)
             End Select
         Catch rEx As Exception
             Throw New ApplicationException(Exceptions.HandleError(rEx))
@@ -658,7 +658,7 @@ Public Class Elements
                 Case "LAN"
                     Dim db As New beldaVan.Data.ElementsDB(Me.Settings.LANLocation)
                     db.ThrowErrors = True
-                    Return db.GetSkinsOBJ(-1, True)
+                    Return db.GetSkinsOBJ(PortalID, ShowAll)
             End Select
         Catch rEx As Exception
             Throw New ApplicationException(Exceptions.HandleError(rEx))
@@ -1281,7 +1281,7 @@ Public Class Elements
                 Case "LAN"
                     Dim db As New beldaVan.Data.ElementsDB(Me.Settings.LANLocation)
                     db.ThrowErrors = True
-                    Return db.GetElementsDS(PortalID, ShowAll, True, False)
+                    Return db.GetElementsDS(TabID, PortalID, ShowAll, ShowTabName)
             End Select
         Catch rEx As Exception
             Throw New ApplicationException(Exceptions.HandleError(rEx))
@@ -1301,7 +1301,7 @@ Public Class Elements
                 Case "LAN"
                     Dim db As New beldaVan.Data.ElementsDB(Me.Settings.LANLocation)
                     db.ThrowErrors = True
-                    Return db.GetElementsOBJ(PortalID, ShowAll, True, False)
+                    Return db.GetElementsOBJ(TabID, PortalID, ShowAll, ShowTabName)
             End Select
         Catch rEx As Exception
             Throw New ApplicationException(Exceptions.HandleError(rEx))
