@@ -222,6 +222,7 @@ Public Class Reviewer
                     Me.GetProxy.UpdateElementStatus(IDElements, Status)
                 Case "LAN"
                     Dim objData As New beldaVan.Data.ReviewerDB(settings.LANLocation)
+                    objData.ThrowErrors = True
                     objData.UpdateElementStatus(IDElements, Status)
             End Select
         Catch ex As Exception
