@@ -227,7 +227,7 @@ Public Class Users
                 Case "LAN"
                     Dim prox As New beldaVan.Data.UsersDB(Settings.LANLocation)
                     prox.ThrowErrors = True
-                    Return prox.GetCustomersDS()
+                    Return prox.GetCustomersDS(UsersID)
             End Select
         Catch ex As Exception
             Throw New ApplicationException(Exceptions.HandleError(ex))
@@ -246,7 +246,7 @@ Public Class Users
                 Case "LAN"
                     Dim prox As New beldaVan.Data.UsersDB(Settings.LANLocation)
                     prox.ThrowErrors = True
-                    Return prox.GetCustomersOBJ()
+                    Return prox.GetCustomersOBJ(UsersID)
             End Select
         Catch ex As Exception
             Throw New ApplicationException(Exceptions.HandleError(ex))
@@ -1695,9 +1695,17 @@ Public Class Users
             Select Case Settings.TypeOfConnection
                 Case "WS"
                     Dim prox As UsersWS.UsersWse = GetProxy()
+                    'Purge cache for the single item
+                    PurgeItem(0, "users:" & IDUsers)
+                    'Purge the List
+                    PurgeList("users")
                     Return prox.FlipUsersApproved(IDUsers)
                 Case "LAN"
                     Dim prox As New beldaVan.Data.UsersDB(Settings.LANLocation)
+                    'Purge cache for the single item
+                    PurgeItem(0, "users:" & IDUsers)
+                    'Purge the List
+                    PurgeList("users")
                     Return prox.FlipUsersApproved(IDUsers)
             End Select
         Catch ex As Exception
