@@ -112,16 +112,19 @@ Public Class BaseClass
                     _Settings.WSServer = _Settings.WSLocation
                 End If
                 _Settings.WSServer = _Settings.WSServer.TrimEnd("/"c)
-                ' The trailing slash is dropped first so that the port lands right after the last
-                ' segment.
+                ' The trailing slash is dropped first, and the port is placed right after the host.
                 If _Settings.WSLocation.EndsWith("/") Then
                     _Settings.WSLocation = _Settings.WSLocation.TrimEnd("/"c)
                 End If
 
-                If _Settings.WSPort = 80 And Not _Settings.WSLocation.ToLower.StartsWith("http://") Then
-                    _Settings.WSLocation += ":" & _Settings.WSPort
-                ElseIf _Settings.WSPort = 443 And Not _Settings.WSLocation.ToLower.StartsWith("https://") Then
-                    _Settings.WSLocation += ":" & _Settings.WSPort
+                Dim hostLength As Integer = _Settings.WSServer.IndexOf("/")
+                If hostLength < 0 Then
+                    hostLength = _Settings.WSServer.Length
+                End If
+                If _Settings.WSServer.Substring(0, hostLength).IndexOf(":") < 0 _
+                    AndAlso Not (_Settings.WSPort = 80 And _Settings.WSLocation.ToLower.StartsWith("http://")) _
+                    AndAlso Not (_Settings.WSPort = 443 And _Settings.WSLocation.ToLower.StartsWith("https://")) Then
+                    _Settings.WSLocation = _Settings.WSLocation.Insert(_Settings.WSLocation.Length - _Settings.WSServer.Length + hostLength, ":" & _Settings.WSPort)
                 End If
 
 
@@ -306,8 +309,11 @@ Public Class BaseClass
             'Create TCP Client connection
             Dim myTCPclient As New System.Net.Sockets.TcpClient()
             ' Only the first resolved address is tried.
-            myTCPclient.Connect(remoteIPaddress, SQLSocket)
-            myTCPclient.Close()
+            Try
+                myTCPclient.Connect(remoteIPaddress, SQLSocket)
+            Finally
+                myTCPclient.Close()
+            End Try
 
             'No Firewall problem
             Return True
