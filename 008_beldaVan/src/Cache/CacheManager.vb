@@ -140,10 +140,11 @@ Namespace Cache
                     Else
                         tDS = CType(MyBase.Item(key), DataSet)
                         If Not tDS Is Nothing And Not NATitle Is Nothing Then
+                            tDS = tDS.Copy()
                             Dim tDV As New DataView(tDS.Tables(0))
                             tDV.RowFilter = "aNumber=-1"
-                            ' Editing through the DataView changes the row in tDS itself, not a
-                            ' copy.
+                            ' Editing through the DataView changes the row in tDS itself, which
+                            ' is a copy of the cached data set.
                             If tDV.Count > 0 Then tDV.Item(0)("Title") = NATitle
                         End If
                         Return tDS
@@ -159,6 +160,7 @@ Namespace Cache
                             End If
                             tDS = CType(MyBase.Item(key), DataSet)
                             If Not tDS Is Nothing And Not NATitle Is Nothing Then
+                                tDS = tDS.Copy()
                                 Dim tDV As New DataView(tDS.Tables(0))
                                 tDV.RowFilter = "aNumber=-1"
                                 If tDV.Count > 0 Then tDV.Item(0)("Title") = NATitle
@@ -255,7 +257,7 @@ Namespace Cache
                     Else
                         tParams.Add(tCount, Params(tCount))
                     End If
-                    key &= ":" & tParams(tCount).ToString
+                    key &= ":" & Convert.ToString(tParams(tCount).Value)
                 Next
             Catch ex As Exception
 
