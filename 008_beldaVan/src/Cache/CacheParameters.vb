@@ -75,8 +75,8 @@ Namespace Cache
         ''' <summary>
         ''' Joins positional values in order, each prefixed with ":" and lowercased. For example,
         ''' order 0 -&gt; 5 and order 1 -&gt; "ABC" give ":5:abc", and no positional entries give
-        ''' "". Orders are expected to run from 0 to Count-1. Any exception is swallowed and
-        ''' whatever was appended before it is returned, which is "" if it fails while filling vals.
+        ''' "". Orders are expected to run from 0 to Count-1. Any exception is passed on to the
+        ''' caller, so no partial key is returned.
         ''' </summary>
         Public ReadOnly Property FunctionKey() As String
             Get
@@ -87,7 +87,7 @@ Namespace Cache
                         If TypeOf (Key) Is Int32 Then
                             ' Placed by order value rather than enumeration order, because
                             ' Hashtable keys come back unordered.
-                            vals(CInt(Key)) = CType(MyBase.Item(tOrder.Item(Key)), funcParameter).ToString
+                            vals(CInt(Key)) = Convert.ToString(CType(MyBase.Item(tOrder.Item(Key)), funcParameter).Value)
                         End If
                     Next
                     Dim tCount As Integer
@@ -95,7 +95,7 @@ Namespace Cache
                         KeyVal += ":" & vals(tCount).ToLower
                     Next
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Return KeyVal.ToLower
             End Get
