@@ -120,7 +120,7 @@ Namespace Core.Support.Designers
                         If Not (_HasLoaded) Then
                             LoadItems(oProp.ListItems)
                             _HasLoaded = True
-                        ElseIf _listBox.Items.Count <> oProp.ListItems.Count Then  ' compare listbox and hash table
+                        Else  ' reload so the listbox matches the hash table
                             LoadItems(oProp.ListItems)
                         End If
 
@@ -133,10 +133,8 @@ Namespace Core.Support.Designers
                                 For ctr = 0 To _listBox.Items.Count - 1
                                     item = CType(_listBox.Items(ctr), ListItem)
                                     If item.Value.Equals(oProp.Value) Then
-                                        ' FindString picks the first item whose text begins with
-                                        ' this title, ignoring case, so a shorter title that
-                                        ' prefixes another is matched first.
-                                        _listBox.SelectedIndex = _listBox.FindString(item.Title)
+                                        ' Select the item found at this index.
+                                        _listBox.SelectedIndex = ctr
                                         Exit For
                                     End If
                                 Next
