@@ -9,12 +9,14 @@ Public Class InsensitiveHash
 
     Public Shadows Default Property Item(ByVal key As Object) As Object
         Get
+            If TypeOf key Is String Then key = key.ToLower
             If MyBase.ContainsKey(key) Then
                 Return MyBase.Item(key)
             End If
             Return Nothing
         End Get
         Set(ByVal value As Object)
+            If TypeOf key Is String Then key = key.ToLower
             If MyBase.ContainsKey(key) Then
                 MyBase.Item(key) = value
             Else
