@@ -420,11 +420,13 @@ Namespace Core.Support
 					If NodeList Is Nothing Then
 						Return False
 					ElseIf Not NodeList Is Nothing Then
-						For Each element In NodeList
-							If element.HasAttribute("title") Then
-								MyClass.Add(element.Name, New PropertyDefinition(element.Name, element.Attributes.GetNamedItem("title").Value, element.Attributes.GetNamedItem("description").Value, element.Attributes.GetNamedItem("category").Value))
+						For Each child As XmlNode In NodeList
+							element = TryCast(child, XmlElement)
+							If element Is Nothing Then
+							ElseIf element.HasAttribute("title") Then
+								MyClass.Add(element.Name, New PropertyDefinition(element.Name, element.Attributes.GetNamedItem("title").Value, AttributeOrNothing(element, "description"), AttributeOrNothing(element, "category")))
 							Else
-								MyClass.Add(element.Name, New PropertyDefinition(element.Name, element.Name, element.Attributes.GetNamedItem("description").Value, element.Attributes.GetNamedItem("category").Value))
+								MyClass.Add(element.Name, New PropertyDefinition(element.Name, element.Name, AttributeOrNothing(element, "description"), AttributeOrNothing(element, "category")))
 							End If
 						Next
 						Return True
@@ -449,6 +451,11 @@ Namespace Core.Support
 				End If
 			End If
 		End Sub
+
+		Private Shared Function AttributeOrNothing(ByVal element As XmlElement, ByVal name As String) As String
+			If element.HasAttribute(name) Then Return element.GetAttribute(name)
+			Return Nothing
+		End Function
 
 		Default Public Overloads ReadOnly Property Item(ByVal key As String) As PropertyDefinition
 			Get
