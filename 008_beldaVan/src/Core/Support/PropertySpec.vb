@@ -130,7 +130,7 @@ Namespace Core.Support
                 ' Keys are the boxed column values and are compared with Equals, so Value must
                 ' match their type. A String "5" does not find an Integer key 5 and falls through
                 ' to the raw value.
-                If Not _listHash Is Nothing AndAlso _listHash.ContainsKey(Value) Then
+                If Not _listHash Is Nothing AndAlso Not Value Is Nothing AndAlso _listHash.ContainsKey(Value) Then
                     Return _listHash(Value)
                 Else
                     ' With no list, or no matching key, the stored value itself is shown.
@@ -477,7 +477,7 @@ Namespace Core.Support
                     Return "n/a"
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
         End Function
     End Class
