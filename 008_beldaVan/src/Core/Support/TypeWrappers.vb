@@ -658,7 +658,7 @@ Namespace Core.Support.Designers
 
         Public Overloads Overrides Function CanConvertTo(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal destinationType As System.Type) As Boolean
             If destinationType Is GetType(PropertyBag) Then Return True
-            Return MyBase.CanConvertFrom(context, destinationType)
+            Return MyBase.CanConvertTo(context, destinationType)
         End Function
 
     End Class
@@ -732,6 +732,10 @@ Namespace Core.Support.Designers
 
         End Function
 
+        Public Overrides Function GetHashCode() As Integer
+            Return _IDUsers.GetHashCode()
+        End Function
+
 #End Region
 
 #Region "IConvertable Implementation"
@@ -793,7 +797,7 @@ Namespace Core.Support.Designers
             Return _FullName
         End Function
 
-        Public Overloads Function ToString() As String
+        Public Overrides Function ToString() As String
             Return _FullName
         End Function
 
@@ -855,11 +859,11 @@ Namespace Core.Support.Designers
         Public Overloads Overrides Function CanConvertTo(ByVal context As System.ComponentModel.ITypeDescriptorContext, _
                                                 ByVal destinationType As System.Type) As Boolean
 
-            ' Allow conversions to SmallUser
-            If destinationType Is GetType(SmallUser) Then
+            ' Allow conversions to SmallUser or Integer
+            If destinationType Is GetType(SmallUser) OrElse destinationType Is GetType(Integer) Then
                 Return True
             End If
-            Return MyBase.CanConvertFrom(context, destinationType)
+            Return MyBase.CanConvertTo(context, destinationType)
 
         End Function
 
