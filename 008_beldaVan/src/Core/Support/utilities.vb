@@ -1019,7 +1019,7 @@ Namespace Core.Support
                     ' Create a dataset to receive the reader data
                     tDataSet = convertFullReaderToDataSet(aSqlDataReader)
                     If ForceCacheTime = -1 Then
-                        Application.Add(Key, tDataSet)
+                        Application.Set(Key, tDataSet)
                     Else
                         Context.Cache.Insert(Key, tDataSet, Nothing, DateTime.Now.AddSeconds(ForceCacheTime), TimeSpan.Zero)
                     End If
@@ -1073,7 +1073,7 @@ Namespace Core.Support
                 End If
 
                 If ForceCacheTime = -1 Then
-                    Application.Add(Key, tDataSet)
+                    Application.Set(Key, tDataSet)
                 Else
                     Context.Cache.Insert(Key, tDataSet, Nothing, DateTime.Now.AddMinutes(ForceCacheTime), TimeSpan.Zero)
                 End If
@@ -1353,7 +1353,7 @@ Namespace Core.Support
                 ' The elements list lives in Application state under "Elements" with no expiry. It
                 ' is reused for the life of the application unless Refresh is set.
                 If Not Refresh AndAlso ReadCache("Elements", dvElements, -1) Then Return True
-                If StoreCache("Elements", aSR, -1, 0, False, tDataSet) Then
+                If StoreCache("Elements", aSR, -1, 0, Refresh, tDataSet) Then
 
                     dvElements = New DataView(tDataSet.Tables(0))
                     Return True
@@ -1529,6 +1529,7 @@ Namespace Core.Support
                 ExceptionManager.Publish(ex)
                 retVal = False
             Finally
+                If Not aFile Is Nothing Then aFile.Close()
                 aFile = Nothing
             End Try
             Return retVal
@@ -1776,6 +1777,9 @@ Namespace Core.Support
             Dim numRows As Integer
             Try
                 Do
+                    ' Each result set gets its own table and column names
+                    aDT = New DataTable
+                    KL = New KeyedList
                     ' Review the next resultset
                     Dim schemaTable As DataTable = reader.GetSchemaTable
                     If Not schemaTable Is Nothing Then
@@ -2111,7 +2115,7 @@ Namespace Core.Support
                 Case Is < 100000000
                     Return CStr(Math.Round(CDec(itemSize / 1000000), 2)) & " Meg"
                 Case Else
-                    Return CStr(Math.Round(CDec(itemSize / 100000000), 2)) & " Meg"
+                    Return CStr(Math.Round(CDec(itemSize / 1000000), 2)) & " Meg"
             End Select
         End Function
 
@@ -2295,7 +2299,7 @@ Namespace Core.Support
                 Return True
             ElseIf strFileExt = "tiff" Then  ' Tiff, Tagged Image File Format
                 Return True
-            ElseIf strFileExt = "icon" Then  ' ICON, Icon file
+            ElseIf strFileExt = ".ico" Then  ' ICON, Icon file
                 Return True
             ElseIf strFileExt = ".wmf" Then  ' WMF, Windows MetaFile
                 Return True
@@ -2320,6 +2324,7 @@ Namespace Core.Support
             Dim imgHeight, imgWidth As Integer
             Dim oImage As System.Drawing.Image
             Dim oBitmap As Bitmap
+            Dim tBitmap As Bitmap
             Dim retVal As Boolean
             Dim changeMade As Boolean = False
             Try
@@ -2330,7 +2335,7 @@ Namespace Core.Support
                 Dim nDimensions As New Size
                 ' Reset its value.
                 Dim tImage As Image = Image.FromFile(strFileName)
-                Dim tBitmap As New Bitmap(tImage)
+                tBitmap = New Bitmap(tImage)
                 ' Only the Bitmap copy is kept. The source Image is disposed at once so its file
                 ' lock does not outlive this line.
                 tImage.Dispose()
@@ -2440,6 +2445,9 @@ Namespace Core.Support
                 If Not oBitmap Is Nothing Then
                     oBitmap.Dispose()
                 End If
+                If Not tBitmap Is Nothing Then
+                    tBitmap.Dispose()
+                End If
             End Try
             Return retVal
         End Function
@@ -2496,6 +2504,7 @@ Namespace Core.Support
                 retPath = System.IO.Path.GetDirectoryName(filename)
                 ' For "docs/a/b.txt", retFile is "b.txt".
                 retFile = System.IO.Path.GetFileName(filename)
+                Return True
             Else
                 Return False
             End If
@@ -2780,6 +2789,7 @@ GetResults:             If ReturnNothing Then
                 aLabel.ToolTip = BlankText
                 aLabel.Text = BlankText
             End If
+            Return True
         End Function
 
         ''' <summary>
@@ -2839,6 +2849,7 @@ GetResults:             If ReturnNothing Then
             Else
                 aHyperLink.ToolTip = Text
             End If
+            Return True
 
         End Function
 
@@ -3429,6 +3440,7 @@ GetResults:             If ReturnNothing Then
                     End If
 
                     If Not HashV.ContainsKey(argItem) Then
+                        HashV.Add(argItem, Nothing)
                         mergeVar = mergeVar & subArray(vrCount) & "|"
                     End If
                 Next
@@ -3446,6 +3458,7 @@ GetResults:             If ReturnNothing Then
                     End If
 
                     If Not HashV.ContainsKey(argItem) Then
+                        HashV.Add(argItem, Nothing)
                         mergeVar = mergeVar & subArray(vrCount) & "|"
                     End If
                 Next
@@ -3651,8 +3664,11 @@ AppendAmb:      If removedVar.EndsWith("&") And Not AppendAmber Then
 
                 ' Open the connection, execute command
                 aSqlConnection.Open()
-                aSqlCommand.ExecuteNonQuery()
-                aSqlConnection.Close()
+                Try
+                    aSqlCommand.ExecuteNonQuery()
+                Finally
+                    aSqlConnection.Close()
+                End Try
 
                 ' verify there is no error Message coming back from SQL
                 If Not paramDescription.Value Is Nothing And Not paramDescription.Value Is DBNull.Value Then
