@@ -79,42 +79,45 @@ Namespace Data
                 ' With CloseConnection, closing the reader also closes the connection, so the
                 ' reader must be closed once the row has been read.
                 Dim objDataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                If Not objDataReader Is Nothing Then
-                    If objDataReader.Read Then
-                        objConfigFields = New beldaVan.Transport.ConfigFields
-                        ' Every column read here must appear in the procedure's result under this
-                        ' exact name and must not be NULL. Otherwise the cast throws and the Catch
-                        ' below handles it.
-                        objConfigFields.IDConfigFields = CType(objDataReader.Item("IDConfigFields"), Integer)
-                        objConfigFields.ConfigTablesID = CType(objDataReader.Item("ConfigTablesID"), Integer)
-                        objConfigFields.Title = CType(objDataReader.Item("Title"), String)
-                        objConfigFields.Name = CType(objDataReader.Item("Name"), String)
-                        objConfigFields.fdSort = CType(objDataReader.Item("fdSort"), Integer)
-                        objConfigFields.fdType = CType(objDataReader.Item("fdType"), Integer)
-                        objConfigFields.fdSize = CType(objDataReader.Item("fdSize"), Integer)
-                        objConfigFields.Translated = CType(objDataReader.Item("Translated"), Integer)
-                        objConfigFields.Logging = CType(objDataReader.Item("Logging"), Integer)
-                        objConfigFields.Release = CType(objDataReader.Item("Release"), Integer)
-                        objConfigFields.LastUpdated = CType(objDataReader.Item("LastUpdated"), DateTime)
-                        objConfigFields.tblVersion = CType(objDataReader.Item("tblVersion"), Integer)
-                        objConfigFields.Description = CType(objDataReader.Item("Description"), String)
-                        objConfigFields.fdDefault = CType(objDataReader.Item("fdDefault"), String)
-                        objConfigFields.fdNull = CType(objDataReader.Item("fdNull"), Boolean)
-                        objConfigFields.fdIdentity = CType(objDataReader.Item("fdIdentity"), Boolean)
-                        objConfigFields.fdSeed = CType(objDataReader.Item("fdSeed"), Integer)
-                        objConfigFields.fdIncrement = CType(objDataReader.Item("fdIncrement"), Integer)
-                        objConfigFields.fdCollate = CType(objDataReader.Item("fdCollate"), String)
-                        objConfigFields.fdPrimary = CType(objDataReader.Item("fdPrimary"), Integer)
-                        objConfigFields.ConfigFieldsID = CType(objDataReader.Item("ConfigFieldsID"), Integer)
-                        objConfigFields.CloneType = CType(objDataReader.Item("CloneType"), Integer)
-                        objConfigFields.PackType = CType(objDataReader.Item("PackType"), Integer)
-                        objConfigFields.ConfigStylesID = CType(objDataReader.Item("ConfigStylesID"), Integer)
-                        objConfigFields.ManageType = CType(objDataReader.Item("ManageType"), Integer)
+                Try
+                    If Not objDataReader Is Nothing Then
+                        If objDataReader.Read Then
+                            objConfigFields = New beldaVan.Transport.ConfigFields
+                            ' Every column read here must appear in the procedure's result under this
+                            ' exact name and must not be NULL. Otherwise the cast throws and the Catch
+                            ' below handles it.
+                            objConfigFields.IDConfigFields = CType(objDataReader.Item("IDConfigFields"), Integer)
+                            objConfigFields.ConfigTablesID = CType(objDataReader.Item("ConfigTablesID"), Integer)
+                            objConfigFields.Title = CType(objDataReader.Item("Title"), String)
+                            objConfigFields.Name = CType(objDataReader.Item("Name"), String)
+                            objConfigFields.fdSort = CType(objDataReader.Item("fdSort"), Integer)
+                            objConfigFields.fdType = CType(objDataReader.Item("fdType"), Integer)
+                            objConfigFields.fdSize = CType(objDataReader.Item("fdSize"), Integer)
+                            objConfigFields.Translated = CType(objDataReader.Item("Translated"), Integer)
+                            objConfigFields.Logging = CType(objDataReader.Item("Logging"), Integer)
+                            objConfigFields.Release = CType(objDataReader.Item("Release"), Integer)
+                            objConfigFields.LastUpdated = CType(objDataReader.Item("LastUpdated"), DateTime)
+                            objConfigFields.tblVersion = CType(objDataReader.Item("tblVersion"), Integer)
+                            objConfigFields.Description = CType(objDataReader.Item("Description"), String)
+                            objConfigFields.fdDefault = CType(objDataReader.Item("fdDefault"), String)
+                            objConfigFields.fdNull = CType(objDataReader.Item("fdNull"), Boolean)
+                            objConfigFields.fdIdentity = CType(objDataReader.Item("fdIdentity"), Boolean)
+                            objConfigFields.fdSeed = CType(objDataReader.Item("fdSeed"), Integer)
+                            objConfigFields.fdIncrement = CType(objDataReader.Item("fdIncrement"), Integer)
+                            objConfigFields.fdCollate = CType(objDataReader.Item("fdCollate"), String)
+                            objConfigFields.fdPrimary = CType(objDataReader.Item("fdPrimary"), Integer)
+                            objConfigFields.ConfigFieldsID = CType(objDataReader.Item("ConfigFieldsID"), Integer)
+                            objConfigFields.CloneType = CType(objDataReader.Item("CloneType"), Integer)
+                            objConfigFields.PackType = CType(objDataReader.Item("PackType"), Integer)
+                            objConfigFields.ConfigStylesID = CType(objDataReader.Item("ConfigStylesID"), Integer)
+                            objConfigFields.ManageType = CType(objDataReader.Item("ManageType"), Integer)
+                        End If
                     End If
-                End If
-                If Not objDataReader Is Nothing Then
-                    objDataReader.Close()
-                End If
+                Finally
+                    If Not objDataReader Is Nothing Then
+                        objDataReader.Close()
+                    End If
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -292,8 +295,11 @@ Namespace Data
                 objCommand.Parameters.Add(prmManageType)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 ' Reads the key assigned by the procedure. Reading it before execution would give
                 ' no value.
                 NewIDConfigFields = CType(prmIDConfigFields.Value, Integer)
@@ -403,8 +409,11 @@ Namespace Data
                 objCommand.Parameters.Add(prmManageType)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -436,8 +445,11 @@ Namespace Data
                 prmRelease.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(prmRelease)
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 ' The output value is available only after execution, so it is read after
                 ' ExecuteNonQuery.
                 NewRelease = CType(prmRelease.Value, Integer)
@@ -502,7 +514,12 @@ Namespace Data
                 prmIDConfigFields.Value = IDConfigFields
                 objCommand.Parameters.Add(prmIDConfigFields)
                 objConnection.Open()
-                objDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    objDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -517,7 +534,7 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' There is no Try block here, so any error reaches the caller whatever ThrowErrors says.
+        ''' Errors are passed on here, so any error reaches the caller whatever ThrowErrors says.
         ''' The caller must close the reader, and that also closes the connection.
         ''' </summary>
         Public Function GetConfigFieldsByTableNameSR(ByVal TableName As String) As SqlDataReader
@@ -529,7 +546,13 @@ Namespace Data
             prmTableName.Value = TableName
             objCommand.Parameters.Add(prmTableName)
             objConnection.Open()
-            Dim objDataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objDataReader As SqlDataReader
+            Try
+                objDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             Return objDataReader
 
