@@ -59,42 +59,45 @@ Namespace Data
                 ' CloseConnection ties the connection's lifetime to the reader, so closing dr
                 ' below also closes the connection.
                 Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                If Not dr Is Nothing Then
-                    ' Only the first row is read. With no row, result stays Nothing.
-                    If dr.Read() Then
-                        result = New Transport.ConfigFile()
-                        result.IDConfigFile = dr("IDConfigFile")
-                        result.ConfigID = dr("ConfigID")
-                        result.FileTitle = dr("FileTitle")
-                        result.FileName = dr("FileName")
-                        result.FileSize = dr("FileSize")
-                        result.FileDate = dr("FileDate")
-                        result.FileMajor = dr("FileMajor")
-                        result.FileMinor = dr("FileMinor")
-                        result.LastUpdated = dr("LastUpdated")
-                        result.Description = dr("Description")
-                        result.FilePath = dr("FilePath")
-                        result.FileStatus = dr("FileStatus")
-                        result.FileMD5 = dr("FileMD5")
-                        result.ConfigFileID = dr("ConfigFileID")
-                        result.FileRev = dr("FileRev")
-                        result.FileBuild = dr("FileBuild")
-                        result.FileIgnore = dr("FileIgnore")
-                        result.Release = dr("Release")
+                Try
+                    If Not dr Is Nothing Then
+                        ' Only the first row is read. With no row, result stays Nothing.
+                        If dr.Read() Then
+                            result = New Transport.ConfigFile()
+                            result.IDConfigFile = dr("IDConfigFile")
+                            result.ConfigID = dr("ConfigID")
+                            result.FileTitle = dr("FileTitle")
+                            result.FileName = dr("FileName")
+                            result.FileSize = dr("FileSize")
+                            result.FileDate = dr("FileDate")
+                            result.FileMajor = dr("FileMajor")
+                            result.FileMinor = dr("FileMinor")
+                            result.LastUpdated = dr("LastUpdated")
+                            result.Description = dr("Description")
+                            result.FilePath = dr("FilePath")
+                            result.FileStatus = dr("FileStatus")
+                            result.FileMD5 = dr("FileMD5")
+                            result.ConfigFileID = dr("ConfigFileID")
+                            result.FileRev = dr("FileRev")
+                            result.FileBuild = dr("FileBuild")
+                            result.FileIgnore = dr("FileIgnore")
+                            result.Release = dr("Release")
+                        End If
                     End If
-                End If
-                If Not dr Is Nothing Then
-                    dr.Close()
-                End If
+                Finally
+                    If Not dr Is Nothing Then
+                        dr.Close()
+                    End If
+                End Try
 
             Catch ex As Exception
-                ' With ThrowErrors off, the exception is published and Nothing or the object built
-                ' so far is returned.
+                ' With ThrowErrors off, the exception is published and Nothing is returned.
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+                result = Nothing
             End Try
             ' Nothing means no record with that ID, or an error that was published instead of
             ' raised.
@@ -253,8 +256,11 @@ Namespace Data
                 myCommand.Parameters.Add(parRelease)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' The new key comes only from the output parameter, read after the command has
                 ' run. 0 means the insert failed or raised an error.
@@ -358,8 +364,11 @@ Namespace Data
                 myCommand.Parameters.Add(parRelease)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -390,8 +399,11 @@ Namespace Data
                 myCommand.Parameters.Add(parNewIDConfigFile)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 result = parNewIDConfigFile.Value
 
@@ -432,8 +444,11 @@ Namespace Data
                 myCommand.Parameters.Add(parIDConfigFile)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' If the procedure leaves the output NULL, its value is DBNull, which cannot
                 ' convert to Integer. That goes to the Catch and the method returns 0, the same as
@@ -601,8 +616,11 @@ Namespace Data
                 myCommand.Parameters.Add(parIDConfigDepend)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
