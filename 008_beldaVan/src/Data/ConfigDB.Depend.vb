@@ -17,6 +17,7 @@ Namespace Data
             Dim objConfigDepend As beldaVan.Transport.ConfigDepend = Nothing
             ' The connection and command are not disposed. Only closing the reader releases the
             ' connection.
+            Dim result As SqlDataReader = Nothing
             Try
                 ' Create Instance of Connection and Command Object
                 Dim myConnection As New SqlConnection(Me.ConnectionString)
@@ -31,14 +32,13 @@ Namespace Data
                 myConnection.Open()
                 ' With CloseConnection, closing this reader also closes myConnection. The
                 ' connection is not closed anywhere else on the success path.
-                Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
                 ' Iterate through results, Transport Object 
                 If Not result Is Nothing AndAlso result.Read Then
                     objConfigDepend = New beldaVan.Transport.ConfigDepend ' User object data
                     ' These assignments convert Item's Object values by late binding. A DBNull in
                     ' a string or numeric column throws at that line. The object is already
-                    ' created by then, so after the error is published a partly filled object is
-                    ' returned.
+                    ' created by then, so the handler discards the partly filled object.
                     objConfigDepend.IDConfigDepend = result.Item("IDConfigDepend")
                     objConfigDepend.ConfigID = result.Item("ConfigID")
                     objConfigDepend.Title = result.Item("Title")
@@ -55,6 +55,8 @@ Namespace Data
                 If Not result Is Nothing Then result.Close()
 
             Catch ex As Exception
+                If Not result Is Nothing Then result.Close()
+                objConfigDepend = Nothing
                 ' When ThrowErrors is False the exception is published and the method continues
                 ' with its fallback result. The same pattern is used in every handler in this
                 ' region.
@@ -64,8 +66,7 @@ Namespace Data
                     ExceptionManager.Publish(ex)
                 End If
             End Try
-            ' The result is Nothing when no row matched or when the error came before the object
-            ' was created.
+            ' The result is Nothing when no row matched or when an error occurred.
             Return objConfigDepend
         End Function
 
@@ -195,9 +196,10 @@ Namespace Data
         ''' <returns>New ConfigDepend ID</returns>
         ''' <remarks></remarks>
         Public Function AddConfigDepend(ByVal ConfigID As Integer, ByVal Title As String, ByVal Name As String, ByVal qpGUID As String, ByVal cMajor As Integer, ByVal cMinor As Integer, ByVal cRev As Integer, ByVal Description As String, ByVal Notes As String) As Integer
+            Dim myConnection As SqlConnection = Nothing
             Try
                 ' Create Instance of Connection and Command Object
-                Dim myConnection As New SqlConnection(Me.ConnectionString)
+                myConnection = New SqlConnection(Me.ConnectionString)
                 Dim myCommand As New SqlCommand("lgk_AddConfigDepend", myConnection)
 
                 ' Mark the Command as a SPROC
@@ -268,6 +270,7 @@ Namespace Data
                 Return parameterIDConfigDepend.Value
 
             Catch ex As Exception
+                If Not myConnection Is Nothing Then myConnection.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -294,9 +297,10 @@ Namespace Data
         ''' <remarks></remarks>
         Public Function UpdateConfigDepend(ByVal IDConfigDepend As Integer, ByVal ConfigID As Integer, ByVal Title As String, ByVal Name As String, ByVal qpGUID As String, ByVal cMajor As Integer, ByVal cMinor As Integer, ByVal cRev As Integer, ByVal Description As String, ByVal Notes As String) As Boolean
             Dim blnSuccess As Boolean = True
+            Dim myConnection As SqlConnection = Nothing
             Try
                 ' Create Instance of Connection and Command Object
-                Dim myConnection As New SqlConnection(Me.ConnectionString)
+                myConnection = New SqlConnection(Me.ConnectionString)
                 Dim myCommand As New SqlCommand("lgk_UpdateConfigDepend", myConnection)
 
                 ' Mark the Command as a SPROC
@@ -357,6 +361,7 @@ Namespace Data
                 myConnection.Close()
 
             Catch ex As Exception
+                If Not myConnection Is Nothing Then myConnection.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -376,9 +381,10 @@ Namespace Data
         ''' <returns>New ConfigDepend ID</returns>
         ''' <remarks></remarks>
         Public Function CopyConfigDepend(ByVal IDConfigDepend As Integer) As Integer
+            Dim myConnection As SqlConnection = Nothing
             Try
                 ' Create Instance of Connection and Command Object
-                Dim myConnection As New SqlConnection(Me.ConnectionString)
+                myConnection = New SqlConnection(Me.ConnectionString)
                 Dim myCommand As New SqlCommand("lgk_CopyConfigDepend", myConnection)
 
                 ' Mark the Command as a SPROC
@@ -404,6 +410,7 @@ Namespace Data
                 Return parameterNew_IDConfigDepend.Value
 
             Catch ex As Exception
+                If Not myConnection Is Nothing Then myConnection.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -439,9 +446,15 @@ Namespace Data
             myConnection.Open()
 
             ' update the data reader with current results
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
-            ' There is no Try here, so errors reach the caller without being published. The caller
+            ' Errors are passed on to the caller without being published. The caller
             ' owns the reader and must close it, which also closes the connection.
             Return result
         End Function
@@ -535,9 +548,10 @@ Namespace Data
         Public Function GetSingleConfigDepend(ByVal IDConfigDepend As Integer) As SqlDataReader
             ' On success the caller owns the reader and must close it, which also closes the
             ' connection. On error the result is Nothing.
+            Dim myConnection As SqlConnection = Nothing
             Try
                 ' Create Instance of Connection and Command Object
-                Dim myConnection As New SqlConnection(Me.ConnectionString)
+                myConnection = New SqlConnection(Me.ConnectionString)
                 Dim myCommand As New SqlCommand("lgk_GetSingleConfigDepend", myConnection)
                 ' Mark the Command as a SPROC
                 myCommand.CommandType = CommandType.StoredProcedure
@@ -551,6 +565,7 @@ Namespace Data
                 ' Return Datareader
                 Return result
             Catch ex As Exception
+                If Not myConnection Is Nothing Then myConnection.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
