@@ -212,6 +212,7 @@ Namespace Data
                 End If
 
             Catch exc As Exception
+                If dr Is Nothing = False Then dr.Close()
 
                 ' If control reaches the end of this handler, Nothing is returned, so callers must
                 ' check for Nothing before using the Sections object.
@@ -251,8 +252,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDConfigMenu)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch exc As Exception
 
 
@@ -295,8 +299,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterPortalID)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch exc As Exception
 
 
@@ -369,32 +376,35 @@ Namespace Data
                 ' CloseConnection ties the connection to the reader, so closing the reader below
                 ' also closes the connection.
                 result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
 
-                ' If we get a row, then create and populate the
-                ' objConfigMenu instance with its
-                ' properties from the database table
+                    ' If we get a row, then create and populate the
+                    ' objConfigMenu instance with its
+                    ' properties from the database table
 
-                If Not (result Is Nothing) Then
-                    If result.Read() Then
+                    If Not (result Is Nothing) Then
+                        If result.Read() Then
 
 
-                        objConfigMenu = New ConfigMenu
-                        objConfigMenu.IDConfigMenu = result.Item("IDConfigMenu")
-                        objConfigMenu.ConfigID = result.Item("ConfigID")
-                        objConfigMenu.PortalID = result.Item("PortalID")
-                        objConfigMenu.Title = result.Item("Title")
-                        objConfigMenu.Name = result.Item("Name")
-                        objConfigMenu.GroupName = result.Item("GroupName")
-                        objConfigMenu.imgMenu = result.Item("imgMenu")
-                        objConfigMenu.urlMenu = result.Item("urlMenu")
-                        objConfigMenu.UserDataString = result.Item("UserDataString")
-                        objConfigMenu.Description = result.Item("Description")
-                        objConfigMenu.Release = result.Item("Release")
-                        objConfigMenu.LastUpdated = result.Item("LastUpdated")
-                        objConfigMenu.ConfigFileID = result.Item("ConfigFileID")
+                            objConfigMenu = New ConfigMenu
+                            objConfigMenu.IDConfigMenu = result.Item("IDConfigMenu")
+                            objConfigMenu.ConfigID = result.Item("ConfigID")
+                            objConfigMenu.PortalID = result.Item("PortalID")
+                            objConfigMenu.Title = result.Item("Title")
+                            objConfigMenu.Name = result.Item("Name")
+                            objConfigMenu.GroupName = result.Item("GroupName")
+                            objConfigMenu.imgMenu = result.Item("imgMenu")
+                            objConfigMenu.urlMenu = result.Item("urlMenu")
+                            objConfigMenu.UserDataString = result.Item("UserDataString")
+                            objConfigMenu.Description = result.Item("Description")
+                            objConfigMenu.Release = result.Item("Release")
+                            objConfigMenu.LastUpdated = result.Item("LastUpdated")
+                            objConfigMenu.ConfigFileID = result.Item("ConfigFileID")
+                        End If
                     End If
-                End If
-                If Not (result Is Nothing) Then result.Close()
+                Finally
+                    If Not (result Is Nothing) Then result.Close()
+                End Try
 
             Catch exc As Exception
 
@@ -594,8 +604,11 @@ Namespace Data
                 ' If the procedure leaves the output parameter unset, converting it to Integer
                 ' fails and the catch returns 0, the same value SaveConfigMenu treats as failure.
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' Return the value generated by the Stored Procedure
                 Return parameterIDConfigMenu.Value
