@@ -80,8 +80,11 @@ Partial Public Class ConfigDB
 
             'Open the Connection and Execute Command
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
 
         Catch exp As Exception
             ' With ThrowErrors off, the exception is only published and the method returns its
@@ -117,8 +120,11 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(paramRelease)
 
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
             ' Output values are filled in only after ExecuteNonQuery, so the new Release value is
             ' read here. 0 is also the value returned on failure.
             retVal = CInt(paramRelease.Value)
@@ -154,8 +160,11 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(param_New_IDConfigMenu)
 
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
             ' The ID of the new copy comes back through @New_IDConfigMenu. 0 means the copy did
             ' not complete.
             retVal = CInt(param_New_IDConfigMenu.Value)
@@ -199,7 +208,13 @@ Partial Public Class ConfigDB
             objCN.Open()
             ' CloseConnection ties the connection to the reader. It stays open until the caller
             ' closes the reader, so every caller must close it.
-            Dim objDR As SqlDataReader = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objDR As SqlDataReader
+            Try
+                objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             Return (objDR)
 
         Catch exp As Exception
@@ -307,7 +322,13 @@ Partial Public Class ConfigDB
 
             objCN.Open()
             ' The returned reader owns the connection, and closing the reader is what releases it.
-            Dim objDR As SqlDataReader = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objDR As SqlDataReader
+            Try
+                objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             Return (objDR)
 
         Catch exp As Exception
@@ -346,8 +367,11 @@ Partial Public Class ConfigDB
 
             'Open the Connection and Execute Command
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
 
         Catch exp As Exception
             If ThrowErrors Then
@@ -441,21 +465,24 @@ Partial Public Class ConfigDB
 
             objCN.Open()
             Dim objDR As SqlDataReader = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
 
-            ' Only the first row is read. When the ID matches no row, returnValue stays Nothing.
-            If (Not (objDR) Is Nothing) AndAlso (objDR.Read()) Then
-                returnValue = New ConfigRoles()
-                returnValue.IDConfigRoles = CInt(objDR("IDConfigRoles"))
-                returnValue.ConfigID = CInt(objDR("ConfigID"))
-                returnValue.RoleCode = CStr(objDR("RoleCode"))
-                returnValue.RoleName = CStr(objDR("RoleName"))
-                returnValue.Description = CStr(objDR("Description"))
-                returnValue.Release = CInt(objDR("Release"))
-                returnValue.LastUpdated = CDate(objDR("LastUpdated"))
-            End If
+                ' Only the first row is read. When the ID matches no row, returnValue stays Nothing.
+                If (Not (objDR) Is Nothing) AndAlso (objDR.Read()) Then
+                    returnValue = New ConfigRoles()
+                    returnValue.IDConfigRoles = CInt(objDR("IDConfigRoles"))
+                    returnValue.ConfigID = CInt(objDR("ConfigID"))
+                    returnValue.RoleCode = CStr(objDR("RoleCode"))
+                    returnValue.RoleName = CStr(objDR("RoleName"))
+                    returnValue.Description = CStr(objDR("Description"))
+                    returnValue.Release = CInt(objDR("Release"))
+                    returnValue.LastUpdated = CDate(objDR("LastUpdated"))
+                End If
 
-            ' Because of CloseConnection, closing the reader also closes the connection.
-            If Not (objDR Is Nothing) Then objDR.Close()
+            Finally
+                ' Because of CloseConnection, closing the reader also closes the connection.
+                If Not (objDR Is Nothing) Then objDR.Close()
+            End Try
 
         Catch exp As Exception
             If ThrowErrors Then
@@ -580,8 +607,11 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(paramLastUpdated)
 
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
             ' A DBNull output cannot convert and lands in the catch, giving 0.
             retVal = CInt(paramIDConfigRoles.Value)
 
@@ -639,8 +669,11 @@ Partial Public Class ConfigDB
 
             'Open the Connection and Execute Command
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
 
         Catch exp As Exception
             If ThrowErrors Then
