@@ -196,8 +196,11 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' The number of rows deleted is ignored, so deleting an ID that does not exist still
             ' returns True.
-            SqlM.ExecuteNonQuery()
-            SqlC.Close()
+            Try
+                SqlM.ExecuteNonQuery()
+            Finally
+                SqlC.Close()
+            End Try
 
         Catch Ex As Exception
             If ThrowErrors Then
@@ -265,22 +268,25 @@ Partial Public Class ConfigDB
             SqlC.Open()
             Dim dr As SqlDataReader = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
             Dim objConfigStyles As Transport.ConfigStyles
-            ' When Read returns False because no row matches the ID, objConfigStyles stays Nothing
-            ' and Nothing is returned.
-            If dr IsNot Nothing Then
-                If dr.Read Then
-                    objConfigStyles = New Transport.ConfigStyles()
-                    objConfigStyles.IDConfigStyles = CType(dr("IDConfigStyles"), Integer)
-                    objConfigStyles.ConfigID = CType(dr("ConfigID"), Integer)
-                    objConfigStyles.Title = CType(dr("Title"), String)
-                    objConfigStyles.Name = CType(dr("Name"), String)
-                    objConfigStyles.Description = CType(dr("Description"), String)
-                    objConfigStyles.Release = CType(dr("Release"), Integer)
-                    objConfigStyles.LastUpdated = CType(dr("LastUpdated"), DateTime)
+            Try
+                ' When Read returns False because no row matches the ID, objConfigStyles stays Nothing
+                ' and Nothing is returned.
+                If dr IsNot Nothing Then
+                    If dr.Read Then
+                        objConfigStyles = New Transport.ConfigStyles()
+                        objConfigStyles.IDConfigStyles = CType(dr("IDConfigStyles"), Integer)
+                        objConfigStyles.ConfigID = CType(dr("ConfigID"), Integer)
+                        objConfigStyles.Title = CType(dr("Title"), String)
+                        objConfigStyles.Name = CType(dr("Name"), String)
+                        objConfigStyles.Description = CType(dr("Description"), String)
+                        objConfigStyles.Release = CType(dr("Release"), Integer)
+                        objConfigStyles.LastUpdated = CType(dr("LastUpdated"), DateTime)
+                    End If
                 End If
-            End If
-            ' Closing the reader also closes the connection, because of CloseConnection.
-            If dr IsNot Nothing Then dr.Close()
+            Finally
+                ' Closing the reader also closes the connection, because of CloseConnection.
+                If dr IsNot Nothing Then dr.Close()
+            End Try
             Return objConfigStyles
 
         Catch Ex As Exception
@@ -436,8 +442,11 @@ Partial Public Class ConfigDB
             SqlM.Parameters.Add(prmLastUpdated)
 
             SqlC.Open()
-            SqlM.ExecuteNonQuery()
-            SqlC.Close()
+            Try
+                SqlM.ExecuteNonQuery()
+            Finally
+                SqlC.Close()
+            End Try
 
             ' If the procedure leaves the output NULL, CInt throws and the handler sets 0, so 0
             ' means no new ID was obtained.
@@ -513,8 +522,11 @@ Partial Public Class ConfigDB
 
             SqlC.Open()
             ' The affected-row count is ignored, so an ID with no matching row still returns True.
-            SqlM.ExecuteNonQuery()
-            SqlC.Close()
+            Try
+                SqlM.ExecuteNonQuery()
+            Finally
+                SqlC.Close()
+            End Try
 
         Catch Ex As Exception
             If ThrowErrors Then
@@ -556,8 +568,11 @@ Partial Public Class ConfigDB
             SqlM.Parameters.Add(prmRelease)
 
             SqlC.Open()
-            SqlM.ExecuteNonQuery()
-            SqlC.Close()
+            Try
+                SqlM.ExecuteNonQuery()
+            Finally
+                SqlC.Close()
+            End Try
 
             ' 0 is returned both on error and when the procedure reports a Release of 0, so the
             ' return value alone cannot tell the two apart.
@@ -605,8 +620,11 @@ Partial Public Class ConfigDB
             SqlM.Parameters.Add(prmNew_IDConfigStyles)
 
             SqlC.Open()
-            SqlM.ExecuteNonQuery()
-            SqlC.Close()
+            Try
+                SqlM.ExecuteNonQuery()
+            Finally
+                SqlC.Close()
+            End Try
 
             ' A NULL output makes CInt throw, and the method then returns 0. The new ID is
             ' readable only after ExecuteNonQuery has finished.
@@ -795,8 +813,11 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' An ID with no matching row still reports success, because the affected-row count is
             ' not checked.
-            SqlM.ExecuteNonQuery()
-            SqlC.Close()
+            Try
+                SqlM.ExecuteNonQuery()
+            Finally
+                SqlC.Close()
+            End Try
 
         Catch Ex As Exception
             If ThrowErrors Then
@@ -861,20 +882,23 @@ Partial Public Class ConfigDB
             SqlC.Open()
             Dim dr As SqlDataReader = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
             Dim objConfigStyleLink As Transport.ConfigStyleLink
-            If dr IsNot Nothing Then
-                ' No matching row leaves objConfigStyleLink as Nothing, and that is what the
-                ' caller receives.
-                If dr.Read Then
-                    objConfigStyleLink = New Transport.ConfigStyleLink()
-                    objConfigStyleLink.IDConfigStyleLink = CType(dr("IDConfigStyleLink"), Integer)
-                    objConfigStyleLink.ConfigStylesID = CType(dr("ConfigStylesID"), Integer)
-                    objConfigStyleLink.ModuleDefID = CType(dr("ModuleDefID"), Integer)
-                    objConfigStyleLink.Release = CType(dr("Release"), Integer)
-                    objConfigStyleLink.LastUpdated = CType(dr("LastUpdated"), DateTime)
+            Try
+                If dr IsNot Nothing Then
+                    ' No matching row leaves objConfigStyleLink as Nothing, and that is what the
+                    ' caller receives.
+                    If dr.Read Then
+                        objConfigStyleLink = New Transport.ConfigStyleLink()
+                        objConfigStyleLink.IDConfigStyleLink = CType(dr("IDConfigStyleLink"), Integer)
+                        objConfigStyleLink.ConfigStylesID = CType(dr("ConfigStylesID"), Integer)
+                        objConfigStyleLink.ModuleDefID = CType(dr("ModuleDefID"), Integer)
+                        objConfigStyleLink.Release = CType(dr("Release"), Integer)
+                        objConfigStyleLink.LastUpdated = CType(dr("LastUpdated"), DateTime)
+                    End If
                 End If
-            End If
-            ' Closing the reader here also releases the connection, through CloseConnection.
-            If dr IsNot Nothing Then dr.Close()
+            Finally
+                ' Closing the reader here also releases the connection, through CloseConnection.
+                If dr IsNot Nothing Then dr.Close()
+            End Try
             Return objConfigStyleLink
 
         Catch Ex As Exception
