@@ -24,8 +24,11 @@ Namespace Data
                 sqlComm.Parameters.Add(paramRelease)
 
                 sqlConn.Open()
-                sqlComm.ExecuteNonQuery()
-                sqlConn.Close()
+                Try
+                    sqlComm.ExecuteNonQuery()
+                Finally
+                    sqlConn.Close()
+                End Try
 
                 ' Output parameters are filled only once the command has finished, so this read
                 ' must come after ExecuteNonQuery.
@@ -61,8 +64,11 @@ Namespace Data
                 sqlComm.Parameters.Add(paramNew_IDConfigStyleAttr)
 
                 sqlConn.Open()
-                sqlComm.ExecuteNonQuery()
-                sqlConn.Close()
+                Try
+                    sqlComm.ExecuteNonQuery()
+                Finally
+                    sqlConn.Close()
+                End Try
 
                 ' This is the ID of the new copy made by the procedure, not the ID passed in.
                 Return CInt(paramNew_IDConfigStyleAttr.Value)
@@ -88,7 +94,12 @@ Namespace Data
                 sqlConn.Open()
                 ' CommandBehavior.CloseConnection ties the connection to the reader, so the caller
                 ' must close the returned reader to release the connection.
-                Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    sqlConn.Close()
+                    Throw
+                End Try
             Catch e As Exception
                 If ThrowErrors Then
                     RaiseError(Me, e)
@@ -187,7 +198,12 @@ Namespace Data
 
                 sqlConn.Open()
                 ' As above, the connection stays open until the caller closes this reader.
-                Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    sqlConn.Close()
+                    Throw
+                End Try
 
             Catch e As Exception
                 If ThrowErrors Then
