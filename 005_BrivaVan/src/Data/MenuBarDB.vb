@@ -218,6 +218,7 @@ Partial Public Class MenuBarDB
             Else
                 ExceptionManager.Publish(ex)
             End If
+            objReturn = Nothing
         End Try
         Return objReturn
     End Function
