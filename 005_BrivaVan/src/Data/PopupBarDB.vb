@@ -249,7 +249,7 @@ Public Class PopupBarDB
             Else
                 ExceptionManager.Publish(ex)
             End If
-
+            objPopupBar = Nothing
         End Try
         Return objPopupBar
     End Function
@@ -1086,7 +1086,7 @@ Public Class PopupBarDB
             Else
                 ExceptionManager.Publish(ex)
             End If
-
+            objPopupState = Nothing
         End Try
         Return objPopupState
     End Function
