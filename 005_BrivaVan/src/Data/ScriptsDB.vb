@@ -486,8 +486,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramNew_IDScriptBlocks)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             Return CType(paramNew_IDScriptBlocks.Value, Integer)
         Catch ex As Exception
@@ -570,7 +573,13 @@ Public Class ScriptsDB
 
         sqlconn.Open()
 
-        Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlconn.Close()
+            Throw
+        End Try
 
 
         Return dr
@@ -597,8 +606,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramIDScriptEvents)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -911,9 +923,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -946,8 +960,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramRelease)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             Return CType(paramRelease.Value, Integer)
         Catch ex As Exception
@@ -982,8 +999,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramNew_IDScriptEvents)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             Return CType(paramNew_IDScriptEvents.Value, Integer)
         Catch ex As Exception
@@ -1013,7 +1033,13 @@ Public Class ScriptsDB
         sqlComm.Parameters.Add(paramPortalID)
 
         sqlconn.Open()
-        Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlconn.Close()
+            Throw
+        End Try
 
 
         Return dr
@@ -1057,7 +1083,13 @@ Public Class ScriptsDB
 
         sqlconn.Open()
 
-        Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlconn.Close()
+            Throw
+        End Try
 
 
         Return dr
@@ -1084,8 +1116,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramIDScripts)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1396,9 +1431,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1431,8 +1468,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramRelease)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             Return CType(paramRelease.Value, Integer)
         Catch ex As Exception
@@ -1467,8 +1507,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramNew_IDScripts)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             Return CType(paramNew_IDScripts.Value, Integer)
         Catch ex As Exception
@@ -1497,7 +1540,13 @@ Public Class ScriptsDB
         sqlComm.Parameters.Add(paramPortalID)
 
         sqlconn.Open()
-        Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlconn.Close()
+            Throw
+        End Try
 
 
         Return dr
@@ -1541,7 +1590,13 @@ Public Class ScriptsDB
 
         sqlconn.Open()
 
-        Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlconn.Close()
+            Throw
+        End Try
 
 
         Return dr
@@ -1567,8 +1622,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramIDScriptLinks)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1792,9 +1850,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             ' A NULL output makes CType throw, and 0 is returned.
             Return CType(paramIDScriptLinks.Value, Integer)
@@ -1841,9 +1901,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1876,8 +1938,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramRelease)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             Return CType(paramRelease.Value, Integer)
         Catch ex As Exception
@@ -1912,8 +1977,11 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramNew_IDScriptLinks)
 
             sqlconn.Open()
-            sqlComm.ExecuteNonQuery()
-            sqlconn.Close()
+            Try
+                sqlComm.ExecuteNonQuery()
+            Finally
+                sqlconn.Close()
+            End Try
 
             Return CType(paramNew_IDScriptLinks.Value, Integer)
         Catch ex As Exception
@@ -1948,7 +2016,13 @@ Optional ByVal ShowAll As Boolean = False) As SqlDataReader
         sqlComm.Parameters.Add(paramShowAll)
 
         sqlconn.Open()
-        Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlconn.Close()
+            Throw
+        End Try
 
 
         Return dr
@@ -1997,7 +2071,13 @@ Optional ByVal ShowAll As Boolean = False) As DataSet
 
         sqlconn.Open()
 
-        Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlconn.Close()
+            Throw
+        End Try
 
 
         Return dr
