@@ -676,8 +676,8 @@ Public Class ScriptsDB
                 If dr.Read() Then
                     objScriptEvents = New ScriptEvents
 
-                    ' All ten columns must be non-NULL. A NULL makes CType throw, and the object
-                    ' is returned holding only the fields set before that column.
+                    ' All ten columns must be non-NULL. A NULL makes CType throw, and Nothing is
+                    ' returned instead of the partly filled object.
                     objScriptEvents.IDScriptEvents = CType(dr("IDScriptEvents"), Integer)
                     objScriptEvents.CreatedByUsersID = CType(dr("CreatedByUsersID"), Integer)
                     objScriptEvents.CreatedDate = CType(dr("CreatedDate"), Date)
@@ -702,6 +702,7 @@ Public Class ScriptsDB
             Else
                 ExceptionManager.Publish(ex)
             End If
+            objScriptEvents = Nothing
         End Try
         Return objScriptEvents
     End Function
@@ -1185,8 +1186,8 @@ Public Class ScriptsDB
                 If dr.Read() Then
                     objScripts = New Scripts
 
-                    ' Every column must be non-NULL. A NULL leaves the object partly filled and
-                    ' sends control to the catch.
+                    ' Every column must be non-NULL. A NULL sends control to the catch, and
+                    ' Nothing is returned instead of the partly filled object.
                     objScripts.IDScripts = CType(dr("IDScripts"), Integer)
                     objScripts.CreatedByUsersID = CType(dr("CreatedByUsersID"), Integer)
                     objScripts.CreatedDate = CType(dr("CreatedDate"), Date)
@@ -1213,6 +1214,7 @@ Public Class ScriptsDB
             Else
                 ExceptionManager.Publish(ex)
             End If
+            objScripts = Nothing
         End Try
         Return objScripts
     End Function
@@ -1692,7 +1694,7 @@ Public Class ScriptsDB
                     objScriptLinks = New ScriptLinks
 
                     ' All five columns must be non-NULL. A NULL throws after the object is
-                    ' created, leaving it partly filled.
+                    ' created, and Nothing is returned instead of the partly filled object.
                     objScriptLinks.IDScriptLinks = CType(dr("IDScriptLinks"), Integer)
                     objScriptLinks.ScriptLinksID = CType(dr("ScriptLinksID"), Integer)
                     objScriptLinks.ElementsID = CType(dr("ElementsID"), Integer)
@@ -1712,6 +1714,7 @@ Public Class ScriptsDB
             Else
                 ExceptionManager.Publish(ex)
             End If
+            objScriptLinks = Nothing
         End Try
         Return objScriptLinks
     End Function
