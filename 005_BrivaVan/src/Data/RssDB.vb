@@ -903,7 +903,13 @@ Namespace Data
             theConn.Open()
             ' The caller must close the returned reader, which also closes its connection. Nothing
             ' is returned if the call fails and the error is published.
-            Dim objReader As SqlClient.SqlDataReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objReader As SqlClient.SqlDataReader = Nothing
+            Try
+                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                theConn.Close()
+                Throw
+            End Try
             Return objReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -950,7 +956,13 @@ Namespace Data
             theConn.Open()
             ' The caller must close the returned reader, which also closes its connection. Nothing
             ' is returned when the error is published.
-            Dim objReader As SqlClient.SqlDataReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objReader As SqlClient.SqlDataReader = Nothing
+            Try
+                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                theConn.Close()
+                Throw
+            End Try
             Return objReader
         Catch ex As Exception
             If ThrowErrors Then
