@@ -621,7 +621,13 @@ Namespace Data
             myCommand.Parameters.Add(paramPortalID)
 
             conn.Open()
-            Dim myReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             ' The caller owns this open reader and must close it, which also closes the
             ' connection. Nothing is returned on failure.
             Return myReader
@@ -679,7 +685,13 @@ Namespace Data
             myCommand.Parameters.Add(paramIDTitleBar)
 
             conn.Open()
-            Dim myReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             ' The caller owns this open reader and must close it, which also closes the
             ' connection. Nothing is returned on failure.
             Return myReader
