@@ -147,6 +147,7 @@ Namespace Data
             Else
                 ExceptionManager.Publish(ex)
             End If
+            objTitleBar = Nothing
         End Try
         ' Nothing means no row matched or the read failed.
         Return objTitleBar
