@@ -101,7 +101,13 @@ Namespace Data
             theConn.Open()
             ' With CloseConnection, closing the reader also closes theConn, so the reader's Close
             ' below is what releases the connection.
-            Dim objReader As SqlClient.SqlDataReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objReader As SqlClient.SqlDataReader
+            Try
+                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                theConn.Close()
+                Throw
+            End Try
             Try
             If Not objReader Is Nothing Then
                 ' Only the first row is read. With no row the method returns Nothing, the same as
@@ -665,7 +671,13 @@ Namespace Data
             IDRSSGUIDParam.Value = IDRSSGUID
             theCMD.Parameters.Add(IDRSSGUIDParam)
             theConn.Open()
-            Dim objReader As SqlClient.SqlDataReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objReader As SqlClient.SqlDataReader
+            Try
+                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                theConn.Close()
+                Throw
+            End Try
             Try
             If Not objReader Is Nothing Then
                 If objReader.Read Then

@@ -149,7 +149,13 @@ Public Class ScriptsDB
 
             ' CloseConnection binds the connection to the reader, so closing dr below also closes
             ' the connection.
-            Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlconn.Close()
+                Throw
+            End Try
             Try
             If Not dr Is Nothing Then
                 ' Only the first row is read. Any further rows from the procedure are ignored.
@@ -670,7 +676,13 @@ Public Class ScriptsDB
             sqlconn.Open()
 
             ' Closing dr below also closes the connection, because of CloseConnection.
-            Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlconn.Close()
+                Throw
+            End Try
             Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
@@ -1180,7 +1192,13 @@ Public Class ScriptsDB
             sqlconn.Open()
 
             ' CloseConnection lets the dr.Close below release the connection as well.
-            Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlconn.Close()
+                Throw
+            End Try
             Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
@@ -1687,7 +1705,13 @@ Public Class ScriptsDB
             sqlconn.Open()
 
             ' Closing dr below also closes the connection.
-            Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlconn.Close()
+                Throw
+            End Try
             Try
             If Not dr Is Nothing Then
                 If dr.Read() Then

@@ -173,7 +173,13 @@ Namespace Data
         cn.Open()
         ' CloseConnection ties the connection to the reader. The dr.Close below is what releases
         ' the connection.
-        Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim dr As SqlDataReader
+        Try
+          dr = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+          cn.Close()
+          Throw
+        End Try
         Try
         If Not dr Is Nothing Then
           If dr.Read Then

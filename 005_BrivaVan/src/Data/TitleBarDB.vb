@@ -100,9 +100,15 @@ Namespace Data
             paramIDTitleBar.Value = IDTitleBar
             myCommand.Parameters.Add(paramIDTitleBar)
             conn.Open()
-            ' With CloseConnection, closing the reader also closes the connection, so the reader
-            ' is the only thing that has to be closed.
-            Dim myReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            ' With CloseConnection, closing the reader also closes the connection, so once it is
+            ' made the reader is the only thing that has to be closed.
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Try
 
             If Not myReader Is Nothing Then
