@@ -35,8 +35,8 @@ Namespace Data
 
                     If myR.Read Then
                         ' retItem is set before the columns are copied. If a later column fails to
-                        ' convert, the exception is published and this partly filled item is still
-                        ' returned, not Nothing.
+                        ' convert, the exception is published and the catch resets retItem, so
+                        ' Nothing is returned instead of a partly filled item.
                         retItem = New BrivaVan.Transport.TabItem
                             retItem.IDTabItem = myR("IDTabItem")
                             retItem.TabID = myR("TabID")
@@ -68,6 +68,7 @@ Namespace Data
                 End If
 
             Catch ex As Exception
+                retItem = Nothing
                 If Not myR Is Nothing Then
                     myR.Close()
                 End If
