@@ -667,7 +667,13 @@ Namespace Data
                 End With
 
                 cn.Open()
-                Dim myD As SqlDataReader = cmdTemp.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim myD As SqlDataReader
+                Try
+                    myD = cmdTemp.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    cn.Close()
+                    Throw
+                End Try
                 Return myD
 
             Catch ex As Exception
@@ -744,7 +750,13 @@ Namespace Data
                 End With
 
                 cn.Open()
-                Dim myR As SqlDataReader = cmdTemp.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim myR As SqlDataReader
+                Try
+                    myR = cmdTemp.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    cn.Close()
+                    Throw
+                End Try
                 Return myR
 
             Catch ex As Exception

@@ -556,7 +556,13 @@ Namespace Data
 
             ' The connection stays open and is closed only when the caller closes the returned
             ' reader, so the caller owns it.
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             Return result
         End Function
@@ -598,7 +604,13 @@ Namespace Data
             objConnection.Open()
 
             ' The caller must close the returned reader, and that also closes the connection.
-            Dim results As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim results As SqlDataReader
+            Try
+                results = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             Return results
         End Function
