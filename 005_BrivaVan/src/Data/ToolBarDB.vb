@@ -208,8 +208,9 @@ Namespace Data
         Public Function GetSingleToolBarOBJ(ByVal IDToolBar As Integer) As ToolBar
             Dim returnToolBar As ToolBar = Nothing
             Dim myReader As SqlDataReader = Nothing
+            Dim DDLCon As SqlConnection = Nothing
             Try
-                Dim DDLCon As New SqlConnection(mConnection)
+                DDLCon = New SqlConnection(mConnection)
                 Dim DDLCmd As New SqlCommand("lgk_GetSingleToolBar", DDLCon)
                 DDLCmd.CommandType = CommandType.StoredProcedure
                 Dim param0 As New SqlParameter("@IDToolBar", SqlDbType.Int, 4)
@@ -268,6 +269,7 @@ Namespace Data
 
             Catch ex As Exception
                 If Not (myReader Is Nothing) Then myReader.Close()
+                If Not (DDLCon Is Nothing) Then DDLCon.Close()
                 returnToolBar = Nothing
                 If Me.ThrowErrors Then
                     RaiseError(Me, ex)
