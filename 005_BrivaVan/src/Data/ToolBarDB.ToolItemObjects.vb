@@ -18,8 +18,11 @@ Partial Public Class ToolBarDB
             prmIDToolSubItem.Value = IDToolSubItem
             MyCommand.Parameters.Add(prmIDToolSubItem)
             myConnection.Open()
-            MyCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                MyCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             ' True is set only after the procedure runs. On failure the function keeps its default
             ' False.
@@ -50,8 +53,11 @@ Partial Public Class ToolBarDB
             prmIDToolItem.Value = IDToolItem
             MyCommand.Parameters.Add(prmIDToolItem)
             myConnection.Open()
-            MyCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                MyCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -103,11 +109,12 @@ Partial Public Class ToolBarDB
 
     Public Function GetSingleToolItemOBJ(ByVal IDToolItem As Integer) As Transport.ToolItem
 
+        Dim reader As SqlDataReader = Nothing
+        Dim conn As SqlConnection = Nothing
         Try
 
             Dim mySqlCommand As SqlCommand
-            Dim reader As SqlDataReader
-            Dim conn As New SqlConnection(mConnection)
+            conn = New SqlConnection(mConnection)
 
             mySqlCommand = New SqlCommand("lgk_GetSingleToolItem", conn)
             mySqlCommand.CommandType = CommandType.StoredProcedure
@@ -128,8 +135,8 @@ Partial Public Class ToolBarDB
                     GetSingleToolItemOBJ = New Transport.ToolItem
 
                     ' Every column read below must be non-NULL, since CType cannot convert DBNull.
-                    ' A failed cast jumps to Catch with the function result already holding the
-                    ' partly filled ToolItem, and that object is what gets returned.
+                    ' A failed cast jumps to Catch, which drops the partly filled ToolItem and
+                    ' returns Nothing.
                     GetSingleToolItemOBJ.IDToolItem = CType(reader("IDToolItem"), Integer)
 
                     GetSingleToolItemOBJ.ToolBarID = CType(reader("ToolBarID"), Integer)
@@ -276,6 +283,9 @@ Partial Public Class ToolBarDB
             If Not reader Is Nothing Then reader.Close()
 
         Catch ex As Exception
+            If Not reader Is Nothing Then reader.Close()
+            If Not conn Is Nothing Then conn.Close()
+            GetSingleToolItemOBJ = Nothing
             If ThrowErrors Then
                 RaiseError(Me, ex)
             Else
