@@ -16,6 +16,13 @@ Public Class TransportRecordTests
         Dim treeItem As New TreeItem : treeItem.IDTreeItem = 47
 
         Assert.Equal("42 43 44 45 46 47", String.Format("{0} {1} {2} {3} {4} {5}", applet, link, graph, tabItem, tabLink, treeItem))
+
+        Dim param As New AppParam : param.IDAppParam = 48
+        Dim jump As New JumpPages : jump.IDJumpPages = 49
+        Dim menu As New MenuBar : menu.IDMenuBar = 50
+        Dim tab As New Tab : tab.IDTab = 51
+        Dim tree As New TreeBar : tree.IDTreeBar = 52
+        Assert.Equal("48 49 50 51 52", String.Format("{0} {1} {2} {3} {4}", param, jump, menu, tab, tree))
     End Sub
 
     Private Shared Function WithProperties(Of T As beldaVan.Transport.Base)(ByVal record As T) As T

@@ -93,7 +93,7 @@ Namespace Transport
         ''' <summary>
         ''' Returns only the id, so two records with the same id print the same.
         ''' </summary>
-        Overloads Function ToString() As String
+        Overrides Function ToString() As String
             Return _IDAppParam.ToString
         End Function
         ''' <summary>

@@ -183,11 +183,10 @@ Namespace Transport
 
 
         ''' <summary>
-        ''' Declared Overloads rather than Overrides, so it is reached only through a reference
-        ''' typed as JumpPages; a call through Object does not run it. Returns the ID as text, so 42
-        ''' gives "42".
+        ''' Declared Overrides, so it runs whatever the type of the reference. Returns the ID as
+        ''' text, so 42 gives "42".
         ''' </summary>
-        Public Overloads Function ToString() As String
+        Public Overrides Function ToString() As String
             Return _IDJumpPages.ToString
         End Function
 

@@ -234,7 +234,7 @@ End Sub
 ''' <summary>
 ''' Returns only the ID as text, so an object that was never loaded prints "0".
 ''' </summary>
-Public Overloads Function ToString() As String
+Public Overrides Function ToString() As String
     ToString = _IDMenuBar.ToString
 End Function
 ''' <summary>

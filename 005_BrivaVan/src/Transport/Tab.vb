@@ -128,11 +128,10 @@ Namespace Transport
             Validate()
         End Sub
         ''' <summary>
-        ''' Declared without Overrides, this hides the inherited ToString instead of overriding it.
-        ''' Only a call through a variable typed as Tab returns the ID text; a call through Object
-        ''' or the base type does not. IConvertible.ToString below returns the same text.
+        ''' Declared Overrides, so a call through Object or the base type also returns the ID
+        ''' text. IConvertible.ToString below returns the same text.
         ''' </summary>
-        Public Function ToString() As String
+        Public Overrides Function ToString() As String
             Return _IDTab.ToString
         End Function
         ''' <summary>
@@ -1208,7 +1207,7 @@ Namespace Transport
             Return Convert.ToSingle(_IDTab)
         End Function
 
-        Public Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
+        Public Overloads Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
             Return Convert.ToString(_IDTab)
         End Function
 

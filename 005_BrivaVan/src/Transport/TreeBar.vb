@@ -192,7 +192,7 @@ Namespace Transport
         ''' <summary>
         ''' Returns only the ID as text, so record 42 gives "42".
         ''' </summary>
-        Public Overloads Function ToString() As String
+        Public Overrides Function ToString() As String
             Return Me._IDTreeBar.ToString()
         End Function
 
