@@ -34,6 +34,7 @@ Public Class TransportRecordTests
     Public Sub APreviewBagWithoutADataSetIsReadOnly()
         Dim none As DataSet = Nothing
         Assert.True(WithProperties(New AppParam).ToPreviewBag(none).IsReadOnly)
+        Assert.True(WithProperties(New Applet).ToPreviewBag(none).IsReadOnly)
         Assert.True(WithProperties(New JumpPages).ToPreviewBag(none).IsReadOnly)
         Assert.True(WithProperties(New MenuBar).ToPreviewBag(none).IsReadOnly)
         Assert.True(WithProperties(New Tab).ToPreviewBag(none).IsReadOnly)

@@ -835,12 +835,11 @@ Public Class Applet
         Return ToPropertyBag
     End Function
     ''' <summary>
-    ''' Works like the dataset overload of ToPropertyBag, but the bag is built by CreatePreviewBag.
-    ''' With a null dataset the bag comes from CreatePropertyBag instead, so it has the editable
-    ''' layout.
+    ''' Works like the dataset overload of ToPropertyBag, but the bag is built by CreatePreviewBag,
+    ''' also with a null dataset, so it is read-only.
     ''' </summary>
     Public Overloads Function ToPreviewBag(ByRef dsApplet As System.Data.DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = Nothing, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
-        If dsApplet Is Nothing Then Return CreatePropertyBag(ToPreviewBag, Nothing, Nothing)
+        If dsApplet Is Nothing Then Return CreatePreviewBag(ToPreviewBag, True, Nothing, Nothing)
         Dim DataView As DataView
         Dim rowApplet As DataRowView
         Dim Result As Boolean = True
