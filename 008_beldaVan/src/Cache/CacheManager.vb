@@ -174,9 +174,6 @@ Namespace Cache
                 Dim tDV2 As New DataView(tDS.Tables(0))
                 tDV2.RowFilter = "aNumber=" & Value
                 If tDV2.Count > 0 Then
-                    ' Title is set before the row is copied, so the copy carries NATitle.
-                    If Value = -1 And Not NATitle Is Nothing Then tDV2.Item(0)("Title") = NATitle
-
                     Dim tempDS As New DataSet
                     ' Clone copies the schema only. LoadDataRow then adds the one matched row, and
                     ' False leaves it in the Added state instead of accepting changes.
@@ -184,6 +181,8 @@ Namespace Cache
                     tempDS.Tables(0).BeginLoadData()
                     tempDS.Tables(0).LoadDataRow(tDV2.Item(0).Row.ItemArray, False)
                     tempDS.Tables(0).EndLoadData()
+                    ' Title is set on the copy, so the cached data set keeps its own title.
+                    If Value = -1 And Not NATitle Is Nothing Then tempDS.Tables(0).Rows(0)("Title") = NATitle
 
                     Return tempDS
                 Else
