@@ -963,7 +963,7 @@ Namespace Core.Support
                 Select Case ForceCacheTime
                     Case 0
                     Case -1
-                        Application.Add(Key, tDataSet)
+                        Application.Set(Key, tDataSet)
                     Case Else
                         ' Expiry is absolute, ForceCacheTime minutes ahead; TimeSpan.Zero turns
                         ' sliding expiry off. A value of 0 builds the dataset without caching it,
@@ -1008,7 +1008,7 @@ Namespace Core.Support
                     ' Create a dataset to receive the reader data
                     tDataSet = convertCurrentReaderToDataSet(aSqlDataReader)
                     If ForceCacheTime = -1 Then
-                        Application.Add(Key, tDataSet)
+                        Application.Set(Key, tDataSet)
                     Else
                         ' In this overload ForceCacheTime counts seconds. The DataTable, DataSet,
                         ' object and StoreAllCache overloads count minutes.
@@ -1112,7 +1112,7 @@ Namespace Core.Support
 
                 ' The cached dataset is a copy, so later edits to aDataSet do not reach it.
                 If ForceCacheTime = -1 Then
-                    Application.Add(Key, tDataSet)
+                    Application.Set(Key, tDataSet)
                 Else
                     Context.Cache.Insert(Key, tDataSet, Nothing, DateTime.Now.AddMinutes(ForceCacheTime), TimeSpan.Zero)
                 End If
@@ -1144,7 +1144,7 @@ Namespace Core.Support
                 End If
 
                 If ForceCacheTime = -1 Then
-                    Application.Add(Key, anObject)
+                    Application.Set(Key, anObject)
                 Else
                     Context.Cache.Insert(Key, anObject, Nothing, DateTime.Now.AddMinutes(ForceCacheTime), TimeSpan.Zero)
                 End If
