@@ -483,8 +483,11 @@ Namespace Data
                 prmNew_IDConfigFields.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(prmNew_IDConfigFields)
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 New_IDConfigFields = CType(prmNew_IDConfigFields.Value, Integer)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -581,7 +584,7 @@ Namespace Data
 
 
         ''' <summary>
-        ''' There is no Try block here, so errors reach the caller directly. The caller must close
+        ''' Errors are passed on here, so they reach the caller directly. The caller must close
         ''' the reader, and that also closes the connection.
         ''' </summary>
         Public Function GetConfigFieldsPackTypeSR(ByVal ConfigTablesID As Integer) As SqlDataReader
@@ -593,7 +596,13 @@ Namespace Data
             prmConfigTablesID.Value = ConfigTablesID
             objCommand.Parameters.Add(prmConfigTablesID)
             objConnection.Open()
-            Dim objDataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim objDataReader As SqlDataReader
+            Try
+                objDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             Return objDataReader
 
@@ -636,8 +645,11 @@ Namespace Data
                 prmIDConfigFile.Value = IDConfigFile
                 objCommand.Parameters.Add(prmIDConfigFile)
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
