@@ -468,7 +468,7 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' There is no Catch, so errors reach the caller whatever ThrowErrors says. The caller must
+        ''' Errors are passed on, so they reach the caller whatever ThrowErrors says. The caller must
         ''' close the reader to release the connection.
         ''' </summary>
         Public Function GetConfigFileSR(ByVal ConfigID As Integer) As SqlDataReader
@@ -482,7 +482,13 @@ Namespace Data
             myCommand.Parameters.Add(parConfigID)
 
             myConnection.Open()
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return result
 
@@ -565,7 +571,13 @@ Namespace Data
             myCommand.Parameters.Add(parIDConfigFile)
 
             myConnection.Open()
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return result
 
@@ -590,7 +602,13 @@ Namespace Data
             myCommand.Parameters.Add(parConfig)
 
             myConnection.Open()
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return result
 
