@@ -403,8 +403,11 @@ Partial Public Class ConfigDB
 
             'Open the Connection and Execute Command
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
 
         Catch exp As Exception
             If ThrowErrors Then
@@ -706,8 +709,11 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(paramRelease)
 
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
             ' The flipped Release value is read from the output parameter after execution. 0 is
             ' also returned on failure.
             retVal = CInt(paramRelease.Value)
@@ -743,8 +749,11 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(param_New_IDConfigRoles)
 
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
             ' The new copy's ID comes back through @New_IDConfigRoles. 0 means the copy did not
             ' complete.
             retVal = CInt(param_New_IDConfigRoles.Value)
