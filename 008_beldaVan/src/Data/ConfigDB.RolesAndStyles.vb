@@ -39,7 +39,13 @@ Partial Public Class ConfigDB
             ' Because of CloseConnection, the connection stays open after this method returns and
             ' closes only when the caller closes the returned reader. A caller that never closes
             ' the reader keeps the connection open.
-            Dim SqlR As SqlDataReader = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim SqlR As SqlDataReader
+            Try
+                SqlR = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                SqlC.Close()
+                Throw
+            End Try
             Return SqlR
 
         Catch Ex As Exception
@@ -158,7 +164,13 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' The returned reader owns the open connection, and closing it closes the connection
             ' too.
-            Dim SqlR As SqlDataReader = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim SqlR As SqlDataReader
+            Try
+                SqlR = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                SqlC.Close()
+                Throw
+            End Try
             Return SqlR
 
         Catch Ex As Exception
@@ -666,7 +678,13 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' The caller owns the returned reader, and closing it is the only thing that closes
             ' this connection.
-            Dim SqlR As SqlDataReader = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim SqlR As SqlDataReader
+            Try
+                SqlR = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                SqlC.Close()
+                Throw
+            End Try
             Return SqlR
 
         Catch Ex As Exception
@@ -777,7 +795,13 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' The connection stays open until the caller closes this reader, because of
             ' CloseConnection.
-            Dim SqlR As SqlDataReader = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim SqlR As SqlDataReader
+            Try
+                SqlR = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                SqlC.Close()
+                Throw
+            End Try
             Return SqlR
 
         Catch Ex As Exception
