@@ -124,6 +124,7 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+                objConfigFields = Nothing
             End Try
 
             ' Still Nothing here if the reader found no row or an exception was handled.

@@ -414,6 +414,7 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(exc)
                 End If
+                objConfigMenu = Nothing
 
 
             End Try

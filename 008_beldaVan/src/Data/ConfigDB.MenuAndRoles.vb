@@ -493,6 +493,7 @@ Partial Public Class ConfigDB
             Else
                 ExceptionManager.Publish(exp)
             End If
+            returnValue = Nothing
         End Try
         Return (returnValue)
 
