@@ -563,17 +563,14 @@ Public MustInherit Class UnmanagedStateMachine
     ' For .NET state machines, the machine is put into its initial state on the first
     'call to SendMessage
 
-    Dim isFirstcall As Boolean
-
     ''' <summary>
-    ''' The first message puts the machine into its startup state, running its EnterState,
-    ''' before delivery. Shadows hides rather than overrides, so calls through a
+    ''' A message to a machine with no current state (the first, or one after a reset) puts
+    ''' it into its startup state, running its EnterState, before delivery. Shadows hides rather than overrides, so calls through a
     ''' StateMachineBase reference skip this.
     ''' </summary>
     Public Shadows Sub SendMessage(ByVal msg As Object, ByVal source As IMessageSource)
         If mCurrentState Is Nothing Then
             Me.SetState(mStartupState)
-            isFirstcall = True
         End If
         MyBase.SendMessage(msg, source)
     End Sub
