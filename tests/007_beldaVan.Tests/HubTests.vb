@@ -3,7 +3,7 @@ Imports TestDouble
 Imports Xunit
 
 ''' <summary>The connector's Hub against the web-service double, through the WSE proxies.</summary>
-Public Class HubTests
+Partial Public Class HubTests
     Implements IClassFixture(Of SiteFixture)
 
     Private ReadOnly _site As SiteFixture

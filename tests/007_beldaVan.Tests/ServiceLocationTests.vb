@@ -2,24 +2,14 @@ Imports beldaVan.Connector
 Imports TestDouble
 Imports Xunit
 
-''' <summary>Signing in to the web-service double at a location that names no port, with the port set apart.</summary>
-Public Class ServiceLocationTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private ReadOnly _site As SiteFixture
-
-    Public Sub New(ByVal site As SiteFixture)
-        _site = site
-    End Sub
+' Signing in to the web-service double at a location that names no port, with the port set apart.
+' A part of HubTests, so that it shares the double that HubTests starts.
+Partial Public Class HubTests
 
     <Fact>
     Public Sub SignsInOnThePortGivenApartFromTheLocation()
-        Dim settings As New AppSettings()
-        settings.TypeOfConnection = "WS"
+        Dim settings As AppSettings = NewSettings(Known.Password)
         settings.WSLocation = "http://127.0.0.1/"
-        settings.WSPort = _site.Port
-        settings.EmailAddress = Known.Email
-        settings.Password = Known.Password
 
         Assert.True(New Hub().AuthenticateUser(settings))
         Assert.Equal(Known.IDUsers, settings.IDUsers)
