@@ -100,8 +100,11 @@ Namespace Data
 			cmd.Parameters.Add(paramConfigID)
 
 			cn.Open()
-			cmd.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cmd.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 
 			' The output value is read only after ExecuteNonQuery has finished, once the procedure
 			' has filled it. Both a missing value and DBNull fall through to the 0 result.
@@ -157,8 +160,11 @@ Namespace Data
 				cmd.Parameters.Add(param)
 
 				cn.Open()
-				cmd.ExecuteNonQuery()
-				cn.Close()
+				Try
+					cmd.ExecuteNonQuery()
+				Finally
+					cn.Close()
+				End Try
 			Catch ex As Exception
 				If ThrowErrors Then
 					RaiseError(Me, ex)
@@ -218,27 +224,29 @@ Namespace Data
 				Dim objConfigSettings As beldaVan.Transport.ConfigSettings
 
 				' With no matching row the result stays Nothing.
-				If Not dr Is Nothing AndAlso dr.Read Then
-					objConfigSettings = New beldaVan.Transport.ConfigSettings()
+				Try
+					If Not dr Is Nothing AndAlso dr.Read Then
+						objConfigSettings = New beldaVan.Transport.ConfigSettings()
 
-					objConfigSettings.IDConfigSettings = CInt(dr.Item("IDConfigSettings"))
-					objConfigSettings.ConfigID = CInt(dr.Item("ConfigID"))
-					objConfigSettings.Title = CType(dr.Item("Title"), String)
-					objConfigSettings.Name = CType(dr.Item("Name"), String)
-					objConfigSettings.Description = CType(dr.Item("Description"), String)
-					objConfigSettings.cTypes = CInt(dr.Item("cType"))
-					objConfigSettings.aValue = CType(dr.Item("aValue"), String)
-					objConfigSettings.Release = CInt(dr.Item("Release"))
-					objConfigSettings.LastUpdated = CDate(dr.Item("LastUpdated"))
-					objConfigSettings.Required = CInt(dr.Item("Required"))
-					objConfigSettings.IsNewer = CInt(dr.Item("IsNew"))
-					objConfigSettings.SectionID = CInt(dr.Item("SectionID"))
-					objConfigSettings.SectionType = CInt(dr.Item("SectionType"))
-					objConfigSettings.SectionPortalID = CInt(dr.Item("SectionPortalID"))
-				End If
-
-				' Because of CloseConnection, closing the reader also closes the connection.
-				If Not dr Is Nothing Then dr.Close()
+						objConfigSettings.IDConfigSettings = CInt(dr.Item("IDConfigSettings"))
+						objConfigSettings.ConfigID = CInt(dr.Item("ConfigID"))
+						objConfigSettings.Title = CType(dr.Item("Title"), String)
+						objConfigSettings.Name = CType(dr.Item("Name"), String)
+						objConfigSettings.Description = CType(dr.Item("Description"), String)
+						objConfigSettings.cTypes = CInt(dr.Item("cType"))
+						objConfigSettings.aValue = CType(dr.Item("aValue"), String)
+						objConfigSettings.Release = CInt(dr.Item("Release"))
+						objConfigSettings.LastUpdated = CDate(dr.Item("LastUpdated"))
+						objConfigSettings.Required = CInt(dr.Item("Required"))
+						objConfigSettings.IsNewer = CInt(dr.Item("IsNew"))
+						objConfigSettings.SectionID = CInt(dr.Item("SectionID"))
+						objConfigSettings.SectionType = CInt(dr.Item("SectionType"))
+						objConfigSettings.SectionPortalID = CInt(dr.Item("SectionPortalID"))
+					End If
+				Finally
+					' Because of CloseConnection, closing the reader also closes the connection.
+					If Not dr Is Nothing Then dr.Close()
+				End Try
 
 				Return objConfigSettings
 
@@ -383,8 +391,11 @@ Namespace Data
 				cmd.Parameters.Add(paramSectionPortalID)
 
 				cn.Open()
-				cmd.ExecuteNonQuery()
-				cn.Close()
+				Try
+					cmd.ExecuteNonQuery()
+				Finally
+					cn.Close()
+				End Try
 
 				' The new ID comes from the @IDConfigSettings output. A handled failure returns 0,
 				' which SaveConfigSettings reads as not saved.
@@ -463,8 +474,11 @@ Namespace Data
 				cmd.Parameters.Add(paramSectionPortalID)
 
 				cn.Open()
-				cmd.ExecuteNonQuery()
-				cn.Close()
+				Try
+					cmd.ExecuteNonQuery()
+				Finally
+					cn.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -495,8 +509,11 @@ Namespace Data
 				cmd.Parameters.Add(paramrelease)
 
 				cn.Open()
-				cmd.ExecuteNonQuery()
-				cn.Close()
+				Try
+					cmd.ExecuteNonQuery()
+				Finally
+					cn.Close()
+				End Try
 
 				' This returns the release value the procedure reports after flipping. A handled
 				' error also returns 0, the same as a flag of 0.
