@@ -42,8 +42,11 @@ Namespace Data
 
 
                 connection.Open()
-                cmd.ExecuteNonQuery()
-                connection.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    connection.Close()
+                End Try
 
             Catch ex As Exception
                 ' ThrowErrors picks the error route: the exception is either handed to RaiseError
@@ -111,9 +114,10 @@ Namespace Data
         ''' </code></remarks>
         Public Function GetSingleConfigTasksOBJ(ByVal IDConfigTasks As Integer) As ConfigTasks
 
-            ' This stays Nothing when no row matches, or when an error occurs before the object is
-            ' created.
+            ' This stays Nothing when no row matches, and is set back to Nothing when an error
+            ' occurs, so no half-filled object is returned.
             Dim objConfigTasks As ConfigTasks
+            Dim dr As SqlDataReader
 
             Try
                 Dim connection As SqlConnection
@@ -130,7 +134,7 @@ Namespace Data
                 connection.Open()
                 ' CommandBehavior.CloseConnection ties the connection's lifetime to the reader, so
                 ' closing the reader also closes this connection.
-                Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
                 If Not dr Is Nothing Then
                     ' Only the first row is read. With no matching row the object is never created
@@ -158,9 +162,6 @@ Namespace Data
 
                     End If
                 End If
-                ' Closing the reader is what closes the connection opened above, because of
-                ' CloseConnection.
-                If Not dr Is Nothing Then dr.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -168,6 +169,11 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+                objConfigTasks = Nothing
+            Finally
+                ' Closing the reader is what closes the connection opened above, because of
+                ' CloseConnection.
+                If Not dr Is Nothing Then dr.Close()
             End Try
 
             Return objConfigTasks
@@ -360,8 +366,11 @@ Namespace Data
                 ' The connection is opened only after every parameter is in place and closed right
                 ' after the call. It is held only while the procedure runs.
                 connection.Open()
-                cmd.ExecuteNonQuery()
-                connection.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    connection.Close()
+                End Try
 
                 ' SQL Server fills the output parameter only once ExecuteNonQuery has finished, so
                 ' it must be read after the call. If the procedure leaves it NULL, converting
@@ -512,8 +521,11 @@ Namespace Data
                 cmd.Parameters.Add(paramConfigFileID)
 
                 connection.Open()
-                cmd.ExecuteNonQuery()
-                connection.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    connection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -570,8 +582,11 @@ Namespace Data
                 cmd.Parameters.Add(paramNew_IDConfigTasks)
 
                 connection.Open()
-                cmd.ExecuteNonQuery()
-                connection.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    connection.Close()
+                End Try
 
                 ' The new record's id is only available from the output parameter after execution.
                 ' A NULL there fails the conversion to Integer, and the catch turns it into the
@@ -854,8 +869,11 @@ Namespace Data
                 cmd.Parameters.Add(paramIDConfigTaskLink)
 
                 connection.Open()
-                cmd.ExecuteNonQuery()
-                connection.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    connection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
