@@ -72,8 +72,11 @@ ByVal PortalID As Integer, ByVal ParentTaskID As Integer, ByVal ConfigTasksID As
             cmd.Parameters.Add(pmLastUpdated)
 
             cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' The output value is read only after ExecuteNonQuery has run. If the procedure leaves
             ' it NULL, the implicit conversion to Integer throws.
@@ -138,8 +141,11 @@ ByVal IDConfigTaskLink As Integer, ByVal PortalID As Integer, ByVal ParentTaskID
                 cmd.Parameters.Add(pmLastUpdated)
 
                 cn.Open()
-                cmd.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
             Catch exp As Exception
                 ' ThrowErrors selects between RaiseError and publishing through ExceptionManager.
@@ -175,8 +181,11 @@ ByVal IDConfigTaskLink As Integer, ByVal PortalID As Integer, ByVal ParentTaskID
             cmd.Parameters.Add(pmRelease)
 
             cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             Return pmRelease.Value
 
@@ -197,8 +206,11 @@ ByVal IDConfigTaskLink As Integer, ByVal PortalID As Integer, ByVal ParentTaskID
             cmd.Parameters.Add(pmNewIDConfigTaskLink)
 
             cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             Return pmNewIDConfigTaskLink.Value
 
@@ -234,7 +246,12 @@ ByVal IDConfigTaskLink As Integer, ByVal PortalID As Integer, ByVal ParentTaskID
             cn.Open()
 
             Dim dr As SqlClient.SqlDataReader
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
             Return dr
 
@@ -379,8 +396,11 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
             cmd.Parameters.Add(pmIsUnique)
 
             cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             Return pmIsUnique.Value
 
@@ -406,8 +426,11 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
                 cmd.Parameters.Add(pmIDConfigPages)
 
                 cn.Open()
-                cmd.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
             Catch exp As Exception
                 If ThrowErrors Then
@@ -460,6 +483,7 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
         Public Function GetSingleConfigPagesOBJ(ByVal IDConfigPages As Integer) As ConfigPages
 
             Dim objConfigPages As ConfigPages
+            Dim dr As SqlClient.SqlDataReader
 
             Try
 
@@ -474,7 +498,6 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
 
                 cn.Open()
 
-                Dim dr As SqlClient.SqlDataReader
                 dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
                 If Not dr Is Nothing Then
@@ -499,6 +522,8 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
                 If Not dr Is Nothing Then dr.Close()
 
             Catch exp As Exception
+                If Not dr Is Nothing Then dr.Close()
+                objConfigPages = Nothing
                 If ThrowErrors Then
                     RaiseError(Me, exp)
                 Else
@@ -654,8 +679,11 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
                 cmd.Parameters.Add(pmIsValid)
 
                 cn.Open()
-                cmd.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
                 ReturnValue = pmRetVal.Value
 
@@ -736,8 +764,11 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
                 cmd.Parameters.Add(pmIsValid)
 
                 cn.Open()
-                cmd.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
             Catch exp As Exception
                 If ThrowErrors Then
