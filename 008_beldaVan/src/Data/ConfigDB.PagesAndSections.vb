@@ -10,23 +10,24 @@ Namespace Data
             ' The result stays True unless the handler runs.
             UpdateConfigPagesShort = True
             Try
-                Dim objConnection As New SqlConnection(ConnectionString)
-                Dim objCommand As New SqlCommand("lgk_UpdateConfigPagesShort", objConnection)
-                objCommand.CommandType = CommandType.StoredProcedure
-                With objCommand.Parameters
-                    .Add(New SqlParameter("@IDConfigPages", SqlDbType.Int, 4)).Value = IDConfigPages
-                    .Add(New SqlParameter("@tabIndex", SqlDbType.Int, 4)).Value = tabIndex
-                    .Add(New SqlParameter("@tabid", SqlDbType.Int, 4)).Value = tabid
-                    .Add(New SqlParameter("@elid", SqlDbType.Int, 4)).Value = elid
-                    ' The timestamp comes from the web server's local clock, not the database
-                    ' server's.
-                    .Add(New SqlParameter("@LastUpdated", SqlDbType.DateTime, 8)).Value = Now
-                    .Add(New SqlParameter("@IsValid", SqlDbType.Int, 4)).Value = IsValid
+                Using objConnection As New SqlConnection(ConnectionString)
+                    Dim objCommand As New SqlCommand("lgk_UpdateConfigPagesShort", objConnection)
+                    objCommand.CommandType = CommandType.StoredProcedure
+                    With objCommand.Parameters
+                        .Add(New SqlParameter("@IDConfigPages", SqlDbType.Int, 4)).Value = IDConfigPages
+                        .Add(New SqlParameter("@tabIndex", SqlDbType.Int, 4)).Value = tabIndex
+                        .Add(New SqlParameter("@tabid", SqlDbType.Int, 4)).Value = tabid
+                        .Add(New SqlParameter("@elid", SqlDbType.Int, 4)).Value = elid
+                        ' The timestamp comes from the web server's local clock, not the database
+                        ' server's.
+                        .Add(New SqlParameter("@LastUpdated", SqlDbType.DateTime, 8)).Value = Now
+                        .Add(New SqlParameter("@IsValid", SqlDbType.Int, 4)).Value = IsValid
 
-                End With
-                objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                    End With
+                    objConnection.Open()
+                    objCommand.ExecuteNonQuery()
+                    objConnection.Close()
+                End Using
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -42,18 +43,19 @@ Namespace Data
 
         Public Function FlipConfigPagesRelease(ByVal IDConfigPages As Integer) As Integer
             Try
-                Dim objConnection As New SqlConnection(ConnectionString)
-                Dim objCommand As New SqlCommand("lgk_FlipConfigPagesRelease", objConnection)
-                objCommand.CommandType = CommandType.StoredProcedure
-                objCommand.Parameters.Add(New SqlParameter("@IDConfigPages", SqlDbType.Int, 4)).Value = IDConfigPages
-                Dim FlipProp As SqlParameter = objCommand.Parameters.Add(New SqlParameter("@Release", SqlDbType.Int, 4))
-                FlipProp.Direction = ParameterDirection.Output
-                objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
-                ' The output value is converted to Integer on return. The handler also returns 0,
-                ' so a release value of 0 and a failure look the same to the caller.
-                Return FlipProp.Value
+                Using objConnection As New SqlConnection(ConnectionString)
+                    Dim objCommand As New SqlCommand("lgk_FlipConfigPagesRelease", objConnection)
+                    objCommand.CommandType = CommandType.StoredProcedure
+                    objCommand.Parameters.Add(New SqlParameter("@IDConfigPages", SqlDbType.Int, 4)).Value = IDConfigPages
+                    Dim FlipProp As SqlParameter = objCommand.Parameters.Add(New SqlParameter("@Release", SqlDbType.Int, 4))
+                    FlipProp.Direction = ParameterDirection.Output
+                    objConnection.Open()
+                    objCommand.ExecuteNonQuery()
+                    objConnection.Close()
+                    ' The output value is converted to Integer on return. The handler also returns 0,
+                    ' so a release value of 0 and a failure look the same to the caller.
+                    Return FlipProp.Value
+                End Using
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -66,17 +68,18 @@ Namespace Data
         End Function
         Public Function CopyConfigPages(ByVal IDConfigPages As Integer) As Integer
             Try
-                Dim objConnection As New SqlConnection(ConnectionString)
-                Dim objCommand As New SqlCommand("lgk_CopyConfigPages", objConnection)
-                objCommand.CommandType = CommandType.StoredProcedure
-                objCommand.Parameters.Add(New SqlParameter("@IDConfigPages", SqlDbType.Int, 4)).Value = IDConfigPages
-                Dim FlipProp As SqlParameter = objCommand.Parameters.Add(New SqlParameter("@New_IDConfigPages", SqlDbType.Int, 4))
-                FlipProp.Direction = ParameterDirection.Output
-                objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
-                ' This is the ID of the new copy made by the procedure. 0 is returned on failure.
-                Return FlipProp.Value
+                Using objConnection As New SqlConnection(ConnectionString)
+                    Dim objCommand As New SqlCommand("lgk_CopyConfigPages", objConnection)
+                    objCommand.CommandType = CommandType.StoredProcedure
+                    objCommand.Parameters.Add(New SqlParameter("@IDConfigPages", SqlDbType.Int, 4)).Value = IDConfigPages
+                    Dim FlipProp As SqlParameter = objCommand.Parameters.Add(New SqlParameter("@New_IDConfigPages", SqlDbType.Int, 4))
+                    FlipProp.Direction = ParameterDirection.Output
+                    objConnection.Open()
+                    objCommand.ExecuteNonQuery()
+                    objConnection.Close()
+                    ' This is the ID of the new copy made by the procedure. 0 is returned on failure.
+                    Return FlipProp.Value
+                End Using
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -176,23 +179,24 @@ Namespace Data
 
         End Function
         Public Function IsConfigSectionsUnique(ByVal Name As String, ByVal Code As String, ByVal EnumValue As Integer, ByVal IDConfigSections As Integer) As Integer
-            Dim objConnection As New SqlConnection(ConnectionString)
-            Dim objCommand As New SqlCommand("lgk_IsConfigSectionsUnique", objConnection)
-            objCommand.CommandType = CommandType.StoredProcedure
-            ' NVarChar with size 50: a longer Name or Code is cut to 50 characters before the
-            ' uniqueness check runs.
-            objCommand.Parameters.Add(New SqlParameter("@Name", SqlDbType.NVarChar, 50)).Value = Name
-            objCommand.Parameters.Add(New SqlParameter("@Code", SqlDbType.NVarChar, 50)).Value = Code
-            objCommand.Parameters.Add(New SqlParameter("@EnumValue", SqlDbType.Int, 4)).Value = EnumValue
-            objCommand.Parameters.Add(New SqlParameter("@IDConfigSections", SqlDbType.Int, 4)).Value = IDConfigSections
-            Dim IsUnique As SqlParameter = objCommand.Parameters.Add(New SqlParameter("@IsUnique", SqlDbType.Int, 4))
-            IsUnique.Direction = ParameterDirection.Output
-            objConnection.Open()
-            objCommand.ExecuteNonQuery()
-            objConnection.Close()
-            ' This method has no handler, so database and conversion errors reach the caller
-            ' whatever ThrowErrors says.
-            Return IsUnique.Value
+            Using objConnection As New SqlConnection(ConnectionString)
+                Dim objCommand As New SqlCommand("lgk_IsConfigSectionsUnique", objConnection)
+                objCommand.CommandType = CommandType.StoredProcedure
+                ' NVarChar with size 50: a longer Name or Code is cut to 50 characters before the
+                ' uniqueness check runs.
+                objCommand.Parameters.Add(New SqlParameter("@Name", SqlDbType.NVarChar, 50)).Value = Name
+                objCommand.Parameters.Add(New SqlParameter("@Code", SqlDbType.NVarChar, 50)).Value = Code
+                objCommand.Parameters.Add(New SqlParameter("@EnumValue", SqlDbType.Int, 4)).Value = EnumValue
+                objCommand.Parameters.Add(New SqlParameter("@IDConfigSections", SqlDbType.Int, 4)).Value = IDConfigSections
+                Dim IsUnique As SqlParameter = objCommand.Parameters.Add(New SqlParameter("@IsUnique", SqlDbType.Int, 4))
+                IsUnique.Direction = ParameterDirection.Output
+                objConnection.Open()
+                objCommand.ExecuteNonQuery()
+                objConnection.Close()
+                ' This method has no handler, so database and conversion errors reach the caller
+                ' whatever ThrowErrors says.
+                Return IsUnique.Value
+            End Using
         End Function
 
         Public Function DeleteConfigSections(ByVal IDConfigSections As Integer) As Boolean
@@ -200,13 +204,14 @@ Namespace Data
             ' still reports True when the procedure raises no error.
             DeleteConfigSections = True
             Try
-                Dim objConnection As New SqlConnection(ConnectionString)
-                Dim objCommand As New SqlCommand("lgk_DeleteConfigSections", objConnection)
-                objCommand.CommandType = CommandType.StoredProcedure
-                objCommand.Parameters.Add(New SqlParameter("@IDConfigSections", SqlDbType.Int, 4)).Value = IDConfigSections
-                objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Using objConnection As New SqlConnection(ConnectionString)
+                    Dim objCommand As New SqlCommand("lgk_DeleteConfigSections", objConnection)
+                    objCommand.CommandType = CommandType.StoredProcedure
+                    objCommand.Parameters.Add(New SqlParameter("@IDConfigSections", SqlDbType.Int, 4)).Value = IDConfigSections
+                    objConnection.Open()
+                    objCommand.ExecuteNonQuery()
+                    objConnection.Close()
+                End Using
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -252,54 +257,55 @@ Namespace Data
                 objConnection.Open()
                 ' Closing the reader below also closes the connection, because of
                 ' CommandBehavior.CloseConnection.
-                Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Dim objConfigSections As Transport.ConfigSections
-                If dr Is Nothing = False Then
-                    ' Only the first row is read. If no row comes back, objConfigSections is never
-                    ' assigned and Nothing is returned.
-                    If dr.Read Then
-                        objConfigSections = New Transport.ConfigSections
-                        ' Each column is assigned straight to a typed property. A NULL in any
-                        ' column fails that conversion and sends the whole call to the handler.
-                        objConfigSections.IDConfigSections = dr("IDConfigSections")
-                        objConfigSections.ConfigID = dr("ConfigID")
-                        objConfigSections.Title = dr("Title")
-                        objConfigSections.Name = dr("Name")
-                        objConfigSections.Code = dr("Code")
-                        objConfigSections.EnumValue = dr("EnumValue")
-                        objConfigSections.ConfigLink = dr("ConfigLink")
-                        objConfigSections.TitleField = dr("TitleField")
-                        objConfigSections.SearchField = dr("SearchField")
-                        objConfigSections.DescField = dr("DescField")
-                        objConfigSections.FromField = dr("FromField")
-                        objConfigSections.OrderBy = dr("OrderBy")
-                        objConfigSections.PortalField = dr("PortalField")
-                        objConfigSections.IDField = dr("IDField")
-                        objConfigSections.Release = dr("Release")
-                        objConfigSections.LastUpdated = dr("LastUpdated")
-                        objConfigSections.UseCTabIndex = dr("UseCTabIndex")
-                        objConfigSections.UseCTabID = dr("UseCTabID")
-                        objConfigSections.UseStartDir = dr("UseStartDir")
-                        objConfigSections.DefaultIcon = dr("DefaultIcon")
-                        objConfigSections.Description = dr("Description")
-                        objConfigSections.GlobalType = dr("GlobalType")
-                        objConfigSections.RecordStats = dr("RecordStats")
-                        objConfigSections.TreeField = dr("TreeField")
-                        objConfigSections.ListField = dr("ListField")
-                        objConfigSections.DateField = dr("DateField")
-                        objConfigSections.ImageField = dr("ImageField")
-                        objConfigSections.CacheData = dr("CacheData")
-                        objConfigSections.AuthField = dr("AuthField")
-                        objConfigSections.PrintSrc = dr("PrintSrc")
-                        objConfigSections.ConfigTablesID = dr("ConfigTablesID")
-                        objConfigSections.PanelSrc = dr("PanelSrc")
-                        objConfigSections.XMLSrc = dr("XMLSrc")
-                        objConfigSections.ReleaseVal = dr("ReleaseVal")
-                        objConfigSections.EditLink = dr("EditLink")
+                Using dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                    Dim objConfigSections As Transport.ConfigSections
+                    If dr Is Nothing = False Then
+                        ' Only the first row is read. If no row comes back, objConfigSections is never
+                        ' assigned and Nothing is returned.
+                        If dr.Read Then
+                            objConfigSections = New Transport.ConfigSections
+                            ' Each column is assigned straight to a typed property. A NULL in any
+                            ' column fails that conversion and sends the whole call to the handler.
+                            objConfigSections.IDConfigSections = dr("IDConfigSections")
+                            objConfigSections.ConfigID = dr("ConfigID")
+                            objConfigSections.Title = dr("Title")
+                            objConfigSections.Name = dr("Name")
+                            objConfigSections.Code = dr("Code")
+                            objConfigSections.EnumValue = dr("EnumValue")
+                            objConfigSections.ConfigLink = dr("ConfigLink")
+                            objConfigSections.TitleField = dr("TitleField")
+                            objConfigSections.SearchField = dr("SearchField")
+                            objConfigSections.DescField = dr("DescField")
+                            objConfigSections.FromField = dr("FromField")
+                            objConfigSections.OrderBy = dr("OrderBy")
+                            objConfigSections.PortalField = dr("PortalField")
+                            objConfigSections.IDField = dr("IDField")
+                            objConfigSections.Release = dr("Release")
+                            objConfigSections.LastUpdated = dr("LastUpdated")
+                            objConfigSections.UseCTabIndex = dr("UseCTabIndex")
+                            objConfigSections.UseCTabID = dr("UseCTabID")
+                            objConfigSections.UseStartDir = dr("UseStartDir")
+                            objConfigSections.DefaultIcon = dr("DefaultIcon")
+                            objConfigSections.Description = dr("Description")
+                            objConfigSections.GlobalType = dr("GlobalType")
+                            objConfigSections.RecordStats = dr("RecordStats")
+                            objConfigSections.TreeField = dr("TreeField")
+                            objConfigSections.ListField = dr("ListField")
+                            objConfigSections.DateField = dr("DateField")
+                            objConfigSections.ImageField = dr("ImageField")
+                            objConfigSections.CacheData = dr("CacheData")
+                            objConfigSections.AuthField = dr("AuthField")
+                            objConfigSections.PrintSrc = dr("PrintSrc")
+                            objConfigSections.ConfigTablesID = dr("ConfigTablesID")
+                            objConfigSections.PanelSrc = dr("PanelSrc")
+                            objConfigSections.XMLSrc = dr("XMLSrc")
+                            objConfigSections.ReleaseVal = dr("ReleaseVal")
+                            objConfigSections.EditLink = dr("EditLink")
+                        End If
                     End If
-                End If
-                If dr Is Nothing = False Then dr.Close()
-                Return objConfigSections
+                    If dr Is Nothing = False Then dr.Close()
+                    Return objConfigSections
+                End Using
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
