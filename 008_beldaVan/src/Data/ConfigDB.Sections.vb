@@ -169,8 +169,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramEditLink)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' If the procedure leaves the output NULL, CInt fails on DBNull. The catch below
                 ' then turns that into the same 0 as any other failure.
@@ -345,8 +348,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramEditLink)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -388,8 +394,11 @@ Namespace Data
 
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' ConfigName is assigned before the ID is converted. If the ID output is NULL, the
                 ' caller's ConfigName may already be changed even though 0 is returned. A NULL
@@ -426,8 +435,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramRelease)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 Return CInt(paramRelease.Value)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -454,8 +466,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramenumValue)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 ' A NULL output, for example when the procedure finds nothing to report, makes
                 ' CInt throw. The catch then gives 0 instead of 1.
                 Return CInt(paramenumValue.Value) + 1
@@ -488,8 +503,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramNew_IDConfigSections)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 Return CInt(paramNew_IDConfigSections.Value)
             Catch ex As Exception
@@ -518,7 +536,12 @@ Namespace Data
 
             myConnection.Open()
             Dim result As SqlDataReader
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return result
         End Function
 
@@ -538,7 +561,12 @@ Namespace Data
 
             myConnection.Open()
             Dim result As SqlDataReader
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return result
         End Function
 
