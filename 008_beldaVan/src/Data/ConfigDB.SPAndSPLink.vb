@@ -34,7 +34,13 @@ Namespace Data
 
             ' CloseConnection ties the connection's lifetime to the reader. A caller that drops
             ' the reader without closing it keeps the connection open.
-            Dim myDR As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myDR As SqlDataReader
+            Try
+                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return myDR
 
@@ -60,8 +66,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDConfigSP)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -116,6 +125,7 @@ Namespace Data
         Public Function GetSingleConfigSPOBJ(ByVal IDConfigSP As Integer) As ConfigSP
 
             Dim objConfigSP As ConfigSP
+            Dim myDR As SqlDataReader
 
             Try
                 Dim myConnection As New SqlConnection(ConnectionString)
@@ -129,7 +139,7 @@ Namespace Data
 
                 myConnection.Open()
 
-                Dim myDR As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
                 If Not myDR Is Nothing Then
 
@@ -161,6 +171,7 @@ Namespace Data
                 End If
 
             Catch ex As Exception
+                If Not myDR Is Nothing Then myDR.Close()
                 If ThrowErrors = True Then
                     RaiseError(Me, ex)
                 Else
@@ -308,8 +319,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramspBody)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' The output value converts implicitly to Integer. If the procedure leaves it
                 ' NULL, the conversion throws and the catch returns 0.
@@ -383,8 +397,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramspBody)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -416,8 +433,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramNewIDConfigSP)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 Return paramNewIDConfigSP.Value
 
@@ -581,8 +601,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDConfigSPLink)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -613,8 +636,11 @@ Namespace Data
             myCommand.Parameters.Add(paramIDConfigSP)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
         End Sub
 
@@ -654,6 +680,7 @@ Namespace Data
         Public Function GetSingleConfigSPLinkOBJ(ByVal IDConfigSPLink As Integer) As ConfigSPLink
 
             Dim objConfigSPLink As ConfigSPLink
+            Dim myDR As SqlDataReader
 
             Try
 
@@ -668,7 +695,7 @@ Namespace Data
 
                 myConnection.Open()
 
-                Dim myDR As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
                 If Not myDR Is Nothing Then
                     If myDR.Read Then
@@ -691,6 +718,7 @@ Namespace Data
                 End If
 
             Catch ex As Exception
+                If Not myDR Is Nothing Then myDR.Close()
                 If ThrowErrors = True Then
                     RaiseError(Me, ex)
                 Else
@@ -810,8 +838,11 @@ Namespace Data
             myCommand.Parameters.Add(paramRelease)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             ' A NULL output value fails the implicit Integer conversion and throws to the caller.
             Return paramIDConfigSPLink.Value
