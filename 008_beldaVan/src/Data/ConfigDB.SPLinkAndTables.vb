@@ -45,8 +45,11 @@ Namespace Data
                 paramRelease.Value = Release
                 objCmd.Parameters.Add(paramRelease)
                 objCN.Open()
-                objCmd.ExecuteNonQuery()
-                objCN.Close()
+                Try
+                    objCmd.ExecuteNonQuery()
+                Finally
+                    objCN.Close()
+                End Try
             Catch ex As System.Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -73,8 +76,11 @@ Namespace Data
                 paramRelease.Direction = ParameterDirection.Output
                 objCmd.Parameters.Add(paramRelease)
                 objCN.Open()
-                objCmd.ExecuteNonQuery()
-                objCN.Close()
+                Try
+                    objCmd.ExecuteNonQuery()
+                Finally
+                    objCN.Close()
+                End Try
                 ' Output values are filled in only after ExecuteNonQuery returns, so this read
                 ' must follow the call. If the procedure leaves @Release as DBNull, CInt throws
                 ' and the method returns 0.
@@ -103,8 +109,11 @@ Namespace Data
             param_newIDConfigSPLink.Direction = ParameterDirection.Output
             objCmd.Parameters.Add(param_newIDConfigSPLink)
             objCN.Open()
-            objCmd.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCmd.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
             Return CInt(param_newIDConfigSPLink.Value)
         End Function
 
@@ -119,7 +128,12 @@ Namespace Data
             objCmd.CommandType = CommandType.StoredProcedure
             objCN.Open()
             Dim objDR As SqlDataReader
-            objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             Return objDR
         End Function
 
@@ -213,8 +227,11 @@ Namespace Data
             param1.Value = Math.Abs(CInt(IsTable))
             objCmd.Parameters.Add(param1)
             objCN.Open()
-            objCmd.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCmd.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -234,8 +251,11 @@ Namespace Data
             param1.Value = Math.Abs(CInt(IsTable))
             objCmd.Parameters.Add(param1)
             objCN.Open()
-            objCmd.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCmd.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
         End Sub
 
 #End Region
@@ -295,8 +315,11 @@ Namespace Data
             paramConfigSPID.Value = ConfigSPID
             objCmd.Parameters.Add(paramConfigSPID)
             objCN.Open()
-            objCmd.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCmd.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
         End Sub
 #End Region
 
@@ -476,8 +499,11 @@ Namespace Data
                 paramIDConfigTables.Value = IDConfigTables
                 objCmd.Parameters.Add(paramIDConfigTables)
                 objCN.Open()
-                objCmd.ExecuteNonQuery()
-                objCN.Close()
+                Try
+                    objCmd.ExecuteNonQuery()
+                Finally
+                    objCN.Close()
+                End Try
             Catch ex As System.Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -534,24 +560,27 @@ Namespace Data
                 Dim objDR As SqlDataReader
                 objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
                 If Not objDR Is Nothing Then
-                    If objDR.Read Then
-                        objConfigTable = New beldaVan.Transport.ConfigTables()
-                        objConfigTable.IDConfigTables = CInt(objDR("IDConfigTables"))
-                        objConfigTable.ConfigID = CInt(objDR("ConfigID"))
-                        objConfigTable.Title = CStr(objDR("Title"))
-                        objConfigTable.Name = CStr(objDR("Name"))
-                        objConfigTable.Translated = CInt(objDR("Translated"))
-                        objConfigTable.Logging = CInt(objDR("Logging"))
-                        objConfigTable.Release = CInt(objDR("Release"))
-                        objConfigTable.LastUpdated = CDate(objDR("LastUpdated"))
-                        objConfigTable.tblVersion = CInt(objDR("tblVersion"))
-                        objConfigTable.Description = CStr(objDR("Description"))
-                        objConfigTable.textImage = CBool(objDR("textImage"))
-                        objConfigTable.fileGroup = CStr(objDR("fileGroup"))
-                        objConfigTable.Clone = CInt(objDR("Clone"))
-                    End If
-                    ' Because of CloseConnection, closing the reader also closes the connection.
-                    objDR.Close()
+                    Try
+                        If objDR.Read Then
+                            objConfigTable = New beldaVan.Transport.ConfigTables()
+                            objConfigTable.IDConfigTables = CInt(objDR("IDConfigTables"))
+                            objConfigTable.ConfigID = CInt(objDR("ConfigID"))
+                            objConfigTable.Title = CStr(objDR("Title"))
+                            objConfigTable.Name = CStr(objDR("Name"))
+                            objConfigTable.Translated = CInt(objDR("Translated"))
+                            objConfigTable.Logging = CInt(objDR("Logging"))
+                            objConfigTable.Release = CInt(objDR("Release"))
+                            objConfigTable.LastUpdated = CDate(objDR("LastUpdated"))
+                            objConfigTable.tblVersion = CInt(objDR("tblVersion"))
+                            objConfigTable.Description = CStr(objDR("Description"))
+                            objConfigTable.textImage = CBool(objDR("textImage"))
+                            objConfigTable.fileGroup = CStr(objDR("fileGroup"))
+                            objConfigTable.Clone = CInt(objDR("Clone"))
+                        End If
+                    Finally
+                        ' Because of CloseConnection, closing the reader also closes the connection.
+                        objDR.Close()
+                    End Try
                 End If
             Catch ex As System.Exception
                 If Me.ThrowErrors Then
@@ -559,6 +588,7 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+                objConfigTable = Nothing
             End Try
             Return objConfigTable
         End Function
