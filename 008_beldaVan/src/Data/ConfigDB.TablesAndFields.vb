@@ -86,8 +86,11 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             ' If the procedure leaves the output NULL, CInt throws on DBNull and the catch path
             ' returns 0.
@@ -176,8 +179,11 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             isSuccessful = False
@@ -207,8 +213,11 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             Return CInt(myParmRelease.Value)
 
@@ -246,8 +255,11 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             Return CInt(myParmIDConfigFields.Value)
 
@@ -280,8 +292,11 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             Return CInt(myParmIDConfigTables.Value)
 
@@ -317,8 +332,11 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             ' If the procedure leaves @TableName as NULL, CStr throws on DBNull and the catch path
             ' returns "" instead.
@@ -352,8 +370,11 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             Return CInt(myParmTotalRecords.Value)
 
@@ -385,8 +406,11 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             Return CInt(myParmNew_IDConfigTables.Value)
 
@@ -421,7 +445,13 @@ Partial Public Class ConfigDB
             ' CloseConnection ties the connection to the reader. The caller owns the reader and
             ' must close it, and closing it is what closes the connection. On failure Nothing is
             ' returned, so callers check for it before reading.
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader = Nothing
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             ' Return the DataReader
             Return result
@@ -433,7 +463,7 @@ Partial Public Class ConfigDB
     End Function
 
     ''' <summary>
-    ''' Unlike the methods above, this has no Try, so any error reaches the caller directly and
+    ''' Unlike the methods above, this catches no error, so any error reaches the caller directly and
     ''' ThrowErrors is not consulted. The returned reader holds the connection through
     ''' CloseConnection and must be closed by the caller.
     ''' </summary>
@@ -454,14 +484,20 @@ Partial Public Class ConfigDB
         ' Execute the command.
         myConnection.Open()
 
-        Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim result As SqlDataReader = Nothing
+        Try
+            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
 
         ' Return the DataReader
         Return result
     End Function
 
     ''' <summary>
-    ''' No Try here either, so errors propagate. Fill opens the connection itself when it is closed
+    ''' No Try here, so errors propagate. Fill opens the connection itself when it is closed
     ''' and closes it again afterwards, which is why there is no explicit Open.
     ''' </summary>
     Public Function GetConfigTableFieldIDsDS(ByVal ConfigTablesID As Integer) As DataSet
@@ -551,7 +587,7 @@ Partial Public Class ConfigDB
     End Function
 
     ''' <summary>
-    ''' This and the next three Subs have no Try, so errors propagate to the caller and ThrowErrors
+    ''' This and the next three Subs catch no error, so errors propagate to the caller and ThrowErrors
     ''' is not consulted. Nothing is returned to confirm how many rows were affected.
     ''' </summary>
     Public Sub DeleteAllConfigFieldsFalse(ByVal ConfigTablesID As Integer)
@@ -570,8 +606,11 @@ Partial Public Class ConfigDB
 
         ' Execute the command.
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
     End Sub
 
@@ -591,8 +630,11 @@ Partial Public Class ConfigDB
 
         ' Execute the command.
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
     End Sub
 
@@ -612,8 +654,11 @@ Partial Public Class ConfigDB
 
         ' Execute the command.
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
     End Sub
 
@@ -633,8 +678,11 @@ Partial Public Class ConfigDB
 
         ' Execute the command.
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
     End Sub
 
@@ -763,8 +811,11 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             isSuccessful = False
