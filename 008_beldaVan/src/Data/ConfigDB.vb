@@ -70,8 +70,11 @@ Namespace Data
 
                 'Executing the Command
                 cn.Open()
-                cm.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cm.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
                 Return True
             Catch ex As Exception
@@ -162,7 +165,12 @@ Namespace Data
                 cn.Open()
                 ' CloseConnection ties the connection to the reader. The connection stays open
                 ' after return and is released only when the caller closes the returned reader.
-                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    cn.Close()
+                    Throw
+                End Try
 
                 Return dr
             Catch e As Exception
@@ -334,8 +342,11 @@ Namespace Data
 
             'Executing the transaction
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' The result is whatever lgk_IsConfigUnique writes to @IsUnique. A DBNull there makes
             ' the conversion to Integer throw.
@@ -499,8 +510,11 @@ Namespace Data
                 End With
 
                 cn.Open()
-                cm.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cm.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
                 Return True
             Catch e As Exception
@@ -556,25 +570,28 @@ Namespace Data
                 cn.Open()
                 Dim dr As SqlClient.SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
 
-                ' Only the first row is read. With no row, the function returns Nothing.
-                If Not dr Is Nothing AndAlso dr.Read Then
-                    objConfig = New Transport.Config()
-                    objConfig.IDConfig = dr("IDConfig")
-                    objConfig.Title = dr("Title")
-                    objConfig.Name = dr("Name")
-                    objConfig.PortalID = dr("PortalID")
-                    objConfig.Release = dr("Release")
-                    objConfig.LastUpdated = dr("LastUpdated")
-                    objConfig.Description = dr("Description")
-                    objConfig.MasterConfigID = dr("MasterConfigID")
-                    objConfig.qpGUID = dr("qpGUID")
-                    objConfig.cMajor = dr("cMajor")
-                    objConfig.cMinor = dr("cMinor")
-                    objConfig.cRev = dr("cRev")
-                End If
+                Try
+                    ' Only the first row is read. With no row, the function returns Nothing.
+                    If Not dr Is Nothing AndAlso dr.Read Then
+                        objConfig = New Transport.Config()
+                        objConfig.IDConfig = dr("IDConfig")
+                        objConfig.Title = dr("Title")
+                        objConfig.Name = dr("Name")
+                        objConfig.PortalID = dr("PortalID")
+                        objConfig.Release = dr("Release")
+                        objConfig.LastUpdated = dr("LastUpdated")
+                        objConfig.Description = dr("Description")
+                        objConfig.MasterConfigID = dr("MasterConfigID")
+                        objConfig.qpGUID = dr("qpGUID")
+                        objConfig.cMajor = dr("cMajor")
+                        objConfig.cMinor = dr("cMinor")
+                        objConfig.cRev = dr("cRev")
+                    End If
 
-                ' Because of CloseConnection, closing the reader also closes the connection.
-                If Not dr Is Nothing Then dr.Close()
+                Finally
+                    ' Because of CloseConnection, closing the reader also closes the connection.
+                    If Not dr Is Nothing Then dr.Close()
+                End Try
             Catch e As Exception
                 If ThrowErrors = True Then
                     RaiseError(Me, e)
@@ -596,7 +613,7 @@ Namespace Data
 
             Try
                 If objConfig.IDConfig <= 0 Then
-                    ' AddConfig has no Try of its own, so its exceptions are handled by the Catch
+                    ' AddConfig has no Catch of its own, so its exceptions are handled by the Catch
                     ' below.
                     result = AddConfig(objConfig.Title, objConfig.Name, objConfig.PortalID, objConfig.Release, objConfig.Description, objConfig.MasterConfigID, objConfig.qpGUID, objConfig.cMajor, objConfig.cMinor, objConfig.cRev)
                     ' The new key is written back into the caller's object, so a later save of the
@@ -716,8 +733,11 @@ Namespace Data
 
             'Executing the transaction
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' @IDConfig is an output parameter filled by lgk_AddConfig. If it comes back as
             ' DBNull, the conversion to Integer throws.
@@ -818,8 +838,11 @@ Namespace Data
                 End With
 
                 cn.Open()
-                cm.ExecuteNonQuery()
-                cn.Close()
+                Try
+                    cm.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                End Try
 
                 Return True
             Catch e As Exception
@@ -940,8 +963,13 @@ Namespace Data
             cn.Open()
             ' The returned reader owns an open connection; the caller must close it to release
             ' that connection.
-            Dim dr As SqlClient.SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
-            Return dr
+            Try
+                Dim dr As SqlClient.SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+                Return dr
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
         Public Function GetConfigOBJ(Optional ByVal PortalID As Integer = -1, Optional ByVal OnlyValue As Boolean = 0) As Transport.Config()
