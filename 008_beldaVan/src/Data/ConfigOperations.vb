@@ -115,7 +115,9 @@ Public Class ConfigOperations
             ' continues.
             For Each mDRV In mDV
                 count += 1
-                RaiseEvent ProgressEvent(count, "Copying files", mDV.Count, False)
+                Dim mCancel As Boolean = False
+                RaiseEvent ProgressEvent(count, "Copying files", mDV.Count, mCancel)
+                If mCancel Then Exit For
                 Try
                     If Not mDRV("FileIgnore") Then
                         Dim mForce As Boolean = _ForceCopy
@@ -134,7 +136,7 @@ Public Class ConfigOperations
                             End If
                             If IO.Directory.Exists(_ConfigDirectory & "\" & mDRV("FilePath")) = False Then _
                                     IO.Directory.CreateDirectory(_ConfigDirectory & "\" & mDRV("FilePath"))
-                            IO.File.Copy(mSFilePath, mDFilePath, _ForceCopy)
+                            IO.File.Copy(mSFilePath, mDFilePath, mForce)
                         Else
                             RaiseEvent MissingFile(mSFilePath)
                         End If
@@ -160,8 +162,8 @@ Public Class ConfigOperations
 
     End Function
     ''' <summary>
-    ''' Deletes the configuration's files from the config folder. A file is kept when rows of
-    ''' another ConfigID list the same name and path.
+    ''' Deletes the configuration's files from the config folder. Unless ForceAllFiles is set, a
+    ''' file is kept when rows of another ConfigID list the same name and path.
     ''' </summary>
     Public Function RemoveConfig(ByVal ConfigID As Integer, Optional ByVal ForceAllFiles As Boolean = False, Optional ByVal tConfigDirectory As String = "") As ConfigCopyProgress
         Dim cc As ConfigCopyProgress = ConfigCopyProgress.AllSuccess
@@ -190,7 +192,9 @@ Public Class ConfigOperations
             If mMDS.Tables(0) Is Nothing = False AndAlso mMDS.Tables(0).Rows.Count > 0 Then mMDV = New DataView(mMDS.Tables(0)) Else mMDV = Nothing
             For Each mDRV In mDV
                 count += 1
-                RaiseEvent ProgressEvent(count, "Removing files", mDV.Count, False)
+                Dim mCancel As Boolean = False
+                RaiseEvent ProgressEvent(count, "Removing files", mDV.Count, mCancel)
+                If mCancel Then Exit For
                 Try
                     If Not mDRV("FileIgnore") Then
                         Dim mForce As Boolean = ForceAllFiles
@@ -198,7 +202,7 @@ Public Class ConfigOperations
 
                         If IO.File.Exists(mSFilePath) Then
                             Dim mDeleteFile As Boolean = True
-                            If IsNothing(mMDV) = False Then
+                            If IsNothing(mMDV) = False AndAlso mForce = False Then
                                 ' Single quotes are doubled for RowFilter literals, e.g. O'Neil
                                 ' becomes 'O''Neil'.
                                 mMDV.RowFilter = "FileName='" & Replace(mDRV("FileName").ToString(), "'", "''") & "' AND FilePath='" & Replace(mDRV("FilePath").ToString(), "'", "''") & "'"
