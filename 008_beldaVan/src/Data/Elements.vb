@@ -270,8 +270,11 @@ Namespace Data
                 ' The connection is opened only after every parameter is built, so it is held just
                 ' for the execute.
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
@@ -340,8 +343,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramElStatus)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
@@ -373,8 +379,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramPortalID)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 ' When ThrowErrors is set, the exception goes to RaiseError instead of being
@@ -409,8 +418,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramDoesExists)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' CBool throws on DBNull.Value, so a NULL output lands in the catch block. The
                 ' result is then False, or a RaiseError call.
@@ -445,8 +457,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramRelease)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' A NULL @Release makes CInt throw, so it is handled as a failure.
                 ReturnVal = CInt(paramRelease.Value)
@@ -491,8 +506,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramtheCount)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' A NULL @theCount makes CInt throw, so it is handled as a failure and not as zero
                 ' rows.
@@ -532,8 +550,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramNewIDElements)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' A NULL new ID makes CInt throw, so it is handled as a failure and 0 is returned.
                 ReturnVal = CInt(paramNewIDElements.Value)
@@ -582,8 +603,14 @@ Namespace Data
                 myConnection.Open()
                 ' With CommandBehavior.CloseConnection, the connection stays open until the caller
                 ' closes the reader, and closing the reader also closes the connection. The
-                ' connection is therefore not closed here.
-                Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                ' connection is therefore closed here only if ExecuteReader fails.
+                Dim result As SqlDataReader
+                Try
+                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
                 ReturnVal = result
 
             Catch ex As Exception
