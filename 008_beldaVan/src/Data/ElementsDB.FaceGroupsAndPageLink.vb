@@ -86,8 +86,11 @@ Namespace Data
                 ocm.Parameters.Add(parameterSkinsID)
 
                 ocn.Open()
-                ocm.ExecuteNonQuery()
-                ocn.Close()
+                Try
+                    ocm.ExecuteNonQuery()
+                Finally
+                    ocn.Close()
+                End Try
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -122,8 +125,11 @@ Namespace Data
                 ocm.Parameters.Add(parameterRelease)
 
                 ocn.Open()
-                ocm.ExecuteNonQuery()
-                ocn.Close()
+                Try
+                    ocm.ExecuteNonQuery()
+                Finally
+                    ocn.Close()
+                End Try
                 ' If the procedure leaves @Release NULL, CInt of DBNull throws. The Catch block
                 ' then turns that into the 0 failure result.
                 intReturn = CInt(parameterRelease.Value)
@@ -163,8 +169,11 @@ Namespace Data
                 ocm.Parameters.Add(parameterIDFaceGroups)
 
                 ocn.Open()
-                ocm.ExecuteNonQuery()
-                ocn.Close()
+                Try
+                    ocm.ExecuteNonQuery()
+                Finally
+                    ocn.Close()
+                End Try
                 ' A NULL output ID makes CInt throw. That lands in the Catch block and yields 0,
                 ' the same as a failed call.
                 intReturn = CInt(parameterIDFaceGroups.Value)
@@ -195,8 +204,11 @@ Namespace Data
                 ocm.Parameters.Add(parameterNew_IDFaceGroups)
 
                 ocn.Open()
-                ocm.ExecuteNonQuery()
-                ocn.Close()
+                Try
+                    ocm.ExecuteNonQuery()
+                Finally
+                    ocn.Close()
+                End Try
                 intReturn = CInt(parameterNew_IDFaceGroups.Value)
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -233,7 +245,12 @@ Namespace Data
 
                 ocn.Open()
                 Dim dr As SqlDataReader
-                dr = ocm.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    dr = ocm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    ocn.Close()
+                    Throw
+                End Try
                 Return dr
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -371,8 +388,11 @@ Namespace Data
                 parameterIDPageLink.Value = IDPageLink
                 ocm.Parameters.Add(parameterIDPageLink)
                 ocn.Open()
-                ocm.ExecuteNonQuery()
-                ocn.Close()
+                Try
+                    ocm.ExecuteNonQuery()
+                Finally
+                    ocn.Close()
+                End Try
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -432,21 +452,24 @@ Namespace Data
 
                 ocn.Open()
                 Dim dr As SqlDataReader = ocm.ExecuteReader(CommandBehavior.CloseConnection)
-                If Not dr Is Nothing Then
-                    If dr.Read() Then
-                        objReturn = New beldaVan.Transport.PageLink
-                        objReturn.IDPageLink = CType(dr.Item("IDPageLink"), Integer)
-                        objReturn.PageChainsID = CType(dr.Item("PageChainsID"), Integer)
-                        objReturn.ElementsID = CType(dr.Item("ElementsID"), Integer)
-                        objReturn.Sort = CType(dr.Item("Sort"), Integer)
-                        objReturn.PageAverage = CType(dr.Item("PageAverage"), Integer)
-                        objReturn.Release = CType(dr.Item("Release"), Integer)
-                        objReturn.LastUpdated = CType(dr.Item("LastUpdated"), Date)
+                Try
+                    If Not dr Is Nothing Then
+                        If dr.Read() Then
+                            objReturn = New beldaVan.Transport.PageLink
+                            objReturn.IDPageLink = CType(dr.Item("IDPageLink"), Integer)
+                            objReturn.PageChainsID = CType(dr.Item("PageChainsID"), Integer)
+                            objReturn.ElementsID = CType(dr.Item("ElementsID"), Integer)
+                            objReturn.Sort = CType(dr.Item("Sort"), Integer)
+                            objReturn.PageAverage = CType(dr.Item("PageAverage"), Integer)
+                            objReturn.Release = CType(dr.Item("Release"), Integer)
+                            objReturn.LastUpdated = CType(dr.Item("LastUpdated"), Date)
 
+                        End If
                     End If
-                End If
-                ' Closing the reader also closes the connection because of CloseConnection.
-                If Not dr Is Nothing Then dr.Close()
+                Finally
+                    ' Closing the reader also closes the connection because of CloseConnection.
+                    If Not dr Is Nothing Then dr.Close()
+                End Try
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -597,8 +620,11 @@ Namespace Data
                 ocm.Parameters.Add(parameterLastUpdated)
 
                 ocn.Open()
-                ocm.ExecuteNonQuery()
-                ocn.Close()
+                Try
+                    ocm.ExecuteNonQuery()
+                Finally
+                    ocn.Close()
+                End Try
                 ' A NULL output ID makes the conversion throw, which the Catch block turns into 0.
                 intReturn = CType(parameterIDPageLink.Value, Integer)
             Catch ex As Exception
@@ -652,8 +678,11 @@ Namespace Data
                 ocm.Parameters.Add(parameterLastUpdated)
 
                 ocn.Open()
-                ocm.ExecuteNonQuery()
-                ocn.Close()
+                Try
+                    ocm.ExecuteNonQuery()
+                Finally
+                    ocn.Close()
+                End Try
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -685,8 +714,11 @@ Namespace Data
                 ocm.Parameters.Add(parameterRelease)
 
                 ocn.Open()
-                ocm.ExecuteNonQuery()
-                ocn.Close()
+                Try
+                    ocm.ExecuteNonQuery()
+                Finally
+                    ocn.Close()
+                End Try
                 ' A NULL @Release makes CInt throw. That exception lands in the Catch block and
                 ' gives the 0 result.
                 intReturn = CInt(parameterRelease.Value)
