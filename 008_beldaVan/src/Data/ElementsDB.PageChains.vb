@@ -31,8 +31,11 @@ Partial Public Class ElementsDB
 
 
             objCN.Open()
-            objCMD.ExecuteNonQuery()
-            objCN.Close()
+            Try
+                objCMD.ExecuteNonQuery()
+            Finally
+                objCN.Close()
+            End Try
             ' The output parameter carries the ID of the copy; 0 is returned on any error.
             CopyPageLink = CInt(pNewIDPageLink.Value)
         Catch ex As Exception
@@ -225,30 +228,34 @@ Partial Public Class ElementsDB
 
             Dim dr As SqlDataReader
             dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            If Not dr Is Nothing Then
-                ' Without a row the function returns Nothing, so callers must check for Nothing.
-                If dr.Read Then
-                    ' A DBNull in any of these columns makes the conversion fail; the catch then
-                    ' leaves the result as Nothing.
-                    GetSinglePageChainsOBJ = New PageChains()
-                    GetSinglePageChainsOBJ.IDPageChains = CInt(dr.Item("IDPageChains"))
-                    GetSinglePageChainsOBJ.CreatedByUsersID = CInt(dr.Item("CreatedByUsersID"))
-                    GetSinglePageChainsOBJ.CreatedDate = CDate(dr.Item("CreatedDate"))
-                    GetSinglePageChainsOBJ.Title = CStr(dr.Item("Title"))
-                    GetSinglePageChainsOBJ.AuthorizedRoles = CStr(dr.Item("AuthorizedRoles"))
-                    GetSinglePageChainsOBJ.IsAuto = CInt(dr.Item("IsAuto"))
-                    GetSinglePageChainsOBJ.Release = CInt(dr.Item("Release"))
-                    GetSinglePageChainsOBJ.LastUpdated = CDate(dr.Item("LastUpdated"))
-                    GetSinglePageChainsOBJ.PortalID = CInt(dr.Item("PortalID"))
+            Try
+                If Not dr Is Nothing Then
+                    ' Without a row the function returns Nothing, so callers must check for Nothing.
+                    If dr.Read Then
+                        ' A DBNull in any of these columns makes the conversion fail; the catch then
+                        ' leaves the result as Nothing.
+                        GetSinglePageChainsOBJ = New PageChains()
+                        GetSinglePageChainsOBJ.IDPageChains = CInt(dr.Item("IDPageChains"))
+                        GetSinglePageChainsOBJ.CreatedByUsersID = CInt(dr.Item("CreatedByUsersID"))
+                        GetSinglePageChainsOBJ.CreatedDate = CDate(dr.Item("CreatedDate"))
+                        GetSinglePageChainsOBJ.Title = CStr(dr.Item("Title"))
+                        GetSinglePageChainsOBJ.AuthorizedRoles = CStr(dr.Item("AuthorizedRoles"))
+                        GetSinglePageChainsOBJ.IsAuto = CInt(dr.Item("IsAuto"))
+                        GetSinglePageChainsOBJ.Release = CInt(dr.Item("Release"))
+                        GetSinglePageChainsOBJ.LastUpdated = CDate(dr.Item("LastUpdated"))
+                        GetSinglePageChainsOBJ.PortalID = CInt(dr.Item("PortalID"))
+                    End If
                 End If
-            End If
 
-            ' The reader is closed here so that CloseConnection also releases the connection
-            ' before returning.
-            If Not dr Is Nothing Then
-                dr.Close()
-            End If
+            Finally
+                ' The reader is closed here so that CloseConnection also releases the connection
+                ' before returning.
+                If Not dr Is Nothing Then
+                    dr.Close()
+                End If
+            End Try
         Catch ex As Exception
+            GetSinglePageChainsOBJ = Nothing
             If Me.ThrowErrors Then
                 Me.RaiseError(Me, ex)
             Else
@@ -424,10 +431,12 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            ' Execute the command
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                ' Execute the command
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
             ' The output parameter carries the new ID; if the procedure leaves it unset, CInt
             ' fails and the catch path returns 0.
             AddPageChains = CInt(paramIDPageChains.Value)
@@ -494,10 +503,12 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            ' Execute the command
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                ' Execute the command
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         Catch ex As Exception
             If Me.ThrowErrors Then
                 Me.RaiseError(Me, ex)
@@ -764,26 +775,30 @@ Partial Public Class ElementsDB
 
             Dim dr As SqlDataReader
             dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            If Not dr Is Nothing Then
-                ' Without a row the function returns Nothing, so callers must check for Nothing.
-                If dr.Read Then
-                    ' A DBNull in any of these columns makes the conversion fail; the catch then
-                    ' leaves the result as Nothing.
-                    GetSingleUserChainsOBJ = New UserChains()
-                    GetSingleUserChainsOBJ.IDUserChains = CInt(dr.Item("IDUserChains"))
-                    GetSingleUserChainsOBJ.PageChainsID = CInt(dr.Item("PageChainsID"))
-                    GetSingleUserChainsOBJ.UsersID = CInt(dr.Item("UsersID"))
-                    GetSingleUserChainsOBJ.TotalTime = CInt(dr.Item("TotalTime"))
-                    GetSingleUserChainsOBJ.Release = CInt(dr.Item("Release"))
-                    GetSingleUserChainsOBJ.LastUpdated = CDate(dr.Item("LastUpdated"))
+            Try
+                If Not dr Is Nothing Then
+                    ' Without a row the function returns Nothing, so callers must check for Nothing.
+                    If dr.Read Then
+                        ' A DBNull in any of these columns makes the conversion fail; the catch then
+                        ' leaves the result as Nothing.
+                        GetSingleUserChainsOBJ = New UserChains()
+                        GetSingleUserChainsOBJ.IDUserChains = CInt(dr.Item("IDUserChains"))
+                        GetSingleUserChainsOBJ.PageChainsID = CInt(dr.Item("PageChainsID"))
+                        GetSingleUserChainsOBJ.UsersID = CInt(dr.Item("UsersID"))
+                        GetSingleUserChainsOBJ.TotalTime = CInt(dr.Item("TotalTime"))
+                        GetSingleUserChainsOBJ.Release = CInt(dr.Item("Release"))
+                        GetSingleUserChainsOBJ.LastUpdated = CDate(dr.Item("LastUpdated"))
+                    End If
                 End If
-            End If
 
-            If Not dr Is Nothing Then
+            Finally
+                If Not dr Is Nothing Then
 
-                dr.Close()
-            End If
+                    dr.Close()
+                End If
+            End Try
         Catch ex As Exception
+            GetSingleUserChainsOBJ = Nothing
             If Me.ThrowErrors Then
                 Me.RaiseError(Me, ex)
             Else
