@@ -169,8 +169,11 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramLastUpdated)
 
             sqlConnection.Open()
-            sqlCMD.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlCMD.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
             ' The output ID is converted to Integer here. If the procedure leaves it NULL, the
             ' conversion throws and 0 is returned from the catch.
             Return paramIDUserChains.Value
@@ -242,8 +245,11 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramLastUpdated)
 
             sqlConnection.Open()
-            sqlCMD.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlCMD.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -276,8 +282,11 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramRelease)
 
             sqlConnection.Open()
-            sqlCMD.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlCMD.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
             ' Returns the release value the procedure sets after flipping it. 0 also comes back on
             ' any error.
@@ -310,8 +319,11 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramNewTasksID)
 
             sqlConnection.Open()
-            sqlCMD.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlCMD.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
             ' The copy's ID comes back through the output parameter @New_IDUserChains. 0 is
             ' returned on error.
@@ -417,8 +429,11 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramIDPageState)
 
             sqlConnection.Open()
-            sqlCMD.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlCMD.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -520,25 +535,28 @@ Partial Public Class ElementsDB
 
                 Dim objPageState As PageState
 
-                If (dr.Read()) Then
-                    objPageState = New PageState()
-                    objPageState.IDPageState = CType(dr("IDPageState"), Integer)
-                    objPageState.CreatedByUsersID = CType(dr("CreatedByUsersID"), Integer)
-                    objPageState.CreatedDate = CType(dr("CreatedDate"), DateTime)
-                    objPageState.UsersID = CType(dr("UsersID"), Integer)
-                    objPageState.ElementsID = CType(dr("ElementsID"), Integer)
-                    objPageState.ModulesID = CType(dr("ModulesID"), Integer)
-                    objPageState.Sort = CType(dr("Sort"), Integer)
-                    objPageState.psPaneName = CType(dr("psPaneName"), String)
-                    objPageState.psCollapsible = CType(dr("psCollapsible"), Integer)
-                    objPageState.psDockable = CType(dr("psDockable"), Integer)
-                    objPageState.Release = CType(dr("Release"), Integer)
-                    objPageState.LastUpdated = CType(dr("LastUpdated"), DateTime)
-                End If
+                Try
+                    If (dr.Read()) Then
+                        objPageState = New PageState()
+                        objPageState.IDPageState = CType(dr("IDPageState"), Integer)
+                        objPageState.CreatedByUsersID = CType(dr("CreatedByUsersID"), Integer)
+                        objPageState.CreatedDate = CType(dr("CreatedDate"), DateTime)
+                        objPageState.UsersID = CType(dr("UsersID"), Integer)
+                        objPageState.ElementsID = CType(dr("ElementsID"), Integer)
+                        objPageState.ModulesID = CType(dr("ModulesID"), Integer)
+                        objPageState.Sort = CType(dr("Sort"), Integer)
+                        objPageState.psPaneName = CType(dr("psPaneName"), String)
+                        objPageState.psCollapsible = CType(dr("psCollapsible"), Integer)
+                        objPageState.psDockable = CType(dr("psDockable"), Integer)
+                        objPageState.Release = CType(dr("Release"), Integer)
+                        objPageState.LastUpdated = CType(dr("LastUpdated"), DateTime)
+                    End If
 
-                If Not dr Is Nothing Then
-                    dr.Close()
-                End If
+                Finally
+                    If Not dr Is Nothing Then
+                        dr.Close()
+                    End If
+                End Try
 
                 ' This is Nothing when no row matches the ID, because objPageState is only created
                 ' after a successful Read.
@@ -723,8 +741,11 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramLastUpdated)
 
             sqlConnection.Open()
-            sqlCMD.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlCMD.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
             ' The output ID is converted to Integer on return. If the procedure leaves it NULL,
             ' the conversion throws and the catch below returns 0.
             Return paramIDPageState.Value
