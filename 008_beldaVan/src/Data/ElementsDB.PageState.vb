@@ -79,8 +79,11 @@ Namespace Data
                 cmd.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
             Catch ex As Exception
                 ' ThrowErrors defaults to True, which raises the ErrorMessage event. Otherwise the
                 ' exception goes to the central log through ExceptionManager. The caller gets no
@@ -115,8 +118,11 @@ Namespace Data
                 cmd.Parameters.Add(paramRelease)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' The output value is read only after execution. A NULL output cannot convert to
                 ' Integer, so it ends in the Catch and yields 0.
                 _result = paramRelease.Value
@@ -147,8 +153,11 @@ Namespace Data
                 cmd.Parameters.Add(paramNewIDPageState)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 _result = paramNewIDPageState.Value
             Catch ex As Exception
                 If ThrowErrors Then
@@ -187,8 +196,13 @@ Namespace Data
                 cmd.Parameters.Add(paramShowAll)
 
                 conn.Open()
-                Dim result As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                GetPageStateSR = result
+                Try
+                    Dim result As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                    GetPageStateSR = result
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -254,8 +268,13 @@ Namespace Data
                 cmd.Parameters.Add(paramIDPageState)
 
                 conn.Open()
-                Dim result As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                GetSinglePageState = result
+                Try
+                    Dim result As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                    GetSinglePageState = result
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
