@@ -333,8 +333,11 @@ Namespace Data
                 ' Nothing reaches the database before ExecuteNonQuery. An exception while building
                 ' the parameters therefore writes no row and still returns zero.
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' If the procedure leaves the output unset, its value is DBNull and CInt throws
                 ' InvalidCastException. That exception is caught below, so the method then returns
