@@ -184,8 +184,13 @@ Namespace Data
                 objConnection.Open()
                 ' CloseConnection ties the connection to the reader: closing or disposing the
                 ' reader is what closes this connection, so the caller owns that step.
-                Dim dataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dataReader
+                Try
+                    Dim dataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                    Return dataReader
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -314,8 +319,13 @@ Namespace Data
                 objConnection.Open()
                 ' The caller owns the returned reader and must close it to release the connection;
                 ' Nothing comes back when the command failed without raising.
-                Dim dataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dataReader
+                Try
+                    Dim dataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                    Return dataReader
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -378,8 +388,13 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam1)
 
                 objConnection.Open()
-                Dim dataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dataReader
+                Try
+                    Dim dataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                    Return dataReader
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -415,8 +430,11 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -454,8 +472,11 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -491,8 +512,11 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -528,8 +552,11 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -565,8 +592,11 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
