@@ -17,7 +17,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySkinsID(ByVal PortalID As Integer, ByVal SkinsID As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -58,6 +58,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -71,7 +72,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByFacesID(ByVal PortalID As Integer, ByVal FacesID As Integer) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -101,6 +102,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -115,7 +117,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCHeader(ByVal PortalID As Integer, ByVal ElColHeader As String, ByVal ElColAHeader As Integer, ByVal ElColVHeader As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -157,6 +159,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -170,7 +173,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCCenter(ByVal PortalID As Integer, ByVal ElColCenter As String, ByVal ElColACenter As Integer, ByVal ElColVCenter As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -212,6 +215,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -224,7 +228,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCLeft(ByVal PortalID As Integer, ByVal ElColLeft As String, ByVal ElColALeft As Integer, ByVal ElColVLeft As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -266,6 +270,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -278,7 +283,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCRight(ByVal PortalID As Integer, ByVal ElColRight As String, ByVal ElColARight As Integer, ByVal ElColVRight As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -320,6 +325,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -333,7 +339,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCFooter(ByVal PortalID As Integer, ByVal ElColFooter As String, ByVal ElColAFooter As Integer, ByVal ElColVFooter As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -375,6 +381,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -388,7 +395,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySHeader(ByVal PortalID As Integer, ByVal ElCSSHeader As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -428,6 +435,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -441,7 +449,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySFooter(ByVal PortalID As Integer, ByVal ElCSSFooter As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -475,6 +483,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -488,7 +497,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySLeft(ByVal PortalID As Integer, ByVal ElCSSLeft As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -522,6 +531,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -535,7 +545,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySCenter(ByVal PortalID As Integer, ByVal ElCSSCenter As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -569,6 +579,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -582,7 +593,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySRight(ByVal PortalID As Integer, ByVal ElCSSRight As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -616,6 +627,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -631,7 +643,7 @@ Namespace Data
             ByVal IDSkins As Integer _
             ) As Boolean
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
 
             Dim returncode As Boolean = True
 
@@ -657,6 +669,7 @@ Namespace Data
                 End If
                 returncode = False
             Finally
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -714,7 +727,8 @@ Namespace Data
 
             Dim objSkins As beldaVan.Transport.Skins = Nothing
 
-            Dim sqlCmd As SqlCommand
+            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlDR As SqlDataReader = Nothing
 
             Try
 
@@ -729,7 +743,7 @@ Namespace Data
                 sqlConnection.Open()
                 ' CloseConnection ties the connection to the reader, so closing the reader below
                 ' also closes the connection.
-                Dim sqlDR As SqlDataReader = sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+                sqlDR = sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
                 If Not sqlDR Is Nothing Then
                     ' Only the first row is read; any further rows in the result are ignored.
@@ -770,7 +784,8 @@ Namespace Data
                 End If
 
             Finally
-
+                If Not sqlDR Is Nothing Then sqlDR.Close()
+                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
             End Try
 
             Return objSkins
