@@ -112,8 +112,11 @@ Namespace Data
                 paramimgFile.Value = imgFile
                 comm.Parameters.Add(paramimgFile)
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' The output parameter is only filled after ExecuteNonQuery, so it must be read
                 ' after the call. A failure returns Nothing, which becomes 0 for this Integer
                 ' result.
@@ -185,8 +188,11 @@ Namespace Data
                 paramimgFile.Value = imgFile
                 comm.Parameters.Add(paramimgFile)
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 blnUpdateSkins = False
@@ -195,7 +201,7 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' Has no Try block, so database errors always reach the caller regardless of ThrowErrors.
+        ''' Catches no error, so database errors always reach the caller regardless of ThrowErrors.
         ''' Returns the release value that the stored procedure writes to its output parameter.
         ''' </summary>
         Public Function FlipSkinsRelease(ByVal IDSkins As Integer) As Integer
@@ -209,8 +215,11 @@ Namespace Data
             paramRelease.Direction = ParameterDirection.Output
             comm.Parameters.Add(paramRelease)
             conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             Return paramRelease.Value
         End Function
 
@@ -225,8 +234,11 @@ Namespace Data
             paramNEW_IDSkins.Direction = ParameterDirection.Output
             comm.Parameters.Add(paramNEW_IDSkins)
             conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             Return paramNEW_IDSkins.Value
         End Function
 
@@ -249,7 +261,12 @@ Namespace Data
             comm.Parameters.Add(paramShowAll)
             conn.Open()
             Dim dr As SqlDataReader
-            dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -288,7 +305,12 @@ Namespace Data
             comm.Parameters.Add(paramIDSkins)
             conn.Open()
             Dim dr As SqlDataReader
-            dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return dr
         End Function
 #End Region
@@ -308,8 +330,11 @@ Namespace Data
                 paramIDSkinStyles.Value = IDSkinStyles
                 comm.Parameters.Add(paramIDSkinStyles)
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 blnDeleteSkinStyles = False
@@ -355,20 +380,23 @@ Namespace Data
                 ' CommandBehavior.CloseConnection means closing the reader below also closes the
                 ' connection.
                 dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
-                ' Only the first row is read. Any further rows with the same key are ignored.
-                If Not dr Is Nothing Then
-                    If dr.Read Then
-                        objSkinStyles = New SkinStyles
-                        objSkinStyles.IDSkinStyles = dr("IDSkinStyles")
-                        objSkinStyles.SkinsID = dr("SkinsID")
-                        objSkinStyles.ConfigStylesID = dr("ConfigStylesID")
-                        objSkinStyles.Title = dr("Title")
-                        objSkinStyles.Name = dr("Name")
-                        objSkinStyles.Release = dr("Release")
-                        objSkinStyles.LastUpdated = dr("LastUpdated")
+                Try
+                    ' Only the first row is read. Any further rows with the same key are ignored.
+                    If Not dr Is Nothing Then
+                        If dr.Read Then
+                            objSkinStyles = New SkinStyles
+                            objSkinStyles.IDSkinStyles = dr("IDSkinStyles")
+                            objSkinStyles.SkinsID = dr("SkinsID")
+                            objSkinStyles.ConfigStylesID = dr("ConfigStylesID")
+                            objSkinStyles.Title = dr("Title")
+                            objSkinStyles.Name = dr("Name")
+                            objSkinStyles.Release = dr("Release")
+                            objSkinStyles.LastUpdated = dr("LastUpdated")
+                        End If
                     End If
-                End If
-                If Not dr Is Nothing Then dr.Close()
+                Finally
+                    If Not dr Is Nothing Then dr.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             End Try
@@ -454,8 +482,11 @@ Namespace Data
                 paramLastUpdated.Value = Now()
                 comm.Parameters.Add(paramLastUpdated)
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 Return paramIDSkinStyles.Value
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
@@ -495,8 +526,11 @@ Namespace Data
                 paramLastUpdated.Value = Now()
                 comm.Parameters.Add(paramLastUpdated)
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 blnUpdateSkinStyles = False
