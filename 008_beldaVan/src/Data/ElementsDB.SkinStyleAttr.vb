@@ -43,8 +43,11 @@ Namespace Data
                 cmd.Parameters.Add(paramNew_IDSkinStyles)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' The new key is returned. A failure below returns 0 instead.
                 Return paramNew_IDSkinStyles.Value
             Catch ex As Exception
@@ -82,7 +85,13 @@ Namespace Data
                 conn.Open()
                 ' CloseConnection ties the connection to the reader. The caller must close the
                 ' returned reader, or the connection stays open.
-                Dim dr As SqlDataReader = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
+                Try
+                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then
@@ -200,8 +209,11 @@ Namespace Data
                 cmd.Parameters.Add(paramIDSkinStyleAttr)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' True means only that the procedure ran without an exception. It is also True if
                 ' no row had that key.
                 Return returnValue
@@ -277,33 +289,36 @@ Namespace Data
                 If dr Is Nothing Then
                     Return returnObject
                 End If
-                ' With no matching row, nothing is created and the method returns Nothing.
-                If dr.Read Then
-                    ' The object exists before its fields are filled. If a column conversion
-                    ' fails, for example on a DBNull, the catch runs and the partly filled object
-                    ' is still returned at the end.
-                    returnObject = New Transport.SkinStyleAttr()
-                    ' Option Strict Off lets each column convert implicitly to the property type.
-                    ' A column whose value cannot convert raises an error here.
-                    returnObject.IDSkinStyleAttr = dr("IDSkinStyleAttr")
-                    returnObject.SkinStylesID = dr("SkinStylesID")
-                    returnObject.StyleType = dr("StyleType")
-                    returnObject.StyleName = dr("StyleName")
-                    returnObject.StyleAdjust = dr("StyleAdjust")
-                    returnObject.StyleColor = dr("StyleColor")
-                    returnObject.StyleFile = dr("StyleFile")
-                    returnObject.StyleValue = dr("StyleValue")
-                    returnObject.StyleDefinition = dr("StyleDefinition")
-                    returnObject.Release = dr("Release")
-                    returnObject.LastUpdated = dr("LastUpdated")
+                Try
+                    ' With no matching row, nothing is created and the method returns Nothing.
+                    If dr.Read Then
+                        ' The object exists before its fields are filled. If a column conversion
+                        ' fails, for example on a DBNull, the catch runs and Nothing is returned
+                        ' instead.
+                        returnObject = New Transport.SkinStyleAttr()
+                        ' Option Strict Off lets each column convert implicitly to the property type.
+                        ' A column whose value cannot convert raises an error here.
+                        returnObject.IDSkinStyleAttr = dr("IDSkinStyleAttr")
+                        returnObject.SkinStylesID = dr("SkinStylesID")
+                        returnObject.StyleType = dr("StyleType")
+                        returnObject.StyleName = dr("StyleName")
+                        returnObject.StyleAdjust = dr("StyleAdjust")
+                        returnObject.StyleColor = dr("StyleColor")
+                        returnObject.StyleFile = dr("StyleFile")
+                        returnObject.StyleValue = dr("StyleValue")
+                        returnObject.StyleDefinition = dr("StyleDefinition")
+                        returnObject.Release = dr("Release")
+                        returnObject.LastUpdated = dr("LastUpdated")
 
-                End If
-                ' The reader owns the connection through CloseConnection, so closing it here also
-                ' closes the connection.
-                If Not dr Is Nothing Then dr.Close()
+                    End If
+                Finally
+                    ' The reader owns the connection through CloseConnection, so closing it here also
+                    ' closes the connection.
+                    If Not dr Is Nothing Then dr.Close()
+                End Try
             Catch ex As Exception
-                ' On the publishing path, the method still returns whatever object was built
-                ' before the error.
+                ' On both paths, the method returns Nothing.
+                returnObject = Nothing
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -472,8 +487,11 @@ Namespace Data
                 cmd.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' Return Nothing in an Integer function yields 0, so a failed add returns key 0.
                 Return paramIDSkinStyleAttr.Value
             Catch ex As Exception
@@ -544,8 +562,11 @@ Namespace Data
                 cmd.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' True means only that the procedure ran without an exception. It does not depend
                 ' on how many rows were changed.
                 Return returnValue
@@ -587,8 +608,11 @@ Namespace Data
                 cmd.Parameters.Add(paramRelease)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' The output value is readable only after ExecuteNonQuery has finished.
                 Return paramRelease.Value
             Catch ex As Exception
@@ -631,8 +655,11 @@ Namespace Data
                 cmd.Parameters.Add(paramNew_IDSkinStyleAttr)
 
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' The new key is returned. On failure the caller gets 0.
                 Return paramNew_IDSkinStyleAttr.Value
             Catch ex As Exception
