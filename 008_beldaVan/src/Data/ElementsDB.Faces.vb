@@ -30,8 +30,11 @@ Partial Public Class ElementsDB
 
 
 			myConnection.Open()
-			myCommand.ExecuteNonQuery()
-			myConnection.Close()
+			Try
+				myCommand.ExecuteNonQuery()
+			Finally
+				myConnection.Close()
+			End Try
 		Catch ex As Exception
 			If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
 			blnSuccess = False
@@ -115,6 +118,7 @@ Partial Public Class ElementsDB
 			End If
 			If Not myReader Is Nothing Then myReader.Close()
 		Catch ex As Exception
+			If Not myReader Is Nothing Then myReader.Close()
 			If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
 		End Try
 
@@ -281,8 +285,11 @@ Partial Public Class ElementsDB
 			myCommand.Parameters.Add(parimgFile)
 
 			myConnection.Open()
-			myCommand.ExecuteNonQuery()
-			myConnection.Close()
+			Try
+				myCommand.ExecuteNonQuery()
+			Finally
+				myConnection.Close()
+			End Try
 			' If the procedure leaves @IDFaces NULL, CInt throws and the Catch returns 0.
 			Return CInt(parIDFaces.Value)
 		Catch ex As Exception
@@ -391,8 +398,11 @@ Partial Public Class ElementsDB
 			myCommand.Parameters.Add(parimgFile)
 
 			myConnection.Open()
-			myCommand.ExecuteNonQuery()
-			myConnection.Close()
+			Try
+				myCommand.ExecuteNonQuery()
+			Finally
+				myConnection.Close()
+			End Try
 		Catch ex As Exception
 			If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
 			blnSuccess = False
@@ -406,7 +416,7 @@ Partial Public Class ElementsDB
 	''' <param name="IDFaces">Faces to flip</param>
 	''' <returns>New status of Release</returns>
 	Public Function FlipFacesRelease(ByVal IDFaces As Integer) As Integer
-		' No Try block here, so errors reach the caller whatever ThrowErrors is set to.
+		' Errors are not caught here, so they reach the caller whatever ThrowErrors is set to.
 		Dim myConnection As New SqlConnection(ConnectionString)
 		Dim myCommand As New SqlCommand("lgk_FlipFacesRelease", myConnection)
 		myCommand.CommandType = CommandType.StoredProcedure
@@ -419,8 +429,11 @@ Partial Public Class ElementsDB
 		myCommand.Parameters.Add(parRelease)
 
 		myConnection.Open()
-		myCommand.ExecuteNonQuery()
-		myConnection.Close()
+		Try
+			myCommand.ExecuteNonQuery()
+		Finally
+			myConnection.Close()
+		End Try
 
 		' The procedure sets @Release to the new value. If it is left NULL, CInt throws.
 		Return CInt(parRelease.Value)
@@ -430,7 +443,7 @@ Partial Public Class ElementsDB
 	Public Function GetFaceByModule(ByVal IDModules As Integer) As Integer
 
 		' Returns 0 when the output comes back NULL, meaning no face was found for the module.
-		' There is no Try here either.
+		' Errors are not caught here either.
 		Dim myConnection As New SqlConnection(ConnectionString)
 		Dim myCommand As New SqlCommand("lgk_GetFaceByModule", myConnection)
 		myCommand.CommandType = CommandType.StoredProcedure
@@ -439,9 +452,12 @@ Partial Public Class ElementsDB
 		myCommand.Parameters.Add(New SqlParameter("@FacesID", SqlDbType.Int, 4)).Direction = ParameterDirection.Output
 		Dim retValue As Integer
 		myConnection.Open()
-		retValue = myCommand.ExecuteNonQuery
-		retValue.ToString()
-		myConnection.Close()
+		Try
+			retValue = myCommand.ExecuteNonQuery
+			retValue.ToString()
+		Finally
+			myConnection.Close()
+		End Try
 
 		If Not myCommand.Parameters("@FacesID").Value Is Nothing And Not myCommand.Parameters("@FacesID").Value Is System.DBNull.Value Then
 			Return CType(myCommand.Parameters("@FacesID").Value, Integer)
@@ -454,7 +470,7 @@ Partial Public Class ElementsDB
 
 	Public Function CopyFaces(ByVal IDFaces As Integer) As Integer
 
-		' Returns the ID of the copy from @New_IDFaces. There is no Try, so errors go to the
+		' Returns the ID of the copy from @New_IDFaces. Errors are not caught, so they go to the
 		' caller.
 		Dim myConnection As New SqlConnection(ConnectionString)
 		Dim myCommand As New SqlCommand("lgk_CopyFaces", myConnection)
@@ -468,8 +484,11 @@ Partial Public Class ElementsDB
 		myCommand.Parameters.Add(parnew_IDFaces)
 
 		myConnection.Open()
-		myCommand.ExecuteNonQuery()
-		myConnection.Close()
+		Try
+			myCommand.ExecuteNonQuery()
+		Finally
+			myConnection.Close()
+		End Try
 
 		Return CInt(parnew_IDFaces.Value)
 
@@ -504,7 +523,12 @@ Partial Public Class ElementsDB
 
 		myConnection.Open()
 		Dim myReader As SqlDataReader
-		myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			myConnection.Close()
+			Throw
+		End Try
 		Return myReader
 	End Function
 
@@ -584,7 +608,12 @@ Partial Public Class ElementsDB
 
 		myConnection.Open()
 		Dim myReader As SqlDataReader
-		myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			myConnection.Close()
+			Throw
+		End Try
 
 		Return myReader
 
@@ -636,8 +665,11 @@ Partial Public Class ElementsDB
 			myCommand.Parameters.Add(parIDFaceLink)
 
 			myConnection.Open()
-			myCommand.ExecuteNonQuery()
-			myConnection.Close()
+			Try
+				myCommand.ExecuteNonQuery()
+			Finally
+				myConnection.Close()
+			End Try
 		Catch ex As Exception
 			If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
 			blnSuccess = False
