@@ -27,23 +27,26 @@ Namespace Data
                 ' CloseConnection ties the connection to the reader, so the reader close further
                 ' down also closes the connection.
                 Dim dtr As SqlClient.SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
-                If Not dtr Is Nothing Then
-                    ' Only the first row is read, and any further rows are ignored.
-                    If dtr.Read Then
-                        objFaceLink = New beldaVan.Transport.FaceLink()
-                        objFaceLink.IDFaceLink = dtr("IDFaceLink")
-                        objFaceLink.CreatedByUsersID = dtr("CreatedByUsersID")
-                        objFaceLink.CreatedDate = dtr("CreatedDate")
-                        objFaceLink.FaceLayoutID = dtr("FaceLayoutID")
-                        objFaceLink.ElementsID = dtr("ElementsID")
-                        objFaceLink.oWidth = dtr("oWidth")
-                        objFaceLink.oHeight = dtr("oHeight")
-                        objFaceLink.oClass = dtr("oClass")
-                        objFaceLink.Release = dtr("Release")
-                        objFaceLink.LastUpdated = dtr("LastUpdated")
+                Try
+                    If Not dtr Is Nothing Then
+                        ' Only the first row is read, and any further rows are ignored.
+                        If dtr.Read Then
+                            objFaceLink = New beldaVan.Transport.FaceLink()
+                            objFaceLink.IDFaceLink = dtr("IDFaceLink")
+                            objFaceLink.CreatedByUsersID = dtr("CreatedByUsersID")
+                            objFaceLink.CreatedDate = dtr("CreatedDate")
+                            objFaceLink.FaceLayoutID = dtr("FaceLayoutID")
+                            objFaceLink.ElementsID = dtr("ElementsID")
+                            objFaceLink.oWidth = dtr("oWidth")
+                            objFaceLink.oHeight = dtr("oHeight")
+                            objFaceLink.oClass = dtr("oClass")
+                            objFaceLink.Release = dtr("Release")
+                            objFaceLink.LastUpdated = dtr("LastUpdated")
+                        End If
                     End If
-                End If
-                If Not dtr Is Nothing Then dtr.Close()
+                Finally
+                    If Not dtr Is Nothing Then dtr.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -165,8 +168,11 @@ Namespace Data
                 comm.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' The new ID comes from the output parameter set by the procedure. If the
                 ' procedure leaves it null, the conversion to Integer fails and the catch returns
                 ' 0.
@@ -233,8 +239,11 @@ Namespace Data
                 comm.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -264,8 +273,11 @@ Namespace Data
                 comm.Parameters.Add(paramRelease)
 
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' The procedure decides the new release value and returns it here. A failure also
                 ' returns 0, so a result of 0 alone does not show success.
                 Return paramRelease.Value
@@ -296,8 +308,11 @@ Namespace Data
                 comm.Parameters.Add(paramNew_IDFaceLink)
 
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 ' Returns the ID of the copy made by the procedure, or 0 on failure.
                 Return paramNew_IDFaceLink.Value
 
@@ -469,8 +484,11 @@ Namespace Data
                 comm.Parameters.Add(paramIDFaceLayout)
 
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -523,28 +541,31 @@ Namespace Data
 
                 conn.Open()
                 Dim dtr As SqlClient.SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
-                ' Same single-row rule as GetSingleFaceLinkOBJ: Nothing when there is no row or an
-                ' error was handled.
-                If Not dtr Is Nothing Then
-                    If dtr.Read Then
-                        objFaceLayout = New beldaVan.Transport.FaceLayout()
-                        objFaceLayout.IDFaceLayout = dtr("IDFaceLayout")
-                        objFaceLayout.CreatedByUsersID = dtr("CreatedByUsersID")
-                        objFaceLayout.CreatedDate = dtr("CreatedDate")
-                        objFaceLayout.FacesID = dtr("FacesID")
-                        objFaceLayout.fRow = dtr("fRow")
-                        objFaceLayout.fCol = dtr("fCol")
-                        objFaceLayout.PaneName = dtr("PaneName")
-                        objFaceLayout.fWidth = dtr("fWidth")
-                        objFaceLayout.fHeight = dtr("fHeight")
-                        objFaceLayout.cssClass = dtr("cssClass")
-                        objFaceLayout.ItemCount = dtr("ItemCount")
-                        objFaceLayout.Release = dtr("Release")
-                        objFaceLayout.LastUpdated = dtr("LastUpdated")
-                        objFaceLayout.DefaultPane = dtr("DefaultPane")
+                Try
+                    ' Same single-row rule as GetSingleFaceLinkOBJ: Nothing when there is no row or an
+                    ' error was handled.
+                    If Not dtr Is Nothing Then
+                        If dtr.Read Then
+                            objFaceLayout = New beldaVan.Transport.FaceLayout()
+                            objFaceLayout.IDFaceLayout = dtr("IDFaceLayout")
+                            objFaceLayout.CreatedByUsersID = dtr("CreatedByUsersID")
+                            objFaceLayout.CreatedDate = dtr("CreatedDate")
+                            objFaceLayout.FacesID = dtr("FacesID")
+                            objFaceLayout.fRow = dtr("fRow")
+                            objFaceLayout.fCol = dtr("fCol")
+                            objFaceLayout.PaneName = dtr("PaneName")
+                            objFaceLayout.fWidth = dtr("fWidth")
+                            objFaceLayout.fHeight = dtr("fHeight")
+                            objFaceLayout.cssClass = dtr("cssClass")
+                            objFaceLayout.ItemCount = dtr("ItemCount")
+                            objFaceLayout.Release = dtr("Release")
+                            objFaceLayout.LastUpdated = dtr("LastUpdated")
+                            objFaceLayout.DefaultPane = dtr("DefaultPane")
+                        End If
                     End If
-                End If
-                If Not dtr Is Nothing Then dtr.Close()
+                Finally
+                    If Not dtr Is Nothing Then dtr.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
