@@ -17,9 +17,10 @@ Namespace Data
 
         Public Function AddFaceLayout(ByVal CreatedByUsersID As Integer, ByVal CreatedDate As DateTime, ByVal FacesID As Integer, ByVal fRow As Integer, ByVal fCol As Integer, ByVal PaneName As String, ByVal fWidth As String, ByVal fHeight As String, ByVal cssClass As String, ByVal ItemCount As Integer, ByVal Release As Integer, ByVal DefaultPane As Integer) As Integer
 
+            Dim m_Conexion As SqlConnection = Nothing
             Try
 
-                Dim m_Conexion As New SqlConnection(ConnectionString)
+                m_Conexion = New SqlConnection(ConnectionString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand("lgk_AddFaceLayout", m_Conexion)
                 cmdToExecute.CommandType = CommandType.StoredProcedure
 
@@ -94,6 +95,7 @@ Namespace Data
 
 
             Catch ex As Exception
+                If Not m_Conexion Is Nothing Then m_Conexion.Close()
                 ' Either branch falls through to Return 0, so a caller sees 0 whenever an
                 ' exception reaches this block.
                 If ThrowErrors Then
@@ -115,9 +117,10 @@ Namespace Data
         Public Function UpdateFaceLayout(ByVal IDFaceLayout As Integer, ByVal CreatedByUsersID As Integer, ByVal CreatedDate As DateTime, ByVal FacesID As Integer, ByVal fRow As Integer, ByVal fCol As Integer, ByVal PaneName As String, ByVal fWidth As String, ByVal fHeight As String, ByVal cssClass As String, ByVal ItemCount As Integer, ByVal Release As Integer, ByVal DefaultPane As Integer) As Boolean
 
             Dim existingItem As Boolean = True
+            Dim m_Conexion As SqlConnection = Nothing
             Try
 
-                Dim m_Conexion As New SqlConnection(ConnectionString)
+                m_Conexion = New SqlConnection(ConnectionString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand("lgk_UpdateFaceLayout", m_Conexion)
                 cmdToExecute.CommandType = CommandType.StoredProcedure
 
@@ -186,6 +189,7 @@ Namespace Data
                 m_Conexion.Close()
 
             Catch ex As Exception
+                If Not m_Conexion Is Nothing Then m_Conexion.Close()
                 If ThrowErrors Then
                     'here we only throw error, not hanling it
                     RaiseError(Me, ex)
@@ -204,9 +208,10 @@ Namespace Data
 
         Public Function FlipFaceLayoutRelease(ByVal IDFaceLayout As Integer) As Integer
 
+            Dim m_Conexion As SqlConnection = Nothing
             Try
 
-                Dim m_Conexion As New SqlConnection(ConnectionString)
+                m_Conexion = New SqlConnection(ConnectionString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand("lgk_FlipFaceLayoutRelease", m_Conexion)
                 cmdToExecute.CommandType = CommandType.StoredProcedure
 
@@ -228,6 +233,7 @@ Namespace Data
 
 
             Catch ex As Exception
+                If Not m_Conexion Is Nothing Then m_Conexion.Close()
                 If ThrowErrors Then
                     'here we only throw error, not hanling it
                     RaiseError(Me, ex)
@@ -245,9 +251,10 @@ Namespace Data
         ''' </summary>
         Public Function CopyFaceLayout(ByVal IDFaceLayout As Integer) As Integer
 
+            Dim m_Conexion As SqlConnection = Nothing
             Try
 
-                Dim m_Conexion As New SqlConnection(ConnectionString)
+                m_Conexion = New SqlConnection(ConnectionString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand("lgk_CopyFaceLayout", m_Conexion)
                 cmdToExecute.CommandType = CommandType.StoredProcedure
 
@@ -269,6 +276,7 @@ Namespace Data
 
 
             Catch ex As Exception
+                If Not m_Conexion Is Nothing Then m_Conexion.Close()
                 If ThrowErrors Then
                     'here we only throw error, not hanling it
                     RaiseError(Me, ex)
@@ -287,9 +295,10 @@ Namespace Data
         ''' </summary>
         Public Function GetFaceLayoutSR(ByVal FacesID As Integer, Optional ByVal ElementsID As Integer = -1, Optional ByVal ShowAll As Boolean = False) As SqlDataReader
 
+            Dim m_Conexion As SqlConnection = Nothing
             Try
 
-                Dim m_Conexion As New SqlConnection(ConnectionString)
+                m_Conexion = New SqlConnection(ConnectionString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand("lgk_GetFaceLayout", m_Conexion)
                 cmdToExecute.CommandType = CommandType.StoredProcedure
 
@@ -314,6 +323,7 @@ Namespace Data
                 Return dr
 
             Catch ex As Exception
+                If Not m_Conexion Is Nothing Then m_Conexion.Close()
                 If ThrowErrors Then
                     'here we only throw error, not hanling it
                     RaiseError(Me, ex)
@@ -438,9 +448,10 @@ Namespace Data
         ''' </summary>
         Public Function GetSingleFaceLayout(ByVal IDFaceLayout As Integer) As SqlDataReader
 
+            Dim m_Conexion As SqlConnection = Nothing
             Try
 
-                Dim m_Conexion As New SqlConnection(ConnectionString)
+                m_Conexion = New SqlConnection(ConnectionString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand("lgk_GetSingleFaceLayout", m_Conexion)
                 cmdToExecute.CommandType = CommandType.StoredProcedure
 
@@ -455,6 +466,7 @@ Namespace Data
                 Return dr
 
             Catch ex As Exception
+                If Not m_Conexion Is Nothing Then m_Conexion.Close()
                 If ThrowErrors Then
                     'here we only throw error, not hanling it
                     RaiseError(Me, ex)
@@ -474,9 +486,10 @@ Namespace Data
         Public Function DeleteFaceGroups(ByVal IDFaceGroups As Integer) As Boolean
 
             Dim currentStatus As Boolean = True
+            Dim m_Conexion As SqlConnection = Nothing
             Try
 
-                Dim m_Conexion As New SqlConnection(ConnectionString)
+                m_Conexion = New SqlConnection(ConnectionString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand("lgk_DeleteFaceGroups", m_Conexion)
                 cmdToExecute.CommandType = CommandType.StoredProcedure
 
@@ -489,6 +502,7 @@ Namespace Data
                 m_Conexion.Close()
 
             Catch ex As Exception
+                If Not m_Conexion Is Nothing Then m_Conexion.Close()
                 If ThrowErrors Then
                     'here we only throw error, not hanling it
                     RaiseError(Me, ex)
@@ -548,6 +562,7 @@ Namespace Data
         Public Function GetSingleFaceGroupsOBJ(ByVal IDFaceGroups As Integer) As FaceGroups
 
             Dim objFaceGroups As FaceGroups = Nothing
+            Dim dr As SqlDataReader = Nothing
             Try
 
                 Dim m_Conexion As New SqlConnection(ConnectionString)
@@ -559,7 +574,7 @@ Namespace Data
                 cmdToExecute.Parameters.Add(paramIDFaceGroups)
 
                 m_Conexion.Open()
-                Dim dr As SqlDataReader = cmdToExecute.ExecuteReader(CommandBehavior.CloseConnection)
+                dr = cmdToExecute.ExecuteReader(CommandBehavior.CloseConnection)
                 If Not dr Is Nothing Then
                     ' Only the first row is read; any further rows are ignored.
                     If dr.Read() Then
@@ -582,6 +597,7 @@ Namespace Data
                 If Not dr Is Nothing Then dr.Close()
 
             Catch ex As Exception
+                If Not dr Is Nothing Then dr.Close()
                 If ThrowErrors Then
                     'here we only throw error, not hanling it
                     RaiseError(Me, ex)
@@ -670,9 +686,10 @@ Namespace Data
 
         Public Function AddFaceGroups(ByVal CreatedByUsersID As Integer, ByVal CreatedDate As DateTime, ByVal iName As String, ByVal Title As String, ByVal Description As String, ByVal PortalID As Integer, ByVal FilePath As String, ByVal Release As Integer, ByVal imgFile As String, ByVal fgGUID As String, ByVal SkinsID As Integer) As Integer
 
+            Dim m_Conexion As SqlConnection = Nothing
             Try
 
-                Dim m_Conexion As New SqlConnection(ConnectionString)
+                m_Conexion = New SqlConnection(ConnectionString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand("lgk_AddFaceGroups", m_Conexion)
                 cmdToExecute.CommandType = CommandType.StoredProcedure
 
@@ -741,6 +758,7 @@ Namespace Data
 
 
             Catch ex As Exception
+                If Not m_Conexion Is Nothing Then m_Conexion.Close()
                 If ThrowErrors Then
                     'here we only throw error, not hanling it
                     RaiseError(Me, ex)
