@@ -48,7 +48,7 @@ Namespace Data
 
 
         ''' <summary>
-        ''' No Try block here, so any database exception reaches the caller whatever ThrowErrors
+        ''' No Catch block here, so any database exception reaches the caller whatever ThrowErrors
         ''' says. The same holds for GetTabByElementsID and DeleteElementsByTabID.
         ''' </summary>
         Public Sub UpdateElOrder(ByVal ElementId As Integer, ByVal ElOrder As Integer)
@@ -70,8 +70,11 @@ Namespace Data
 
             ' Execute the command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
         End Sub
         Public Function GetTabByElementsID(ByVal IDElements As Integer) As Integer
@@ -96,10 +99,13 @@ Namespace Data
 
             ' Execute the command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            ' Read the output value only after ExecuteNonQuery has returned. It is kept after
-            ' Close.
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                ' Read the output value only after ExecuteNonQuery has returned. It is kept after
+                ' Close.
+                myConnection.Close()
+            End Try
 
             ' Return Value
             If Not parameterTabID.Value Is Nothing And parameterTabID.Value IsNot System.DBNull.Value Then
@@ -129,8 +135,11 @@ Namespace Data
 
             ' Execute the command
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
         End Sub
         ''' <summary>
@@ -154,8 +163,11 @@ Namespace Data
 
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch ex As Exception
                 ' With ThrowErrors set, the error goes to RaiseError. Otherwise it is published
                 ' and swallowed. In both cases False is returned if control reaches the next line.
@@ -229,12 +241,13 @@ Namespace Data
                         objTransport_Elements = New Transport.Elements(CType(dreader("IDElements"), Integer), CType(dreader("ElOrder"), Integer), CType(dreader("TabID"), Integer), CType(dreader("ElName"), String), CType(dreader("MobileElName"), String), CType(dreader("AuthorizedRoles"), String), CType(dreader("ShowMobile"), Boolean), CType(dreader("ElImgOff"), String), CType(dreader("ElImgOn"), String), CType(dreader("PortalID"), Integer), CType(dreader("Release"), Integer), CType(dreader("ElColLeft"), String), CType(dreader("ElColRight"), String), CType(dreader("ElColCenter"), String), CType(dreader("ElCSSLeft"), String), CType(dreader("ElCSSRight"), String), CType(dreader("ElCSSCenter"), String), CType(dreader("ElCSSHeader"), String), CType(dreader("ElCSSFooter"), String), CType(dreader("ElURL"), String), CType(dreader("TitleBarID"), Integer), CType(dreader("ElType"), Integer), CType(dreader("ElItemID"), Integer), CType(dreader("RequireLogin"), Integer), CType(dreader("ReturnTo"), Integer), CType(dreader("ElStatus"), Integer), CType(dreader("Title"), String), CType(dreader("Description"), String), CType(dreader("TabListID"), Integer), CType(dreader("StatusBarID"), Integer), CType(dreader("MenuBarID"), Integer), CType(dreader("IsSecure"), Boolean), CType(dreader("LinkInternal"), Boolean), CType(dreader("LinkTabID"), Integer), CType(dreader("LinkelID"), Integer), CType(dreader("LinkPortalID"), Integer), CType(dreader("SearchText"), String), CType(dreader("MetaDesc"), String), CType(dreader("MetaKeyword"), String), CType(dreader("MetaAbstract"), String), CType(dreader("MetaAuthor"), String), CType(dreader("MetaRevisit"), Integer), CType(dreader("MetaRobots"), Integer), CType(dreader("MetaCopyright"), String), CType(dreader("MetaExpire"), Integer), CType(dreader("IsStart"), Boolean), CType(dreader("MetaRefresh"), Integer), CType(dreader("MetaLocation"), String), CType(dreader("PageTop"), Integer), CType(dreader("PageOnLoad"), String), CType(dreader("PageOnRefresh"), String), CType(dreader("SkinsID"), Integer), CType(dreader("FacesID"), Integer), CType(dreader("PageTypeID"), Integer), CType(dreader("LastUpdated"), Date), CType(dreader("ElColHeader"), String), CType(dreader("ElColFooter"), String), CType(dreader("ElColALeft"), Integer), CType(dreader("ElColARight"), Integer), CType(dreader("ElColACenter"), Integer), CType(dreader("ElColAHeader"), Integer), CType(dreader("ElColAFooter"), Integer), CType(dreader("ElColVLeft"), Integer), CType(dreader("ElColVCenter"), Integer), CType(dreader("ElColVRight"), Integer), CType(dreader("ElColVHeader"), Integer), CType(dreader("ElColVFooter"), Integer), CType(dreader("lockFormat"), Integer), CType(dreader("AutoKeyword"), Integer), CType(dreader("PopupBarID"), Integer))
                     End If
                 End If
+            Catch ex As Exception
+                If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
+            Finally
                 ' Closing the reader also closes the connection opened above.
                 If dreader IsNot Nothing Then
                     dreader.Close()
                 End If
-            Catch ex As Exception
-                If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             End Try
             ' Nothing is returned when no row matched or when an error was caught.
             Return objTransport_Elements
@@ -321,8 +334,11 @@ Namespace Data
                 myCommand.Parameters.Add(parameterTitleBarID)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 ' Finished. Return
 
             Catch ex As Exception
@@ -385,11 +401,14 @@ Namespace Data
                 myCommand.Parameters.Add(parameterPageTypeID)
                 ' Execute the command
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                ' An output parameter keeps its value after Close. If the procedure leaves
-                ' @IDElements NULL, converting DBNull to Integer on assignment throws, the catch
-                ' runs, and 0 is returned.
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    ' An output parameter keeps its value after Close. If the procedure leaves
+                    ' @IDElements NULL, converting DBNull to Integer on assignment throws, the catch
+                    ' runs, and 0 is returned.
+                    myConnection.Close()
+                End Try
                 ' Finished. Return
                 ResultAddElements = parameterIDElements.Value
             Catch ex As Exception
