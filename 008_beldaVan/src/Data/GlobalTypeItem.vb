@@ -59,25 +59,26 @@ Public Class GlobalTypeItem
 
         dGlobalType = New GlobalTypesDB(mConnection)
         sdr = dGlobalType.GetGlobalTypesSR(GroupType, PortalID, False, True)
-
-        If Not sdr Is Nothing Then
-            If sdr.HasRows Then
-                Do While sdr.Read
-                    gType = New GlobalTypeItem
-                    gType.Id = sdr.Item("IDGlobalTypes")
-                    gType.Title = sdr.Item("Title")
-                    ' Orders go 0, 2, 4 so each gap leaves one free odd number: an item given
-                    ' Order 3 sorts between the rows at 2 and 4. Release is not read and stays 0.
-                    gType.Order = i
-                    arr.Add(gType)
-                    i = i + 2
-                Loop
+        Try
+            If Not sdr Is Nothing Then
+                If sdr.HasRows Then
+                    Do While sdr.Read
+                        gType = New GlobalTypeItem
+                        gType.Id = sdr.Item("IDGlobalTypes")
+                        gType.Title = sdr.Item("Title")
+                        ' Orders go 0, 2, 4 so each gap leaves one free odd number: an item given
+                        ' Order 3 sorts between the rows at 2 and 4. Release is not read and stays 0.
+                        gType.Order = i
+                        arr.Add(gType)
+                        i = i + 2
+                    Loop
+                End If
             End If
-        End If
-
-        If Not sdr Is Nothing Then
-            sdr.Close()
-        End If
+        Finally
+            If Not sdr Is Nothing Then
+                sdr.Close()
+            End If
+        End Try
         dGlobalType = Nothing
 
         Return arr
