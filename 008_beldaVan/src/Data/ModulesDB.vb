@@ -79,8 +79,11 @@ Public Class ModulesDB
             param0.Value = IDModuleDef
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -114,6 +117,7 @@ Public Class ModulesDB
     End Function
     Public Function GetSingleModuleDefOBJ(ByVal IDModuleDef As Integer) As Transport.ModuleDef
         Dim objModuleDef As Transport.ModuleDef = Nothing
+        Dim GetSingleModuleDefReader As SqlDataReader = Nothing
         Try
             Dim myConnection As New SqlConnection(ConnectionString)
             Dim myCommand As New SqlCommand("lgk_GetSingleModuleDef", myConnection)
@@ -122,7 +126,7 @@ Public Class ModulesDB
             param0.Value = IDModuleDef
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim GetSingleModuleDefReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            GetSingleModuleDefReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             If GetSingleModuleDefReader IsNot Nothing Then
                 If GetSingleModuleDefReader.Read Then
                     objModuleDef = New Transport.ModuleDef
@@ -160,6 +164,8 @@ Public Class ModulesDB
                 RaiseError(Me, ex)
             Else : ExceptionManager.Publish(ex)
             End If
+        Finally
+            If GetSingleModuleDefReader IsNot Nothing Then GetSingleModuleDefReader.Close()
         End Try
         Return objModuleDef
     End Function
@@ -992,7 +998,12 @@ Public Class ModulesDB
             If (rdrModules IsNot Nothing) Then rdrModules.Close()
             Return True
         Catch ex As Exception
-            Err.Clear()
+            If ThrowErrors Then
+                RaiseError(Me, ex)
+            Else : ExceptionManager.Publish(ex)
+            End If
+        Finally
+            If (rdrModules IsNot Nothing) Then rdrModules.Close()
         End Try
         If (rdrModules IsNot Nothing) Then rdrModules = Nothing
         Return Nothing
@@ -1835,10 +1846,17 @@ Public Class ModulesDB
                 retParm.Direction = ParameterDirection.Output
                 myCommand.Parameters.Add(retParm)
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 retVal = CBool(retParm.Value)
             Catch ex As Exception
+                If ThrowErrors Then
+                    RaiseError(Me, ex)
+                Else : ExceptionManager.Publish(ex)
+                End If
             Finally
                 thereader = Nothing
             End Try
@@ -1874,7 +1892,9 @@ Public Class ModulesDB
         Dim myCommand As New SqlDataAdapter("SQLPassThrough", myConnection)
         myCommand.SelectCommand.CommandType = CommandType.StoredProcedure
         Dim param0 As New SqlParameter("@Query", SqlDbType.NText)
-        sqlQuery = "SELECT TOP " & NumberofRecs & " CASE ModuleDef.Release WHEN 0 THEN '(OFF) ' WHEN 1 THEN '(ON) ' ELSE '(OVR) ' END + ModuleDef.FriendlyName AS DbComboText, ModuleDef.IDModuleDef AS DbComboValue FROM ModuleDef "
+        Dim topClause As String = ""
+        If NumberofRecs > 0 Then topClause = "TOP " & NumberofRecs & " "
+        sqlQuery = "SELECT " & topClause & "CASE ModuleDef.Release WHEN 0 THEN '(OFF) ' WHEN 1 THEN '(ON) ' ELSE '(OVR) ' END + ModuleDef.FriendlyName AS DbComboText, ModuleDef.IDModuleDef AS DbComboValue FROM ModuleDef "
         sqlQuery = sqlQuery & "WHERE (ModuleDef.PortalID = -1) AND "
         If ConfigID > -1 Then
             sqlQuery = sqlQuery & "(ModuleDef.ConfigID = " & ConfigID & ") AND "
@@ -1897,6 +1917,7 @@ Public Class ModulesDB
     Public Function ReadModuleTitle(ByVal FromField As String, ByVal fldTitle As String, ByVal fldID As String, ByVal TheID As Integer, Optional ByVal fldPortal As String = "", Optional ByRef retPortalID As Integer = -1) As String
         Dim retVal As String = ""
         If (TheID <> 0) And (fldTitle <> "") And (fldID <> "") And (FromField <> "") Then
+            Dim thereader As SqlClient.SqlDataReader = Nothing
             Try
                 Dim myConnection As New SqlConnection(ConnectionString)
                 Dim myCommand As New SqlCommand("SQLPassThrough", myConnection)
@@ -1909,7 +1930,7 @@ Public Class ModulesDB
                 End If
                 myCommand.Parameters.Add(sqlParam)
                 myConnection.Open()
-                Dim thereader As SqlClient.SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                thereader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
                 If thereader.Read Then
                     If fldPortal.Length <> 0 Then
                         retPortalID = CInt(thereader(1))
@@ -1928,6 +1949,8 @@ Public Class ModulesDB
                 Else : ExceptionManager.Publish(ex)
                 End If
 
+            Finally
+                If thereader IsNot Nothing Then thereader.Close()
             End Try
         Else
             retVal = ""
@@ -2492,7 +2515,7 @@ Public Class ModulesDB
     End Function
     Public Function GetModuleListOBJ(Optional ByVal PortalID As Integer = -1) As Transport.ModuleList()
         Try
-            Dim ModuleListDS As DataSet = GetModuleListDS()
+            Dim ModuleListDS As DataSet = GetModuleListDS(PortalID)
             Dim ModuleListDV As DataView = New DataView(ModuleListDS.Tables(0))
 
             If ModuleListDV.Count > 0 Then
