@@ -126,8 +126,11 @@ Partial Public Class PortalDB
             parametericonPortal.Value = iconPortal
             myCommand.Parameters.Add(parametericonPortal)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             ' With ThrowErrors set, the exception is handed to RaiseError. Otherwise it is only
             ' published to the exception log. In both cases success becomes False if control comes
@@ -230,8 +233,11 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterptGUID)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             ' If the procedure leaves @IDPortal NULL, converting DBNull to Integer throws. The
             ' catch block then handles it like any other failure.
@@ -333,8 +339,11 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterptGUID)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             success = False
@@ -359,8 +368,11 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterRelease)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             Return CType(parameterRelease.Value, Integer)
         Catch ex As Exception
@@ -384,8 +396,11 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterNewIDPortal)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             Return CType(parameterNewIDPortal.Value, Integer)
         Catch ex As Exception
@@ -410,7 +425,13 @@ Partial Public Class PortalDB
             ' The reader is opened with CommandBehavior.CloseConnection, so the connection stays
             ' open until the caller closes the reader. The caller owns the reader and must close
             ' it.
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return result
 
@@ -467,7 +488,13 @@ Partial Public Class PortalDB
 
             myConnection.Open()
 
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return result
 
@@ -520,8 +547,11 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterIDLanguage)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             success = False
@@ -560,6 +590,7 @@ Partial Public Class PortalDB
     ''' </summary>
     Public Function GetSingleLanguageOBJ(ByVal IDLanguage As Integer) As beldaVan.Transport.Language
         Dim result As beldaVan.Transport.Language
+        Dim reader As SqlDataReader = Nothing
 
         Try
             Dim myConnection As New SqlConnection(ConnectionString)
@@ -574,7 +605,7 @@ Partial Public Class PortalDB
             'Execute the command
             myConnection.Open()
             ' Because of CloseConnection, closing this reader also closes the connection.
-            Dim reader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            reader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
             If Not reader Is Nothing AndAlso reader.Read Then
                 result = New beldaVan.Transport.Language
@@ -594,6 +625,8 @@ Partial Public Class PortalDB
             End If
             If Not reader Is Nothing Then reader.Close()
         Catch ex As Exception
+            If Not reader Is Nothing Then reader.Close()
+            result = Nothing
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
         End Try
 
