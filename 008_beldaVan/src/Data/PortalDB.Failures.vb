@@ -183,8 +183,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramLastUpdated)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' The output value is converted to Integer on return. If the procedure leaves it
                 ' as DBNull, the conversion throws, the catch below runs, and the caller gets 0.
@@ -316,8 +319,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramLastUpdated)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -346,8 +352,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramRelease)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 Return paramRelease.Value
             Catch ex As Exception
@@ -379,8 +388,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramNew_IDFailures)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 Return paramNew_IDFailures.Value
             Catch ex As Exception
@@ -410,11 +422,16 @@ Namespace Data
                 myCommand.Parameters.Add(paramPortalID)
 
                 myConnection.Open()
-                ' CommandBehavior.CloseConnection hands the open connection to the reader. The
-                ' caller must close the reader, or the connection stays open.
-                Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    ' CommandBehavior.CloseConnection hands the open connection to the reader. The
+                    ' caller must close the reader, or the connection stays open.
+                    Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                Return dr
+                    Return dr
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -515,9 +532,14 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDFailures)
 
                 myConnection.Open()
-                Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                Return dr
+                    Return dr
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -545,8 +567,11 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDTasks)
 
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -609,7 +634,12 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDTasks)
 
                 myConnection.Open()
-                dr = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    dr = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
 
                 ' A row is mapped only if Read returns True, so an IDTasks with no row leaves
                 ' objTasks as Nothing.
@@ -640,6 +670,7 @@ Namespace Data
                     End If
                 End If
             Catch ex As Exception
+                objTasks = Nothing
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
