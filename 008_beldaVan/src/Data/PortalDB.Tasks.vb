@@ -137,8 +137,8 @@ Partial Public Class PortalDB
 
         Try
 
-            'Returns all Tasks
-            Dim myDataSet As DataSet = GetTasksDS()
+            'Returns the Tasks for the given portal
+            Dim myDataSet As DataSet = GetTasksDS(PortalID)
 
             'Create DataView to Store DataROws
             Dim dv As DataView = New DataView(myDataSet.Tables(0))
@@ -306,10 +306,12 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-
-            'clean up
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                'clean up
+                myConnection.Close()
+            End Try
 
             ' The output parameter is filled by lgk_AddTasks only after ExecuteNonQuery; CInt
             ' throws if the procedure leaves it DBNull.
@@ -444,10 +446,12 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-
-            'clean up
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                'clean up
+                myConnection.Close()
+            End Try
 
         Catch e As Exception
 
@@ -499,10 +503,12 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-
-            'clean up
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                'clean up
+                myConnection.Close()
+            End Try
 
             ' The procedure reports the release value after the flip; 0 is also returned on
             ' failure, so a caller cannot tell the two apart.
@@ -557,10 +563,12 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-
-            'clean up
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                'clean up
+                myConnection.Close()
+            End Try
 
             ' Returns the ID the procedure assigned to the copy; on failure Return Nothing gives
             ' 0.
@@ -611,7 +619,13 @@ Partial Public Class PortalDB
             myConnection.Open()
             ' CloseConnection ties the connection to the reader: the caller must close the reader,
             ' or the connection stays open.
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             'Return DataReader
             Return result
@@ -759,10 +773,12 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-
-            'clean up
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                'clean up
+                myConnection.Close()
+            End Try
 
         Catch e As Exception
 
@@ -865,28 +881,31 @@ Partial Public Class PortalDB
             Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
             Dim returnValue As TaskState
-            ' Only the first row is read; any further rows are ignored.
-            If dr IsNot Nothing AndAlso dr.Read Then
+            Try
+                ' Only the first row is read; any further rows are ignored.
+                If dr IsNot Nothing AndAlso dr.Read Then
 
-                returnValue = New TaskState
+                    returnValue = New TaskState
 
-                ' Each field is converted directly, so a DBNull in any column throws and the call
-                ' fails.
-                returnValue.IDTaskState = CInt(dr("IDTaskState"))
-                returnValue.CreatedByUsersID = CInt(dr("CreatedByUsersID"))
-                returnValue.CreatedDate = CDate(dr("CreatedDate"))
-                returnValue.PortalID = CInt(dr("PortalID"))
-                returnValue.Scope = CInt(dr("Scope"))
-                returnValue.ScopeID = CInt(dr("ScopeID"))
-                returnValue.UsersID = CInt(dr("UsersID"))
-                returnValue.Message = CStr(dr("Message"))
-                returnValue.Release = CInt(dr("Release"))
-                returnValue.LastUpdated = CDate(dr("LastUpdated"))
+                    ' Each field is converted directly, so a DBNull in any column throws and the call
+                    ' fails.
+                    returnValue.IDTaskState = CInt(dr("IDTaskState"))
+                    returnValue.CreatedByUsersID = CInt(dr("CreatedByUsersID"))
+                    returnValue.CreatedDate = CDate(dr("CreatedDate"))
+                    returnValue.PortalID = CInt(dr("PortalID"))
+                    returnValue.Scope = CInt(dr("Scope"))
+                    returnValue.ScopeID = CInt(dr("ScopeID"))
+                    returnValue.UsersID = CInt(dr("UsersID"))
+                    returnValue.Message = CStr(dr("Message"))
+                    returnValue.Release = CInt(dr("Release"))
+                    returnValue.LastUpdated = CDate(dr("LastUpdated"))
 
-            End If
+                End If
 
-            ' Closing the reader also closes the connection because of CloseConnection.
-            If dr IsNot Nothing Then dr.Close()
+            Finally
+                ' Closing the reader also closes the connection because of CloseConnection.
+                If dr IsNot Nothing Then dr.Close()
+            End Try
 
             Return returnValue
 
