@@ -140,8 +140,11 @@ Namespace Data
 			cmd.Parameters.Add(paramIsUnique)
 
 			cn.Open()
-			cmd.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cmd.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 
 			' There is no handler here. Connection or procedure errors, and a null @IsUnique (CInt
 			' of DBNull throws), reach the caller whatever ThrowErrors says.
@@ -543,8 +546,11 @@ Namespace Data
 				cmd.Parameters.Add(paramNew_IDConfigSettings)
 
 				cn.Open()
-				cmd.ExecuteNonQuery()
-				cn.Close()
+				Try
+					cmd.ExecuteNonQuery()
+				Finally
+					cn.Close()
+				End Try
 
 				' This is the ID of the new copy. A handled failure returns 0.
 				Return CInt(paramNew_IDConfigSettings.Value)
