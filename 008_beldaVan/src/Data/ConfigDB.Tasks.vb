@@ -934,9 +934,10 @@ Namespace Data
         ''' </code></remarks>
         Public Function GetSingleConfigTaskLinkOBJ(ByVal IDConfigTaskLink As Integer) As ConfigTaskLink
 
-            ' This stays Nothing when no link has this id, or when an error occurs before the
-            ' object is created.
+            ' This stays Nothing when no link has this id, and is set back to Nothing when an
+            ' error occurs, so no half-filled object is returned.
             Dim objConfigTaskLink As ConfigTaskLink
+            Dim dr As SqlDataReader
 
             Try
                 Dim connection As SqlConnection
@@ -951,7 +952,7 @@ Namespace Data
                 cmd.Parameters.Add(paramIDConfigTaskLink)
 
                 connection.Open()
-                Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
                 If Not dr Is Nothing Then
                     ' Only the first row is used. If no link has this id, Nothing is returned.
@@ -971,9 +972,6 @@ Namespace Data
 
                     End If
                 End If
-                ' Closing the reader also closes the connection, because the reader was opened
-                ' with CloseConnection.
-                If Not dr Is Nothing Then dr.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -981,6 +979,11 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+                objConfigTaskLink = Nothing
+            Finally
+                ' Closing the reader also closes the connection, because the reader was opened
+                ' with CloseConnection.
+                If Not dr Is Nothing Then dr.Close()
             End Try
 
             Return objConfigTaskLink
