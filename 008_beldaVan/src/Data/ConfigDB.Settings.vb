@@ -45,7 +45,12 @@ Namespace Data
 			Dim dr As SqlDataReader
 			' With CloseConnection the caller owns the reader. The connection stays open until the
 			' caller closes the reader, so every caller must close it.
-			dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 			Return dr
 		End Function
@@ -77,7 +82,12 @@ Namespace Data
 
 			cn.Open()
 			Dim dr As SqlDataReader
-			dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 			Return dr
 		End Function
@@ -575,7 +585,12 @@ Namespace Data
 
 			cn.Open()
 			Dim dr As SqlDataReader
-			dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 			Return dr
 		End Function
@@ -640,7 +655,12 @@ Namespace Data
 
 				cn.Open()
 				Dim dr As SqlDataReader
-				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+				Try
+					dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					cn.Close()
+					Throw
+				End Try
 
 				' As with GetSingleConfig, the caller must close the returned reader to release
 				' the connection.
