@@ -643,7 +643,7 @@ Namespace Data
         ''' </code></remarks>
         Public Function GetConfigTasksSR(ByVal ConfigID As Integer) As SqlDataReader
 
-            ' There is no Try here. Errors from opening the connection or running the procedure
+            ' There is no handler here. Errors from opening the connection or running the procedure
             ' reach the caller directly and bypass ThrowErrors and the exception log.
             Dim connection As SqlConnection
             Dim cmd As SqlCommand
@@ -661,7 +661,12 @@ Namespace Data
             ' The reader is returned still open, and it holds the open connection. The caller must
             ' close the reader, which also closes the connection through CloseConnection. Until
             ' then the connection stays in use.
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
             Return dr
 
         End Function
@@ -798,7 +803,12 @@ Namespace Data
             Dim dr As SqlDataReader
             ' The reader goes back to the caller with the connection still open. Closing the
             ' reader closes the connection. The result holds zero rows or the matching row.
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
 
             Return dr
         End Function
