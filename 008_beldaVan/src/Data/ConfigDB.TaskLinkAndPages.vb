@@ -345,7 +345,12 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
             cn.Open()
 
             Dim dr As SqlClient.SqlDataReader
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
             Return dr
 
