@@ -101,7 +101,13 @@ Namespace Data
             objConnection.Open()
             ' CommandBehavior.CloseConnection ties the connection to the reader: the caller owns
             ' the returned reader and must close it to release the connection.
-            Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -166,7 +172,12 @@ Namespace Data
                 Dim dr As SqlDataReader
                 ' The connection closes only when the caller closes the returned reader. On an
                 ' error the handler returns Nothing instead of a reader.
-                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then
