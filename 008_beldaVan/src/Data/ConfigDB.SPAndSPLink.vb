@@ -139,7 +139,12 @@ Namespace Data
 
                 myConnection.Open()
 
-                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
 
                 If Not myDR Is Nothing Then
 
@@ -469,7 +474,13 @@ Namespace Data
 
             myConnection.Open()
 
-            Dim myDR As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myDR As SqlDataReader
+            Try
+                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return myDR
         End Function
@@ -555,7 +566,13 @@ Namespace Data
 
             myConnection.Open()
 
-            Dim myDR As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myDR As SqlDataReader
+            Try
+                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return myDR
         End Function
@@ -576,7 +593,13 @@ Namespace Data
 
             myConnection.Open()
 
-            Dim myDR As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myDR As SqlDataReader
+            Try
+                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Return myDR
         End Function
@@ -695,7 +718,12 @@ Namespace Data
 
                 myConnection.Open()
 
-                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
 
                 If Not myDR Is Nothing Then
                     If myDR.Read Then
