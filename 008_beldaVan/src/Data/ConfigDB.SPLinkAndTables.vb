@@ -299,7 +299,12 @@ Namespace Data
             objCmd.Parameters.Add(paramFlipOff)
             objCN.Open()
             Dim objDR As SqlDataReader
-            objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             Return objDR
         End Function
 
@@ -339,7 +344,12 @@ Namespace Data
             objCmd.Parameters.Add(paramConfigTablesID)
             objCN.Open()
             Dim objDR As SqlDataReader
-            objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             Return objDR
         End Function
 
@@ -356,7 +366,12 @@ Namespace Data
             objCmd.Parameters.Add(paramIDConfigSPLink)
             objCN.Open()
             Dim objDR As SqlDataReader
-            objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             Return objDR
         End Function
 
@@ -378,7 +393,12 @@ Namespace Data
             objCmd.Parameters.Add(paramConfigID)
             objCN.Open()
             Dim objDR As SqlDataReader
-            objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             Return objDR
         End Function
 
@@ -452,7 +472,12 @@ Namespace Data
             objCmd.Parameters.Add(paramTablename)
             objCN.Open()
             Dim objDR As SqlDataReader
-            objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             Return objDR
         End Function
 
@@ -558,7 +583,12 @@ Namespace Data
                 objCmd.Parameters.Add(paramIDConfigTables)
                 objCN.Open()
                 Dim objDR As SqlDataReader
-                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    objCN.Close()
+                    Throw
+                End Try
                 If Not objDR Is Nothing Then
                     Try
                         If objDR.Read Then
