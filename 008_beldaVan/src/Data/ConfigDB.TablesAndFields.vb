@@ -529,7 +529,7 @@ Partial Public Class ConfigDB
     End Function
 
     ''' <summary>
-    ''' No Try, so errors reach the caller. The returned reader must be closed by the caller to
+    ''' Catches no error, so errors reach the caller. The returned reader must be closed by the caller to
     ''' release its connection.
     ''' </summary>
     Public Function GetConfigTablesByFieldIDSR(ByVal ConfigTablesID As Integer) As SqlDataReader
@@ -549,7 +549,13 @@ Partial Public Class ConfigDB
         ' Execute the command.
         myConnection.Open()
 
-        Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim result As SqlDataReader = Nothing
+        Try
+            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
 
         ' Return the DataReader
         Return result
@@ -691,7 +697,7 @@ Partial Public Class ConfigDB
 #Region " ConfigFields SqlDataReaders "
 
     ''' <summary>
-    ''' No Try, so errors reach the caller. The reader holds the connection through CloseConnection
+    ''' Catches no error, so errors reach the caller. The reader holds the connection through CloseConnection
     ''' and must be closed by the caller.
     ''' </summary>
     Public Function GetConfigFieldsSR(ByVal ConfigTablesID As Integer) As SqlDataReader
@@ -711,7 +717,13 @@ Partial Public Class ConfigDB
         ' Execute the command.
         myConnection.Open()
 
-        Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim result As SqlDataReader = Nothing
+        Try
+            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
 
         ' Return the DataReader
         Return result
