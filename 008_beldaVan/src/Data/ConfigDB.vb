@@ -245,7 +245,12 @@ Namespace Data
             cn.Open()
             ' The returned reader owns an open connection; the caller must close it to release
             ' that connection.
-            dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
             Return dr
 
@@ -302,7 +307,12 @@ Namespace Data
             cn.Open()
             ' The returned reader owns an open connection; the caller must close it to release
             ' that connection.
-            dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
             Return dr
 
@@ -405,7 +415,12 @@ Namespace Data
             cn.Open()
             ' The returned reader owns an open connection; the caller must close it to release
             ' that connection.
-            dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
             Return dr
 
@@ -432,7 +447,7 @@ Namespace Data
             ' each run on their own connection while the reader is still open.
             If Not drConfig Is Nothing Then drConfig.Close()
 
-            ' Unlike the child deletions, the steps from here on have no Try, so a failure reaches
+            ' Unlike the child deletions, the steps from here on have no Catch, so a failure reaches
             ' the caller as an exception.
             moduleConfig.DeleteAllModuleDefsByConfig(IDConfig)
             moduleConfig = Nothing
@@ -451,12 +466,15 @@ Namespace Data
 
             'Executing the Command
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
         End Sub
         ''' <summary>
-        ''' Removes all configs of the portal through a single procedure call. There is no Try here,
+        ''' Removes all configs of the portal through a single procedure call. There is no Catch here,
         ''' so errors reach the caller.
         ''' </summary>
         Public Sub DeleteConfigByPortalID(ByVal PortalID As Integer)
@@ -480,8 +498,11 @@ Namespace Data
 
             'Executing the Command
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
         End Sub
         ''' <summary>
@@ -568,9 +589,10 @@ Namespace Data
 
                 'Executing the Command
                 cn.Open()
-                Dim dr As SqlClient.SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlClient.SqlDataReader = Nothing
 
                 Try
+                    dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
                     ' Only the first row is read. With no row, the function returns Nothing.
                     If Not dr Is Nothing AndAlso dr.Read Then
                         objConfig = New Transport.Config()
@@ -590,7 +612,7 @@ Namespace Data
 
                 Finally
                     ' Because of CloseConnection, closing the reader also closes the connection.
-                    If Not dr Is Nothing Then dr.Close()
+                    If Not dr Is Nothing Then dr.Close() Else cn.Close()
                 End Try
             Catch e As Exception
                 If ThrowErrors = True Then
@@ -884,8 +906,11 @@ Namespace Data
 
             'Executing the transaction
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' Returns whatever lgk_FlipConfigRelease writes to @Release. A DBNull there makes the
             ' conversion to Integer throw.
@@ -922,8 +947,11 @@ Namespace Data
 
             'Executing the transaction
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' A DBNull in @ConfigID, for example when nothing matches, makes the conversion to
             ' Integer throw.
