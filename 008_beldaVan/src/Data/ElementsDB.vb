@@ -227,9 +227,14 @@ Namespace Data
 
                 ' Execute the command
                 myConnection.Open()
-                ' With CloseConnection, closing the reader also closes myConnection, so there is
-                ' no separate Close here.
-                dreader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                ' With CloseConnection, closing the reader also closes myConnection, so it is
+                ' closed here only if ExecuteReader fails.
+                Try
+                    dreader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
 
                 If dreader IsNot Nothing Then
                     If dreader.Read Then
