@@ -357,7 +357,12 @@ Namespace Data
 
                 ocn.Open()
                 Dim dr As SqlDataReader
-                dr = ocm.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    dr = ocm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    ocn.Close()
+                    Throw
+                End Try
                 Return dr
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -451,8 +456,9 @@ Namespace Data
                 ocm.Parameters.Add(parameterIDPageLink)
 
                 ocn.Open()
-                Dim dr As SqlDataReader = ocm.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader = Nothing
                 Try
+                    dr = ocm.ExecuteReader(CommandBehavior.CloseConnection)
                     If Not dr Is Nothing Then
                         If dr.Read() Then
                             objReturn = New beldaVan.Transport.PageLink
@@ -468,7 +474,8 @@ Namespace Data
                     End If
                 Finally
                     ' Closing the reader also closes the connection because of CloseConnection.
-                    If Not dr Is Nothing Then dr.Close()
+                    ' Without a reader (ExecuteReader failed) the connection is closed directly.
+                    If Not dr Is Nothing Then dr.Close() Else ocn.Close()
                 End Try
             Catch ex As Exception
                 If Me.ThrowErrors Then
