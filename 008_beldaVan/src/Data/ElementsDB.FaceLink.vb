@@ -26,8 +26,9 @@ Namespace Data
                 conn.Open()
                 ' CloseConnection ties the connection to the reader, so the reader close further
                 ' down also closes the connection.
-                Dim dtr As SqlClient.SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dtr As SqlClient.SqlDataReader = Nothing
                 Try
+                    dtr = comm.ExecuteReader(CommandBehavior.CloseConnection)
                     If Not dtr Is Nothing Then
                         ' Only the first row is read, and any further rows are ignored.
                         If dtr.Read Then
@@ -45,7 +46,8 @@ Namespace Data
                         End If
                     End If
                 Finally
-                    If Not dtr Is Nothing Then dtr.Close()
+                    ' Without a reader (ExecuteReader failed) the connection is closed directly.
+                    If Not dtr Is Nothing Then dtr.Close() Else conn.Close()
                 End Try
             Catch ex As Exception
                 If ThrowErrors Then
@@ -356,7 +358,13 @@ Namespace Data
                 ' The open reader goes back to the caller, who must close it. Because of
                 ' CommandBehavior.CloseConnection, closing the reader also releases the
                 ' connection. On error the caller gets Nothing.
-                Dim dtr As SqlClient.SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dtr As SqlClient.SqlDataReader
+                Try
+                    dtr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
                 Return dtr
 
             Catch ex As Exception
@@ -451,7 +459,13 @@ Namespace Data
                 conn.Open()
                 ' The caller owns this reader, as in GetFaceLinkSR, and closing it also closes the
                 ' connection.
-                Dim dtr As SqlClient.SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dtr As SqlClient.SqlDataReader
+                Try
+                    dtr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
                 Return dtr
 
             Catch ex As Exception
@@ -540,8 +554,9 @@ Namespace Data
                 comm.Parameters.Add(paramIDFaceLayout)
 
                 conn.Open()
-                Dim dtr As SqlClient.SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dtr As SqlClient.SqlDataReader = Nothing
                 Try
+                    dtr = comm.ExecuteReader(CommandBehavior.CloseConnection)
                     ' Same single-row rule as GetSingleFaceLinkOBJ: Nothing when there is no row or an
                     ' error was handled.
                     If Not dtr Is Nothing Then
@@ -564,7 +579,8 @@ Namespace Data
                         End If
                     End If
                 Finally
-                    If Not dtr Is Nothing Then dtr.Close()
+                    ' Without a reader (ExecuteReader failed) the connection is closed directly.
+                    If Not dtr Is Nothing Then dtr.Close() Else conn.Close()
                 End Try
             Catch ex As Exception
                 If ThrowErrors Then
