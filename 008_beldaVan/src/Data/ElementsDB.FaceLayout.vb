@@ -563,9 +563,10 @@ Namespace Data
 
             Dim objFaceGroups As FaceGroups = Nothing
             Dim dr As SqlDataReader = Nothing
+            Dim m_Conexion As SqlConnection = Nothing
             Try
 
-                Dim m_Conexion As New SqlConnection(ConnectionString)
+                m_Conexion = New SqlConnection(ConnectionString)
                 Dim cmdToExecute As SqlCommand = New SqlCommand("lgk_GetSingleFaceGroups", m_Conexion)
                 cmdToExecute.CommandType = CommandType.StoredProcedure
 
@@ -598,6 +599,7 @@ Namespace Data
 
             Catch ex As Exception
                 If Not dr Is Nothing Then dr.Close()
+                If Not m_Conexion Is Nothing Then m_Conexion.Close()
                 If ThrowErrors Then
                     'here we only throw error, not hanling it
                     RaiseError(Me, ex)
