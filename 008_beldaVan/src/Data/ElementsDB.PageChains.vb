@@ -156,10 +156,12 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            ' Execute the command
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                ' Execute the command
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         Catch ex As Exception
             ' Errors here are always published, whatever ThrowErrors says; False is the only sign
             ' of failure, and True does not prove a row existed.
@@ -545,10 +547,12 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            ' Execute the command
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                ' Execute the command
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
             ' The procedure reports the Release value after the flip through the output parameter.
             FlipPageChainsRelease = CInt(paramRelease.Value)
         Catch ex As Exception
@@ -579,10 +583,12 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            ' Execute the command
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                ' Execute the command
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
             ' The output parameter carries the ID of the copy; 0 is returned on any error.
             CopyPageChains = CInt(pNewIDPageChains.Value)
         Catch ex As Exception
@@ -695,10 +701,12 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            ' Execute the command
-            cmd.ExecuteNonQuery()
-
-            cn.Close()
+            Try
+                ' Execute the command
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         Catch ex As Exception
             If Me.ThrowErrors Then
                 Me.RaiseError(Me, ex)
