@@ -470,8 +470,11 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramElementsID)
 
             sqlConnection.Open()
-            sqlCMD.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlCMD.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
