@@ -119,6 +119,7 @@ Partial Public Class ElementsDB
 			If Not myReader Is Nothing Then myReader.Close()
 		Catch ex As Exception
 			If Not myReader Is Nothing Then myReader.Close()
+			If Not myConnection Is Nothing Then myConnection.Close()
 			If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
 		End Try
 
@@ -636,7 +637,12 @@ Partial Public Class ElementsDB
 
 		myConnection.Open()
 		Dim myReader As SqlDataReader
-		myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			myConnection.Close()
+			Throw
+		End Try
 
 		Return myReader
 
