@@ -120,6 +120,7 @@ Partial Public Class ElementsDB
 		Catch ex As Exception
 			If Not myReader Is Nothing Then myReader.Close()
 			If Not myConnection Is Nothing Then myConnection.Close()
+			objFaces = Nothing
 			If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
 		End Try
 
