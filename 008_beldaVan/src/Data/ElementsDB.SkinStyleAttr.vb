@@ -179,7 +179,13 @@ Namespace Data
 
                 conn.Open()
                 '   Execute Command
-                Dim dr As SqlDataReader = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
+                Try
+                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
                 '   Return Reader
                 Return dr
             Catch ex As Exception
@@ -285,7 +291,13 @@ Namespace Data
 
                 conn.Open()
                 '   Execute Command
-                Dim dr As SqlDataReader = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
+                Try
+                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
                 If dr Is Nothing Then
                     Return returnObject
                 End If
@@ -693,7 +705,13 @@ Namespace Data
                 cmd.CommandType = CommandType.StoredProcedure
                 conn.Open()
                 ' The caller owns the returned reader and must close it to release the connection.
-                Dim dr As SqlDataReader = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
+                Try
+                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then
@@ -870,7 +888,13 @@ Namespace Data
 
                 conn.Open()
                 '   Execute Command
-                Dim dr As SqlDataReader = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
+                Try
+                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
                 '   Return Reader
                 Return dr
             Catch ex As Exception
