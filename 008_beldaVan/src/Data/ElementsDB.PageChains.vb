@@ -64,7 +64,12 @@ Partial Public Class ElementsDB
             Dim objDR As SqlDataReader
             ' CloseConnection ties the connection to the reader, so the caller must close the
             ' returned reader or the connection stays open.
-            objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             GetPageLinkSR = objDR
             objDR = Nothing
         Catch ex As Exception
@@ -127,7 +132,12 @@ Partial Public Class ElementsDB
 
             ' The caller owns this reader; closing it also closes the connection because of
             ' CloseConnection.
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
             Return dr
         Catch ex As Exception
             If Me.ThrowErrors Then
@@ -229,7 +239,12 @@ Partial Public Class ElementsDB
             cn.Open()
 
             Dim dr As SqlDataReader
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
             Try
                 If Not dr Is Nothing Then
                     ' Without a row the function returns Nothing, so callers must check for Nothing.
@@ -618,7 +633,12 @@ Partial Public Class ElementsDB
             Dim objDR As SqlDataReader
             ' The caller owns this reader; closing it also closes the connection because of
             ' CloseConnection.
-            objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objCN.Close()
+                Throw
+            End Try
             Return objDR
         Catch ex As Exception
             ' This method always publishes errors and never passes them to RaiseError.
@@ -675,7 +695,12 @@ Partial Public Class ElementsDB
             Dim dr As SqlDataReader
             ' The caller owns this reader; closing it also closes the connection because of
             ' CloseConnection.
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
             Return dr
         Catch ex As Exception
             ' This method always publishes errors and never passes them to RaiseError.
@@ -782,7 +807,12 @@ Partial Public Class ElementsDB
             cn.Open()
 
             Dim dr As SqlDataReader
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
             Try
                 If Not dr Is Nothing Then
                     ' Without a row the function returns Nothing, so callers must check for Nothing.
