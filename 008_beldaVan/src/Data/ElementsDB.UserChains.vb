@@ -350,7 +350,13 @@ Partial Public Class ElementsDB
             sqlConnection.Open()
             ' CommandBehavior.CloseConnection ties the connection to the reader. The connection
             ' stays open until the caller closes the returned reader.
-            Dim drUserChains As SqlDataReader = sqlCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim drUserChains As SqlDataReader
+            Try
+                drUserChains = sqlCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlConnection.Close()
+                Throw
+            End Try
             Return drUserChains
         Catch ex As Exception
             If ThrowErrors Then
@@ -399,7 +405,13 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramIDUserChains)
 
             sqlConnection.Open()
-            Dim drUserChains As SqlDataReader = sqlCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim drUserChains As SqlDataReader
+            Try
+                drUserChains = sqlCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlConnection.Close()
+                Throw
+            End Try
             Return drUserChains
         Catch ex As Exception
             If ThrowErrors Then
@@ -533,7 +545,13 @@ Partial Public Class ElementsDB
 
             sqlConnection.Open()
             ' With CloseConnection, closing this reader below also closes the connection.
-            Dim dr As SqlDataReader = sqlCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = sqlCMD.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlConnection.Close()
+                Throw
+            End Try
             If Not (dr Is Nothing) Then
 
                 Dim objPageState As PageState
