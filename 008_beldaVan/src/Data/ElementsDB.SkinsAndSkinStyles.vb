@@ -554,8 +554,11 @@ Namespace Data
                 paramRelease.Direction = ParameterDirection.Output
                 comm.Parameters.Add(paramRelease)
                 conn.Open()
-                comm.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 Return paramRelease.Value
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
