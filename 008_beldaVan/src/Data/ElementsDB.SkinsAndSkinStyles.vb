@@ -398,6 +398,7 @@ Namespace Data
                     If Not dr Is Nothing Then dr.Close()
                 End Try
             Catch ex As Exception
+                objSkinStyles = Nothing
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             End Try
             Return objSkinStyles
