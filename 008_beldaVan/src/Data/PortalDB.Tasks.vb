@@ -722,7 +722,13 @@ Partial Public Class PortalDB
             myConnection.Open()
             ' As in GetTasksSR, the caller owns the reader and closing it also closes the
             ' connection.
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim result As SqlDataReader
+            Try
+                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             'Return DataReader
             Return result
