@@ -426,8 +426,11 @@ Public Class ModulesDB
             param24.Value = ReleaseVal
             myCommand.Parameters.Add(param24)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -552,8 +555,11 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param25)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -576,8 +582,11 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -603,8 +612,11 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -765,8 +777,11 @@ Public Class ModulesDB
         paramReturningModuleDefID.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(paramReturningModuleDefID)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
         If paramReturningModuleDefID.Value IsNot Nothing And paramReturningModuleDefID.Value IsNot DBNull.Value Then
             ModuleDefID = CType(paramReturningModuleDefID.Value, Integer)
         End If
@@ -788,8 +803,11 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, String)
@@ -810,8 +828,11 @@ Public Class ModulesDB
         myCommand.Parameters.Add(retParm)
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
@@ -831,8 +852,11 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -853,8 +877,11 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -872,8 +899,11 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -891,8 +921,11 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -940,8 +973,11 @@ Public Class ModulesDB
         param1.Value = ElementID
         myCommand.Parameters.Add(param1)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
     End Sub
     Public Sub UpdateModuleItem(ByVal ModuleId As Integer, ByVal ModItemID As Integer)
         Dim myConnection As New SqlConnection(ConnectionString)
@@ -954,8 +990,11 @@ Public Class ModulesDB
         param1.Value = ModItemID
         myCommand.Parameters.Add(param1)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
     End Sub
     Public Function CopyModules(ByVal SourceElementID As Integer, ByVal DestElementID As Integer, ByVal DestTabID As Integer) As Boolean
         Dim rdrModules As SqlDataReader = GetModulesByElementIDSR(SourceElementID, DestTabID)
@@ -1123,8 +1162,11 @@ Public Class ModulesDB
         param5.Value = pane
         myCommand.Parameters.Add(param5)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
     End Sub
     Public Function DeleteAllModules(ByVal ElementID As Integer) As Boolean
         Dim myConnection As New SqlConnection(ConnectionString)
@@ -1134,8 +1176,11 @@ Public Class ModulesDB
         param0.Value = ElementID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
         Return True
     End Function
     Public Function SwitchAllModules(ByVal ElementID As Integer, Optional ByVal Release As Integer = 2) As Boolean
@@ -1149,8 +1194,11 @@ Public Class ModulesDB
         param1.Value = Release
         myCommand.Parameters.Add(param1)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
         Return True
     End Function
     Public Function DeleteModules(ByVal IDModules As Integer) As Boolean
@@ -1163,8 +1211,11 @@ Public Class ModulesDB
             param0.Value = IDModules
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1542,8 +1593,11 @@ Public Class ModulesDB
             myCommand.Parameters.Add(v24)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -1687,8 +1741,11 @@ Public Class ModulesDB
             myCommand.Parameters.Add(v24)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1714,8 +1771,11 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -1738,8 +1798,11 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -1878,8 +1941,11 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -1972,8 +2038,11 @@ Public Class ModulesDB
             param0.Value = IDModuleLink
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2176,8 +2245,11 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param7)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -2234,8 +2306,11 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param7)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2261,8 +2336,11 @@ Public Class ModulesDB
             myCommand.Parameters.Add(retParm)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -2286,8 +2364,11 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -2368,8 +2449,11 @@ Public Class ModulesDB
             param0.Value = IDModuleList
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2635,8 +2719,11 @@ Public Class ModulesDB
             myCommand.Parameters.Add(v12)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -2728,8 +2815,11 @@ Public Class ModulesDB
             myCommand.Parameters.Add(v12)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2752,8 +2842,11 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
