@@ -641,8 +641,13 @@ Public Class ModulesDB
             param2.Value = Math.Abs(CInt(ShowAll))
             myCommand.Parameters.Add(param2)
             myConnection.Open()
-            Dim myReader As SqlDataReader = _
-                myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -689,8 +694,13 @@ Public Class ModulesDB
             param0.Value = IDModuleDef
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader = _
-                myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -709,8 +719,13 @@ Public Class ModulesDB
             param0.Value = mdGUID
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader = _
-                myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -747,8 +762,13 @@ Public Class ModulesDB
         param2.Value = Math.Abs(CInt(ShowAll))
         myCommand.Parameters.Add(param2)
         myConnection.Open()
-        Dim myReader As SqlDataReader = _
-            myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim myReader As SqlDataReader
+        Try
+            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         Return myReader
     End Function
     Public Function GetModuleDefByMasterSR(ByVal MasterDefID As Integer) As SqlDataReader
@@ -759,8 +779,13 @@ Public Class ModulesDB
         param0.Value = MasterDefID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        Dim myReader As SqlDataReader = _
-            myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim myReader As SqlDataReader
+        Try
+            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         Return myReader
     End Function
     Public Function GetMasterDefByModuleID(ByVal ModuleID As Integer, Optional ByRef ModuleDefID As Integer = 0) As Integer
@@ -958,8 +983,13 @@ Public Class ModulesDB
         param2.Value = Math.Abs(CInt(ShowAll))
         myCommand.Parameters.Add(param2)
         myConnection.Open()
-        Dim myReader As SqlDataReader = _
-            myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim myReader As SqlDataReader
+        Try
+            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         Return myReader
     End Function
     Public Sub SetModuleView(ByVal moduleId As Integer, ByVal ElementID As Integer)
@@ -1056,8 +1086,13 @@ Public Class ModulesDB
         param0.Value = FacesID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        Dim myReader As SqlDataReader = _
-            myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim myReader As SqlDataReader
+        Try
+            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         Return myReader
     End Function
     Public Function GetModulesByFacesIDDS(ByVal FacesID As Integer) As DataSet
@@ -1119,8 +1154,13 @@ Public Class ModulesDB
         param0.Value = ElementID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        Dim myReader As SqlDataReader = _
-            myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim myReader As SqlDataReader
+        Try
+            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         Return myReader
     End Function
     Public Function GetModulesByDefIDDS(ByVal ModuleDefID As Integer) As DataSet
@@ -1144,8 +1184,13 @@ Public Class ModulesDB
         param0.Value = ModuleDefID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        Dim myReader As SqlDataReader = _
-            myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim myReader As SqlDataReader
+        Try
+            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         Return myReader
     End Function
     Public Sub UpdateModuleOrder(ByVal ModuleId As Integer, ByVal ModuleOrder As Integer, ByVal pane As String)
@@ -1821,8 +1866,13 @@ Public Class ModulesDB
             param0.Value = ConfigID
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader = _
-                myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -1863,8 +1913,13 @@ Public Class ModulesDB
             param0.Value = IDModules
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader = _
-                myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -1885,8 +1940,13 @@ Public Class ModulesDB
         param1.Value = PortalID
         myCommand.Parameters.Add(param1)
         myConnection.Open()
-        Dim myReader As SqlDataReader = _
-            myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim myReader As SqlDataReader
+        Try
+            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         Return myReader
     End Function
     Public Function VerifyRequiredModule(ByVal requiredModule As Integer, ByVal ElementsID As Integer) As Boolean
@@ -2384,8 +2444,13 @@ Public Class ModulesDB
             Dim myCommand As New SqlCommand("lgk_GetModuleLink", myConnection)
             myCommand.CommandType = CommandType.StoredProcedure
             myConnection.Open()
-            Dim myReader As SqlDataReader = _
-                myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -2423,8 +2488,13 @@ Public Class ModulesDB
             param0.Value = IDModuleLink
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader = _
-                myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -2865,8 +2935,13 @@ Public Class ModulesDB
             param0.Value = PortalID
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader = _
-                myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -2907,8 +2982,13 @@ Public Class ModulesDB
             param0.Value = IDModuleList
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader = _
-                myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim myReader As SqlDataReader
+            Try
+                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
