@@ -1294,6 +1294,7 @@ Public Class ModulesDB
     End Function
     Public Function GetSingleModulesOBJ(ByVal IDModules As Integer) As Transport.Modules
         Dim objModules As Transport.Modules = Nothing
+        Dim GetSingleModulesReader As SqlDataReader = Nothing
         Try
             Dim myConnection As New SqlConnection(ConnectionString)
             Dim myCommand As New SqlCommand("lgk_GetSingleModules", myConnection)
@@ -1302,7 +1303,7 @@ Public Class ModulesDB
             param0.Value = IDModules
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim GetSingleModulesReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            GetSingleModulesReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             If GetSingleModulesReader IsNot Nothing Then
                 If GetSingleModulesReader.Read Then
                     objModules = New Transport.Modules
@@ -1345,6 +1346,8 @@ Public Class ModulesDB
                 RaiseError(Me, ex)
             Else : ExceptionManager.Publish(ex)
             End If
+        Finally
+            If GetSingleModulesReader IsNot Nothing Then GetSingleModulesReader.Close()
         End Try
         Return objModules
     End Function
@@ -2136,6 +2139,7 @@ Public Class ModulesDB
     End Function
     Public Function GetSingleModuleLinkOBJ(ByVal IDModuleLink As Integer) As Transport.ModuleLink
         Dim objModuleLink As Transport.ModuleLink = Nothing
+        Dim GetSingleModuleLinkReader As SqlDataReader = Nothing
         Try
             Dim myConnection As New SqlConnection(ConnectionString)
             Dim myCommand As New SqlCommand("lgk_GetSingleModuleLink", myConnection)
@@ -2144,7 +2148,7 @@ Public Class ModulesDB
             param0.Value = IDModuleLink
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim GetSingleModuleLinkReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            GetSingleModuleLinkReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             If GetSingleModuleLinkReader IsNot Nothing Then
                 If GetSingleModuleLinkReader.Read Then
                     objModuleLink = New Transport.ModuleLink
@@ -2164,6 +2168,8 @@ Public Class ModulesDB
                 RaiseError(Me, ex)
             Else : ExceptionManager.Publish(ex)
             End If
+        Finally
+            If GetSingleModuleLinkReader IsNot Nothing Then GetSingleModuleLinkReader.Close()
         End Try
         Return objModuleLink
     End Function
@@ -2555,6 +2561,7 @@ Public Class ModulesDB
     End Function
     Public Function GetSingleModuleListOBJ(ByVal IDModuleList As Integer) As Transport.ModuleList
         Dim objModuleList As Transport.ModuleList = Nothing
+        Dim GetSingleModuleListReader As SqlDataReader = Nothing
         Try
             Dim myConnection As New SqlConnection(ConnectionString)
             Dim myCommand As New SqlCommand("lgk_GetSingleModuleList", myConnection)
@@ -2563,7 +2570,7 @@ Public Class ModulesDB
             param0.Value = IDModuleList
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim GetSingleModuleListReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            GetSingleModuleListReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             If GetSingleModuleListReader IsNot Nothing Then
                 If GetSingleModuleListReader.Read Then
                     objModuleList = New Transport.ModuleList
@@ -2590,6 +2597,8 @@ Public Class ModulesDB
                 RaiseError(Me, ex)
             Else : ExceptionManager.Publish(ex)
             End If
+        Finally
+            If GetSingleModuleListReader IsNot Nothing Then GetSingleModuleListReader.Close()
         End Try
         Return objModuleList
     End Function
