@@ -884,7 +884,13 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             Dim returnValue As TaskState
             Try
