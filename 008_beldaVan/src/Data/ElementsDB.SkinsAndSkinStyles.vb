@@ -379,7 +379,12 @@ Namespace Data
                 Dim dr As SqlDataReader
                 ' CommandBehavior.CloseConnection means closing the reader below also closes the
                 ' connection.
-                dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
                 Try
                     ' Only the first row is read. Any further rows with the same key are ignored.
                     If Not dr Is Nothing Then
