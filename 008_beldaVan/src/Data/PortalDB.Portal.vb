@@ -605,7 +605,12 @@ Partial Public Class PortalDB
             'Execute the command
             myConnection.Open()
             ' Because of CloseConnection, closing this reader also closes the connection.
-            reader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                reader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
 
             If Not reader Is Nothing AndAlso reader.Read Then
                 result = New beldaVan.Transport.Language
