@@ -126,7 +126,12 @@ Public Class ModulesDB
             param0.Value = IDModuleDef
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            GetSingleModuleDefReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                GetSingleModuleDefReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             If GetSingleModuleDefReader IsNot Nothing Then
                 If GetSingleModuleDefReader.Read Then
                     objModuleDef = New Transport.ModuleDef
@@ -1303,7 +1308,12 @@ Public Class ModulesDB
             param0.Value = IDModules
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            GetSingleModulesReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                GetSingleModulesReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             If GetSingleModulesReader IsNot Nothing Then
                 If GetSingleModulesReader.Read Then
                     objModules = New Transport.Modules
@@ -2059,7 +2069,12 @@ Public Class ModulesDB
                 End If
                 myCommand.Parameters.Add(sqlParam)
                 myConnection.Open()
-                thereader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    thereader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    myConnection.Close()
+                    Throw
+                End Try
                 If thereader.Read Then
                     If fldPortal.Length <> 0 Then
                         retPortalID = CInt(thereader(1))
@@ -2148,7 +2163,12 @@ Public Class ModulesDB
             param0.Value = IDModuleLink
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            GetSingleModuleLinkReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                GetSingleModuleLinkReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             If GetSingleModuleLinkReader IsNot Nothing Then
                 If GetSingleModuleLinkReader.Read Then
                     objModuleLink = New Transport.ModuleLink
@@ -2570,7 +2590,12 @@ Public Class ModulesDB
             param0.Value = IDModuleList
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            GetSingleModuleListReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                GetSingleModuleListReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
             If GetSingleModuleListReader IsNot Nothing Then
                 If GetSingleModuleListReader.Read Then
                     objModuleList = New Transport.ModuleList
