@@ -71,7 +71,7 @@ Partial Public Class EditPage
         ' CInt(pFacesID.SelectedValue) runs even for the All button. An empty or non-numeric face
         ' selection throws, and with no Try in these handlers the exception leaves the handler.
         ' The same rule holds for every sync handler below except syncFaceAll_Click.
-        If objHub.Element.UpdateElementsByCHeader(PortalList.SelectedValue, pColCenter.Text, pColAHeader.SelectedValue, pColVHeader.SelectedValue, IIf(sender.id = "syncCHeaderAll", -2, CInt(pFacesID.SelectedValue))) Then theMessage.setMessage("Pages have been updated.", TypMessages.Success) Else theMessage.setMessage("Failed to update pages.", TypMessages.Failure)
+        If objHub.Element.UpdateElementsByCHeader(PortalList.SelectedValue, pColHeader.Text, pColAHeader.SelectedValue, pColVHeader.SelectedValue, IIf(sender.id = "syncCHeaderAll", -2, CInt(pFacesID.SelectedValue))) Then theMessage.setMessage("Pages have been updated.", TypMessages.Success) Else theMessage.setMessage("Failed to update pages.", TypMessages.Failure)
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
         ' Tab 2 is reselected after every sync so the result message is shown with the controls
@@ -80,10 +80,7 @@ Partial Public Class EditPage
     End Sub
 
     Private Sub syncCFooterAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles syncCFooterFace.Click, syncCFooterAll.Click
-        ' Argument order differs from the header, center and left handlers: the alignment goes
-        ' first, converted to Integer, and the width text goes last. Match the data method's
-        ' signature before reordering.
-        If objHub.Element.UpdateElementsByCFooter(PortalList.SelectedValue, CInt(pColAFooter.SelectedValue), pColVFooter.SelectedValue, pColCenter.Text, IIf(sender.id = "syncCFooterAll", -2, CInt(pFacesID.SelectedValue))) Then theMessage.setMessage("Pages have been updated.", TypMessages.Success) Else theMessage.setMessage("Failed to update pages.", TypMessages.Failure)
+        If objHub.Element.UpdateElementsByCFooter(PortalList.SelectedValue, pColFooter.Text, pColAFooter.SelectedValue, pColVFooter.SelectedValue, IIf(sender.id = "syncCFooterAll", -2, CInt(pFacesID.SelectedValue))) Then theMessage.setMessage("Pages have been updated.", TypMessages.Success) Else theMessage.setMessage("Failed to update pages.", TypMessages.Failure)
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
         tabPage.SelectedTab = 2
@@ -107,9 +104,8 @@ Partial Public Class EditPage
     End Sub
 
     Private Sub syncCRightAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles syncCRightFace.Click, syncCRightAll.Click
-        ' Same order as the footer handler: the alignment as Integer, then the vertical alignment,
-        ' then the width text.
-        If objHub.Element.UpdateElementsByCRight(PortalList.SelectedValue, CInt(pColARight.SelectedValue), pColVRight.SelectedValue, pColRight.Text, IIf(sender.id = "syncCRightAll", -2, CInt(pFacesID.SelectedValue))) Then theMessage.setMessage("Pages have been updated.", TypMessages.Success) Else theMessage.setMessage("Failed to update pages.", TypMessages.Failure)
+        ' Same order as the center handler, but with the right column's width and alignments.
+        If objHub.Element.UpdateElementsByCRight(PortalList.SelectedValue, pColRight.Text, pColARight.SelectedValue, pColVRight.SelectedValue, IIf(sender.id = "syncCRightAll", -2, CInt(pFacesID.SelectedValue))) Then theMessage.setMessage("Pages have been updated.", TypMessages.Success) Else theMessage.setMessage("Failed to update pages.", TypMessages.Failure)
         SystemMSG1.Visible = True
         SystemMSG2.Visible = True
         tabPage.SelectedTab = 2
