@@ -45,7 +45,6 @@ Namespace Data
                 sqlConnection.Open()
                 ' The affected-row count returned by ExecuteNonQuery is discarded.
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 ' With ThrowErrors set, the exception goes to RaiseError on the base class.
@@ -92,7 +91,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -149,7 +147,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -205,7 +202,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -260,7 +256,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -315,7 +310,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -371,7 +365,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -425,7 +418,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -473,7 +465,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -521,7 +512,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -569,7 +559,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -617,7 +606,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -659,7 +647,6 @@ Namespace Data
 
                 sqlConnection.Open()
                 sqlCmd.ExecuteNonQuery()
-                sqlConnection.Close()
 
             Catch ex As Exception
                 If ThrowErrors Then
