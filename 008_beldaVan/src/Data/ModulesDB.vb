@@ -1079,7 +1079,6 @@ Public Class ModulesDB
         Finally
             If (rdrModules IsNot Nothing) Then rdrModules.Close()
         End Try
-        If (rdrModules IsNot Nothing) Then rdrModules = Nothing
         Return Nothing
     End Function
 
