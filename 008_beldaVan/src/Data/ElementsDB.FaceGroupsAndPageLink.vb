@@ -478,6 +478,7 @@ Namespace Data
                     If Not dr Is Nothing Then dr.Close() Else ocn.Close()
                 End Try
             Catch ex As Exception
+                objReturn = Nothing
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
                 Else

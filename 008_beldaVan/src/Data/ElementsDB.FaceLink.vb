@@ -50,6 +50,7 @@ Namespace Data
                     If Not dtr Is Nothing Then dtr.Close() Else conn.Close()
                 End Try
             Catch ex As Exception
+                objFaceLink = Nothing
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -583,6 +584,7 @@ Namespace Data
                     If Not dtr Is Nothing Then dtr.Close() Else conn.Close()
                 End Try
             Catch ex As Exception
+                objFaceLayout = Nothing
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
