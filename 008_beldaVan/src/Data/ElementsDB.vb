@@ -102,12 +102,12 @@ Namespace Data
             Try
                 myCommand.ExecuteNonQuery()
             Finally
-                ' Read the output value only after ExecuteNonQuery has returned. It is kept after
-                ' Close.
                 myConnection.Close()
             End Try
 
             ' Return Value
+            ' Read the output value only after ExecuteNonQuery has returned. It is kept after
+            ' Close.
             If Not parameterTabID.Value Is Nothing And parameterTabID.Value IsNot System.DBNull.Value Then
                 Return CType(parameterTabID.Value, Integer)
             Else
@@ -409,12 +409,12 @@ Namespace Data
                 Try
                     myCommand.ExecuteNonQuery()
                 Finally
-                    ' An output parameter keeps its value after Close. If the procedure leaves
-                    ' @IDElements NULL, converting DBNull to Integer on assignment throws, the catch
-                    ' runs, and 0 is returned.
                     myConnection.Close()
                 End Try
                 ' Finished. Return
+                ' An output parameter keeps its value after Close. If the procedure leaves
+                ' @IDElements NULL, converting DBNull to Integer on assignment throws, the catch
+                ' runs, and 0 is returned.
                 ResultAddElements = parameterIDElements.Value
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
