@@ -26,7 +26,6 @@ Namespace Data
                     End With
                     objConnection.Open()
                     objCommand.ExecuteNonQuery()
-                    objConnection.Close()
                 End Using
             Catch ex As Exception
                 If ThrowErrors Then
@@ -51,7 +50,6 @@ Namespace Data
                     FlipProp.Direction = ParameterDirection.Output
                     objConnection.Open()
                     objCommand.ExecuteNonQuery()
-                    objConnection.Close()
                     ' The output value is converted to Integer on return. The handler also returns 0,
                     ' so a release value of 0 and a failure look the same to the caller.
                     Return FlipProp.Value
@@ -76,7 +74,6 @@ Namespace Data
                     FlipProp.Direction = ParameterDirection.Output
                     objConnection.Open()
                     objCommand.ExecuteNonQuery()
-                    objConnection.Close()
                     ' This is the ID of the new copy made by the procedure. 0 is returned on failure.
                     Return FlipProp.Value
                 End Using
@@ -203,7 +200,6 @@ Namespace Data
                 IsUnique.Direction = ParameterDirection.Output
                 objConnection.Open()
                 objCommand.ExecuteNonQuery()
-                objConnection.Close()
                 ' This method has no handler, so database and conversion errors reach the caller
                 ' whatever ThrowErrors says.
                 Return IsUnique.Value
@@ -221,7 +217,6 @@ Namespace Data
                     objCommand.Parameters.Add(New SqlParameter("@IDConfigSections", SqlDbType.Int, 4)).Value = IDConfigSections
                     objConnection.Open()
                     objCommand.ExecuteNonQuery()
-                    objConnection.Close()
                 End Using
             Catch ex As Exception
                 If ThrowErrors Then
@@ -266,7 +261,7 @@ Namespace Data
                 objCommand.CommandType = CommandType.StoredProcedure
                 objCommand.Parameters.Add(New SqlParameter("@IDConfigSections", SqlDbType.Int, 4)).Value = IDConfigSections
                 objConnection.Open()
-                ' Closing the reader below also closes the connection, because of
+                ' Disposing the reader at End Using also closes the connection, because of
                 ' CommandBehavior.CloseConnection.
                 Using dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
                     Dim objConfigSections As Transport.ConfigSections
@@ -314,7 +309,6 @@ Namespace Data
                             objConfigSections.EditLink = dr("EditLink")
                         End If
                     End If
-                    If dr Is Nothing = False Then dr.Close()
                     Return objConfigSections
                 End Using
             Catch ex As Exception
