@@ -231,13 +231,13 @@ Namespace Data
 				cmd.Parameters.Add(param)
 
 				cn.Open()
-				Dim dr As SqlDataReader
-				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader = Nothing
 
 				Dim objConfigSettings As beldaVan.Transport.ConfigSettings
 
 				' With no matching row the result stays Nothing.
 				Try
+					dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 					If Not dr Is Nothing AndAlso dr.Read Then
 						objConfigSettings = New beldaVan.Transport.ConfigSettings()
 
@@ -258,7 +258,7 @@ Namespace Data
 					End If
 				Finally
 					' Because of CloseConnection, closing the reader also closes the connection.
-					If Not dr Is Nothing Then dr.Close()
+					If Not dr Is Nothing Then dr.Close() Else cn.Close()
 				End Try
 
 				Return objConfigSettings
