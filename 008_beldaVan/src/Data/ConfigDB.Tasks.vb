@@ -118,9 +118,9 @@ Namespace Data
             ' occurs, so no half-filled object is returned.
             Dim objConfigTasks As ConfigTasks
             Dim dr As SqlDataReader
+            Dim connection As SqlConnection = Nothing
 
             Try
-                Dim connection As SqlConnection
                 Dim cmd As SqlCommand
 
                 connection = New SqlConnection(ConnectionString)
@@ -173,7 +173,7 @@ Namespace Data
             Finally
                 ' Closing the reader is what closes the connection opened above, because of
                 ' CloseConnection.
-                If Not dr Is Nothing Then dr.Close()
+                If Not dr Is Nothing Then dr.Close() Else If Not connection Is Nothing Then connection.Close()
             End Try
 
             Return objConfigTasks
@@ -948,9 +948,9 @@ Namespace Data
             ' error occurs, so no half-filled object is returned.
             Dim objConfigTaskLink As ConfigTaskLink
             Dim dr As SqlDataReader
+            Dim connection As SqlConnection = Nothing
 
             Try
-                Dim connection As SqlConnection
                 Dim cmd As SqlCommand
 
                 connection = New SqlConnection(ConnectionString)
@@ -993,7 +993,7 @@ Namespace Data
             Finally
                 ' Closing the reader also closes the connection, because the reader was opened
                 ' with CloseConnection.
-                If Not dr Is Nothing Then dr.Close()
+                If Not dr Is Nothing Then dr.Close() Else If Not connection Is Nothing Then connection.Close()
             End Try
 
             Return objConfigTaskLink
