@@ -489,10 +489,11 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
 
             Dim objConfigPages As ConfigPages
             Dim dr As SqlClient.SqlDataReader
+            Dim cn As SqlClient.SqlConnection = Nothing
 
             Try
 
-                Dim cn As New SqlClient.SqlConnection(ConnectionString)
+                cn = New SqlClient.SqlConnection(ConnectionString)
 
                 Dim cmd As New SqlClient.SqlCommand("lgk_GetSingleConfigPages", cn)
                 cmd.CommandType = CommandType.StoredProcedure
@@ -527,7 +528,7 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
                 If Not dr Is Nothing Then dr.Close()
 
             Catch exp As Exception
-                If Not dr Is Nothing Then dr.Close()
+                If Not dr Is Nothing Then dr.Close() Else If Not cn Is Nothing Then cn.Close()
                 objConfigPages = Nothing
                 If ThrowErrors Then
                     RaiseError(Me, exp)
