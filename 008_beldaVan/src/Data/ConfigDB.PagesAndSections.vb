@@ -256,60 +256,61 @@ Namespace Data
 
         Public Function GetSingleConfigSectionsOBJ(ByVal IDConfigSections As Integer) As Transport.ConfigSections
             Try
-                Dim objConnection As New SqlConnection(ConnectionString)
-                Dim objCommand As New SqlCommand("lgk_GetSingleConfigSections", objConnection)
-                objCommand.CommandType = CommandType.StoredProcedure
-                objCommand.Parameters.Add(New SqlParameter("@IDConfigSections", SqlDbType.Int, 4)).Value = IDConfigSections
-                objConnection.Open()
-                ' Disposing the reader at End Using also closes the connection, because of
-                ' CommandBehavior.CloseConnection.
-                Using dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                    Dim objConfigSections As Transport.ConfigSections
-                    If dr Is Nothing = False Then
-                        ' Only the first row is read. If no row comes back, objConfigSections is never
-                        ' assigned and Nothing is returned.
-                        If dr.Read Then
-                            objConfigSections = New Transport.ConfigSections
-                            ' Each column is assigned straight to a typed property. A NULL in any
-                            ' column fails that conversion and sends the whole call to the handler.
-                            objConfigSections.IDConfigSections = dr("IDConfigSections")
-                            objConfigSections.ConfigID = dr("ConfigID")
-                            objConfigSections.Title = dr("Title")
-                            objConfigSections.Name = dr("Name")
-                            objConfigSections.Code = dr("Code")
-                            objConfigSections.EnumValue = dr("EnumValue")
-                            objConfigSections.ConfigLink = dr("ConfigLink")
-                            objConfigSections.TitleField = dr("TitleField")
-                            objConfigSections.SearchField = dr("SearchField")
-                            objConfigSections.DescField = dr("DescField")
-                            objConfigSections.FromField = dr("FromField")
-                            objConfigSections.OrderBy = dr("OrderBy")
-                            objConfigSections.PortalField = dr("PortalField")
-                            objConfigSections.IDField = dr("IDField")
-                            objConfigSections.Release = dr("Release")
-                            objConfigSections.LastUpdated = dr("LastUpdated")
-                            objConfigSections.UseCTabIndex = dr("UseCTabIndex")
-                            objConfigSections.UseCTabID = dr("UseCTabID")
-                            objConfigSections.UseStartDir = dr("UseStartDir")
-                            objConfigSections.DefaultIcon = dr("DefaultIcon")
-                            objConfigSections.Description = dr("Description")
-                            objConfigSections.GlobalType = dr("GlobalType")
-                            objConfigSections.RecordStats = dr("RecordStats")
-                            objConfigSections.TreeField = dr("TreeField")
-                            objConfigSections.ListField = dr("ListField")
-                            objConfigSections.DateField = dr("DateField")
-                            objConfigSections.ImageField = dr("ImageField")
-                            objConfigSections.CacheData = dr("CacheData")
-                            objConfigSections.AuthField = dr("AuthField")
-                            objConfigSections.PrintSrc = dr("PrintSrc")
-                            objConfigSections.ConfigTablesID = dr("ConfigTablesID")
-                            objConfigSections.PanelSrc = dr("PanelSrc")
-                            objConfigSections.XMLSrc = dr("XMLSrc")
-                            objConfigSections.ReleaseVal = dr("ReleaseVal")
-                            objConfigSections.EditLink = dr("EditLink")
+                Using objConnection As New SqlConnection(ConnectionString)
+                    Dim objCommand As New SqlCommand("lgk_GetSingleConfigSections", objConnection)
+                    objCommand.CommandType = CommandType.StoredProcedure
+                    objCommand.Parameters.Add(New SqlParameter("@IDConfigSections", SqlDbType.Int, 4)).Value = IDConfigSections
+                    objConnection.Open()
+                    ' Disposing the reader at End Using also closes the connection, because of
+                    ' CommandBehavior.CloseConnection.
+                    Using dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                        Dim objConfigSections As Transport.ConfigSections
+                        If dr Is Nothing = False Then
+                            ' Only the first row is read. If no row comes back, objConfigSections is never
+                            ' assigned and Nothing is returned.
+                            If dr.Read Then
+                                objConfigSections = New Transport.ConfigSections
+                                ' Each column is assigned straight to a typed property. A NULL in any
+                                ' column fails that conversion and sends the whole call to the handler.
+                                objConfigSections.IDConfigSections = dr("IDConfigSections")
+                                objConfigSections.ConfigID = dr("ConfigID")
+                                objConfigSections.Title = dr("Title")
+                                objConfigSections.Name = dr("Name")
+                                objConfigSections.Code = dr("Code")
+                                objConfigSections.EnumValue = dr("EnumValue")
+                                objConfigSections.ConfigLink = dr("ConfigLink")
+                                objConfigSections.TitleField = dr("TitleField")
+                                objConfigSections.SearchField = dr("SearchField")
+                                objConfigSections.DescField = dr("DescField")
+                                objConfigSections.FromField = dr("FromField")
+                                objConfigSections.OrderBy = dr("OrderBy")
+                                objConfigSections.PortalField = dr("PortalField")
+                                objConfigSections.IDField = dr("IDField")
+                                objConfigSections.Release = dr("Release")
+                                objConfigSections.LastUpdated = dr("LastUpdated")
+                                objConfigSections.UseCTabIndex = dr("UseCTabIndex")
+                                objConfigSections.UseCTabID = dr("UseCTabID")
+                                objConfigSections.UseStartDir = dr("UseStartDir")
+                                objConfigSections.DefaultIcon = dr("DefaultIcon")
+                                objConfigSections.Description = dr("Description")
+                                objConfigSections.GlobalType = dr("GlobalType")
+                                objConfigSections.RecordStats = dr("RecordStats")
+                                objConfigSections.TreeField = dr("TreeField")
+                                objConfigSections.ListField = dr("ListField")
+                                objConfigSections.DateField = dr("DateField")
+                                objConfigSections.ImageField = dr("ImageField")
+                                objConfigSections.CacheData = dr("CacheData")
+                                objConfigSections.AuthField = dr("AuthField")
+                                objConfigSections.PrintSrc = dr("PrintSrc")
+                                objConfigSections.ConfigTablesID = dr("ConfigTablesID")
+                                objConfigSections.PanelSrc = dr("PanelSrc")
+                                objConfigSections.XMLSrc = dr("XMLSrc")
+                                objConfigSections.ReleaseVal = dr("ReleaseVal")
+                                objConfigSections.EditLink = dr("EditLink")
+                            End If
                         End If
-                    End If
-                    Return objConfigSections
+                        Return objConfigSections
+                    End Using
                 End Using
             Catch ex As Exception
                 If ThrowErrors Then
