@@ -55,7 +55,6 @@ Namespace Data
                 Using mConn
                     mConn.Open()
                     mComm.ExecuteNonQuery()
-                    mConn.Close()
                 End Using
 
             Catch ex As System.Exception
@@ -111,8 +110,8 @@ Namespace Data
 
                 Dim mRet As SqlDataReader
                 mConn.Open()
-                ' With CloseConnection, closing the reader also closes the connection, so the
-                ' Close below releases both.
+                ' With CloseConnection, closing the reader also closes the connection, so End
+                ' Using releases both.
                 mRet = mComm.ExecuteReader(CommandBehavior.CloseConnection)
                 Using mRet
 
@@ -135,7 +134,6 @@ Namespace Data
                     mHtmlText.AutoActivate = mRet("AutoActivate")
                     mHtmlText.cssContainer = mRet("cssContainer")
                 End If
-                If Not mRet Is Nothing Then mRet.Close()
                 End Using
             Catch ex As System.Exception
                 If ThrowErrors Then
@@ -314,7 +312,6 @@ Namespace Data
                 Using mConn
                     mConn.Open()
                     mComm.ExecuteNonQuery()
-                    mConn.Close()
                 End Using
                 ' The new key comes back only through the output parameter. If it is not set, the
                 ' conversion throws, the error is handled below and the result is 0.
@@ -404,7 +401,6 @@ Namespace Data
                 Using mConn
                     mConn.Open()
                     mComm.ExecuteNonQuery()
-                    mConn.Close()
                 End Using
 
             Catch ex As System.Exception
@@ -456,7 +452,6 @@ Namespace Data
                 Using mConn
                     mConn.Open()
                     mComm.ExecuteNonQuery()
-                    mConn.Close()
                 End Using
 
             Catch ex As System.Exception
@@ -492,7 +487,6 @@ Namespace Data
                 Using mConn
                     mConn.Open()
                     mComm.ExecuteNonQuery()
-                    mConn.Close()
                 End Using
 
                 Return CType(prmRelease.Value, Integer)
@@ -527,7 +521,6 @@ Namespace Data
                 Using mConn
                     mConn.Open()
                     mComm.ExecuteNonQuery()
-                    mConn.Close()
                 End Using
 
                 Return CType(prmNew_IDHtmlText.Value, Integer)
