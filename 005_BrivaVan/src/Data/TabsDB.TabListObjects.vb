@@ -189,7 +189,6 @@ Partial Public Class TabsDB
 
             conn.Open()
             cmd.ExecuteNonQuery()
-            conn.Close()
 
             ' If the procedure leaves @IDTabList unset, its Value is DBNull, the cast throws, and
             ' the Catch returns 0.

@@ -96,7 +96,6 @@ Namespace Data
 
         cn.Open()
         myCommand.ExecuteNonQuery()
-        cn.Close()
         End Using
       Catch ex As Exception
         ' ThrowErrors selects between handing the exception to RaiseError and publishing it

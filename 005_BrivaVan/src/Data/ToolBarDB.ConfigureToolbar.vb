@@ -30,7 +30,6 @@ Partial Public Class ToolBarDB
             cmd2.Parameters.Add(paramR3)
             cn2.Open()
             cmd2.ExecuteNonQuery()
-            cn2.Close()
             Return CInt(paramR3.Value)
             End Using
         Catch ex As Exception

@@ -300,10 +300,9 @@ Namespace Data
 				paramiWidth.Value = iWidth
 				myCommand.Parameters.Add(paramiWidth)
 
-				' Opening this late keeps the connection held only for the execute itself.
+				' Opening this late keeps the connection closed while the parameters are built.
 				myConnection.Open()
 				myCommand.ExecuteNonQuery()
-				myConnection.Close()
 
 				' The output value is set only once the procedure has run. If it comes back NULL,
 				' converting DBNull to the Integer result throws here, inside the Try, and control
@@ -601,11 +600,10 @@ Namespace Data
 				paramiWidth.Value = iWidth
 				myCommand.Parameters.Add(paramiWidth)
 
-				' If Open or ExecuteNonQuery throws, execution jumps straight to the Catch and
-				' Close is not reached; End Using still closes the connection on the way out.
+				' End Using closes the connection, also when Open or ExecuteNonQuery throws and
+				' execution jumps to the Catch.
 				myConnection.Open()
 				myCommand.ExecuteNonQuery()
-				myConnection.Close()
 				End Using
 
 
@@ -647,7 +645,6 @@ Namespace Data
 
 				myConnection.Open()
 				myCommand.ExecuteNonQuery()
-				myConnection.Close()
 
 				' As in AddToolSubItem, a NULL output throws when converted to Integer and ends in
 				' the Catch.
