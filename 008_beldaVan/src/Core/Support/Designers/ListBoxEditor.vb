@@ -14,7 +14,6 @@ Namespace Core.Support.Designers
    Class ListBoxEditor
       Inherits UITypeEditor
 
-        Private _HasLoaded As Boolean = False
         Private _listBox As ListBox = New ListBox()
         Private _service As IWindowsFormsEditorService
 
@@ -115,14 +114,8 @@ Namespace Core.Support.Designers
                     ' The cast throws if the descriptor is not a PropertySpecDescriptor. The error
                     ' is caught, and release builds fall back to the base style.
                     If TypeOf CType(context.PropertyDescriptor, PropertyBag.PropertySpecDescriptor).Item Is PropertyListSpec Then
-                        'If this is the first time it is called, find the data
                         oProp = CType(context.PropertyDescriptor, PropertyBag.PropertySpecDescriptor).Item
-                        If Not (_HasLoaded) Then
-                            LoadItems(oProp.ListItems)
-                            _HasLoaded = True
-                        Else  ' reload so the listbox matches the hash table
-                            LoadItems(oProp.ListItems)
-                        End If
+                        LoadItems(oProp.ListItems)
 
                         If oProp.Value Is Nothing Then
                             ' Setting -1 clears any selection left from an earlier edit.
