@@ -422,11 +422,8 @@ Namespace Core.Support
 					ElseIf Not NodeList Is Nothing Then
 						For Each child As XmlNode In NodeList
 							element = TryCast(child, XmlElement)
-							If element Is Nothing Then
-							ElseIf element.HasAttribute("title") Then
-								MyClass.Add(element.Name, New PropertyDefinition(element.Name, element.Attributes.GetNamedItem("title").Value, AttributeOrNothing(element, "description"), AttributeOrNothing(element, "category")))
-							Else
-								MyClass.Add(element.Name, New PropertyDefinition(element.Name, element.Name, AttributeOrNothing(element, "description"), AttributeOrNothing(element, "category")))
+							If Not element Is Nothing Then
+								MyClass.Add(element.Name, New PropertyDefinition(element.Name, AttributeOrNothing(element, "title"), AttributeOrNothing(element, "description"), AttributeOrNothing(element, "category")))
 							End If
 						Next
 						Return True
