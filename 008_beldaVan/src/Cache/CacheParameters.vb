@@ -81,22 +81,18 @@ Namespace Cache
         Public ReadOnly Property FunctionKey() As String
             Get
                 Dim KeyVal As String = ""
-                Try
-                    Dim vals(Count - 1) As String
-                    For Each Key As Object In tOrder.Keys
-                        If TypeOf (Key) Is Int32 Then
-                            ' Placed by order value rather than enumeration order, because
-                            ' Hashtable keys come back unordered.
-                            vals(CInt(Key)) = Convert.ToString(CType(MyBase.Item(tOrder.Item(Key)), funcParameter).Value)
-                        End If
-                    Next
-                    Dim tCount As Integer
-                    For tCount = 0 To UBound(vals)
-                        KeyVal += ":" & vals(tCount).ToLower
-                    Next
-                Catch ex As Exception
-                    Throw
-                End Try
+                Dim vals(Count - 1) As String
+                For Each Key As Object In tOrder.Keys
+                    If TypeOf (Key) Is Int32 Then
+                        ' Placed by order value rather than enumeration order, because
+                        ' Hashtable keys come back unordered.
+                        vals(CInt(Key)) = Convert.ToString(CType(MyBase.Item(tOrder.Item(Key)), funcParameter).Value)
+                    End If
+                Next
+                Dim tCount As Integer
+                For tCount = 0 To UBound(vals)
+                    KeyVal += ":" & vals(tCount).ToLower
+                Next
                 Return KeyVal.ToLower
             End Get
         End Property

@@ -468,17 +468,13 @@ Namespace Core.Support
         ''' Hands the ID to the form's own ReadData and returns its text.
         ''' </summary>
         Public Function ReadData(ByVal ID As Integer) As String
-            Try
-                ' TypeOf on Nothing is False, so a missing or non-reader form yields "n/a" and
-                ' ReadData is never called on it.
-                If TypeOf Form Is DesignerFormReader Then
-                    Return Form.ReadData(ID)
-                Else
-                    Return "n/a"
-                End If
-            Catch ex As Exception
-                Throw
-            End Try
+            ' TypeOf on Nothing is False, so a missing or non-reader form yields "n/a" and
+            ' ReadData is never called on it.
+            If TypeOf Form Is DesignerFormReader Then
+                Return Form.ReadData(ID)
+            Else
+                Return "n/a"
+            End If
         End Function
     End Class
 
