@@ -2112,8 +2112,6 @@ Namespace Core.Support
                     Return CStr(itemSize) & " bytes"
                 Case Is < 1000000 ' size < 1 meg
                     Return CStr(CInt(itemSize / 1000)) & " Kb"
-                Case Is < 100000000
-                    Return CStr(Math.Round(CDec(itemSize / 1000000), 2)) & " Meg"
                 Case Else
                     Return CStr(Math.Round(CDec(itemSize / 1000000), 2)) & " Meg"
             End Select
