@@ -1554,6 +1554,7 @@ Namespace Core.Support
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
             Finally
+                If Not aFile Is Nothing Then aFile.Close()
                 aFile = Nothing
             End Try
             Return tString
