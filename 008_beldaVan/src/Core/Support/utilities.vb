@@ -1769,18 +1769,15 @@ Namespace Core.Support
         Function convertFullReaderToDataSet(ByRef reader As SqlClient.SqlDataReader) As DataSet
             ' Create a dataset to receive the reader data
             Dim aDS As New DataSet
-            ' Add a new datatable to the dataset
-            Dim aDT As New DataTable
-
-            ' Need a list of consistently named columns
-            Dim KL As New KeyedList
+            Dim aDT As DataTable = Nothing
 
             Dim numRows As Integer
             Try
                 Do
                     ' Each result set gets its own table and column names
                     aDT = New DataTable
-                    KL = New KeyedList
+                    ' Need a list of consistently named columns
+                    Dim KL As New KeyedList
                     ' Review the next resultset
                     Dim schemaTable As DataTable = reader.GetSchemaTable
                     If Not schemaTable Is Nothing Then
