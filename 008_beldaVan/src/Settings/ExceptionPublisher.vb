@@ -158,21 +158,23 @@ Namespace Settings
                             Directory.CreateDirectory(dPath & "\logs")
                         End If
 
+                        ' Two-digit day, two-digit month and the four-digit year are joined with
+                        ' no separators, e.g. day 5 of month 3 gives "0503" followed by the year,
+                        ' then ".xml". The clock is read once, so the parts are of the same day.
+                        Dim logDay As Date = Now
+                        Dim logName As String = "\logs\" & logDay.Day.ToString("00") & logDay.Month.ToString("00") & logDay.Year & ".xml"
                         If Not configSettings Is Nothing Then
                             Try
                                 If configSettings("fileName") <> "" Then
                                     dPath = configSettings("fileName")
                                 Else
-                                    ' Two-digit day, two-digit month and the four-digit year are
-                                    ' joined with no separators, e.g. day 5 of month 3 gives "0503"
-                                    ' followed by the year, then ".xml".
-                                    dPath &= "\logs\" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
+                                    dPath &= logName
                                 End If
                             Catch ex As Exception
-                                dPath &= "\logs\" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
+                                dPath &= logName
                             End Try
                         Else
-                            dPath &= "\logs\" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
+                            dPath &= logName
                         End If
 
                         Try
