@@ -256,7 +256,7 @@ Namespace Cache
                     Else
                         tParams.Add(tCount, Params(tCount))
                     End If
-                    key &= ":" & Convert.ToString(tParams(tCount).Value)
+                    key &= ":" & tParams(tCount).ToString
                 Next
             Catch ex As Exception
 

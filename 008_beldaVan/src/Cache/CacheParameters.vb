@@ -86,7 +86,7 @@ Namespace Cache
                     If TypeOf (Key) Is Int32 Then
                         ' Placed by order value rather than enumeration order, because
                         ' Hashtable keys come back unordered.
-                        vals(CInt(Key)) = Convert.ToString(CType(MyBase.Item(tOrder.Item(Key)), funcParameter).Value)
+                        vals(CInt(Key)) = CType(MyBase.Item(tOrder.Item(Key)), funcParameter).ToString
                     End If
                 Next
                 Dim tCount As Integer
@@ -149,10 +149,10 @@ Namespace Cache
             _Value = Value
         End Sub
         ''' <summary>
-        ''' Lowercased so keys built from parameters ignore case. A Nothing value makes this throw.
+        ''' Lowercased so keys built from parameters ignore case. A Nothing value gives "".
         ''' </summary>
         Public Overloads Overrides Function ToString() As String
-            Return _Value.ToString.ToLower
+            Return Convert.ToString(_Value).ToLower
         End Function
     End Class
 
