@@ -264,10 +264,6 @@ Public MustInherit Class StateMachine
       End If
 
       wrActiveMessageSource = Value
-
-      If Value Is Nothing Then
-        Exit Property
-      End If
     End Set
 
   End Property
