@@ -15,7 +15,6 @@ Public Class StreamMessageSource
   ''' Begin call throws while it is set.
   ''' </summary>
   Private asyncResult As IAsyncResult
-  Private privateWait As WaitHandle
   Private recentException As Exception
   Private privateBytesRead As Integer
   Private ReadOnly syncRoot As New Object()
@@ -138,19 +137,10 @@ Public Class StreamMessageSource
   ReadOnly Property MessageReadySignal() As System.Threading.WaitHandle Implements IMessageSource.MessageReadySignal
     Get
       If asyncResult Is Nothing Then
-        ' A signalled event makes a wait return at once while no operation is pending.
-        If privateWait Is Nothing Then
-          privateWait = New ManualResetEvent(True)
-        End If
-        Return privateWait
+        ' The shared signalled handle makes a wait return at once while no operation is pending.
+        Return AlwaysSignaledWaitHandle.Handle
       Else
-        If Not privateWait Is Nothing Then
-          privateWait.Close()
-          privateWait = Nothing
-        End If
-
-        ' Once an operation starts, the idle event is closed and the operation's own handle is
-        ' waited on.
+        ' Once an operation starts, the operation's own handle is waited on.
         Return asyncResult.AsyncWaitHandle
       End If
 
@@ -190,10 +180,6 @@ Public Class StreamMessageSource
   ''' Disposing also closes the wrapped stream, so the caller must not go on using it.
   ''' </summary>
   Sub Dispose() Implements System.IDisposable.Dispose
-    If Not privateWait Is Nothing Then
-      privateWait.Close()
-    End If
-
     If Not wrappedStream Is Nothing Then
       wrappedStream.Close()
     End If
