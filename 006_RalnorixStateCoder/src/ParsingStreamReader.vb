@@ -180,10 +180,7 @@ Public NotInheritable Class ParsingStreamReader
     Public Sub StopRead()
         SyncLock myqueue
             If Not buftimer Is Nothing Then buftimer.Dispose()
-            If bytesinbuffer > 0 Then
-                ProcessBufRead(bytesinbuffer)
-                bytesinbuffer = 0
-            End If
+            BufferTimer(Nothing)
             ProcessBufRead(0)
             myStream = Nothing
         End SyncLock
