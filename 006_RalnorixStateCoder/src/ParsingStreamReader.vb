@@ -88,7 +88,6 @@ Public NotInheritable Class ParsingStreamReader
     Private Sub ProcessBufRead(ByVal Amount As Integer)
         Dim CharLen As Integer
         Dim TmpBuf() As Char
-        Dim Dec As System.Text.Decoder = myDec
         Dim SaveOffset As Integer
 
         ' An Amount of 0 means end of stream. Leftover characters are queued only with
@@ -101,7 +100,7 @@ Public NotInheritable Class ParsingStreamReader
             ' reader queue waiters will wake up and see the null message
             myqueue.Enqueue(Nothing)
         Else
-            CharLen = Dec.GetCharCount(buf, 0, Amount)
+            CharLen = myDec.GetCharCount(buf, 0, Amount)
 
             If Not charbuf Is Nothing Then
                 SaveOffset = charbuf.Length
@@ -115,7 +114,7 @@ Public NotInheritable Class ParsingStreamReader
             End If
 
 
-            Dec.GetChars(buf, 0, Amount, TmpBuf, SaveOffset)
+            myDec.GetChars(buf, 0, Amount, TmpBuf, SaveOffset)
             ' The parser may replace TmpBuf with its unconsumed tail or with Nothing.
             myParser.Parse(myqueue, TmpBuf)
             If Not TmpBuf Is Nothing AndAlso TmpBuf.Length > 0 Then
