@@ -60,7 +60,7 @@ Partial Public Class QuickPack
                 If Not Directory.Exists(AppPath & "\logs") Then Directory.CreateDirectory(AppPath & "\logs")
                 ' The file name joins two-digit day, two-digit month and year, so 5 March 2024
                 ' gives "05032024.xml". Every save on the same day appends to that one file.
-                AppPath &= "\logs\" & Now.Day.ToString("00") & Now.Month.ToString("00") & Now.Year & ".xml"
+                AppPath &= "\logs\" & Now.ToString("ddMMyyyy", System.Globalization.CultureInfo.InvariantCulture) & ".xml"
                 If File.Exists(AppPath) Then
                     Try
                         ' An existing file that fails to load is left out. The document stays
