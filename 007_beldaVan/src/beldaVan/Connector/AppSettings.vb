@@ -423,10 +423,7 @@ Namespace beldaVan.Connector
 
             xmlDoc.Load(Me._configFileName)
             parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings" + CStr(IIf(subKey.Length > 0, "/" + subKey, "")))
-            If Not parent Is Nothing Then
-                'found node, append at that location
-                If Not node Is Nothing Then parent.AppendChild(node)
-            Else
+            If parent Is Nothing Then
                 'need to build dependencies
                 Try
                     parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration")
