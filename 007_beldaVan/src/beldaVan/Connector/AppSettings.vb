@@ -422,7 +422,8 @@ Namespace beldaVan.Connector
             End If
 
             xmlDoc.Load(Me._configFileName)
-            parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings" + CStr(IIf(subKey.Length > 0, "/" + subKey, "")))
+            Dim sectionPath As String = "/configuration/appSettings" + CStr(IIf(subKey.Length > 0, "/" + subKey, ""))
+            parent = xmlDoc.DocumentElement.SelectSingleNode(sectionPath)
             If parent Is Nothing Then
                 'need to build dependencies
                 Try
@@ -475,7 +476,7 @@ Namespace beldaVan.Connector
                     Else
                         node.SetAttribute("value", valueHash(key))
                     End If
-                    parent = xmlDoc.DocumentElement.SelectSingleNode("/configuration/appSettings" + CStr(IIf(subKey.Length > 0, "/" + subKey, "")))
+                    parent = xmlDoc.DocumentElement.SelectSingleNode(sectionPath)
                     parent.AppendChild(node)
                 End If
             Next
