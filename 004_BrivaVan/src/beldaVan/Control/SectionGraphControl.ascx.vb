@@ -111,8 +111,6 @@ Namespace beldaVan.Control
 						Title = _portalSettings.SectionTypes.Section(currentEnum).Title
 						If Not _portalSettings.SectionTypes.Section(currentEnum).RecordStats Then
 							If _portalSettings.EditMode(Me, False) Then Title = Title & "(not recorded)"
-							' Closed here before the early return; the Finally below also closes it.
-							drConfig.Close()
 							Return False
 						End If
 

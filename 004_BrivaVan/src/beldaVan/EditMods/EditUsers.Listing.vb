@@ -124,7 +124,6 @@ Partial Public Class EditUsers
                     EditUserPane.Visible = False
                     SetReturn(portalModule.SectionTypes.Section("User", True).Value, TabTypes.Cancel)
                 End If
-                If Not objSQL Is Nothing Then objSQL.Close()
             Else
                 theMessage.MessageType = TypMessages.Warn
                 theMessage.TextMessage = "Error locating actual User."
