@@ -141,6 +141,7 @@ Public Class SectionPopularControl
             'execute the stored procedure
             If Not TheID = 0 Then
                 objDR = objHub.Config.GetSingleConfigSections(TheID)
+                Try
 
                 'Read contents of the datareader returned by the SP
                 If Not objDR Is Nothing AndAlso objDR.Read Then
@@ -153,9 +154,6 @@ Public Class SectionPopularControl
                         If _portalSettings.EditMode(Me, False) Then
                             Title &= "(not recorded)"
                         End If
-                        ' This early return skips the Close further down, so the reader is closed
-                        ' here.
-                        objDR.Close()
                         Return False
                     End If
 
@@ -183,9 +181,11 @@ Public Class SectionPopularControl
                     tmpBool = False
                 End If
 
+                Finally
                 If Not objDR Is Nothing Then
                     objDR.Close()
                 End If
+                End Try
             Else
                 Me.sectionGrid.Visible = False
                 tmpBool = False
@@ -193,9 +193,6 @@ Public Class SectionPopularControl
         Catch ex As Exception
             'Pass the current page instance to use when adding additional information
             ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
-            If Not objDR Is Nothing AndAlso Not objDR.IsClosed Then
-                objDR.Close()
-            End If
         End Try
         Return tmpBool
     End Function
