@@ -29,6 +29,7 @@ Namespace beldaVan.EditMods
         ''' </summary>
         Private Sub LoadUser(ByVal UsersID As Integer)
             Dim dr As SqlDataReader = Nothing
+            Dim udr As SqlDataReader = Nothing
             Try
                 dr = objHub.User.GetSingleUsers(UsersID)
                 ' A null reader and an empty result both take the error branch.
@@ -113,7 +114,7 @@ Namespace beldaVan.EditMods
                     ' The role list is rebuilt on every load, so the ON/OFF suffixes added below
                     ' never pile up.
                     objControlUtils.RolesDropdown(linkList, -1, PortalList.SelectedValue, "No Roles")
-                    Dim udr As SqlDataReader = objHub.User.GetUserRolesSR(curUserID.Text, True, True)
+                    udr = objHub.User.GetUserRolesSR(curUserID.Text, True, True)
                     If Not udr Is Nothing Then
                         If udr.HasRows Then
                             ' Clears any default selection, so that only roles linked to this user
@@ -150,6 +151,9 @@ Namespace beldaVan.EditMods
             Finally
                 If Not dr Is Nothing AndAlso Not dr.IsClosed Then
                     dr.Close()
+                End If
+                If Not udr Is Nothing AndAlso Not udr.IsClosed Then
+                    udr.Close()
                 End If
             End Try
         End Sub
