@@ -692,12 +692,18 @@ Public MustInherit Class EditFlash
 
     Private Sub FlashDeleteBtn_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles FlashDeleteBtn.Click
         If IsNumeric(tFLASHID.Text) And Not tFLASHID.Text = "0" Then
-            objHub.Flash.DeleteFlash(CInt(tFLASHID.Text))
-            SetFlashPreview(0)
-            theMessage.MessageType = beldaVan.TypMessages.Emphasis
-            theMessage.TextMessage = "The flash was deleted."
-            theMessage2.MessageType = beldaVan.TypMessages.Emphasis
-            theMessage2.TextMessage = "The flash was deleted."
+            If objHub.Flash.DeleteFlash(CInt(tFLASHID.Text)) Then
+                SetFlashPreview(0)
+                theMessage.MessageType = beldaVan.TypMessages.Emphasis
+                theMessage.TextMessage = "The flash was deleted."
+                theMessage2.MessageType = beldaVan.TypMessages.Emphasis
+                theMessage2.TextMessage = "The flash was deleted."
+            Else
+                theMessage.MessageType = beldaVan.TypMessages.Notice
+                theMessage.TextMessage = "The flash could not be deleted."
+                theMessage2.MessageType = beldaVan.TypMessages.Notice
+                theMessage2.TextMessage = "The flash could not be deleted."
+            End If
         Else
             theMessage.MessageType = beldaVan.TypMessages.Notice
             theMessage.TextMessage = "Please select a flash to delete."
