@@ -51,7 +51,7 @@ Namespace beldaVan
                         file = Request.Files("SourceFile_" & CStr(x))
 
                         Dim sFileName As String = System.IO.Path.GetFileName(file.FileName)
-                        If IsServerScript(sFileName) AndAlso Not beldaVan.Security.UserProfile.IsInRole("SYS") Then
+                        If JavaUpload.IsBlockedExtension(sFileName) AndAlso Not beldaVan.Security.UserProfile.IsInRole("SYS") Then
                             Throw New InvalidOperationException("File type not allowed: " & sFileName)
                         End If
 
@@ -74,18 +74,6 @@ Namespace beldaVan
                 Response.StatusCode = 500
             End Try
         End Sub
-
-        Private Function IsServerScript(ByVal fileName As String) As Boolean
-            Dim sExt As String = System.IO.Path.GetExtension(fileName.TrimEnd("."c, " "c)).ToLower
-            Select Case sExt
-                Case ".aspx", ".asp", ".asa", ".asax", ".ascx", ".ashx", ".asmx", ".axd", ".cdx", ".cer", _
-                     ".config", ".cs", ".vb", ".cshtml", ".vbhtml", ".master", ".rem", ".soap", ".svc", _
-                     ".shtml", ".shtm", ".stm", ".php", ".pl", ".cgi", ".exe", ".dll", ".bat", ".cmd", _
-                     ".idc", ".htr", ".printer", ".xamlx", ".licx", ".resx"
-                    Return True
-            End Select
-            Return False
-        End Function
 
         Private Function IsInsideFolder(ByVal target As String, ByVal baseFolder As String) As Boolean
             If baseFolder Is Nothing Then Return False

@@ -80,7 +80,7 @@ Partial Public Class JavaUpload
 
     Friend Shared Function IsBlockedExtension(ByVal name As String) As Boolean
         Dim ext As String = Path.GetExtension(name.TrimEnd("."c, " "c)).ToLower()
-        Dim blocked As String() = New String() {".asp", ".aspx", ".ascx", ".ashx", ".asmx", ".asa", ".asax", ".axd", ".cer", ".cdx", ".config", ".cs", ".vb", ".cshtml", ".vbhtml", ".svc", ".shtml", ".shtm", ".stm", ".soap", ".rem", ".master", ".skin", ".browser", ".compiled", ".resx", ".sitemap", ".licx", ".xamlx", ".xoml", ".htr", ".idc", ".idq", ".exe", ".dll", ".bat", ".cmd", ".com", ".ps1", ".php", ".pl", ".cgi", ".jsp"}
+        Dim blocked As String() = New String() {".asp", ".aspx", ".ascx", ".ashx", ".asmx", ".asa", ".asax", ".axd", ".cer", ".cdx", ".config", ".cs", ".vb", ".cshtml", ".vbhtml", ".svc", ".shtml", ".shtm", ".stm", ".soap", ".rem", ".master", ".skin", ".browser", ".compiled", ".resx", ".sitemap", ".licx", ".xamlx", ".xoml", ".htr", ".idc", ".idq", ".printer", ".exe", ".dll", ".bat", ".cmd", ".com", ".ps1", ".php", ".pl", ".cgi", ".jsp"}
         Return Array.IndexOf(blocked, ext) >= 0
     End Function
 
