@@ -63,11 +63,7 @@ Namespace beldaVan
                         Loop
 
                         sFileName = sSaveFileName
-                        Try
-                            file.SaveAs(TargetFolder & sFileName)
-                        Catch ex As Exception
-                            Throw
-                        End Try
+                        file.SaveAs(TargetFolder & sFileName)
                     Next x
                 End If
             Catch ex As Exception
