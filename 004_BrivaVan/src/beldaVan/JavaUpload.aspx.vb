@@ -62,7 +62,7 @@ Partial Public Class JavaUpload
                         Try
                             If fileCol(i).ContentLength > 0 Then
                                 If IsBlockedExtension(fileName) AndAlso Not UserProfile.IsInRole("SYS") Then
-                                    Throw New InvalidOperationException("Tipo di file non consentito: " & fileName)
+                                    Throw New InvalidOperationException("File type not allowed: " & fileName)
                                 End If
                                 fileCol(i).SaveAs(localPath & fileName)
                             End If
