@@ -71,7 +71,7 @@ Namespace beldaVan
             End Try
         End Sub
 
-        Private Function IsInsideFolder(ByVal target As String, ByVal baseFolder As String) As Boolean
+        Friend Shared Function IsInsideFolder(ByVal target As String, ByVal baseFolder As String) As Boolean
             If baseFolder Is Nothing Then Return False
             If baseFolder.Length = 0 Then Return False
             Dim sBase As String = System.IO.Path.GetFullPath(baseFolder)

@@ -42,8 +42,8 @@ Partial Public Class JavaUpload
             If _portalSettings.CurrentUser.IsLoggedIn Then
                 localPath = Request.Headers("pathLocation")
                 localPath = Path.GetFullPath(localPath)
-                If CStr(Context.Items("Common.ImagePath")) <> "" AndAlso localPath.ToLower.StartsWith(CStr(Context.Items("Common.ImagePath")).ToLower) Then
-                ElseIf CStr(Context.Items("Common.AttachPath")) <> "" AndAlso localPath.ToLower.StartsWith(CStr(Context.Items("Common.AttachPath")).ToLower) Then
+                If FileUpload.IsInsideFolder(localPath, CStr(Context.Items("Common.ImagePath"))) Then
+                ElseIf FileUpload.IsInsideFolder(localPath, CStr(Context.Items("Common.AttachPath"))) Then
                 ElseIf UserProfile.IsInRole("SYS") Then
                 Else
                     Exit Sub
