@@ -692,12 +692,7 @@ Namespace beldaVan
                                     If IO.Path.GetExtension(aFilename) = ".zip" Then
                                         theText.Text = objPageUtils.ReadZip(imageFile)
                                     Else
-                                        Dim reader As IO.StreamReader = IO.File.OpenText(imageFile)
-                                        Try
-                                            theText.Text = reader.ReadToEnd
-                                        Finally
-                                            reader.Close()
-                                        End Try
+                                        theText.Text = IO.File.ReadAllText(imageFile)
                                     End If
 
                                 Catch ex As Exception
