@@ -80,8 +80,6 @@ Partial Class EditFaces
 					End If
 				Next
 			End If
-		Catch e As Exception
-			Throw
 		Finally
 			srC = Nothing
 		End Try
