@@ -284,7 +284,7 @@ Namespace beldaVan.Control
             End If
         End Sub
 
-        Private Function TempFileName() As String
+        Friend Shared Function TempFileName() As String
             ' GetTempFileName also creates an empty file in the system temp folder; only its
             ' name is used, so that file is deleted at once.
             Dim tempName As String = Path.GetTempFileName

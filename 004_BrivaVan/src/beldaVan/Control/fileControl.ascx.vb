@@ -597,9 +597,7 @@ Namespace beldaVan.Control
                     theMessage.TextMessage = "Can not use path modifiers."
                 ElseIf File.Exists(Server.MapPath(objFileName)) Then
                     Dim objFileLocation As String = Server.MapPath(objFileName)
-                    Dim tempName As String = Path.GetTempFileName()
-                    File.Delete(tempName)
-                    Dim objTemp As String = Context.Items("Common.TempDirectory") & Path.GetFileName(tempName)
+                    Dim objTemp As String = Context.Items("Common.TempDirectory") & Path.GetFileName(MultiEditControl.TempFileName)
                     If objPageUtils.ZipFile(objFileLocation, objTemp, "", False) Then
                         Dim objFInfo As System.IO.FileInfo
                         objFInfo = New System.IO.FileInfo(objTemp)
