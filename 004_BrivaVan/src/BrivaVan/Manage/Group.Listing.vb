@@ -94,7 +94,8 @@ Partial Public Class Group
             If IsNumeric(ps.SelectedValue) Then EnumGrid.PageSize = ReturnInt(ps.SelectedValue, 1) * 10 Else EnumGrid.PageSize = 10
             ' Clamps the stored page to the last existing page, so a smaller result or a larger
             ' page size does not leave the grid past its end.
-            If ReturnInt(pageIndex.Text, 0) > Math.Max(0, (rowCount - 1) \ EnumGrid.PageSize) Then pageIndex.Text = Math.Max(0, (rowCount - 1) \ EnumGrid.PageSize)
+            Dim lastPage As Integer = Math.Max(0, (rowCount - 1) \ EnumGrid.PageSize)
+            If ReturnInt(pageIndex.Text, 0) > lastPage Then pageIndex.Text = lastPage
             EnumGrid.CurrentPageIndex = ReturnInt(pageIndex.Text, 0)
         End If
 

@@ -82,8 +82,9 @@ Partial Public Class Group
                 ItemGrid.PageSize = 10
             End If
             'check pageindex
-            If ReturnInt(pageIndex.Text) > Math.Max(0, (GroupsCount - 1) \ ItemGrid.PageSize) Then
-                pageIndex.Text = Math.Max(0, (GroupsCount - 1) \ ItemGrid.PageSize)
+            Dim lastPage As Integer = Math.Max(0, (GroupsCount - 1) \ ItemGrid.PageSize)
+            If ReturnInt(pageIndex.Text) > lastPage Then
+                pageIndex.Text = lastPage
             End If
             ItemGrid.CurrentPageIndex = ReturnInt(pageIndex.Text)
         End If

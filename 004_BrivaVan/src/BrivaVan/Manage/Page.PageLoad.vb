@@ -342,8 +342,9 @@ nextStep:
 				End If
 				' This pulls PageIndex back when it points past the end, e.g. after a larger page
 				' size or a "last" value equal to the page count.
-				If ReturnInt(PageIndex, 0) > Math.Max(0, (intResults - 1) \ EnumGrid.PageSize) Then
-					PageIndex = Math.Max(0, (intResults - 1) \ EnumGrid.PageSize)
+				Dim lastPage As Integer = Math.Max(0, (intResults - 1) \ EnumGrid.PageSize)
+				If ReturnInt(PageIndex, 0) > lastPage Then
+					PageIndex = lastPage
 				End If
 				EnumGrid.CurrentPageIndex = PageIndex
 
