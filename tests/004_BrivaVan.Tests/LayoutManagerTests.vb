@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Runtime.Serialization
-Imports System.Web
 Imports Xunit
 
 Partial Public Class SiteHost
@@ -11,15 +9,9 @@ Partial Public Class SiteHost
     Public Function SaveLayout(ByVal page As Integer) As String()
         Dim published As New StringWriter
         Dim listener As New Diagnostics.TextWriterTraceListener(published)
-        Dim context As HttpContext = NewContext("default.aspx", "", New StringWriter)
-        Dim settings As beldaVan.Settings.PortalSettings = CType(context.Items("PortalSettings"), beldaVan.Settings.PortalSettings)
-        context.Items("System.Utilities") = FormatterServices.GetUninitializedObject(GetType(beldaVan.Support.Utilities))
-        settings.CurrentUser = New beldaVan.Security.UserProfile
-        GetType(beldaVan.Settings.PortalSettings).GetField("_Utilities", Flags).SetValue(settings, context.Items("System.Utilities"))
-        Dim handler As New ControlPage("~/editmodules/layouts/defaultLayout.ascx")
-        CType(handler, IHttpHandler).ProcessRequest(context)
+        Dim layout As Object = Show("editmodules/layouts/defaultLayout.ascx", "")(1)
         Diagnostics.Trace.Listeners.Add(listener)
-        Dim saved As Boolean = CType(handler.FindControl("box"), beldaVan.EditMods.Layouts.layoutManager).SaveModules(page)
+        Dim saved As Boolean = CType(layout, beldaVan.EditMods.Layouts.layoutManager).SaveModules(page)
         Diagnostics.Trace.Listeners.Remove(listener)
         Return New String() {saved.ToString, published.ToString}
     End Function
