@@ -711,32 +711,25 @@ Namespace beldaVan.Control
             Dim name As String
             Dim Value As String
 
-            Try
-
-                tmp = Variables.Split("|")
-                Array.Sort(tmp)
-                For i = tmp.GetLowerBound(0) To tmp.GetUpperBound(0)
-                    ' An entry without "=" throws here. The exception is published and passed on
-                    ' to the caller, so the count is not run.
-                    tmpArray = tmp(i).split("=")
-                    name = tmpArray(0)
-                    Value = tmpArray(1)
-                    If Value.StartsWith("<") And Value.EndsWith(">") Then
-                        If Not Me.Page.Request(Value.Substring(1, Value.Length - 2)) Is Nothing Then
-                            Value = Me.Page.Request(Value.Substring(1, Value.Length - 2))
-                            aCommand.Parameters.Add(New SqlClient.SqlParameter("@" & name, SqlDbType.VarChar, 100))
-                            aCommand.Parameters("@" & name).Value = Value
-                        End If
-                    Else
+            tmp = Variables.Split("|")
+            Array.Sort(tmp)
+            For i = tmp.GetLowerBound(0) To tmp.GetUpperBound(0)
+                ' An entry without "=" throws here. The exception is passed on to the caller,
+                ' which publishes it, so the count is not run.
+                tmpArray = tmp(i).split("=")
+                name = tmpArray(0)
+                Value = tmpArray(1)
+                If Value.StartsWith("<") And Value.EndsWith(">") Then
+                    If Not Me.Page.Request(Value.Substring(1, Value.Length - 2)) Is Nothing Then
+                        Value = Me.Page.Request(Value.Substring(1, Value.Length - 2))
                         aCommand.Parameters.Add(New SqlClient.SqlParameter("@" & name, SqlDbType.VarChar, 100))
                         aCommand.Parameters("@" & name).Value = Value
                     End If
-                Next
-
-            Catch ex As Exception
-                ExceptionManagement.ExceptionManager.Publish(ex, AdditionalInfo.SetInfo(Me.Context))
-                Throw
-            End Try
+                Else
+                    aCommand.Parameters.Add(New SqlClient.SqlParameter("@" & name, SqlDbType.VarChar, 100))
+                    aCommand.Parameters("@" & name).Value = Value
+                End If
+            Next
         End Sub
 
         Public Function GetCountForNode(ByVal IDTreeItem As Integer, ByVal AppendVar As String, ByVal spName As String, ByRef theCount As Integer, ByRef theToolTip As String) As Boolean
