@@ -29,8 +29,11 @@ Namespace Data
                 comm.Parameters.Add(returnValue)
 
                 Conn.Open()
-                comm.ExecuteNonQuery()
-                Conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    Conn.Close()
+                End Try
 
                 ' CInt throws if the procedure leaves @Release as DBNull. The Catch below then
                 ' turns that into 0.
@@ -60,8 +63,11 @@ Namespace Data
                 comm.Parameters.Add(returnValue)
 
                 Conn.Open()
-                comm.ExecuteNonQuery()
-                Conn.Close()
+                Try
+                    comm.ExecuteNonQuery()
+                Finally
+                    Conn.Close()
+                End Try
 
                 Return CInt(returnValue.Value)
 
@@ -82,7 +88,13 @@ Namespace Data
                 comm.CommandType = CommandType.StoredProcedure
                 Conn.Open()
 
-                Dim dr As SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader = Nothing
+                Try
+                    dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    Conn.Close()
+                    Throw
+                End Try
                 Return dr
             Catch Exp As Exception
                 If ThrowErrors Then RaiseError(Me, Exp) Else Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(Exp)
@@ -129,7 +141,13 @@ Namespace Data
 
                 Conn.Open()
 
-                Dim dr As SqlDataReader = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader = Nothing
+                Try
+                    dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    Conn.Close()
+                    Throw
+                End Try
                 Return dr
 
             Catch Exp As Exception
