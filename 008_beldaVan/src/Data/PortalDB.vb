@@ -176,9 +176,12 @@ Namespace Data
                 End With
                 ' Execute the command
                 myConnection.Open()
-                Dim result As Integer = myCommand.ExecuteNonQuery()
-                result.ToString()
-                myConnection.Close()
+                Try
+                    Dim result As Integer = myCommand.ExecuteNonQuery()
+                    result.ToString()
+                Finally
+                    myConnection.Close()
+                End Try
                 ' An output parameter that the procedure never assigns comes back as DBNull.
                 ' CDBNull maps it to a string, so a null or empty title becomes "Unknown".
                 If Not myCommand.Parameters("@Title").Value Is Nothing AndAlso CDBNull(myCommand.Parameters("@Title").Value, DBDataTypes.DBString) <> "" Then
@@ -221,13 +224,17 @@ Namespace Data
                 myCommand.Parameters.Add(paramPortalID)
                 myConnection.Open()
                 Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                ' Only the first row is read, and a portal with no row gives "".
-                If dr.Read() Then
-                    ' A null Terms value makes CType throw, so the caller gets "" from the catch.
-                    Return CType(dr("Terms"), String)
-                Else
-                    Return ""
-                End If
+                Try
+                    ' Only the first row is read, and a portal with no row gives "".
+                    If dr.Read() Then
+                        ' A null Terms value makes CType throw, so the caller gets "" from the catch.
+                        Return CType(dr("Terms"), String)
+                    Else
+                        Return ""
+                    End If
+                Finally
+                    dr.Close()
+                End Try
             Catch e As Exception
                 ' Handle the Error
                 If ThrowErrors Then
@@ -258,8 +265,11 @@ Namespace Data
                 myConnection.Open()
                 ' The affected row count is not checked, so deleting an IDPortal that does not
                 ' exist still returns True.
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
             Catch e As Exception
                 ' Handle the Error
                 If ThrowErrors Then
@@ -327,40 +337,43 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDPortal)
                 myConnection.Open()
                 Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                ' The reader is checked before use. If Read finds no row, objReturn stays Nothing.
-                If Not dr Is Nothing Then
-                    If dr.Read Then
-                        objReturn = New Portal
-                        objReturn.IDPortal = DirectCast(dr.Item("IDPortal"), Integer)
-                        objReturn.PortalAlias = DirectCast(dr.Item("PortalAlias"), String)
-                        objReturn.PortalName = DirectCast(dr.Item("PortalName"), String)
-                        objReturn.AlwaysShowEditButton = DirectCast(dr.Item("AlwaysShowEditButton"), Boolean)
-                        objReturn.MainURL = DirectCast(dr.Item("MainURL"), String)
-                        ' DirectCast needs the boxed value to be exactly the target type, while
-                        ' CType converts. A DBNull in any column, or a smallint read as Integer,
-                        ' throws here. The catch then leaves objReturn as Nothing.
-                        objReturn.PortalShort = CType(dr.Item("PortalShort"), String)
-                        objReturn.DefaultPortal = DirectCast(dr.Item("DefaultPortal"), Boolean)
-                        objReturn.Description = DirectCast(dr.Item("Description"), String)
-                        objReturn.Terms = DirectCast(dr.Item("Terms"), String)
-                        objReturn.Release = DirectCast(dr.Item("Release"), Integer)
-                        objReturn.IsProtect = DirectCast(dr.Item("IsProtect"), Integer)
-                        objReturn.AuthorizedViewRoles = DirectCast(dr.Item("AuthorizedViewRoles"), String)
-                        objReturn.SkinsID = DirectCast(dr.Item("SkinsID"), Integer)
-                        objReturn.FacesID = DirectCast(dr.Item("FacesID"), Integer)
-                        objReturn.IsSkinable = DirectCast(dr.Item("IsSkinable"), Integer)
-                        objReturn.IsFacable = DirectCast(dr.Item("IsFacable"), Integer)
-                        objReturn.LanguageID = DirectCast(dr.Item("LanguageID"), Integer)
-                        objReturn.FaceGroupsID = DirectCast(dr.Item("FaceGroupsID"), Integer)
-                        objReturn.ptGUID = CType(dr.Item("ptGUID"), String)
-                        objReturn.pMajor = CType(dr.Item("pMajor"), Integer)
-                        objReturn.pMinor = CType(dr.Item("pMinor"), Integer)
-                        objReturn.pRev = CType(dr.Item("pRev"), Integer)
-                        objReturn.iconPortal = CType(dr.Item("iconPortal"), String)
+                Try
+                    ' The reader is checked before use. If Read finds no row, objReturn stays Nothing.
+                    If Not dr Is Nothing Then
+                        If dr.Read Then
+                            objReturn = New Portal
+                            objReturn.IDPortal = DirectCast(dr.Item("IDPortal"), Integer)
+                            objReturn.PortalAlias = DirectCast(dr.Item("PortalAlias"), String)
+                            objReturn.PortalName = DirectCast(dr.Item("PortalName"), String)
+                            objReturn.AlwaysShowEditButton = DirectCast(dr.Item("AlwaysShowEditButton"), Boolean)
+                            objReturn.MainURL = DirectCast(dr.Item("MainURL"), String)
+                            ' DirectCast needs the boxed value to be exactly the target type, while
+                            ' CType converts. A DBNull in any column, or a smallint read as Integer,
+                            ' throws here. The catch then leaves objReturn as Nothing.
+                            objReturn.PortalShort = CType(dr.Item("PortalShort"), String)
+                            objReturn.DefaultPortal = DirectCast(dr.Item("DefaultPortal"), Boolean)
+                            objReturn.Description = DirectCast(dr.Item("Description"), String)
+                            objReturn.Terms = DirectCast(dr.Item("Terms"), String)
+                            objReturn.Release = DirectCast(dr.Item("Release"), Integer)
+                            objReturn.IsProtect = DirectCast(dr.Item("IsProtect"), Integer)
+                            objReturn.AuthorizedViewRoles = DirectCast(dr.Item("AuthorizedViewRoles"), String)
+                            objReturn.SkinsID = DirectCast(dr.Item("SkinsID"), Integer)
+                            objReturn.FacesID = DirectCast(dr.Item("FacesID"), Integer)
+                            objReturn.IsSkinable = DirectCast(dr.Item("IsSkinable"), Integer)
+                            objReturn.IsFacable = DirectCast(dr.Item("IsFacable"), Integer)
+                            objReturn.LanguageID = DirectCast(dr.Item("LanguageID"), Integer)
+                            objReturn.FaceGroupsID = DirectCast(dr.Item("FaceGroupsID"), Integer)
+                            objReturn.ptGUID = CType(dr.Item("ptGUID"), String)
+                            objReturn.pMajor = CType(dr.Item("pMajor"), Integer)
+                            objReturn.pMinor = CType(dr.Item("pMinor"), Integer)
+                            objReturn.pRev = CType(dr.Item("pRev"), Integer)
+                            objReturn.iconPortal = CType(dr.Item("iconPortal"), String)
+                        End If
                     End If
-                End If
-                ' Closing the reader also closes the connection, because of CloseConnection.
-                If Not dr Is Nothing Then dr.Close()
+                Finally
+                    ' Closing the reader also closes the connection, because of CloseConnection.
+                    If Not dr Is Nothing Then dr.Close()
+                End Try
             Catch e As Exception
                 ' Handle the Error
                 If ThrowErrors Then
@@ -641,8 +654,11 @@ Namespace Data
                 paramiconPortal.Value = iconPortal
                 myCommand.Parameters.Add(paramiconPortal)
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
                 ' The procedure must set @IDPortal. If it leaves it null, the CType on DBNull
                 ' throws and the catch returns 0, so 0 always means no portal was added.
                 Return CType(paramIDPortal.Value, Integer)
