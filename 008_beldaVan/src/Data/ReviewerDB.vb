@@ -54,8 +54,11 @@ Namespace Data
         myCommand.Parameters.Add(paramStatus)
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
     End Sub
     Public Function DeleteReviewer(ByVal IDReviewer As Integer) As Boolean
         Dim blnSuccess = True
@@ -69,8 +72,11 @@ Namespace Data
             myCommand.Parameters.Add(paramIDReviewer)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             ' Depending on ThrowErrors the error is passed to RaiseError or published, then False
             ' is returned.
@@ -118,20 +124,23 @@ Namespace Data
             ' closes the connection.
             Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             ' Only the first row is read. With no row, the method returns Nothing.
-            If dr IsNot Nothing AndAlso dr.Read Then
-                objReviewer = New Reviewer
-                objReviewer.IDReviewer = dr("IDReviewer")
-                objReviewer.CreatedDate = dr("CreatedDate")
-                objReviewer.ElementsID = dr("ElementsID")
-                objReviewer.UsersID = dr("UsersID")
-                objReviewer.Operation = dr("Operation")
-                objReviewer.ElStatus = dr("ElStatus")
-                objReviewer.Notes = dr("Notes")
-                objReviewer.Release = dr("Release")
-                objReviewer.LastUpdated = dr("LastUpdated")
-                objReviewer.ModulesID = dr("ModulesID")
-            End If
-            If dr IsNot Nothing Then dr.Close()
+            Try
+                If dr IsNot Nothing AndAlso dr.Read Then
+                    objReviewer = New Reviewer
+                    objReviewer.IDReviewer = dr("IDReviewer")
+                    objReviewer.CreatedDate = dr("CreatedDate")
+                    objReviewer.ElementsID = dr("ElementsID")
+                    objReviewer.UsersID = dr("UsersID")
+                    objReviewer.Operation = dr("Operation")
+                    objReviewer.ElStatus = dr("ElStatus")
+                    objReviewer.Notes = dr("Notes")
+                    objReviewer.Release = dr("Release")
+                    objReviewer.LastUpdated = dr("LastUpdated")
+                    objReviewer.ModulesID = dr("ModulesID")
+                End If
+            Finally
+                If dr IsNot Nothing Then dr.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
         End Try
@@ -268,8 +277,11 @@ Namespace Data
             myCommand.Parameters.Add(paramModulesID)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             ' Option Strict Off converts the output Object to Integer here. If the procedure
             ' leaves it NULL, the DBNull conversion throws and the catch returns 0.
@@ -330,8 +342,11 @@ Namespace Data
             myCommand.Parameters.Add(paramModulesID)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             blnSuccess = False
