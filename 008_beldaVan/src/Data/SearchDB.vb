@@ -74,10 +74,13 @@ Namespace Data
 				cm.Parameters.Add(pRating)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -146,24 +149,27 @@ Namespace Data
 
 				' Because of CloseConnection, closing the reader below also closes objCN.
 				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				If Not dr Is Nothing Then
-					If dr.Read Then
+				Try
+					If Not dr Is Nothing Then
+						If dr.Read Then
 
-						objSearchRating = New SearchRating
+							objSearchRating = New SearchRating
 
-						' Each value arrives as an Object and is converted on assignment. A column
-						' name missing from the result set throws IndexOutOfRangeException.
-						objSearchRating.IDSearchRating = dr("IDSearchRating")
-						objSearchRating.SearchLinkID = dr("SearchLinkID")
-						objSearchRating.UsersID = dr("UsersID")
-						objSearchRating.Rating = dr("Rating")
-						objSearchRating.Release = dr("Release")
-						objSearchRating.LastUpdated = dr("LastUpdated")
+							' Each value arrives as an Object and is converted on assignment. A column
+							' name missing from the result set throws IndexOutOfRangeException.
+							objSearchRating.IDSearchRating = dr("IDSearchRating")
+							objSearchRating.SearchLinkID = dr("SearchLinkID")
+							objSearchRating.UsersID = dr("UsersID")
+							objSearchRating.Rating = dr("Rating")
+							objSearchRating.Release = dr("Release")
+							objSearchRating.LastUpdated = dr("LastUpdated")
 
+						End If
 					End If
-				End If
 
-				If Not dr Is Nothing Then dr.Close()
+				Finally
+					If Not dr Is Nothing Then dr.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -356,10 +362,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				' Output values are filled in only after ExecuteNonQuery returns, so this read
 				' must stay below it. If the procedure leaves @IDSearchRating NULL, the DBNull
@@ -534,7 +543,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return dr
 
@@ -710,7 +725,7 @@ Namespace Data
 						objSearchRelation = New SearchRelation
 
 						' A column name absent from the result set throws here, and the method
-						' then returns what it holds at that point.
+						' then returns Nothing.
 						objSearchRelation.IDSearchRelation = dr("IDSearchRelation")
 						objSearchRelation.SearchLinkID = dr("SearchLinkID")
 						objSearchRelation.SearchMatchID = dr("SearchMatchID")
@@ -730,6 +745,7 @@ Namespace Data
 					ExceptionManager.Publish(ex)
 				End If
 
+				objSearchRelation = Nothing
 			End Try
 
 			Return objSearchRelation
@@ -2740,9 +2756,13 @@ Namespace Data
 					End If
 				Next
 			Catch ex As Exception
-				' Unlike the other SaveAll methods, this catch never consults ThrowErrors or calls
-				' RaiseError. Errors here are only published, and the count so far is returned.
-				ExceptionManager.Publish(ex)
+				' As in the other SaveAll methods, this catch consults ThrowErrors before calling
+				' RaiseError or publishing, and the count so far is returned.
+				If ThrowErrors Then
+					RaiseError(Me, ex)
+				Else
+					ExceptionManager.Publish(ex)
+				End If
 			End Try
 
 			Return iCount
@@ -2769,36 +2789,39 @@ Namespace Data
 				objCN.Open()
 
 				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				If Not dr Is Nothing Then
-					If dr.Read Then
+				Try
+					If Not dr Is Nothing Then
+						If dr.Read Then
 
-						objSearchMatch = New SearchMatch
+							objSearchMatch = New SearchMatch
 
-						' All nineteen columns must be in the result set; a missing name throws.
-						objSearchMatch.IDSearchMatch = dr("IDSearchMatch")
-						objSearchMatch.CreatedDate = dr("CreatedDate")
-						objSearchMatch.SearchLinkID = dr("SearchLinkID")
-						objSearchMatch.Title = dr("Title")
-						objSearchMatch.Description = dr("Description")
-						objSearchMatch.LastUpdated = dr("LastUpdated")
-						objSearchMatch.Internal = dr("Internal")
-						objSearchMatch.TabID = dr("TabID")
-						objSearchMatch.ElementsID = dr("ElementsID")
-						objSearchMatch.PortalID = dr("PortalID")
-						objSearchMatch.AppendVars = dr("AppendVars")
-						objSearchMatch.URL = dr("URL")
-						objSearchMatch.searchType = dr("searchType")
-						objSearchMatch.searchItemID = dr("searchItemID")
-						objSearchMatch.Validity = dr("Validity")
-						objSearchMatch.Sort = dr("Sort")
-						objSearchMatch.Release = dr("Release")
-						objSearchMatch.AuthorizedRoles = dr("AuthorizedRoles")
-						objSearchMatch.MatchTypeID = dr("MatchTypeID")
+							' All nineteen columns must be in the result set; a missing name throws.
+							objSearchMatch.IDSearchMatch = dr("IDSearchMatch")
+							objSearchMatch.CreatedDate = dr("CreatedDate")
+							objSearchMatch.SearchLinkID = dr("SearchLinkID")
+							objSearchMatch.Title = dr("Title")
+							objSearchMatch.Description = dr("Description")
+							objSearchMatch.LastUpdated = dr("LastUpdated")
+							objSearchMatch.Internal = dr("Internal")
+							objSearchMatch.TabID = dr("TabID")
+							objSearchMatch.ElementsID = dr("ElementsID")
+							objSearchMatch.PortalID = dr("PortalID")
+							objSearchMatch.AppendVars = dr("AppendVars")
+							objSearchMatch.URL = dr("URL")
+							objSearchMatch.searchType = dr("searchType")
+							objSearchMatch.searchItemID = dr("searchItemID")
+							objSearchMatch.Validity = dr("Validity")
+							objSearchMatch.Sort = dr("Sort")
+							objSearchMatch.Release = dr("Release")
+							objSearchMatch.AuthorizedRoles = dr("AuthorizedRoles")
+							objSearchMatch.MatchTypeID = dr("MatchTypeID")
 
+						End If
 					End If
-				End If
 
-				If Not dr Is Nothing Then dr.Close()
+				Finally
+					If Not dr Is Nothing Then dr.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2932,9 +2955,13 @@ Namespace Data
 				End If
 
 			Catch ex As Exception
-				' This catch only publishes. RaiseError is not called even when ThrowErrors is
-				' set, and Nothing is returned.
-				ExceptionManager.Publish(ex)
+				' RaiseError is called when ThrowErrors is set, the error is published otherwise,
+				' and Nothing is returned.
+				If ThrowErrors Then
+					RaiseError(Me, ex)
+				Else
+					ExceptionManager.Publish(ex)
+				End If
 
 				Return Nothing
 			Finally
@@ -3146,10 +3173,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
