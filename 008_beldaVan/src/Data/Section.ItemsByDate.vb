@@ -59,6 +59,7 @@ Namespace Data
                     da.Fill(ResultSet)
                     cn.Close()
                 Catch ex As Exception
+                    ExceptionManager.Publish(ex)
                     ResultSet.Tables.Add(New DataTable("blank"))
                 End Try
 
