@@ -255,21 +255,21 @@ Partial Public Class Section
                 End If
                 Select Case DateFilter
                     Case -2
-                        Str &= "(DATEDIFF(hh," & _FromField & "." & FieldDate & ",'" & FilterDate & "') = 0) AND "
+                        Str &= "(DATEDIFF(hh," & _FromField & "." & FieldDate & ",'" & FilterDate.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "') = 0) AND "
                     Case -1
                         'for calendar use
-                        Str &= "(DATEDIFF(d," & _FromField & "." & FieldDate & ",'" & FilterDate & "') = 0) AND "
+                        Str &= "(DATEDIFF(d," & _FromField & "." & FieldDate & ",'" & FilterDate.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "') = 0) AND "
                     Case 1
                         'for calendar use
-                        Str &= "(DATEDIFF(wk," & _FromField & "." & FieldDate & ",'" & FilterDate & "') = 0) AND "
+                        Str &= "(DATEDIFF(wk," & _FromField & "." & FieldDate & ",'" & FilterDate.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "') = 0) AND "
                     Case 2
                         'for calendar use
-                        Str &= "(DATEDIFF(yyyy," & _FromField & "." & FieldDate & ",'" & FilterDate & "') = 0) AND "
+                        Str &= "(DATEDIFF(yyyy," & _FromField & "." & FieldDate & ",'" & FilterDate.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "') = 0) AND "
                     Case 3
                     Case Else
                         '0
                         'for calendar use
-                        Str &= "(DATEDIFF(m," & _FromField & "." & FieldDate & ",'" & FilterDate & "') = 0) AND "
+                        Str &= "(DATEDIFF(m," & _FromField & "." & FieldDate & ",'" & FilterDate.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "') = 0) AND "
                 End Select
 
 
