@@ -31,12 +31,14 @@ Partial Public Class Section
                 TheDConnection.Close()
             Catch ex As Exception
                 TheDSet.Tables.Add(New DataTable("blank"))
+                Throw
             End Try
 
             Return TheDSet
 
         Catch te As Exception
             ExceptionManager.Publish(te)
+            Throw
         End Try
 
     End Function
@@ -157,7 +159,12 @@ Partial Public Class Section
 
             'Now return the reader.
             TheDConnection.Open()
-            Return TheCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return TheCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                TheDConnection.Close()
+                Throw
+            End Try
 
         Catch te As Exception
             ExceptionManager.Publish(te)
@@ -287,6 +294,7 @@ Partial Public Class Section
 
         Catch te As Exception
             ExceptionManager.Publish(te)
+            Throw
         End Try
     End Function
 
@@ -322,7 +330,7 @@ Partial Public Class Section
 
         'Now return the Description.
         Try
-            Return CType(TheDRV(_DescField), String)
+            Return Convert.ToString(TheDRV(_DescField))
         Catch te As Exception
             Return "Error"
         End Try
