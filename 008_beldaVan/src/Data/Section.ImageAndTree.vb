@@ -1,5 +1,6 @@
 Imports System.Data
 Imports System.Data.SqlClient
+Imports System.Globalization
 
 Namespace Data
     Partial Public Class Section
@@ -48,30 +49,32 @@ Namespace Data
                 Exit Function
             End If
             Try
-                Dim Conn As New SqlConnection(_Connection)
-                Dim sqlCommand As New SqlCommand("SQLPassThrough", Conn)
-                sqlCommand.CommandType = CommandType.StoredProcedure
-                Dim param1 As New SqlParameter("@Query", SqlDbType.NText)
-                Dim columnName As String = QuoteColumnName(theField)
-                If TypeOf (theValue) Is String Then
-                    If CType(theValue, String).IndexOf("'") >= 0 Then
-                        theValue = CType(theValue, String).Replace("'", "''")
-                    End If
-                    param1.Value = "UPDATE " & _FromField & " SET " & columnName & "='" & theValue & "' WHERE " & _IDField & "=" & TheID
-                ElseIf TypeOf (theValue) Is Date Then
-                    param1.Value = "UPDATE " & _FromField & " SET " & columnName & "=#" & theValue & "# WHERE " & _IDField & "=" & TheID
-                ElseIf IsNumericValue(theValue) Then
-                    param1.Value = "UPDATE " & _FromField & " SET " & columnName & "=" & theValue & " WHERE " & _IDField & "=" & TheID
-                ElseIf theValue Is Nothing OrElse TypeOf (theValue) Is DBNull Then
-                    param1.Value = "UPDATE " & _FromField & " SET " & columnName & "=NULL WHERE " & _IDField & "=" & TheID
-                Else
-                    Dim textValue As String = Convert.ToString(theValue).Replace("'", "''")
-                    param1.Value = "UPDATE " & _FromField & " SET " & columnName & "='" & textValue & "' WHERE " & _IDField & "=" & TheID
-                End If
-                sqlCommand.Parameters.Add(param1)
-                Conn.Open()
-                sqlCommand.ExecuteNonQuery()
-                Conn.Close()
+                Using Conn As New SqlConnection(_Connection)
+                    Using sqlCommand As New SqlCommand("SQLPassThrough", Conn)
+                        sqlCommand.CommandType = CommandType.StoredProcedure
+                        Dim param1 As New SqlParameter("@Query", SqlDbType.NText)
+                        Dim columnName As String = QuoteColumnName(theField)
+                        If TypeOf (theValue) Is String Then
+                            If CType(theValue, String).IndexOf("'") >= 0 Then
+                                theValue = CType(theValue, String).Replace("'", "''")
+                            End If
+                            param1.Value = "UPDATE " & _FromField & " SET " & columnName & "='" & theValue & "' WHERE " & _IDField & "=" & TheID
+                        ElseIf TypeOf (theValue) Is Date Then
+                            param1.Value = "UPDATE " & _FromField & " SET " & columnName & "='" & CType(theValue, Date).ToString("yyyy-MM-dd'T'HH:mm:ss.fff", CultureInfo.InvariantCulture) & "' WHERE " & _IDField & "=" & TheID
+                        ElseIf IsNumericValue(theValue) Then
+                            param1.Value = "UPDATE " & _FromField & " SET " & columnName & "=" & Convert.ToString(theValue, CultureInfo.InvariantCulture) & " WHERE " & _IDField & "=" & TheID
+                        ElseIf theValue Is Nothing OrElse TypeOf (theValue) Is DBNull Then
+                            param1.Value = "UPDATE " & _FromField & " SET " & columnName & "=NULL WHERE " & _IDField & "=" & TheID
+                        Else
+                            Dim textValue As String = Convert.ToString(theValue).Replace("'", "''")
+                            param1.Value = "UPDATE " & _FromField & " SET " & columnName & "='" & textValue & "' WHERE " & _IDField & "=" & TheID
+                        End If
+                        sqlCommand.Parameters.Add(param1)
+                        Conn.Open()
+                        sqlCommand.ExecuteNonQuery()
+                        Conn.Close()
+                    End Using
+                End Using
                 Return True
             Catch ex As Exception
                 ' Publish The Exception to the Application Block Exception Handler...
