@@ -27,9 +27,9 @@ Namespace Data
         Public Function GetSectionRequest(ByVal DateFilter As Integer, ByVal theDate As Date, Optional ByVal ItemID As Integer = 0, Optional ByVal ObeyIgnore As Boolean = True) As DataSet
             Try
                 Dim theData as DataSet
-                ' The cache key holds only DateFilter and theDate. On a hit the database is not
-                ' queried.
-                If ReadOtherSection("SectionRequest:" & CInt(DateFilter) & ":" & theDate, theData) = False Then
+                ' The cache key holds DateFilter, theDate, ItemID and ObeyIgnore. On a hit the
+                ' database is not queried.
+                If ReadOtherSection("SectionRequest:" & CInt(DateFilter) & ":" & theDate & ":" & ItemID & ":" & ObeyIgnore, theData) = False Then
                     Dim cnn As New SqlConnection(_Connection)
                     ' SQLCommandData stays empty for a single item, so only one table comes back
                     ' in that case.
@@ -137,7 +137,7 @@ Namespace Data
                         cnn.Close()
                         ' The result is cached only after Fill succeeds, so a failed query is run
                         ' again on the next request.
-                        StoreOtherSections("SectionRequest:" & CInt(DateFilter) & ":" & theDate, theData, True, 2)
+                        StoreOtherSections("SectionRequest:" & CInt(DateFilter) & ":" & theDate & ":" & ItemID & ":" & ObeyIgnore, theData, True, 2)
                     Catch ex As Exception
                         ExceptionManager.Publish(ex)
                     End Try
