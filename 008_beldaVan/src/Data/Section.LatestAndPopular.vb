@@ -41,7 +41,7 @@ Partial Public Class Section
             Dim SectionDataSet As DataSet
             ' When the cache lookup succeeds, the database is not queried and whatever
             ' SectionDataSet holds is returned.
-            If Not Me.ReadOtherSection("SectionSubmit:" & theYear, SectionDataSet) Then
+            If Not Me.ReadOtherSection("SectionSubmit:" & theYear & ":" & ObeyIgnore, SectionDataSet) Then
                 Dim eConnection As New SqlConnection(_Connection)
                 ' The whole SQL text is passed to the SQLPassThrough procedure as a single NText
                 ' parameter, so nothing in the query is bound separately.
@@ -72,9 +72,10 @@ Partial Public Class Section
                     ' what closes the connection.
                     Dim dr As SqlDataReader = eCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                    SectionDataSet = Me.StoreOtherSections("SectionSubmit:" & theYear, dr, True, 2)
+                    SectionDataSet = Me.StoreOtherSections("SectionSubmit:" & theYear & ":" & ObeyIgnore, dr, True, 2)
                 Catch ex As Exception
                     ExceptionManager.Publish(ex)
+                    eConnection.Close()
                 End Try
             End If
 
@@ -97,8 +98,8 @@ Partial Public Class Section
 
         Try
             Dim SectionDataSet As DataSet
-            ' The cache key is built from theCount and the fixed prefix.
-            If Not Me.ReadOtherSection("SectionLatest:" & theCount, SectionDataSet) Then
+            ' The cache key is built from theCount, Descending, ObeyIgnore and the fixed prefix.
+            If Not Me.ReadOtherSection("SectionLatest:" & theCount & ":" & Descending & ":" & ObeyIgnore, SectionDataSet) Then
                 Dim eConnection As New SqlConnection(_Connection)
                 Dim eCommand As New SqlCommand("SQLPassThrough", eConnection)
 
@@ -144,7 +145,7 @@ Partial Public Class Section
                 Try
                     Dim dr As SqlDataReader = eCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                    SectionDataSet = Me.StoreOtherSections("SectionLatest:" & theCount, dr, True, 2)
+                    SectionDataSet = Me.StoreOtherSections("SectionLatest:" & theCount & ":" & Descending & ":" & ObeyIgnore, dr, True, 2)
                 Catch ex As Exception
                     ExceptionManager.Publish(ex)
                 End Try
@@ -168,7 +169,7 @@ Partial Public Class Section
 
         Try
             Dim SectionDataSet As DataSet
-            If Not Me.ReadOtherSection("SectionPopular:" & theCount, SectionDataSet) Then
+            If Not Me.ReadOtherSection("SectionPopular:" & theCount & ":" & Descending & ":" & ObeyIgnore, SectionDataSet) Then
                 Dim eConnection As New SqlConnection(_Connection)
                 Dim eCommand As New SqlCommand("SQLPassThrough", eConnection)
 
@@ -217,7 +218,7 @@ Partial Public Class Section
                 Try
                     Dim dr As SqlDataReader = eCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                    SectionDataSet = Me.StoreOtherSections("SectionPopular:" & theCount, dr, True, 2)
+                    SectionDataSet = Me.StoreOtherSections("SectionPopular:" & theCount & ":" & Descending & ":" & ObeyIgnore, dr, True, 2)
                 Catch ex As Exception
                     ExceptionManager.Publish(ex)
                 End Try
