@@ -20,7 +20,7 @@ Namespace Data
                     ' Clone copies only the schema. Just the row whose ID field equals
                     ' onlyRecordID is imported, and aDataSet must contain that row.
                     tmpDataSet = aDataSet.Clone
-                    Dim rView As New DataView(tmpDataSet.Tables(0))
+                    Dim rView As New DataView(aDataSet.Tables(0))
                     rView.RowFilter = Me._IDField & "=" & onlyRecordID
                     tmpDataSet.Tables(0).ImportRow(rView(0).Row)
                 Else
@@ -116,9 +116,9 @@ Use_SQlPas:
                     cnSQL.Open()
                     rdr = cmSQL.ExecuteReader(CommandBehavior.CloseConnection)
                 Else
+                    Dim cnSQL As New SqlClient.SqlConnection(_Connection)
                     Try
                         ' Call the standard "getsingle" stored procedue
-                        Dim cnSQL As New SqlClient.SqlConnection(_Connection)
                         ' For example, _FromField "Events" calls lgk_GetSingleEvents, with a
                         ' single integer parameter named "@" plus IDField.
                         Dim cmSQL As New SqlClient.SqlCommand("lgk_GetSingle" + _FromField, cnSQL)
@@ -129,6 +129,7 @@ Use_SQlPas:
                         cnSQL.Open()
                         rdr = cmSQL.ExecuteReader(CommandBehavior.CloseConnection)
                     Catch
+                        cnSQL.Close()
                         ' Use the SqlPassThrough routine
                         GoTo Use_SQlPas
                     End Try
@@ -137,6 +138,8 @@ Use_SQlPas:
                 ' Cater for data return
                 If Not rdr Is Nothing AndAlso rdr.Read Then
                     aDataRowView = StoreSingleSection(rdr, Refresh)
+                ElseIf Not rdr Is Nothing Then
+                    rdr.Close()
                 End If
             Catch aex As Exception
                 ExceptionManager.Publish(aex)
@@ -148,7 +151,7 @@ Use_SQlPas:
             Dim aDataSet As DataSet
             Try
                 ' Check whether we can find a reference first. No need to retrieve the table also.
-                If ReadOtherSection("Top:" & TopRecords, aDataSet) Then Exit Try
+                If ReadOtherSection("Top:" & TopRecords & IIf(ShowAll, ":All", ""), aDataSet) Then Exit Try
 
                 ' Create dataset and read table using the "SQLPassThrough" procedure
                 Dim cnSQL As New SqlClient.SqlConnection(_Connection)
@@ -177,8 +180,11 @@ Use_SQlPas:
                 If rdr Is Nothing Then Exit Try
 
                 ' Cater for data return
-                If Not rdr.Read Then Exit Try
-                aDataSet = StoreOtherSections("Top:" & TopRecords, rdr)
+                If Not rdr.Read Then
+                    rdr.Close()
+                    Exit Try
+                End If
+                aDataSet = StoreOtherSections("Top:" & TopRecords & IIf(ShowAll, ":All", ""), rdr)
             Catch aex As Exception
                 ExceptionManager.Publish(aex)
             End Try
@@ -218,6 +224,7 @@ Use_SQlPas:
                             Parent.Cache.Remove(ID)
                         End If
                 End Select
+                Return True
             Catch aex As Exception
                 ExceptionManager.Publish(aex)
             End Try
