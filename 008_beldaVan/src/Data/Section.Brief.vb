@@ -140,6 +140,8 @@ Partial Public Class Section
             ' Do...Loop While handles the current result before NextResult advances, so the first
             ' result set is always read.
             Do
+                dt = New DataTable
+                columnNames = New KeyedList()
                 Dim schemaTable As DataTable = reader.GetSchemaTable()
 
                 ' A Nothing schema table means the current result returned no row set, as with an
@@ -200,6 +202,7 @@ Partial Public Class Section
             ' On failure the error is published and a RowsAffected row is built in place of the
             ' result, so the caller gets a DataSet rather than the exception.
             ExceptionManager.Publish(ex)
+            dt = New DataTable
             Dim column As New DataColumn("RowsAffected")
             dt.Columns.Add(column)
             ds.Tables.Add(dt)
@@ -279,6 +282,7 @@ Partial Public Class Section
             End If
         Catch ex As Exception
             ExceptionManager.Publish(ex)
+            dt = New DataTable
             Dim column As New DataColumn("RowsAffected")
             dt.Columns.Add(column)
             ds.Tables.Add(dt)
