@@ -53,7 +53,7 @@ Partial Public Class Section
 #Region " My Constructors"
 
     Public Sub New()
-        _Context = New Hashtable
+        _Context = New InsensitiveHash
     End Sub
 
     Public Overrides Function ToString() As String
@@ -377,9 +377,9 @@ Partial Public Class Section
 
             ' Links that already carry "tkey=" are skipped so the key is not added twice. The item
             ' ID is read after the code of the "Element" section, not this one.
-            If url.IndexOf(Parent("Element").Code & "=") > -1 And url.IndexOf("tkey=") = -1 Then
+            If url.IndexOf(Parent("Element").Code.ToLower & "=") > -1 And url.IndexOf("tkey=") = -1 Then
                 'Get the Sub string from the PlaceHolder up until the next "&"
-                Dim PH As String = url.Substring(url.IndexOf(Parent("Element").Code & "="))
+                Dim PH As String = url.Substring(url.IndexOf(Parent("Element").Code.ToLower & "="))
                 If PH.IndexOfAny("&") > -1 Then PH = PH.Substring(0, PH.IndexOfAny("&"))
                 PH = PH.Substring(PH.IndexOf("=") + 1)
                 If IsNumeric(PH) Then
