@@ -96,7 +96,7 @@ Namespace Data
                             Return CType(_Sections("***"), Section)
                         End If
                     Else
-                        If IndexOrValue <= _Sections.Count And IndexOrValue >= 0 Then
+                        If IndexOrValue <= _Sections.Count And IndexOrValue >= 1 Then
                             Return CType(_Sections.Item(IndexOrValue), Section)
                         Else
                             Return CType(_Sections("***"), Section)
@@ -277,6 +277,7 @@ Namespace Data
                 bolReply = False
             Finally
                 If dtr IsNot Nothing Then
+                    dtr.Close()
                     dtr = Nothing
                 End If
             End Try
@@ -288,7 +289,7 @@ Namespace Data
                 If IsValue Then
                     Return _Value.ContainsKey(IndexOrValue)
                 Else
-                    If IndexOrValue <= _Sections.Count And IndexOrValue >= 0 Then
+                    If IndexOrValue <= _Sections.Count And IndexOrValue >= 1 Then
                         Return True
                     Else
                         Return False
@@ -347,8 +348,8 @@ Namespace Data
                 For x As Integer = 0 To Codes.Length - 1
                     If IsExist(Codes(x), False) = True And Not Request(Codes(x)) Is Nothing Then
                         If IsNumeric(Request(Codes(x))) Then
-                            If Section(Codes(x)).Value = SelectType And Section(Codes(x)).Link <> "" Then
-                                _LastSection = Section(Codes(x))
+                            If Section(Codes(x), False).Value = SelectType And Section(Codes(x), False).Link <> "" Then
+                                _LastSection = Section(Codes(x), False)
                                 Return True
                             End If
                         End If
@@ -394,8 +395,8 @@ Namespace Data
                 For x As Integer = 0 To Codes.Length - 1
                     If IsExist(Codes(x).ToLower, False) = True And Not Request(Codes(x).ToLower) Is Nothing Then
                         If IsNumeric(Request(Codes(x).ToLower)) Then
-                            If Section(Codes(x)).Link <> "" Then
-                                _LastSection = Section(Codes(x))
+                            If Section(Codes(x), False).Link <> "" Then
+                                _LastSection = Section(Codes(x), False)
                                 Return True
                             End If
                         End If
