@@ -73,6 +73,9 @@ Namespace Data
             Dim objDataSet As New DataSet
             objAdapter.Fill(objDataSet)
             objConnection.Close()
+            If Not s_UsersCount.Value Is System.DBNull.Value Then
+                UsersCount = CType(s_UsersCount.Value, Integer)
+            End If
             Return objDataSet
         End Function
         'by section
@@ -102,7 +105,13 @@ Namespace Data
             ' With CloseConnection, the connection closes only when the caller closes this reader.
             ' The caller owns the reader and must close it. The @UsersCount output value can be
             ' read only after the reader has been closed, not while rows are still being read.
-            Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             Return dr
         End Function
@@ -124,8 +133,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDPageHistory)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -176,31 +188,33 @@ Namespace Data
                 objConnection.Open()
                 Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                If Not dr Is Nothing Then
-                    ' Only the first row is read. With no matching row the method returns Nothing.
-                    If dr.Read Then
-                        objPageHistory = New Transport.PageHistory
-                        ' Each column is cast with CType, so a NULL in any column throws. The
-                        ' catch then leaves the result as Nothing.
-                        objPageHistory.IDPageHistory = CType(dr("IDPageHistory"), Int32)
-                        objPageHistory.CustomersID = CType(dr("CustomersID"), Int32)
-                        objPageHistory.UsersID = CType(dr("UsersID"), Int32)
-                        objPageHistory.PortalID = CType(dr("PortalID"), Int32)
-                        objPageHistory.ElementsID = CType(dr("ElementsID"), Int32)
-                        objPageHistory.PreLocation = CType(dr("PreLocation"), String)
-                        objPageHistory.Location = CType(dr("Location"), String)
-                        objPageHistory.IPAddress = CType(dr("IPAddress"), String)
-                        objPageHistory.DateStamp = CType(dr("DateStamp"), DateTime)
-                        objPageHistory.ReturnTo = CType(dr("ReturnTo"), Int32)
-                        objPageHistory.Release = CType(dr("Release"), Int32)
-                        objPageHistory.LastUpdated = CType(dr("LastUpdated"), DateTime)
+                Try
+                    If Not dr Is Nothing Then
+                        ' Only the first row is read. With no matching row the method returns Nothing.
+                        If dr.Read Then
+                            objPageHistory = New Transport.PageHistory
+                            ' Each column is cast with CType, so a NULL in any column throws. The
+                            ' catch then leaves the result as Nothing.
+                            objPageHistory.IDPageHistory = CType(dr("IDPageHistory"), Int32)
+                            objPageHistory.CustomersID = CType(dr("CustomersID"), Int32)
+                            objPageHistory.UsersID = CType(dr("UsersID"), Int32)
+                            objPageHistory.PortalID = CType(dr("PortalID"), Int32)
+                            objPageHistory.ElementsID = CType(dr("ElementsID"), Int32)
+                            objPageHistory.PreLocation = CType(dr("PreLocation"), String)
+                            objPageHistory.Location = CType(dr("Location"), String)
+                            objPageHistory.IPAddress = CType(dr("IPAddress"), String)
+                            objPageHistory.DateStamp = CType(dr("DateStamp"), DateTime)
+                            objPageHistory.ReturnTo = CType(dr("ReturnTo"), Int32)
+                            objPageHistory.Release = CType(dr("Release"), Int32)
+                            objPageHistory.LastUpdated = CType(dr("LastUpdated"), DateTime)
 
+                        End If
                     End If
-                End If
-
-                If Not dr Is Nothing Then
-                    dr.Close()
-                End If
+                Finally
+                    If Not dr Is Nothing Then
+                        dr.Close()
+                    End If
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -365,8 +379,11 @@ Namespace Data
                 s_IncludeCount.Value = Math.Abs(CInt(IncludeCount))
                 objCommand.Parameters.Add(s_IncludeCount)
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 ' The output key is read only after ExecuteNonQuery. A NULL key makes this cast
                 ' throw, which is caught and reported as 0.
                 intRetVal = CType(s_IDPageHistory.Value, Int32)
@@ -429,8 +446,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_LastUpdated)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
 
                 ' This method publishes every failure and never consults ThrowErrors. Callers
@@ -456,8 +476,11 @@ Namespace Data
                 s_New_IDPageHistory.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_New_IDPageHistory)
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 intRetval = CType(s_New_IDPageHistory.Value, Int32)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -495,7 +518,13 @@ Namespace Data
             objCommand.Parameters.Add(s_ShowAll)
 
             objConnection.Open()
-            Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -539,7 +568,13 @@ Namespace Data
             objCommand.Parameters.Add(s_IDPageHistory)
 
             objConnection.Open()
-            Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -562,8 +597,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_RELEASE)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -609,8 +647,11 @@ Namespace Data
             s_Total.Direction = ParameterDirection.Output
             objCommand.Parameters.Add(s_Total)
             objConnection.Open()
-            objCommand.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                objCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             ' The output is NULL when the procedure sets no total, and that case is mapped to 0. A
             ' missing row and a real total of zero therefore both return 0. Both tests use Is, so
@@ -661,8 +702,11 @@ Namespace Data
             objCommand.Parameters.Add(s_oTotal)
 
             objConnection.Open()
-            objCommand.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                objCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             ' Each of the four outputs is checked on its own, and any output left NULL by the
             ' procedure comes back as 0. If the procedure finds nothing, the caller gets 0 for
@@ -713,8 +757,11 @@ Namespace Data
             End With
 
             objConnection.Open()
-            objCommand.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                objCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         End Sub
 
 #End Region
@@ -736,8 +783,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDPageCounts)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -786,27 +836,29 @@ Namespace Data
                 objConnection.Open()
                 Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                If Not dr Is Nothing Then
-                    If dr.Read Then
-                        objPageCounts = New Transport.PageCounts
-                        ' A NULL in any column makes its CType throw, and the method then returns
-                        ' Nothing.
-                        objPageCounts.IDPageCounts = CType(dr("IDPageCounts"), Int32)
-                        objPageCounts.ElementsID = CType(dr("ElementsID"), Int32)
-                        objPageCounts.theCount = CType(dr("theCount"), Int32)
-                        objPageCounts.aDay = CType(dr("aDay"), Int32)
-                        objPageCounts.aMonth = CType(dr("aMonth"), Int32)
-                        objPageCounts.aYear = CType(dr("aYear"), Int32)
-                        objPageCounts.LastUpdated = CType(dr("LastUpdated"), DateTime)
-                        objPageCounts.aWeek = CType(dr("aWeek"), Int32)
-                        objPageCounts.aHour = CType(dr("aHour"), Int32)
+                Try
+                    If Not dr Is Nothing Then
+                        If dr.Read Then
+                            objPageCounts = New Transport.PageCounts
+                            ' A NULL in any column makes its CType throw, and the method then returns
+                            ' Nothing.
+                            objPageCounts.IDPageCounts = CType(dr("IDPageCounts"), Int32)
+                            objPageCounts.ElementsID = CType(dr("ElementsID"), Int32)
+                            objPageCounts.theCount = CType(dr("theCount"), Int32)
+                            objPageCounts.aDay = CType(dr("aDay"), Int32)
+                            objPageCounts.aMonth = CType(dr("aMonth"), Int32)
+                            objPageCounts.aYear = CType(dr("aYear"), Int32)
+                            objPageCounts.LastUpdated = CType(dr("LastUpdated"), DateTime)
+                            objPageCounts.aWeek = CType(dr("aWeek"), Int32)
+                            objPageCounts.aHour = CType(dr("aHour"), Int32)
 
+                        End If
                     End If
-                End If
-
-                If Not dr Is Nothing Then
-                    dr.Close()
-                End If
+                Finally
+                    If Not dr Is Nothing Then
+                        dr.Close()
+                    End If
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -947,8 +999,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_aHour)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 ' The output key is read only after ExecuteNonQuery. A NULL key makes this cast
                 ' throw, and 0 is returned.
                 intRetVal = CType(s_IDPageCounts.Value, Int32)
@@ -1001,8 +1056,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_aHour)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1029,8 +1087,11 @@ Namespace Data
                 s_New_IDPageCounts.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_New_IDPageCounts)
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 intRetval = CType(s_New_IDPageCounts.Value, Int32)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1056,7 +1117,13 @@ Namespace Data
             objCommand.Parameters.Add(s_ElementsID)
 
             objConnection.Open()
-            Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -1087,7 +1154,13 @@ Namespace Data
             objCommand.Parameters.Add(s_IDPageCounts)
 
             objConnection.Open()
-            Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -1128,8 +1201,11 @@ Namespace Data
             End With
 
             objConnection.Open()
-            objCommand.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                objCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -1147,8 +1223,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDSectionCounts)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1196,28 +1275,30 @@ Namespace Data
                 objConnection.Open()
                 Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                If Not dr Is Nothing Then
-                    If dr.Read Then
-                        objSectionCounts = New Transport.SectionCounts
-                        ' A NULL in any column makes its CType throw, and the method then returns
-                        ' Nothing.
-                        objSectionCounts.IDSectionCounts = CType(dr("IDSectionCounts"), Int32)
-                        objSectionCounts.SectionID = CType(dr("SectionID"), Int32)
-                        objSectionCounts.itemID = CType(dr("itemID"), Int32)
-                        objSectionCounts.theCount = CType(dr("theCount"), Int32)
-                        objSectionCounts.aDay = CType(dr("aDay"), Int32)
-                        objSectionCounts.aMonth = CType(dr("aMonth"), Int32)
-                        objSectionCounts.aYear = CType(dr("aYear"), Int32)
-                        objSectionCounts.LastUpdated = CType(dr("LastUpdated"), DateTime)
-                        objSectionCounts.aWeek = CType(dr("aWeek"), Int32)
-                        objSectionCounts.aHour = CType(dr("aHour"), Int32)
+                Try
+                    If Not dr Is Nothing Then
+                        If dr.Read Then
+                            objSectionCounts = New Transport.SectionCounts
+                            ' A NULL in any column makes its CType throw, and the method then returns
+                            ' Nothing.
+                            objSectionCounts.IDSectionCounts = CType(dr("IDSectionCounts"), Int32)
+                            objSectionCounts.SectionID = CType(dr("SectionID"), Int32)
+                            objSectionCounts.itemID = CType(dr("itemID"), Int32)
+                            objSectionCounts.theCount = CType(dr("theCount"), Int32)
+                            objSectionCounts.aDay = CType(dr("aDay"), Int32)
+                            objSectionCounts.aMonth = CType(dr("aMonth"), Int32)
+                            objSectionCounts.aYear = CType(dr("aYear"), Int32)
+                            objSectionCounts.LastUpdated = CType(dr("LastUpdated"), DateTime)
+                            objSectionCounts.aWeek = CType(dr("aWeek"), Int32)
+                            objSectionCounts.aHour = CType(dr("aHour"), Int32)
 
+                        End If
                     End If
-                End If
-
-                If Not dr Is Nothing Then
-                    dr.Close()
-                End If
+                Finally
+                    If Not dr Is Nothing Then
+                        dr.Close()
+                    End If
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1359,8 +1440,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_aHour)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 ' The output key is read only after ExecuteNonQuery. A NULL key makes this cast
                 ' throw, and 0 is returned.
                 intRetVal = CType(s_IDSectionCounts.Value, Int32)
@@ -1416,8 +1500,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_aHour)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1444,8 +1531,11 @@ Namespace Data
                 s_New_IDSectionCounts.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_New_IDSectionCounts)
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 intRetval = CType(s_New_IDSectionCounts.Value, Int32)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1474,7 +1564,13 @@ Namespace Data
             objCommand.Parameters.Add(s_ItemID)
 
             objConnection.Open()
-            Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -1507,7 +1603,13 @@ Namespace Data
             objCommand.Parameters.Add(s_IDSectionCounts)
 
             objConnection.Open()
-            Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -1530,8 +1632,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDSectionIgnore)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1584,25 +1689,27 @@ Namespace Data
                 objConnection.Open()
                 Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                If Not dr Is Nothing Then
-                    If dr.Read Then
-                        objSectionIgnore = New Transport.SectionIgnore
-                        ' A NULL in any column makes its CType throw, and the method then returns
-                        ' Nothing.
-                        objSectionIgnore.IDSectionIgnore = CType(dr("IDSectionIgnore"), Int32)
-                        objSectionIgnore.CreatedByUsersID = CType(dr("CreatedByUsersID"), Int32)
-                        objSectionIgnore.CreatedDate = CType(dr("CreatedDate"), DateTime)
-                        objSectionIgnore.SectionID = CType(dr("SectionID"), Int32)
-                        objSectionIgnore.itemID = CType(dr("itemID"), Int32)
-                        objSectionIgnore.Release = CType(dr("Release"), Int32)
-                        objSectionIgnore.LastUpdated = CType(dr("LastUpdated"), DateTime)
+                Try
+                    If Not dr Is Nothing Then
+                        If dr.Read Then
+                            objSectionIgnore = New Transport.SectionIgnore
+                            ' A NULL in any column makes its CType throw, and the method then returns
+                            ' Nothing.
+                            objSectionIgnore.IDSectionIgnore = CType(dr("IDSectionIgnore"), Int32)
+                            objSectionIgnore.CreatedByUsersID = CType(dr("CreatedByUsersID"), Int32)
+                            objSectionIgnore.CreatedDate = CType(dr("CreatedDate"), DateTime)
+                            objSectionIgnore.SectionID = CType(dr("SectionID"), Int32)
+                            objSectionIgnore.itemID = CType(dr("itemID"), Int32)
+                            objSectionIgnore.Release = CType(dr("Release"), Int32)
+                            objSectionIgnore.LastUpdated = CType(dr("LastUpdated"), DateTime)
 
+                        End If
                     End If
-                End If
-
-                If Not dr Is Nothing Then
-                    dr.Close()
-                End If
+                Finally
+                    If Not dr Is Nothing Then
+                        dr.Close()
+                    End If
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1743,8 +1850,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_LastUpdated)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 ' The output key is read only after ExecuteNonQuery. A NULL key makes this cast
                 ' throw, and 0 is returned.
                 intRetVal = CType(s_IDSectionIgnore.Value, Int32)
@@ -1791,8 +1901,11 @@ Namespace Data
                 objCommand.Parameters.Add(s_LastUpdated)
 
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1822,8 +1935,11 @@ Namespace Data
                 s_Release.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_Release)
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 ' A NULL Release from the procedure makes this cast throw, and the method returns
                 ' 0.
                 intRetVal = CType(s_Release.Value, Int32)
@@ -1853,8 +1969,11 @@ Namespace Data
                 s_New_IDSectionIgnore.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_New_IDSectionIgnore)
                 objConnection.Open()
-                objCommand.ExecuteNonQuery()
-                objConnection.Close()
+                Try
+                    objCommand.ExecuteNonQuery()
+                Finally
+                    objConnection.Close()
+                End Try
                 intRetval = CType(s_New_IDSectionIgnore.Value, Int32)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1886,7 +2005,13 @@ Namespace Data
                 objCommand.Parameters.Add(s_ShowAll)
 
                 objConnection.Open()
-                Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
+                Try
+                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1946,7 +2071,13 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDSectionIgnore)
 
                 objConnection.Open()
-                Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
+                Try
+                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    objConnection.Close()
+                    Throw
+                End Try
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then
