@@ -50,8 +50,9 @@ Partial Public Class UsersDB
     ''' </remarks>
     ''' -----------------------------------------------------------------------------
     Public Function GetSingleCustomers(ByVal IDCustomers As Integer) As SqlDataReader
+        Dim lgkConnection As SqlConnection = Nothing
         Try
-            Dim lgkConnection As New SqlConnection(ConnectionString)
+            lgkConnection = New SqlConnection(ConnectionString)
             Dim lgkCommand As New SqlCommand("lgk_GetSingleCustomers", lgkConnection)
             Dim lgkDataReader As SqlDataReader
 
@@ -68,6 +69,7 @@ Partial Public Class UsersDB
             lgkDataReader = lgkCommand.ExecuteReader(CommandBehavior.CloseConnection)
             Return lgkDataReader
         Catch theErr As System.Exception
+            If lgkConnection IsNot Nothing Then lgkConnection.Close()
             If Me.ThrowErrors Then
                 RaiseError(Me, theErr)
             Else
@@ -139,7 +141,12 @@ Partial Public Class UsersDB
         lgkConnection.Open()
 
         ' return datareader 
-        lgkDataReader = lgkCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            lgkDataReader = lgkCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            lgkConnection.Close()
+            Throw
+        End Try
         Return lgkDataReader
     End Function
 
@@ -162,11 +169,14 @@ Partial Public Class UsersDB
         End With
 
         lgkConnection.Open()
-        rowsAffected = lgkCommand.ExecuteNonQuery()
-        rowsAffected.ToString()
-        ' Output parameters are already filled once ExecuteNonQuery returns, so they can be read
-        ' after the connection is closed.
-        lgkConnection.Close()
+        Try
+            rowsAffected = lgkCommand.ExecuteNonQuery()
+            rowsAffected.ToString()
+        Finally
+            ' Output parameters are already filled once ExecuteNonQuery returns, so they can be read
+            ' after the connection is closed.
+            lgkConnection.Close()
+        End Try
 
         If Not lgkCommand.Parameters("@Approved").Value Is Nothing Then
             ' Only a positive @Approved counts as approved. Zero and negative values return False.
@@ -215,11 +225,13 @@ Partial Public Class UsersDB
 
         lgkConnection.Open()
 
-        ' There is no Try in this method, so database errors go straight to the caller, unlike the
+        ' There is no Catch in this method, so database errors go straight to the caller, unlike the
         ' methods with ThrowErrors handling.
-        lgkCommand.ExecuteNonQuery()
-
-        lgkConnection.Close()
+        Try
+            lgkCommand.ExecuteNonQuery()
+        Finally
+            lgkConnection.Close()
+        End Try
         Return CBool(paramIsOnline.Value)
     End Function
     ''' -----------------------------------------------------------------------------
@@ -230,8 +242,9 @@ Partial Public Class UsersDB
     ''' </remarks>
     ''' -----------------------------------------------------------------------------
     Public Function CleanCustomers(ByVal Timespan As DateTime, Optional ByVal PortalID As Integer = -1) As Boolean
+        Dim lgkConnection As SqlConnection = Nothing
         Try
-            Dim lgkConnection As New SqlConnection(ConnectionString)
+            lgkConnection = New SqlConnection(ConnectionString)
             Dim lgkCommand As New SqlCommand("lgk_CleanCustomers", lgkConnection)
             Dim paramPortalID As SqlParameter
             Dim paramTimespan As SqlParameter
@@ -260,6 +273,7 @@ Partial Public Class UsersDB
             ' the function ends without a Return and yields False.
             Return True
         Catch theErr As System.Exception
+            If lgkConnection IsNot Nothing Then lgkConnection.Close()
             If Me.ThrowErrors Then
                 RaiseError(Me, theErr)
             Else
@@ -381,7 +395,7 @@ Partial Public Class UsersDB
                               "FROM " & _
                               aSection.FromField & _
                               " INNER JOIN UserPermission ON " & IDField & " = UserPermission.ItemID " & _
-                              "LEFT OUTER JOIN Users ON UserPermission.UsersID = Users.IDUsers WHERE UserPermission.ItemType=" & aSection.Value & " " & _
+                              "LEFT OUTER JOIN Users ON UserPermission.UsersID = Users.IDUsers WHERE UserPermission.ItemType=" & aSection.Value & " AND UserPermission.UsersID = " & IDUsers & " " & _
                               OrderBy
                 Else
                     NoQuery = "UserPermission.IDUserPermission AS DbComboValue, " & _
@@ -390,7 +404,7 @@ Partial Public Class UsersDB
                               "FROM " & _
                               aSection.FromField & _
                               " INNER JOIN UserPermission ON " & IDField & " = UserPermission.ItemID " & _
-                              "LEFT OUTER JOIN Users ON UserPermission.UsersID = Users.IDUsers WHERE UserPermission.ItemType=" & aSection.Value & " AND " & PortalField & " = " & PortalID & " " & _
+                              "LEFT OUTER JOIN Users ON UserPermission.UsersID = Users.IDUsers WHERE UserPermission.ItemType=" & aSection.Value & " AND UserPermission.UsersID = " & IDUsers & " AND " & PortalField & " = " & PortalID & " " & _
                               OrderBy
                 End If
 
@@ -401,7 +415,7 @@ Partial Public Class UsersDB
                             "FROM " & _
                             aSection.FromField & _
                             " INNER JOIN UserPermission ON " & IDField & " = UserPermission.ItemID " & _
-                            "LEFT OUTER JOIN Users ON UserPermission.UsersID = Users.IDUsers WHERE UserPermission.ItemType=" & aSection.Value & " AND " & aSection.TitleField & " LIKE N'<REPLACE>%' " & _
+                            "LEFT OUTER JOIN Users ON UserPermission.UsersID = Users.IDUsers WHERE UserPermission.ItemType=" & aSection.Value & " AND UserPermission.UsersID = " & IDUsers & " AND " & aSection.TitleField & " LIKE N'<REPLACE>%' " & _
                             OrderBy
                 Else
                     Query = "UserPermission.IDUserPermission AS DbComboValue, " & _
@@ -410,7 +424,7 @@ Partial Public Class UsersDB
                             "FROM " & _
                             aSection.FromField & _
                             " INNER JOIN UserPermission ON " & IDField & " = UserPermission.ItemID " & _
-                            "LEFT OUTER JOIN Users ON UserPermission.UsersID = Users.IDUsers WHERE UserPermission.ItemType=" & aSection.Value & " AND " & PortalField & " = " & PortalID & " AND " & aSection.TitleField & " LIKE N'<REPLACE>%' " & _
+                            "LEFT OUTER JOIN Users ON UserPermission.UsersID = Users.IDUsers WHERE UserPermission.ItemType=" & aSection.Value & " AND UserPermission.UsersID = " & IDUsers & " AND " & PortalField & " = " & PortalID & " AND " & aSection.TitleField & " LIKE N'<REPLACE>%' " & _
                             OrderBy
                 End If
             End If
