@@ -107,8 +107,11 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramRemember)
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery().ToString()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery().ToString()
+            Finally
+                sqlConn.Close()
+            End Try
 
             If Not paramRemember.Value Is Nothing And paramRemember.Value IsNot System.DBNull.Value Then
                 UsersID = paramUsersID.Value
@@ -166,8 +169,11 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPassword)
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery().ToString()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery().ToString()
+            Finally
+                sqlConn.Close()
+            End Try
 
             If Not paramPassword.Value Is Nothing And paramPassword.Value IsNot System.DBNull.Value Then
                 Dim enc As Encoding = New UTF8Encoding
@@ -216,8 +222,11 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPassword)
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery().ToString()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery().ToString()
+            Finally
+                sqlConn.Close()
+            End Try
 
             If Not paramPassword.Value Is Nothing And paramPassword.Value IsNot System.DBNull.Value Then
                 Dim enc As Encoding = New UTF8Encoding
@@ -428,8 +437,11 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramResult)
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
 
             If Not paramResult.Value Is Nothing And paramResult.Value IsNot System.DBNull.Value Then
                 Return_value = paramResult.Value
@@ -470,8 +482,11 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPassword)
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -592,6 +607,7 @@ Partial Public Class UsersDB
         Dim isSuccess As Boolean = True
 
         Try
+            userSignature = System.Net.WebUtility.HtmlEncode(userSignature)
             userSignature = Regex.Replace(userSignature, GetCaseInsensitiveSearch("<script"), "&lt;script")
             userSignature = Regex.Replace(userSignature, GetCaseInsensitiveSearch("</script>"), "&lt;/script&gt;")
 
@@ -609,8 +625,11 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -648,8 +667,11 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramSignature)
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery().ToString()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery().ToString()
+            Finally
+                sqlConn.Close()
+            End Try
 
             If Not paramSignature.Value Is Nothing And paramSignature.Value IsNot System.DBNull.Value Then
                 Return CType(paramSignature.Value, String)
