@@ -63,8 +63,11 @@ Namespace Data
 
                 End With
                 MyConnection.Open()
-                sp.ExecuteNonQuery()
-                MyConnection.Close()
+                Try
+                    sp.ExecuteNonQuery()
+                Finally
+                    MyConnection.Close()
+                End Try
                 UpdateContactInfo = True
 
             Catch ex As Exception
@@ -106,8 +109,11 @@ Namespace Data
 
                 End With
                 MyConnection.Open()
-                sp.ExecuteNonQuery()
-                MyConnection.Close()
+                Try
+                    sp.ExecuteNonQuery()
+                Finally
+                    MyConnection.Close()
+                End Try
                 UpdatePersonalInfo = True
             Catch ex As Exception
                 If ThrowErrors Then
@@ -167,8 +173,11 @@ Namespace Data
                 sp.Parameters.Add(ProfileApprovedParam)
 
                 MyConnection.Open()
-                sp.ExecuteNonQuery()
-                MyConnection.Close()
+                Try
+                    sp.ExecuteNonQuery()
+                Finally
+                    MyConnection.Close()
+                End Try
 
                 Return CInt(IDUsersParam.Value)
 
@@ -205,8 +214,11 @@ Namespace Data
                 sp.Parameters.Add(UserNameParam)
 
                 MyConnection.Open()
-                sp.ExecuteNonQuery()
-                MyConnection.Close()
+                Try
+                    sp.ExecuteNonQuery()
+                Finally
+                    MyConnection.Close()
+                End Try
 
                 If Not UserNameParam.Value Is Nothing And Not UserNameParam.Value Is System.DBNull.Value Then
                     Return CType(UserNameParam.Value, String).Trim
@@ -240,8 +252,11 @@ Namespace Data
                 sp.Parameters.Add(CustomersIDParam)
 
                 MyConnection.Open()
-                sp.ExecuteNonQuery()
-                MyConnection.Close()
+                Try
+                    sp.ExecuteNonQuery()
+                Finally
+                    MyConnection.Close()
+                End Try
                 Return True
 
             Catch ex As Exception
@@ -273,8 +288,11 @@ Namespace Data
 
                 End With
                 MyConnection.Open()
-                sp.ExecuteNonQuery()
-                MyConnection.Close()
+                Try
+                    sp.ExecuteNonQuery()
+                Finally
+                    MyConnection.Close()
+                End Try
                 Return True
             Catch ex As Exception
                 If ThrowErrors Then
@@ -300,8 +318,11 @@ Namespace Data
                 sp.Parameters.Add(IDUsersParam)
 
                 MyConnection.Open()
-                sp.ExecuteNonQuery()
-                MyConnection.Close()
+                Try
+                    sp.ExecuteNonQuery()
+                Finally
+                    MyConnection.Close()
+                End Try
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -474,8 +495,11 @@ Namespace Data
                 sp.Parameters.Add(MessageFormatParam)
 
                 MyConnection.Open()
-                sp.ExecuteNonQuery()
-                MyConnection.Close()
+                Try
+                    sp.ExecuteNonQuery()
+                Finally
+                    MyConnection.Close()
+                End Try
 
                 Return CInt(IDUsersParam.Value)
 
