@@ -210,8 +210,11 @@ Partial Public Class UsersDB
 
             ' Execute the command
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
         Catch ex As Exception
             ' With ThrowErrors set, the error goes to RaiseError. Otherwise it is published
@@ -249,8 +252,11 @@ Partial Public Class UsersDB
 
             ' Execute the command
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' Value is an Object and is converted implicitly to Integer. A DBNull output throws
             ' InvalidCastException inside the Try, so the caller gets 0.
@@ -295,9 +301,14 @@ Partial Public Class UsersDB
             cn.Open()
             ' CloseConnection ties the connection to the reader, so the caller must close the
             ' reader to release the connection.
-            Dim sr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Dim sr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
 
-            Return sr
+                Return sr
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -431,9 +442,14 @@ Partial Public Class UsersDB
             ' Execute the Query
             cn.Open()
             ' The caller must close the reader; that is what closes the connection here.
-            Dim sr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Dim sr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
 
-            Return sr
+                Return sr
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -532,10 +548,15 @@ Partial Public Class UsersDB
 
         ' Execute the Query
         cn.Open()
-        ' The connection closes only when the caller closes the returned reader.
-        Dim sr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+        ' Once the reader is returned, the connection closes only when the caller closes it.
+        Try
+            Dim sr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
 
-        Return sr
+            Return sr
+        Catch
+            cn.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -559,8 +580,11 @@ Partial Public Class UsersDB
 
         ' Execute the command
         cn.Open()
-        cm.ExecuteNonQuery()
-        cn.Close()
+        Try
+            cm.ExecuteNonQuery()
+        Finally
+            cn.Close()
+        End Try
 
         ' A DBNull output makes this CType throw InvalidCastException in the caller's context.
         Return CType(prmApproved.Value, Integer)
@@ -569,7 +593,7 @@ Partial Public Class UsersDB
 
     ''' <summary>
     ''' Writes only the three activity dates. Every date must be set, as in UpdateUsers, and errors
-    ''' propagate because there is no Try.
+    ''' propagate because there is no Catch.
     ''' </summary>
     Sub UpdateUsersDate(ByVal IDUsers As Integer, ByVal FirstPageDate As Date, ByVal LastPageDate As Date, ByVal LastLoginDate As Date)
 
@@ -599,8 +623,11 @@ Partial Public Class UsersDB
 
         ' Execute the command
         cn.Open()
-        cm.ExecuteNonQuery()
-        cn.Close()
+        Try
+            cm.ExecuteNonQuery()
+        Finally
+            cn.Close()
+        End Try
 
     End Sub
 
@@ -628,8 +655,11 @@ Partial Public Class UsersDB
 
         ' Execute the command
         cn.Open()
-        cm.ExecuteNonQuery()
-        cn.Close()
+        Try
+            cm.ExecuteNonQuery()
+        Finally
+            cn.Close()
+        End Try
 
         ' A DBNull count makes this CType throw InvalidCastException.
         Return CType(prmtheCount.Value, Integer)
@@ -654,9 +684,12 @@ Partial Public Class UsersDB
         End With
 
         cn.Open()
-        Dim i As Integer = cm.ExecuteNonQuery
-        i.ToString()
-        cn.Close()
+        Try
+            Dim i As Integer = cm.ExecuteNonQuery
+            i.ToString()
+        Finally
+            cn.Close()
+        End Try
 
         ' Both tests always run because And does not short-circuit. This is harmless here, since
         ' Is comparisons cannot throw.
