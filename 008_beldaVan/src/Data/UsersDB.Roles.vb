@@ -86,8 +86,11 @@ Partial Public Class UsersDB
             myCommand.Parameters.Add(paramIDRoles)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -134,24 +137,27 @@ Partial Public Class UsersDB
             ' CloseConnection.
             Dim dtrReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             If Not dtrReader Is Nothing Then
-                If dtrReader.Read() Then
-                    objRoles = New Roles
-                    ' CType throws on DBNull, so a NULL in any of these columns sends the method
-                    ' to the error path instead of returning a partly filled object.
-                    objRoles.IDRoles = CType(dtrReader("IDRoles"), Integer)
-                    objRoles.RoleCode = CType(dtrReader("RoleCode"), String)
-                    objRoles.RoleName = CType(dtrReader("RoleName"), String)
-                    objRoles.PortalID = CType(dtrReader("PortalID"), Integer)
-                    objRoles.Description = CType(dtrReader("Description"), String)
-                    objRoles.BlockAccess = CType(dtrReader("BlockAccess"), Integer)
-                    objRoles.Release = CType(dtrReader("Release"), Integer)
-                    objRoles.LastUpdated = CType(dtrReader("LastUpdated"), Date)
-                    objRoles.IgnoreStats = CType(dtrReader("IgnoreStats"), Integer)
-                    objRoles.IsPublic = CType(dtrReader("IsPublic"), Integer)
-                    objRoles.RequestText = CType(dtrReader("RequestText"), String)
-                    objRoles.AuthorizedRoles = CType(dtrReader("AuthorizedRoles"), String)
-                End If
-                dtrReader.Close()
+                Try
+                    If dtrReader.Read() Then
+                        objRoles = New Roles
+                        ' CType throws on DBNull, so a NULL in any of these columns sends the method
+                        ' to the error path instead of returning a partly filled object.
+                        objRoles.IDRoles = CType(dtrReader("IDRoles"), Integer)
+                        objRoles.RoleCode = CType(dtrReader("RoleCode"), String)
+                        objRoles.RoleName = CType(dtrReader("RoleName"), String)
+                        objRoles.PortalID = CType(dtrReader("PortalID"), Integer)
+                        objRoles.Description = CType(dtrReader("Description"), String)
+                        objRoles.BlockAccess = CType(dtrReader("BlockAccess"), Integer)
+                        objRoles.Release = CType(dtrReader("Release"), Integer)
+                        objRoles.LastUpdated = CType(dtrReader("LastUpdated"), Date)
+                        objRoles.IgnoreStats = CType(dtrReader("IgnoreStats"), Integer)
+                        objRoles.IsPublic = CType(dtrReader("IsPublic"), Integer)
+                        objRoles.RequestText = CType(dtrReader("RequestText"), String)
+                        objRoles.AuthorizedRoles = CType(dtrReader("AuthorizedRoles"), String)
+                    End If
+                Finally
+                    dtrReader.Close()
+                End Try
             End If
         Catch ex As Exception
             If ThrowErrors Then
@@ -336,8 +342,11 @@ Partial Public Class UsersDB
             paramAuthorizedRoles.Value = AuthorizedRoles
             myCommand.Parameters.Add(paramAuthorizedRoles)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             ' The output value can be read only after ExecuteNonQuery has run. If the procedure
             ' leaves it NULL, the cast fails and 0 is returned through the catch.
             AddRoles = CType(paramIDRoles.Value, Integer)
@@ -394,8 +403,11 @@ Partial Public Class UsersDB
             paramAuthorizedRoles.Value = AuthorizedRoles
             myCommand.Parameters.Add(paramAuthorizedRoles)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -434,7 +446,7 @@ Partial Public Class UsersDB
     End Function
 
     ''' <summary>
-    ''' Returns the release value the procedure reports after the flip. There is no Try, so errors
+    ''' Returns the release value the procedure reports after the flip. There is no Catch, so errors
     ''' reach the caller directly.
     ''' </summary>
     Public Function FlipRolesRelease(ByVal IDRoles As Integer) As Integer
@@ -448,8 +460,11 @@ Partial Public Class UsersDB
         paramRelease.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(paramRelease)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
         ' A NULL output value makes this cast throw.
         FlipRolesRelease = CType(paramRelease.Value, Integer)
     End Function
@@ -520,7 +535,7 @@ Partial Public Class UsersDB
 
     Public Function GetAllRolesSR() As SqlDataReader
         Dim myConnection As New SqlConnection(ConnectionString)
-        Dim myCommand As New SqlCommand("lgk_GetRoles", myConnection)
+        Dim myCommand As New SqlCommand("lgk_GetAllRoles", myConnection)
         myCommand.CommandType = CommandType.StoredProcedure
         myConnection.Open()
         GetAllRolesSR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
