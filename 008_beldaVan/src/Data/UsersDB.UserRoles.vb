@@ -17,7 +17,7 @@ Namespace Data
 
 
         ''' <summary>
-        ''' Runs lgk_CleanUserRoles for one user. There is no Try block, so any database error
+        ''' Runs lgk_CleanUserRoles for one user. There is no Catch block, so any database error
         ''' reaches the caller whatever ThrowErrors is set to.
         ''' </summary>
         Public Sub CleanUserRoles(ByVal UsersID As Integer)
@@ -29,8 +29,11 @@ Namespace Data
             parameterUsersID.Value = UsersID
             myCommand.Parameters.Add(parameterUsersID)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
 
         End Sub
@@ -51,8 +54,11 @@ Namespace Data
             parameterRolesID.Value = RolesID
             myCommand.Parameters.Add(parameterRolesID)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
 
         End Sub
@@ -66,8 +72,11 @@ Namespace Data
             parameterUsersID.Value = UsersID
             myCommand.Parameters.Add(parameterUsersID)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
 
         End Sub
@@ -88,8 +97,11 @@ Namespace Data
             parameterRolesID.Value = RolesID
             myCommand.Parameters.Add(parameterRolesID)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
         End Sub
 
@@ -214,6 +226,7 @@ Namespace Data
         ''' </summary>
         Public Function GetSingleUserRolesOBJ(ByVal IDUserRoles As Integer) As UserRoles
 
+            Dim myDataReader As SqlDataReader = Nothing
             Try
                 Dim myConnection As SqlConnection = New SqlConnection(ConnectionString)
                 Dim myCommand As SqlCommand = New SqlCommand("lgk_GetSingleUserRoles", myConnection)
@@ -224,7 +237,7 @@ Namespace Data
                 myConnection.Open()
                 ' With CloseConnection, closing the reader also closes myConnection. The reader
                 ' Close calls below are what free the connection.
-                Dim myDataReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                myDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
                 If Not myDataReader Is Nothing Then
                     If myDataReader.Read() Then
                         Dim TheUserRoles As New UserRoles
@@ -235,8 +248,8 @@ Namespace Data
                         TheUserRoles.LastUpdated = CType(myDataReader("LastUpdated"), Date)
                         TheUserRoles.Request = CType(myDataReader("Request"), Integer)
                         TheUserRoles.RequestMessage = CType(myDataReader("RequestMessage"), String)
-                        ' The reader must be closed before Return, because returning skips the
-                        ' Close further down.
+                        ' Closed here as well as in the Finally, so that a failing Close is still
+                        ' handled by the Catch.
                         myDataReader.Close()
                         Return TheUserRoles
                     End If
@@ -248,6 +261,8 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+            Finally
+                If Not myDataReader Is Nothing Then myDataReader.Close()
             End Try
 
         End Function
@@ -436,8 +451,11 @@ Namespace Data
 			parameterRelease.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(parameterRelease)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
 			Return CType(parameterRelease.Value, Integer)
 
@@ -651,6 +669,7 @@ Namespace Data
 		''' </summary>
 		Public Function GetSingleUserPreferenceOBJ(ByVal IDUserPreference As Integer) As UserPreference
 
+			Dim myDataReader As SqlDataReader = Nothing
 			Try
 				Dim myConnection As SqlConnection = New SqlConnection(ConnectionString)
 				Dim myCommand As SqlCommand = New SqlCommand("lgk_GetSingleUserPreference", myConnection)
@@ -659,7 +678,7 @@ Namespace Data
 				parameterIDUserPreference.Value = IDUserPreference
 				myCommand.Parameters.Add(parameterIDUserPreference)
 				myConnection.Open()
-				Dim myDataReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+				myDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 				If Not myDataReader Is Nothing Then
 					If myDataReader.Read() Then
 						Dim TheUserPreference As New UserPreference
@@ -670,8 +689,8 @@ Namespace Data
 						TheUserPreference.PortalID = CType(myDataReader("PortalID"), Integer)
 						TheUserPreference.Release = CType(myDataReader("Release"), Integer)
 						TheUserPreference.LastUpdated = CType(myDataReader("LastUpdated"), Date)
-						' The reader is closed before returning, because Return skips the Close
-						' below. Closing it also closes the connection.
+						' Closed here as well as in the Finally, so that a failing Close is still
+						' handled by the Catch. Closing it also closes the connection.
 						myDataReader.Close()
 						Return TheUserPreference
 					End If
@@ -683,6 +702,8 @@ Namespace Data
 				Else
 					ExceptionManager.Publish(ex)
 				End If
+			Finally
+				If Not myDataReader Is Nothing Then myDataReader.Close()
 			End Try
 
 		End Function
