@@ -53,8 +53,9 @@ Namespace Data
         ''' taken from the caller.
         ''' </summary>
         Public Function AddUserPreference(ByVal UsersID As Integer, ByVal FaceGroupsID As Integer, ByVal SkinsID As Integer, ByVal PortalID As Integer, ByVal Release As Integer) As Integer
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_AddUserPreference", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -88,6 +89,7 @@ Namespace Data
                 ' null, CType throws and the handler returns 0.
                 Return CType(objApply_cmd.Parameters("@IDUserPreference").Value(), Integer)
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -100,8 +102,9 @@ Namespace Data
             ' This starts as True and only an exception sets it to False, so an ID that matches no
             ' row still reports success.
             Dim lngReturnValue As Boolean = True
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_UpdateUserPreference", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -130,6 +133,7 @@ Namespace Data
                 objApply_cmd.ExecuteNonQuery()
                 objCn.Close()
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -248,8 +252,9 @@ Namespace Data
         ''' decided by the stored procedure.
         ''' </summary>
         Public Function GetUserPreferenceSR(ByVal UsersID As Integer, Optional ByVal PortalID As Integer = -1, Optional ByVal ShowAll As Boolean = False) As SqlDataReader
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_GetUserPreference", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -271,6 +276,7 @@ Namespace Data
                 Dim dr As SqlDataReader = objApply_cmd.ExecuteReader(CommandBehavior.CloseConnection)
                 Return dr
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -387,8 +393,9 @@ Namespace Data
         ''' </summary>
         Public Function DeleteUserPermission(ByVal IDUserPermission As Integer) As Boolean
             Dim lngReturnValue As Boolean = True
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_DeleteUserPermission", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -399,6 +406,7 @@ Namespace Data
                 objApply_cmd.ExecuteNonQuery()
                 objCn.Close()
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -438,8 +446,9 @@ Namespace Data
         End Function
 
         Public Function GetSingleUserPermissionOBJ(ByVal IDUserPermission As Integer) As UserPermission
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_GetSingleUserPermission", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -478,6 +487,7 @@ Namespace Data
                 If Not (dr Is Nothing) Then dr.Close()
                 Return objUserPermission
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 ' There is no Return after this handler, so when the error is published the
                 ' function ends with Nothing, the default for a reference result.
                 If ThrowErrors Then
@@ -561,8 +571,9 @@ Namespace Data
         ''' date and not taken from the caller.
         ''' </summary>
         Public Function AddUserPermission(ByVal CreatedByUsersID As Integer, ByVal CreatedDate As Date, ByVal UsersID As Integer, ByVal ItemType As Integer, ByVal ItemID As Integer, ByVal expireDate As Date, ByVal Message As String, ByVal RequestCount As Integer, ByVal AttemptCount As Integer, ByVal NumRequests As Integer, ByVal Block As Boolean, ByVal Release As Integer, ByVal Manage As Integer) As Integer
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_AddUserPermission", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -624,6 +635,7 @@ Namespace Data
                 ' the caller receives 0, the same as any other failure.
                 Return CType(objApply_cmd.Parameters("@IDUserPermission").Value(), Integer)
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
