@@ -133,8 +133,11 @@ Partial Public Class UsersDB
 
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
         Catch ex As Exception
             ' catch any exceptions and publish the error to the exception block
@@ -175,8 +178,11 @@ Partial Public Class UsersDB
         ' The output parameter is filled only after the command has run. The value must therefore
         ' be read after ExecuteNonQuery, never before.
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
         ' This is the Release value the procedure sets after flipping it, not the value sent in.
         Return CType(myParam.Value, Integer)
@@ -254,9 +260,15 @@ Partial Public Class UsersDB
 
         myConnection.Open()
         ' CommandBehavior.CloseConnection ties the connection's life to the reader. The caller
-        ' must close the returned reader, or the connection stays open. This method never closes
-        ' it itself.
-        Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        ' must close the returned reader, or the connection stays open. This method closes it
+        ' itself only when the reader cannot be created.
+        Dim result As SqlDataReader
+        Try
+            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
 
         Return result
     End Function
@@ -590,11 +602,11 @@ Partial Public Class UsersDB
 
         ' The ByRef counts are assigned only when an output value is present. Otherwise the
         ' caller's own values are kept, so callers should initialise them.
-        If Not myCommand.Parameters("@UserCount").Value Is Nothing Then
+        If Not myCommand.Parameters("@UserCount").Value Is Nothing AndAlso Not myCommand.Parameters("@UserCount").Value Is DBNull.Value Then
             UserCount = CInt(myCommand.Parameters("@UserCount").Value)
         End If
 
-        If Not myCommand.Parameters("@CustomerCount").Value Is Nothing Then
+        If Not myCommand.Parameters("@CustomerCount").Value Is Nothing AndAlso Not myCommand.Parameters("@CustomerCount").Value Is DBNull.Value Then
             CustomerCount = CInt(myCommand.Parameters("@CustomerCount").Value)
         End If
 
@@ -755,6 +767,7 @@ Partial Public Class UsersDB
 
             ' Any failure, including one while opening the connection, is reported as -1 and no
             ' exception reaches the caller. Callers must check for -1.
+            myConnection.Close()
             Return -1
         End Try
     End Function
