@@ -41,8 +41,11 @@ Namespace Data
 			command.Parameters.Add(parameterIDUsers)
 
 			connection.Open()
-			command.ExecuteNonQuery()
-			connection.Close()
+			Try
+				command.ExecuteNonQuery()
+			Finally
+				connection.Close()
+			End Try
 
 			If Not parameterIDUsers.Value Is Nothing And Not parameterIDUsers.Value Is DBNull.Value Then
 				Return CInt(parameterIDUsers.Value)
@@ -67,8 +70,11 @@ Namespace Data
 			command.Parameters.Add(parameterIDUsers)
 
 			connection.Open()
-			command.ExecuteNonQuery()
-			connection.Close()
+			Try
+				command.ExecuteNonQuery()
+			Finally
+				connection.Close()
+			End Try
 
 			If Not parameterIDUsers.Value Is Nothing And Not parameterIDUsers.Value Is DBNull.Value Then
 				Return CInt(parameterIDUsers.Value)
@@ -103,8 +109,11 @@ Namespace Data
 			command.Parameters.Add(parameterIDUsers)
 
 			connection.Open()
-			command.ExecuteNonQuery()
-			connection.Close()
+			Try
+				command.ExecuteNonQuery()
+			Finally
+				connection.Close()
+			End Try
 
 			If Not parameterIDUsers.Value Is Nothing And Not parameterIDUsers.Value Is DBNull.Value Then
 				Return CInt(parameterIDUsers.Value)
@@ -132,8 +141,11 @@ Namespace Data
 			command.Parameters.Add(parameterAttemptDate)
 
 			connection.Open()
-			command.ExecuteNonQuery()
-			connection.Close()
+			Try
+				command.ExecuteNonQuery()
+			Finally
+				connection.Close()
+			End Try
 
 			If Not parameterUserAttempts.Value Is Nothing And Not parameterUserAttempts.Value Is DBNull.Value Then
 				UserAttempts = CInt(parameterUserAttempts.Value)
@@ -187,8 +199,11 @@ Namespace Data
 				command.Parameters.Add(parameterePassword)
 
 				connection.Open()
-				command.ExecuteNonQuery()
-				connection.Close()
+				Try
+					command.ExecuteNonQuery()
+				Finally
+					connection.Close()
+				End Try
 
 				If Not parameterUserAttempts.Value Is Nothing And Not parameterUserAttempts.Value Is DBNull.Value Then
 					UserAttempts = CInt(parameterUserAttempts.Value)
@@ -229,8 +244,11 @@ Namespace Data
 				command.Parameters.Add(parameterIDCustomers)
 
 				connection.Open()
-				command.ExecuteNonQuery()
-				connection.Close()
+				Try
+					command.ExecuteNonQuery()
+				Finally
+					connection.Close()
+				End Try
 			Catch ex As Exception
 				If ThrowErrors Then
 					RaiseError(Me, ex)
@@ -279,22 +297,25 @@ Namespace Data
 				connection.Open()
 				Dim result As SqlClient.SqlDataReader = command.ExecuteReader(CommandBehavior.CloseConnection)
 
-				If Not result Is Nothing AndAlso result.Read Then
-					objItem = New beldaVan.Transport.Customers
-					objItem.IDCustomers = CInt(result("IDCustomers"))
-					objItem.csGUID = CStr(result("csGUID"))
-					objItem.UsersID = CInt(result("UsersID"))
-					objItem.CreatedDate = CDate(result("CreatedDate"))
-					objItem.IsValid = CInt(result("IsValid"))
-					objItem.LastUpdated = CDate(result("LastUpdated"))
-					objItem.LoginAttempt = CInt(result("LoginAttempt"))
-					objItem.AttemptDate = CDate(result("AttemptDate"))
-					objItem.Recognize = CInt(result("Recognize"))
-					objItem.PossibleMatch = CInt(result("PossibleMatch"))
-					objItem.IPAddress = CStr(result("IPAddress"))
-					objItem.tempName = CStr(result("tempName"))
-				End If
-				If Not (result Is Nothing) Then result.Close()
+				Try
+					If Not result Is Nothing AndAlso result.Read Then
+						objItem = New beldaVan.Transport.Customers
+						objItem.IDCustomers = CInt(result("IDCustomers"))
+						objItem.csGUID = CStr(result("csGUID"))
+						objItem.UsersID = CInt(result("UsersID"))
+						objItem.CreatedDate = CDate(result("CreatedDate"))
+						objItem.IsValid = CInt(result("IsValid"))
+						objItem.LastUpdated = CDate(result("LastUpdated"))
+						objItem.LoginAttempt = CInt(result("LoginAttempt"))
+						objItem.AttemptDate = CDate(result("AttemptDate"))
+						objItem.Recognize = CInt(result("Recognize"))
+						objItem.PossibleMatch = CInt(result("PossibleMatch"))
+						objItem.IPAddress = CStr(result("IPAddress"))
+						objItem.tempName = CStr(result("tempName"))
+					End If
+				Finally
+					If Not (result Is Nothing) Then result.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -417,8 +438,11 @@ Namespace Data
 				command.Parameters.Add(parametertempName)
 
 				connection.Open()
-				command.ExecuteNonQuery()
-				connection.Close()
+				Try
+					command.ExecuteNonQuery()
+				Finally
+					connection.Close()
+				End Try
 
 				returnValue = CInt(parameterIDCustomers.Value)
 			Catch ex As Exception
@@ -483,8 +507,11 @@ Namespace Data
 				command.Parameters.Add(parametertempName)
 
 				connection.Open()
-				command.ExecuteNonQuery()
-				connection.Close()
+				Try
+					command.ExecuteNonQuery()
+				Finally
+					connection.Close()
+				End Try
 			Catch ex As Exception
 				If ThrowErrors Then
 					RaiseError(Me, ex)
@@ -512,8 +539,11 @@ Namespace Data
 				command.Parameters.Add(parameterNew_IDCustomers)
 
 				connection.Open()
-				command.ExecuteNonQuery()
-				connection.Close()
+				Try
+					command.ExecuteNonQuery()
+				Finally
+					connection.Close()
+				End Try
 
 				returnValue = CInt(parameterNew_IDCustomers.Value)
 			Catch ex As Exception
@@ -539,7 +569,13 @@ Namespace Data
 				command.Parameters.Add(parameterUsersID)
 
 				connection.Open()
-				Dim result As SqlClient.SqlDataReader = command.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim result As SqlClient.SqlDataReader = Nothing
+				Try
+					result = command.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					connection.Close()
+					Throw
+				End Try
 				Return result
 
 			Catch ex As Exception
