@@ -53,7 +53,12 @@ Namespace Data
             Dim results As SqlDataReader
             ' CloseConnection ties the connection to the returned reader. The caller must close
             ' the reader, or the pooled connection stays open.
-            results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return results
         End Function
         ''' <summary>
@@ -74,8 +79,11 @@ Namespace Data
                 paramEmail.Direction = ParameterDirection.Output
                 cmd.Parameters.Add(paramEmail)
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
                 If Not paramEmail.Value Is Nothing And Not paramEmail.Value Is DBNull.Value Then
                     Return CStr(paramEmail.Value).Trim
                 Else
@@ -331,6 +339,7 @@ Namespace Data
                 End If
                 If Not results Is Nothing Then results.Close()
             Catch ex As Exception
+                If Not results Is Nothing Then results.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
