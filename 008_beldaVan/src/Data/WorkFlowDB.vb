@@ -69,9 +69,12 @@ Namespace Data
 
             'Execute DELETE SProc
             objConnection.Open()
-            ' The affected-row count is discarded, so success does not mean a row was removed.
-            cmdDelete.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                ' The affected-row count is discarded, so success does not mean a row was removed.
+                cmdDelete.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         Catch ex As Exception
             ' When ThrowErrors is set, the error goes to RaiseError. Otherwise it is published and
             ' the method returns False.
@@ -147,28 +150,31 @@ Namespace Data
             If Not drResults Is Nothing Then
                 ' When no row matches, objWorkFlow is never assigned and Nothing is returned. This
                 ' is the same result as a failure.
-                If drResults.Read() Then
+                Try
+                    If drResults.Read() Then
 
-                    'Create new instance of WorkFlow Object
-                    objWorkFlow = New beldaVan.Transport.WorkFlow()
+                        'Create new instance of WorkFlow Object
+                        objWorkFlow = New beldaVan.Transport.WorkFlow()
 
-                    'Read the Data Into Object
-                    objWorkFlow.IDWorkFlow = CType(drResults("IDWorkFlow"), Integer)
-                    ' Every column is cast directly. A NULL in any of them throws, and the method
-                    ' returns Nothing through the Catch.
-                    objWorkFlow.CreatedByUsersID = CType(drResults("CreatedByUsersID"), Integer)
-                    objWorkFlow.CreatedDate = CType(drResults("CreatedDate"), Date)
-                    objWorkFlow.CompanyID = CType(drResults("CompanyID"), Integer)
-                    objWorkFlow.WorkType = CType(drResults("WorkType"), Integer)
-                    objWorkFlow.WorkOrder = CType(drResults("WorkOrder"), Integer)
-                    objWorkFlow.DisableCompleted = CType(drResults("DisableCompleted"), Integer)
-                    objWorkFlow.Title = CType(drResults("Title"), String)
-                    objWorkFlow.Release = CType(drResults("Release"), Integer)
-                    objWorkFlow.LastUpdated = CType(drResults("LastUpdated"), Date)
+                        'Read the Data Into Object
+                        objWorkFlow.IDWorkFlow = CType(drResults("IDWorkFlow"), Integer)
+                        ' Every column is cast directly. A NULL in any of them throws, and the method
+                        ' returns Nothing through the Catch.
+                        objWorkFlow.CreatedByUsersID = CType(drResults("CreatedByUsersID"), Integer)
+                        objWorkFlow.CreatedDate = CType(drResults("CreatedDate"), Date)
+                        objWorkFlow.CompanyID = CType(drResults("CompanyID"), Integer)
+                        objWorkFlow.WorkType = CType(drResults("WorkType"), Integer)
+                        objWorkFlow.WorkOrder = CType(drResults("WorkOrder"), Integer)
+                        objWorkFlow.DisableCompleted = CType(drResults("DisableCompleted"), Integer)
+                        objWorkFlow.Title = CType(drResults("Title"), String)
+                        objWorkFlow.Release = CType(drResults("Release"), Integer)
+                        objWorkFlow.LastUpdated = CType(drResults("LastUpdated"), Date)
 
-                End If
-                ' Closing the reader here also closes the connection because of CloseConnection.
-                drResults.Close()
+                    End If
+                Finally
+                    ' Closing the reader here also closes the connection because of CloseConnection.
+                    drResults.Close()
+                End Try
             End If
 
 
@@ -370,8 +376,11 @@ Namespace Data
 
             'Execute INSERT SProc
             objConnection.Open()
-            cmdInsert.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdInsert.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return ID of newly created object
             Return CType(parameterIDWorkFlow.Value, Integer)
@@ -448,9 +457,12 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            ' The row count from ExecuteNonQuery is ignored.
-            cmdInsert.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                ' The row count from ExecuteNonQuery is ignored.
+                cmdInsert.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -487,8 +499,11 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            cmdUpdate.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdUpdate.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return new Release value to calling code
             intLastUpdated = CType(parameterRelease.Value, Integer)
@@ -562,7 +577,13 @@ Namespace Data
             objConnection.Open()
             ' CloseConnection passes responsibility for the connection to whoever closes this
             ' reader.
-            Dim dr As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Return Results
             Return dr
@@ -740,27 +761,30 @@ Namespace Data
             If Not drResults Is Nothing Then
                 ' No matching row leaves objWorkUser as Nothing, the same value returned on
                 ' failure.
-                If drResults.Read() Then
+                Try
+                    If drResults.Read() Then
 
-                    'Create new instance of WorkUser Object
-                    objWorkUser = New beldaVan.Transport.WorkUser()
+                        'Create new instance of WorkUser Object
+                        objWorkUser = New beldaVan.Transport.WorkUser()
 
-                    'Read the Data Into Object
-                    objWorkUser.IDWorkUser = CType(drResults("IDWorkUser"), Integer)
-                    objWorkUser.WorkListID = CType(drResults("WorkListID"), Integer)
-                    objWorkUser.UsersID = CType(drResults("UsersID"), Integer)
-                    objWorkUser.WorkAccess = CType(drResults("WorkAccess"), Integer)
-                    objWorkUser.WorkNotify = CType(drResults("WorkNotify"), Integer)
-                    objWorkUser.NotifyContact = CType(drResults("NotifyContact"), Integer)
-                    ' A NULL NotifySubject or NotifyBody cannot be cast to String by CType. It
-                    ' throws, and the method returns Nothing.
-                    objWorkUser.NotifySubject = CType(drResults("NotifySubject"), String)
-                    objWorkUser.NotifyBody = CType(drResults("NotifyBody"), String)
-                    objWorkUser.Release = CType(drResults("Release"), Integer)
-                    objWorkUser.LastUpdated = CType(drResults("LastUpdated"), Date)
+                        'Read the Data Into Object
+                        objWorkUser.IDWorkUser = CType(drResults("IDWorkUser"), Integer)
+                        objWorkUser.WorkListID = CType(drResults("WorkListID"), Integer)
+                        objWorkUser.UsersID = CType(drResults("UsersID"), Integer)
+                        objWorkUser.WorkAccess = CType(drResults("WorkAccess"), Integer)
+                        objWorkUser.WorkNotify = CType(drResults("WorkNotify"), Integer)
+                        objWorkUser.NotifyContact = CType(drResults("NotifyContact"), Integer)
+                        ' A NULL NotifySubject or NotifyBody cannot be cast to String by CType. It
+                        ' throws, and the method returns Nothing.
+                        objWorkUser.NotifySubject = CType(drResults("NotifySubject"), String)
+                        objWorkUser.NotifyBody = CType(drResults("NotifyBody"), String)
+                        objWorkUser.Release = CType(drResults("Release"), Integer)
+                        objWorkUser.LastUpdated = CType(drResults("LastUpdated"), Date)
 
-                End If
-                drResults.Close()
+                    End If
+                Finally
+                    drResults.Close()
+                End Try
             End If
 
 
@@ -1296,28 +1320,31 @@ Namespace Data
             'Read Single Row and load Current Details
             If Not drResults Is Nothing Then
                 ' Returns Nothing when the ID matches no step.
-                If drResults.Read() Then
+                Try
+                    If drResults.Read() Then
 
-                    'Create new instance of WorkStep Object
-                    objWorkStep = New beldaVan.Transport.WorkStep()
+                        'Create new instance of WorkStep Object
+                        objWorkStep = New beldaVan.Transport.WorkStep()
 
-                    'Read the Data Into Object
-                    objWorkStep.IDWorkStep = CType(drResults("IDWorkStep"), Integer)
-                    objWorkStep.WorkListID = CType(drResults("WorkListID"), Integer)
-                    objWorkStep.WorkType = CType(drResults("WorkType"), Integer)
-                    objWorkStep.WorkItemID = CType(drResults("WorkItemID"), Integer)
-                    objWorkStep.iNotes = CType(drResults("iNotes"), String)
-                    objWorkStep.eNotes = CType(drResults("eNotes"), String)
-                    objWorkStep.Release = CType(drResults("Release"), Integer)
-                    objWorkStep.LastUpdated = CType(drResults("LastUpdated"), Date)
-                    objWorkStep.IsChecked = CType(drResults("IsChecked"), Integer)
-                    ' A NULL CompleteDate or CompleteUsersID throws on the cast, so the whole step
-                    ' comes back as Nothing.
-                    objWorkStep.CompleteDate = CType(drResults("CompleteDate"), Date)
-                    objWorkStep.CompleteUsersID = CType(drResults("CompleteUsersID"), Integer)
+                        'Read the Data Into Object
+                        objWorkStep.IDWorkStep = CType(drResults("IDWorkStep"), Integer)
+                        objWorkStep.WorkListID = CType(drResults("WorkListID"), Integer)
+                        objWorkStep.WorkType = CType(drResults("WorkType"), Integer)
+                        objWorkStep.WorkItemID = CType(drResults("WorkItemID"), Integer)
+                        objWorkStep.iNotes = CType(drResults("iNotes"), String)
+                        objWorkStep.eNotes = CType(drResults("eNotes"), String)
+                        objWorkStep.Release = CType(drResults("Release"), Integer)
+                        objWorkStep.LastUpdated = CType(drResults("LastUpdated"), Date)
+                        objWorkStep.IsChecked = CType(drResults("IsChecked"), Integer)
+                        ' A NULL CompleteDate or CompleteUsersID throws on the cast, so the whole step
+                        ' comes back as Nothing.
+                        objWorkStep.CompleteDate = CType(drResults("CompleteDate"), Date)
+                        objWorkStep.CompleteUsersID = CType(drResults("CompleteUsersID"), Integer)
 
-                End If
-                drResults.Close()
+                    End If
+                Finally
+                    drResults.Close()
+                End Try
             End If
 
 
@@ -1506,8 +1533,11 @@ Namespace Data
 
             'Execute INSERT SProc
             objConnection.Open()
-            cmdInsert.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdInsert.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return ID of newly created object
             Return CType(parameterIDWorkStep.Value, Integer)
@@ -1865,40 +1895,43 @@ Namespace Data
             'Read Single Row and load Current Details
             If Not drResults Is Nothing Then
                 ' Nothing is returned when no list item has this ID.
-                If drResults.Read() Then
+                Try
+                    If drResults.Read() Then
 
-                    'Create new instance of WorkList Object
-                    objWorkList = New beldaVan.Transport.WorkList()
+                        'Create new instance of WorkList Object
+                        objWorkList = New beldaVan.Transport.WorkList()
 
-                    'Read the Data Into Object
-                    objWorkList.IDWorkList = CType(drResults("IDWorkList"), Integer)
-                    objWorkList.WorkFlowID = CType(drResults("WorkFlowID"), Integer)
-                    objWorkList.wStep = CType(drResults("wStep"), Integer)
-                    objWorkList.Title = CType(drResults("Title"), String)
-                    objWorkList.Summary = CType(drResults("Summary"), String)
-                    objWorkList.ToValue = CType(drResults("ToValue"), String)
-                    objWorkList.FromValue = CType(drResults("FromValue"), String)
-                    objWorkList.Approx = CType(drResults("Approx"), String)
-                    objWorkList.Sort = CType(drResults("Sort"), Integer)
-                    ' WholeStep and wrkInternal are read straight into Boolean, so the columns
-                    ' must hold bit values and not NULL.
-                    objWorkList.WholeStep = CType(drResults("WholeStep"), Boolean)
-                    objWorkList.updateRoles = CType(drResults("updateRoles"), String)
-                    objWorkList.wrkInternal = CType(drResults("wrkInternal"), Boolean)
-                    objWorkList.wrkTabIndex = CType(drResults("wrkTabIndex"), Integer)
-                    objWorkList.wrkTabID = CType(drResults("wrkTabID"), Integer)
-                    objWorkList.wrkElementsID = CType(drResults("wrkElementsID"), Integer)
-                    objWorkList.wrkPortalID = CType(drResults("wrkPortalID"), Integer)
-                    objWorkList.wrkURL = CType(drResults("wrkURL"), String)
-                    objWorkList.AppendVars = CType(drResults("AppendVars"), String)
-                    objWorkList.Release = CType(drResults("Release"), Integer)
-                    objWorkList.LastUpdated = CType(drResults("LastUpdated"), Date)
-                    objWorkList.listImage = CType(drResults("listImage"), String)
-                    objWorkList.listIcon = CType(drResults("listIcon"), String)
-                    objWorkList.AllowBack = CType(drResults("AllowBack"), Integer)
+                        'Read the Data Into Object
+                        objWorkList.IDWorkList = CType(drResults("IDWorkList"), Integer)
+                        objWorkList.WorkFlowID = CType(drResults("WorkFlowID"), Integer)
+                        objWorkList.wStep = CType(drResults("wStep"), Integer)
+                        objWorkList.Title = CType(drResults("Title"), String)
+                        objWorkList.Summary = CType(drResults("Summary"), String)
+                        objWorkList.ToValue = CType(drResults("ToValue"), String)
+                        objWorkList.FromValue = CType(drResults("FromValue"), String)
+                        objWorkList.Approx = CType(drResults("Approx"), String)
+                        objWorkList.Sort = CType(drResults("Sort"), Integer)
+                        ' WholeStep and wrkInternal are read straight into Boolean, so the columns
+                        ' must hold bit values and not NULL.
+                        objWorkList.WholeStep = CType(drResults("WholeStep"), Boolean)
+                        objWorkList.updateRoles = CType(drResults("updateRoles"), String)
+                        objWorkList.wrkInternal = CType(drResults("wrkInternal"), Boolean)
+                        objWorkList.wrkTabIndex = CType(drResults("wrkTabIndex"), Integer)
+                        objWorkList.wrkTabID = CType(drResults("wrkTabID"), Integer)
+                        objWorkList.wrkElementsID = CType(drResults("wrkElementsID"), Integer)
+                        objWorkList.wrkPortalID = CType(drResults("wrkPortalID"), Integer)
+                        objWorkList.wrkURL = CType(drResults("wrkURL"), String)
+                        objWorkList.AppendVars = CType(drResults("AppendVars"), String)
+                        objWorkList.Release = CType(drResults("Release"), Integer)
+                        objWorkList.LastUpdated = CType(drResults("LastUpdated"), Date)
+                        objWorkList.listImage = CType(drResults("listImage"), String)
+                        objWorkList.listIcon = CType(drResults("listIcon"), String)
+                        objWorkList.AllowBack = CType(drResults("AllowBack"), Integer)
 
-                End If
-                drResults.Close()
+                    End If
+                Finally
+                    drResults.Close()
+                End Try
             End If
 
 
@@ -2137,8 +2170,11 @@ Namespace Data
 
             'Execute INSERT SProc
             objConnection.Open()
-            cmdInsert.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdInsert.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return ID of newly created object
             Return CType(parameterIDWorkList.Value, Integer)
