@@ -20,7 +20,7 @@ Partial Public Class Section
 			Dim ExtColumnSQL As String
 
 			'CanChange must be true (SectionList must be there) toMakeCountWork
-			If Not ReadOtherSection("SectionCount:" & tGlobalType, tDS) Then
+			If Not ReadOtherSection("SectionCount:" & tGlobalType & CStr(IIf(ObeyIgnore, "", ":NoIgnore")), tDS) Then
 				Dim conn As New SqlClient.SqlConnection(_Connection)
 				Dim cmd As New SqlCommand("SQLPassThrough", conn)
 				cmd.CommandType = CommandType.StoredProcedure
@@ -126,10 +126,11 @@ Partial Public Class Section
 						'closing the reader closes conn
 						aSqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
-						' The result is cached under the list value only. For example, tGlobalType
-						' -1 gives the key "SectionCount:-1", whatever ObeyIgnore is.
-						tDS = StoreOtherSections("SectionCount:" & tGlobalType, aSqlDataReader, True, 2)
+						' The result is cached under the list value and the ignore mode. For example,
+						' tGlobalType -1 gives the key "SectionCount:-1" when ObeyIgnore is True.
+						tDS = StoreOtherSections("SectionCount:" & tGlobalType & CStr(IIf(ObeyIgnore, "", ":NoIgnore")), aSqlDataReader, True, 2)
 					Catch ex2 As Exception
+						conn.Close()
 						ExceptionManager.Publish(ex2)
 					End Try
 				End If
@@ -260,9 +261,9 @@ Partial Public Class Section
 
 		Try
 
-			' Key 0 is the whole-section set. Only the default NegNumericKey of 0 lines up with
-			' this lookup.
-			If UpdateIfPresent = False AndAlso ReadSection(0, tDataSet) Then
+			' Key 0 is the whole-section set. The lookup uses the same NegNumericKey the set
+			' is stored under.
+			If UpdateIfPresent = False AndAlso ReadSection(NegNumericKey, tDataSet) Then
 				'return tDataSet as read by ReadSection
 			Else
 				'first convert to DataSet
@@ -297,46 +298,53 @@ Partial Public Class Section
 	'if seperating the Store from the Read, the reader can be closed in this function (true) or closed in the calling code (false)
 	Public Function StoreSection(ByRef aSqlDataReader As SqlDataReader, Optional ByVal onlyCurrent As Boolean = True, Optional ByVal CloseReader As Boolean = False, Optional ByVal UpdateIfPresent As Boolean = True, Optional ByRef tDataSet As DataSet = Nothing) As Boolean
 
-		'check for Cache options
-		If Me.Parent.Application Is Nothing Then
-			Return (False)
-		ElseIf _CacheData = 0 Then
-			Return (True)
-		End If
-
 		Try
-
-			If onlyCurrent Then
-				If UpdateIfPresent = False AndAlso ReadSection(aSqlDataReader(0), tDataSet) Then
-					' False here means an entry already existed, so callers cannot tell this apart
-					' from a failure.
-					Return (False)
-				End If
-				'from here on by directly caching the record we already read
-				tDataSet = convertCurrentReaderToDataSet(aSqlDataReader)
-
-				Select Case Me._CacheData
-				Case -1
-					Me.Parent.Application.Add(CStr(_Value) & ":" & CInt(aSqlDataReader(0)), tDataSet)
-				Case Else
-					Me.Parent.Cache.Insert(CStr(_Value) & ":" & CInt(aSqlDataReader(0)), tDataSet, Nothing, Date.Now.AddMinutes(_CacheData), TimeSpan.Zero)
-				End Select
-			Else
-				If UpdateIfPresent = False AndAlso ReadSection(0, tDataSet) Then
-					Return (False)
-				End If
-				'from here on by directly caching the record we already read
-				tDataSet = convertFullReaderToDataSet(aSqlDataReader)
-
-				'now store
-				If Me._CacheData = -1 Then
-					' The whole set goes under ":0", the same key ReadSection(0) reads.
-					Me.Parent.Application.Add(CStr(_Value) & ":0", tDataSet)
-				Else
-					Me.Parent.Cache.Insert(CStr(_Value) & ":0", tDataSet, Nothing, Date.Now.AddMinutes(_CacheData), TimeSpan.Zero)
-				End If
+			'check for Cache options
+			If Me.Parent.Application Is Nothing Then
+				Return (False)
+			ElseIf _CacheData = 0 Then
+				Return (True)
 			End If
 
+			Try
+
+				If onlyCurrent Then
+					If UpdateIfPresent = False AndAlso ReadSection(aSqlDataReader(0), tDataSet) Then
+						' False here means an entry already existed, so callers cannot tell this apart
+						' from a failure.
+						Return (False)
+					End If
+					'from here on by directly caching the record we already read
+					tDataSet = convertCurrentReaderToDataSet(aSqlDataReader)
+
+					Select Case Me._CacheData
+					Case -1
+						Me.Parent.Application.Add(CStr(_Value) & ":" & CInt(aSqlDataReader(0)), tDataSet)
+					Case Else
+						Me.Parent.Cache.Insert(CStr(_Value) & ":" & CInt(aSqlDataReader(0)), tDataSet, Nothing, Date.Now.AddMinutes(_CacheData), TimeSpan.Zero)
+					End Select
+				Else
+					If UpdateIfPresent = False AndAlso ReadSection(0, tDataSet) Then
+						Return (False)
+					End If
+					'from here on by directly caching the record we already read
+					tDataSet = convertFullReaderToDataSet(aSqlDataReader)
+
+					'now store
+					If Me._CacheData = -1 Then
+						' The whole set goes under ":0", the same key ReadSection(0) reads.
+						Me.Parent.Application.Add(CStr(_Value) & ":0", tDataSet)
+					Else
+						Me.Parent.Cache.Insert(CStr(_Value) & ":0", tDataSet, Nothing, Date.Now.AddMinutes(_CacheData), TimeSpan.Zero)
+					End If
+				End If
+
+				Return True
+			Catch ex As Exception
+				ExceptionManager.Publish(ex)
+				Return (False)
+			End Try
+		Finally
 			Try
 				'conditional closing of the reader (not sure if this is Okay from here)
 				If CloseReader Then
@@ -345,11 +353,6 @@ Partial Public Class Section
 			Catch ex As Exception
 				ExceptionManager.Publish(ex)
 			End Try
-
-			Return True
-		Catch ex As Exception
-			ExceptionManager.Publish(ex)
-			Return (False)
 		End Try
 
 	End Function
