@@ -70,13 +70,13 @@ Public Class ExcelObject
     Private Function SetExcelFile(ByVal tFilename As String, Optional ByVal tHasHeader As Boolean = True) As Boolean
         _ExcelFile = tFilename
         _HasHeader = tHasHeader
-        ' HDR=YES makes Jet take column names from each sheet's first row.
-        _Connection = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & tFilename & ";Extended Properties=""Excel 8.0;HDR=YES"""
+        ' HDR=YES (tHasHeader) makes Jet take column names from each sheet's first row.
+        _Connection = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & tFilename & ";Extended Properties=""Excel 8.0;HDR=" & If(tHasHeader, "YES", "NO") & """"
         Return True
     End Function
 
     Public Function Open(ByVal tFilename As String, ByVal tHasHeader As Boolean, Optional ByRef sheetHash As KeyedList = Nothing, Optional ByVal CreateIfExists As Boolean = True) As Boolean
-        If File.Exists(_ExcelFile) And (Not CreateIfExists) Then Exit Function
+        If File.Exists(tFilename) And (Not CreateIfExists) Then Exit Function
         If Not SetExcelFile(tFilename, tHasHeader) Then Exit Function
         Dim excelConnection As OleDbConnection
         Dim blnResult As Boolean = True
@@ -109,6 +109,7 @@ Public Class ExcelObject
             ExceptionManager.Publish(ex)
             blnResult = False
         Finally
+            excelConnection?.Close()
             excelConnection = Nothing
         End Try
         Open = blnResult
@@ -163,6 +164,7 @@ Public Class ExcelObject
             dr = com.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Catch ex As Exception
+            excelConnection?.Close()
             If _RasieErrors Then Throw ex
             ExceptionManager.Publish(ex)
             Return Nothing
@@ -262,6 +264,7 @@ Public Class ExcelObject
             ExceptionManager.Publish(ex)
             blnResult = False
         Finally
+            excelConnection?.Close()
             excelConnection = Nothing
         End Try
         Return blnResult
@@ -313,7 +316,7 @@ Public Class ExcelObject
                         ColumnDesc = strName + " date, " + ColumnDesc
                     Case Else
                         ' MaxLength plays the role ColumnSize plays in the schema-table overload.
-                        If column.MaxLength <= 255 Then
+                        If column.MaxLength >= 0 AndAlso column.MaxLength <= 255 Then
                             ColumnDesc = strName + " nvarchar(" & column.MaxLength & "), " & ColumnDesc
                         Else
                             ColumnDesc = strName + " ntext, " & ColumnDesc
@@ -332,6 +335,7 @@ Public Class ExcelObject
             ExceptionManager.Publish(ex)
             blnResult = False
         Finally
+            excelConnection?.Close()
             excelConnection = Nothing
         End Try
         Return blnResult
@@ -343,10 +347,10 @@ Public Class ExcelObject
         Dim columnSizes As New KeyedList
         Dim excelConnection As OleDbConnection
         Try
-            ' The lookup uses the name as passed, before "$" is added, and compares it against the
+            ' The lookup tries the name as passed and with "$" added, against the
             ' TABLE_NAME keys stored by Open. The Worksheets list only changes when Open runs, so
             ' sheets created here are not added to it.
-            If Not Worksheets.ContainsKey(SheetName) Then
+            If Not Worksheets.ContainsKey(SheetName) AndAlso Not Worksheets.ContainsKey(SheetName & "$") Then
                 If Not AddSheet(SheetName, reader.GetSchemaTable) Then Return False
             End If
 
@@ -421,9 +425,9 @@ Public Class ExcelObject
                             Case "decimal"
                                 myNewParam.OleDbType = OleDbType.Decimal
                             Case "int64"
-                                myNewParam.OleDbType = OleDbType.UnsignedBigInt
+                                myNewParam.OleDbType = OleDbType.BigInt
                             Case "int16"
-                                myNewParam.OleDbType = OleDbType.UnsignedSmallInt
+                                myNewParam.OleDbType = OleDbType.SmallInt
                             Case "float"
                                 myNewParam.OleDbType = OleDbType.Currency
                             Case "int32"
@@ -455,17 +459,19 @@ Public Class ExcelObject
 
                 While reader.Read()
                     Dim drCurrent As DataRow = dsCurrent.Tables(0).NewRow()
+                    Dim ordinal As Integer = 0
                     For Each column In fieldOrder.Keys
                         Try
-                            ' Values are copied by column name into the table filled from the
-                            ' sheet. With HDR=YES those column names come from the sheet's first
-                            ' row, so they must match the reader's names.
-                            drCurrent(column) = reader(column)
+                            ' Values are read by position, in schema order, and written by
+                            ' column name into the table filled from the sheet. With HDR=YES those
+                            ' column names come from the sheet's first row, so they must match.
+                            drCurrent(column) = reader(ordinal)
                         Catch ex As Exception
                             If _RasieErrors Then Throw ex
                             ExceptionManager.Publish(ex)
                             blnResult = False
                         End Try
+                        ordinal += 1
                     Next
                     dsCurrent.Tables(0).Rows.Add(drCurrent)
                 End While
@@ -550,9 +556,9 @@ Public Class ExcelObject
                         Case "decimal"
                             myNewParam.OleDbType = OleDbType.Decimal
                         Case "int64"
-                            myNewParam.OleDbType = OleDbType.UnsignedBigInt
+                            myNewParam.OleDbType = OleDbType.BigInt
                         Case "int16"
-                            myNewParam.OleDbType = OleDbType.UnsignedSmallInt
+                            myNewParam.OleDbType = OleDbType.SmallInt
                         Case "float"
                             myNewParam.OleDbType = OleDbType.Currency
                         Case "int32"
@@ -682,9 +688,9 @@ Public Class ExcelObject
             ExceptionManager.Publish(ex)
             Dim column As New DataColumn("RowsAffected")
             dt.Columns.Add(column)
-            ds.Tables.Add(dt)
+            If dt.DataSet Is Nothing Then ds.Tables.Add(dt)
             Dim dr As DataRow = dt.NewRow()
-            dr(0) = reader.RecordsAffected
+            dr(column) = reader.RecordsAffected
             dt.Rows.Add(dr)
         End Try
         Return ds
@@ -750,10 +756,10 @@ Public Class ExcelObject
             ExceptionManager.Publish(ex)
             column = New DataColumn("RowsAffected")
             dt.Columns.Add(column)
-            ds.Tables.Add(dt)
+            If dt.DataSet Is Nothing Then ds.Tables.Add(dt)
 
             dr = dt.NewRow()
-            dr(0) = reader.RecordsAffected
+            dr(column) = reader.RecordsAffected
             dt.Rows.Add(dr)
         End Try
         Return ds
