@@ -142,7 +142,7 @@ Public Class PortalModuleControl
             If Not [Global] Then
                 Key = "Mod:" & _moduleConfiguration.IDModules & ":" & Key
             End If
-            Return Utilities.ReadCache(Key, aDataView, aCacheTime, 0)
+            Return Utilities.ReadCache(Key, aDataView, aCacheTime, TableIndex)
         Catch Ex As Exception
             Return False
         End Try
