@@ -26,15 +26,19 @@ Public Class Encryption
         Dim rijn As New RijndaelManaged
         Dim memoryStream As New MemoryStream(cipher)
         Dim decryptStream As New CryptoStream(memoryStream, rijn.CreateDecryptor(keyb, ivb), CryptoStreamMode.Read)
+        Dim total As Integer
 
         Try
 
-            decryptStream.Read(bytes, 0, bytes.Length)
-            decryptStream.FlushFinalBlock()
+            Dim n As Integer = decryptStream.Read(bytes, 0, bytes.Length)
+            While n > 0
+                total += n
+                n = decryptStream.Read(bytes, total, bytes.Length - total)
+            End While
 
         Catch ex As Exception
 
-            Err.Clear()
+            Throw
 
         Finally
 
@@ -43,13 +47,9 @@ Public Class Encryption
 
         End Try
 
-        Dim i As Integer
         Dim chars As New StringBuilder
 
-        While i < bytes.Length
-            chars.Append(Chr(bytes(i)))
-            i += 1
-        End While
+        chars.Append(Encoding.UTF8.GetString(bytes, 0, total))
 
         Return chars.ToString
 
@@ -57,7 +57,7 @@ Public Class Encryption
 
     Public Function EncryptString(ByVal src As String) As String
 
-        Dim bytes() As Byte = System.Text.ASCIIEncoding.ASCII.GetBytes(src.ToCharArray)
+        Dim bytes() As Byte = System.Text.Encoding.UTF8.GetBytes(src.ToCharArray)
         Dim memoryStream As New MemoryStream()
         Dim rijn As New RijndaelManaged()
         Dim encryptStream As New CryptoStream(memoryStream, rijn.CreateEncryptor(keyb, ivb), CryptoStreamMode.Write)
@@ -111,7 +111,6 @@ Public Class Encryption
     End Function
 
     Public Shared Function Decrypt(ByVal pToDecrypt As String, ByVal sKey As String) As String
-        Dim DecByte As Byte
         Dim des As New DESCryptoServiceProvider
         Dim byteInput(CInt(pToDecrypt.Length / 2) - 1) As Byte
         For x As Integer = 0 To CInt((pToDecrypt.Length / 2) - 1)
@@ -126,9 +125,7 @@ Public Class Encryption
         cs.Write(byteInput, 0, byteInput.Length)
         cs.FlushFinalBlock()
         Dim ret As New System.Text.StringBuilder
-        For Each DecByte In ms.ToArray
-            ret.Append(Chr(DecByte))
-        Next
+        ret.Append(Encoding.UTF8.GetString(ms.ToArray))
         Return ret.ToString
     End Function ' Decrypt fn
 
