@@ -109,6 +109,9 @@ Public Class BaseClass
 
         Catch ex As Exception
 
+            ds = New DataSet()
+            dt = New DataTable()
+
             Dim RowsAffected As DataColumn = New DataColumn("RowsAffected")
             dt.Columns.Add(RowsAffected)
             ds.Tables.Add(dt)
