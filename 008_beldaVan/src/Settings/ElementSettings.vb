@@ -597,7 +597,7 @@ Namespace Settings
             ' makes the whole load report False.
             If fExtras Then
 
-              If Not _ActiveSkin.LoadSkin(aDRV("FacesID"), ConnectionString) Then
+              If Not _ActiveSkin.LoadSkin(aDRV("SkinsID"), ConnectionString) Then
                 fSuccess = False
               End If
               ' LoadFace receives _ElementID, which was set from the row above, so this call must
@@ -708,7 +708,7 @@ Namespace Settings
 
             If fExtras Then
 
-              If Not _ActiveSkin.LoadSkin(aSR("FacesID"), ConnectionString) Then
+              If Not _ActiveSkin.LoadSkin(aSR("SkinsID"), ConnectionString) Then
                 fSuccess = False
               End If
               If Not _ActiveFace.LoadFace(aSR("FacesID"), ConnectionString, _ElementID) Then
