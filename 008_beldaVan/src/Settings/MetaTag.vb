@@ -162,8 +162,9 @@ Namespace Settings
             If tKey = appendOps.Permanent Then Return False
             ' Add length check of the existing keyword with the additional Keyword.
 
-            If _Keyword.Length + aWord.Length > 80 Then Return False
-            _Keyword = _Keyword & ", " & aWord
+            Dim sep As String = If(_Keyword.Length = 0, "", ", ")
+            If _Keyword.Length + sep.Length + aWord.Length > 80 Then Return False
+            _Keyword = _Keyword & sep & aWord
             Return True
         End Function
 
