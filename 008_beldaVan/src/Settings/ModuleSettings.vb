@@ -651,6 +651,7 @@ Public Class ModuleSettings
             ExceptionManager.Publish(tException)
             aRC = False
         Finally
+            If Not aSR Is Nothing Then aSR.Close()
             aSR = Nothing
         End Try
         Return aRC
