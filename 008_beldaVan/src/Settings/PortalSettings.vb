@@ -726,8 +726,9 @@ Namespace Settings
                             Else
                                 SetContext("System.PortalID", 0)
                             End If
+                            ' The redirect attribute holds "True" or "False", as the factory's Site writes it.
                             If theSite.HasAttribute("redirect") AndAlso theSite.GetAttribute("redirect") <> "" Then
-                                SetContext("Start.Redirect", IIf(theSite.GetAttribute("redirect") = "", True, False))
+                                SetContext("Start.Redirect", IIf(theSite.GetAttribute("redirect").ToLower = "true", True, False))
                             Else
                                 SetContext("Start.Redirect", False)
                             End If
@@ -891,9 +892,9 @@ Namespace Settings
                                         If Not (Request.UrlReferrer Is Nothing) Then theSendPage = Request.UrlReferrer.Query
                                         ' The referrer's query has "&" replaced by "#" so it
                                         ' survives as one parameter value, and is then
-                                        ' HTML-encoded. For example, "?a=1&b=2" becomes
+                                        ' URL-encoded. For example, "?a=1&b=2" becomes
                                         ' "?a=1#b=2".
-                                        Response.Redirect(Utilities.BuildLink(Context.Items("Common.MissingPage"), "MissingID=" & elementID & "&PrevQuery=" & Server.HtmlEncode(theSendPage.Replace("&", "#")), False, False))
+                                        Response.Redirect(Utilities.BuildLink(Context.Items("Common.MissingPage"), "MissingID=" & elementID & "&PrevQuery=" & Server.UrlEncode(theSendPage.Replace("&", "#")), False, False))
                                         Exit Sub
                                     End If
                                     Response.Redirect(Context.Items("Return.Address") & "restricted.htm")
@@ -1202,7 +1203,7 @@ ExitNoAnon:         'No login or anonymous can only be customers
                 SetContext("User.UserID", UsersID)
                 If objUser.ApproveLevel = ApprovalTypes.Disabled Then
                     Try
-                        If Context.Items("Common.AccessRestrict") Is Nothing AndAlso (Context.Items("Common.AccessRestrict") = "") Then
+                        If Context.Items("Common.AccessRestrict") Is Nothing OrElse (Context.Items("Common.AccessRestrict") = "") Then
                             Response.Redirect(Context.Items("Return.Address") & "restricted.htm")
                         Else
                             Response.Redirect(Context.Items("Return.Address") & Context.Items("Common.AccessRestrict"))
@@ -1241,7 +1242,7 @@ ExitNoAnon:         'No login or anonymous can only be customers
                 Else
                     dsData = objPortal.GetPortalConfigDS(ElementsID, PortalID, TabID)
                     If dsData Is Nothing Then GoTo GotFail
-                    If Not Utilities.StoreCache("Config:" & ElementsID, dsData, -1, 0, False, Nothing) Then GoTo GotPassThrough
+                    If Not Utilities.StoreCache("Config:" & ElementsID, dsData, -1, 0, False, Nothing) Then ExceptionManager.Publish(New Exception("Store cache failed for ElementsID:" & ElementsID))
                 End If
                 If dsData.Tables.Count = 0 Then GoTo GotFail
                 tb = New DataView(dsData.Tables(0))
@@ -1291,13 +1292,13 @@ ExitNoAnon:         'No login or anonymous can only be customers
                         _IsValid = False
                         dr.Close()
                     Else
-                        dr.Close()
+                        If Not dr Is Nothing Then dr.Close()
                         If buildStartPage(TabID, ElementsID, PortalID) Then
                             ' buildStartPage takes its ids ByRef and sets TabID to 0 and
                             ' ElementsID to the new element, so this recursive call loads the page
                             ' it just created. When the portal already has elements, no start page
                             ' is built and the missing element simply leaves the page invalid.
-                            _IsValid = LoadPageDS(ElementsID, PortalID, TabID)
+                            _IsValid = LoadPageDS(ElementsID, PortalID, TabID) AndAlso _IsValid
                         Else
                             ExceptionManager.Publish(New Exception("Build start page failed"))
                             _IsValid = False
@@ -1603,8 +1604,9 @@ EndItAll:
         ''' Calls the stored procedure for this user. Errors are published and swallowed.
         ''' </summary>
         Public Sub FlipViewModule(ByVal IDUsers As Integer, ByVal ViewModules As Integer)
+            Dim thecn As SqlConnection = Nothing
             Try
-                Dim thecn As New SqlConnection(_Connection)
+                thecn = New SqlConnection(_Connection)
                 Dim thecm As New SqlCommand("lgk_FlipViewModules", thecn)
                 thecm.CommandType = CommandType.StoredProcedure
                 Dim theIDUsers As New SqlParameter("@IDUsers", SqlDbType.Int, 4)
@@ -1615,15 +1617,17 @@ EndItAll:
                 thecm.Parameters.Add(theViewModules)
                 thecn.Open()
                 thecm.ExecuteNonQuery()
-                thecn.Close()
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
+            Finally
+                If Not thecn Is Nothing Then thecn.Close()
             End Try
         End Sub
 
         Public Sub FlipStateModule(ByVal IDUsers As Integer, ByVal StateModule As Integer)
+            Dim thecn As SqlConnection = Nothing
             Try
-                Dim thecn As New SqlConnection(_Connection)
+                thecn = New SqlConnection(_Connection)
                 Dim thecm As New SqlCommand("lgk_FlipStateModule", thecn)
                 thecm.CommandType = CommandType.StoredProcedure
                 Dim theIDUsers As New SqlParameter("@IDUsers", SqlDbType.Int, 4)
@@ -1634,9 +1638,10 @@ EndItAll:
                 thecm.Parameters.Add(theStateModule)
                 thecn.Open()
                 thecm.ExecuteNonQuery()
-                thecn.Close()
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
+            Finally
+                If Not thecn Is Nothing Then thecn.Close()
             End Try
         End Sub
 
