@@ -20,7 +20,9 @@ Namespace Transport
         ''' call.
         ''' </summary>
         Protected Sub PropertyChange(ByRef sender As Baseface, ByVal propertyName As String, ByVal newValue As Object, ByVal oldValue As Object, ByRef Cancel As Boolean)
-            RaiseEvent PropertyChanged(sender, New TransportPropertyEventArgs(propertyName, newValue, oldValue, Cancel))
+            Dim e As New TransportPropertyEventArgs(propertyName, newValue, oldValue, Cancel)
+            RaiseEvent PropertyChanged(sender, e)
+            Cancel = e.Cancel
         End Sub
 
         ''' <summary>
