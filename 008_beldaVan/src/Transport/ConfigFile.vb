@@ -105,7 +105,7 @@ Public Class ConfigFile
 
 #Region "Functions"
     ' primary key
-    Public Function ToString() As String
+    Public Overrides Function ToString() As String
         ' Returns the ID as text, for example 42 gives "42".
         Return _IDConfigFile.ToString
     End Function
@@ -1191,7 +1191,7 @@ Public Class ConfigFile
         Return (Convert.ToSingle(Me._IDConfigFile))
     End Function
 
-    Public Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
+    Public Overloads Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
         Return (Convert.ToString(Me._IDConfigFile))
     End Function
 
