@@ -639,7 +639,7 @@ Implements IConvertible
         Dim drConfigPages As DataRowView
         Dim blnSuccess As Boolean = True
         Dim dvConfigPages As DataView
-        If dsConfigPages Is Nothing Then Return CreatePropertyBag(pbConfigPages)
+        If dsConfigPages Is Nothing Then Return CreatePreviewBag(pbConfigPages, True, DefaultProperty, DisplayProperty)
         Try
             If CreatePreviewBag(pbConfigPages, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
             dvConfigPages = New DataView(dsConfigPages.Tables(TableIndex))
