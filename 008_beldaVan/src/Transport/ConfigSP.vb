@@ -127,7 +127,7 @@ Namespace Transport
 		''' </summary>
 		''' <returns>The string representation of the ConfigSP/returns>
 		''' <remarks></remarks>
-		Overloads Function ToString() As String
+		Overloads Overrides Function ToString() As String
 			' Only the ID is returned; for example, ID 42 gives "42".
 			Return _IDConfigSP.ToString
 		End Function
@@ -510,7 +510,7 @@ Namespace Transport
 				tbConfigSP.Columns.Add("spMinor", Type.GetType("System.Int32"))
 				tbConfigSP.Columns.Add("LastUpdated", Type.GetType("System.DateTime"))
 				tbConfigSP.Columns.Add("Description", Type.GetType("System.String"))
-				tbConfigSP.Columns.Add("spBody", Type.GetType("System.String"))
+				tbConfigSP.Columns.Add("spBody", Type.GetType("System.Byte[]"))
 
 				'  Set primary key
 				tbConfigSP.PrimaryKey = New DataColumn() {pk}
