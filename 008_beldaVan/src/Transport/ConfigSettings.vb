@@ -95,7 +95,7 @@ Namespace Transport
             _Release = Release
             _LastUpdated = LastUpdated
             _Required = Required
-            _IsNew = IsNew
+            _IsNewer = IsNew
             _SectionID = SectionID
             _SectionType = SectionType
             _SectionPortalID = SectionPortalID
@@ -134,7 +134,7 @@ Namespace Transport
             _Release = Release
             _LastUpdated = LastUpdated
             _Required = Required
-            _IsNew = IsNew
+            _IsNewer = IsNew
             _SectionID = SectionID
             _SectionType = SectionType
             _SectionPortalID = SectionPortalID
@@ -812,7 +812,7 @@ Namespace Transport
                     _Release = CType(pbConfigSettings.Properties("Release").Value, Integer)
                     _LastUpdated = CType(pbConfigSettings.Properties("LastUpdated").Value, Date)
                     _Required = CType(pbConfigSettings.Properties("Required").Value, Integer)
-                    _IsNew = CType(pbConfigSettings.Properties("IsNew").Value, Boolean)
+                    _IsNewer = CType(pbConfigSettings.Properties("IsNew").Value, Integer)
                     _SectionID = CType(pbConfigSettings.Properties("SectionID").RawValue.ToInt32(), Integer)
                     _SectionType = CType(pbConfigSettings.Properties("SectionType").Value, Integer)
                     _SectionPortalID = CType(pbConfigSettings.Properties("SectionPortalID").RawValue.ToInt32(), Integer)
@@ -830,7 +830,7 @@ Namespace Transport
                     objConfigSettings.Release = CType(pbConfigSettings.Properties("Release").Value, Integer)
                     objConfigSettings.LastUpdated = CType(pbConfigSettings.Properties("LastUpdated").Value, Date)
                     objConfigSettings.Required = CType(pbConfigSettings.Properties("Required").Value, Integer)
-                    objConfigSettings.IsNew = CType(pbConfigSettings.Properties("IsNew").Value, Boolean)
+                    objConfigSettings.IsNewer = CType(pbConfigSettings.Properties("IsNew").Value, Integer)
                     objConfigSettings.SectionID = CType(pbConfigSettings.Properties("SectionID").RawValue.ToInt32(), Integer)
                     objConfigSettings.SectionType = CType(pbConfigSettings.Properties("SectionType").Value, Integer)
                     objConfigSettings.SectionPortalID = CType(pbConfigSettings.Properties("SectionPortalID").RawValue.ToInt32(), Integer)
