@@ -547,9 +547,9 @@ Namespace Transport
 		Public Function ToPreviewBag(ByRef dsConfigStyleLink As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
 
 			If dsConfigStyleLink Is Nothing Then
-				' With no dataset, the result comes from CreatePropertyBag, so it has no values
+				' With no dataset, the result comes from CreatePreviewBag, so it has no values
 				' and the caller's DefaultProperty and DisplayProperty are not used.
-				Return CreatePropertyBag(ToPreviewBag, Nothing, Nothing)
+				Return CreatePreviewBag(ToPreviewBag, True, Nothing, Nothing)
 			Else
 				Dim myret As Boolean = True
 				Dim dv As DataView
