@@ -308,6 +308,7 @@ Namespace Transport
                         ' later row fails.
                         ReDim objElements(dvwItems.Count - 1)
                         For Each drwItem In dvwItems
+                            objElements(intPosition) = New Elements()
                             ' Arguments are passed by position, so their order must match Fill's
                             ' parameter list. Adding or moving a field means changing this call as
                             ' well as the single-row branch above.
