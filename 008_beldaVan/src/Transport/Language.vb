@@ -86,7 +86,7 @@ Namespace Transport
         ''' <summary>
         ''' Returns the ID as text, e.g. ID 12 gives "12".
         ''' </summary>
-        Public Overloads Function ToString() As String
+        Public Overloads Overrides Function ToString() As String
             Return _IDLanguage.ToString
         End Function
         Public Overrides Function Equals(ByVal obj As Object) As Boolean
