@@ -1071,7 +1071,7 @@ Namespace Transport
 		''' </summary>
 		Public Function ToPreviewBag(ByRef dsModuleDef As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
 			If dsModuleDef Is Nothing Then
-				Return CreatePropertyBag(ToPreviewBag, Nothing, Nothing)
+				Return CreatePreviewBag(ToPreviewBag, True, Nothing, Nothing)
 			End If
 
 			Try
