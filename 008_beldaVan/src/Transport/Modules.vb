@@ -1162,7 +1162,7 @@ Namespace Transport
         Public Function ToPreviewBag(ByRef dsModules As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
 
             If dsModules Is Nothing Then
-                Return CreatePropertyBag(ToPreviewBag)
+                Return CreatePreviewBag(ToPreviewBag)
             End If
             Dim bSuccess As Boolean = True
             Try
