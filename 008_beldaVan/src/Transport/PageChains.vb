@@ -791,7 +791,7 @@ Namespace Transport
                 pbBag.Properties.Add(pRet)
                 pRet = New PropertySpec("CreatedDate", Properties("CreatedDate").Title, GetType(System.DateTime), Properties("CreatedDate").Category, Properties("CreatedDate").Description)
                 pbBag.Properties.Add(pRet)
-                pRet = New PropertyRoleSpec("Title", Properties("Title").Title, GetType(System.String), Properties("Title").Category, Properties("Title").Description, True)
+                pRet = New PropertyTextSpec("Title", Properties("Title").Title, GetType(System.String), Properties("Title").Category, Properties("Title").Description, "", 150)
                 pbBag.Properties.Add(pRet)
                 pRet = New PropertyRoleSpec("AuthorizedRoles", Properties("AuthorizedRoles").Title, GetType(System.String), Properties("AuthorizedRoles").Category, Properties("AuthorizedRoles").Description, True)
                 pbBag.Properties.Add(pRet)
