@@ -93,7 +93,7 @@ Public Class PageState
     ''' <summary>
     ''' Returns only the record id, for example "42".
     ''' </summary>
-    Public Function [ToString]() As String
+    Public Overrides Function [ToString]() As String
         Return _IDPageState.ToString
     End Function
 
@@ -940,7 +940,7 @@ Public Class PageState
         Return Convert.ToSingle(_IDPageState)
     End Function
 
-    Public Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
+    Public Overloads Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
         Return Convert.ToString(_IDPageState)
     End Function
 
