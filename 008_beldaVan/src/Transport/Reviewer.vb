@@ -107,7 +107,7 @@ Namespace Transport
         ''' <summary>
         ''' The text form of a record is its ID alone, for example "42".
         ''' </summary>
-        Public Overloads Function ToString() As String
+        Public Overloads Overrides Function ToString() As String
 
             Return _IDReviewer.ToString
 
