@@ -661,7 +661,7 @@ Public Class SearchPage
       pbBag.Properties.Add(pspec)
       pspec = New beldaVan.Core.Support.PropertySpec("CreatedDate", Properties("CreatedDate").Title, GetType(Date), Properties("CreatedDate").Category, Properties("CreatedDate").Description)
       pbBag.Properties.Add(pspec)
-      pspec = New beldaVan.Core.Support.PropertyRoleSpec("PathQuery", Properties("PathQuery").Title, GetType(String), Properties("PathQuery").Category, Properties("PathQuery").Description, True)
+      pspec = New beldaVan.Core.Support.PropertyTextSpec("PathQuery", Properties("PathQuery").Title, GetType(String), Properties("PathQuery").Category, Properties("PathQuery").Description, "", 400)
       pbBag.Properties.Add(pspec)
       pspec = New beldaVan.Core.Support.PropertySpec("ElementsID", Properties("ElementsID").Title, GetType(Integer), Properties("ElementsID").Category, Properties("ElementsID").Description)
       pbBag.Properties.Add(pspec)
