@@ -441,7 +441,7 @@ Namespace Transport
 		End Function
 
 		Public Function ToPreviewBag(ByRef dsSearchRating As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
-			If dsSearchRating Is Nothing Then Return CreatePropertyBag(ToPreviewBag)
+			If dsSearchRating Is Nothing Then Return CreatePreviewBag(ToPreviewBag)
 			Dim bSuccess As Boolean = True
 			Dim dr As DataRowView
 			Try
