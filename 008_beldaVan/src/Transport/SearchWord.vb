@@ -421,9 +421,9 @@ Namespace Transport
 
         Public Function ToPreviewBag(ByRef dsSearchWord As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
             If dsSearchWord Is Nothing Then
-                ' With no data set, this returns the editable layout from CreatePropertyBag, which
-                ' has Word as a text spec. DefaultProperty and DisplayProperty are ignored here.
-                Return CreatePropertyBag(ToPreviewBag, Nothing, Nothing)
+                ' With no data set, this returns the read-only preview layout without values.
+                ' DefaultProperty and DisplayProperty are ignored here.
+                Return CreatePreviewBag(ToPreviewBag, True, Nothing, Nothing)
             Else
                 Dim retValue As Boolean = True
                 Dim drvCurrent As DataRowView
