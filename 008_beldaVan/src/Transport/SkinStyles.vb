@@ -79,7 +79,7 @@ Namespace Transport
         ''' <summary>
         ''' This returns only the id, for example "42", the same as the IConvertible ToString.
         ''' </summary>
-        Public Overloads Function ToString() As String
+        Public Overloads Overrides Function ToString() As String
             Return _IDSkinStyles.ToString
         End Function
         ''' <summary>
