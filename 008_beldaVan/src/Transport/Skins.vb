@@ -770,7 +770,7 @@ Namespace Transport
         ''' </summary>
         Function ToPreviewBag(ByRef dsSkins As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
             If dsSkins Is Nothing Then
-                Return CreatePropertyBag(Nothing, Nothing, Nothing)
+                Return CreatePreviewBag(Nothing, True, Nothing, Nothing)
             End If
             Dim blnSuccess As Boolean = True
             Dim drSkins As DataRowView
