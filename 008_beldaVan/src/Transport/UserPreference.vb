@@ -430,7 +430,7 @@ Namespace Transport
         End Function
 			
 		Public Function ToPreviewBag(ByRef dsUserPreference as DataSet, Optional ByVal RowIndex as Integer = 0, Optional ByVal TableIndex as Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
-			If dsUserPreference is nothing then return CreatePropertyBag(ToPreviewBag, nothing, nothing)
+			If dsUserPreference is nothing then return CreatePreviewBag(ToPreviewBag, true, DefaultProperty, DisplayProperty)
 			Dim OK as Boolean = True    	
 			Try				
                 ' Passing true makes the bag read-only as a whole.
