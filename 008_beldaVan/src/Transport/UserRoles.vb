@@ -72,7 +72,7 @@ Namespace Transport
         ''' The text form is the record number alone, so 42 gives "42" and the other fields are not
         ''' shown.
         ''' </summary>
-        Public Function ToString() As String
+        Public Overrides Function ToString() As String
             Return _IDUserRoles.ToString()
         End Function
         ''' <summary>
@@ -673,7 +673,7 @@ Namespace Transport
             Return Convert.ToSingle(_IDUserRoles)
         End Function
     
-        Public Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
+        Public Overloads Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
             Return Convert.ToString(_IDUserRoles)
         End Function
     
