@@ -111,6 +111,7 @@ Namespace Configuration
                     ExceptionManager.Publish(ex)
                     RaiseEvent ConfigRolesError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load configuration role", ex.Message & ex.StackTrace & vbNewLine & beldaVan.Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
                 Finally
+                    If Not rdConfigRoles Is Nothing Then rdConfigRoles.Close()
                     rdConfigRoles = Nothing
                 End Try
                 Return Load
