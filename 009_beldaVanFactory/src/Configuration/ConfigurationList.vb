@@ -343,6 +343,7 @@ Namespace Configuration
                 tValue = False
 
             Finally
+                If Not tReader Is Nothing Then tReader.Close()
                 tReader = Nothing
                 mDR = Nothing
             End Try
@@ -487,6 +488,9 @@ Namespace Configuration
 
             _RoleList = New RoleList(_ConnectionString)
             _RoleList.Parent = Me
+            AddHandler _RoleList.RoleListError, AddressOf SendConfigError
+            AddHandler _RoleList.VerboseEvent, AddressOf SendConfigVerbose
+            AddHandler _RoleList.ProgressEvent, AddressOf SendProgress
 
             ' A role load failure is reported, but the configurations are still loaded.
             If Not _RoleList.Load(_PortalID) Then
@@ -667,8 +671,8 @@ Namespace Configuration
 
                 If bResult Then
                     ' This is the only place that sets a return value. When any CopyTable failed,
-                    ' or an exception was raised, Clone keeps its default False. SyncTables itself
-                    ' always returns True.
+                    ' or an exception was raised, Clone keeps its default False. SyncTables returns
+                    ' False when an exception stops it.
                     Clone = SyncTables()
                 End If
 
@@ -740,7 +744,7 @@ Namespace Configuration
                                     "=" & aTableReader(bridgeField)
                                     aRecordReader = objConfig.GetSQLPassThroughSR(aSQL, Nothing)
                                     If aRecordReader.Read Then
-                                        Return aRecordReader("PortalID")
+                                        Return aRecordReader(aPortalField)
                                     Else
                                         'If no portal is found then return -1
                                         Return -1
@@ -766,6 +770,10 @@ Namespace Configuration
                 ExceptionManager.Publish(ex)
                 RaiseEvent ConfigError(Me, _
                 New DbaseEventArgs("ReadPortal", EventArgType.Message, EventLogEntryType.Error, ex.Message, ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(ex.InnerException)))
+                Return -1
+            Finally
+                If Not aRecordReader Is Nothing Then aRecordReader.Close()
+                If Not aTableReader Is Nothing Then aTableReader.Close()
             End Try
         End Function
         ''' <summary>
@@ -818,6 +826,10 @@ Namespace Configuration
                 ExceptionManager.Publish(ex)
                 RaiseEvent ConfigError(Me, _
                 New DbaseEventArgs("ReadDefinition", EventArgType.Message, EventLogEntryType.Error, ex.Message, ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(ex.InnerException)))
+                Return currentID
+            Finally
+                If Not aRecordReader Is Nothing Then aRecordReader.Close()
+                If Not aTableReader Is Nothing Then aTableReader.Close()
             End Try
         End Function
         Private Function SyncTables() As Boolean
@@ -943,8 +955,9 @@ Namespace Configuration
                 ExceptionManager.Publish(ex)
                 RaiseEvent ConfigError(Me, _
                     New DbaseEventArgs("SyncTables", EventArgType.Message, EventLogEntryType.Error, ex.Message, ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(ex.InnerException)))
+                Return False
             End Try
-            ' Always True. Failures inside are only reported through ConfigError.
+            ' True unless an exception stopped the sync. Other failures inside are only reported through ConfigError.
             Return True
         End Function
         ''' <summary>
@@ -1153,6 +1166,7 @@ Namespace Configuration
                 ExceptionManager.Publish(ex)
                 RaiseEvent ConfigError(Me, _
                     New DbaseEventArgs("CopyTable", EventArgType.Message, EventLogEntryType.Error, ex.Message, ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(ex.InnerException)))
+                bResult = False
             End Try
             Return bResult
         End Function
@@ -1217,12 +1231,26 @@ Namespace Configuration
             End Set
         End Property
 
+        Private Function PackNode(ByVal aName As String) As System.Xml.XmlElement
+            Dim aRoot As System.Xml.XmlElement = _xmlPack.DocumentElement
+            If aRoot Is Nothing Then
+                aRoot = _xmlPack.CreateElement("root")
+                _xmlPack.AppendChild(aRoot)
+            End If
+            Dim aNode As System.Xml.XmlElement = CType(aRoot.SelectSingleNode(aName), System.Xml.XmlElement)
+            If aNode Is Nothing Then
+                aNode = _xmlPack.CreateElement(aName)
+                aRoot.AppendChild(aNode)
+            End If
+            Return aNode
+        End Function
+
         Private Function StorePages(ByRef aConfig As Configuration) As Boolean
             Dim Pages As System.Xml.XmlElement, aReader As SqlClient.SqlDataReader, Setting As System.Xml.XmlElement
             Try
 
                 Pages = _xmlPack.SelectSingleNode("//root/Pages")
-                If Pages Is Nothing Then Pages = _xmlPack.CreateElement("//root/Pages")
+                If Pages Is Nothing Then Pages = PackNode("Pages")
 
 
                 aReader = objConfig.GetConfigPagesSR(aConfig.ID)
@@ -1278,7 +1306,7 @@ Namespace Configuration
             Try
 
                 Settings = _xmlPack.SelectSingleNode("//root/Settings")
-                If Settings Is Nothing Then Settings = _xmlPack.CreateElement("//root/Settings")
+                If Settings Is Nothing Then Settings = PackNode("Settings")
 
                 aReader = objConfig.GetConfigSettingsSR(aConfig.ID)
                 If aReader.HasRows Then
@@ -1327,6 +1355,7 @@ Namespace Configuration
                         If Not _modListings.ContainsKey(CStr(aReader("mdGUID"))) Then _modListings.Add(CStr(aReader("mdGUID")), 0)
                     Loop
                 End If
+                aReader.Close()
                 Return True
 
             Catch ex As Exception
@@ -1348,7 +1377,7 @@ Namespace Configuration
 
                 Dim aPages As System.Xml.XmlElement
                 aPages = _xmlPack.SelectSingleNode("//root/Elements")
-                If aPages Is Nothing Then aPages = _xmlPack.CreateElement("//root/Elements")
+                If aPages Is Nothing Then aPages = PackNode("Elements")
 
                 aReader = objElement.GetElementsSR(-1, _CopyPortalID, True, False)
                 If aReader.HasRows Then
@@ -1369,6 +1398,7 @@ Namespace Configuration
                                 _pageListings.Add(CInt(aReader("idelements")), False)
                             End If
                         End If
+                        bReader.Close()
                     Loop
 
                 End If
@@ -1616,6 +1646,7 @@ Namespace Configuration
                 SendConfigError(Me, _
                     New DbaseEventArgs("Pack", EventArgType.Message, EventLogEntryType.Error, ex.Message, ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(ex.InnerException)))
                 ExceptionManager.Publish(ex)
+                bResult = False
             End Try
             Return bResult
         End Function
