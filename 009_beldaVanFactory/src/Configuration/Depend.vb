@@ -144,6 +144,7 @@ Public Class Depend
             RaiseEvent DependError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load Depend", _
              ex.Message & ex.StackTrace & vbCrLf & Utilities.ReturnInnerException(ex.InnerException)))
         Finally
+            If Not myDR Is Nothing Then myDR.Close()
             myDR = Nothing
         End Try
 
