@@ -93,14 +93,17 @@ Namespace Configuration
 			' state. An inserted item takes the new ID returned by AddConfigDepend.
 			For Each aDepend In Me
 				rsData = conFact.GetSingleConfigDepend(aDepend.ID)
-				If rsData.Read Then
-					' The list's ConfigID is written for every item, not the item's own ConfigID
-					' property.
-					Call conFact.UpdateConfigDepend(aDepend.ID, _ID, aDepend.Title, aDepend.Name, aDepend.qpGUID, aDepend.cMajor, aDepend.cMinor, aDepend.cRev, aDepend.Description, aDepend.Notes)
-				Else
-					aDepend.ID = conFact.AddConfigDepend(_ID, aDepend.Title, aDepend.Name, aDepend.qpGUID, aDepend.cMajor, aDepend.cMinor, aDepend.cRev, aDepend.Description, aDepend.Notes)
-				End If
-				rsData.Close()
+				Try
+					If rsData.Read Then
+						' The list's ConfigID is written for every item, not the item's own ConfigID
+						' property.
+						Call conFact.UpdateConfigDepend(aDepend.ID, _ID, aDepend.Title, aDepend.Name, aDepend.qpGUID, aDepend.cMajor, aDepend.cMinor, aDepend.cRev, aDepend.Description, aDepend.Notes)
+					Else
+						aDepend.ID = conFact.AddConfigDepend(_ID, aDepend.Title, aDepend.Name, aDepend.qpGUID, aDepend.cMajor, aDepend.cMinor, aDepend.cRev, aDepend.Description, aDepend.Notes)
+					End If
+				Finally
+					rsData.Close()
+				End Try
 				rsData = Nothing
 			Next
 
@@ -179,7 +182,7 @@ Namespace Configuration
 			' raised. True is returned either way.
 			If DependExist(id, xDepend) Then
 				conFact.DeleteConfigDepend(xDepend.ID)
-				Remove(xDepend.Name)
+				Remove(xDepend.qpGUID)
 			Else
 				conFact.DeleteConfigDepend(id)
 				RaiseEvent DependListError(Me, New DbaseEventArgs("RemoveDepend", EventArgType.Message, EventLogEntryType.Error, "Depend does not exist", ""))
