@@ -155,6 +155,7 @@ Namespace Configuration
 				RaiseEvent MenuError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load menu item", xExcept.Message & xExcept.StackTrace & ControlChars.NewLine & beldaVan.Core.Support.Utilities.ReturnInnerException(xExcept.InnerException)))
 
 			Finally
+				If Not rsMenu Is Nothing Then rsMenu.Close()
 				rsMenu = Nothing
 			End Try
 
