@@ -105,14 +105,17 @@ Namespace Configuration
                 For Each tmpMenu In Me
                     rdConfigMenu = ConfigDB.GetSingleConfigMenu(tmpMenu.ID)
 
-                    If rdConfigMenu.Read Then 'Update the Menu
-                        ConfigDB.UpdateConfigMenu(tmpMenu.ID, _ID, tmpMenu.PortalID, tmpMenu.Title, tmpMenu.Name, tmpMenu.GroupName, tmpMenu.imgMenu, tmpMenu.urlMenu, tmpMenu.UserDataString, tmpMenu.Description, tmpMenu.Release, tmpMenu.ConfigFileID)
-                    Else ' Add the Menu
-                        ' Storing the new ID makes a second Save update this row instead of
-                        ' inserting it again.
-                        tmpMenu.ID = ConfigDB.AddConfigMenu(_ID, tmpMenu.PortalID, tmpMenu.Title, tmpMenu.Name, tmpMenu.GroupName, tmpMenu.imgMenu, tmpMenu.urlMenu, tmpMenu.UserDataString, tmpMenu.Description, tmpMenu.Release, tmpMenu.ConfigFileID)
-                    End If
-                    rdConfigMenu.Close()
+                    Try
+                        If rdConfigMenu.Read Then 'Update the Menu
+                            ConfigDB.UpdateConfigMenu(tmpMenu.ID, _ID, tmpMenu.PortalID, tmpMenu.Title, tmpMenu.Name, tmpMenu.GroupName, tmpMenu.imgMenu, tmpMenu.urlMenu, tmpMenu.UserDataString, tmpMenu.Description, tmpMenu.Release, tmpMenu.ConfigFileID)
+                        Else ' Add the Menu
+                            ' Storing the new ID makes a second Save update this row instead of
+                            ' inserting it again.
+                            tmpMenu.ID = ConfigDB.AddConfigMenu(_ID, tmpMenu.PortalID, tmpMenu.Title, tmpMenu.Name, tmpMenu.GroupName, tmpMenu.imgMenu, tmpMenu.urlMenu, tmpMenu.UserDataString, tmpMenu.Description, tmpMenu.Release, tmpMenu.ConfigFileID)
+                        End If
+                    Finally
+                        rdConfigMenu.Close()
+                    End Try
                     rdConfigMenu = Nothing
                 Next
             End If
