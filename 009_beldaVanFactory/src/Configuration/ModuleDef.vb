@@ -210,7 +210,7 @@ Public Class ModuleDef
             Next
           End If
           ' The reader stays open while the child modules are fetched and loaded. It is closed
-          ' only afterwards, on this path and on the no-row path below.
+          ' only afterwards, on this path, on the no-row path below, and in Finally if a step throws.
           dr.Close()
           ds = Nothing
           Return True
@@ -222,6 +222,7 @@ Public Class ModuleDef
       RaiseEvent ModuleDefError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load module definitions", Exp.Message & Exp.StackTrace & vbCrLf & Support.Utilities.ReturnInnerException(Exp.InnerException)))
       Err.Clear()
     Finally
+      If Not dr Is Nothing Then dr.Close()
       dr = Nothing
     End Try
   End Function
