@@ -279,6 +279,9 @@ Namespace Configuration
                         End If
                     Else
                         RaiseEvent ModuleDefListError(Me, New DbaseEventArgs("AddModuleDef", EventArgType.Message, EventLogEntryType.Error, "Unable to add module definition"))
+                        RemoveHandler aModuleDef.ModuleDefError, AddressOf SendModuleDefListError
+                        RemoveHandler aModuleDef.VerboseEvent, AddressOf SendModuleDefListVerbose
+                        RemoveHandler aModuleDef.ProgressEvent, AddressOf SendProgress
                     End If
                 Catch ex As Exception
                     ExceptionManager.Publish(ex)
@@ -384,17 +387,20 @@ Namespace Configuration
                 ' overwrite the rest. Both update and insert use the definition's ConfigID,
                 ' whereas AddModuleDef passes the list's ConfigID.
                 mdrModuleDef = dbModules.GetSingleModuleDef(emModuleDef.ID)
-                If mdrModuleDef.Read Then
-                    dbModules.UpdateModuleDef(emModuleDef.ID, _PortalID, emModuleDef.Name, emModuleDef.DesktopSrc, emModuleDef.EditSrc, emModuleDef.MobileSrc, emModuleDef.Release, emModuleDef.CreatedDate, emModuleDef.OrderBy, emModuleDef.TitleField, emModuleDef.PortalField, emModuleDef.IDField, _
-                    emModuleDef.ConfigID, emModuleDef.Description, emModuleDef.MasterDefID, emModuleDef.WhereField, emModuleDef.FromField, CType(mdrModuleDef("defInternal"), Boolean), CType(mdrModuleDef("defTabID"), Integer), CType(mdrModuleDef("defElementsID"), Integer), _
-                    CType(mdrModuleDef("defPortalID"), Integer), emModuleDef.mdGUID, emModuleDef.RequirePack, emModuleDef.ConfigTablesID, emModuleDef.defType, emModuleDef.ReleaseVal)
-                Else
-                    ' When no stored row exists, the definition is inserted again and takes the
-                    ' new ID. The list key stays the mdGUID, so the item is still found by mdGUID.
-                    emModuleDef.ID = dbModules.AddModuleDef(_PortalID, emModuleDef.Name, emModuleDef.DesktopSrc, emModuleDef.EditSrc, emModuleDef.MobileSrc, emModuleDef.Release, emModuleDef.CreatedDate, emModuleDef.OrderBy, emModuleDef.TitleField, emModuleDef.PortalField, emModuleDef.IDField, _
-                        emModuleDef.ConfigID, emModuleDef.Description, emModuleDef.MasterDefID, emModuleDef.WhereField, emModuleDef.FromField, False, 0, 0, -1, emModuleDef.mdGUID, emModuleDef.RequirePack, emModuleDef.ConfigTablesID, emModuleDef.defType, emModuleDef.ReleaseVal)
-                End If
-                mdrModuleDef.Close()
+                Try
+                    If mdrModuleDef.Read Then
+                        dbModules.UpdateModuleDef(emModuleDef.ID, _PortalID, emModuleDef.Name, emModuleDef.DesktopSrc, emModuleDef.EditSrc, emModuleDef.MobileSrc, emModuleDef.Release, emModuleDef.CreatedDate, emModuleDef.OrderBy, emModuleDef.TitleField, emModuleDef.PortalField, emModuleDef.IDField, _
+                        emModuleDef.ConfigID, emModuleDef.Description, emModuleDef.MasterDefID, emModuleDef.WhereField, emModuleDef.FromField, CType(mdrModuleDef("defInternal"), Boolean), CType(mdrModuleDef("defTabID"), Integer), CType(mdrModuleDef("defElementsID"), Integer), _
+                        CType(mdrModuleDef("defPortalID"), Integer), emModuleDef.mdGUID, emModuleDef.RequirePack, emModuleDef.ConfigTablesID, emModuleDef.defType, emModuleDef.ReleaseVal)
+                    Else
+                        ' When no stored row exists, the definition is inserted again and takes the
+                        ' new ID. The list key stays the mdGUID, so the item is still found by mdGUID.
+                        emModuleDef.ID = dbModules.AddModuleDef(_PortalID, emModuleDef.Name, emModuleDef.DesktopSrc, emModuleDef.EditSrc, emModuleDef.MobileSrc, emModuleDef.Release, emModuleDef.CreatedDate, emModuleDef.OrderBy, emModuleDef.TitleField, emModuleDef.PortalField, emModuleDef.IDField, _
+                            emModuleDef.ConfigID, emModuleDef.Description, emModuleDef.MasterDefID, emModuleDef.WhereField, emModuleDef.FromField, False, 0, 0, -1, emModuleDef.mdGUID, emModuleDef.RequirePack, emModuleDef.ConfigTablesID, emModuleDef.defType, emModuleDef.ReleaseVal)
+                    End If
+                Finally
+                    mdrModuleDef.Close()
+                End Try
                 dbModules = Nothing
                 Return True
             Else
@@ -501,6 +507,7 @@ Namespace Configuration
                     ExceptionManager.Publish(ex)
                     RaiseEvent ModuleDefListError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load table list", ex.Message & ex.StackTrace & vbCrLf & Utilities.ReturnInnerException(ex.InnerException)))
                     Err.Clear()
+                    Return False
                 Finally
                 End Try
             End With
