@@ -101,10 +101,10 @@ Namespace Configuration
                 Return False
             End If
 
+            Dim sdr As SqlClient.SqlDataReader = Nothing
             Try
                 'load db
                 Dim axdb As New beldaVan.Data.ConfigDB(_ConnectionString)
-                Dim sdr As SqlClient.SqlDataReader
 
                 'Get Record
                 sdr = axdb.GetSingleConfigPages(ConfigPagesID)
@@ -130,6 +130,8 @@ Namespace Configuration
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
                 RaiseEvent PageError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load page", ex.Message & ex.StackTrace & "" & vbCrLf & beldaVan.Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
+            Finally
+                If Not sdr Is Nothing Then sdr.Close()
             End Try
         End Function
 
