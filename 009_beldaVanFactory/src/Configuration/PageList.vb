@@ -133,14 +133,17 @@ Namespace Configuration
             'save each page to the Database
             For Each aPage In Me
                 dsTemp = DB.GetSingleConfigPages(aPage.ID)
-                ' Read returns True only when this ID already has a row. The reader opened for
-                ' each page is closed before the next one is opened.
-                If dsTemp.Read Then
-                    DB.UpdateConfigPages(aPage.ID, _ID, aPage.Title, aPage.Name, aPage.Description, aPage.tabIndex, aPage.TabID, aPage.ElementsID, aPage.ModuleDefID, aPage.Release, aPage.IsValid)
-                Else
-                    aPage.ID = DB.AddConfigPages(_ID, aPage.Title, aPage.Name, aPage.Description, aPage.tabIndex, aPage.TabID, aPage.ElementsID, aPage.ModuleDefID, aPage.Release, aPage.IsValid)
-                End If
-                dsTemp.Close()
+                Try
+                    ' Read returns True only when this ID already has a row. The reader opened for
+                    ' each page is closed before the next one is opened.
+                    If dsTemp.Read Then
+                        DB.UpdateConfigPages(aPage.ID, _ID, aPage.Title, aPage.Name, aPage.Description, aPage.tabIndex, aPage.TabID, aPage.ElementsID, aPage.ModuleDefID, aPage.Release, aPage.IsValid)
+                    Else
+                        aPage.ID = DB.AddConfigPages(_ID, aPage.Title, aPage.Name, aPage.Description, aPage.tabIndex, aPage.TabID, aPage.ElementsID, aPage.ModuleDefID, aPage.Release, aPage.IsValid)
+                    End If
+                Finally
+                    dsTemp.Close()
+                End Try
             Next aPage
             Return retValue
         End Function
@@ -306,8 +309,8 @@ Namespace Configuration
         ''' <summary>
         ''' Brings this list in line with the pages of configuration MasterID, matched by Name. The
         ''' order matters: fill, mark, match, delete leftovers, then Save, which writes changed
-        ''' fields. MarkItems and DeleteMarks always return True, so a False result comes from Load
-        ''' or Save.
+        ''' fields. MarkItems and DeleteMarks always return True, so a False result comes from Load,
+        ''' a failed read of the master pages (nothing is deleted then) or Save.
         ''' </summary>
         Public Function Sync(ByVal MasterID As Integer) As Boolean
 
@@ -403,6 +406,7 @@ Namespace Configuration
                     RaiseEvent PageListError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load page list", ex.Message & ex.StackTrace _
                                 & vbCrLf & Utilities.ReturnInnerException(ex.InnerException)))
                     Err.Clear()
+                    Return False
                 End Try
             Finally
                 DB = Nothing
