@@ -374,8 +374,11 @@ Namespace Data
             myCommand.Parameters.Add(paramRelease)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             Return paramRelease.Value
         Catch ex As Exception
@@ -401,8 +404,11 @@ Namespace Data
             myCommand.Parameters.Add(paramNew_IDReviewer)
 
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
 
             Return paramNew_IDReviewer.Value
         Catch ex As Exception
