@@ -295,9 +295,10 @@ Namespace Data
 				command.Parameters.Add(parameterIDCustomers)
 
 				connection.Open()
-				Dim result As SqlClient.SqlDataReader = command.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim result As SqlClient.SqlDataReader = Nothing
 
 				Try
+					result = command.ExecuteReader(CommandBehavior.CloseConnection)
 					If Not result Is Nothing AndAlso result.Read Then
 						objItem = New beldaVan.Transport.Customers
 						objItem.IDCustomers = CInt(result("IDCustomers"))
@@ -315,6 +316,7 @@ Namespace Data
 					End If
 				Finally
 					If Not (result Is Nothing) Then result.Close()
+					connection.Close()
 				End Try
 
 			Catch ex As Exception
