@@ -281,7 +281,12 @@ Namespace Data
                 conn.Open()
                 ' The reader owns the connection from here on. Closing the reader below also
                 ' closes the connection.
-                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
+                    results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
 
                 If Not results Is Nothing Then
                     If results.Read Then
