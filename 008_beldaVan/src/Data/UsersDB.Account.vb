@@ -271,8 +271,11 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPhotoURL)
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery().ToString()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery().ToString()
+            Finally
+                sqlConn.Close()
+            End Try
 
             If Not paramPhotoURL.Value Is Nothing And paramPhotoURL.Value IsNot System.DBNull.Value Then
                 strReturnUserPhotoImage = paramPhotoURL.Value
@@ -320,8 +323,11 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPhotoURL)
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery().ToString()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery().ToString()
+            Finally
+                sqlConn.Close()
+            End Try
 
             If Not paramPhotoURL.Value Is Nothing And paramPhotoURL.Value IsNot System.DBNull.Value Then
                 strGetUserHomepage = paramPhotoURL.Value
@@ -361,8 +367,11 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -395,8 +404,11 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -519,8 +531,11 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -553,8 +568,11 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -587,8 +605,11 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            sqlCmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlCmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
 
         Catch ex As System.Exception
             If ThrowErrors Then
