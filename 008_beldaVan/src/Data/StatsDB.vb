@@ -186,9 +186,10 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDPageHistory)
 
                 objConnection.Open()
-                Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
 
                 Try
+                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
                     If Not dr Is Nothing Then
                         ' Only the first row is read. With no matching row the method returns Nothing.
                         If dr.Read Then
@@ -214,6 +215,7 @@ Namespace Data
                     If Not dr Is Nothing Then
                         dr.Close()
                     End If
+                    objConnection.Close()
                 End Try
             Catch ex As Exception
                 If ThrowErrors Then
@@ -834,9 +836,10 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDPageCounts)
 
                 objConnection.Open()
-                Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
 
                 Try
+                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
                     If Not dr Is Nothing Then
                         If dr.Read Then
                             objPageCounts = New Transport.PageCounts
@@ -858,6 +861,7 @@ Namespace Data
                     If Not dr Is Nothing Then
                         dr.Close()
                     End If
+                    objConnection.Close()
                 End Try
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1273,9 +1277,10 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDSectionCounts)
 
                 objConnection.Open()
-                Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
 
                 Try
+                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
                     If Not dr Is Nothing Then
                         If dr.Read Then
                             objSectionCounts = New Transport.SectionCounts
@@ -1298,6 +1303,7 @@ Namespace Data
                     If Not dr Is Nothing Then
                         dr.Close()
                     End If
+                    objConnection.Close()
                 End Try
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1687,9 +1693,10 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDSectionIgnore)
 
                 objConnection.Open()
-                Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dr As SqlDataReader
 
                 Try
+                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
                     If Not dr Is Nothing Then
                         If dr.Read Then
                             objSectionIgnore = New Transport.SectionIgnore
@@ -1709,6 +1716,7 @@ Namespace Data
                     If Not dr Is Nothing Then
                         dr.Close()
                     End If
+                    objConnection.Close()
                 End Try
             Catch ex As Exception
                 If ThrowErrors Then
