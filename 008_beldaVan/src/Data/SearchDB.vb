@@ -428,10 +428,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -468,10 +471,13 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				' Read after ExecuteNonQuery, once the output value has arrived. A NULL here fails
 				' the Integer conversion and the catch sets 0.
@@ -508,10 +514,13 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -650,10 +659,13 @@ Namespace Data
 				cm.Parameters.Add(pRelation)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -911,10 +923,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				' Valid only after ExecuteNonQuery. A NULL output fails the Integer conversion and
 				' the method returns 0.
@@ -972,10 +987,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -1012,10 +1030,13 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Rel = pRelease.Value
 
@@ -1050,10 +1071,13 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -1185,9 +1209,12 @@ Namespace Data
 				cm.Parameters.Add(pWord)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -1439,10 +1466,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				' Read after the command has run; until then the output parameter holds no value.
 				Id = pID.Value
@@ -1499,10 +1529,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -1538,10 +1571,13 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Rel = pRelease.Value
 
@@ -1576,10 +1612,13 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -1708,10 +1747,13 @@ Namespace Data
 				cm.Parameters.Add(pData)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -1956,10 +1998,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				' A NULL output fails the Integer conversion, which gives 0.
 				Id = pID.Value
@@ -2015,10 +2060,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2054,10 +2102,13 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Rel = pRelease.Value
 
@@ -2092,10 +2143,13 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -2221,10 +2275,13 @@ Namespace Data
 				cm.Parameters.Add(pLink)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2464,10 +2521,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -2517,10 +2577,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2556,10 +2619,13 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Rel = pRelease.Value
 
@@ -2594,10 +2660,13 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -2721,10 +2790,13 @@ Namespace Data
 				cm.Parameters.Add(pMatch)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -3061,10 +3133,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				' A NULL output fails the Integer conversion, and the catch returns 0.
 				Id = pID.Value
@@ -3215,10 +3290,13 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Rel = pRelease.Value
 
@@ -3253,10 +3331,13 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -3389,10 +3470,13 @@ Namespace Data
 				cm.Parameters.Add(pPage)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -3652,10 +3736,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -3722,10 +3809,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -3761,10 +3851,13 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Rel = pRelease.Value
 
@@ -3799,10 +3892,13 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -3925,10 +4021,13 @@ Namespace Data
 				cm.Parameters.Add(pIDSearchPattern)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -4171,10 +4270,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
@@ -4232,10 +4334,13 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -4271,10 +4376,13 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Rel = pRelease.Value
 
@@ -4309,10 +4417,13 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				' execute the data command
-				cm.ExecuteNonQuery()
-				' close the data connection
-				objCN.Close()
+				Try
+					' execute the data command
+					cm.ExecuteNonQuery()
+				Finally
+					' close the data connection
+					objCN.Close()
+				End Try
 
 				Id = pID.Value
 
