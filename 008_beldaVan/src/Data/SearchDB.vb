@@ -624,7 +624,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return (dr)
 
@@ -1109,7 +1115,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return dr
 
@@ -1175,7 +1187,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return (dr)
 
@@ -1649,7 +1667,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return dr
 
@@ -1713,7 +1737,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return (dr)
 
@@ -2180,7 +2210,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return dr
 
@@ -2241,7 +2277,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return (dr)
 
@@ -2698,7 +2740,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return dr
 
@@ -2756,7 +2804,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return (dr)
 
@@ -3372,7 +3426,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return dr
 
@@ -3436,7 +3496,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return (dr)
 
@@ -3929,7 +3995,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return dr
 
@@ -3987,7 +4059,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return (dr)
 
@@ -4454,7 +4532,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return dr
 
@@ -4516,7 +4600,13 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Dim dr As SqlDataReader
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+				Catch
+					objCN.Close()
+					Throw
+				End Try
 				' return reader
 				Return (dr)
 
