@@ -147,9 +147,9 @@ Namespace Data
 
 				objCN.Open()
 
-				' Because of CloseConnection, closing the reader below also closes objCN.
-				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
 				Try
+					' Because of CloseConnection, closing the reader below also closes objCN.
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -168,7 +168,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close()
+					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
 				End Try
 
 			Catch ex As Exception
@@ -735,26 +735,29 @@ Namespace Data
 
 				objCN.Open()
 
-				' Closing this reader below also closes objCN, because of CloseConnection.
-				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				If Not dr Is Nothing Then
-					If dr.Read Then
+				Try
+					' Closing this reader below also closes objCN, because of CloseConnection.
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					If Not dr Is Nothing Then
+						If dr.Read Then
 
-						objSearchRelation = New SearchRelation
+							objSearchRelation = New SearchRelation
 
-						' A column name absent from the result set throws here, and the method
-						' then returns Nothing.
-						objSearchRelation.IDSearchRelation = dr("IDSearchRelation")
-						objSearchRelation.SearchLinkID = dr("SearchLinkID")
-						objSearchRelation.SearchMatchID = dr("SearchMatchID")
-						objSearchRelation.Sort = dr("Sort")
-						objSearchRelation.Release = dr("Release")
-						objSearchRelation.LastUpdated = dr("LastUpdated")
+							' A column name absent from the result set throws here, and the method
+							' then returns Nothing.
+							objSearchRelation.IDSearchRelation = dr("IDSearchRelation")
+							objSearchRelation.SearchLinkID = dr("SearchLinkID")
+							objSearchRelation.SearchMatchID = dr("SearchMatchID")
+							objSearchRelation.Sort = dr("Sort")
+							objSearchRelation.Release = dr("Release")
+							objSearchRelation.LastUpdated = dr("LastUpdated")
 
+						End If
 					End If
-				End If
 
-				If Not dr Is Nothing Then dr.Close()
+				Finally
+					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -1296,24 +1299,27 @@ Namespace Data
 
 				objCN.Open()
 
-				' CloseConnection: closing dr below closes the connection as well.
-				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				If Not dr Is Nothing Then
-					If dr.Read Then
+				Try
+					' CloseConnection: closing dr below closes the connection as well.
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					If Not dr Is Nothing Then
+						If dr.Read Then
 
-						objSearchWord = New SearchWord
+							objSearchWord = New SearchWord
 
-						objSearchWord.IDSearchWord = dr("IDSearchWord")
-						objSearchWord.CreatedDate = dr("CreatedDate")
-						objSearchWord.Word = dr("Word")
-						objSearchWord.Strength = dr("Strength")
-						objSearchWord.Release = dr("Release")
-						objSearchWord.LastUpdated = dr("LastUpdated")
+							objSearchWord.IDSearchWord = dr("IDSearchWord")
+							objSearchWord.CreatedDate = dr("CreatedDate")
+							objSearchWord.Word = dr("Word")
+							objSearchWord.Strength = dr("Strength")
+							objSearchWord.Release = dr("Release")
+							objSearchWord.LastUpdated = dr("LastUpdated")
 
+						End If
 					End If
-				End If
 
-				If Not dr Is Nothing Then dr.Close()
+				Finally
+					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -1847,23 +1853,26 @@ Namespace Data
 
 				objCN.Open()
 
-				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				If Not dr Is Nothing Then
-					If dr.Read Then
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					If Not dr Is Nothing Then
+						If dr.Read Then
 
-						objSearchData = New SearchData
+							objSearchData = New SearchData
 
-						objSearchData.IDSearchData = dr("IDSearchData")
-						objSearchData.SearchPageID = dr("SearchPageID")
-						objSearchData.DataBlock = dr("DataBlock")
-						objSearchData.Sort = dr("Sort")
-						objSearchData.Release = dr("Release")
-						objSearchData.LastUpdated = dr("LastUpdated")
+							objSearchData.IDSearchData = dr("IDSearchData")
+							objSearchData.SearchPageID = dr("SearchPageID")
+							objSearchData.DataBlock = dr("DataBlock")
+							objSearchData.Sort = dr("Sort")
+							objSearchData.Release = dr("Release")
+							objSearchData.LastUpdated = dr("LastUpdated")
 
+						End If
 					End If
-				End If
 
-				If Not dr Is Nothing Then dr.Close()
+				Finally
+					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2385,23 +2394,26 @@ Namespace Data
 
 				objCN.Open()
 
-				' Closing this reader closes the connection too, because of CloseConnection.
-				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				If Not dr Is Nothing Then
-					If dr.Read Then
+				Try
+					' Closing this reader closes the connection too, because of CloseConnection.
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					If Not dr Is Nothing Then
+						If dr.Read Then
 
-						objSearchLink = New SearchLink
+							objSearchLink = New SearchLink
 
-						objSearchLink.IDSearchLink = dr("IDSearchLink")
-						objSearchLink.CreatedDate = dr("CreatedDate")
-						objSearchLink.CreatedByUsersID = dr("CreatedByUsersID")
-						objSearchLink.Release = dr("Release")
-						objSearchLink.LastUpdated = dr("LastUpdated")
+							objSearchLink.IDSearchLink = dr("IDSearchLink")
+							objSearchLink.CreatedDate = dr("CreatedDate")
+							objSearchLink.CreatedByUsersID = dr("CreatedByUsersID")
+							objSearchLink.Release = dr("Release")
+							objSearchLink.LastUpdated = dr("LastUpdated")
 
+						End If
 					End If
-				End If
 
-				If Not dr Is Nothing Then dr.Close()
+				Finally
+					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2914,8 +2926,8 @@ Namespace Data
 
 				objCN.Open()
 
-				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
 				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -2946,7 +2958,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close()
+					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
 				End Try
 
 			Catch ex As Exception
@@ -3604,26 +3616,29 @@ Namespace Data
 
 				objCN.Open()
 
-				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				If Not dr Is Nothing Then
-					If dr.Read Then
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					If Not dr Is Nothing Then
+						If dr.Read Then
 
-						objSearchPage = New SearchPage
+							objSearchPage = New SearchPage
 
-						objSearchPage.IDSearchPage = dr("IDSearchPage")
-						objSearchPage.CreatedDate = dr("CreatedDate")
-						objSearchPage.PathQuery = dr("PathQuery")
-						objSearchPage.ElementsID = dr("ElementsID")
-						objSearchPage.PageTime = dr("PageTime")
-						objSearchPage.AuthorizedRoles = dr("AuthorizedRoles")
-						objSearchPage.LastChecked = dr("LastChecked")
-						objSearchPage.Release = dr("Release")
-						objSearchPage.LastUpdated = dr("LastUpdated")
+							objSearchPage.IDSearchPage = dr("IDSearchPage")
+							objSearchPage.CreatedDate = dr("CreatedDate")
+							objSearchPage.PathQuery = dr("PathQuery")
+							objSearchPage.ElementsID = dr("ElementsID")
+							objSearchPage.PageTime = dr("PageTime")
+							objSearchPage.AuthorizedRoles = dr("AuthorizedRoles")
+							objSearchPage.LastChecked = dr("LastChecked")
+							objSearchPage.Release = dr("Release")
+							objSearchPage.LastUpdated = dr("LastUpdated")
 
+						End If
 					End If
-				End If
 
-				If Not dr Is Nothing Then dr.Close()
+				Finally
+					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -4167,24 +4182,27 @@ Namespace Data
 
 				objCN.Open()
 
-				dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				If Not dr Is Nothing Then
-					If dr.Read Then
+				Try
+					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					If Not dr Is Nothing Then
+						If dr.Read Then
 
-						objSearchPattern = New SearchPattern
+							objSearchPattern = New SearchPattern
 
-						objSearchPattern.IDSearchPattern = dr("IDSearchPattern")
-						objSearchPattern.SearchLinkID = dr("SearchLinkID")
-						objSearchPattern.SearchWordID = dr("SearchWordID")
-						objSearchPattern.Unity = dr("Unity")
-						objSearchPattern.Sort = dr("Sort")
-						objSearchPattern.Release = dr("Release")
-						objSearchPattern.LastUpdated = dr("LastUpdated")
+							objSearchPattern.IDSearchPattern = dr("IDSearchPattern")
+							objSearchPattern.SearchLinkID = dr("SearchLinkID")
+							objSearchPattern.SearchWordID = dr("SearchWordID")
+							objSearchPattern.Unity = dr("Unity")
+							objSearchPattern.Sort = dr("Sort")
+							objSearchPattern.Release = dr("Release")
+							objSearchPattern.LastUpdated = dr("LastUpdated")
 
+						End If
 					End If
-				End If
 
-				If Not dr Is Nothing Then dr.Close()
+				Finally
+					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+				End Try
 
 			Catch ex As Exception
 				If ThrowErrors Then
