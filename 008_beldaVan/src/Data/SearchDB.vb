@@ -128,7 +128,7 @@ Namespace Data
 
 		''' <summary>
 		''' Only the first row is read. Returns Nothing when no row matches or when an error is
-		''' caught before the object is built.
+		''' caught.
 		''' </summary>
 		Public Function GetSingleSearchRatingOBJ(ByVal IDSearchRating As Integer) As SearchRating
 			Dim objSearchRating As SearchRating
@@ -178,6 +178,7 @@ Namespace Data
 					ExceptionManager.Publish(ex)
 				End If
 
+				objSearchRating = Nothing
 			End Try
 
 			Return objSearchRating
@@ -1328,6 +1329,7 @@ Namespace Data
 					ExceptionManager.Publish(ex)
 				End If
 
+				objSearchWord = Nothing
 			End Try
 
 			Return objSearchWord
@@ -1881,6 +1883,7 @@ Namespace Data
 					ExceptionManager.Publish(ex)
 				End If
 
+				objSearchData = Nothing
 			End Try
 
 			Return objSearchData
@@ -2422,6 +2425,7 @@ Namespace Data
 					ExceptionManager.Publish(ex)
 				End If
 
+				objSearchLink = Nothing
 			End Try
 
 			Return objSearchLink
@@ -2968,6 +2972,7 @@ Namespace Data
 					ExceptionManager.Publish(ex)
 				End If
 
+				objSearchMatch = Nothing
 			End Try
 
 			Return objSearchMatch
@@ -3647,6 +3652,7 @@ Namespace Data
 					ExceptionManager.Publish(ex)
 				End If
 
+				objSearchPage = Nothing
 			End Try
 
 			Return objSearchPage
@@ -4211,6 +4217,7 @@ Namespace Data
 					ExceptionManager.Publish(ex)
 				End If
 
+				objSearchPattern = Nothing
 			End Try
 
 			Return objSearchPattern
