@@ -544,8 +544,11 @@ Namespace Data
 
             'Execute COPY SProc
             objConnection.Open()
-            cmdUpdate.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdUpdate.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return ID of the copy to calling code
             intNewID = CType(parameterNewIDWorkFlow.Value, Integer)
@@ -692,8 +695,11 @@ Namespace Data
 
             'Execute DELETE SProc
             objConnection.Open()
-            cmdDelete.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdDelete.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -970,8 +976,11 @@ Namespace Data
 
             'Execute INSERT SProc
             objConnection.Open()
-            cmdInsert.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdInsert.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return ID of newly created object
             Return CType(parameterIDWorkUser.Value, Integer)
@@ -1044,8 +1053,11 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            cmdInsert.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdInsert.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1081,8 +1093,11 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            cmdUpdate.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdUpdate.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return new Release value to calling code
             intLastUpdated = CType(parameterRelease.Value, Integer)
@@ -1119,8 +1134,11 @@ Namespace Data
 
             'Execute COPY SProc
             objConnection.Open()
-            cmdUpdate.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdUpdate.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return ID of the copy to calling code
             intNewID = CType(parameterNewIDWorkUser.Value, Integer)
@@ -1254,8 +1272,11 @@ Namespace Data
 
             'Execute DELETE SProc
             objConnection.Open()
-            cmdDelete.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdDelete.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1616,8 +1637,11 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            cmdInsert.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdInsert.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1656,8 +1680,11 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            cmdUpdate.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdUpdate.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return new Release value to calling code
             intLastUpdated = CType(parameterRelease.Value, Integer)
@@ -1694,8 +1721,11 @@ Namespace Data
 
             'Execute COPY SProc
             objConnection.Open()
-            cmdUpdate.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdUpdate.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return ID of the copy to calling code
             intNewID = CType(parameterNewIDWorkStep.Value, Integer)
@@ -1829,8 +1859,11 @@ Namespace Data
 
             'Execute DELETE SProc
             objConnection.Open()
-            cmdDelete.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdDelete.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2304,8 +2337,11 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            cmdInsert.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdInsert.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2341,8 +2377,11 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            cmdUpdate.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdUpdate.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return new Release value to calling code
             intLastUpdated = CType(parameterRelease.Value, Integer)
@@ -2379,8 +2418,11 @@ Namespace Data
 
             'Execute COPY SProc
             objConnection.Open()
-            cmdUpdate.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                cmdUpdate.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
 
             'Return ID of the copy to calling code
             intNewID = CType(parameterNewIDWorkList.Value, Integer)
