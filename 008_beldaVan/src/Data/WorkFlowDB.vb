@@ -144,7 +144,13 @@ Namespace Data
             objConnection.Open()
             ' CloseConnection ties the connection's lifetime to the reader, so closing the reader
             ' closes the connection. SingleRow reads at most one row.
-            Dim drResults As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection Or CommandBehavior.SingleRow)
+            Dim drResults As SqlDataReader
+            Try
+                drResults = cmdGet.ExecuteReader(CommandBehavior.CloseConnection Or CommandBehavior.SingleRow)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Read Single Row and load Current Details
             If Not drResults Is Nothing Then
@@ -658,7 +664,13 @@ Namespace Data
             'Execute reader
             objConnection.Open()
             ' SingleRow is not set, so every row the procedure returns can be read.
-            Dim dr As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Return Results
             Return dr
@@ -761,7 +773,13 @@ Namespace Data
             objConnection.Open()
             ' CloseConnection means the connection closes with the reader, and SingleRow limits
             ' the read to one row.
-            Dim drResults As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection Or CommandBehavior.SingleRow)
+            Dim drResults As SqlDataReader
+            Try
+                drResults = cmdGet.ExecuteReader(CommandBehavior.CloseConnection Or CommandBehavior.SingleRow)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Read Single Row and load Current Details
             If Not drResults Is Nothing Then
@@ -1168,7 +1186,13 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Return Results
             Return dr
@@ -1235,7 +1259,13 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Return Results
             Return dr
@@ -1336,7 +1366,13 @@ Namespace Data
             cmdGet.Parameters.Add(parameterIDWorkStep)
             objConnection.Open()
             ' Closing this reader also closes its connection. At most one row is read.
-            Dim drResults As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection Or CommandBehavior.SingleRow)
+            Dim drResults As SqlDataReader
+            Try
+                drResults = cmdGet.ExecuteReader(CommandBehavior.CloseConnection Or CommandBehavior.SingleRow)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Read Single Row and load Current Details
             If Not drResults Is Nothing Then
@@ -1754,7 +1790,13 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Return Results
             Return dr
@@ -1822,7 +1864,13 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Return Results
             Return dr
@@ -1923,7 +1971,13 @@ Namespace Data
             cmdGet.Parameters.Add(parameterIDWorkList)
             objConnection.Open()
             ' The reader owns the connection through CloseConnection, and only one row is read.
-            Dim drResults As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection Or CommandBehavior.SingleRow)
+            Dim drResults As SqlDataReader
+            Try
+                drResults = cmdGet.ExecuteReader(CommandBehavior.CloseConnection Or CommandBehavior.SingleRow)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Read Single Row and load Current Details
             If Not drResults Is Nothing Then
@@ -2452,7 +2506,13 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Return Results
             Return dr
@@ -2520,7 +2580,13 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                objConnection.Close()
+                Throw
+            End Try
 
             'Return Results
             Return dr
