@@ -431,8 +431,11 @@ Partial Public Class UsersDB
             paramNewCopy_IDRoles.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(paramNewCopy_IDRoles)
             myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
+            Try
+                myCommand.ExecuteNonQuery()
+            Finally
+                myConnection.Close()
+            End Try
             ' Returns the ID of the new copy, or 0 when the copy failed.
             CopyRoles = CType(paramNewCopy_IDRoles.Value, Integer)
         Catch ex As Exception
