@@ -173,8 +173,11 @@ Namespace Data
 				parameterIDUserRoles.Value = IDUserRoles
 				myCommand.Parameters.Add(parameterIDUserRoles)
 				myConnection.Open()
-				myCommand.ExecuteNonQuery()
-				myConnection.Close()
+				Try
+					myCommand.ExecuteNonQuery()
+				Finally
+					myConnection.Close()
+				End Try
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
 					MyBase.RaiseError(Me, ex)
@@ -371,8 +374,11 @@ Namespace Data
                 parameterRequestMessage.Value = RequestMessage
                 myCommand.Parameters.Add(parameterRequestMessage)
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
                 ' Assigning to the function name sets the return value. It happens only after the
                 ' connection is closed and the output parameter is filled.
@@ -423,8 +429,11 @@ Namespace Data
                 parameterRequestMessage.Value = RequestMessage
                 myCommand.Parameters.Add(parameterRequestMessage)
                 myConnection.Open()
-                myCommand.ExecuteNonQuery()
-                myConnection.Close()
+                Try
+                    myCommand.ExecuteNonQuery()
+                Finally
+                    myConnection.Close()
+                End Try
 
             Catch ex As Exception
                 If Me.ThrowErrors = True Then
@@ -619,8 +628,11 @@ Namespace Data
 				parameterIDUserPreference.Value = IDUserPreference
 				myCommand.Parameters.Add(parameterIDUserPreference)
 				myConnection.Open()
-				myCommand.ExecuteNonQuery()
-				myConnection.Close()
+				Try
+					myCommand.ExecuteNonQuery()
+				Finally
+					myConnection.Close()
+				End Try
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
 					MyBase.RaiseError(Me, ex)
