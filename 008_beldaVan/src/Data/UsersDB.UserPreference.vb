@@ -150,8 +150,9 @@ Namespace Data
         ''' </summary>
         Public Function UpdateUserPreferenceByUser(ByVal UsersID As Integer, ByVal FaceGroupsID As Integer, ByVal SkinsID As Integer, ByVal PortalID As Integer) As Boolean
             Dim lngReturnValue As Boolean = True
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_UpdateUserPreferenceByUser", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -174,6 +175,7 @@ Namespace Data
                 objApply_cmd.ExecuteNonQuery()
                 objCn.Close()
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -190,8 +192,9 @@ Namespace Data
         ''' </summary>
         Public Function FlipUserPreferenceRelease(ByVal IDUserPreference As Integer) As Integer
 
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_FlipUserPreferenceRelease", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -208,6 +211,7 @@ Namespace Data
                 ' returns 0, so a stored 0 cannot be told apart from an error.
                 Return CType(objApply_cmd.Parameters("@Release").Value(), Integer)
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -219,8 +223,9 @@ Namespace Data
 
         Public Function CopyUserPreference(ByVal IDUserPreference As Integer) As Integer
 
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_CopyUserPreference", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -237,6 +242,7 @@ Namespace Data
                 ' changed, and failure returns 0.
                 Return CType(objApply_cmd.Parameters("@New_IDUserPreference").Value(), Integer)
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
@@ -362,8 +368,9 @@ Namespace Data
 
         Public Function GetSingleUserPreference(ByVal IDUserPreference As Integer) As SqlDataReader
 
+            Dim objCn As SqlConnection = Nothing
             Try
-                Dim objCn As SqlConnection = New SqlConnection(ConnectionString)
+                objCn = New SqlConnection(ConnectionString)
                 Dim objApply_cmd As SqlCommand = New SqlCommand("lgk_GetSingleUserPreference", objCn)
                 objApply_cmd.CommandType = CommandType.StoredProcedure
                 Dim objParameter As SqlParameter
@@ -376,6 +383,7 @@ Namespace Data
                 Dim dr As SqlDataReader = objApply_cmd.ExecuteReader(CommandBehavior.CloseConnection)
                 Return dr
             Catch ex As Exception
+                If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
