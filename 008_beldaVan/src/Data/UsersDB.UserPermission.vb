@@ -211,8 +211,11 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
         ' This is the ID of the newly created copy. The original IDUserPermission row is left in
         ' place.
@@ -443,8 +446,11 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery().ToString()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery().ToString()
+        Finally
+            myConnection.Close()
+        End Try
 
     End Function
 
@@ -478,8 +484,11 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery().ToString()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery().ToString()
+        Finally
+            myConnection.Close()
+        End Try
 
     End Sub
 
@@ -499,8 +508,11 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery().ToString()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery().ToString()
+        Finally
+            myConnection.Close()
+        End Try
 
     End Sub
 
@@ -597,8 +609,11 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery().ToString()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery().ToString()
+        Finally
+            myConnection.Close()
+        End Try
 
         ' The ByRef counts are assigned only when an output value is present. Otherwise the
         ' caller's own values are kept, so callers should initialise them.
@@ -636,9 +651,12 @@ Partial Public Class UsersDB
         oConn.Open()
         'Execute Command
         Dim intReturnValue As Integer
-        intReturnValue = oCmd.ExecuteNonQuery
-        intReturnValue.ToString()
-        oConn.Close()
+        Try
+            intReturnValue = oCmd.ExecuteNonQuery
+            intReturnValue.ToString()
+        Finally
+            oConn.Close()
+        End Try
 
         ' A missing or DBNull name is turned into "" through CDBNull. After this, Username is
         ' always a string, never Nothing.
@@ -682,9 +700,12 @@ Partial Public Class UsersDB
         oConn.Open()
         'Execute Command
         Dim intReturnValue As Integer
-        intReturnValue = oCmd.ExecuteNonQuery
-        intReturnValue.ToString()
-        oConn.Close()
+        Try
+            intReturnValue = oCmd.ExecuteNonQuery
+            intReturnValue.ToString()
+        Finally
+            oConn.Close()
+        End Try
 
         ' An empty or DBNull name returns "", so callers cannot tell an unknown user from a user
         ' with no name.
@@ -713,9 +734,12 @@ Partial Public Class UsersDB
         oConn.Open()
         'Execute Command
         Dim intReturnValue As Integer
-        intReturnValue = oCmd.ExecuteNonQuery
-        intReturnValue.ToString()
-        oConn.Close()
+        Try
+            intReturnValue = oCmd.ExecuteNonQuery
+            intReturnValue.ToString()
+        Finally
+            oConn.Close()
+        End Try
 
         'If Email exists, set the email
         If Not oCmd.Parameters("@TheEmail").Value Is Nothing AndAlso Not CDBNull(oCmd.Parameters("@TheEmail").Value, PriteLix.Support.DBConvertNulls.DBDataTypes.DBString) = "" Then
@@ -808,8 +832,11 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
         ' A positive @IsExist means the customer was verified. When an identity string was given,
         ' that same value is written back into the caller's UsersID. -1 clears IDCustomers to 0
