@@ -381,7 +381,13 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim result As SqlDataReader
+        Try
+            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
 
         Return result
 
@@ -415,7 +421,13 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim result As SqlDataReader
+        Try
+            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
 
         Return result
 
@@ -535,7 +547,13 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim result As SqlDataReader
+        Try
+            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
 
         Return result
 
@@ -568,7 +586,13 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Dim result As SqlDataReader
+        Try
+            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
 
         Return result
 
