@@ -307,6 +307,7 @@ Namespace Configuration
                 ExceptionManager.Publish(ex)
                 RaiseEvent SettingListError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load setting list", ex.Message & ex.StackTrace & ControlChars.NewLine & Utilities.ReturnInnerException(ex.InnerException)))
                 Err.Clear()
+                Return False
             Finally
                 vb = Nothing
             End Try
