@@ -181,16 +181,18 @@ Namespace Configuration
 
                 aDB = New ConfigDB(_ConnectionString)
                 aReader = aDB.GetSingleConfig(aConfig.ID)
-                ' An existing row with this ID is updated. Otherwise a new row is inserted and the
-                ' configuration takes the new ID.
-                If aReader.Read Then
-                    ' Math.Abs(CInt(...)) turns a VB True (-1) into 1 before storing Release.
-                    aDB.UpdateConfig(aConfig.ID, aConfig.Title, aConfig.Name, aConfig.PortalID, Math.Abs(CInt(aConfig.Release)), aConfig.Description, aConfig.MasterID, aConfig.qpGUID, aConfig.Major, aConfig.Minor, aConfig.Revision)
-                Else
-                    aConfig.ID = aDB.AddConfig(aConfig.Title, aConfig.Name, aConfig.PortalID, Math.Abs(CInt(aConfig.Release)), aConfig.Description, aConfig.MasterID, aConfig.qpGUID, aConfig.Major, aConfig.Minor, aConfig.Revision)
-                End If
-
-                aReader.Close()
+                Try
+                    ' An existing row with this ID is updated. Otherwise a new row is inserted and the
+                    ' configuration takes the new ID.
+                    If aReader.Read Then
+                        ' Math.Abs(CInt(...)) turns a VB True (-1) into 1 before storing Release.
+                        aDB.UpdateConfig(aConfig.ID, aConfig.Title, aConfig.Name, aConfig.PortalID, Math.Abs(CInt(aConfig.Release)), aConfig.Description, aConfig.MasterID, aConfig.qpGUID, aConfig.Major, aConfig.Minor, aConfig.Revision)
+                    Else
+                        aConfig.ID = aDB.AddConfig(aConfig.Title, aConfig.Name, aConfig.PortalID, Math.Abs(CInt(aConfig.Release)), aConfig.Description, aConfig.MasterID, aConfig.qpGUID, aConfig.Major, aConfig.Minor, aConfig.Revision)
+                    End If
+                Finally
+                    aReader.Close()
+                End Try
                 Return True
             Else
                 RaiseEvent ConfigError(Me, _
