@@ -148,6 +148,7 @@ Partial Public Class Section
                     SectionDataSet = Me.StoreOtherSections("SectionLatest:" & theCount & ":" & Descending & ":" & ObeyIgnore, dr, True, 2)
                 Catch ex As Exception
                     ExceptionManager.Publish(ex)
+                    eConnection.Close()
                 End Try
             End If
 
@@ -221,6 +222,7 @@ Partial Public Class Section
                     SectionDataSet = Me.StoreOtherSections("SectionPopular:" & theCount & ":" & Descending & ":" & ObeyIgnore, dr, True, 2)
                 Catch ex As Exception
                     ExceptionManager.Publish(ex)
+                    eConnection.Close()
                 End Try
             End If
 
