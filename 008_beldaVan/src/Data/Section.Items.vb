@@ -312,7 +312,7 @@ Partial Public Class Section
 
             'Now return the title.
             Try
-                Return CType(TheDRV(TheTitleField), String)
+                Return Convert.ToString(TheDRV(TheTitleField))
             Catch te As Exception
                 Return "Error"
             End Try
