@@ -110,7 +110,7 @@ Implements IConvertible
 	''' <summary>
 	''' Returns the record ID as text, the same result as the IConvertible ToString.
 	''' </summary>
-	Public Overloads Function ToString() As String
+	Public Overloads Overrides Function ToString() As String
 		Return _IDConfigPages.ToString
 	End Function
 

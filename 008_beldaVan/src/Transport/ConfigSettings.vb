@@ -142,10 +142,9 @@ Namespace Transport
         End Sub
 
         ''' <summary>
-        ''' This returns the ID as text, so ID 42 gives "42". It is declared Overloads rather than
-        ''' Overrides, so calls made through an Object reference do not reach it.
+        ''' This returns the ID as text, so ID 42 gives "42", also through an Object reference.
         ''' </summary>
-        Public Overloads Function ToString() As String
+        Public Overloads Overrides Function ToString() As String
             Return _IDConfigSettings.ToString
         End Function
 

@@ -90,7 +90,7 @@ Namespace Transport
 
 #Region "Object Specific Public Properties"
 
-		Public Overloads Function ToString() As String
+		Public Overloads Overrides Function ToString() As String
 			Return _IDConfigStyleLink.ToString
 		End Function
 

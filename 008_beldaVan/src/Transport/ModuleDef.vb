@@ -117,7 +117,7 @@ Namespace Transport
 		''' <summary>
 		''' Returns only the ID as text; for example, ID 42 gives "42".
 		''' </summary>
-		Public Overloads Function ToString() As String
+		Public Overloads Overrides Function ToString() As String
 			Return _IDModuleDef.ToString
 		End Function
 

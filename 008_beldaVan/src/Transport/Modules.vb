@@ -134,7 +134,7 @@ Namespace Transport
         ''' Returns only the ID as text, e.g. "42", so two different records with the same ID print
         ''' the same.
         ''' </summary>
-        Public Overloads Function ToString() As String
+        Public Overloads Overrides Function ToString() As String
             Return _IDModules.ToString
         End Function
 

@@ -118,7 +118,7 @@ Namespace Transport
         ''' <summary>
         ''' Returns only the ID, so a record with ID 7 prints as "7".
         ''' </summary>
-        Overloads Function ToString() As String
+        Overloads Overrides Function ToString() As String
             Return _IDPageChains.ToString
         End Function
 

@@ -103,7 +103,7 @@ Public Class SearchPage
   End Sub
 
   ' Overrides
-  Public Overloads Function ToString() As String
+  Public Overloads Overrides Function ToString() As String
       ' The text form of the record is just its ID, for example "42".
       Return _IDSearchPage.ToString
   End Function

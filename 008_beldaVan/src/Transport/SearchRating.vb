@@ -90,7 +90,7 @@ Namespace Transport
 		''' <summary>
 		''' Returns only the ID, so lists that show ToString display the ID number.
 		''' </summary>
-		Public Overloads Function ToString() As String
+		Public Overloads Overrides Function ToString() As String
 			Return _IDSearchRating.ToString
 		End Function
 

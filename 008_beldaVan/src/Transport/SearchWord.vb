@@ -80,7 +80,7 @@ Namespace Transport
             Validate()
         End Sub
 
-        Public Overloads Function ToString() As String
+        Public Overloads Overrides Function ToString() As String
             ' Returns only the id as text, for example "42" for id 42.
             Return _IDSearchWord.ToString
         End Function

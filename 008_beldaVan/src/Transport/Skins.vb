@@ -154,10 +154,9 @@ Namespace Transport
         End Sub
 
         ''' <summary>
-        ''' Returns the id as text; for example, id 42 gives "42". This is declared with Overloads,
-        ''' not Overrides, so only calls made through a Skins reference reach it.
+        ''' Returns the id as text; for example, id 42 gives "42", also through an Object reference.
         ''' </summary>
-        Overloads Function ToString() As String
+        Overloads Overrides Function ToString() As String
 
             Return _IDSkins.ToString
 

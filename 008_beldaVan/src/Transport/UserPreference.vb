@@ -70,7 +70,7 @@ Namespace Transport
 		''' <summary>
 		''' Returns the ID as text, the same value ToString(provider) gives.
 		''' </summary>
-		Public Function ToString() As String
+		Public Overrides Function ToString() As String
 			Return _IDUserPreference.ToString
 		End Function
 
@@ -716,7 +716,7 @@ Namespace Transport
     ''' <summary>
     ''' The provider is not used; this formats the ID the same way as ToString().
     ''' </summary>
-    Public Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
+    Public Overloads Function ToString(ByVal provider As System.IFormatProvider) As String Implements System.IConvertible.ToString
         Return Convert.ToString(_IDUserPreference)
     End Function
 
