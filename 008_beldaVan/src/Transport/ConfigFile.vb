@@ -772,9 +772,8 @@ Public Class ConfigFile
     End Function
 
     Public Overloads Function ToPreviewBag(ByRef dsConfigFile As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As beldaVan.Core.Support.PropertyBag
-        ' For a null dataset the layout comes from CreatePropertyBag, not from the read-only
-        ' preview layout built below.
-        If dsConfigFile Is Nothing Then Return CreatePropertyBag(Nothing)
+        ' For a null dataset the read-only preview layout is returned without values.
+        If dsConfigFile Is Nothing Then Return CreatePreviewBag(Nothing)
 
         Dim Succeeded As Boolean = True
         Try

@@ -632,9 +632,8 @@ Namespace Transport
 		''' <returns>The property bag represented by the dataset or nothing if error/returns>
 		''' <remarks>The Default Property returned is IDConfigSP</remarks>
 		Function ToPreviewBag(ByRef dsConfigSP As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
-			' A missing dataset gives an empty bag from CreatePropertyBag, not CreatePreviewBag,
-			' so IsReadOnly is not set on it.
-			If dsConfigSP Is Nothing Then Return CreatePropertyBag(ToPreviewBag)
+			' A missing dataset gives an empty read-only bag from CreatePreviewBag.
+			If dsConfigSP Is Nothing Then Return CreatePreviewBag(ToPreviewBag)
 			Dim tablerow As DataRowView
 			Dim bSuccess As Boolean = True
 			Try

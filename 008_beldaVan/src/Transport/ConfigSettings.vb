@@ -700,9 +700,8 @@ Namespace Transport
 
         Public Overloads Function ToPreviewBag(ByRef dsConfigSettings As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As beldaVan.Core.Support.PropertyBag
             Dim aBag As beldaVan.Core.Support.PropertyBag
-            ' A Nothing dataset returns an empty bag built by CreatePropertyBag, which does not
-            ' set IsReadOnly on the bag.
-            If dsConfigSettings Is Nothing Then Return CreatePropertyBag(aBag)
+            ' A Nothing dataset returns an empty read-only bag built by CreatePreviewBag.
+            If dsConfigSettings Is Nothing Then Return CreatePreviewBag(aBag)
             Dim bolTransfered As Boolean = True
             Try
                 ' The True argument makes the whole preview bag read-only.

@@ -539,9 +539,8 @@ Namespace Transport
         End Function
 
         Public Function ToPreviewBag(ByRef dsLanguage As DataSet, Optional ByVal RowIndex As Int32 = 0, Optional ByVal TableIndex As Int32 = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As beldaVan.Core.Support.PropertyBag
-            ' A missing DataSet yields an empty editable bag from CreatePropertyBag, not a
-            ' read-only preview bag.
-            If dsLanguage Is Nothing Then Return CreatePropertyBag(Nothing)
+            ' A missing DataSet yields an empty read-only preview bag.
+            If dsLanguage Is Nothing Then Return CreatePreviewBag(Nothing)
             Dim Success As Boolean = True
             Dim objRow As DataRowView
             Try

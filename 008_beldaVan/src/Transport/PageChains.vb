@@ -581,7 +581,7 @@ Namespace Transport
             '''' 
             '''' Return a property bag representing a dataview, with an optional row index
             ''''
-            If dsPageChains Is Nothing Then Return CreatePropertyBag(Nothing)
+            If dsPageChains Is Nothing Then Return CreatePreviewBag(Nothing)
 
             Dim blnRetVal As Boolean = True
 

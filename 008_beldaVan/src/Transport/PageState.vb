@@ -612,7 +612,7 @@ Public Class PageState
         Dim drvMember As DataRowView
         Dim pbBag As PropertyBag
 
-        If dsPageState Is Nothing Then Return CreatePropertyBag(pbBag, Nothing, Nothing)
+        If dsPageState Is Nothing Then Return CreatePreviewBag(pbBag, True, Nothing, Nothing)
         Dim Success As Boolean = True
         Try
             If CreatePreviewBag(pbBag, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing

@@ -628,7 +628,7 @@ Namespace Transport
         Public Function ToPreviewBag(ByRef dsReviewer As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As PropertyBag
 
             Dim pbBag As PropertyBag
-            If dsReviewer Is Nothing Then Return CreatePropertyBag(pbBag, Nothing, Nothing)
+            If dsReviewer Is Nothing Then Return CreatePreviewBag(pbBag, True, Nothing, Nothing)
 
             Dim blnReturn As Boolean = True
 

@@ -494,7 +494,7 @@ Public Class SearchPage
   End Function
 
   Public Function ToPreviewBag(ByRef dsSearchPage As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As beldaVan.Core.Support.PropertyBag
-    If dsSearchPage Is Nothing Then Return CreatePropertyBag(ToPreviewBag, Nothing, Nothing)
+    If dsSearchPage Is Nothing Then Return CreatePreviewBag(ToPreviewBag, True, Nothing, Nothing)
     Dim blnReturn As Boolean = True
     Try
       Dim drv As DataRowView

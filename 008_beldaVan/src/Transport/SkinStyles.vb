@@ -476,9 +476,9 @@ Namespace Transport
         '*  Returns: PropertyBag
         '*************************************************************************
         Public Function ToPreviewBag(ByRef dsSkinStyles As DataSet, Optional ByVal RowIndex As Integer = 0, Optional ByVal TableIndex As Integer = 0, Optional ByVal DefaultProperty As String = Nothing, Optional ByVal DisplayProperty As String = Nothing) As support.propertyBag
-            ' A null dataset gives a bag from CreatePropertyBag with default settings, not
-            ' Nothing.
-            If dsSkinStyles Is Nothing Then Return CreatePropertyBag(Nothing, Nothing)
+            ' A null dataset gives a read-only bag from CreatePreviewBag with default settings,
+            ' not Nothing.
+            If dsSkinStyles Is Nothing Then Return CreatePreviewBag(Nothing, True, Nothing)
             Dim ret As Boolean = True
             Dim pbBag As support.PropertyBag
             Try

@@ -419,9 +419,9 @@ Namespace Transport
             Dim dvUserRoles As DataView
             Dim bRtn As Boolean
             Dim drView As DataRowView
-            ' A Nothing dataset returns a bag from CreatePropertyBag, with no values and without
-            ' DefaultProperty or DisplayProperty. IsReadOnly is not set on that bag here.
-            If dsUserRoles Is Nothing Then Return CreatePropertyBag(pbBag)
+            ' A Nothing dataset returns a read-only bag from CreatePreviewBag, with no values and
+            ' without DefaultProperty or DisplayProperty.
+            If dsUserRoles Is Nothing Then Return CreatePreviewBag(pbBag)
             bRtn = True
             Try
                 If CreatePreviewBag(pbBag, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
