@@ -503,7 +503,7 @@ Public Class ExcelObject
         Dim columnSizes As New KeyedList
         Dim excelConnection As OleDbConnection
         Try
-            If Not Worksheets.ContainsKey(SheetName) Then
+            If Not Worksheets.ContainsKey(SheetName) AndAlso Not Worksheets.ContainsKey(SheetName & "$") Then
                 If Not AddSheet(SheetName, reader.Columns) Then Return False
             End If
 
