@@ -1367,7 +1367,7 @@ GotFail:        'Failure
                         If _ActiveElement.IsStart Then
                             Utilities.RemoveCache("Config:0")
                         End If
-                        _IsValid = LoadPageDS(ElementsID, PortalID, TabID)
+                        _IsValid = LoadPageDS(ElementsID, PortalID, TabID) AndAlso _IsValid
                     Else
                         ExceptionManager.Publish(New Exception("Build start page failed"))
                         _IsValid = False
@@ -1434,9 +1434,9 @@ EndBack:
                                 _IsValid = False
                                 dro.Close()
                             Else
-                                dro.Close()
+                                If Not dro Is Nothing Then dro.Close()
                                 If buildStartPage(TabID, ElementsID, PortalID) Then
-                                    _IsValid = LoadPageDS(ElementsID, PortalID, TabID)
+                                    _IsValid = LoadPageDS(ElementsID, PortalID, TabID) AndAlso _IsValid
                                 Else
                                     ExceptionManager.Publish(New Exception("Build start page failed"))
                                     _IsValid = False
@@ -1505,7 +1505,7 @@ GetOut:
                     Else
                         If Not dro Is Nothing Then dro.Close()
                         If buildStartPage(TabID, ElementsID, PortalID) Then
-                            _IsValid = LoadPageDS(ElementsID, PortalID, TabID)
+                            _IsValid = LoadPageDS(ElementsID, PortalID, TabID) AndAlso _IsValid
                         Else
                             ExceptionManager.Publish(New Exception("Build start page failed"))
                             _IsValid = False
