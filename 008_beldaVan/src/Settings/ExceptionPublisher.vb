@@ -178,10 +178,12 @@ Namespace Settings
                         End If
 
                         Try
-                            ' A missing or unparsable file leaves XMLF empty. A new root is then
-                            ' started, and Save writes a document holding only this entry.
+                            ' A missing file leaves XMLF empty. A new root is then started, and
+                            ' Save writes a document holding only this entry. An existing file
+                            ' that cannot be loaded skips this entry and is left as it is.
                             XMLF.Load(dPath)
                         Catch ex As Exception
+                            If File.Exists(dPath) Then Throw
                         End Try
 
                         ' Insert to the XmlFile
