@@ -50,11 +50,11 @@ Public Class ExceptionXMLPublisher
             End If
 
             Try
-                ' A missing or unreadable file leaves an empty document, and the save below then
-                ' writes a new file in its place.
+                ' A missing file leaves an empty document, and the save below then writes a new
+                ' file. An existing file that cannot be loaded skips this entry and is kept.
                 objXML.Load(m_LogName)
             Catch ex As Exception
-
+                If File.Exists(m_LogName) Then Throw
             End Try
 
             Node = objXML.SelectSingleNode("//root")
