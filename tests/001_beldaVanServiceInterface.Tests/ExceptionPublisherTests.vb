@@ -66,3 +66,24 @@ Public Class ExceptionPublisherTests
     End Sub
 
 End Class
+
+' The XML publisher of the same section: it appends each exception to its day's XML log.
+Public Class ExceptionXMLPublisherTests
+
+    <Fact>
+    Public Sub LogFileThatCannotBeLoadedIsNotOverwritten()
+        Dim logFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        File.WriteAllText(logFile, "<root><admin>earlier</admin>")
+        Dim settings As New NameValueCollection
+        settings("fileName") = logFile
+        Dim info As New Xml.XmlDocument
+        info.LoadXml("<ExceptionInformation />")
+        Try
+            Call New ExceptionXMLPublisher().Publish(info, settings)
+            Assert.Equal("<root><admin>earlier</admin>", File.ReadAllText(logFile))
+        Finally
+            File.Delete(logFile)
+        End Try
+    End Sub
+
+End Class

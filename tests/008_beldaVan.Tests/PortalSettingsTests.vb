@@ -61,6 +61,15 @@ Public Class PortalSettingsTests
         Assert.Equal("0", CStr(other.Items("System.PortalID")))
     End Sub
 
+    <Fact>
+    Public Sub SiteRedirectFlagIsReadAsWritten()
+        Dim hubs As New XmlDocument
+        hubs.LoadXml(SettingsXml.Replace("<shop ", "<shop redirect=""True"" ").Replace("<default ", "<default redirect=""False"" "))
+        HttpRuntime.Cache.Insert("XMLSettings", hubs)
+        Assert.True(CBool(Resolve("shop").Items("Start.Redirect")))
+        Assert.False(CBool(Resolve("elsewhere").Items("Start.Redirect")))
+    End Sub
+
     ''' <summary>An object set for the request is read back by its own type, as each control asks for the page helper.</summary>
     <Fact>
     Public Sub ReadObjectFindsWhatSetObjectStored()

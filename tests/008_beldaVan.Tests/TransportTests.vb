@@ -89,4 +89,12 @@ Public Class TransportTests
         Assert.Equal(9, elements(0).IDElements)
     End Sub
 
+    <Fact>
+    Public Sub PropertyChangedHandlerCanRefuseAChange()
+        Dim r As Reviewer = NewReviewer()
+        AddHandler r.PropertyChanged, Sub(sender As Object, e As TransportPropertyEventArgs) e.Cancel = True
+        r.Notes = "changed"
+        Assert.Equal("checked", r.Notes)
+    End Sub
+
 End Class
