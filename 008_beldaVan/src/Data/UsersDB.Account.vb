@@ -628,7 +628,6 @@ Partial Public Class UsersDB
         Dim isSuccess As Boolean = True
 
         Try
-            userSignature = System.Net.WebUtility.HtmlEncode(userSignature)
             userSignature = Regex.Replace(userSignature, GetCaseInsensitiveSearch("<script"), "&lt;script")
             userSignature = Regex.Replace(userSignature, GetCaseInsensitiveSearch("</script>"), "&lt;/script&gt;")
 
