@@ -505,8 +505,8 @@ Partial Public Class PortalDB
             End If
 
         Catch ex As Exception
-            If Not dr Is Nothing Then dr.Close()
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
+            If Not dr Is Nothing Then dr.Close()
         End Try
 
         Return objUpdateLog

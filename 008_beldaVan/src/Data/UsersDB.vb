@@ -344,12 +344,12 @@ Namespace Data
                 End If
                 If Not results Is Nothing Then results.Close()
             Catch ex As Exception
-                If Not results Is Nothing Then results.Close()
                 If ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
                     Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
                 End If
+                If Not results Is Nothing Then results.Close()
             End Try
             Return result
 		End Function
