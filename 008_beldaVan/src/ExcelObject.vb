@@ -530,7 +530,7 @@ Public Class ExcelObject
                 strName = column.ColumnName
                 ' MaxLength decides between the ntext mapping and the type-name mapping, as
                 ' ColumnSize does in AppendReader.
-                If column.MaxLength <= 255 Then
+                If column.MaxLength >= 0 AndAlso column.MaxLength <= 255 Then
                     fieldOrder.Add(strName, DirectCast(column.DataType, System.Type).Name.ToLower)
                 Else
                     fieldOrder.Add(strName, "ntext")
