@@ -893,7 +893,7 @@ Namespace Settings
                                         ' The referrer's query has "&" replaced by "#" so it
                                         ' survives as one parameter value, and is then
                                         ' URL-encoded. For example, "?a=1&b=2" becomes
-                                        ' "?a=1#b=2".
+                                        ' "?a=1#b=2" before encoding.
                                         Response.Redirect(Utilities.BuildLink(Context.Items("Common.MissingPage"), "MissingID=" & elementID & "&PrevQuery=" & Server.UrlEncode(theSendPage.Replace("&", "#")), False, False))
                                         Exit Sub
                                     End If
