@@ -66,8 +66,12 @@ Public Class PortalSettingsTests
         Dim hubs As New XmlDocument
         hubs.LoadXml(SettingsXml.Replace("<shop ", "<shop redirect=""True"" ").Replace("<default ", "<default redirect=""False"" "))
         HttpRuntime.Cache.Insert("XMLSettings", hubs)
-        Assert.True(CBool(Resolve("shop").Items("Start.Redirect")))
-        Assert.False(CBool(Resolve("elsewhere").Items("Start.Redirect")))
+        Try
+            Assert.True(CBool(Resolve("shop").Items("Start.Redirect")))
+            Assert.False(CBool(Resolve("elsewhere").Items("Start.Redirect")))
+        Finally
+            HttpRuntime.Cache.Remove("XMLSettings")
+        End Try
     End Sub
 
     ''' <summary>An object set for the request is read back by its own type, as each control asks for the page helper.</summary>
