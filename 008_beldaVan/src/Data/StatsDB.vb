@@ -102,7 +102,8 @@ Namespace Data
             objCommand.Parameters.Add(s_UsersCount)
 
             objConnection.Open()
-            ' With CloseConnection, the connection closes only when the caller closes this reader.
+            ' With CloseConnection, the connection closes when the caller closes this reader, or
+            ' below if ExecuteReader fails.
             ' The caller owns the reader and must close it. The @UsersCount output value can be
             ' read only after the reader has been closed, not while rows are still being read.
             Dim dr As SqlDataReader
@@ -496,8 +497,8 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' This method has no handler, so database errors reach the caller. On success the caller
-        ''' owns the reader and must close it to free the connection.
+        ''' Database errors reach the caller, after a failing ExecuteReader has closed the connection.
+        ''' On success the caller owns the reader and must close it to free the connection.
         ''' </summary>
         Public Function GetPageHistorySR(Optional ByVal UsersID As Integer = -1, Optional ByVal PortalID As Integer = -1, Optional ByVal ShowAll As Boolean = False) As SqlDataReader
             Dim objConnection As New SqlConnection(ConnectionString)
@@ -558,8 +559,8 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' The caller must close the returned reader, which also closes the connection. Errors are
-        ''' not caught here.
+        ''' The caller must close the returned reader, which also closes the connection. Errors reach
+        ''' the caller; a failing ExecuteReader closes the connection first.
         ''' </summary>
         Public Function GetSinglePageHistory(ByVal IDPageHistory As Int32) As SqlDataReader
             Dim objConnection As New SqlConnection(ConnectionString)
@@ -1109,8 +1110,8 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' The caller must close the returned reader, which also closes the connection. Errors are
-        ''' not caught here.
+        ''' The caller must close the returned reader, which also closes the connection. Errors reach
+        ''' the caller; a failing ExecuteReader closes the connection first.
         ''' </summary>
         Public Function GetPageCountsSR(ByVal ElementsID As Integer) As SqlDataReader
             Dim objConnection As New SqlConnection(ConnectionString)
@@ -1146,8 +1147,8 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' The caller must close the returned reader, which also closes the connection. Errors are
-        ''' not caught here.
+        ''' The caller must close the returned reader, which also closes the connection. Errors reach
+        ''' the caller; a failing ExecuteReader closes the connection first.
         ''' </summary>
         Public Function GetSinglePageCounts(ByVal IDPageCounts As Int32) As SqlDataReader
             Dim objConnection As New SqlConnection(ConnectionString)
@@ -1597,8 +1598,8 @@ Namespace Data
         End Function
 
         ''' <summary>
-        ''' The caller must close the returned reader, which also closes the connection. Errors are
-        ''' not caught here.
+        ''' The caller must close the returned reader, which also closes the connection. Errors reach
+        ''' the caller; a failing ExecuteReader closes the connection first.
         ''' </summary>
         Public Function GetSingleSectionCounts(ByVal IDSectionCounts As Int32) As SqlDataReader
             Dim objConnection As New SqlConnection(ConnectionString)
