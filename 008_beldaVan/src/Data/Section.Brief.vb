@@ -199,8 +199,8 @@ Partial Public Class Section
                 End If
             Loop While reader.NextResult()
         Catch ex As Exception
-            ' On failure the error is published and a RowsAffected row is built in place of the
-            ' result, so the caller gets a DataSet rather than the exception.
+            ' On failure the error is published and a RowsAffected table is added after any tables
+            ' already read, so the caller gets a DataSet rather than the exception.
             ExceptionManager.Publish(ex)
             dt = New DataTable
             Dim column As New DataColumn("RowsAffected")
