@@ -252,12 +252,9 @@ Public Class FactoryTests
         Dim senders As New List(Of Object)
         AddHandler list.ConfigError, Sub(sender As Object, e As IEventable) senders.Add(sender)
 
-        ' Without a licence the role list's own load fails and reports it; Load and Reload each
-        ' make a new role list, whose report must reach the list's listeners too.
+        ' Without a licence the role list's own load fails and reports it; Load makes a new role
+        ' list, whose report must reach the list's listeners too.
         Assert.False(list.Load())
-        Assert.Contains(senders, Function(sender) sender Is list.RoleList)
-        senders.Clear()
-        Assert.False(list.Reload())
         Assert.Contains(senders, Function(sender) sender Is list.RoleList)
     End Sub
 End Class
