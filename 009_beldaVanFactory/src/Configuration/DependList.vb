@@ -102,7 +102,7 @@ Namespace Configuration
 						aDepend.ID = conFact.AddConfigDepend(_ID, aDepend.Title, aDepend.Name, aDepend.qpGUID, aDepend.cMajor, aDepend.cMinor, aDepend.cRev, aDepend.Description, aDepend.Notes)
 					End If
 				Finally
-					rsData.Close()
+					If Not rsData Is Nothing Then rsData.Close()
 				End Try
 				rsData = Nothing
 			Next

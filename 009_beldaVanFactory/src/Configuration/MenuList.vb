@@ -114,7 +114,7 @@ Namespace Configuration
                             tmpMenu.ID = ConfigDB.AddConfigMenu(_ID, tmpMenu.PortalID, tmpMenu.Title, tmpMenu.Name, tmpMenu.GroupName, tmpMenu.imgMenu, tmpMenu.urlMenu, tmpMenu.UserDataString, tmpMenu.Description, tmpMenu.Release, tmpMenu.ConfigFileID)
                         End If
                     Finally
-                        rdConfigMenu.Close()
+                        If Not rdConfigMenu Is Nothing Then rdConfigMenu.Close()
                     End Try
                     rdConfigMenu = Nothing
                 Next

@@ -399,7 +399,7 @@ Namespace Configuration
                             emModuleDef.ConfigID, emModuleDef.Description, emModuleDef.MasterDefID, emModuleDef.WhereField, emModuleDef.FromField, False, 0, 0, -1, emModuleDef.mdGUID, emModuleDef.RequirePack, emModuleDef.ConfigTablesID, emModuleDef.defType, emModuleDef.ReleaseVal)
                     End If
                 Finally
-                    mdrModuleDef.Close()
+                    If Not mdrModuleDef Is Nothing Then mdrModuleDef.Close()
                 End Try
                 dbModules = Nothing
                 Return True

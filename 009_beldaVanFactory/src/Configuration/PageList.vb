@@ -142,7 +142,7 @@ Namespace Configuration
                         aPage.ID = DB.AddConfigPages(_ID, aPage.Title, aPage.Name, aPage.Description, aPage.tabIndex, aPage.TabID, aPage.ElementsID, aPage.ModuleDefID, aPage.Release, aPage.IsValid)
                     End If
                 Finally
-                    dsTemp.Close()
+                    If Not dsTemp Is Nothing Then dsTemp.Close()
                 End Try
             Next aPage
             Return retValue
