@@ -959,7 +959,8 @@ Namespace Configuration
                     New DbaseEventArgs("SyncTables", EventArgType.Message, EventLogEntryType.Error, ex.Message, ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(ex.InnerException)))
                 Return False
             End Try
-            ' True unless an exception stopped the sync. Other failures inside are only reported through ConfigError.
+            ' True unless an exception stopped the sync. Other failures inside are only reported
+            ' through ConfigError.
             Return True
         End Function
         ''' <summary>
