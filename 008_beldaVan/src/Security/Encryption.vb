@@ -36,10 +36,6 @@ Public Class Encryption
                 n = decryptStream.Read(bytes, total, bytes.Length - total)
             End While
 
-        Catch ex As Exception
-
-            Throw
-
         Finally
 
             memoryStream.Close()
@@ -47,11 +43,7 @@ Public Class Encryption
 
         End Try
 
-        Dim chars As New StringBuilder
-
-        chars.Append(Encoding.UTF8.GetString(bytes, 0, total))
-
-        Return chars.ToString
+        Return Encoding.UTF8.GetString(bytes, 0, total)
 
     End Function
 
@@ -124,9 +116,7 @@ Public Class Encryption
         Dim cs As New CryptoStream(ms, des.CreateDecryptor, CryptoStreamMode.Write)
         cs.Write(byteInput, 0, byteInput.Length)
         cs.FlushFinalBlock()
-        Dim ret As New System.Text.StringBuilder
-        ret.Append(Encoding.UTF8.GetString(ms.ToArray))
-        Return ret.ToString
+        Return Encoding.UTF8.GetString(ms.ToArray)
     End Function ' Decrypt fn
 
 
