@@ -1240,12 +1240,7 @@ Namespace Configuration
                 aRoot = _xmlPack.CreateElement("root")
                 _xmlPack.AppendChild(aRoot)
             End If
-            Dim aNode As System.Xml.XmlElement = CType(aRoot.SelectSingleNode(aName), System.Xml.XmlElement)
-            If aNode Is Nothing Then
-                aNode = _xmlPack.CreateElement(aName)
-                aRoot.AppendChild(aNode)
-            End If
-            Return aNode
+            Return CType(aRoot.AppendChild(_xmlPack.CreateElement(aName)), System.Xml.XmlElement)
         End Function
 
         Private Function StorePages(ByRef aConfig As Configuration) As Boolean
