@@ -131,18 +131,21 @@ Namespace Configuration
                 If Me.Remove(tRoleCode) Then
                     Dim aData As New Data.UsersDB(_ConnectionString)
                     Dim dr As SqlClient.SqlDataReader = aData.GetAllRolesSR
+                    Try
                     If dr.HasRows Then
                         Do While dr.Read
-                            ' Every row from GetAllRolesSR with this RoleCode is deleted; there is
-                            ' no PortalID check here.
-                            If dr.Item("RoleCode") = tRoleCode Then
+                            ' Only rows from GetAllRolesSR with this RoleCode under this list's
+                            ' portal are deleted.
+                            If dr.Item("RoleCode") = tRoleCode AndAlso dr.Item("PortalID") = _ID Then
                                 aData.DeleteRoles(dr.Item("IDRoles"))
                             End If
                         Loop
                     End If
-                    dr.Close()
+                    Finally
+                        dr.Close()
+                    End Try
                     If Not aRole Is Nothing Then
-                        Node.Items.Remove(aRole.Node)
+                        If Not Node Is Nothing Then Node.Items.Remove(aRole.Node)
                         RemoveHandler aRole.RoleError, AddressOf SendRoleListError
                         RemoveHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                     End If
@@ -168,7 +171,7 @@ Namespace Configuration
                         If Me.Remove(aRole.RoleCode) Then
                             Dim aModule As New Data.UsersDB(_ConnectionString)
                             aModule.DeleteRoles(aRole.ID)
-                            Node.Items.Remove(aRole.Node)
+                            If Not Node Is Nothing Then Node.Items.Remove(aRole.Node)
                             RemoveHandler aRole.RoleError, AddressOf SendRoleListError
                             RemoveHandler aRole.VerboseEvent, AddressOf SendRoleListVerbose
                         Else
@@ -199,6 +202,7 @@ Namespace Configuration
                     ' A role with no database row is inserted, and its new ID is written back, so
                     ' a second Save updates it instead of inserting again.
                     Dim dr As SqlClient.SqlDataReader = aData.GetSingleRoles(aRole.ID, -1)
+                    Try
                     If dr.Read Then
                         ' Release goes through CInt, where VB turns True into -1, so Math.Abs
                         ' stores 1 for True and 0 for False.
@@ -206,15 +210,18 @@ Namespace Configuration
                     Else
                         aRole.ID = aData.AddRoles(aRole.RoleCode, aRole.RoleName, aRole.PortalID, aRole.Description, aRole.BlockAccess, Math.Abs(CInt(aRole.Release)), aRole.IgnoreStats, aRole.IsPublic, aRole.RequestText, aRole.AuthorizedRoles)
                     End If
-                    dr.Close()
+                    Finally
+                        dr.Close()
+                    End Try
                 Next
             Catch er As Exception
                 ExceptionManagement.ExceptionManager.Publish(er)
                 RaiseEvent RoleListError(Me, New DbaseEventArgs("Save", tMessage:="Unable to load sp list", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                flgSuccess = False
                 Err.Clear()
             End Try
-            ' flgSuccess is never cleared here, so Save returns True even after a caught
-            ' exception. Failures reach callers only through RoleListError.
+            ' flgSuccess is cleared by a caught exception, so Save returns False after a failed
+            ' save. Details reach callers through RoleListError.
             Return flgSuccess
         End Function
         Public Function SaveRole(ByVal aRoleCode As String) As Boolean
