@@ -93,9 +93,10 @@ Public Class SP
         ' finds no row.
         ResetCollection()
 
+        Dim drSingleItem As SqlDataReader = Nothing
         Try
             Dim conConfiguration As beldaVan.Data.ConfigDB = New beldaVan.Data.ConfigDB(_ConnectionString)
-            Dim drSingleItem As SqlDataReader = conConfiguration.GetSingleConfigSP(ConfigSPID)
+            drSingleItem = conConfiguration.GetSingleConfigSP(ConfigSPID)
             ' When no row matches, the reader is closed and the function ends without a Return, so
             ' it yields False and raises no SPError.
             If drSingleItem.Read = True Then
@@ -151,6 +152,9 @@ Public Class SP
         Catch eErr As Exception
             ExceptionManager.Publish(eErr)
             RaiseEvent SPError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load stored procedure", eErr.Message & eErr.StackTrace & vbCrLf & beldaVan.Core.Support.Utilities.ReturnInnerException(eErr.InnerException)))
+            If Not drSingleItem Is Nothing Then
+                drSingleItem.Close()
+            End If
             Err.Clear()
         End Try
 
