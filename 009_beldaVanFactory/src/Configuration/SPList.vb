@@ -89,15 +89,18 @@ Public Class SPList
             ' An SP whose ID has no row in the database is inserted and gets the new ID; an
             ' existing row is updated and assigned to this list's config ID.
             LookupData = ConnectionControl.GetSingleConfigSP(SP.ID)
-            If LookupData.Read Then
-                ConnectionControl.UpdateConfigSP(SP.ID, _ID, SP.Title, SP.Name, SP.SPType, SP.Major, SP.Minor, SP.Description, SP.Body)
-            Else
-                SP.ID = ConnectionControl.AddConfigSP(_ID, SP.Title, SP.Name, SP.SPType, SP.Major, SP.Minor, SP.Description, SP.Body)
-            End If
-            LookupData.Close()
+            Try
+                If LookupData.Read Then
+                    ConnectionControl.UpdateConfigSP(SP.ID, _ID, SP.Title, SP.Name, SP.SPType, SP.Major, SP.Minor, SP.Description, SP.Body)
+                Else
+                    SP.ID = ConnectionControl.AddConfigSP(_ID, SP.Title, SP.Name, SP.SPType, SP.Major, SP.Minor, SP.Description, SP.Body)
+                End If
+            Finally
+                LookupData.Close()
+            End Try
 
         Next
-        ' Always True once the connection string is set; there is no Try here, so database
+        ' Always True once the connection string is set; there is no Catch here, so database
         ' exceptions reach the caller.
         Return bRet
     End Function
@@ -290,6 +293,8 @@ Public Class SPList
             ' Names are the collection keys, so a second SP with the same name is refused.
             If IsExist(aSP.Name) Then
                 RaiseEvent SPListError(Me, New DbaseEventArgs("AddSP", EventArgType.Message, EventLogEntryType.Error, "SP already exists", ""))
+                RemoveHandler aSP.SPError, AddressOf SendSPListError
+                RemoveHandler aSP.VerboseEvent, AddressOf SendSPListVerbose
                 Return False
             End If
             If SaveTheSP = True Then
@@ -330,12 +335,15 @@ Public Class SPList
             Dim ConnectionControl As New ConfigDB(_ConnectionString)
             ' Same update-or-insert rule as Save, for one procedure.
             Dim LookupData As SqlDataReader = ConnectionControl.GetSingleConfigSP(aSP.ID)
-            If LookupData.Read Then
-                ConnectionControl.UpdateConfigSP(aSP.ID, _ID, aSP.Title, aSP.Name, aSP.SPType, aSP.Major, aSP.Minor, aSP.Description, aSP.Body)
-            Else
-                aSP.ID = ConnectionControl.AddConfigSP(_ID, aSP.Title, aSP.Name, aSP.SPType, aSP.Major, aSP.Minor, aSP.Description, aSP.Body)
-            End If
-            LookupData.Close()
+            Try
+                If LookupData.Read Then
+                    ConnectionControl.UpdateConfigSP(aSP.ID, _ID, aSP.Title, aSP.Name, aSP.SPType, aSP.Major, aSP.Minor, aSP.Description, aSP.Body)
+                Else
+                    aSP.ID = ConnectionControl.AddConfigSP(_ID, aSP.Title, aSP.Name, aSP.SPType, aSP.Major, aSP.Minor, aSP.Description, aSP.Body)
+                End If
+            Finally
+                LookupData.Close()
+            End Try
         Catch ex As Exception
             ExceptionManager.Publish(ex)
             RaiseEvent SPListError(Me, New DbaseEventArgs("SaveSP", EventArgType.Message, EventLogEntryType.Error, "Unable to load sp", ex.Message & ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(ex.InnerException)))
