@@ -108,18 +108,21 @@ Namespace Configuration
             For Each asection As Section In Me
                 ''save section
                 Dim sdr As SqlClient.SqlDataReader = dBase.GetSingleConfigSections(asection.ID)
+                Try
                 If sdr.Read Then
                   ' The arguments are positional, so their order must match the parameter list of
                   ' UpdateConfigSections.
-                  dBase.UpdateConfigSections(asection.ID, Me._ID, asection.Title, asection.Name,asection.Code, asection.EnumValue, asection.ConfigLink, asection.TitleField, asection.DescField, asection.FromField, asection.OrderBy, asection.PortalField, asection.IDField, asection.Release, asection.UseCTabIndex, asection.UseCTabID, asection.UseStartDir, asection.DefaultIcon, asection.Description, asection.GlobalType, asection.RecordStats, asection.SearchField, asection.TreeField, asection.ListField, asection.DateField, asection.ImageField, asection.CacheData, asection.AuthField, asection.PrintSrc, asection.ConfigTablesID, asection.PanelSrc, asection.XMLSrc, asection.ReleaseVal, asection.EditLink)
+                  dBase.UpdateConfigSections(asection.ID, Me._ID, asection.Title, asection.Name,asection.Code, asection.EnumValue, asection.ConfigLink, asection.TitleField, asection.SearchField, asection.DescField, asection.FromField, asection.OrderBy, asection.PortalField, asection.IDField, asection.Release, asection.UseCTabIndex, asection.UseCTabID, asection.UseStartDir, asection.DefaultIcon, asection.Description, asection.GlobalType, asection.RecordStats, asection.TreeField, asection.ListField, asection.DateField, asection.ImageField, asection.CacheData, asection.AuthField, asection.PrintSrc, asection.ConfigTablesID, asection.PanelSrc, asection.XMLSrc, asection.ReleaseVal, asection.EditLink)
 
                 Else
                     ' The new ID is written back so that the next Save updates this row and does
                     ' not insert it again.
-                    asection.ID = (dBase.AddConfigSections(Me._ID, asection.Title, asection.Name,asection.Code, asection.EnumValue, asection.ConfigLink, asection.TitleField, asection.DescField, asection.FromField, asection.OrderBy, asection.PortalField, asection.IDField, asection.Release, asection.UseCTabIndex, asection.UseCTabID, asection.UseStartDir, asection.DefaultIcon, asection.Description, asection.GlobalType, asection.RecordStats, asection.SearchField, asection.TreeField, asection.ListField, asection.DateField, asection.ImageField, asection.CacheData, asection.AuthField, asection.PrintSrc, asection.ConfigTablesID, asection.PanelSrc, asection.XMLSrc, asection.ReleaseVal, asection.EditLink))
+                    asection.ID = (dBase.AddConfigSections(Me._ID, asection.Title, asection.Name,asection.Code, asection.EnumValue, asection.ConfigLink, asection.TitleField, asection.SearchField, asection.DescField, asection.FromField, asection.OrderBy, asection.PortalField, asection.IDField, asection.Release, asection.UseCTabIndex, asection.UseCTabID, asection.UseStartDir, asection.DefaultIcon, asection.Description, asection.GlobalType, asection.RecordStats, asection.TreeField, asection.ListField, asection.DateField, asection.ImageField, asection.CacheData, asection.AuthField, asection.PrintSrc, asection.ConfigTablesID, asection.PanelSrc, asection.XMLSrc, asection.ReleaseVal, asection.EditLink))
                 End If
+                Finally
                 sdr.Close()
                 sdr = Nothing
+                End Try
 
             Next
             Return aResult
