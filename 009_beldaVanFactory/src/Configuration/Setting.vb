@@ -144,6 +144,7 @@ Namespace Configuration
                 ExceptionManager.Publish(ex)
                 RaiseEvent SettingError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load setting", ex.Message & ex.StackTrace & vbNewLine & beldaVan.Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
             Finally
+                If Not oReader Is Nothing AndAlso Not oReader.IsClosed Then oReader.Close()
                 oReader = Nothing
             End Try
         End Function
