@@ -103,8 +103,7 @@ Public Class Site
             Else
                 _SupportsMobile = False
             End If
-            ' Read as InnerText but written back through InnerXml, so the hub id must be valid XML
-            ' content when filled.
+            ' Read and written back as InnerText, so the hub id is kept as plain text.
             _HubID = Me._ndeSite.InnerText
             Return True
 
@@ -136,7 +135,7 @@ Public Class Site
             Me._ndeSite.SetAttribute("tabid", CStr(Me._TabID))
             ' CInt(True) is -1, so Abs gives 1; False gives 0.
             Me._ndeSite.SetAttribute("mobile", CStr(Math.Abs(CInt(Me._SupportsMobile))))
-            Me._ndeSite.InnerXml = _HubID
+            Me._ndeSite.InnerText = _HubID
             Return True
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -167,7 +166,7 @@ Public Class Site
             Me._ndeSite.SetAttribute("elementsid", CStr(Me._ElementsID))
             Me._ndeSite.SetAttribute("tabid", CStr(Me._TabID))
             Me._ndeSite.SetAttribute("mobile", CStr(Math.Abs(CInt(Me._SupportsMobile))))
-            Me._ndeSite.InnerXml = _HubID
+            Me._ndeSite.InnerText = _HubID
             ' Hands the element back so a caller can append a newly created one.
             ndeSite = Me._ndeSite
             Return True
