@@ -56,22 +56,24 @@ Namespace Configuration
                 Return False
             ElseIf _ndeSites Is Nothing And Me.xmlDoc IsNot Nothing Then
                 ' Without a given node, the existing root/Sites element is used; otherwise a new
-                ' Sites element is appended directly to the document.
+                ' Sites element is appended to the document element, and an empty document first
+                ' gets a root element.
                 _ndeSites = xmlDoc.SelectSingleNode("//root/Sites")
                 If _ndeSites Is Nothing Then
                     _ndeSites = xmlDoc.CreateElement("Sites")
-                    xmlDoc.AppendChild(_ndeSites)
+                    If xmlDoc.DocumentElement Is Nothing Then xmlDoc.AppendChild(xmlDoc.CreateElement("root"))
+                    xmlDoc.DocumentElement.AppendChild(_ndeSites)
                 End If
             End If
 
-            ' Parent must be set before loading whenever the parent of the Sites element has a
-            ' name attribute.
-            If CType(_ndeSites.ParentNode, XmlElement).HasAttribute("name") Then Parent.Name = CType(_ndeSites.ParentNode, XmlElement).GetAttribute("name")
+            ' When Parent is set, it takes the name attribute of the parent of the Sites element.
+            If Parent IsNot Nothing AndAlso CType(_ndeSites.ParentNode, XmlElement).HasAttribute("name") Then Parent.Name = CType(_ndeSites.ParentNode, XmlElement).GetAttribute("name")
             Dim aSite As XmlElement
             Dim dbaseA As Site
             If _ndeSites.ChildNodes.Count <> 0 Then
 
                 For Each aSite In _ndeSites.ChildNodes
+                    dbaseA = Nothing
                     Try
                         dbaseA = New Site(aSite)
                         AddHandler dbaseA.SiteError, AddressOf Me.SendSiteError
@@ -88,8 +90,10 @@ Namespace Configuration
                     Catch ex As Exception
                         Publish(ex)
                         RaiseEvent SiteError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load, site: " & aSite.Name, ex.Message & ex.StackTrace & vbNewLine & beldaVan.Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
-                        RemoveHandler dbaseA.SiteError, AddressOf Me.SendSiteError
-                        RemoveHandler dbaseA.VerboseEvent, AddressOf Me.SendSiteVerbose
+                        If dbaseA IsNot Nothing Then
+                            RemoveHandler dbaseA.SiteError, AddressOf Me.SendSiteError
+                            RemoveHandler dbaseA.VerboseEvent, AddressOf Me.SendSiteVerbose
+                        End If
                         Err.Clear()
                     End Try
                 Next
@@ -225,11 +229,12 @@ Namespace Configuration
 
             Dim ndeSite As XmlElement
             Try
-                ' Only portalid and port are written here. The key uses portNumber as given,
-                ' together with whatever SupportsMobile the new Site reports.
+                ' Only portalid, port and mobile are written here. The key uses portNumber as
+                ' given, together with the SupportsMobile the new Site reads back.
                 ndeSite = xmlDoc.CreateElement(webAddress)
                 ndeSite.SetAttribute("portalid", PortalID)
                 ndeSite.SetAttribute("port", portNumber)
+                ndeSite.SetAttribute("mobile", CStr(Math.Abs(CInt(IsMobile))))
                 _ndeSites.AppendChild(ndeSite)
                 dbaseA = New Site(ndeSite)
                 AddHandler dbaseA.SiteError, AddressOf Me.SendSiteError
@@ -239,8 +244,10 @@ Namespace Configuration
             Catch ex As Exception
                 Publish(ex)
                 RaiseEvent SiteError(Me, New DbaseEventArgs("Load", Core.EventArgType.Message, EventLogEntryType.Error, "Unable to load, site: " & webAddress, ex.Message & ex.StackTrace & vbNewLine & beldaVan.Core.Support.Utilities.ReturnInnerException(ex.InnerException)))
-                RemoveHandler dbaseA.SiteError, AddressOf Me.SendSiteError
-                RemoveHandler dbaseA.VerboseEvent, AddressOf Me.SendSiteVerbose
+                If dbaseA IsNot Nothing Then
+                    RemoveHandler dbaseA.SiteError, AddressOf Me.SendSiteError
+                    RemoveHandler dbaseA.VerboseEvent, AddressOf Me.SendSiteVerbose
+                End If
                 Err.Clear()
             End Try
         End Function
