@@ -56,7 +56,7 @@ Public Class Table
 
 #Region " Properties "
     ''' <summary>
-    ''' Reload reads ConfigID from Parent, so Parent must be set before Reload is called.
+    ''' The table list that owns this table.
     ''' </summary>
     <System.ComponentModel.Browsable(False)> _
     Public Parent As TableList
@@ -134,6 +134,7 @@ Public Class Table
             ' The collection is keyed by field name, so removal goes by Name even when the lookup
             ' was by ID.
             Remove(Field.Name)
+            Return True
         Else
             RaiseEvent TableError(Me, New DbaseEventArgs("RemoveField", EventArgType.Message, EventLogEntryType.Error, "Field does not exist", ""))
         End If
@@ -150,6 +151,7 @@ Public Class Table
             Dim ConfigDB As New Data.ConfigDB(_ConnectionString)
             ConfigDB.DeleteConfigFields(Field.ID)
             Remove(Field.Name)
+            Return True
         Else
             RaiseEvent TableError(Me, New DbaseEventArgs("RemoveField", EventArgType.Message, EventLogEntryType.Error, "Field does not exist", ""))
         End If
@@ -226,6 +228,7 @@ Public Class Table
                         RemoveHandler Field.VerboseEvent, AddressOf SendTableVerbose
                     Else
                         'all is good
+                        sr.Close()
                         Return True
                     End If
                 End If
@@ -305,6 +308,7 @@ Public Class Table
                         RemoveHandler aField.VerboseEvent, AddressOf SendTableVerbose
                     Else
                         'all is good
+                        sr.Close()
                         Return True
                     End If
                 End If
@@ -365,6 +369,7 @@ Public Class Table
 
             Dim sr As SqlDataReader
             sr = ConfigDB.GetSingleConfigFields(Field.ID)
+            Try
             If sr.Read Then
                 ' Release is copied from the stored row, so saving a field never changes its
                 ' release value.
@@ -419,7 +424,9 @@ Public Class Table
                                       Field.ConfigStylesID, _
                                       Field.ManageType)
             End If
-            sr.Close()
+            Finally
+                If Not sr Is Nothing Then sr.Close()
+            End Try
             Return True
         Else
             RaiseEvent TableError(Me, New DbaseEventArgs("SaveField", EventArgType.Message, EventLogEntryType.Error, "Field does not exist", ""))
@@ -540,6 +547,7 @@ Public Class Table
 
         Catch Ex As Exception
             ExceptionManager.Publish(Ex)
+            Success = False
             RaiseEvent TableError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load table", Ex.Message & Ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(Ex.InnerException)))
 
         End Try
@@ -575,8 +583,7 @@ Public Class Table
     ''' Discards the in-memory fields and loads again from the database.
     ''' </summary>
     Public Function Reload() As Boolean
-        ' The ID passed to Load is always the parent's ConfigID.
-        If Not _ID = Me.Parent.ConfigID Then _ID = Me.Parent.ConfigID
+        ' The ID passed to Load is this table's own ID.
         Return Me.Load(_ID)
     End Function
 
@@ -695,11 +702,11 @@ Public Class Table
         ResetCollection()
 
         Dim Success As Boolean = True
+        Dim sr As SqlDataReader = Nothing
         Try
             'load the tables
             Dim ConfigDB As New beldaVan.Data.ConfigDB(_ConnectionString)
 
-            Dim sr As SqlDataReader
             ' If no row matches ConfigTablesID, nothing is raised, the table values keep their
             ' previous contents, and the result stays True with no fields.
             sr = ConfigDB.GetSingleConfigTables(ConfigTablesID)
@@ -772,6 +779,7 @@ Public Class Table
             Success = False
             ExceptionManager.Publish(Ex)        'Load table
             RaiseEvent TableError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load table", Ex.Message & Ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(Ex.InnerException)))
+            If Not sr Is Nothing Then sr.Close()
 
         End Try
 
