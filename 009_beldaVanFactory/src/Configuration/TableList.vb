@@ -94,7 +94,7 @@ Namespace Configuration
                 ' throws, the exception propagates and the collection is left unchanged.
                 Call ConfigDB.DeleteConfigTables(aTable.ID)
 
-                Remove(aTable.Name)
+                Return Remove(aTable.Name)
             Else
                 RaiseEvent TableListError(Me, New DbaseEventArgs("RemoveTable", EventArgType.Message, EventLogEntryType.Error, "Table does not exist", ""))
             End If
@@ -110,7 +110,7 @@ Namespace Configuration
                 Dim ConfigDB As New ConfigDB(_ConnectionString)
                 Call ConfigDB.DeleteConfigTables(aTable.ID)
 
-                Remove(aTable.Name)
+                Return Remove(aTable.Name)
             Else
                 RaiseEvent TableListError(Me, New DbaseEventArgs("RemoveTable", EventArgType.Message, EventLogEntryType.Error, "Field does not exist", ""))
             End If
@@ -181,6 +181,7 @@ Namespace Configuration
 
                     If Not Add(aTable, aTable.Name) Then
                         RaiseEvent TableListError(Me, New DbaseEventArgs("AddTable", EventArgType.Message, EventLogEntryType.Error, "Unable to add table", ""))
+                        Call ConfigDB.DeleteConfigTables(aTable.ID)
                         RemoveHandler aTable.TableError, AddressOf SendTableListError
                         RemoveHandler aTable.VerboseEvent, AddressOf SendTableListVerbose
                         RemoveHandler aTable.ProgressEvent, AddressOf SendProgress
