@@ -437,8 +437,8 @@ Namespace Hub
             If _logFile And logString.Length = 0 Then logString = "file" Else If _logFile Then logString += ",file"
             If _logEvent And logString.Length = 0 Then logString = "event" Else If _logEvent Then logString += ",event"
             _ndeConfig.SetAttribute("log", logString)
-            _ndeConfig.SetAttribute("ignoredb", _IgnoreDB)
-            _ndeConfig.SetAttribute("verbose", _Verbose)
+            _ndeConfig.SetAttribute("ignoredb", Math.Abs(CInt(_IgnoreDB)).ToString)
+            _ndeConfig.SetAttribute("verbose", Math.Abs(CInt(_logVerbose)).ToString)
             If _IsConfig Then
                 ' _Tasklist must be set whenever _IsConfig is True. Create sets it before
                 ' _IsConfig, and Load sets it through ReloadTasks.
@@ -552,17 +552,18 @@ Namespace Hub
                 Dim blnExist As Boolean = False
                 Dim portalGUID As String
                 dbPortal = New beldaVan.Data.PortalDB(_ConnectionString)
-                ' Every row is read, so if several rows have PortalID -1, the GUID from the last
+                ' Every row is read, so if several rows have IDPortal -1, the GUID from the last
                 ' one is used.
                 sdr = dbPortal.GetPortalSR(True)
                 If sdr.HasRows Then
                     Do While sdr.Read
-                        If sdr.Item("PortalID") = -1 Then
+                        If sdr.Item("IDPortal") = -1 Then
                             blnExist = True
                             portalGUID = sdr.Item("ptGUID")
                         End If
                     Loop
                 End If
+                sdr.Close()
                 'if the portal does not exist we need to create it
                 If Not blnExist Then
                     Dim newGuid As Guid
@@ -715,6 +716,7 @@ Namespace Hub
                         End If
                     Loop
                 End If
+                sdr.Close()
                 If Not blnExist Then
                     'create new guid
                     newGuid = Guid.NewGuid
@@ -740,7 +742,7 @@ Namespace Hub
                     tPortal.PortalAlias = PortalName
                     tPortal.Title = PortalTitle
                     tPortal.LanguageID = -1
-                    If PortalURL.StartsWith("http://") Then
+                    If PortalURL.StartsWith("http://") OrElse PortalURL.StartsWith("https://") Then
                         tPortal.MainURL = PortalURL
                     Else
                         tPortal.MainURL = "http://" & PortalURL
@@ -1095,6 +1097,7 @@ Namespace Hub
                     Dim dvPortals As New DataView(dsPortals.Tables(0))
                     Dim iHits As Integer
                     If Not dvPortals Is Nothing Then
+                        Dim ndeStale As New System.Collections.Generic.List(Of System.Xml.XmlElement)
                         For Each Configuration In _ndeConfig.SelectNodes("Portal")
 
                             ' The node's id is put into the filter text as it stands. Example:
@@ -1102,10 +1105,13 @@ Namespace Hub
                             dvPortals.RowFilter = "IDPortal=" & Configuration.GetAttribute("id")
                             iHits = dvPortals.Count
                             If iHits = 0 Then
-                                _ndeConfig.RemoveChild(Configuration)
+                                ndeStale.Add(Configuration)
                             End If
                             dvPortals.RowFilter = ""
 
+                        Next
+                        For Each Configuration In ndeStale
+                            _ndeConfig.RemoveChild(Configuration)
                         Next
                     End If
                 End If
