@@ -299,7 +299,7 @@ Public Class HubList
 
         Else
             aHubs = _xmlDoc.CreateElement("Hubs")
-            _xmlDoc.AppendChild(aHubs)
+            If _xmlDoc.DocumentElement Is Nothing Then _xmlDoc.AppendChild(aHubs) Else _xmlDoc.DocumentElement.AppendChild(aHubs)
             Save("", True)
             Return HubStartup.AllSuccess
         End If
@@ -525,7 +525,7 @@ Public Class HubList
 
         Try
             If Hubs(HubID).logEvent = True And Hubs(HubID).logVerbose = True Then
-                Dim aEventLog As New Diagnostics.EventLog
+                Using aEventLog As New Diagnostics.EventLog
                 Dim aTaskLog As String = ""
                 Dim aCount As Integer = 0
 
@@ -543,6 +543,7 @@ Public Class HubList
                 aEventLog.Log = Hubs(HubID).eventLog
                 aEventLog.Source = HubID
                 aEventLog.WriteEntry(aTaskLog & vbCr & e.TaskType.ToString & ": " & e.aMessage & vbCr & e.StackTrace, e.Response)
+                End Using
 
             End If
 
@@ -623,13 +624,12 @@ Public Class HubList
                     aTask.SetAttribute("Status", e.Response.ToString)
                     aTask.SetAttribute("Timestamp", Now.ToString)
 
-                    ' The message is set as markup, not text. Text that is not well-formed XML
-                    ' throws here, the entry is not saved, and the error is raised as a
-                    ' VerboseEvent with the file name.
+                    ' The message is set as text, not markup, so any markup characters in it
+                    ' are escaped when the entry is saved.
                     If e.StackTrace.Length = 0 Then
-                        aTask.InnerXml = e.aMessage
+                        aTask.InnerText = e.aMessage
                     Else
-                        aTask.InnerXml = e.aMessage & " [StackTrace] " & e.StackTrace
+                        aTask.InnerText = e.aMessage & " [StackTrace] " & e.StackTrace
                     End If
 
                     aHubLog.AppendChild(aTask)
