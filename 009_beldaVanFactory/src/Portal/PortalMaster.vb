@@ -399,6 +399,7 @@ Namespace Portal
             If ReadDB = True Then
                 Dim ptDB As New beldaVan.Data.PortalDB(_ConnectionString)
                 Dim sr As SqlDataReader = ptDB.GetSinglePortal(_PortalID)
+                Try
                 If Not sr Is Nothing AndAlso sr.Read = True Then
                     ' Column-to-field mapping: PortalName fills Title, PortalShort fills
                     ' PortalName, AlwaysShowEditButton fills AutoLogin, and Release fills Enable.
@@ -421,7 +422,9 @@ Namespace Portal
                         _LanguageID = -1
                     End Try
                 End If
-                If Not (sr Is Nothing) Then sr.Close()
+                Finally
+                    If Not (sr Is Nothing) Then sr.Close()
+                End Try
             End If
             ' An empty web directory is passed here, so the path comes from the XML attribute or
             ' stays as it is.
@@ -714,6 +717,7 @@ Namespace Portal
                         _PortalID = ptDB.AddPortal(_PortalAlias, _Title, _AutoLogin, _MainURL, _PortalName, _Default, _Description, "", Math.Abs(CType(_Enable, Integer)), CType(_IsProtect, Integer), "", -1, -1, 0, 0, _LanguageID, 0, _PortalGUID)
                     Else
                         Dim sqlDR As SqlDataReader = ptDB.GetSinglePortal(_PortalID)
+                        Try
                         If sqlDR.Read() Then
                             If Not (sqlDR.Item("ptGUID") = "") Then _PortalGUID = CStr(sqlDR.Item("ptGUID"))
                             ' Terms, AuthorizedViewRoles and the skin and face columns are written
@@ -724,6 +728,9 @@ Namespace Portal
                             ' the id the database returns.
                             _PortalID = ptDB.AddPortal(_PortalAlias, _Title, _AutoLogin, _MainURL, _PortalName, _Default, _Description, "", Math.Abs(CType(_Enable, Integer)), CType(_IsProtect, Integer), "", -1, -1, 0, 0, _LanguageID, 0, _PortalGUID)
                         End If
+                        Finally
+                            If Not (sqlDR Is Nothing) Then sqlDR.Close()
+                        End Try
                     End If
                     ' This result replaces bolStatus, so the configuration list's outcome decides
                     ' the database step.
@@ -740,8 +747,12 @@ Namespace Portal
             Next
             ' Task elements whose id is no longer in the collection are removed, so tasks removed
             ' in memory also disappear from the file.
+            Dim staleTasks As New System.Collections.ArrayList
             For Each child As XmlElement In xmlDefine.SelectNodes("Tasks/Task")
-                If Not IsExist(child.GetAttribute("id")) Then child.ParentNode.RemoveChild(child)
+                If Not IsExist(child.GetAttribute("id")) Then staleTasks.Add(child)
+            Next
+            For Each child As XmlElement In staleTasks
+                child.ParentNode.RemoveChild(child)
             Next
             Try
                 If ForceSave Then xmlDoc.Save(_xmlFile)
