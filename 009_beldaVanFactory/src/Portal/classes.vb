@@ -173,7 +173,7 @@ Public Class ExceptionXMLPublisher
     Public Sub Publish(ByVal exceptionInfo As System.Xml.XmlDocument, ByVal configSettings As System.Collections.Specialized.NameValueCollection) Implements IExceptionXmlPublisher.Publish
         Dim strFileName As String
         ' Without config settings the fixed default path is used.
-        If Not configSettings Is Nothing Then
+        If Not configSettings Is Nothing AndAlso Not configSettings.Item("fileName") Is Nothing AndAlso configSettings.Item("fileName").Length > 0 Then
             strFileName = configSettings.Item("fileName")
         Else
             strFileName = "C:\ErrorLog.xml"
