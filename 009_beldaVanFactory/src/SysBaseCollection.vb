@@ -65,7 +65,15 @@ Public MustInherit Class SysBaseCollection
                 End If
             Else
                 If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then
-                    _Value.Remove(_Items(IndexOrValue))
+                    Dim target As Object = _Items(IndexOrValue)
+                    Dim foundKey As String = Nothing
+                    For Each k As Object In _Value.Keys
+                        If _Items(CStr(k)) Is target Then
+                            foundKey = CStr(k)
+                            Exit For
+                        End If
+                    Next
+                    If foundKey IsNot Nothing Then _Value.Remove(foundKey)
                     _Items.Remove(IndexOrValue)
                     Return True
                 Else
@@ -131,7 +139,7 @@ Public MustInherit Class SysBaseCollection
             If IsElements Then
                 Return _Value.ContainsKey(IndexOrValue.ToString)
             Else
-                If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then Return True
+                If IndexOrValue <= _Items.Count And IndexOrValue >= 1 Then Return True
                 Return False
             End If
         Catch ex As Exception
