@@ -199,8 +199,14 @@ Public MustInherit Class SysCollection
                 End If
             Else
                 If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then
-                    _Value.Remove(_Items(IndexOrValue))
+                    Dim keys As New ArrayList
+                    For Each k As String In _Value.Keys
+                        If _Items.Contains(k) Then keys.Add(k)
+                    Next
                     _Items.Remove(IndexOrValue)
+                    For Each k As String In keys
+                        If Not _Items.Contains(k) Then _Value.Remove(k)
+                    Next
                     Return True
                 Else
                     Return False
@@ -242,7 +248,7 @@ Public MustInherit Class SysCollection
             If IsElements Then
                 Return _Value.ContainsKey(IndexOrValue.ToString)
             Else
-                If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then Return True
+                If IndexOrValue <= _Items.Count And IndexOrValue >= 1 Then Return True
                 Return False
             End If
         Catch ex As Exception
