@@ -81,7 +81,15 @@ Public MustInherit Class SysConfigCollection
                 End If
             Else
                 If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then
-                    _Value.Remove(_Items(IndexOrValue))
+                    Dim item As Object = _Items(IndexOrValue)
+                    Dim itemKey As Object = Nothing
+                    For Each k As Object In _Value.Keys
+                        If _Items(CStr(k)) Is item Then
+                            itemKey = k
+                            Exit For
+                        End If
+                    Next
+                    If Not itemKey Is Nothing Then _Value.Remove(itemKey)
                     _Items.Remove(IndexOrValue)
                     Return True
                 Else
@@ -128,7 +136,7 @@ Public MustInherit Class SysConfigCollection
             If IsElements Then
                 Return _Value.ContainsKey(IndexOrValue.ToString)
             Else
-                If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then Return True
+                If IndexOrValue <= _Items.Count And IndexOrValue >= 1 Then Return True
                 Return False
             End If
         Catch ex As Exception
