@@ -69,7 +69,7 @@ Public MustInherit Class SysStateCollection
         ' The number is matched by its string form, so 42 finds only the key "42".
         Return _Value.ContainsKey(IndexOrValue.ToString)
       Else
-        If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then Return True
+        If IndexOrValue <= _Items.Count And IndexOrValue >= 1 Then Return True
         Return False
       End If
     Catch 
@@ -100,9 +100,15 @@ Public MustInherit Class SysStateCollection
         End If
       Else
         If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then
-          _Value.Remove(_Items(IndexOrValue))
-          _Items.Remove(IndexOrValue)
-          Return True
+          Dim item As Object = _Items(IndexOrValue)
+          For Each k As Object In _Value.Keys
+            If _Items(CStr(k)) Is item Then
+              _Items.Remove(CStr(k))
+              _Value.Remove(k)
+              Return True
+            End If
+          Next
+          Return False
         Else
           Return False
         End If
