@@ -79,7 +79,7 @@ Namespace Task
                     ' Process a disabled task that is set to force its children
                 ElseIf _Task.Force And _Task.Validate(Now()) And _
                         (_Task.Status = ITaskable.TaskStatus.NotFound Or _Task.Status = ITaskable.TaskStatus.dbMissing) And _
-                        Machine.TaskStatus <> TaskMasterStatus.Skipping Then
+                        Machine.TaskStatus <> TaskMasterStatus.Skipping And Machine.TaskState <> TaskMasterState.ExitNow Then
 
                     ' Send start event to tag as beginning of task
                     Machine.SendStartTask(_Task)
