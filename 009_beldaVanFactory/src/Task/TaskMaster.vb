@@ -231,7 +231,7 @@ Namespace Task
                                 RaiseEvent VerboseEvent(Me, New TaskEventArgs(ID, EventArgType.Message, EventLogEntryType.Error, "Error deleting child task: " & TaskID, ""), False)
                                 ret = False
                             Else
-                                If Not Me.Remove(TaskID, True) Then
+                                If Not Me.Remove(itm.ID, True) Then
                                     RaiseEvent VerboseEvent(Me, New TaskEventArgs(ID, EventArgType.Message, EventLogEntryType.Error, "Error removing child task: " & TaskID, ""), False)
                                     ret = False
                                 End If
@@ -622,6 +622,7 @@ Namespace Task
             If Not _Task Is Nothing Then
                 If Not _Task.Save Then
                     RaiseEvent TaskError(Me, New TaskEventArgs(ID, EventArgType.Message, EventLogEntryType.Error, "Task was unable to save custom requirements" & ID, ""), False)
+                    ret = False
                 End If
             End If
 
@@ -674,6 +675,8 @@ Namespace Task
                         Catch ex As Exception
                             ExceptionManager.Publish(ex)
                             RaiseEvent VerboseEvent(Me, New TaskEventArgs(ID, EventArgType.Message, EventLogEntryType.Error, Err.Description & " in task: " & ID, ""), False)
+                            If Not objDataReader Is Nothing Then objDataReader.Close()
+                            ret = False
                         End Try
                     End If
 
@@ -690,8 +693,12 @@ Namespace Task
                     Next
 
                     'test for removal of xmldefinition portal entry from xmlDoc.
+                    Dim lstRemove As New ArrayList
                     For Each ndeRemove In xmlDefine.SelectNodes("Task")
-                        If Not IsExist(ndeRemove.GetAttribute("id")) Then xmlDefine.RemoveChild(ndeRemove)
+                        If Not IsExist(ndeRemove.GetAttribute("id")) Then lstRemove.Add(ndeRemove)
+                    Next
+                    For Each ndeRemove In lstRemove
+                        xmlDefine.RemoveChild(ndeRemove)
                     Next
                 End If
 
