@@ -26,8 +26,9 @@ Public Class Tasklist
     Private _xmlFile As String
 
     ''' <summary>
-    ''' Both flags are reset by each Load. _LoadTable is only ever set by the database Load, and
-    ''' Save writes ndeTasklist back into the hub only while it is True.
+    ''' Both flags are reset by each Load. _LoadTable is only ever set to True by the database
+    ''' Load, ClearTasks sets it to False, and Save writes ndeTasklist back into the hub only
+    ''' while it is True.
     ''' </summary>
     Private _IsLoad As Boolean = False
     Private _LoadTable As Boolean = False
@@ -97,7 +98,10 @@ Public Class Tasklist
         nodeTasklist = ndeHub.SelectSingleNode("Tasks")
 
         'remove the old tasks node
-        ndeHub.RemoveChild(nodeTasklist)
+        If Not nodeTasklist Is Nothing Then
+            ndeHub.RemoveChild(nodeTasklist)
+        End If
+        _LoadTable = False
 
         'only clear the collection when asked to, the default is to 'not' clear
         If ClearCollection Then
@@ -211,10 +215,10 @@ Public Class Tasklist
             Return False
         End If
 
+        Dim drTR As SqlDataReader = Nothing
         Try
             'load all tasks from the database based on the configuration id
             Dim TaskLoader As Data.ConfigDB
-            Dim drTR As SqlDataReader
             TaskLoader = New beldaVan.Data.ConfigDB(_ConnectionString)
             drTR = TaskLoader.GetConfigTasksSR(ConfigID)
             'add each task
@@ -322,6 +326,10 @@ Public Class Tasklist
         Catch Ex As Exception
             ExceptionManager.Publish(Ex)
             RaiseEvent HubError(Me, New DefineEventArgs(EventArgType.Message, EventLogEntryType.Error, Ex.Message, Ex.StackTrace & vbCrLf & Utilities.ReturnInnerException(Ex.InnerException)))
+        Finally
+            If Not drTR Is Nothing AndAlso Not drTR.IsClosed Then
+                drTR.Close()
+            End If
         End Try
         Return _IsLoad
     End Function
@@ -403,7 +411,17 @@ Public Class Tasklist
         SetDefault()
 
         'get all task nodes and create the task definitions
-        For Each ndeTask In nodeTasks.ChildNodes
+        For Each ndeChild As XmlNode In nodeTasks.ChildNodes
+            ndeTask = TryCast(ndeChild, XmlElement)
+            If ndeTask Is Nothing Then Continue For
+            'reset the values taken from the previous task
+            AsmName = ""
+            AsmCulture = ""
+            AsmVersion = ""
+            AsmPublicToken = ""
+            ClassName = ""
+            ClassType = ""
+            strTitle = ""
             Try
                 'collect all the basics from the tasklist.xml tasks
                 'the taskList has no relation to the associated configuration file id.
