@@ -137,6 +137,7 @@ Namespace Alter
                     Me.Machine.SetCaptionBar("Error creating IDs for new table: " & ex.Message, EventLogEntryType.Error, True, "Table Manager", , Windows.Forms.MessageBoxIcon.Error)
                     If Not Machine.sbMain Is Nothing Then Me.Machine.sbMain.Panels("Close").Enabled = True
                     If Not Machine.sbMain Is Nothing Then Me.Machine.sbMain.Panels("Alter").Enabled = True
+                    bRetVal = False
                     Exit Try
                 End If
 
@@ -202,9 +203,14 @@ Namespace Alter
                             bFailed = True
                         End If
                         If Not dr Is Nothing Then dr.Close()
-                        ' Total is sent as Count - 1 while i reaches Count; with 10 rows the
-                        ' reports run 1 to 10 against a total of 9.
-                        Me.Machine.IsProgress(i, "Copying records...", ds.Tables(0).Rows.Count - 1, False)
+                        ' Total is sent as Count and i reaches Count; with 10 rows the
+                        ' reports run 1 to 10 against a total of 10.
+                        Me.Machine.IsProgress(i, "Copying records...", ds.Tables(0).Rows.Count, Me.Machine.Cancel)
+                        If Me.Machine.Cancel Then
+                            Me.Machine.Cancel = False
+                            bRetVal = False
+                            Exit Try
+                        End If
                     Next
                 End If
                 Me.Machine.IsProgress(0, "Completed copying records", 0, False)
@@ -213,6 +219,7 @@ Namespace Alter
 
                 ' 5.) Summary
                 If bFailed Then
+                    bRetVal = False
                     ' The old table must be renamed first to free its name. For example, "Orders"
                     ' becomes "Orders_OLD", then the new table becomes "Orders". Errors from
                     ' either rename are not checked.
