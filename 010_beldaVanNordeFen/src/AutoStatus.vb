@@ -40,6 +40,7 @@ Public Class AutoStatus
             If ConfigTableID <> -1 Then
                 objConfig = New beldaVan.Data.ConfigDB(ConnectionString)
                 Dim sdrConfig As SqlClient.SqlDataReader = objConfig.GetConfigFieldsSR(ConfigTableID)
+                Try
                 While sdrConfig.Read
                     ' Only released fields enter aOld, keyed by name with the upper-cased
                     ' SqlDbType name as value. A repeated name makes Add throw, which ends in the
@@ -49,7 +50,9 @@ Public Class AutoStatus
                         If sdrConfig("fdPrimary") <> 0 Then oldIDField = sdrConfig("Name")
                     End If
                 End While
-                sdrConfig.Close()
+                Finally
+                    sdrConfig.Close()
+                End Try
             Else
                 Return False
             End If
