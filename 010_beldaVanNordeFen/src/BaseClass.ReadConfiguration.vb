@@ -176,7 +176,7 @@ Partial Public Class BaseClass
             strTemp = Path.GetTempPath()
             ' Only config.xml is extracted from the pack. The rest of the contents are not needed
             ' for a preview.
-            Xceed.Zip.QuickZip.Unzip(_QuickPack, Path.GetDirectoryName(strTemp), _Password, True, True, True, _
+            Xceed.Zip.QuickZip.Unzip(filename, Path.GetDirectoryName(strTemp), _Password, True, True, True, _
                                      New String() {"config.xml"})
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -414,6 +414,7 @@ Partial Public Class BaseClass
             Return True
         Catch ex As Exception
             ExceptionManager.Publish(ex)
+            If Not dtrList Is Nothing Then dtrList.Close()
         End Try
     End Function
     'FillSection
@@ -445,6 +446,7 @@ Partial Public Class BaseClass
             Return True
         Catch ex As Exception
             ExceptionManager.Publish(ex)
+            If Not dtrList Is Nothing Then dtrList.Close()
         End Try
     End Function
     'FillDepends
@@ -452,6 +454,9 @@ Partial Public Class BaseClass
     Friend Function FillPages(ByVal aConfigID As Integer) As Boolean
         Dim ndeItem As XmlElement
         Dim dtrList As SqlDataReader
+        Dim dtrMDFSingle As SqlDataReader
+        Dim dtrConfigList As SqlDataReader
+        Dim dtrDepends As SqlDataReader
 
         Try
             ndePages = _xmlDoc.CreateElement("Pages")
@@ -472,7 +477,7 @@ Partial Public Class BaseClass
                         Dim objModules As New beldaVan.Data.ModulesDB(_ConnectionString)
                         ' A separate ModulesDB is created for each page that has a module
                         ' definition, and it uses the same connection string.
-                        Dim dtrMDFSingle As SqlDataReader = objModules.GetSingleModuleDef(dtrList.Item("moduledefid"))
+                        dtrMDFSingle = objModules.GetSingleModuleDef(dtrList.Item("moduledefid"))
 
                         If dtrMDFSingle.Read Then
                             ndeItem.SetAttribute("mdguid", dtrMDFSingle.Item("mdGUID"))
@@ -483,7 +488,7 @@ Partial Public Class BaseClass
                             If dtrMDFSingle.Item("ConfigID") <> _ConfigID Then
 
                                 'get the config information
-                                Dim dtrConfigList As SqlDataReader = _
+                                dtrConfigList = _
                                     objConfig.GetSingleConfig(dtrMDFSingle.Item("ConfigID"))
 
                                 If dtrConfigList.Read Then
@@ -492,7 +497,7 @@ Partial Public Class BaseClass
                                     ' Dependencies are matched by qpGUID, and the scan stops at
                                     ' the first match. Matching ignores version, so an existing
                                     ' dependency on any version counts as found.
-                                    Dim dtrDepends As SqlDataReader = objConfig.GetConfigDependSR(_ConfigID)
+                                    dtrDepends = objConfig.GetConfigDependSR(_ConfigID)
                                     If dtrDepends.HasRows Then
                                         Do While dtrDepends.Read
                                             If dtrDepends.Item("qpGUID") = dtrConfigList.Item("qpGUID") Then
@@ -550,6 +555,10 @@ Partial Public Class BaseClass
             Return True
         Catch ex As Exception
             ExceptionManager.Publish(ex)
+            If Not dtrDepends Is Nothing Then dtrDepends.Close()
+            If Not dtrConfigList Is Nothing Then dtrConfigList.Close()
+            If Not dtrMDFSingle Is Nothing Then dtrMDFSingle.Close()
+            If Not dtrList Is Nothing Then dtrList.Close()
         End Try
     End Function
     'FillPages
