@@ -22,10 +22,11 @@ Partial Public Class BaseClass
     ''' </summary>
     Friend Function FillSettings(ByVal aConfigID As Integer) As Boolean
 
+        Dim dtrSettings As SqlDataReader = Nothing
         Try
             ndeSettings = _xmlDoc.CreateElement("Settings")
 
-            Dim dtrSettings As SqlDataReader = objConfig.GetConfigSettingsSR(_ConfigID)
+            dtrSettings = objConfig.GetConfigSettingsSR(_ConfigID)
             If dtrSettings.HasRows = True Then
                 Dim nde As XmlElement = _xmlDoc.CreateElement("Setting")
                 Do While dtrSettings.Read
@@ -50,6 +51,8 @@ Partial Public Class BaseClass
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If dtrSettings IsNot Nothing Then dtrSettings.Close()
         End Try
     End Function
 
@@ -58,9 +61,10 @@ Partial Public Class BaseClass
     ''' rules are the same as in FillSettings.
     ''' </summary>
     Friend Function FillMenu(ByVal aConfigID As Integer) As Boolean
+        Dim dtrMenus As SqlDataReader = Nothing
         Try
             ndeMenu = _xmlDoc.CreateElement("Menus")
-            Dim dtrMenus As SqlDataReader = objConfig.GetConfigMenuSR(_ConfigID, _PortalID)
+            dtrMenus = objConfig.GetConfigMenuSR(_ConfigID, _PortalID)
             If dtrMenus.HasRows = True Then
 
                 Dim nde As XmlElement = _xmlDoc.CreateElement("Menu")
@@ -83,6 +87,8 @@ Partial Public Class BaseClass
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If dtrMenus IsNot Nothing Then dtrMenus.Close()
         End Try
     End Function
 
@@ -121,6 +127,8 @@ Partial Public Class BaseClass
     ''' </summary>
     Friend Function ReadTaskLinks(ByVal aConfigID As Integer, ByVal ParentTaskID As Integer, ByVal aPortalID As Integer, ByRef ndeTaskParent As XmlElement) As Boolean
         Dim c As Integer
+        Dim dtrGetConfig As SqlDataReader = Nothing
+        Dim dtrdepend As SqlDataReader = Nothing
         Try
             Dim dtsChild As DataSet = objConfig.GetConfigTaskLinkDS(aPortalID, ParentTaskID, True)
             'child tasks
@@ -135,11 +143,11 @@ Partial Public Class BaseClass
                     ' is added here.
                     If aConfigID <> drwChildTask("ConfigID") Then
                         bolTaskChildAllow = False
-                        Dim dtrGetConfig As SqlDataReader = objConfig.GetSingleConfig(CType(drwChildTask("ConfigID"), Integer))
+                        dtrGetConfig = objConfig.GetSingleConfig(CType(drwChildTask("ConfigID"), Integer))
                         If dtrGetConfig.Read Then
                             'locate which task add in this config to associate
                             Dim dtrTaskMatch As Boolean = False
-                            Dim dtrdepend As SqlDataReader = objConfig.GetConfigDependSR(_ConfigID)
+                            dtrdepend = objConfig.GetConfigDependSR(_ConfigID)
                             If dtrdepend.HasRows Then
                                 Do While dtrdepend.Read
                                     ' The qpGUID values are compared as Objects through late
@@ -187,6 +195,9 @@ Partial Public Class BaseClass
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If dtrdepend IsNot Nothing Then dtrdepend.Close()
+            If dtrGetConfig IsNot Nothing Then dtrGetConfig.Close()
         End Try
     End Function
 
@@ -195,10 +206,11 @@ Partial Public Class BaseClass
     ''' when some chains were skipped.
     ''' </summary>
     Friend Function FillTaskLinks(ByVal aConfigID As Integer, ByVal aPortalID As Integer) As Boolean
+        Dim dtrTaskLinks As SqlDataReader = Nothing
         Try
             ndeTaskLinks = _xmlDoc.CreateElement("TaskLinks")
 
-            Dim dtrTaskLinks As SqlDataReader = objConfig.GetConfigTaskLinkSR(aPortalID, 0, True)
+            dtrTaskLinks = objConfig.GetConfigTaskLinkSR(aPortalID, 0, True)
             If dtrTaskLinks.HasRows = True Then
                 Do While dtrTaskLinks.Read
                     ' The reader returns links for the whole portal. Only rows owned by
@@ -235,6 +247,8 @@ Partial Public Class BaseClass
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If dtrTaskLinks IsNot Nothing Then dtrTaskLinks.Close()
         End Try
     End Function
 
@@ -284,11 +298,13 @@ Partial Public Class BaseClass
     ''' references may be rewritten in the database while the XML is built.
     ''' </summary>
     Friend Function FillTables(ByVal aConfigID As Integer) As Boolean
+        Dim dtrTables As SqlDataReader = Nothing
+        Dim dtrTBField As SqlDataReader = Nothing
         Try
 
             ndeTables = _xmlDoc.CreateElement("Tables")
 
-            Dim dtrTables As SqlDataReader = objConfig.GetConfigTablesSR(_ConfigID)
+            dtrTables = objConfig.GetConfigTablesSR(_ConfigID)
             If dtrTables.HasRows = True Then
 
                 Do While dtrTables.Read
@@ -305,7 +321,7 @@ Partial Public Class BaseClass
 
                     ' A separate reader is opened for each table while the table reader is
                     ' still open. It is closed before the next table row is read.
-                    Dim dtrTBField As SqlDataReader = objConfig.GetConfigFieldsSR(CType(dtrTables("IDConfigTables"), Integer))
+                    dtrTBField = objConfig.GetConfigFieldsSR(CType(dtrTables("IDConfigTables"), Integer))
                     If dtrTBField.HasRows = True Then
                         Do While dtrTBField.Read
 
@@ -377,6 +393,9 @@ Partial Public Class BaseClass
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If dtrTBField IsNot Nothing Then dtrTBField.Close()
+            If dtrTables IsNot Nothing Then dtrTables.Close()
         End Try
     End Function
 
@@ -385,10 +404,14 @@ Partial Public Class BaseClass
     ''' A missing dependency is added to the database as a side effect.
     ''' </summary>
     Friend Function FillSPs(ByVal aConfigID As Integer) As Boolean
+        Dim dtrSPs As SqlDataReader = Nothing
+        Dim dtrTables As SqlDataReader = Nothing
+        Dim dtrGetConfig As SqlDataReader = Nothing
+        Dim dtrdepend As SqlDataReader = Nothing
         Try
             ndeSPs = _xmlDoc.CreateElement("Procedures")
 
-            Dim dtrSPs As SqlDataReader = objConfig.GetConfigSPSR(_ConfigID)
+            dtrSPs = objConfig.GetConfigSPSR(_ConfigID)
             If dtrSPs.HasRows = True Then
                 Do While dtrSPs.Read
                     Dim ndeSP As XmlElement = _xmlDoc.CreateElement("Procedure")
@@ -401,7 +424,7 @@ Partial Public Class BaseClass
                     ndeSP.SetAttribute("date", CType(dtrSPs("lastupdated"), String))
 
                     'links to tables
-                    Dim dtrTables As SqlDataReader = objConfig.GetConfigSPLinkTableSR(CType(dtrSPs("IDConfigSP"), Integer), False)
+                    dtrTables = objConfig.GetConfigSPLinkTableSR(CType(dtrSPs("IDConfigSP"), Integer), False)
                     If dtrTables.HasRows = True Then
                         Do While dtrTables.Read
                             Dim ndeTable As XmlElement = _xmlDoc.CreateElement("Table")
@@ -410,10 +433,10 @@ Partial Public Class BaseClass
                             If dtrTables("ConfigID") = _ConfigID Then
                             Else
                                 Dim bolTable As Boolean = False
-                                Dim dtrGetConfig As SqlDataReader = objConfig.GetSingleConfig(CType(dtrTables("ConfigID"), Integer))
+                                dtrGetConfig = objConfig.GetSingleConfig(CType(dtrTables("ConfigID"), Integer))
                                 If dtrGetConfig.Read Then
                                     'locate which table add in this config to associate
-                                    Dim dtrdepend As SqlDataReader = objConfig.GetConfigDependSR(_ConfigID)
+                                    dtrdepend = objConfig.GetConfigDependSR(_ConfigID)
                                     If dtrdepend.HasRows Then
                                         Do While dtrdepend.Read
                                             If dtrdepend("qpGUID") = dtrGetConfig("qpGUID") Then
@@ -452,6 +475,11 @@ Partial Public Class BaseClass
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If dtrdepend IsNot Nothing Then dtrdepend.Close()
+            If dtrGetConfig IsNot Nothing Then dtrGetConfig.Close()
+            If dtrTables IsNot Nothing Then dtrTables.Close()
+            If dtrSPs IsNot Nothing Then dtrSPs.Close()
         End Try
     End Function
 
