@@ -168,6 +168,7 @@ Public Partial Class BaseClass
     ''' </summary>
     Friend Function FillModules(ByVal aConfigID As Integer) As Boolean
 
+        Dim dr As SqlClient.SqlDataReader = Nothing
         Try
             'create the module xml area
             ndeModuleDefs = _xmlDoc.CreateElement("ModuleDefs")
@@ -175,7 +176,7 @@ Public Partial Class BaseClass
             'create a module accessor object
             Dim cm As New beldaVan.Data.ModulesDB(_ConnectionString)
             'build a reader for the config/module allocation
-            Dim dr As SqlClient.SqlDataReader = cm.GetModuleDefByConfigSR(_ConfigID, True)
+            dr = cm.GetModuleDefByConfigSR(_ConfigID, True)
 
             'if a reader has been created then cycle through it's contents
             If dr.HasRows Then
@@ -226,6 +227,8 @@ Public Partial Class BaseClass
         Catch ex As Exception
             ' Call the publish method on the exception manager class
             ExceptionManager.Publish(ex)
+        Finally
+            If Not dr Is Nothing Then dr.Close()
         End Try
     End Function
 
@@ -236,6 +239,7 @@ Public Partial Class BaseClass
     Friend Function FillFiles(ByVal aConfigID As Integer, ByVal DeepScan As Boolean, ByVal _
                               CopyFile As Boolean) As Boolean
 
+        Dim dr As SqlClient.SqlDataReader = Nothing
         Try
 
             ' Each call replaces ndeFiles with a new empty element, so files from an earlier
@@ -243,7 +247,7 @@ Public Partial Class BaseClass
             ndeFiles = _xmlDoc.CreateElement("Files")
 
             'open the file reader for the configuration
-            Dim dr As SqlClient.SqlDataReader = objConfig.GetConfigFileSR(_ConfigID)
+            dr = objConfig.GetConfigFileSR(_ConfigID)
 
             Dim major As Integer
             Dim fileOutline As ConfigFile
@@ -350,6 +354,8 @@ Public Partial Class BaseClass
         Catch ex As Exception
             ' Call the publish method on the exception manager class
             ExceptionManager.Publish(ex)
+        Finally
+            If Not dr Is Nothing Then dr.Close()
         End Try
 
     End Function
@@ -427,7 +433,7 @@ Public Partial Class BaseClass
                 fileHash.Add(f.ToLower, buildPath.ToLower)
             Next
             For Each f In IO.Directory.GetDirectories(aDir)
-                If ScanDir(f, buildPath & Path.GetFileNameWithoutExtension(f) & "\", fileHash) = False Then
+                If ScanDir(f, buildPath & Path.GetFileName(f) & "\", fileHash) = False Then
                     Return False
                 End If
             Next
