@@ -76,6 +76,7 @@ Partial Public Class BaseClass
 
         Catch ex As Exception
             ExceptionManager.Publish(ex)
+            returnvalue = False
 
         Finally
             Copyfile = Nothing
@@ -270,6 +271,7 @@ Partial Public Class BaseClass
 
     Function GetPrimaryFields(ByVal tbName As String, ByRef aHash As Hashtable) As Boolean
         Dim returnvalue As Boolean = True
+        Dim aSR As SqlDataReader = Nothing
         Try
             ' aHash is replaced even if the query later fails, so callers always get a fresh
             ' table.
@@ -279,7 +281,7 @@ Partial Public Class BaseClass
             ' the same name. The column1 subquery must return a single row, so an index over
             ' several columns makes SQL Server raise an error, and the function returns False.
             Dim tstring As String = "SELECT t.name as 'table',i.name as 'index',it.xtype, (select c.name from syscolumns c inner join sysindexkeys k on k.indid=i.indid and c.colid = k.colid and c.id=t.id and k.id=t.id)as 'column1' from sysobjects t inner join sysindexes i on i.id=t.id inner join sysobjects it on it.parent_obj=t.id and it.name = i.name WHERE t.name='" & tbName.Replace("'", "''") & "' order by t.name, i.name;"
-            Dim aSR As SqlDataReader = aConfigDB.GetSQLPassThroughSR(tstring)
+            aSR = aConfigDB.GetSQLPassThroughSR(tstring)
             If aSR IsNot Nothing Then
                 If aSR.HasRows Then
                     While aSR.Read
@@ -295,6 +297,7 @@ Partial Public Class BaseClass
 
         Catch ex As Exception
             returnvalue = False
+            If aSR IsNot Nothing AndAlso Not aSR.IsClosed Then aSR.Close()
         End Try
         Return returnvalue
     End Function
@@ -387,15 +390,16 @@ Partial Public Class BaseClass
     End Function
 
     Friend Sub FillConfigTables()
+        Dim aSR As SqlDataReader = Nothing
         Try
             SetConnection()
             _TableHash = New Hashtable
-            Dim aSR As SqlDataReader = objConfig.GetConfigTablesSR(-1)
+            aSR = objConfig.GetConfigTablesSR(-1)
             If aSR IsNot Nothing Then
                 If aSR.HasRows Then
                     While aSR.Read
                         ' Maps lowercase table name to ID. Names that differ only in case
-                        ' collide and Add throws. The empty Catch then leaves the hash holding
+                        ' collide and Add throws. The Catch then leaves the hash holding
                         ' only the rows read so far.
                         _TableHash.Add(CStr(aSR("Name")).ToLower, CInt(aSR("IDConfigTables")))
                     End While
@@ -403,7 +407,8 @@ Partial Public Class BaseClass
             End If
             If aSR IsNot Nothing Then aSR.Close()
         Catch ex As Exception
-
+            ExceptionManager.Publish(ex)
+            If aSR IsNot Nothing AndAlso Not aSR.IsClosed Then aSR.Close()
         End Try
     End Sub
 
@@ -500,6 +505,11 @@ Partial Public Class BaseClass
 
         Catch ex As Exception
             SendMsgError(Me, New QuickPackEventArgs(ex))
+        Finally
+            If aSR IsNot Nothing AndAlso Not aSR.IsClosed Then aSR.Close()
+            If aSR2 IsNot Nothing AndAlso Not aSR2.IsClosed Then aSR2.Close()
+            If aSR3 IsNot Nothing AndAlso Not aSR3.IsClosed Then aSR3.Close()
+            If aSR4 IsNot Nothing AndAlso Not aSR4.IsClosed Then aSR4.Close()
         End Try
 
 
