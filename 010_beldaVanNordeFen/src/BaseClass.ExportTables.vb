@@ -39,8 +39,9 @@ Partial Public Class BaseClass
             Return False
         End If
 
+        Dim drRead As SqlClient.SqlDataReader = Nothing
+        Dim drField As SqlClient.SqlDataReader = Nothing
         Try
-            Dim drRead As SqlClient.SqlDataReader
             Dim ds As DataSet
 
             'Open connection
@@ -73,7 +74,7 @@ Partial Public Class BaseClass
                 ' literal.
                 cmd = "select * from Information_Schema.Columns where Table_Name='" _
                  & Replace(CStr(drRead("name")), "'", "''") & "' ORDER BY ORDINAL_POSITION;"
-                Dim drField As SqlClient.SqlDataReader = objConfig.GetSQLPassThroughSR(cmd, Nothing)
+                drField = objConfig.GetSQLPassThroughSR(cmd, Nothing)
                 Dim isPrimary As Boolean
                 Dim CanBeNull As Boolean
                 If drField.HasRows Then
@@ -112,7 +113,7 @@ Partial Public Class BaseClass
                         If Not dv Is Nothing Then
                             ' The filter is set for each column and cleared afterwards, so the
                             ' view is back to all entries between columns.
-                            dv.RowFilter = "Name='" & drField("COLUMN_NAME") & "'"
+                            dv.RowFilter = "Name='" & Replace(CStr(drField("COLUMN_NAME")), "'", "''") & "'"
                             Dim br As Integer = dv.Count
                             Dim tblVerID As Integer
                             If br = 0 Then
@@ -197,6 +198,9 @@ Partial Public Class BaseClass
             ' Any exception ends the sync and is reported, not rethrown.
             SendMsgError(Me, New QuickPackEventArgs(ex))
             Return False
+        Finally
+            If drField IsNot Nothing AndAlso Not drField.IsClosed Then drField.Close()
+            If drRead IsNot Nothing AndAlso Not drRead.IsClosed Then drRead.Close()
         End Try
     End Function
 
