@@ -114,6 +114,7 @@ Partial Public Class BaseClass
                 SW = File.CreateText(_InstallDirectory & "Table\" & tbName & ".TAB")
                 SW.Write(SB.ToString)
                 SW.Close()
+                DR.Close()
                 Return True
             Else
                 ' With no configured fields, no file is written and the function returns its
@@ -235,6 +236,7 @@ Partial Public Class BaseClass
             Table = CType(DR.Item("Name"), String)
         Else
             SendMsgError(Me, New QuickPackEventArgs("Table not found"))
+            DR.Close()
             Return False
         End If
         DR.Close()
@@ -366,6 +368,7 @@ Partial Public Class BaseClass
                 ' False is passed so the procedures loaded once above are not reloaded for
                 ' every table. The first table that fails stops the whole sync.
                 If Not SyncSP(CInt(DR("IDConfigTables")), False) Then
+                    DR.Close()
                     Return False
                 End If
             End While
