@@ -60,7 +60,8 @@ Partial Public Class BaseClass
       ' syscomments can split one procedure's text across several rows with the same id. The loop
       ' below joins them and relies on those rows arriving next to each other.
       strSQL = "SELECT UPPER(sysobjects.name) AS SPName, syscomments.text, sysobjects.id " & _
-            "FROM sysobjects INNER JOIN syscomments ON sysobjects.id = syscomments.id WHERE (sysobjects.type = 'P') AND (sysobjects.category = 0);"
+            "FROM sysobjects INNER JOIN syscomments ON sysobjects.id = syscomments.id WHERE (sysobjects.type = 'P') AND (sysobjects.category = 0) " & _
+            "ORDER BY sysobjects.id, syscomments.number, syscomments.colid;"
       ds = objConfig.GetSQLPassThroughDS(strSQL, Nothing)
 
       If ds.Tables(0).Rows.Count <> 0 Then
@@ -170,9 +171,10 @@ Partial Public Class BaseClass
                   Else
                     'No SP in view - and we found table in stored procedure above, hence add link and new procedure
                     ChangeMinor = True
-                    If CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).ID <> 0 Then
-                      objConfig.AddConfigSPLink(TableIndex, CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).ID, 0, 1)
+                    If CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).ID = 0 Then
+                      CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).ID = objConfig.AddConfigSP(_ConfigID, strSPLast, strSPLast, ParseType(strSPLast), Major, Minor, "", CompressZLibText(CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).Text, Xceed.Compression.CompressionMethod.Deflated64, Xceed.Compression.CompressionLevel.Highest))
                     End If
+                    objConfig.AddConfigSPLink(TableIndex, CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).ID, 0, 1)
                   End If
                 Else
                   'Ignore Tables ==> Not in configuration - or Non-Named Table
