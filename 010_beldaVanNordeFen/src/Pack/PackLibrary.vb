@@ -356,6 +356,7 @@ Public Class PackLibrary
       SendMsgError(Me, New QuickPackEventArgs(cErr3))
 
     Finally
+      If Not rdConfig Is Nothing Then rdConfig.Close()
       rdConfig = Nothing
     End Try
 
