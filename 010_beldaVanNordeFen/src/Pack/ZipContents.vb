@@ -28,6 +28,8 @@ Class ZipContents
                 End If
             Catch Exc As Exception
                 ExceptionManager.Publish(Exc)
+                Machine.SendStatusStep(6, "Failed to pack files")
+                Machine.SkipStates = True
             End Try
         Else
             Machine.SendStatusStep(6, "Skipping packing files.")
