@@ -29,10 +29,8 @@ Partial Public Class QuickPack
                 lsvSettings.Items.Add(lvwItem)
             Else
                 Dim xml As XmlElement
-                ' Every child must be an XmlElement. A comment or text node fails the loop
-                ' cast, and the Catch below stops the fill with the rows added so far still
-                ' listed.
-                For Each xml In xmlSetting.ChildNodes
+                ' Only child elements are listed; comment and text nodes are skipped.
+                For Each xml In xmlSetting.SelectNodes("*")
                     Dim lvwItem As System.Windows.Forms.ListViewItem
                     Dim lvwSubItem As System.Windows.Forms.ListViewItem.ListViewSubItem
                     If xml.HasAttribute("error") Then
