@@ -460,6 +460,7 @@ Partial Public Class QuickPack
       ' Created on first use as a one-shot 4-second timer (4000 ms), since AutoReset is off.
       _Timer = New System.Timers.Timer(New TimeSpan(0, 0, 4).TotalMilliseconds)
       _Timer.AutoReset = False
+      _Timer.SynchronizingObject = Me
     End If
 
     ' Turning the timer off before turning it on again restarts the countdown, so a new caption
