@@ -72,12 +72,12 @@ Partial Public Class QuickPack
         Try
 
             If e.Button = MouseButtons.Right And IsError Then
-                If Not lsvTables.SelectedItems Is Nothing Then
+                If lsvTables.SelectedItems.Count > 0 Then
                     CType(tblMain.Tools, ToolsCollectionBase).Item("Resloved").SharedProps.Visible = False
                     CType(tblMain.Tools, ToolsCollectionBase).Item("Ignore").SharedProps.Visible = True
                     ' Needs at least one selected row whose Tag is an XmlElement. With no
-                    ' selection, SelectedItems(0) throws and the Catch publishes it before the
-                    ' popup opens.
+                    ' selection this block is skipped and the list-wide tools below are still
+                    ' set before the popup opens.
                     If CType(lsvTables.SelectedItems(0).Tag, XmlElement).HasAttribute("qptableid") Then
                         ' A row whose element has qptableid gets the "View/Alter" caption and
                         ' image. Other rows get "View/Create". Caption and image are set
