@@ -310,24 +310,24 @@ TryAgain:
                         ' name and known-colour state as well as its ARGB value. A row must
                         ' therefore have been coloured with Color.Red itself, not with an equal
                         ' ARGB colour, to count as unresolved.
-                        If myItem.ForeColor.Equals(Color.Red) = True AndAlso myItem.Tag.GetType Is GetType(XmlElement) Then
-                            If CType(lsvFiles.SelectedItems.Item(0).Tag, Xml.XmlElement).HasAttribute("name") Then
-                                For Each myItem In lsvSPs.Items
-                                    If CType(lsvFiles.SelectedItems.Item(0).Tag, Xml.XmlElement).HasAttribute("error") Then
-                                        CType(lsvFiles.SelectedItems.Item(0).Tag, Xml.XmlElement).RemoveAttribute("error")
+                        For Each myItem In lsvFiles.Items
+                            If myItem.ForeColor.Equals(Color.Red) = True AndAlso myItem.Tag.GetType Is GetType(XmlElement) Then
+                                If CType(myItem.Tag, Xml.XmlElement).HasAttribute("name") Then
+                                    If CType(myItem.Tag, Xml.XmlElement).HasAttribute("error") Then
+                                        CType(myItem.Tag, Xml.XmlElement).RemoveAttribute("error")
                                     End If
-                                    If CType(lsvFiles.SelectedItems.Item(0).Tag, Xml.XmlElement).HasAttribute("qpalter") Then
-                                        CType(lsvFiles.SelectedItems.Item(0).Tag, Xml.XmlElement).RemoveAttribute("qpalter")
+                                    If CType(myItem.Tag, Xml.XmlElement).HasAttribute("qpalter") Then
+                                        CType(myItem.Tag, Xml.XmlElement).RemoveAttribute("qpalter")
                                     End If
-                                    CType(lsvFiles.SelectedItems.Item(0).Tag, Xml.XmlElement).SetAttribute("qpreplace", "1")
-                                    CType(lsvFiles.SelectedItems.Item(0).Tag, Xml.XmlElement).SetAttribute("qpvalid", "1")
-                                    lsvFiles.SelectedItems.Item(0).Text = "Replace"
-                                    lsvFiles.SelectedItems.Item(0).ForeColor = Color.Green
-                                Next
-                            Else
-                                MessageBox.Show("Unable to locate file for operation. Configuration file has been tampered with.", "File Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                    CType(myItem.Tag, Xml.XmlElement).SetAttribute("qpreplace", "1")
+                                    CType(myItem.Tag, Xml.XmlElement).SetAttribute("qpvalid", "1")
+                                    myItem.Text = "Replace"
+                                    myItem.ForeColor = Color.Green
+                                Else
+                                    MessageBox.Show("Unable to locate file for operation. Configuration file has been tampered with.", "File Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                End If
                             End If
-                        End If
+                        Next
                     End If
                 Case WindowTypes.SP
                     If MessageBox.Show("Are you sure you want to replace ALL the stored procedures (if exists) with the new one?", "Stored Procedure Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then
@@ -380,6 +380,7 @@ TryAgain:
                     End If
             End Select
         Catch exp As Exception
+            MessageBox.Show(exp.Message, "QuickPack Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ExceptionManager.Publish(exp)
         End Try
         Return
