@@ -80,14 +80,14 @@ Public Class StoredProcedure
         Try
             ' Only a bare word followed by whitespace or the end of text is matched, so dotted or
             ' bracketed names are not recorded.
-            Dim install1 As String = "INSERT INTO\s+(\w+(\s+|$))"
-            Dim install2 As String = "UPDATE\s+(\w+(\s+|$))"
+            Dim install1 As String = "INSERT INTO\s+(\w+(?:\s+|$))"
+            Dim install2 As String = "UPDATE\s+(\w+(?:\s+|$))"
 
             ' This also hits the FROM of DELETE FROM, so tables deleted from are recorded too.
-            Dim FromPattern As String = "FROM\s+(\w+(\s+|$))"
-            Dim JoinPattern1 As String = "INNER JOIN\s+(\w+(\s+|$))"
-            Dim JoinPattern2 As String = "LEFT OUTER JOIN\s+(\w+(\s+|$))"
-            Dim JoinPattern3 As String = "RIGHT OUTER JOIN\s+(\w+(\s+|$))"
+            Dim FromPattern As String = "FROM\s+(\w+(?:\s+|$))"
+            Dim JoinPattern1 As String = "INNER JOIN\s+(\w+(?:\s+|$))"
+            Dim JoinPattern2 As String = "LEFT OUTER JOIN\s+(\w+(?:\s+|$))"
+            Dim JoinPattern3 As String = "RIGHT OUTER JOIN\s+(\w+(?:\s+|$))"
 
             ClearTables()
             If _Text.Length = 0 Then
@@ -98,7 +98,7 @@ Public Class StoredProcedure
             Dim m As MatchCollection = r.Matches(_Text)
             For Each tMatch As Match In m
                 ' Group 0 repeats the whole match and is skipped by the comparison. The Length
-                ' test skips empty end-of-text captures, and Trim drops the whitespace kept with
+                ' test skips empty captures, and Trim drops the whitespace kept with
                 ' the name.
                 For Each g As Group In tMatch.Groups
                     For Each c As Capture In g.Captures
