@@ -32,15 +32,15 @@ Public MustInherit Class SysCollection
         Try
             '-- see if we remove by making the specified value the index or the raw implementation
             If (IsElements = True) Then
-                If (_Value.ContainsKey(IndexOrValue)) Then
-                    _Items.Remove(IndexOrValue)
-                    _Value.Remove(IndexOrValue)
+                If (_Value.ContainsKey(CStr(IndexOrValue))) Then
+                    _Items.Remove(CStr(IndexOrValue))
+                    _Value.Remove(CStr(IndexOrValue))
                     '-- TRUE
                     Return True
                 End If
             Else
                 If ((IndexOrValue <= _Items.Count) And (IndexOrValue >= 0)) Then
-                    _Value.Remove(_Items.Item(IndexOrValue))
+                    _Value.Remove(KeyAt(IndexOrValue))
                     _Items.Remove(IndexOrValue)
                     '-- TRUE
                     Return True
@@ -78,6 +78,13 @@ Public MustInherit Class SysCollection
             Err.Clear()
         End Try
     End Function
+    Private Function KeyAt(ByVal Index As Integer) As String
+        Dim target As Object = _Items.Item(Index)
+        For Each k As String In _Value.Keys
+            If _Items.Item(k) Is target Then Return k
+        Next
+        Return Nothing
+    End Function
     Public Function Add(ByRef obj As Object, ByVal Key As String) As Boolean
         ' A Nothing key throws here, outside the Try.
         If Key.Length = 0 Then
@@ -101,11 +108,11 @@ Public MustInherit Class SysCollection
         Try
             If (IsElements = True) Then
                 '-- Value is the index passed off the callers item
-                Return _Value.ContainsKey(IndexOrValue)
+                Return _Value.ContainsKey(CStr(IndexOrValue))
             Else
                 '-- Its as advertised  
                 '( BAd choice of words I suppose) raw index need not accessed as client's dont do this
-                If ((IndexOrValue <= _Items.Count) And (IndexOrValue >= 0)) Then
+                If ((IndexOrValue <= _Items.Count) And (IndexOrValue >= 1)) Then
                     Return True
                 Else
                     Return False
