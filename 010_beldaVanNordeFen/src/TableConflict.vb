@@ -62,6 +62,7 @@ Public Class TableConflict
 
                 objConfig = New beldaVan.Data.ConfigDB(ConnectionString)
                 Dim drConfig As SqlClient.SqlDataReader = objConfig.GetConfigFieldsSR(ConfigTableID)
+                Try
                 Dim aList As ListViewItem
                 Dim aSubItem As ListViewItem.ListViewSubItem
                 While drConfig.Read
@@ -98,7 +99,9 @@ Public Class TableConflict
                         If Not drConfig.Item("fdPrimary") = 0 Then oldIDField = CStr(drConfig.Item("Name"))
                     End If
                 End While
+                Finally
                 drConfig.Close()
+                End Try
 
             Else
                 lsvFields.Visible = False
@@ -120,7 +123,7 @@ Public Class TableConflict
                             aList.ForeColor = Color.Red
                             HasIssues = True
                         ElseIf ndeTable.HasAttribute("qpalter") Then
-                            AddError("Alter", ndeTable.GetAttribute("error"))
+                            AddError("Alter", ndeTable.GetAttribute("qpalter"))
                             aList.ForeColor = Color.Blue
                             HasIssues = True
                         End If
@@ -180,9 +183,10 @@ Public Class TableConflict
                                     ' lsvNewField, so it has to come earlier in the child list
                                     ' than this element.
                                     aList = FindItems(lsvNewField, ndeTable.GetAttribute("configfield"))
-                                    ' aNew maps each incoming field name to the old field its data
-                                    ' comes from. An empty value means the field has no source and
-                                    ' is treated as new.
+                                    ' aNew maps each old field name to the new field its data is
+                                    ' copied into: AlterStateMachine reads the key from the old row
+                                    ' and writes it to the value's column. An empty value copies
+                                    ' nothing.
                                     aNew.Item(ndeTable.GetAttribute("name")) = ndeTable.GetAttribute("configfield")
                                     aSubItem = aList.SubItems.Item(1)
                                     aSubItem.Text = ndeTable.GetAttribute("name")
@@ -299,6 +303,8 @@ Public Class TableConflict
             'Handle the Exception
             ExceptionManager.Publish(ex)
             InState = False
+            sbMain.Panels("Close").Enabled = True
+            sbMain.Panels("Alter").Enabled = True
         End Try
     End Sub
 
@@ -421,6 +427,7 @@ Public Class TableConflict
                 ' A four-second one-shot timer that clears the status text after each message.
                 _Timer = New System.Timers.Timer(New TimeSpan(0, 0, 4).TotalMilliseconds)
                 _Timer.AutoReset = False
+                _Timer.SynchronizingObject = Me
             End If
             ' Turning the timer off and then on again restarts the countdown, so each new message
             ' gets the full four seconds.
