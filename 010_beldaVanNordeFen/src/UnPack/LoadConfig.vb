@@ -27,6 +27,9 @@ Class LoadConfig
                 End If
             Catch Exc As Exception
                 ExceptionManager.Publish(Exc)
+                Machine.SendStatusStep(6, "Failed to load configuration")
+                Machine.StartState = "LoadConfig"
+                Machine.SkipStates = True
             End Try
         Else
             Machine.SendStatusStep(6, "Skipping loading configuration")
