@@ -27,6 +27,9 @@ Class LoadSP
                 End If
             Catch Exc As Exception
                 ExceptionManager.Publish(Exc)
+                Machine.SendStatusStep(5, "Failed to load stored procedures")
+                Machine.StartState = "LoadSP"
+                Machine.SkipStates = True
             End Try
         Else
             Machine.SendStatusStep(5, "Skipping loading stored procedures")
