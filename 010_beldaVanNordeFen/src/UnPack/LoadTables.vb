@@ -25,6 +25,9 @@ Class LoadTables
                 End If
             Catch Exc As Exception
                 ExceptionManager.Publish(Exc)
+                Machine.SendStatusStep(4, "Load tables failed")
+                Machine.StartState = "LoadTables"
+                Machine.SkipStates = True
             End Try
         Else
             Machine.SendStatusStep(4, "Skipping loading tables")
