@@ -26,9 +26,9 @@ Namespace UnPack
         End Property
         Public Function LoadATable(ByVal Tablename As String, Optional ByVal NewName As String = "") As Boolean
             Dim retVal As Boolean = True
+            Dim tReader As StreamReader = Nothing
             Try
                 If NewName.Length = 0 Then NewName = Tablename
-                Dim tReader As StreamReader
                 Dim myConnection As New SqlConnection(_ConnectionString)
                 Dim FileName As String = _InstallDirectory & "Table\" & Tablename & ".TAB"
                 If Not File.Exists(_InstallDirectory & "Table\" & Tablename & ".TAB") Then
@@ -60,8 +60,9 @@ Namespace UnPack
                         If NewName <> Tablename Then
                             Command = Command.Replace("[dbo].[" & Tablename & "]", "[dbo].[" & NewName & "]")
                             Command = Command.Replace("N'table', N'" & Tablename & "',", "N'table', N'" & NewName & "',")
-                            Command = Command.Replace("_" & Tablename & "_" & Tablename, "_" & NewName & "_" & Tablename)
+                            Command = Command.Replace("_" & Tablename & "_" & Tablename, ControlChars.NullChar)
                             Command = Command.Replace("_" & Tablename, "_" & NewName)
+                            Command = Command.Replace(ControlChars.NullChar, "_" & NewName & "_" & Tablename)
                         End If
                         ' check to replace dbname
                         Command = Command.Replace("<DBNAME>", _DatabaseName)
@@ -84,6 +85,8 @@ Namespace UnPack
                 retVal = False
                 ExceptionManager.Publish(ex)
                 SendMsgError(Me, New QuickPackEventArgs(ex))
+            Finally
+                If tReader IsNot Nothing Then tReader.Close()
             End Try
             Return retVal
         End Function
@@ -96,6 +99,7 @@ Namespace UnPack
                 retVal = False
             Else
                 Dim Command As String = tReader.ReadToEnd
+                tReader.Close()
                 ' check to replace dbname
                 Command = Command.Replace("<DBNAME>", _DatabaseName)
                 Dim myCommand As SqlCommand = New SqlCommand(Command, myConnection)
@@ -186,8 +190,8 @@ Namespace UnPack
         End Function
         Public Function LoadASP(ByVal Procedure As String) As Boolean
             Dim retVal As Boolean = True
+            Dim tReader As StreamReader = Nothing
             Try
-                Dim tReader As StreamReader
                 Dim myConnection As New SqlConnection(_ConnectionString)
                 Dim FileName As String = _InstallDirectory & "SP\" & Procedure & ".PRC"
                 If Not File.Exists(_InstallDirectory & "SP\" & Procedure & ".PRC") Then
@@ -238,6 +242,8 @@ Namespace UnPack
                 retVal = False
                 ExceptionManager.Publish(ex)
                 SendMsgError(Me, New QuickPackEventArgs(ex))
+            Finally
+                If tReader IsNot Nothing Then tReader.Close()
             End Try
             Return retVal
         End Function
@@ -285,6 +291,7 @@ Namespace UnPack
                         myConnection.Close()
                     End Try
                 End If
+                tReader.Close()
             End If
             Return retVal
         End Function
@@ -1165,6 +1172,7 @@ Namespace UnPack
                         End If
                     End While
                 End If
+                rs.Close()
                 If configID = -1 Then
                     SendMsgInfo(Me, New QuickPackEventArgs("Configuration not found for DesktopSrc:" & desktopsrc))
                 Else
@@ -1326,7 +1334,7 @@ Namespace UnPack
                                                             Select Case dv.Count
                                                                 Case 0
                                                                     _Conflict = True
-                                                                    strError = "Table exists - Unknown configuration"
+                                                                    strError = "Table exists - Unknown configuration, "
                                                                 Case Is > 0
                                                                     ' Now need to verify each part of the column is the same.
                                                                     If CBool(cf.GetAttribute("identity")) Then
@@ -1395,10 +1403,10 @@ Namespace UnPack
                                             ce.SetAttribute("qptableid", dvResult(0)("IDConfigTables"))
                                             If CInt(dvResult(0)("ConfigID")) <> _ConfigID And Not _Upgrade Then
                                                 _Conflict = True
-                                                strError = "Table exists - Configurations do not match"
+                                                strError = "Table exists - Configurations do not match, "
                                             ElseIf CInt(dvResult(0)("tblVersion")) > CInt(ce.GetAttribute("version")) Then
                                                 _Conflict = True
-                                                strError = "Table found - New version may be required"
+                                                strError = "Table found - New version may be required, "
                                             End If
                                             'check the fields & make sure it is not new
                                             Dim ds As DataSet
@@ -1486,7 +1494,7 @@ Namespace UnPack
                                 Else
                                     If IsTableExist(ce.GetAttribute("name")) Then
                                         _Conflict = True
-                                        strError = "Table exists - Unknown configuration"
+                                        strError = "Table exists - Unknown configuration, "
                                     End If
                                 End If
                             End If
@@ -1521,16 +1529,16 @@ Namespace UnPack
                                         Case 0
                                             If IsSPExist(ce.GetAttribute("name")) Then
                                                 _Conflict = True
-                                                strError = "Stored Procedure exists - Unknown configuration"
+                                                strError = "Stored Procedure exists - Unknown configuration, "
                                             End If
                                         Case Is > 0
                                             If CInt(dvResult(0)("ConfigID")) <> _ConfigID And Not _Upgrade Then
                                                 _Conflict = True
-                                                strError = "Stored Procedure exists - Configurations do not match"
+                                                strError = "Stored Procedure exists - Configurations do not match, "
                                             ElseIf dvResult(0)("spMajor") > CInt(ce.GetAttribute("major")) Then
                                                 _Conflict = True
                                                 ce.SetAttribute("error", "Stored Procedure found - New version required")
-                                            ElseIf dvResult(0)("spMajor") <= CInt(ce.GetAttribute("major")) And dvResult(0)("spMinor") > CInt(ce.GetAttribute("minor")) Then
+                                            ElseIf dvResult(0)("spMajor") = CInt(ce.GetAttribute("major")) And dvResult(0)("spMinor") > CInt(ce.GetAttribute("minor")) Then
                                                 ce.SetAttribute("error", "Stored Procedure found - Possible version limitation")
                                                 _Conflict = True
                                             End If
@@ -1539,7 +1547,7 @@ Namespace UnPack
                                 Else
                                     If IsSPExist(ce.GetAttribute("name")) Then
                                         _Conflict = True
-                                        strError = "Stored Procedure exists - Unknown configuration"
+                                        strError = "Stored Procedure exists - Unknown configuration, "
                                     End If
                                 End If
                             End If
@@ -1763,7 +1771,7 @@ Namespace UnPack
                     Dim strFile As String
                     Dim strFullFile As String
                     dsFile = objConfig.GetConfigFileDS(-1)
-                    If dsFile.Tables(0) IsNot Nothing AndAlso dsFile.Tables(0).Rows.Count > 0 Then
+                    If dsFile.Tables(0) IsNot Nothing Then
                         dvFile = New DataView(dsFile.Tables(0))
                     Else
                         dvFile = Nothing
@@ -1826,7 +1834,7 @@ Namespace UnPack
                                                     ce.SetAttribute("error", "File found - Version in consistent")
                                                 End If
                                             End If
-                                            If strFile.Length Then ce.SetAttribute("error", strFile.Substring(0, strFile.Length - 2)) ' Chop off the comma
+                                            If strFile.Length Then ce.SetAttribute("error", strFile) ' Report the file message
                                     End Select
                                     dvFile.RowFilter = ""
                                 End If
