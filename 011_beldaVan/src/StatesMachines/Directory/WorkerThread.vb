@@ -257,19 +257,19 @@ Public Class WorkerThread
                     pos += 1
                     If temp.Length = pos Then
                         If isDir Then
-                            BuildXPath &= "Directory[@name='" & t & "']"
+                            BuildXPath &= "Directory[@name=" & XPathLiteral(t) & "]"
                         Else
-                            BuildXPath &= "File[@name='" & t & "']"
+                            BuildXPath &= "File[@name=" & XPathLiteral(t) & "]"
                         End If
                     Else
-                        BuildXPath &= "Directory[@name='" & t & "']/"
+                        BuildXPath &= "Directory[@name=" & XPathLiteral(t) & "]/"
                     End If
                 Next
             Else
                 If isDir Then
-                    BuildXPath &= "Directory[@name='" & path & "']"
+                    BuildXPath &= "Directory[@name=" & XPathLiteral(path) & "]"
                 Else
-                    BuildXPath &= "File[@name='" & path & "']"
+                    BuildXPath &= "File[@name=" & XPathLiteral(path) & "]"
                 End If
             End If
 
@@ -367,13 +367,13 @@ Public Class WorkerThread
             Dim aDirInfo As New DirectoryInfo(curPath)
             Dim aMD5 As New MD5CryptoServiceProvider
             If Not aDirInfo Is Nothing Then
-                ' The XPath already starts with "/", so the "/" added below makes a "//" search
-                ' from the document node.
+                ' The XPath already starts with "/", so the "/*" added below makes it a path
+                ' from the document element.
                 Dim xpath As String = BuildXPath(curPath.ToLower, basePath, True)
 
                 Dim newDirNode As XmlElement
                 If xpath.Length > 0 Then
-                    newDirNode = xmlDoc.SelectSingleNode("/" & xpath)
+                    newDirNode = xmlDoc.SelectSingleNode("/*" & xpath)
                     If newDirNode Is Nothing Then
                         newDirNode = xmlDoc.CreateElement("Directory")
                         newDirNode.SetAttribute("path", aDirInfo.FullName.ToLower)
@@ -420,7 +420,7 @@ Public Class WorkerThread
 
                 For Each aFileInfo As FileInfo In aDirInfo.GetFiles
                     Dim newNode As XmlElement = Nothing
-                    newNode = xmlDoc.SelectSingleNode("/" & BuildXPath(aFileInfo.FullName.ToLower, basePath, False))
+                    newNode = xmlDoc.SelectSingleNode("/*" & BuildXPath(aFileInfo.FullName.ToLower, basePath, False))
                     If newNode Is Nothing Then
                         newNode = xmlDoc.CreateElement("File")
                         newNode.SetAttribute("name", aFileInfo.Name.ToLower)
@@ -483,7 +483,7 @@ Public Class WorkerThread
                                 End If
 
                                 newDirNode.SetAttribute("status", Status)
-                            ElseIf DateDiff(DateInterval.Second, CDate(newNode.GetAttribute("server_lastwrite")), CDate(newNode.GetAttribute("local_lastwrite"))) > 0 Then
+                            ElseIf DateDiff(DateInterval.Second, CDate(newNode.GetAttribute("local_lastwrite")), CDate(newNode.GetAttribute("server_lastwrite"))) > 0 Then
                                 'file changed on serverside
                                 newNode.SetAttribute("status", Core.Support.FileStatus.ChangedServer)
 
@@ -507,7 +507,7 @@ Public Class WorkerThread
                                 newDirNode.SetAttribute("status", Status)
                             End If
                         Else
-                            newNode.SetAttribute("status", Status)
+                            newNode.SetAttribute("status", Core.Support.FileStatus.InSync)
                         End If
                     End If
                 Next
@@ -544,15 +544,15 @@ Public Class WorkerThread
             basePath = pathLocal
 
             Dim boolUpdating As Boolean = False
-            ' An existing set is refilled in place and is already bound, so only the first call
-            ' binds the grid.
+            ' An existing set is refilled in place, so the grid is bound on the first call or
+            ' when it currently shows another set.
             If Not Machine.DirectoryDS Is Nothing Then boolUpdating = True
 
             Machine.DirectoryGrid.BeginUpdate()
 
             BuildFilesDS(Machine.DirectoryDS, curPath, Machine.xmlDirectory)
 
-            If Not boolUpdating Then
+            If Not boolUpdating OrElse Machine.DirectoryGrid.DataSource IsNot Machine.DirectoryDS Then
                 Machine.DirectoryGrid.DataSource = Machine.DirectoryDS
                 Machine.DirectoryGrid.DataBind()
 
@@ -1302,7 +1302,9 @@ TheEnd:
                 aDR("time") = Now.Subtract(startTime).ToString
             End If
 
-            Machine.SendFileTransfer(currentLocalPath, fileName, CInt(Total / Current) * 100)
+            Dim percent As Integer = 0
+            If Current > 0 Then percent = CInt(Min(100, Current * 100 / Total))
+            Machine.SendFileTransfer(currentLocalPath, fileName, percent)
 
         Catch ex As Exception
             Machine.Logger.AddEntry(ex)
@@ -1312,6 +1314,12 @@ TheEnd:
     Private Sub aFTP_ErrorMessage(ByVal sender As Object, ByVal ex As System.Exception) Handles aFTP.ErrorMessage
         Machine.Logger.AddEntry(ex)
     End Sub
+
+    Private Function XPathLiteral(ByVal value As String) As String
+        If value.IndexOf("'") < 0 Then Return "'" & value & "'"
+        If value.IndexOf("""") < 0 Then Return """" & value & """"
+        Return "concat('" & value.Replace("'", "',""'"",'") & "')"
+    End Function
 
     Private Function IsUnderFolder(ByVal candidate As String, ByVal folder As String) As Boolean
         ' An empty root imposes no limit, so every path counts as inside.
