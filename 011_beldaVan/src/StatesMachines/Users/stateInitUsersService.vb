@@ -25,6 +25,7 @@ Friend Class stateInitUsersService
         Try
             If Me.Machine.Logger Is Nothing Then
                 Me.NextState("stateEndUsersService")
+                Exit Sub
             End If
             Select Case Me.Machine.CurrentOperation
                 Case CurrentTask.LoadUsers
