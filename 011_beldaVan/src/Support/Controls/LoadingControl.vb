@@ -13,6 +13,7 @@ Namespace Support.Controls
             InitializeComponent()
 
             'Add any initialization after the InitializeComponent() call
+            _Timer.SynchronizingObject = Me
 
         End Sub
 
