@@ -208,7 +208,7 @@ Namespace Support.Controls
                         If Success And DirectCast(tbMain.Tools.Item("Pause"), StateButtonTool).Checked Then
                             'Small pause in between
                             If _DirectorySM.QueueLength > 0 Then
-                                _Timer = New System.Timers.Timer(500)
+                                If _Timer Is Nothing Then _Timer = New System.Timers.Timer(500)
                                 _Timer.Enabled = True
                             End If
                         End If
@@ -220,7 +220,7 @@ Namespace Support.Controls
                 ' LoadData set this flag because it was called while the machine was still
                 ' running. The deferred reload runs now that the machine has finished.
                 If reScan Then
-                    _Timer = New System.Timers.Timer(500)
+                    If _Timer Is Nothing Then _Timer = New System.Timers.Timer(500)
                     _Timer.Enabled = True
                 End If
             Catch ex As Exception
@@ -518,6 +518,9 @@ any:
                         Dim sRows As SelectedRowsCollection = CType(CType(e.Data.GetData(GetType(Selected)), Selected).Rows, Infragistics.Win.UltraWinGrid.SelectedRowsCollection)
                         Dim theRowAfter As UltraGridRow = sRows.Item(0)
                         Dim dups As Hashtable = New Hashtable()
+                        For Each rxsel As UltraGridRow In sRows
+                            dups(rxsel.Cells("localpath").Value) = True
+                        Next
                         ' Every assignment below takes the next counter value, so no two rows end
                         ' this pass with the same order number. The dragged rows take the numbers
                         ' right after the row they were dropped on.
