@@ -107,7 +107,7 @@ Public Class EditRole
         Try
             If Not Me._HasPrepped Then
                 ' Set before the work so Load and any outside caller cannot add the columns or
-                ' start the state machine twice; a failure is not retried.
+                ' start the state machine twice; a failure clears it so a later call can retry.
                 Me._HasPrepped = True
                 Me.lsvRoles.Enabled = False
                 Me.lsvRoles.Columns.Add("Name", 100, HorizontalAlignment.Left)
@@ -121,7 +121,9 @@ Public Class EditRole
                 Me._UserSM.Start()
             End If
         Catch ex As Exception
-
+            Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(ex)
+            Me.lsvRoles.Columns.Clear()
+            Me._HasPrepped = False
         End Try
 
     End Sub
