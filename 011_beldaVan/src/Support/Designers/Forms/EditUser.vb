@@ -144,7 +144,8 @@ Public Class EditUser
                 _UserSM.Start()
             End If
         Catch ex As Exception
-
+            Me.cboSearch.Enabled = True
+            Logger.AddEntry(ex)
         End Try
     End Sub
 
@@ -186,7 +187,7 @@ Public Class EditUser
                 Me.cboSearch.Enabled = True
                 ' SelectUser at set time finds nothing while the combo is still empty, so the old
                 ' value is selected again once loading fills it.
-                SelectUser(_oValue)
+                If IsNumeric(_oValue) Then SelectUser(_oValue)
 
             Case CurrentTask.FindUsers
 
