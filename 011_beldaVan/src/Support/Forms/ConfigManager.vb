@@ -129,7 +129,7 @@ Public Class ConfigManager
 
     Public Sub ActivateData(Optional ByRef e As beldaVan.Forms.BaseEventArgs = Nothing) Implements beldaVan.Interfaces.Form.ActivateData
         ' Data is reloaded only when the arguments differ from the ones already applied.
-        If Not e.Equals(ExtendedSettings) Then
+        If e Is Nothing OrElse Not e.Equals(ExtendedSettings) Then
             LoadData(e)
         End If
     End Sub
@@ -619,6 +619,7 @@ Public Class ConfigManager
                     End If
             End Select
         Catch ex As Exception
+            Logger.AddEntry(ex)
         End Try
     End Sub
 
@@ -680,6 +681,7 @@ Public Class ConfigManager
                     End If
             End Select
         Catch ex As Exception
+            Logger.AddEntry(ex)
         End Try
     End Sub
 
