@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Web
+Imports System.Collections.Generic
 Imports System.Xml
 
 
@@ -139,8 +140,7 @@ Public Class DirectoryManager
                 LoadSettings()
             End If
 
-            ' The loading overlay is stopped in _DirectorySM_Finished, and only when the load
-            ' succeeds.
+            ' The loading overlay is stopped in _DirectorySM_Finished when the load ends.
             LoadingControl1.StartMe()
 
             DirectoryTree1.LoadData(e)
@@ -208,8 +208,8 @@ Public Class DirectoryManager
                     ' passes the AppState with value -1 to EnableControls and a failed load passes
                     ' the one with value 0.
                     EnableControls(CType(CInt(Success), beldaVan.Forms.AppState))
+                    LoadingControl1.StopMe()
                     If Success Then
-                        LoadingControl1.StopMe()
                         ' State is copied back only on success. After a failed load the form keeps
                         ' the previous dataset, node, path and document.
                         DirectoryDS = _DirectorySM.DirectoryDS
@@ -344,7 +344,7 @@ Public Class DirectoryManager
                                     Dim theElement As XmlElement
                                     If CType(e.Cell.Row.Cells("isDir").Value, Boolean) Then
                                         Dim dirInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(theValue)
-                                        theElement = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name='" & dirInfo.Name.ToLower & "']")
+                                        theElement = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name=" & XPathLiteral(dirInfo.Name.ToLower) & "]")
 
                                         dirInfo.MoveTo(dirInfo.Parent.FullName & "\" & e.NewValue)
 
@@ -359,7 +359,7 @@ Public Class DirectoryManager
                                         End If
                                     Else
                                         Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo(theValue)
-                                        theElement = _DirectorySM.CurrentNode.SelectSingleNode("File[@name='" & fileInfo.Name.ToLower & "']")
+                                        theElement = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & XPathLiteral(fileInfo.Name.ToLower) & "]")
 
                                         ' The file is moved on disk before the XML node changes.
                                         ' Name and path are stored in lower case, status becomes
@@ -378,6 +378,7 @@ Public Class DirectoryManager
                                         End If
                                     End If
                                 Catch ex As Exception
+                                    Logger.AddEntry(ex)
                                     e.Cancel = True
                                 End Try
                         End Select
@@ -523,35 +524,43 @@ Public Class DirectoryManager
                         ' items are removed at once, not queued.
                         ToolbarState(False)
 
-                        If MessageBox.Show("Are you sure you want to delete the items?  Local items are removed immediately.", "Directory Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                            ' This repeats until no rows remain selected, so DeleteTree must take
-                            ' each deleted row out of the selection or the loop does not end.
-                            Do
-                                For Each theCell As UltraGridCell In fileGrid.Selected.Cells
-                                    Dim theRow As UltraGridRow = theCell.Row
-                                    Dim theNode As XmlElement
+                        Try
+                            If MessageBox.Show("Are you sure you want to delete the items?  Local items are removed immediately.", "Directory Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                                ' This repeats until no rows remain selected, so DeleteTree must take
+                                ' each deleted row out of the selection or the loop does not end.
+                                Do
+                                    Dim theRows As New List(Of UltraGridRow)
+                                    For Each theCell As UltraGridCell In fileGrid.Selected.Cells
+                                        If Not theRows.Contains(theCell.Row) Then
+                                            theRows.Add(theCell.Row)
+                                        End If
+                                    Next
 
-                                    If CType(theRow.Cells("isDir").Value, Boolean) Then
-                                        theNode = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name='" & theRow.Cells("name").Value & "']")
+                                    For Each theRow As UltraGridRow In theRows
+                                        Dim theNode As XmlElement
 
-                                        Logger.AddEntry("Directory has been deleted.", EventLogEntryType.SuccessAudit, theNode.GetAttribute("path"), False)
-                                    Else
-                                        theNode = _DirectorySM.CurrentNode.SelectSingleNode("File[@name='" & theRow.Cells("name").Value & "']")
+                                        If CType(theRow.Cells("isDir").Value, Boolean) Then
+                                            theNode = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name=" & XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
 
-                                        Logger.AddEntry("File has been deleted.", EventLogEntryType.SuccessAudit, theNode.GetAttribute("path"), False)
-                                    End If
+                                            Logger.AddEntry("Directory has been deleted.", EventLogEntryType.SuccessAudit, theNode.GetAttribute("path"), False)
+                                        Else
+                                            theNode = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
 
-                                    If Not theNode.HasAttribute("queue") OrElse theNode.GetAttribute("queue") <> "1" Then
-                                        theNode.SetAttribute("queue", CStr(0))
-                                    End If
+                                            Logger.AddEntry("File has been deleted.", EventLogEntryType.SuccessAudit, theNode.GetAttribute("path"), False)
+                                        End If
 
-                                    _DirectorySM.aWorkerThread.DeleteTree(theNode)
-                                Next
+                                        If Not theNode.HasAttribute("queue") OrElse theNode.GetAttribute("queue") <> "1" Then
+                                            theNode.SetAttribute("queue", CStr(0))
+                                        End If
 
-                            Loop While fileGrid.Selected.Rows.Count > 0
-                        End If
+                                        _DirectorySM.aWorkerThread.DeleteTree(theNode)
+                                    Next
 
-                        ToolbarState(True)
+                                Loop While fileGrid.Selected.Rows.Count > 0
+                            End If
+                        Finally
+                            ToolbarState(True)
+                        End Try
                     Else
                         Logger.AddEntry("Select item to delete.", EventLogEntryType.Warning, True, "Directory Manager", MessageBoxButtons.OK, MessageBoxIcon.Information, False, "", False)
                     End If
@@ -590,7 +599,7 @@ Public Class DirectoryManager
                             ' Folders are queued with their whole subtree through QueueTree; for
                             ' files only the queue attribute is set.
                             If CType(theRow.Cells("isDir").Value, Boolean) Then
-                                theNode = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name='" & theRow.Cells("name").Value & "']")
+                                theNode = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name=" & XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
                                 If Not theNode.HasAttribute("queue") OrElse theNode.GetAttribute("queue") <> "1" Then
                                     theNode.SetAttribute("queue", CStr(0))
                                 End If
@@ -599,7 +608,7 @@ Public Class DirectoryManager
 
                                 _DirectorySM.aWorkerThread.QueueTree(theNode)
                             Else
-                                theNode = _DirectorySM.CurrentNode.SelectSingleNode("File[@name='" & theRow.Cells("name").Value & "']")
+                                theNode = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
                                 If Not theNode.HasAttribute("queue") OrElse theNode.GetAttribute("queue") <> "1" Then
                                     theNode.SetAttribute("queue", CStr(0))
                                 End If
@@ -641,6 +650,13 @@ Public Class DirectoryManager
 
 #End Region
 
+
+    Private Shared Function XPathLiteral(ByVal value As String) As String
+        If value Is Nothing Then value = ""
+        If value.IndexOf("'"c) < 0 Then Return "'" & value & "'"
+        If value.IndexOf(""""c) < 0 Then Return """" & value & """"
+        Return "concat('" & value.Replace("'", "', ""'"", '") & "')"
+    End Function
 
     Private Sub ToolbarState(ByVal Enable As Boolean, Optional ByVal toolIndex As Integer = 0)
         Try
