@@ -191,7 +191,7 @@ Partial Public Class PreferenceManager
     ''' <remarks></remarks>
     Public Sub ActivateData(Optional ByRef e As BaseEventArgs = Nothing) Implements beldaVan.Interfaces.Form.ActivateData
         ' Data is reloaded only when the arguments differ from the current ones.
-        If Not e.Equals(ExtendedSettings) Then
+        If Not Object.Equals(e, ExtendedSettings) Then
             LoadData(e)
         End If
     End Sub
