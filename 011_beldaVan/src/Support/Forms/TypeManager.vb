@@ -152,7 +152,7 @@ Public Class TypeManager
 
     Public Sub ActivateData(Optional ByRef e As beldaVan.Forms.BaseEventArgs = Nothing) Implements beldaVan.Interfaces.Form.ActivateData
         ' The grid is reloaded only when the arguments differ from the ones already held.
-        If e.Equals(Me.ExtendedSettings) Then
+        If Not (e Is Nothing) AndAlso e.Equals(Me.ExtendedSettings) Then
             'Do nothing if the two settings are the same 
         Else
             LoadData(e)
@@ -345,7 +345,7 @@ Public Class TypeManager
                 If Me.hub.GlobalTypes.SaveGlobalTypes(Me.aGlobal) <= 0 Then
                     Me.Logger.AddEntry("Error saving section", EventLogEntryType.Error, True, "GlobalType Manager", MessageBoxButtons.OK, MessageBoxIcon.Error, False, CType(Me.aGlobal.IDGlobalTypes, String), False)
                 Else
-                    Me.hub.Cache.RemoveSingleDS(Me.aGlobal.ID, "configsections")
+                    Me.hub.Cache.RemoveSingleDS(Me.SingleType1.ID, "GlobalTypes")
                     Me.Logger.AddEntry("Section saved", EventLogEntryType.SuccessAudit, CType(Me.aGlobal.IDGlobalTypes, String), False)
                     ' After a successful save the editor returns to view mode. The bag is rebuilt
                     ' from the saved object, set read-only, Save is disabled and Edit is
