@@ -138,7 +138,7 @@ Namespace Support.Helper
                         End If
                     Next
                 Else
-                    retColumn = tGrid.DisplayLayout.Bands(0).Columns(strColumnKey)
+                    retColumn = tGrid.DisplayLayout.Bands(Band).Columns(strColumnKey)
                     If oRow.Cells(retColumn.Key).Value Is Nothing Then Return False
 
                     If Match(searchValue, oRow.Cells(retColumn.Key).Value) Then
@@ -282,7 +282,7 @@ Namespace Support.Helper
 
                 Dim Curent As System.Web.UI.WebControls.ListItem
                 For Each Curent In aDrop.Items
-                    Item = New ValueListItem(Curent.Value, Curent.Text)
+                    Item = New ValueListItem(Curent.Text, Curent.Value)
                     valueList.ValueListItems.Add(Item)
                     ' If several items are selected, the last one becomes the selected item.
                     ' Exceptions are swallowed and the items added so far are returned.
