@@ -141,7 +141,7 @@ Implements beldaVan.Interfaces.Form
     End Sub
     Public Sub ActivateData(Optional ByRef e As beldaVan.Forms.BaseEventArgs = Nothing) Implements beldaVan.Interfaces.Form.ActivateData
         ' Data is reloaded only when the arguments differ from the stored ExtendedSettings.
-        If Not e.Equals(Me.ExtendedSettings) Then
+        If Not Object.Equals(e, Me.ExtendedSettings) Then
             Me.LoadData(e)
         End If
     End Sub
@@ -333,7 +333,7 @@ Implements beldaVan.Interfaces.Form
             propSpec = New beldaVan.Core.Support.PropertySpec("InitDir", "Initial Directory", GetType(String), "Connection Information", "The initial directory of the files to sync")
             pbBag.Properties.Add(propSpec)
 
-            propSpec = New beldaVan.Core.Support.PropertySpec("Anonymous", "Is Anonymous", GetType(String), "Connection Information", "Whether the user access is anonymous")
+            propSpec = New beldaVan.Core.Support.PropertySpec("Anonymous", "Is Anonymous", GetType(Boolean), "Connection Information", "Whether the user access is anonymous")
             pbBag.Properties.Add(propSpec)
 
         Catch ex As Exception
