@@ -26,16 +26,17 @@ Partial Public Class TestFTP
     Private Sub cmdConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdConnect.Click
         Try
             Me.aFTP.VerboseDebugging = True
-            Me.aFTP.Login(txtServer.Text, txtUser.Text, txtPassword.Text)
+            If Not Me.aFTP.Login(txtServer.Text, txtUser.Text, txtPassword.Text) Then Exit Sub
             Dim Items() As String
             ' Each listing replaces Items, so only the GetDirectory result remains when Close
             ' runs.
             Items = Me.aFTP.GetFileList("tools/sr/")
             Items = Me.aFTP.GetFileList("*.*")
             Items = Me.aFTP.GetDirectory("tools/sr")
-            Me.aFTP.Close()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
+        Finally
+            Me.aFTP.Close()
         End Try
     End Sub
     Private Sub aFTP_Progress(ByVal Operation As beldaVan.FTP.FtpClient.FileDirection, ByVal Current As Double, ByVal Total As Double, ByVal fileName As String, ByRef CancelOperation As Boolean) Handles aFTP.Progress
@@ -55,6 +56,12 @@ Partial Public Class TestFTP
         End Try
 
 
+    End Sub
+    ''' <summary>
+    ''' The client catches its own failures and reports them here, not by throwing.
+    ''' </summary>
+    Private Sub aFTP_ErrorMessage(ByVal sender As Object, ByVal ex As System.Exception) Handles aFTP.ErrorMessage
+        MessageBox.Show(ex.Message)
     End Sub
 
     Public Sub ReceiveTask(ByVal sender As Object, ByRef e As beldaVan.Forms.BaseEventArgs) Implements beldaVan.Interfaces.Form.ReceiveTask
@@ -105,28 +112,30 @@ Partial Public Class TestFTP
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Try
             Me.aFTP.VerboseDebugging = True
-            Me.aFTP.Login(txtServer.Text, txtUser.Text, txtPassword.Text)
+            If Not Me.aFTP.Login(txtServer.Text, txtUser.Text, txtPassword.Text) Then Exit Sub
 
-            ' Download returns a Boolean, and that result alone chooses which message appears.
+            ' Download returns a Boolean, and that result alone chooses between Score and Fail.
             If Me.aFTP.Download("hubs.zip", "c:\habs2.zip") Then
                 MessageBox.Show("Score")
             Else
                 MessageBox.Show("Fail")
             End If
-            Me.aFTP.Close()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
+        Finally
+            Me.aFTP.Close()
         End Try
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Try
             Me.aFTP.VerboseDebugging = True
-            Me.aFTP.Login(txtServer.Text, txtUser.Text, txtPassword.Text)
+            If Not Me.aFTP.Login(txtServer.Text, txtUser.Text, txtPassword.Text) Then Exit Sub
             Me.aFTP.UploadDirectory("C:\tools", True)
-            Me.aFTP.Close()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
+        Finally
+            Me.aFTP.Close()
         End Try
 
     End Sub
