@@ -1241,7 +1241,9 @@ Public Class BaseClass
                         Case Else
                             TableName = SRDR("Name")
                     End Select
-                Else : Continue For
+                Else
+                    If Not SRDR Is Nothing Then SRDR.Close()
+                    Continue For
                 End If
 
                 ndeSupportTable = _xmlDoc.CreateElement("Table")
@@ -2181,6 +2183,7 @@ Public Class BaseClass
                 If SRDR.Read Then
                     tTable = SRDR("TBName")
                     tField = SRDR("FDName")
+                    SRDR.Close()
                     Return True
                 End If
                 SRDR.Close()
@@ -2188,7 +2191,7 @@ Public Class BaseClass
                 Return True
             End If
         Catch ex As Exception
-            Return ""
+            Return False
         End Try
     End Function
 #End Region
