@@ -111,6 +111,7 @@ Namespace Pack
                 Catch exp As Exception
                     ExceptionManager.Publish(exp)
                     SendMsgError(Me, New PortalPackEventArgs(exp))
+                    Return False
                 Finally
                     ' finish progress bar
                     SendProgress(0, "Cleaning up workspace...", 1, False)
@@ -185,6 +186,9 @@ Namespace Pack
                                 keyField = CType(config.Item("primaryField"), String)
                         End Select
                     Else
+                        If config IsNot Nothing Then
+                            config.Close()
+                        End If
                         Continue For
                     End If
 
@@ -225,7 +229,7 @@ Namespace Pack
                                     Select Case CType(RowView.Item("fdType"), SqlDbType)
                                         Case SqlDbType.Binary, SqlDbType.Image, SqlDbType.VarBinary
                                         Case Else
-                                            XmlRecord.SetAttribute(CStr(RowView.Item("name")).ToLower, CStr(tblDS.Tables(0).Rows(0).Item(RowView.Item("name"))))
+                                            If Not IsDBNull(tblDS.Tables(0).Rows(0).Item(RowView.Item("name"))) Then XmlRecord.SetAttribute(CStr(RowView.Item("name")).ToLower, CStr(tblDS.Tables(0).Rows(0).Item(RowView.Item("name"))))
                                             Continue For
                                     End Select
                                     XmlRecord.SetAttribute(CStr(RowView.Item("name")).ToLower, ByteText(tblDS.Tables(0).Rows(0).Item(RowView.Item("name"))))
@@ -324,7 +328,7 @@ Namespace Pack
                                         Select Case CType(RowView.Item("fdType"), SqlDbType)
                                             Case SqlDbType.Binary, SqlDbType.Image, SqlDbType.VarBinary
                                             Case Else
-                                                XmlRecord.SetAttribute(CStr(RowView.Item("name")).ToLower, CStr(tblRowView.Item(RowView.Item("name"))))
+                                                If Not IsDBNull(tblRowView.Item(RowView.Item("name"))) Then XmlRecord.SetAttribute(CStr(RowView.Item("name")).ToLower, CStr(tblRowView.Item(RowView.Item("name"))))
                                                 Continue For
                                         End Select
                                         XmlRecord.SetAttribute(CStr(RowView.Item("name")).ToLower, ByteText(tblRowView.Item(RowView.Item("name"))))
