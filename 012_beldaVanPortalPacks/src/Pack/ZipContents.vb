@@ -41,9 +41,11 @@ Namespace Pack
                         Machine.SendStatusStep(4, "Completed packing files.")
                     End If
                 Catch Ex As Exception
-                    ' The exception is published and not rethrown, and SkipStates is left
-                    ' unchanged before moving on to DeleteDirectory.
+                    ' The exception is published and not rethrown, and SkipStates is set
+                    ' before moving on to DeleteDirectory.
                     ExceptionManagement.ExceptionManager.Publish(Ex)
+                    Machine.SendStatusStep(4, "Failed to pack files")
+                    Machine.SkipStates = True
                 End Try
             Else
                 Machine.SendStatusStep(4, "Skipping packing files.")
