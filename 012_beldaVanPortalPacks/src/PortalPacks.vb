@@ -342,10 +342,10 @@ Public Class ConfigItems
     <System.Runtime.CompilerServices.IndexerName("Config")> Default Public ReadOnly Property Config(ByVal EnumValue As Integer) As ConfigItem
         Get
             Try
-                If _Value.ContainsKey(EnumValue) Then
+                If _Value.ContainsKey(CStr(EnumValue)) Then
                     ' _Value holds the item's 1-based position in _Items as recorded at Add,
-                    ' and that position is used as the Collection index.
-                    Return (CType(_Items(_Value(EnumValue)), ConfigItem))
+                    ' but the key itself is used as the Collection index.
+                    Return (CType(_Items(CStr(EnumValue)), ConfigItem))
                 Else
                     Return Nothing
                 End If
@@ -359,7 +359,7 @@ Public Class ConfigItems
         Get
             Try
                 If _Value.ContainsKey(NameID) Then
-                    Return (CType(_Items(_Value(NameID)), ConfigItem))
+                    Return (CType(_Items(NameID), ConfigItem))
                 Else
                     Return Nothing
                 End If
@@ -407,14 +407,18 @@ Public MustInherit Class SysCollection
     Public Function Remove(ByVal IndexOrValue As Integer, Optional ByVal IsElements As Boolean = True) As Boolean
         Try
             If IsElements Then
-                If _Value.ContainsKey(IndexOrValue) Then
-                    _Items.Remove(IndexOrValue)
-                    _Value.Remove(IndexOrValue)
+                If _Value.ContainsKey(CStr(IndexOrValue)) Then
+                    _Items.Remove(CStr(IndexOrValue))
+                    _Value.Remove(CStr(IndexOrValue))
                     Return True
                 End If
             Else
                 If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then
-                    _Value.Remove(_Items(IndexOrValue))
+                    Dim tKey As Object = Nothing
+                    For Each k As Object In _Value.Keys
+                        If _Items(CStr(k)) Is _Items(IndexOrValue) Then tKey = k
+                    Next
+                    If Not tKey Is Nothing Then _Value.Remove(tKey)
                     _Items.Remove(IndexOrValue)
                     Return True
                 End If
@@ -475,9 +479,9 @@ Public MustInherit Class SysCollection
     Public Function IsExist(ByVal IndexOrValue As Integer, Optional ByVal IsElements As Boolean = True) As Boolean
         Try
             If IsElements Then
-                Return _Value.ContainsKey(IndexOrValue)
+                Return _Value.ContainsKey(CStr(IndexOrValue))
             End If
-            If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then
+            If IndexOrValue <= _Items.Count And IndexOrValue >= 1 Then
                 Return True
             End If
             Return False
