@@ -292,6 +292,7 @@ Public Class UnpackLibrary
                 If aElement.HasAttribute(primaryField) AndAlso IsNumeric(aElement.GetAttribute(primaryField)) Then
                     If Not IsInSection(tableID, CInt(aElement.GetAttribute(primaryField)), True) Then
                         Dim comparisonHash As New Hashtable
+                        Dim rowHash As Hashtable = CType(fieldHash.Clone(), Hashtable)
                         fieldList = ""
                         paramList = ""
                         For Each fieldName In fieldHash.Keys
@@ -306,7 +307,7 @@ Public Class UnpackLibrary
                         Next
 
                         For Each fieldName In comparisonHash.Keys
-                            fieldHash(fieldName) = ""
+                            rowHash(fieldName) = ""
                         Next
 
                         If fieldList.EndsWith(", ") Then
@@ -323,7 +324,7 @@ Public Class UnpackLibrary
 
                         'create params
                         For Each fieldName In fieldHash.Keys
-                            If (Not fieldName = "" And Not primaryField = fieldName.ToLower()) And Not fieldHash(fieldName) = "" Then
+                            If (Not fieldName = "" And Not primaryField = fieldName.ToLower()) And Not rowHash(fieldName) = "" Then
                                 If remapFields.ContainsKey(fieldName.ToLower()) Then
                                     Select Case remapFields(fieldName.ToLower())
                                         Case 3
@@ -481,6 +482,7 @@ Public Class UnpackLibrary
 
                         Catch exp As Exception
                             Me.SendMsgError(Me, New PortalPackEventArgs(exp))
+                            ProcessTable = False
                         End Try
                     End If
                 End If
@@ -542,7 +544,9 @@ Public Class UnpackLibrary
                 _TableHash = New Hashtable
                 _PagesHash = New Hashtable
                 _InstallHash = New Hashtable
-                LoadTables = Me.LoadElements(tConfigurationList, False)
+                If Not Me.LoadElements(tConfigurationList, False) Then
+                    LoadTables = False
+                End If
                 it = 0
                 For Each myConfigItem In PackInfo
 
@@ -570,6 +574,8 @@ Public Class UnpackLibrary
                     LoadTables = False
                 End If
 
+            Else
+                LoadTables = False
             End If
             Me.SendMsgInfo(Me, New PortalPackEventArgs(it & " tables loaded"))
         Catch exp As Exception
@@ -633,6 +639,7 @@ Public Class UnpackLibrary
             If Not myDR Is Nothing AndAlso myDR.HasRows() Then
                 Do While myDR.Read()
                     If CStr(myDR("name")).ToLower = tbName.ToLower Then
+                        myDR.Close()
                         Return True
                     End If
                 Loop
@@ -697,7 +704,7 @@ Public Class UnpackLibrary
                 Select Case IncludePages
                     Case 0
                         'do nothing
-                        Return True
+                        Return LoadElements
                     Case Else
                         For Each tTable In PackInfo
                             If tTable.ProcessConfig Then
@@ -759,7 +766,7 @@ Public Class UnpackLibrary
                                 For Each aSettings In cPage.Settings
                                     If Not aSettings.HasAttribute("qpignore") Then
                                         If Not myDV Is Nothing Then
-                                            myDV.RowFilter = "Name='" + aSettings.GetAttribute("name") + "'"
+                                            myDV.RowFilter = "Name='" + aSettings.GetAttribute("name").Replace("'", "''") + "'"
                                             Select Case myDV.Count
                                                 'not found add
                                                 Case 0
@@ -825,7 +832,7 @@ Public Class UnpackLibrary
                                             ModuleDefID = CInt(moduleHash.Item(CInt(cPages.GetAttribute("moduledefid"))))
                                         End If
                                         If Not myDV Is Nothing Then
-                                            myDV.RowFilter = "Name='" + cPages.GetAttribute("name") + "'"
+                                            myDV.RowFilter = "Name='" + cPages.GetAttribute("name").Replace("'", "''") + "'"
                                             Select Case myDV.Count
                                                 Case 0
                                                     'not found add
@@ -900,7 +907,7 @@ Public Class UnpackLibrary
                                                      tTask.GetAttribute("description"), tTask.GetAttribute("assemblyname"), tTask.GetAttribute("assemblyversion"), _
                                                      tTask.GetAttribute("assemblyculture"), tTask.GetAttribute("assemblytoken"), tTask.GetAttribute("classname"), _
                                                      CInt(tTask.GetAttribute("tasktype")), CBool(tTask.GetAttribute("ignoredb")), CInt(tTask.GetAttribute("enable")), configfileID)
-                                                    If Not cSettings.ContainsKey(tTask.GetAttribute("name")) Then
+                                                    If Not cSettings.ContainsKey(tTask.GetAttribute("title")) Then
                                                         cSettings.Add(tTask.GetAttribute("title"), tTask.GetAttribute("description"))
                                                     End If
                                                 Case Else
@@ -919,11 +926,11 @@ Public Class UnpackLibrary
                                              tTask.GetAttribute("description"), tTask.GetAttribute("assemblyname"), tTask.GetAttribute("assemblyversion"), _
                                              tTask.GetAttribute("assemblyculture"), tTask.GetAttribute("assemblytoken"), tTask.GetAttribute("classname"), _
                                              CInt(tTask.GetAttribute("tasktype")), CBool(tTask.GetAttribute("ignoredb")), CInt(tTask.GetAttribute("enable")), configfileID)
-                                            If Not cSettings.ContainsKey(tTask.GetAttribute("name")) Then
+                                            If Not cSettings.ContainsKey(tTask.GetAttribute("title")) Then
                                                 cSettings.Add(tTask.GetAttribute("title"), tTask.GetAttribute("description"))
                                             End If
                                         End If
-                                        If pLinkHash.ContainsKey(configTaskID) Then
+                                        If pLinkHash.ContainsKey(CInt(tTask.GetAttribute("srcid"))) Then
                                             Me.SendMsgError(Me, New PortalPackEventArgs("Duplicate id for task:" & tTask.GetAttribute("srcid")))
                                         Else
                                             pLinkHash.Add(CInt(tTask.GetAttribute("srcid")), configTaskID)
@@ -1092,7 +1099,9 @@ Public Class UnpackLibrary
                 LoadConfiguration = False
             Else
                 'at the very end of load configuration, set page stuff (other stuff is query)
-                SetPortal()
+                If Not SetPortal() Then
+                    LoadConfiguration = False
+                End If
             End If
 
 
