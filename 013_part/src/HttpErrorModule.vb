@@ -58,7 +58,7 @@ AddressOf Me.OnPreSendRequestHeaders
             If Not EventLog.SourceExists(LogName) Then
               EventLog.CreateEventSource(LogName, LogName)
             End If
-            Dim Log As New EventLog
+            Using Log As New EventLog
             Log.Source = LogName
 
             'The following code writes the log entry as a warning
@@ -72,6 +72,7 @@ AddressOf Me.OnPreSendRequestHeaders
                 Log.WriteEntry(Entry, EventLogEntryType.Error)
 
             End Select
+            End Using
           Catch ex As System.Exception
             ' Any failure while creating the source or writing the entry is discarded so the
             ' response still goes out.
