@@ -100,7 +100,7 @@ Namespace Customer
 
                                 Dim tempStart As DateTime = CDate("1/1/1970") 'blank dateTime
                                 ' 1/1/1970 marks the start time as unset. It is set from the first
-                                ' detail row and never reset for the rest of this customer.
+                                ' detail row and again from the row that starts each new chain.
                                 If (tempStart.Equals(dtStartTime)) Then dtStartTime = rvPageHistoryDetail("DateStamp")
 
 
@@ -116,6 +116,7 @@ Namespace Customer
                                     End If
                                     totTime = 0
                                     pageChain = New StringBuilder
+                                    dtStartTime = rvPageHistoryDetail("DateStamp")
                                 End If
 
 
@@ -212,7 +213,7 @@ Namespace Customer
                         End If
 
                     ElseIf newChain.Length > chain.Length Then
-                        If newChain.IndexOf(chain) > -1 Then
+                        If (":" & newChain & ":").IndexOf(":" & chain & ":") > -1 Then
                             If objHub.Element.AddUserChains(chainID, UsersID, totTime, 1) <= 0 Then
                                 'supress errors
                             End If
