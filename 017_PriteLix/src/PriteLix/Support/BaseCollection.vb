@@ -51,14 +51,22 @@ Namespace PriteLix.Support
                                Optional ByVal IsElements As Boolean = True) As Boolean
             Try
                 If IsElements Then
-                    If _Value.ContainsKey(IndexOrValue) Then
-                        _Items.Remove(IndexOrValue)
-                        _Value.Remove(IndexOrValue)
+                    If _Value.ContainsKey(CStr(IndexOrValue)) Then
+                        _Items.Remove(CStr(IndexOrValue))
+                        _Value.Remove(CStr(IndexOrValue))
                         Remove = True
                     End If
                 Else
                     If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then
-                        _Value.Remove(_Items.Item(IndexOrValue))
+                        Dim Target As Object = _Items.Item(IndexOrValue)
+                        Dim Found As Object = Nothing
+                        For Each K As Object In _Value.Keys
+                            If _Items.Item(CStr(K)) Is Target Then
+                                Found = K
+                                Exit For
+                            End If
+                        Next
+                        If Not Found Is Nothing Then _Value.Remove(Found)
                         _Items.Remove(IndexOrValue)
                         Remove = True
                     Else
@@ -115,9 +123,9 @@ Namespace PriteLix.Support
                                 Optional ByVal IsElements As Boolean = True) As Boolean
             Try
                 If IsElements Then
-                    Return _Value.ContainsKey(IndexOrValue)
+                    Return _Value.ContainsKey(CStr(IndexOrValue))
                 Else
-                    If IndexOrValue <= _Items.Count And IndexOrValue >= 0 Then
+                    If IndexOrValue <= _Items.Count And IndexOrValue >= 1 Then
                         Return True
                     Else
                         Return False
