@@ -112,6 +112,7 @@ Namespace PriteLix.Support
 				'Registry could not be found
 				ErrInfo = ex.Message
 			Finally
+				If Not RSub Is Nothing Then RSub.Close()
 				' VB treats Nothing as "", so a missing subkey, a missing value and an empty value
 				' all get this message unless an exception already set ErrInfo.
 				If ErrInfo = "" And RetVal = "" Then
@@ -163,6 +164,8 @@ Namespace PriteLix.Support
 				' Every failure, including a missing hive, comes back as False rather than an
 				' exception.
 				Return False
+			Finally
+				If Not Key Is Nothing Then Key.Close()
 			End Try
 
 		End Function
@@ -646,7 +649,7 @@ Namespace PriteLix.Support
 		Sub Publish(ByVal exceptionInfo As System.Xml.XmlDocument, _
 		ByVal configSettings As System.Collections.Specialized.NameValueCollection) Implements Microsoft.ApplicationBlocks.ExceptionManagement.IExceptionXmlPublisher.Publish
 			Dim filename As String
-			If Not (configSettings Is Nothing) Then
+			If Not (configSettings Is Nothing) AndAlso Not (configSettings("fileName") Is Nothing) Then
 				filename = configSettings("fileName")
 			Else
 				filename = "C:\ErrorLog.xml"
