@@ -86,11 +86,11 @@ Public Class ExcelObject
         _ExcelFile = tFilename
         _HasHeader = tHasHeader
 
-        ' HDR=YES makes Jet read the first row of each sheet as column names, and Excel 8.0
-        ' selects the .xls format.
+        ' HDR=YES (tHasHeader) makes Jet read the first row of each sheet as column names, and
+        ' Excel 8.0 selects the .xls format.
         _Connection = _
             "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" _
-            & tFilename & ";Extended Properties=""Excel 8.0;HDR=YES"""
+            & tFilename & ";Extended Properties=""Excel 8.0;HDR=" & IIf(tHasHeader, "YES", "NO") & """"
 
         Return True
     End Function
@@ -99,7 +99,7 @@ Public Class ExcelObject
     Public Function Open(ByVal tFilename As String, ByVal tHasHeader As Boolean, Optional ByRef sheetHash As KeyedList = Nothing, Optional ByVal CreateIfExists As Boolean = True) As Boolean
 
         ' Check if file exists
-        If File.Exists(_ExcelFile) And CreateIfExists = False Then Exit Function
+        If File.Exists(tFilename) And CreateIfExists = False Then Exit Function
 
         ' If using diff file, change to new file
         If SetExcelFile(tFilename, tHasHeader) = False Then Exit Function
@@ -154,6 +154,7 @@ Public Class ExcelObject
             End If
         Finally
             ' Dont worry about any errors
+            If Not cn Is Nothing Then cn.Close()
             cn = Nothing
         End Try
 
@@ -233,12 +234,13 @@ Public Class ExcelObject
             ' Create the reader
             Dim cmd As New OleDbCommand("Select * From [" & SheetName & "]", cn)
             ' CloseConnection ties the connection to the returned reader: the caller owns the
-            ' reader, and closing it closes the connection. For the same reason cn is only
-            ' released in Finally, not closed.
+            ' reader, and closing it closes the connection. For the same reason cn is closed
+            ' only on failure and is otherwise just released in Finally.
             Dim DR As OleDbDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
             Return DR
         Catch ex As Exception
+            If Not cn Is Nothing Then cn.Close()
             If _RasieErrors = True Then
                 Throw ex
             Else
@@ -352,6 +354,7 @@ Public Class ExcelObject
             End Try
         Finally
             ' Dont worry about any errors
+            cn.Close()
             cn = Nothing
         End Try
 
@@ -413,7 +416,7 @@ Public Class ExcelObject
                         Case "datetime"
                             sQuery = sQuery & cFieldName & " date, "
                         Case Else
-                            If schemaRow.MaxLength <= 255 Then
+                            If schemaRow.MaxLength >= 0 AndAlso schemaRow.MaxLength <= 255 Then
                                 sQuery = sQuery & cFieldName & " nvarchar(" & schemaRow.MaxLength & "), "
                             Else
                                 sQuery = sQuery & cFieldName & " ntext, "
@@ -438,6 +441,7 @@ Public Class ExcelObject
             End Try
         Finally
             ' Dont worry about any errors
+            cn.Close()
             cn = Nothing
         End Try
 
@@ -462,11 +466,12 @@ Public Class ExcelObject
             ' Check if worksheet exists, if not create it
             If Worksheets.ContainsKey(SheetName) = False Then
                 ' The lookup above uses the name before "$" is appended, so it must match the key
-                ' form stored by Open. Worksheets is filled only by Open; AddSheet does not add
-                ' the new sheet to it.
+                ' form stored by Open. AddSheet does not add the new sheet to Worksheets, so it
+                ' is recorded here once created.
                 If Me.AddSheet(SheetName, reader.GetSchemaTable) = False Then
                     Return False
                 End If
+                Worksheets.Add(SheetName, SheetName & "$")
             End If
 
             cn = New OleDbConnection(_Connection)
@@ -562,7 +567,7 @@ Public Class ExcelObject
                             Case "byte"
                                 p.OleDbType = OleDbType.Binary
                             Case "datetime"
-                                p.OleDbType = OleDbType.DBDate
+                                p.OleDbType = OleDbType.Date
                             Case "ntext"
                                 p.OleDbType = OleDbType.LongVarWChar
                             Case Else
@@ -670,6 +675,7 @@ Public Class ExcelObject
                 If Me.AddSheet(SheetName, reader.Columns) = False Then
                     Return False
                 End If
+                Worksheets.Add(SheetName, SheetName & "$")
             End If
 
             cn = New OleDbConnection(_Connection)
@@ -700,7 +706,7 @@ Public Class ExcelObject
                 cFieldName = schemaRow.ColumnName
 
                 ' Get the dataype and size for nvarchar
-                If schemaRow.MaxLength <= 255 Then
+                If schemaRow.MaxLength >= 0 AndAlso schemaRow.MaxLength <= 255 Then
                     fieldList.Add(cFieldName, schemaRow.DataType.Name.ToLower)
                 Else
                     fieldList.Add(cFieldName, "ntext")
@@ -743,7 +749,7 @@ Public Class ExcelObject
                         Case "byte"
                             p.OleDbType = OleDbType.Binary
                         Case "datetime"
-                            p.OleDbType = OleDbType.DBDate
+                            p.OleDbType = OleDbType.Date
                         Case "ntext"
                             p.OleDbType = OleDbType.LongVarWChar
                         Case Else
@@ -869,7 +875,8 @@ Public Class ExcelObject
                 ' Return an empty data set with a record affected message
                 Dim column As New DataColumn("RowsAffected")
                 ' The RowsAffected row goes into the table that was being built when the error
-                ' happened.
+                ' happened, or into a new table when that one is already in the dataset.
+                If Not myTable.DataSet Is Nothing Then myTable = New DataTable
                 myTable.Columns.Add(column)
                 ds.Tables.Add(myTable)
                 Dim row As DataRow = myTable.NewRow()
@@ -939,6 +946,7 @@ Public Class ExcelObject
                 ExceptionManager.Publish(ex)
                 ' Return an empty data set with a record affected message
                 Dim column As New DataColumn("RowsAffected")
+                If Not myTable.DataSet Is Nothing Then myTable = New DataTable
                 myTable.Columns.Add(column)
                 ds.Tables.Add(myTable)
                 Dim row As DataRow = myTable.NewRow()
