@@ -33,8 +33,8 @@ Public Enum FlashScaling
 End Enum
 
 ''' <summary>
-''' PARAM QUALITY gets the member name, but EMBED QUALITY gets the numeric position (High is 1).
-''' Reordering members changes the EMBED output.
+''' PARAM QUALITY and EMBED QUALITY both get the member name, e.g. "High".
+''' Reordering members does not change the output.
 ''' </summary>
 Public Enum FlashQuality
     Best
@@ -50,7 +50,7 @@ End Enum
 ''' Class FlashControl
 ''' </summary>
 <Designer(GetType(PriteLix.WebControls.Design.FlashDesigner)), _
-ToolboxData("<{0}:Flash runat=server></{0}:Flash>"), _
+ToolboxData("<{0}:FlashControl runat=server></{0}:FlashControl>"), _
 DefaultProperty("FileUrl")> _
 Public Class FlashControl
     Inherits Control
@@ -140,9 +140,9 @@ Public Class FlashControl
             writer.Append(""" LOOP=""")
             writer.Append(_loop)
             writer.Append(""" QUALITY=""")
-            ' CInt gives the enum position. For example, FlashQuality.AutoLow gives
-            ' QUALITY="4" here, while the PARAM above says "AutoLow".
-            writer.Append(CInt(_quality))
+            ' The member name is written, as in the PARAM above. For example,
+            ' FlashQuality.AutoLow gives QUALITY="AutoLow" here.
+            writer.Append(_quality.ToString)
             writer.Append(""" PLUGINSPAGE=""" & _PluginPage & """>")
 
             writer.Append("</EMBED></OBJECT>")
