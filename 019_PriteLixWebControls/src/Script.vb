@@ -169,6 +169,7 @@ Public Class Script
     ''' wins.
     ''' </summary>
     Protected Overrides Sub OnPreRender(ByVal e As System.EventArgs)
+        MyBase.OnPreRender(e)
         Dim iName As String
         For Each iName In _Function.Keys
             If Not Parent.Page.IsClientScriptBlockRegistered(iName) Then
