@@ -64,11 +64,11 @@ Public Class Editor
                     Exit Property
                 End If
                 If _HasLoaded Then
-                    If Not htmlEditor.GetRawHtml Is Nothing Then
-                        ' Measures GetRawHtml, not the InnerHtml length shown in the Count panel.
+                    If Not htmlEditor.InnerHtml Is Nothing Then
+                        ' Measures InnerHtml, the same length shown in the Count panel.
                         ' txtCode.MaxLength always equals _MaxLength because the setter keeps them
                         ' in step.
-                        If htmlEditor.GetRawHtml.Length > txtCode.MaxLength Then
+                        If htmlEditor.InnerHtml.Length > txtCode.MaxLength Then
                             Valid = False
                             Exit Property
                         End If
@@ -162,10 +162,10 @@ Public Class Editor
                     ' Nothing is ignored, and an unchanged value skips the reload.
                     If _HTML <> Value Then
                         _HTML = Value
-                        ' Once the document has loaded, a new Value is stored only in _HTML and
-                        ' not pushed into the editor. Value then reads back the live editor
-                        ' content instead.
-                        If Not _HasLoaded Then htmlEditor.LoadHtml(Value)
+                        ' A new Value is stored in _HTML and pushed into the editor, and into the
+                        ' code view when it is the selected tab.
+                        If tabMain.SelectedTab.Key = "Code" Then txtCode.Text = Value
+                        htmlEditor.LoadHtml(Value)
                     End If
                 End If
             Catch Ex As Exception
@@ -629,7 +629,7 @@ Public Class Editor
                 Else
 
                     ' Same rule as in the code view, applied to InnerHtml length. The host can
-                    ' still read Valid, which measures raw HTML.
+                    ' still read Valid, which measures the same length.
                     If htmlEditor.InnerHtml.Length > txtCode.MaxLength And Not txtCode.MaxLength = 0 Then
                         sbMain.Panels("Count").Appearance.ForeColor = Drawing.Color.Red
                         sbMain.Panels("Content").Text = "Max Length exceeded"
