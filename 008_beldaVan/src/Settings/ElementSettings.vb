@@ -878,8 +878,8 @@ Namespace Settings
           ' Because this is the default property, element(5) looks up the module whose IDModules
           ' is 5, not the fifth module. _Value maps that id to an index into _Items. An unknown id
           ' or any error returns Nothing.
-          If _Value.ContainsKey(ModuleID) Then
-            Return CType(_Items(_Value(ModuleID)), ModuleSettings)
+          If _Value.ContainsKey(CStr(ModuleID)) Then
+            Return CType(_Items(_Value(CStr(ModuleID))), ModuleSettings)
           Else
             Return Nothing
           End If

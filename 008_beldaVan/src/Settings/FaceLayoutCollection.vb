@@ -103,8 +103,8 @@ Public Class FaceLayoutCollection
         Get
             Try
 
-                If _Value.ContainsKey(IDFaceLayout) Then
-                    Return CType(_Items(_Value(IDFaceLayout)), FaceLayout)
+                If _Value.ContainsKey(CStr(IDFaceLayout)) Then
+                    Return CType(_Items(_Value(CStr(IDFaceLayout))), FaceLayout)
                 End If
                 Return Nothing
 

@@ -317,8 +317,8 @@ Public Class FaceSettings
         Get
             Try
 
-                If _Value.ContainsKey(ModuleID) Then
-                    Return CType(_Items(_Value(ModuleID)), ModuleSettings)
+                If _Value.ContainsKey(CStr(ModuleID)) Then
+                    Return CType(_Items(_Value(CStr(ModuleID))), ModuleSettings)
                 End If
                 Return Nothing
 
