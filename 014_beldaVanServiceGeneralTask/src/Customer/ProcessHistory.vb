@@ -20,7 +20,7 @@ Namespace Customer
         End Sub
         Public Overrides Function Save() As Boolean
             Try
-
+                Return True
             Catch ex As Exception
                 PublishError(ex)
 
