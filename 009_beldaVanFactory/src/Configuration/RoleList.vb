@@ -236,20 +236,24 @@ Namespace Configuration
                     Dim aRole As Role
                     aRole = Roles(aRoleCode)
                     Dim dr As SqlClient.SqlDataReader = aData.GetSingleRoles(aRole.ID, -1)
+                    Try
                     If dr.Read Then
                         aData.UpdateRoles(aRole.ID, aRole.RoleCode, aRole.RoleName, aRole.PortalID, aRole.Description, aRole.BlockAccess, Math.Abs(CInt(aRole.Release)), aRole.IgnoreStats, aRole.IsPublic, aRole.RequestText, aRole.AuthorizedRoles)
                     Else
                         aRole.ID = aData.AddRoles(aRole.RoleCode, aRole.RoleName, aRole.PortalID, aRole.Description, aRole.BlockAccess, Math.Abs(CInt(aRole.Release)), aRole.IgnoreStats, aRole.IsPublic, aRole.RequestText, aRole.AuthorizedRoles)
                     End If
-                    dr.Close()
+                    Finally
+                        dr.Close()
+                    End Try
                 Else
-                    ' False only when the code is not in the collection. Database errors are
-                    ' reported by event and still return True.
+                    ' False when the code is not in the collection, and after a database error,
+                    ' which is also reported by event.
                     flgSuccess = False
                 End If
             Catch er As Exception
                 ExceptionManagement.ExceptionManager.Publish(er)
                 RaiseEvent RoleListError(Me, New DbaseEventArgs("SaveRole", tMessage:="Unable to load sp list", tDetails:=er.Message + er.StackTrace & vbNewLine & Core.Support.Utilities.ReturnInnerException(er.InnerException)))
+                flgSuccess = False
                 Err.Clear()
             End Try
             Return flgSuccess
