@@ -86,6 +86,7 @@ Namespace Configuration
             ' to False.
             For Each aSetting In Me
                 dr = vb.GetSingleConfigSettings(aSetting.ID)
+                Try
                 If dr.Read Then
                     If Not vb.UpdateConfigSettings(aSetting.ID, _ID, aSetting.Title, aSetting.Name, aSetting.Description, aSetting.CTypes, aSetting.aValue, aSetting.Release, aSetting.Required, aSetting.IsNew, aSetting.SectionID, aSetting.SectionType, aSetting.SectionPortalID) Then vSuccess = False
                 Else
@@ -93,10 +94,12 @@ Namespace Configuration
                     ' AddConfigSettings returning 0 or less counts as a failed insert.
                     If aSetting.ID <= 0 Then vSuccess = False
                 End If
+                Finally
                 ' The reader is closed on every pass, before the next GetSingleConfigSettings
                 ' call.
-                dr.Close()
+                If Not dr Is Nothing Then dr.Close()
                 dr = Nothing
+                End Try
             Next
             Return vSuccess
         End Function
