@@ -223,7 +223,8 @@ Namespace Configuration
                 _ndeSites = xmlDoc.SelectSingleNode("//root/Sites")
                 If _ndeSites Is Nothing Then
                     _ndeSites = xmlDoc.CreateElement("Sites")
-                    xmlDoc.AppendChild(_ndeSites)
+                    If xmlDoc.DocumentElement Is Nothing Then xmlDoc.AppendChild(xmlDoc.CreateElement("root"))
+                    xmlDoc.DocumentElement.AppendChild(_ndeSites)
                 End If
             End If
 
@@ -284,7 +285,8 @@ Namespace Configuration
                 _ndeSites = xmlDoc.SelectSingleNode("//root/Sites")
                 If _ndeSites Is Nothing Then
                     _ndeSites = xmlDoc.CreateElement("Sites")
-                    xmlDoc.AppendChild(_ndeSites)
+                    If xmlDoc.DocumentElement Is Nothing Then xmlDoc.AppendChild(xmlDoc.CreateElement("root"))
+                    xmlDoc.DocumentElement.AppendChild(_ndeSites)
                 End If
             End If
             Dim ndeSite As XmlElement
