@@ -453,6 +453,7 @@ Public Class Table
             Dim sr As SqlDataReader
             sr = ConfigDB.GetSingleConfigFields(Field.ID)
 
+            Try
             If sr.Read Then
                 ConfigDB.UpdateConfigFields(Field.ID, _
                                         _ID, _
@@ -504,7 +505,9 @@ Public Class Table
                                       Field.ConfigStylesID, _
                                       Field.ManageType)
             End If
-            sr.Close()
+            Finally
+                If Not sr Is Nothing Then sr.Close()
+            End Try
 
             Return True
         Else
@@ -518,6 +521,7 @@ Public Class Table
     ''' </summary>
     Friend Function Save(ByVal ConfigID As Integer, Optional ByVal IncludeFields As Boolean = True) As Boolean
         Dim Success As Boolean = True
+        Dim sr As SqlDataReader = Nothing
         Try
             If _ConnectionString.Length = 0 Then
                 RaiseEvent TableError(Me, New DbaseEventArgs("Save", EventArgType.Message, EventLogEntryType.Error, "Connection string not set", ""))
@@ -526,7 +530,6 @@ Public Class Table
 
             Dim ConfigDB As New beldaVan.Data.ConfigDB(_ConnectionString)
 
-            Dim sr As SqlDataReader
             ' The table row is read first only to decide between update and insert, and to keep
             ' its stored Release.
             sr = ConfigDB.GetSingleConfigTables(_ID)
@@ -549,6 +552,7 @@ Public Class Table
             ExceptionManager.Publish(Ex)
             Success = False
             RaiseEvent TableError(Me, New DbaseEventArgs("Load", EventArgType.Message, EventLogEntryType.Error, "Unable to load table", Ex.Message & Ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(Ex.InnerException)))
+            If Not sr Is Nothing Then sr.Close()
 
         End Try
 
