@@ -241,6 +241,7 @@ Namespace Configuration
             If TableExist(ID, aTable) Then
                 Dim ConfigDB As New ConfigDB(_ConnectionString)
                 Dim srTables As SqlClient.SqlDataReader = ConfigDB.GetSingleConfigTables(aTable.ID)
+                Try
                 If srTables.Read Then
                     ' Release is taken from the stored row, so syncing never changes it.
                     Call ConfigDB.UpdateConfigTables(aTable.ID, _ID, aTable.Title, aTable.Name, aTable.Translated, aTable.Logging, srTables.Item("Release"), aTable.Version, aTable.Description, aTable.textImage, aTable.fileGroup, aTable.Clone)
@@ -249,7 +250,9 @@ Namespace Configuration
                     ' the table receives a new ID.
                     aTable.ID = ConfigDB.AddConfigTables(_ID, aTable.Title, aTable.Name, aTable.Translated, aTable.Logging, 1, aTable.Version, aTable.Description, aTable.textImage, aTable.fileGroup, aTable.Clone)
                 End If
-                srTables.Close()
+                Finally
+                    If Not srTables Is Nothing Then srTables.Close()
+                End Try
 
                 Return True
             Else
@@ -302,12 +305,15 @@ Namespace Configuration
             If TableExist(ID, aTable) Then
                 Dim ConfigDB As New ConfigDB(_ConnectionString)
                 Dim srTables As SqlClient.SqlDataReader = ConfigDB.GetSingleConfigTables(aTable.ID)
+                Try
                 If srTables.Read Then
                     Call ConfigDB.UpdateConfigTables(aTable.ID, _ID, aTable.Title, aTable.Name, aTable.Translated, aTable.Logging, srTables.Item("Release"), aTable.Version, aTable.Description, aTable.textImage, aTable.fileGroup, aTable.Clone)
                 Else
                     aTable.ID = ConfigDB.AddConfigTables(_ID, aTable.Title, aTable.Name, aTable.Translated, aTable.Logging, 1, aTable.Version, aTable.Description, aTable.textImage, aTable.fileGroup, aTable.Clone)
                 End If
-                srTables.Close()
+                Finally
+                    If Not srTables Is Nothing Then srTables.Close()
+                End Try
 
                 Return aTable.SaveFields
             Else
