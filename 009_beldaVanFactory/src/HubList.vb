@@ -177,7 +177,7 @@ Public Class HubList
 
             If aHubs Is Nothing Then
                 aHubs = _xmlDoc.CreateElement("Hubs")
-                _xmlDoc.AppendChild(aHubs)
+                If _xmlDoc.DocumentElement Is Nothing Then _xmlDoc.AppendChild(aHubs) Else _xmlDoc.DocumentElement.AppendChild(aHubs)
             End If
 
             Dim aElement As XmlElement = _xmlDoc.CreateElement("Hub")
