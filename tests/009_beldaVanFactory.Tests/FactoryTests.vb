@@ -88,6 +88,16 @@ Public Class FactoryTests
     End Sub
 
     <Fact>
+    Public Sub SettingsFileWithoutAHubsNodeLoadsAndGetsOne()
+        Dim file As String = NewSettingsFile("<root name=""Main""><Sites /></root>")
+        Dim factory As New PortalFactory
+
+        Assert.Equal(HubStartup.AllSuccess, factory.Load(file))
+        Assert.True(factory.Save())
+        Assert.Contains("<Hubs", IO.File.ReadAllText(file))
+    End Sub
+
+    <Fact>
     Public Sub CreatedSettingsFileIsRestoredFromItsBackupWhenEmptied()
         Dim file As String = NewSettingsFile("")
         Assert.Equal(HubStartup.CreateSuccess, New PortalFactory().Create(file))
@@ -153,6 +163,21 @@ Public Class FactoryTests
         ' It ran now, so with its five-minute interval it is not due again until then.
         Assert.False(task.Validate(Now.AddMinutes(4)))
         Assert.True(task.Validate(Now.AddMinutes(6)))
+    End Sub
+
+    <Fact>
+    Public Sub TaskListSkipsCommentsAndTakesNothingFromThePreviousTask()
+        Dim doc As New XmlDocument
+        doc.LoadXml("<root><Hubs><Hub id=""h1""><Tasks><!-- mail tasks -->" &
+            "<Task id=""101"" title=""Mail""><Assembly name=""beldaVan.Service.GeneralTask"" version=""1.0.0.0"">" &
+            "<Class name=""beldaVan.Service.GeneralTask.Message.MailMessages"" type=""50"" /></Assembly></Task>" &
+            "<Task id=""8""><Assembly name=""beldaVan.Service.GeneralTask"" version=""1.0.0.0""><Class type=""50"" /></Assembly></Task>" &
+            "</Tasks></Hub></Hubs></root>")
+        Dim list As New Tasklist(doc, "", "Data Source=127.0.0.1", "h1")
+
+        Assert.True(list.Load(CType(doc.SelectSingleNode("//Tasks"), XmlElement)))
+        Assert.Equal("", list("8").Title)
+        Assert.Equal("", list("8").ClassName)
     End Sub
 
     <Fact>
