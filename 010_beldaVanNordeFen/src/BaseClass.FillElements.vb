@@ -96,10 +96,11 @@ Partial Public Class BaseClass
     ''' Builds the Roles section. The failure and null rules are the same as in FillSettings.
     ''' </summary>
     Friend Function FillRoles(ByVal aConfigID As Integer) As Boolean
+        Dim dtrRoles As SqlDataReader = Nothing
         Try
             ndeRoles = _xmlDoc.CreateElement("Roles")
 
-            Dim dtrRoles As SqlDataReader = objConfig.GetConfigRolesSR(_ConfigID)
+            dtrRoles = objConfig.GetConfigRolesSR(_ConfigID)
             If dtrRoles.HasRows = True Then
 
                 Dim nde As XmlElement = _xmlDoc.CreateElement("Role")
@@ -118,6 +119,8 @@ Partial Public Class BaseClass
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If dtrRoles IsNot Nothing Then dtrRoles.Close()
         End Try
     End Function
 
@@ -257,10 +260,11 @@ Partial Public Class BaseClass
     ''' checks that they resolve to a loadable type.
     ''' </summary>
     Friend Function FillTasks(ByVal aConfigID As Integer) As Boolean
+        Dim dtrTasks As SqlDataReader = Nothing
         Try
             ndeTasks = _xmlDoc.CreateElement("Tasks")
 
-            Dim dtrTasks As SqlDataReader = objConfig.GetConfigTasksSR(_ConfigID)
+            dtrTasks = objConfig.GetConfigTasksSR(_ConfigID)
             If dtrTasks.HasRows = True Then
 
                 Dim nde As XmlElement = _xmlDoc.CreateElement("Task")
@@ -290,6 +294,8 @@ Partial Public Class BaseClass
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
+        Finally
+            If dtrTasks IsNot Nothing Then dtrTasks.Close()
         End Try
     End Function
 
