@@ -408,7 +408,7 @@ Partial Public Class BaseClass
             ' A long procedure body can span several syscomments rows, which are appended
             ' together below. Both sides are uppercased so the name match ignores case, and
             ' quotes in the name are doubled.
-            SQL = "SELECT UPPER(sysobjects.name) AS SPName, syscomments.text, sysobjects.id FROM sysobjects INNER JOIN syscomments ON sysobjects.id = syscomments.id WHERE (UPPER(sysobjects.name) = '" & Replace(SPName, "'", "''") & "') AND (sysobjects.type = 'P') AND (sysobjects.category = 0);"
+            SQL = "SELECT UPPER(sysobjects.name) AS SPName, syscomments.text, sysobjects.id FROM sysobjects INNER JOIN syscomments ON sysobjects.id = syscomments.id WHERE (UPPER(sysobjects.name) = '" & Replace(SPName, "'", "''") & "') AND (sysobjects.type = 'P') AND (sysobjects.category = 0) ORDER BY syscomments.number, syscomments.colid;"
             DR = objConfig.GetSQLPassThroughSR(SQL, Nothing)
 
             If DR.HasRows Then
