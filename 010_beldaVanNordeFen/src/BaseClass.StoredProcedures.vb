@@ -313,11 +313,12 @@ Partial Public Class BaseClass
                         Else ' SPLink Table is EMPTY
                             'SP Found in FileModel NOT in DBMaster but not Linked
                             ChangeMinor = True
-                            ' When the table has no links at all, only procedures that already
-                            ' have an ID are linked. Nothing new is added to the config here.
-                            If CType(_SPValues.Item(_SPNames(Key)), StoredProcedure).ID <> 0 Then
-                                objConfig.AddConfigSPLink(ConfigTableID, CType(_SPValues.Item(_SPNames(Key)), StoredProcedure).ID, 0, 1)
+                            ' As when no link exists yet: a procedure without an ID is added
+                            ' to the config first, then it is linked to this table.
+                            If CType(_SPValues.Item(_SPNames(Key)), StoredProcedure).ID = 0 Then
+                                CType(_SPValues.Item(_SPNames(Key)), StoredProcedure).ID = objConfig.AddConfigSP(ConfigID, Key, Key, ParseType(Key), Major, Minor, "", CompressZLibText(CType(_SPValues.Item(_SPNames(Key)), StoredProcedure).Text, CompressionMethod.Deflated64, CompressionLevel.Highest))
                             End If
+                            objConfig.AddConfigSPLink(ConfigTableID, CType(_SPValues.Item(_SPNames(Key)), StoredProcedure).ID, 0, 1)
                         End If
                     ElseIf FileKey.Length <> 0 Then
                         'Do Nothing
