@@ -82,7 +82,7 @@ Partial Public Class QuickPack
                 lsvModules.Items.Add(lvwItem)
             Else
                 Dim xml As XmlElement
-                For Each xml In xmlModule.ChildNodes
+                For Each xml In xmlModule.SelectNodes("*")
                     Dim lvwItem As System.Windows.Forms.ListViewItem
                     Dim lvwSubItem As System.Windows.Forms.ListViewItem.ListViewSubItem
                     If xml.HasAttribute("error") Then
@@ -125,7 +125,7 @@ Partial Public Class QuickPack
                 lsvTasks.Items.Add(lvwItem)
             Else
                 Dim xml As XmlElement
-                For Each xml In xmlTasks.ChildNodes
+                For Each xml In xmlTasks.SelectNodes("*")
                     Dim lvwItem As System.Windows.Forms.ListViewItem
                     Dim lvwSubItem As System.Windows.Forms.ListViewItem.ListViewSubItem
                     If xml.HasAttribute("error") Then
@@ -168,7 +168,7 @@ Partial Public Class QuickPack
                 lsvLinks.Items.Add(lvwItem)
             Else
                 Dim xml As XmlElement
-                For Each xml In xmlLinks.ChildNodes
+                For Each xml In xmlLinks.SelectNodes("*")
                     Dim lvwItem As System.Windows.Forms.ListViewItem
                     Dim lvwSubItem As System.Windows.Forms.ListViewItem.ListViewSubItem
                     If xml.HasAttribute("error") Then
