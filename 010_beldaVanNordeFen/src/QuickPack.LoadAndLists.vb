@@ -291,6 +291,7 @@ Partial Public Class QuickPack
             ' The scan is not run inside Load. It starts 2,000 ms after load, when this timer
             ' fires.
             _Scan = New System.Timers.Timer(New TimeSpan(0, 0, 2).TotalMilliseconds)
+            _Scan.SynchronizingObject = Me
             _Scan.Enabled = True
 
         Catch ex As Exception
