@@ -1252,7 +1252,7 @@ Namespace UnPack
                 Try
                     SendProgress(0, "Reading dependency", 8, False)
                     dsConfig = objConfig.GetConfigDS(-1, True)
-                    If dsConfig.Tables(0) IsNot Nothing AndAlso dsConfig.Tables(0).Rows.Count > 0 Then
+                    If dsConfig.Tables(0) IsNot Nothing Then
                         dvResult = New DataView(dsConfig.Tables(0))
                     Else
                         dvResult = Nothing
