@@ -9,8 +9,8 @@ Public Class ConfigItems
     Default Public ReadOnly Property Config(ByVal EnumValue As Integer) As ConfigItem
         Get
             Try
-                If (_Value.ContainsKey(EnumValue) = True) Then
-                    Return CType(_Items.Item(_Value(EnumValue)), ConfigItem)
+                If (_Value.ContainsKey(CStr(EnumValue)) = True) Then
+                    Return CType(_Items.Item(_Value(CStr(EnumValue))), ConfigItem)
                 Else
                     Return Nothing
                 End If
