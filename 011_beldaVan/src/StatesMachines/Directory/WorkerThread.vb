@@ -229,9 +229,9 @@ Public Class WorkerThread
     Public Function BuildXPath(ByVal xmlNode As XmlElement) As String
         If Not xmlNode.ParentNode Is Nothing AndAlso xmlNode.OwnerDocument.DocumentElement IsNot xmlNode.ParentNode Then
 
-            Return BuildXPath(xmlNode.ParentNode) & "/" & xmlNode.Name & "[@name='" & xmlNode.GetAttribute("name") & "']"
+            Return BuildXPath(xmlNode.ParentNode) & "/" & xmlNode.Name & "[@name=" & XPathLiteral(xmlNode.GetAttribute("name")) & "]"
         Else
-            Return "/" & xmlNode.Name & "[@name='" & xmlNode.GetAttribute("name") & "']"
+            Return "/" & xmlNode.Name & "[@name=" & XPathLiteral(xmlNode.GetAttribute("name")) & "]"
         End If
     End Function
 
@@ -613,7 +613,7 @@ Public Class WorkerThread
             If xpath.Length = 0 Then
                 Machine.CurrentNode = xmlDoc.DocumentElement
             Else
-                Machine.CurrentNode = xmlDoc.SelectSingleNode("/" & xpath)
+                Machine.CurrentNode = xmlDoc.SelectSingleNode("/*" & xpath)
             End If
 
             If Machine.CurrentNode Is Nothing Then Return aDS
@@ -889,7 +889,7 @@ Public Class WorkerThread
             If xpath.Length = 0 Then
                 Machine.CurrentNode = xmlDoc.DocumentElement
             Else
-                Machine.CurrentNode = xmlDoc.SelectSingleNode("/" & xpath)
+                Machine.CurrentNode = xmlDoc.SelectSingleNode("/*" & xpath)
             End If
 
             If Not Machine.CurrentNode Is Nothing Then
@@ -1049,7 +1049,7 @@ Public Class WorkerThread
 
                 If CStr(aDRV("xpath")).Length > 0 Then
                     Try
-                        Machine.CurrentNode = Machine.xmlDirectory.SelectSingleNode("/" & CStr(aDRV("xpath")).Replace("\", "/"))
+                        Machine.CurrentNode = Machine.xmlDirectory.SelectSingleNode("/*" & CStr(aDRV("xpath")).Replace("\", "/"))
                         If Not Machine.CurrentNode Is Nothing Then
                             ' Removing queue means ScanQueue picks the item again only after it is
                             ' selected anew.
@@ -1243,7 +1243,7 @@ TheEnd:
 
                 'update the row status on the server side and auto clear/uncheck if selected..
                 If CStr(aDR("xpath")).Length > 0 Then
-                    Machine.CurrentNode = Machine.xmlDirectory.SelectSingleNode("/" & aDR("xpath"))
+                    Machine.CurrentNode = Machine.xmlDirectory.SelectSingleNode("/*" & aDR("xpath"))
                     If Not Machine.CurrentNode Is Nothing Then
                         ' Only a completed row (status 2) resets the node's status to 0. A failed
                         ' row leaves the compared status, so the item still shows as out of step.
