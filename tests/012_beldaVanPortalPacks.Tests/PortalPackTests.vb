@@ -65,4 +65,29 @@ Public Class PortalPackTests
         Assert.Equal("Too many password attempts for portal pack", message)
     End Sub
 
+    <Fact>
+    Public Sub AListedFileThatIsMissingFailsThePack()
+        Dim work As String = Path.Combine(_root, "pg")
+        Directory.CreateDirectory(work)
+        File.WriteAllText(Path.Combine(work, "config.xml"), "<Configurations />")
+
+        Dim pack As New Pack.PackLibrary
+        pack.InstallDirectory = _root
+        pack.PackGUID = "pg"
+        pack.PortalPack = Path.Combine(_root, "portal.ppk")
+        Assert.False(pack.ZipContents(New String() {Path.Combine(work, "config.xml"), Path.Combine(work, "Users.xml")}))
+    End Sub
+
+    <Fact>
+    Public Sub AConfigIsFoundByNameAfterAnEarlierOneIsRemoved()
+        Dim items As New ConfigItems
+        Dim users As New ConfigItem("Users"), news As New ConfigItem("News"), links As New ConfigItem("Links")
+        items.Add(users, "Users")
+        items.Add(news, "News")
+        items.Add(links, "Links")
+        Assert.True(items.Remove("Users"))
+
+        Assert.Same(news, items("News"))
+    End Sub
+
 End Class
