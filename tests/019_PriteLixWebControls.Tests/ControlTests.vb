@@ -27,6 +27,33 @@ Public Class ControlTests
     End Sub
 
     <Fact>
+    Public Sub FlashControlWritesTheQualityByNameInTheEmbedToo()
+        Dim flash As New FlashControl
+        flash.FileUrl = "intro.swf"
+        flash.Quality = FlashQuality.AutoLow
+        Dim html As String = Render(flash)
+        Assert.Contains("<PARAM NAME=""QUALITY"" VALUE=""AutoLow"">", html)
+        Assert.Contains(" QUALITY=""AutoLow"" ", html)
+    End Sub
+
+    Private Class ScriptOnAPage
+        Inherits Script
+
+        Public Sub RunPreRender()
+            OnPreRender(EventArgs.Empty)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ScriptRaisesItsPreRenderEvent()
+        Dim script As New ScriptOnAPage
+        Dim raised As Boolean = False
+        AddHandler script.PreRender, Sub(s, e) raised = True
+        script.RunPreRender()
+        Assert.True(raised)
+    End Sub
+
+    <Fact>
     Public Sub JavaRendersTheAppletWithItsParameters()
         Dim applet As New Java
         applet.Code = "Clock.class"
