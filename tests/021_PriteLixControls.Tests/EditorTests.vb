@@ -78,6 +78,26 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub ContentWithinMaxLengthIsValid()
+        Using ed As New PriteLix.Controls.Editor
+            ed.MaxLength = 30
+            ' The editor keeps its content inside the document's wrapper markup.
+            ed.Value = "<html><head><title>Greeting</title></head><body><p>Hello world</p></body></html>"
+            Assert.True(Find(Of Button)(ed, "cmdOK").Enabled)
+            Assert.True(ed.Valid)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ANewValueAfterLoadingReplacesTheContent()
+        Using host As New Form
+            Dim ed As PriteLix.Controls.Editor = Shown(host, "<p>Hello world</p>")
+            ed.Value = "<p>Goodbye</p>"
+            Assert.Equal("<p>Goodbye</p>", ed.Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CodeTabShowsTheWholeTextAndHandsItsEditBackToDesign()
         Using host As New Form
             Dim text As String = "<p>Hello world</p><p>A second paragraph of some length</p>"
