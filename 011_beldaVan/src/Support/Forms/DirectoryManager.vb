@@ -172,9 +172,8 @@ Public Class DirectoryManager
     End Sub
 
     Public Sub ActivateData(Optional ByRef e As beldaVan.Forms.BaseEventArgs = Nothing) Implements beldaVan.Interfaces.Form.ActivateData
-        ' e must not be Nothing even though it is Optional, because Equals is called on it. The
-        ' form reloads only when e differs from the stored settings.
-        If Not e.Equals(ExtendedSettings) Then
+        ' The form reloads when e is Nothing or differs from the stored settings.
+        If e Is Nothing OrElse Not e.Equals(ExtendedSettings) Then
             LoadData(e)
         End If
     End Sub
