@@ -60,4 +60,16 @@ Public Class BaseClassTests
         Assert.False(unpack.CopyFiles2Web())
     End Sub
 
+    <Fact>
+    Public Sub ZipContentsFailsWhenAListedFileIsMissing()
+        Dim install As String = Path.Combine(_root, "Users")
+        Directory.CreateDirectory(install)
+        File.WriteAllText(Path.Combine(install, "config.xml"), "<Configurations />")
+        Dim pack As New Pack.PackLibrary
+        pack.InstallDirectory = install
+        pack.QuickPack = Path.Combine(_root, "Users.qpk")
+
+        Assert.False(pack.ZipContents(New String() {Path.Combine(install, "config.xml"), Path.Combine(install, "gone.xml")}))
+    End Sub
+
 End Class

@@ -134,6 +134,7 @@ Public Class PackLibrary
       Catch ex As Exception
         ExceptionManager.Publish(ex)
         SendMsgError(Me, New QuickPackEventArgs(ex))
+        Return False
       Finally
         SendProgress(0, "Cleaning up workspace...", 1, False)
         zaArchiveFile.EndUpdate()
