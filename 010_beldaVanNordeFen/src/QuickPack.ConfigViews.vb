@@ -296,10 +296,8 @@ Partial Public Class QuickPack
                 Return
             End If
 
-            ' Every child of the node must be an element, because the loop variable is typed
-            ' XmlElement. A comment or text node makes the loop throw. The Catch then publishes
-            ' the error and leaves the list holding only the items added so far.
-            For Each xmlChild As XmlElement In xmlSP.ChildNodes
+            ' Only child elements are listed; comment and text nodes are skipped.
+            For Each xmlChild As XmlElement In xmlSP.SelectNodes("*")
 
                 xmlChildSection = xmlChild
 
@@ -363,7 +361,7 @@ Partial Public Class QuickPack
                 Return
             End If
 
-            For Each xmlChild As XmlElement In xmlTable.ChildNodes
+            For Each xmlChild As XmlElement In xmlTable.SelectNodes("*")
 
                 ' Increment total
                 intTotal += 1
@@ -451,9 +449,8 @@ Partial Public Class QuickPack
             Return
         End If
 
-        ' The same element-only rule applies here. A non-element child throws and escapes this
-        ' method.
-        For Each xmlChild As XmlElement In xmlDepend.ChildNodes
+        ' Here too only child elements are listed.
+        For Each xmlChild As XmlElement In xmlDepend.SelectNodes("*")
 
             ' Check if this dependency is valid
             If xmlChild.HasAttribute("error") Then
@@ -510,7 +507,7 @@ Partial Public Class QuickPack
             Return
         End If
 
-        For Each xmlChild As XmlElement In xmlFile.ChildNodes
+        For Each xmlChild As XmlElement In xmlFile.SelectNodes("*")
 
             ' Check if current file has error flag set
             If xmlChild.HasAttribute("error") Then
@@ -566,7 +563,7 @@ Partial Public Class QuickPack
                 Return
             End If
 
-            For Each xmlChild As XmlElement In xmlSection.ChildNodes
+            For Each xmlChild As XmlElement In xmlSection.SelectNodes("*")
 
                 xmlChildSection = xmlChild
 
@@ -626,7 +623,7 @@ Partial Public Class QuickPack
                 Return
             End If
 
-            For Each xmlChild As XmlElement In xmlPage.ChildNodes
+            For Each xmlChild As XmlElement In xmlPage.SelectNodes("*")
 
                 xmlChildSection = xmlChild
 
