@@ -483,9 +483,9 @@ Public Class DirectoryManager
                         Dim theFile As New System.IO.FileInfo(OpenFileDialog1.FileName)
 
                         If theFile.Exists Then
-                            ' The name is checked against the XML tree before anything is copied.
+                            ' The name is checked against the current folder's entries before anything is copied.
                             ' An existing entry stops the add, and nothing is written to disk.
-                            Dim theNode As XmlElement = _DirectorySM.CurrentNode.SelectSingleNode("/" & _DirectorySM.aWorkerThread.BuildXPath(theFile.Name.ToLower, "", False))
+                            Dim theNode As XmlElement = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & XPathLiteral(theFile.Name.ToLower) & "]")
 
                             If theNode Is Nothing Then
                                 theFile = theFile.CopyTo(_DirectorySM.aWorkerThread.BuildPath(_DirectorySM.CurrentNode) & "\" & theFile.Name)
