@@ -68,8 +68,8 @@ Public Class PackLibrary
 #Region "Public"
   ''' <summary>
   ''' Rebuilds the package file _QuickPack from scratch, storing each file under its folder relative
-  ''' to _InstallDirectory. Returns False only when the archive cannot be created. Errors while
-  ''' adding files are reported, stop the loop, and still return True.
+  ''' to _InstallDirectory. Returns False when the archive cannot be created or a file fails to go
+  ''' in; the loop stops at that file, and the files added so far are still committed.
   ''' </summary>
   Public Function ZipContents(ByVal arrFiles() As String) As Boolean
     Dim iCount As Integer
