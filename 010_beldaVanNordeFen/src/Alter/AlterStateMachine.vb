@@ -209,6 +209,7 @@ Namespace Alter
                         If Me.Machine.Cancel Then
                             Me.Machine.Cancel = False
                             bRetVal = False
+                            Me.Machine.IsProgress(0, "Copy cancelled", 0, False)
                             Exit Try
                         End If
                     Next
