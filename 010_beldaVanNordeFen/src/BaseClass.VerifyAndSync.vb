@@ -484,7 +484,7 @@ Partial Public Class BaseClass
                     ' claimed by another configuration.
                     If IgnoreOthers Or (Not nonMasterTables.ContainsKey(aSR2("name")) And IgnoreOthers = False) Then
                         If aDV IsNot Nothing Then
-                            aDV.RowFilter = "Name='" & aSR2("Name") & "'"
+                            aDV.RowFilter = "Name='" & Replace(CStr(aSR2("Name")), "'", "''") & "'"
                             Dim Tempcount As Integer = aDV.Count
                             If Tempcount = 0 Then
                                 'add because not here
