@@ -255,6 +255,8 @@ Namespace UnPack
                 SendMsgError(Me, New QuickPackEventArgs("File not found from un-packing:" & fileName))
                 retVal = False
             Else
+                Dim spText As String = tReader.ReadToEnd
+                tReader.Close()
                 Dim Command As String
                 Dim sBuild As New StringBuilder
                 sBuild.Append("if exists (select * from dbo.sysobjects where id = object_id(N'[dbo].[" & Replace(Replace(Path.GetFileNameWithoutExtension(fileName), "]", "]]"), "'", "''") & "]') and OBJECTPROPERTY(id, N'IsProcedure') = 1)" & ControlChars.Cr)
@@ -274,7 +276,7 @@ Namespace UnPack
                     myConnection.Close()
                 End Try
                 If retVal Then
-                    Command = tReader.ReadToEnd
+                    Command = spText
                     If Not _SPCollection.ContainsKey(Path.GetFileNameWithoutExtension(fileName)) Then _SPCollection.Add(Path.GetFileNameWithoutExtension(fileName), Command)
                     myCommand = New SqlCommand(Command, myConnection)
                     myCommand.CommandTimeout = _CommandTimeout
@@ -291,7 +293,6 @@ Namespace UnPack
                         myConnection.Close()
                     End Try
                 End If
-                tReader.Close()
             End If
             Return retVal
         End Function
