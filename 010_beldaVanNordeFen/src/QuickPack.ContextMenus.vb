@@ -93,6 +93,12 @@ Partial Public Class QuickPack
                     CType(tblMain.Tools, ToolsCollectionBase).Item("Alter").SharedProps.Visible = True
                     CType(tblMain.Tools, ToolsCollectionBase).Item("Drop").SharedProps.Visible = True
                     CType(tblMain.Tools, ToolsCollectionBase).Item("Replace").SharedProps.Visible = False
+                Else
+                    CType(tblMain.Tools, ToolsCollectionBase).Item("Resloved").SharedProps.Visible = False
+                    CType(tblMain.Tools, ToolsCollectionBase).Item("Ignore").SharedProps.Visible = False
+                    CType(tblMain.Tools, ToolsCollectionBase).Item("Alter").SharedProps.Visible = False
+                    CType(tblMain.Tools, ToolsCollectionBase).Item("Drop").SharedProps.Visible = False
+                    CType(tblMain.Tools, ToolsCollectionBase).Item("Replace").SharedProps.Visible = False
                 End If
                 CType(tblMain.Tools, ToolsCollectionBase).Item("AutoAlter").SharedProps.Visible = True
                 CType(tblMain.Tools, ToolsCollectionBase).Item("IgnoreAll").SharedProps.Visible = True
