@@ -10,7 +10,7 @@ Public Class ConfigItems
         Get
             Try
                 If (_Value.ContainsKey(CStr(EnumValue)) = True) Then
-                    Return CType(_Items.Item(_Value(CStr(EnumValue))), ConfigItem)
+                    Return CType(_Items.Item(CStr(EnumValue)), ConfigItem)
                 Else
                     Return Nothing
                 End If
