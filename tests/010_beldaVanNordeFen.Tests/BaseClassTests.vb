@@ -2,6 +2,7 @@ Imports System.IO
 Imports beldaVan.NordeFen
 Imports Xunit
 
+<Collection("Temp config.xml")>
 Public Class BaseClassTests
     Implements IDisposable
 
