@@ -658,9 +658,9 @@ Namespace Task
                                 objDataReader = objDatabase.GetSingleConfigTaskLink(_IDConfigTaskLink)
                                 If objDataReader.Read Then
                                     If TypeOf Me.Parent Is TaskMaster Then
-                                        objDatabase.UpdateConfigTaskLink(_IDConfigTaskLink, Me.Portal.ID, CType(Me.Parent, TaskMaster).IDConfigTaskLink, Me.Portal.Parent.Tasklist(CStr(ID)).ID, Title, Math.Abs(CType(Force, Integer)), LastExecution, Math.Abs(CType(Enable, Integer)), Me.Task.ReturnTimeInterval(TimeInterval))
+                                        If Not objDatabase.UpdateConfigTaskLink(_IDConfigTaskLink, Me.Portal.ID, CType(Me.Parent, TaskMaster).IDConfigTaskLink, Me.Portal.Parent.Tasklist(CStr(ID)).ID, Title, Math.Abs(CType(Force, Integer)), LastExecution, Math.Abs(CType(Enable, Integer)), Me.Task.ReturnTimeInterval(TimeInterval)) Then ret = False
                                     Else
-                                        objDatabase.UpdateConfigTaskLink(_IDConfigTaskLink, Me.Portal.ID, 0, Me.Portal.Parent.Tasklist(CStr(ID)).ID, Title, Math.Abs(CType(Force, Integer)), LastExecution, Math.Abs(CType(Enable, Integer)), Me.Task.ReturnTimeInterval(TimeInterval))
+                                        If Not objDatabase.UpdateConfigTaskLink(_IDConfigTaskLink, Me.Portal.ID, 0, Me.Portal.Parent.Tasklist(CStr(ID)).ID, Title, Math.Abs(CType(Force, Integer)), LastExecution, Math.Abs(CType(Enable, Integer)), Me.Task.ReturnTimeInterval(TimeInterval)) Then ret = False
                                     End If
                                 Else
                                     If TypeOf Me.Parent Is TaskMaster Then
