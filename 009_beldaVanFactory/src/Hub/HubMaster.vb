@@ -538,6 +538,7 @@ Namespace Hub
 
             Dim ndePortal As System.Xml.XmlElement
             Dim ndeSetting As System.Xml.XmlElement
+            Dim sdr As SqlClient.SqlDataReader = Nothing
             Try
                 ' A Portal node with id -1 already in the XML blocks creation, even when
                 ' DefaultPortal is Nothing in memory.
@@ -548,7 +549,6 @@ Namespace Hub
                 End If
                 'get the portal if it exists already
                 Dim dbPortal As beldaVan.Data.PortalDB
-                Dim sdr As SqlClient.SqlDataReader
                 Dim blnExist As Boolean = False
                 Dim portalGUID As String
                 dbPortal = New beldaVan.Data.PortalDB(_ConnectionString)
@@ -607,6 +607,7 @@ Namespace Hub
             Catch exp As Exception
                 ExceptionManager.Publish(exp)
                 RaiseEvent VerboseEvent(Me, New HubEventArgs(_ID, EventArgType.Message, EventLogEntryType.Error, Err.Description + " in config: " + _ID, ""), False)
+                If sdr IsNot Nothing Then sdr.Close()
             End Try
 
 
@@ -699,7 +700,7 @@ Namespace Hub
             Dim portalGUID As String = ""
             Dim blnExist As Boolean = False
             Dim dbPortal As beldaVan.Data.PortalDB
-            Dim sdr As SqlClient.SqlDataReader
+            Dim sdr As SqlClient.SqlDataReader = Nothing
             Dim newGuid As Guid
             Try
                 dbPortal = New beldaVan.Data.PortalDB(_ConnectionString)
@@ -772,6 +773,7 @@ Namespace Hub
             Catch exp As Exception
                 ExceptionManager.Publish(exp)
                 RaiseEvent VerboseEvent(Me, New HubEventArgs(_ID, EventArgType.Message, EventLogEntryType.Error, Err.Description + " in config: " + _ID, ""), False)
+                If sdr IsNot Nothing Then sdr.Close()
                 Return -1
             End Try
             Return id
