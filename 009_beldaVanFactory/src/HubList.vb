@@ -177,7 +177,8 @@ Public Class HubList
 
             If aHubs Is Nothing Then
                 aHubs = _xmlDoc.CreateElement("Hubs")
-                If _xmlDoc.DocumentElement Is Nothing Then _xmlDoc.AppendChild(aHubs) Else _xmlDoc.DocumentElement.AppendChild(aHubs)
+                If _xmlDoc.DocumentElement Is Nothing Then _xmlDoc.AppendChild(_xmlDoc.CreateElement("root"))
+                _xmlDoc.DocumentElement.AppendChild(aHubs)
             End If
 
             Dim aElement As XmlElement = _xmlDoc.CreateElement("Hub")
@@ -299,7 +300,8 @@ Public Class HubList
 
         Else
             aHubs = _xmlDoc.CreateElement("Hubs")
-            If _xmlDoc.DocumentElement Is Nothing Then _xmlDoc.AppendChild(aHubs) Else _xmlDoc.DocumentElement.AppendChild(aHubs)
+            If _xmlDoc.DocumentElement Is Nothing Then _xmlDoc.AppendChild(_xmlDoc.CreateElement("root"))
+            _xmlDoc.DocumentElement.AppendChild(aHubs)
             Save("", True)
             Return HubStartup.AllSuccess
         End If
