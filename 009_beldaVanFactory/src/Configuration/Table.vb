@@ -169,6 +169,7 @@ Public Class Table
         If Not Me.FieldExist(Name) Then
             Dim ConfigDB As New Data.ConfigDB(_ConnectionString)
             Dim Field As New Field
+            Dim sr As SqlDataReader = Nothing
             Try
 
                 'make sure the event gets passed on
@@ -210,7 +211,6 @@ Public Class Table
                 '****************
                 'Load
 
-                Dim sr As SqlDataReader
 
                 ' If the row just inserted cannot be read back, nothing is added and the function
                 ' falls through returning False.
@@ -237,6 +237,7 @@ Public Class Table
             Catch Ex As Exception
                 ExceptionManager.Publish(Ex)
                 RaiseEvent TableError(Me, New DbaseEventArgs("AddField", EventArgType.Message, EventLogEntryType.Error, "Unable to load table", Ex.Message & Ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(Ex.InnerException)))
+                If Not sr Is Nothing Then sr.Close()
                 'don't throw an error we want to load the rest of the records
 
                 'an event was added to catch the error
@@ -259,6 +260,7 @@ Public Class Table
         ' without an error event.
         If Not Me.FieldExist(aField.Name) Then
             Dim ConfigDB As New Data.ConfigDB(_ConnectionString)
+            Dim sr As SqlDataReader = Nothing
             Try
 
                 'make sure the event gets passed on
@@ -294,7 +296,6 @@ Public Class Table
                 '****************
                 'Load
 
-                Dim sr As SqlDataReader
 
                 sr = ConfigDB.GetSingleConfigFields(aField.ID)
                 If sr.Read Then
@@ -316,6 +317,7 @@ Public Class Table
             Catch Ex As Exception
                 ExceptionManager.Publish(Ex)
                 RaiseEvent TableError(Me, New DbaseEventArgs("AddField", EventArgType.Message, EventLogEntryType.Error, "Unable to load table", Ex.Message & Ex.StackTrace & vbNewLine & Utilities.ReturnInnerException(Ex.InnerException)))
+                If Not sr Is Nothing Then sr.Close()
                 'don't throw an error we want to load the rest of the records
 
                 'an event was added to catch the error
