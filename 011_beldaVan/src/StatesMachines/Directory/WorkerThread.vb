@@ -868,8 +868,8 @@ Public Class WorkerThread
 
     ''' <summary>
     ''' Adds queue rows for everything waiting under curPath and shows the queue set in
-    ''' DirectoryGrid, binding only the first time. Leaves Machine.CurrentNode on the folder
-    ''' scanned.
+    ''' DirectoryGrid, binding it when the grid shows another set. Leaves Machine.CurrentNode on
+    ''' the folder scanned.
     ''' </summary>
     Public Function BuildQueueDS(ByVal curPath As String, ByRef xmlDoc As XmlDocument, Optional ByVal Force As Boolean = False) As DataSet
         'assume if AutoClear then user wants to be notified when a transfer begins
@@ -898,7 +898,7 @@ Public Class WorkerThread
 
             Machine.SendDisable()
 
-            If Not boolUpdating Then
+            If Not boolUpdating OrElse Machine.DirectoryGrid.DataSource IsNot Machine.QueueDS Then
                 Machine.DirectoryGrid.BeginUpdate()
 
                 Machine.DirectoryGrid.DataSource = Machine.QueueDS
