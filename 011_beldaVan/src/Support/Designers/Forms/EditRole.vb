@@ -151,6 +151,8 @@ Public Class EditRole
     End Sub
 
     Private Sub cmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOk.Click
+        ' With the roles never loaded, OK cancels instead of returning an empty role string.
+        If Not Me._HasPrepped Then Me.DialogResult = DialogResult.Cancel : Exit Sub
         Me._nValue = ""
         Dim lvi As ListViewItem
         For Each lvi In Me.lsvRoles.Items
