@@ -145,6 +145,7 @@ Public Class EditUser
             End If
         Catch ex As Exception
             Me.cboSearch.Enabled = True
+            _HasPrepped = False
             Logger.AddEntry(ex)
         End Try
     End Sub
