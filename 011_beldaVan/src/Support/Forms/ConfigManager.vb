@@ -682,6 +682,8 @@ Public Class ConfigManager
             End Select
         Catch ex As Exception
             Logger.AddEntry(ex)
+            ' Cancelling keeps the editor in edit mode, so the unsaved values are not shown as saved.
+            e.Cancel = True
         End Try
     End Sub
 
