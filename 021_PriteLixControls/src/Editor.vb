@@ -159,8 +159,9 @@ Public Class Editor
         Set(ByVal Value As String)
             Try
                 If Not Value Is Nothing Then
-                    ' Nothing is ignored, and an unchanged value skips the reload.
-                    If _HTML <> Value Then
+                    ' Nothing is ignored, and a value that both _HTML and the editor's content already
+                    ' hold skips the reload.
+                    If _HTML <> Value OrElse (_HasLoaded AndAlso returnData() <> Value) Then
                         _HTML = Value
                         ' A new Value is stored in _HTML and pushed into the editor, and into the
                         ' code view when it is the selected tab.

@@ -94,6 +94,12 @@ Public Class EditorTests
             Dim ed As PriteLix.Controls.Editor = Shown(host, "<p>Hello world</p>")
             ed.Value = "<p>Goodbye</p>"
             Assert.Equal("<p>Goodbye</p>", ed.Value)
+
+            ed.FormattingVisible = True
+            Find(Of RichTextBox)(ed, "htmlEditor").Select(0, "Goodbye".Length)
+            FindTool(ed, "Bold").PerformClick()
+            ed.Value = "<p>Goodbye</p>"
+            Assert.Equal("<p>Goodbye</p>", ed.Value)
         End Using
     End Sub
 
