@@ -1843,6 +1843,7 @@ Namespace Core.Support
 
                 ' create a column for the row
                 Dim aDC As New DataColumn("RowsAffected")
+                If Not aDT.DataSet Is Nothing Then aDT = New DataTable
                 aDT.Columns.Add(aDC)
                 ' Add it to the dataset
                 aDS.Tables.Add(aDT)
@@ -1923,6 +1924,7 @@ Namespace Core.Support
 
                 ' create a column for the row
                 Dim aDC As New DataColumn("RowsAffected")
+                If Not aDT.DataSet Is Nothing Then aDT = New DataTable
                 aDT.Columns.Add(aDC)
                 ' Add it to the dataset
                 aDS.Tables.Add(aDT)
