@@ -221,7 +221,7 @@ Public Class UserSelect
             ' Single quotes are doubled so a name like O'Brien stays inside the filter literal
             ' ('%O''Brien%'), and the % on both sides matches the text anywhere in FullName. Empty
             ' input matches every row with a FullName.
-            tView.RowFilter = "FullName LIKE '%" & EscapeLikeValue(tString) & "%'"
+            tView.RowFilter = "FullName LIKE '%" & Designers.Forms.EditUser.EscapeLikeValue(tString) & "%'"
 
             If tView.Count > 0 Then
                 Dim aRow As DataRowView, LsvItem As ListViewItem
@@ -247,21 +247,6 @@ Public Class UserSelect
         Catch ex As Exception
             Logger.AddEntry(ex)
         End Try
-    End Function
-
-    Private Shared Function EscapeLikeValue(ByVal value As String) As String
-        Dim sb As New System.Text.StringBuilder(value.Length)
-        For Each c As Char In value
-            Select Case c
-                Case "*"c, "%"c, "["c, "]"c
-                    sb.Append("[").Append(c).Append("]")
-                Case "'"c
-                    sb.Append("''")
-                Case Else
-                    sb.Append(c)
-            End Select
-        Next
-        Return sb.ToString()
     End Function
 
     Private Sub lsvNames_ItemActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvNames.ItemActivate

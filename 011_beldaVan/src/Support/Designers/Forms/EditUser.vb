@@ -257,7 +257,7 @@ Public Class EditUser
     ''' "O'Neil 5%" becomes "O''Neil 5[%]". Nothing becomes "", so the filter turns into '%%' and
     ''' lists every named user.
     ''' </summary>
-    Private Function EscapeLikeValue(ByVal value As String) As String
+    Friend Shared Function EscapeLikeValue(ByVal value As String) As String
         If value Is Nothing Then Return ""
         Dim sb As New System.Text.StringBuilder
         For Each ch As Char In value
