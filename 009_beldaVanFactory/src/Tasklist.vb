@@ -411,9 +411,7 @@ Public Class Tasklist
         SetDefault()
 
         'get all task nodes and create the task definitions
-        For Each ndeChild As XmlNode In nodeTasks.ChildNodes
-            ndeTask = TryCast(ndeChild, XmlElement)
-            If ndeTask Is Nothing Then Continue For
+        For Each ndeTask In nodeTasks.SelectNodes("*")
             'reset the values taken from the previous task
             AsmName = ""
             AsmCulture = ""
