@@ -81,12 +81,8 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                ' The affected-row count from ExecuteNonQuery is not used.
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ' The affected-row count from ExecuteNonQuery is not used.
+            ExecuteNonQueryAndClose(cmd)
 
         Catch ex As Exception
             ' ThrowErrors picks the path. When it is set, the exception goes to RaiseError;
@@ -633,11 +629,7 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             ' The key is read only after the command has run. If the procedure left it DBNull, the
             ' cast throws and the result becomes 0.
@@ -872,11 +864,7 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -915,11 +903,7 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             ' The value comes from the procedure's output parameter, so the caller gets what was
             ' stored, not a value computed here.
@@ -967,11 +951,7 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             intNewIDCalendarBar = CType(prmNewIDCalendarBar.Value, Integer)
 
@@ -1139,11 +1119,7 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -1570,11 +1546,7 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             ' A DBNull key makes the cast throw, which yields 0.
             intNewCalendarSeriesID = CType(prmID.Value, Integer)
@@ -1737,11 +1709,7 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -1780,11 +1748,7 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             ' The result is what the procedure stored, read after the command has run.
             intRelease = CType(prmRelease.Value, Integer)
@@ -1830,11 +1794,7 @@ Public Class CalendarBarDB
 
             cn.Open()
 
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             intNewIDCalendarSeries = CType(prmNewIDCalendarSeries.Value, Integer)
 

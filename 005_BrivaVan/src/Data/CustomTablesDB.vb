@@ -66,11 +66,7 @@ Namespace Data
             cmd.Parameters.Add(New_IDCustomTablesParam)
 
             conn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             ' No error is caught here. Failures to connect, to run the procedure or to
             ' cast the output all reach the caller. A DBNull output makes CType throw
@@ -94,11 +90,7 @@ Namespace Data
             cmd.Parameters.Add(TheCountParam)
 
             conn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             Return CType(TheCountParam.Value, Integer)
 
@@ -119,11 +111,7 @@ Namespace Data
             cmd.Parameters.Add(CustomRowsIDParam)
 
             conn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             Return CType(CustomRowsIDParam.Value, Integer)
 
@@ -146,11 +134,7 @@ Namespace Data
                 cmd.Parameters.Add(IDCustomTablesParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch ex As Exception
                 ' When ThrowErrors is set, the exception is handed to RaiseError. Otherwise it is
@@ -625,11 +609,7 @@ Namespace Data
                 cmd.Parameters.Add(inameParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
                 ' If the procedure leaves the output unset, the DBNull value makes CType throw.
                 ' The catch below then reports 0.
@@ -792,11 +772,7 @@ Namespace Data
                 cmd.Parameters.Add(inameParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -831,11 +807,7 @@ Namespace Data
                 cmd.Parameters.Add(ReleaseParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
                 Results = CType(ReleaseParam.Value, Integer)
 
@@ -871,12 +843,7 @@ Namespace Data
             ' The reader is returned open. CloseConnection ties the connection to it, so the
             ' caller owns the reader and closing it is what closes the connection. A reader left
             ' open keeps its connection open.
-            Try
-                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            results = ExecuteReaderOrClose(cmd)
             Return results
         End Function
 
@@ -915,12 +882,7 @@ Namespace Data
             conn.Open()
             Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            Try
-                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            results = ExecuteReaderOrClose(cmd)
             Return results
         End Function
 
@@ -974,11 +936,7 @@ Namespace Data
             cmd.Parameters.Add(New_IDCustomRowsParam)
 
             conn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             Return CType(New_IDCustomRowsParam.Value, Integer)
 
@@ -1003,11 +961,7 @@ Namespace Data
             cmd.Parameters.Add(SortParam)
 
             conn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
         End Sub
 
         ''' <summary>
@@ -1027,11 +981,7 @@ Namespace Data
                 cmd.Parameters.Add(IDCustomRowsParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -1348,11 +1298,7 @@ Namespace Data
                 cmd.Parameters.Add(LastUpdatedParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
                 ' A DBNull output makes CType throw here, and the catch turns it into 0.
                 Results = CType(IDCustomRowsParam.Value, Integer)
@@ -1443,11 +1389,7 @@ Namespace Data
                 cmd.Parameters.Add(LastUpdatedParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -1482,11 +1424,7 @@ Namespace Data
                 cmd.Parameters.Add(ReleaseParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
                 Results = CType(ReleaseParam.Value, Integer)
 
@@ -1523,12 +1461,7 @@ Namespace Data
             Dim results As SqlDataReader
             ' Same ownership as the other readers: the caller must close it to release the
             ' connection.
-            Try
-                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            results = ExecuteReaderOrClose(cmd)
             Return results
         End Function
 
@@ -1569,12 +1502,7 @@ Namespace Data
             conn.Open()
             Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            Try
-                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            results = ExecuteReaderOrClose(cmd)
             Return results
         End Function
 
@@ -1605,11 +1533,7 @@ Namespace Data
             cmd.Parameters.Add(New_IDCustomCellsParam)
 
             conn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             Return CType(New_IDCustomCellsParam.Value, Integer)
 
@@ -1634,11 +1558,7 @@ Namespace Data
             cmd.Parameters.Add(SortParam)
 
             conn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
         End Sub
 
         ''' <summary>
@@ -1657,11 +1577,7 @@ Namespace Data
                 cmd.Parameters.Add(IDCustomCellsParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -2157,11 +2073,7 @@ Namespace Data
                 cmd.Parameters.Add(AutoActivateParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
                 ' A DBNull output makes CType throw, and the catch reports 0.
                 Results = CType(IDCustomCellsParam.Value, Integer)
@@ -2353,11 +2265,7 @@ Namespace Data
                 cmd.Parameters.Add(AutoActivateParam)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -2385,12 +2293,7 @@ Namespace Data
             conn.Open()
             Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            Try
-                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            results = ExecuteReaderOrClose(cmd)
             Return results
         End Function
 
@@ -2429,12 +2332,7 @@ Namespace Data
             conn.Open()
             Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            Try
-                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            results = ExecuteReaderOrClose(cmd)
             Return results
         End Function
 

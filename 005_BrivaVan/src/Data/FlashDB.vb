@@ -53,11 +53,7 @@ Public Class FlashDB
             comm.Parameters.Add(paramIDFlash)
 
             conn.Open()
-            Try
-                comm.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(comm)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -321,11 +317,7 @@ Public Class FlashDB
             comm.Parameters.Add(paramLastUpdated)
 
             conn.Open()
-            Try
-                comm.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(comm)
             ' The new key comes back through the output parameter that the procedure sets. The
             ' Catch branch returns 0 instead.
             Return paramIDFlash.Value
@@ -407,11 +399,7 @@ Public Class FlashDB
             comm.Parameters.Add(paramLastUpdated)
 
             conn.Open()
-            Try
-                comm.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(comm)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -441,11 +429,7 @@ Public Class FlashDB
             comm.Parameters.Add(paramRelease)
 
             conn.Open()
-            Try
-                comm.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(comm)
             Return paramRelease.Value
         Catch ex As Exception
             If ThrowErrors Then
@@ -472,12 +456,7 @@ Public Class FlashDB
 
         conn.Open()
         Dim results As SqlDataReader
-        Try
-            results = comm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            conn.Close()
-            Throw
-        End Try
+        results = ExecuteReaderOrClose(comm)
         Return results
 
     End Function
@@ -513,12 +492,7 @@ Public Class FlashDB
 
         conn.Open()
         Dim results As SqlDataReader
-        Try
-            results = comm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            conn.Close()
-            Throw
-        End Try
+        results = ExecuteReaderOrClose(comm)
         Return results
 
     End Function
@@ -541,12 +515,7 @@ Public Class FlashDB
 
         conn.Open()
         Dim results As SqlDataReader
-        Try
-            results = comm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            conn.Close()
-            Throw
-        End Try
+        results = ExecuteReaderOrClose(comm)
         Return results
 
     End Function

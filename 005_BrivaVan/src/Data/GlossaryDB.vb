@@ -61,11 +61,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pNewKeyGlossary)
 
                 connectionGlossary.Open()
-                Try
-                    cmdGlossary.ExecuteNonQuery()
-                Finally
-                    connectionGlossary.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossary)
 
                 ' A NULL output value makes CType throw, which ends in the Catch and returns 0.
                 Return CType(pNewKeyGlossary.Value, Integer)
@@ -99,12 +95,7 @@ Namespace Data
 
                 connectionGlossary.Open()
                 Dim dr As SqlDataReader
-                Try
-                    dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    connectionGlossary.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(cmdGlossary)
                 Return dr
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -167,12 +158,7 @@ Namespace Data
 
                 connectionGlossary.Open()
                 Dim dr As SqlDataReader
-                Try
-                    dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    connectionGlossary.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(cmdGlossary)
                 Return dr
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -299,11 +285,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(piNameGlossary)
 
                 connectionGlossary.Open()
-                Try
-                    cmdGlossary.ExecuteNonQuery()
-                Finally
-                    connectionGlossary.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossary)
 
                 Return CInt(pKeyGlossary.Value)
             Catch ex As Exception
@@ -429,11 +411,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(piNameGlossary)
 
                 connectionGlossary.Open()
-                Try
-                    cmdGlossary.ExecuteNonQuery()
-                Finally
-                    connectionGlossary.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossary)
 
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -463,11 +441,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pKeyGlossary)
 
                 connectionGlossary.Open()
-                Try
-                    cmdGlossary.ExecuteNonQuery()
-                Finally
-                    connectionGlossary.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossary)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -677,11 +651,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(pNewKeyGlossary)
 
             connectionGlossary.Open()
-            Try
-                cmdGlossary.ExecuteNonQuery()
-            Finally
-                connectionGlossary.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdGlossary)
 
             Return CType(pNewKeyGlossary.Value, Integer)
 
@@ -706,11 +676,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(pTheCount)
 
             connectionGlossary.Open()
-            Try
-                cmdGlossary.ExecuteNonQuery()
-            Finally
-                connectionGlossary.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdGlossary)
 
             Return CType(pTheCount.Value, Integer)
 
@@ -729,11 +695,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pKeyGlossary)
 
                 connectionGlossary.Open()
-                Try
-                    cmdGlossary.ExecuteNonQuery()
-                Finally
-                    connectionGlossary.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossary)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -972,11 +934,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pSuggestedFlagGlossary)
 
                 connectionGlossary.Open()
-                Try
-                    cmdGlossary.ExecuteNonQuery()
-                Finally
-                    connectionGlossary.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossary)
 
                 Return CInt(pKeyGlossary.Value)
             Catch ex As Exception
@@ -1051,11 +1009,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(pSuggestedFlagGlossary)
 
                 connectionGlossary.Open()
-                Try
-                    cmdGlossary.ExecuteNonQuery()
-                Finally
-                    connectionGlossary.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossary)
 
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -1088,11 +1042,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(pRelease)
 
             connectionGlossary.Open()
-            Try
-                cmdGlossary.ExecuteNonQuery()
-            Finally
-                connectionGlossary.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdGlossary)
 
             Return CInt(pRelease.Value)
 
@@ -1144,12 +1094,7 @@ Namespace Data
 
             connectionGlossary.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connectionGlossary.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGlossary)
             Return dr
 
 
@@ -1173,11 +1118,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(pSortGlossaryLink)
 
             connectionGlossary.Open()
-            Try
-                cmdGlossary.ExecuteNonQuery()
-            Finally
-                connectionGlossary.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdGlossary)
 
         End Sub
 
@@ -1201,11 +1142,7 @@ Namespace Data
                 cmdGlossaryLink.Parameters.Add(pRecursive)
 
                 connectionGlossaryLink.Open()
-                Try
-                    cmdGlossaryLink.ExecuteNonQuery()
-                Finally
-                    connectionGlossaryLink.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossaryLink)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -1431,11 +1368,7 @@ Namespace Data
                 cmdGlossaryLink.Parameters.Add(pRecursive)
 
                 connectionGlossaryLink.Open()
-                Try
-                    cmdGlossaryLink.ExecuteNonQuery()
-                Finally
-                    connectionGlossaryLink.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossaryLink)
 
                 Return CInt(pKeyGlossaryLink.Value)
             Catch ex As Exception
@@ -1501,11 +1434,7 @@ Namespace Data
 
 
                 connectionGlossaryLink.Open()
-                Try
-                    cmdGlossaryLink.ExecuteNonQuery()
-                Finally
-                    connectionGlossaryLink.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossaryLink)
 
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -1538,11 +1467,7 @@ Namespace Data
                 cmdGlossaryLink.Parameters.Add(pRelease)
 
                 connectionGlossaryLink.Open()
-                Try
-                    cmdGlossaryLink.ExecuteNonQuery()
-                Finally
-                    connectionGlossaryLink.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmdGlossaryLink)
 
                 Return CInt(pRelease.Value)
             Catch ex As Exception
@@ -1579,11 +1504,7 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pPortalID)
 
             connectionGlossaryLink.Open()
-            Try
-                cmdGlossaryLink.ExecuteNonQuery()
-            Finally
-                connectionGlossaryLink.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdGlossaryLink)
         End Sub
 
         ''' <summary>
@@ -1608,11 +1529,7 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pPortalID)
 
             connectionGlossaryLink.Open()
-            Try
-                cmdGlossaryLink.ExecuteNonQuery()
-            Finally
-                connectionGlossaryLink.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdGlossaryLink)
 
         End Sub
 
@@ -1635,12 +1552,7 @@ Namespace Data
 
             connectionGlossaryLink.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connectionGlossaryLink.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGlossaryLink)
             Return dr
 
         End Function
@@ -1699,12 +1611,7 @@ Namespace Data
 
             connectionGlossaryLink.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connectionGlossaryLink.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGlossaryLink)
             Return dr
 
         End Function
@@ -1733,12 +1640,7 @@ Namespace Data
 
             connectionGlossaryLink.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connectionGlossaryLink.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGlossaryLink)
             Return dr
 
         End Function
@@ -1755,12 +1657,7 @@ Namespace Data
 
             connectionGlossaryLink.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGlossaryLink.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connectionGlossaryLink.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGlossaryLink)
             Return dr
 
         End Function
@@ -2389,12 +2286,7 @@ Namespace Data
 
             connectionGlossary.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connectionGlossary.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGlossary)
             Return dr
 
         End Function
@@ -2549,12 +2441,7 @@ Namespace Data
 
             connectionGlossary.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connectionGlossary.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGlossary)
             Return dr
 
         End Function
@@ -2575,12 +2462,7 @@ Namespace Data
 
             connectionGlossary.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connectionGlossary.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGlossary)
             Return dr
 
         End Function
@@ -2600,12 +2482,7 @@ Namespace Data
 
             connectionGlossary.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGlossary.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connectionGlossary.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGlossary)
             Return dr
 
         End Function

@@ -60,11 +60,7 @@ Namespace Data
                 myCommand.Parameters.Add(parGraph)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 ' With ThrowErrors off the error is only published, and the False result is the
@@ -365,11 +361,7 @@ Namespace Data
                 myCommand.Parameters.Add(parFooter)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' SqlClient fills the output value only once ExecuteNonQuery has finished, so it
                 ' must be read after that call. It is converted to Integer on return. If the
@@ -486,11 +478,7 @@ Namespace Data
                 myCommand.Parameters.Add(parFooter)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
@@ -512,11 +500,7 @@ Namespace Data
             myCommand.Parameters.Add(parRelease)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             ' The output parameter is only set after execution, so it is read last and converted
             ' to Integer on return.
@@ -536,11 +520,7 @@ Namespace Data
             myCommand.Parameters.Add(parNewGraphID)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             ' The new ID is read only after ExecuteNonQuery, once the output value has been filled
             ' in.
@@ -562,12 +542,7 @@ Namespace Data
             ' that also closes the connection opened here. Any error still reaches the caller
             ' whatever ThrowErrors is set to.
             Dim result As SqlClient.SqlDataReader = Nothing
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             Return result
         End Function
@@ -603,12 +578,7 @@ Namespace Data
             ' The returned reader holds the connection open until the caller closes it. Errors
             ' always reach the caller.
             Dim result As SqlClient.SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             Return result
         End Function
@@ -627,11 +597,7 @@ Namespace Data
                 myCommand.Parameters.Add(parGraphSeries)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 DeleteGraphSeries = False
@@ -912,11 +878,7 @@ Namespace Data
                 myCommand.Parameters.Add(parSort)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' Read only after ExecuteNonQuery. A NULL output value fails the Integer
                 ' conversion, and the catch returns 0.
@@ -1042,11 +1004,7 @@ Namespace Data
                 myCommand.Parameters.Add(parSort)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 UpdateGraphSeries = False
@@ -1068,11 +1026,7 @@ Namespace Data
                 myCommand.Parameters.Add(parRelease)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' The new Release value is only available once ExecuteNonQuery has returned.
                 Return parRelease.Value
@@ -1098,11 +1052,7 @@ Namespace Data
                 myCommand.Parameters.Add(parNewGraphSeriesID)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' The new series ID from @New_IDGraphSeries is returned; on failure the catch
                 ' returns 0.
@@ -1133,12 +1083,7 @@ Namespace Data
                 ' The caller must close this reader, which also closes the connection because of
                 ' CloseConnection.
                 Dim result As SqlClient.SqlDataReader
-                Try
-                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                result = ExecuteReaderOrClose(myCommand)
 
                 Return result
             Catch ex As Exception
@@ -1190,12 +1135,7 @@ Namespace Data
                 ' Closing the returned reader also closes the connection, so the caller is
                 ' responsible for closing it.
                 Dim result As SqlClient.SqlDataReader
-                Try
-                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                result = ExecuteReaderOrClose(myCommand)
 
                 Return result
             Catch ex As Exception

@@ -74,11 +74,7 @@ Namespace Data
             myCommand.Parameters.Add(parameterGroupSection)
             ' Execute the command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             ' If the procedure leaves @GroupSection null, for example for an unknown ID, this
             ' CType throws an InvalidCastException rather than returning 0.
             Return CType(parameterGroupSection.Value, Integer)
@@ -104,11 +100,7 @@ Namespace Data
                 ' Execute the command
                 myConnection.Open()
                 ' The row count returned by ExecuteNonQuery is ignored here.
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -527,11 +519,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterPortalID)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 ' A null output makes this CType throw. That error is caught, and the method
                 ' returns 0.
                 Return CType(parameterIDGroups.Value, Integer)
@@ -707,11 +695,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterShowImage)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 ' If the procedure does not set @IDGroups, the value is DBNull and this CType
                 ' throws. The Catch then makes the method return 0.
                 Return CType( _
@@ -886,11 +870,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterShowImage)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -924,11 +904,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterRelease)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 ' A null @Release, for example for an unknown ID, makes this CType throw. The
                 ' Catch then returns 0.
                 Return CType(parameterRelease.Value, Integer)
@@ -965,11 +941,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameter_IDGroups)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 Return CType(parameter_IDGroups.Value, Integer)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1045,11 +1017,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterAuthorizedViewRoles)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1082,12 +1050,7 @@ Namespace Data
                 ' The connection stays open after this method returns. It is released only when
                 ' the reader is closed.
                 Dim result As SqlDataReader
-                Try
-                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                result = ExecuteReaderOrClose(myCommand)
                 Return result
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1157,12 +1120,7 @@ Namespace Data
                 ' Execute the command
                 myConnection.Open()
                 Dim result As SqlDataReader
-                Try
-                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                result = ExecuteReaderOrClose(myCommand)
                 Return result
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1194,11 +1152,7 @@ Namespace Data
             myCommand.Parameters.Add(parameterGroupID)
             ' Execute the command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(parameterGroupID.Value, Integer)
         End Function
 
@@ -1220,11 +1174,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroupLink)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1264,11 +1214,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterGroupItemID)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1638,11 +1584,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterAppendVars)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 Return CType( _
                     parameterIDGroupLink.Value, Integer)
             Catch myException As Exception
@@ -1695,11 +1637,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterLastUpdated)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 Return CType( _
                     parameterIDGroupLink.Value, Integer)
             Catch myException As Exception
@@ -1807,11 +1745,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterAppendVars)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1844,11 +1778,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterRelease)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 ' A null @Release throws here, and the Catch returns 0.
                 Return CType(parameterRelease.Value, Integer)
             Catch myException As Exception
@@ -1880,11 +1810,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameter_IDGroupLink)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 Return CType(parameter_IDGroupLink.Value, Integer)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1924,12 +1850,7 @@ Namespace Data
                 myConnection.Open()
                 ' CloseConnection keeps the connection open until the caller closes the reader.
                 Dim result As SqlDataReader
-                Try
-                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                result = ExecuteReaderOrClose(myCommand)
                 Return result
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -1995,12 +1916,7 @@ Namespace Data
                 ' Execute the command
                 myConnection.Open()
                 Dim result As SqlDataReader
-                Try
-                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                result = ExecuteReaderOrClose(myCommand)
                 Return result
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
@@ -2032,11 +1948,7 @@ Namespace Data
             myCommand.Parameters.Add(parameterSort)
             ' Execute the command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         End Sub
         ''' <summary>
         ''' Returns the file group ID for a product, or 0 when the procedure leaves the output null.
@@ -2240,11 +2152,7 @@ Namespace Data
             myCommand.Parameters.Add(parameterIDGroups)
             ' Execute the command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(parameterIDGroups.Value, Integer)
         End Function
 
@@ -2266,11 +2174,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroups)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -2301,11 +2205,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroups)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -2338,11 +2238,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterRelease)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -2379,11 +2275,7 @@ Namespace Data
             myCommand.Parameters.Add(parameterTheCount)
             ' Execute the command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(parameterTheCount.Value, Integer)
         End Function
 
@@ -2407,12 +2299,7 @@ Namespace Data
             ' Execute the command
             myConnection.Open()
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
             Return result
         End Function
 
@@ -2456,12 +2343,7 @@ Namespace Data
             ' Execute the command
             myConnection.Open()
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
             Return result
         End Function
 

@@ -548,12 +548,7 @@ Namespace Data
             mComm.Parameters.Add(prmPortalID)
 
             mConn.Open()
-            Try
-                Return mComm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                mConn.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(mComm)
         End Function
 
         ''' <summary>
@@ -589,12 +584,7 @@ Namespace Data
             mComm.Parameters.Add(prmIDHtmlText)
 
             mConn.Open()
-            Try
-                Return mComm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                mConn.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(mComm)
 
         End Function
 
@@ -615,12 +605,7 @@ Namespace Data
             mComm.Parameters.Add(prmGroupType)
 
             mConn.Open()
-            Try
-                Return mComm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                mConn.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(mComm)
         End Function
 
         ''' <summary>

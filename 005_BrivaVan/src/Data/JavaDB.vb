@@ -64,11 +64,7 @@ Public Function DeleteApplet(ByVal IDApplet As Integer) As Boolean
         objCommand.Parameters.Add(idParamId)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
     Catch ex As Exception
         ' When ThrowErrors is set, the error goes to RaiseError. Otherwise it is published. Either
@@ -355,11 +351,7 @@ Public Function AddApplet(ByVal CreatedByUsersID As Integer, ByVal CreatedDate A
         objCommand.Parameters.Add(parmSuggestedFlag)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
         ' If the procedure leaves the output NULL, CInt throws and the catch returns 0. Callers
         ' treat 0 as "not added".
@@ -468,11 +460,7 @@ Public Function UpdateApplet(ByVal IDApplet As Integer, ByVal CreatedByUsersID A
         objCommand.Parameters.Add(parmSuggestedFlag)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
     Catch ex As Exception
         If Me.ThrowErrors Then
@@ -502,11 +490,7 @@ Public Function FlipAppletRelease(ByVal IDApplet As Integer) As Integer
         objCommand.Parameters.Add(parmRelease)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
         ' The new Release value comes back through the output parameter. 0 is also the failure
         ' value, and it matches the Off state shown in GetAllApplet labels.
@@ -539,11 +523,7 @@ Public Function CopyApplet(ByVal IDApplet As Integer) As Integer
         objCommand.Parameters.Add(parmNewIDApplet)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
         ' The id of the new copy comes back through @New_IDApplet. 0 means the copy failed.
         retval = CInt(parmNewIDApplet.Value)
@@ -575,12 +555,7 @@ Public Function GetAppletSR(Optional ByVal PortalID As Integer = -1) As SqlDataR
     ' The caller owns this reader and must close it. Because of CloseConnection, that also closes
     ' the connection, which otherwise stays open.
     Dim dr As SqlDataReader
-    Try
-        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-    Catch
-        objConnection.Close()
-        Throw
-    End Try
+    dr = ExecuteReaderOrClose(objCommand)
 
     Return dr
 End Function
@@ -616,12 +591,7 @@ Public Function GetSingleApplet(ByVal IDApplet As Integer) As SqlDataReader
     objConnection.Open()
     ' The caller must close the reader, and that also closes the connection.
     Dim dr As SqlDataReader
-    Try
-        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-    Catch
-        objConnection.Close()
-        Throw
-    End Try
+    dr = ExecuteReaderOrClose(objCommand)
 
     Return dr
 End Function
@@ -646,11 +616,7 @@ Public Function DeleteAppParam(ByVal IDAppParam As Integer) As Boolean
         objCommand.Parameters.Add(idParamId)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
     Catch ex As Exception
         If Me.ThrowErrors Then
@@ -847,11 +813,7 @@ Public Function AddAppParam(ByVal AppletID As Integer, ByVal pName As String, By
         objCommand.Parameters.Add(parmLastUpdated)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
         ' Same rule as AddApplet: a NULL or failed output ends as 0.
         objParamId = CInt(idParamId.Value)
@@ -902,11 +864,7 @@ Public Function UpdateAppParam(ByVal IDAppParam As Integer, ByVal AppletID As In
         objCommand.Parameters.Add(parmLastUpdated)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
     Catch ex As Exception
         If Me.ThrowErrors Then
@@ -936,11 +894,7 @@ Public Function FlipAppParamRelease(ByVal IDAppParam As Integer) As Integer
         objCommand.Parameters.Add(parmRelease)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
         ' Returns the toggled Release, or 0 on failure.
         retval = CInt(parmRelease.Value)
@@ -972,11 +926,7 @@ Public Function CopyAppParam(ByVal IDAppParam As Integer) As Integer
         objCommand.Parameters.Add(parmNewIDAppParam)
 
         objConnection.Open()
-        Try
-            objCommand.ExecuteNonQuery()
-        Finally
-            objConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(objCommand)
 
         ' The id of the copied parameter, or 0 on failure.
         retval = CInt(parmNewIDAppParam.Value)
@@ -1004,12 +954,7 @@ Public Function GetAppParamSR(ByVal AppletID As Integer) As SqlDataReader
     objConnection.Open()
     ' The caller closes this reader, and the connection closes with it.
     Dim dr As SqlDataReader
-    Try
-        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-    Catch
-        objConnection.Close()
-        Throw
-    End Try
+    dr = ExecuteReaderOrClose(objCommand)
 
     Return dr
 End Function
@@ -1045,12 +990,7 @@ Public Function GetSingleAppParam(ByVal IDAppParam As Integer) As SqlDataReader
     objConnection.Open()
     ' Closing the returned reader also closes its connection.
     Dim dr As SqlDataReader
-    Try
-        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-    Catch
-        objConnection.Close()
-        Throw
-    End Try
+    dr = ExecuteReaderOrClose(objCommand)
 
     Return dr
 End Function
@@ -1076,12 +1016,7 @@ End Function
         objConnection.Open()
         ' Closing the returned reader also closes its connection.
         Dim dr As SqlDataReader
-        Try
-            dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            objConnection.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(objCommand)
 
         Return dr
     End Function

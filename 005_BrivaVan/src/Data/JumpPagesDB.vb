@@ -45,11 +45,7 @@ Namespace Data
             conn.Open()
             ' The affected-row count is ignored, so True means the procedure ran without an
             ' exception, not that a row with this ID existed.
-            Try
-                cmdDelete.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdDelete)
         Catch ex As Exception
             ' With ThrowErrors off the exception is only published, and execution falls through to
             ' the failure value below.
@@ -427,11 +423,7 @@ Namespace Data
             cmdAdd.Parameters.Add(paramAuthorizedRoles)
 
             conn.Open()
-            Try
-                cmdAdd.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdAdd)
 
             ' A NULL output value fails CInt and is caught, giving 0, the failure result
             ' SaveJumpPages relies on.
@@ -540,11 +532,7 @@ Namespace Data
             conn.Open()
             ' As with delete, True only means no exception occurred; the number of rows changed is
             ' not checked.
-            Try
-                cmdUpdate.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdUpdate)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -576,11 +564,7 @@ Namespace Data
         cmdFlip.Parameters.Add(paramRelease)
 
         conn.Open()
-        Try
-            cmdFlip.ExecuteNonQuery()
-        Finally
-            conn.Close()
-        End Try
+        ExecuteNonQueryAndClose(cmdFlip)
         ' The procedure alone decides the new release state; its @Release output is converted from
         ' Object to Integer on return.
         Return paramRelease.Value
@@ -610,11 +594,7 @@ Namespace Data
         cmdGetJumpPageMatches.Parameters.Add(paramIsMatch)
 
         conn.Open()
-        Try
-            cmdGetJumpPageMatches.ExecuteNonQuery()
-        Finally
-            conn.Close()
-        End Try
+        ExecuteNonQueryAndClose(cmdGetJumpPageMatches)
 
         ' The procedure's @IsMatch bit is converted from Object to Boolean on return.
         Return paramIsMatch.Value
@@ -637,11 +617,7 @@ Namespace Data
         cmdCopy.Parameters.Add(paramNewIDJumpPages)
 
         conn.Open()
-        Try
-            cmdCopy.ExecuteNonQuery()
-        Finally
-            conn.Close()
-        End Try
+        ExecuteNonQueryAndClose(cmdCopy)
         Return paramNewIDJumpPages.Value
     End Function
 
@@ -665,12 +641,7 @@ Namespace Data
         cmdSelect.Parameters.Add(paramShowAll)
         conn.Open()
         Dim dr As SqlDataReader
-        Try
-            dr = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            conn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(cmdSelect)
         Return dr
     End Function
 #End Region
@@ -710,12 +681,7 @@ Namespace Data
         cmdSelect.Parameters.Add(paramIDJumpPages)
         conn.Open()
         Dim dr As SqlDataReader
-        Try
-            dr = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            conn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(cmdSelect)
         Return dr
     End Function
 #End Region
@@ -740,12 +706,7 @@ Namespace Data
         cmdSelect.Parameters.Add(paramPortalID)
         conn.Open()
         Dim dr As SqlDataReader
-        Try
-            dr = cmdSelect.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            conn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(cmdSelect)
         Return dr
     End Function
 

@@ -456,13 +456,9 @@ Namespace Data
 
                 'Run the Command
                 iDB.Open()
-                Try
-                    ' Nothing is read back except the @IDMenuItem output, so the row count returned by
-                    ' ExecuteNonQuery is ignored.
-                    iCmd.ExecuteNonQuery()
-                Finally
-                    iDB.Close()
-                End Try
+                ' Nothing is read back except the @IDMenuItem output, so the row count returned by
+                ' ExecuteNonQuery is ignored.
+                ExecuteNonQueryAndClose(iCmd)
 
                 'Return the Values
                 AddMenuItem = CInt(prmID.Value)

@@ -236,11 +236,7 @@ Namespace Data
                 ' Output parameters are filled only once ExecuteNonQuery has returned, so the ID
                 ' can only be read after this call.
                 cn.Open()
-                Try
-                    cm.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cm)
 
                 ' CInt on a DBNull output throws, which ends in the catch block and the 0 result.
                 Return CInt(paramIDMenuBar.Value)
@@ -477,11 +473,7 @@ Namespace Data
                 cm.Parameters.Add(paramCssClass)
 
                 cn.Open()
-                Try
-                    cm.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cm)
 
                 ' True only means the procedure ran without an exception. The rows affected are
                 ' not checked, so an ID that matches no bar still returns True.
@@ -521,11 +513,7 @@ Namespace Data
                 cm.Parameters.Add(paramRelease)
 
                 cn.Open()
-                Try
-                    cm.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cm)
 
                 ' A DBNull here throws into the catch block, so the method returns 0.
                 Return CInt(paramRelease.Value)
@@ -569,11 +557,7 @@ Namespace Data
 
 
                 cn.Open()
-                Try
-                    cm.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cm)
                 Return CInt(paramNewIDMenuBar.Value)
 
             Catch ex As Exception

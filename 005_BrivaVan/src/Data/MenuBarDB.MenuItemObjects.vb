@@ -29,12 +29,7 @@ Partial Public Class MenuBarDB : Inherits beldaVan.Data.Base
         ' closes the returned reader, because of CommandBehavior.CloseConnection. A caller that
         ' drops the reader unclosed holds a pooled connection.
         Dim objDataReader As SqlDataReader
-        Try
-            objDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            objConnection.Close()
-            Throw
-        End Try
+        objDataReader = ExecuteReaderOrClose(objCommand)
 
 
         Return objDataReader
@@ -93,11 +88,7 @@ Partial Public Class MenuBarDB : Inherits beldaVan.Data.Base
             objConnection.Open()
             ' The number of affected rows is ignored. Deleting an ID that does not exist still
             ' returns True, and only an exception gives False.
-            Try
-                objCommand.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCommand)
 
 
         Catch ex As Exception

@@ -68,11 +68,7 @@ Partial Public Class MenuBarDB
             oCmd.Parameters.Add(pIDMenuBar)
 
             oConn.Open()
-            Try
-                oCmd.ExecuteNonQuery()
-            Finally
-                oConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(oCmd)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)

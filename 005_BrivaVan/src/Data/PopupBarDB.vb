@@ -73,11 +73,7 @@ Public Class PopupBarDB
             paramIDPopupBar.Value = IDPopupBar
             myCommand.Parameters.Add(paramIDPopupBar)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
         Catch Ex As Exception
             ' With ThrowErrors set, RaiseError handles the error. Otherwise it is only published.
@@ -576,11 +572,7 @@ Public Class PopupBarDB
             myCommand.Parameters.Add(paramurlTarget)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             ' The new ID comes from the output parameter. If the procedure leaves it unset,
             ' converting DBNull throws and 0 is returned.
@@ -799,11 +791,7 @@ Public Class PopupBarDB
             myCommand.Parameters.Add(paramurlTarget)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
         Catch Ex As Exception
             If ThrowErrors Then

@@ -102,12 +102,7 @@ Namespace Data
             ' With CloseConnection, closing the reader also closes theConn, so the reader's Close
             ' below is what releases the connection.
             Dim objReader As SqlClient.SqlDataReader
-            Try
-                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                theConn.Close()
-                Throw
-            End Try
+            objReader = ExecuteReaderOrClose(theCMD)
             Try
             If Not objReader Is Nothing Then
                 ' Only the first row is read. With no row the method returns Nothing, the same as
@@ -344,11 +339,7 @@ Namespace Data
             SuggestedFlagParam.Value = SuggestedFlag
             theCMD.Parameters.Add(SuggestedFlagParam)
             theConn.Open()
-            Try
-                theCMD.ExecuteNonQuery()
-            Finally
-                theConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(theCMD)
             ' The output value is read only after the command finishes. On any error the result is
             ' 0, which SaveRSSFeeds treats as "not saved".
             theResult = CInt(theResultParam.Value)
@@ -468,11 +459,7 @@ Namespace Data
             ReleaseParam.Direction = ParameterDirection.Output
             theCMD.Parameters.Add(ReleaseParam)
             theConn.Open()
-            Try
-                theCMD.ExecuteNonQuery()
-            Finally
-                theConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(theCMD)
             ' The returned value is the Release value reported by the procedure. 0 is also the
             ' failure result, so a 0 return does not tell a failure apart from a Release of 0.
             theResult = CInt(ReleaseParam.Value)
@@ -503,11 +490,7 @@ Namespace Data
             NewRSSFeeds.Direction = ParameterDirection.Output
             theCMD.Parameters.Add(NewRSSFeeds)
             theConn.Open()
-            Try
-                theCMD.ExecuteNonQuery()
-            Finally
-                theConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(theCMD)
             theResult = CInt(NewRSSFeeds.Value)
         Catch ex As Exception
             If ThrowErrors Then
@@ -539,12 +522,7 @@ Namespace Data
             ' caller must close the reader to release the connection. Nothing is returned when the
             ' call fails and the error is published.
             Dim objReader As SqlClient.SqlDataReader = Nothing
-            Try
-                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                theConn.Close()
-                Throw
-            End Try
+            objReader = ExecuteReaderOrClose(theCMD)
             Return objReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -596,12 +574,7 @@ Namespace Data
             ' The reader is returned open and the caller must close it, which also closes the
             ' connection. Nothing is returned when the error is published.
             Dim objReader As SqlClient.SqlDataReader = Nothing
-            Try
-                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                theConn.Close()
-                Throw
-            End Try
+            objReader = ExecuteReaderOrClose(theCMD)
             Return objReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -672,12 +645,7 @@ Namespace Data
             theCMD.Parameters.Add(IDRSSGUIDParam)
             theConn.Open()
             Dim objReader As SqlClient.SqlDataReader
-            Try
-                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                theConn.Close()
-                Throw
-            End Try
+            objReader = ExecuteReaderOrClose(theCMD)
             Try
             If Not objReader Is Nothing Then
                 If objReader.Read Then
@@ -815,11 +783,7 @@ Namespace Data
             LastUpdatedParam.Value = Now
             theCMD.Parameters.Add(LastUpdatedParam)
             theConn.Open()
-            Try
-                theCMD.ExecuteNonQuery()
-            Finally
-                theConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(theCMD)
             ' The new row's ID from the output parameter. 0 on failure, which SaveRSSGUID reports
             ' as not saved.
             theResult = CInt(IDRSSGUIDParam.Value)
@@ -856,11 +820,7 @@ Namespace Data
             LastUpdatedParam.Value = Now
             theCMD.Parameters.Add(LastUpdatedParam)
             theConn.Open()
-            Try
-                theCMD.ExecuteNonQuery()
-            Finally
-                theConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(theCMD)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -887,11 +847,7 @@ Namespace Data
             NewRSSGUID.Direction = ParameterDirection.Output
             theCMD.Parameters.Add(NewRSSGUID)
             theConn.Open()
-            Try
-                theCMD.ExecuteNonQuery()
-            Finally
-                theConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(theCMD)
             theResult = CInt(NewRSSGUID.Value)
         Catch ex As Exception
             If ThrowErrors Then
@@ -916,12 +872,7 @@ Namespace Data
             ' The caller must close the returned reader, which also closes its connection. Nothing
             ' is returned if the call fails and the error is published.
             Dim objReader As SqlClient.SqlDataReader = Nothing
-            Try
-                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                theConn.Close()
-                Throw
-            End Try
+            objReader = ExecuteReaderOrClose(theCMD)
             Return objReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -969,12 +920,7 @@ Namespace Data
             ' The caller must close the returned reader, which also closes its connection. Nothing
             ' is returned when the error is published.
             Dim objReader As SqlClient.SqlDataReader = Nothing
-            Try
-                objReader = theCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                theConn.Close()
-                Throw
-            End Try
+            objReader = ExecuteReaderOrClose(theCMD)
             Return objReader
         Catch ex As Exception
             If ThrowErrors Then

@@ -76,11 +76,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramIDScriptBlocks)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
         Catch ex As Exception
             ' This is the error rule used throughout the class. With ThrowErrors set, the
             ' exception is handed to RaiseError. Otherwise ExceptionManager.Publish records it,
@@ -150,12 +146,7 @@ Public Class ScriptsDB
             ' CloseConnection binds the connection to the reader, so closing dr below also closes
             ' the connection.
             Dim dr As SqlDataReader
-            Try
-                dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                sqlconn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(sqlComm)
             Try
             If Not dr Is Nothing Then
                 ' Only the first row is read. Any further rows from the procedure are ignored.
@@ -350,11 +341,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             ' If the procedure leaves the output NULL, CType throws and the catch returns 0.
             Return CType(paramIDScriptBlocks.Value, Integer)
@@ -411,11 +398,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -450,11 +433,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramRelease)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             Return CType(paramRelease.Value, Integer)
         Catch ex As Exception
@@ -492,11 +471,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramNew_IDScriptBlocks)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             Return CType(paramNew_IDScriptBlocks.Value, Integer)
         Catch ex As Exception
@@ -528,12 +503,7 @@ Public Class ScriptsDB
 
         sqlconn.Open()
         Dim dr As SqlDataReader
-        Try
-            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            sqlconn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(sqlComm)
 
 
         Return dr
@@ -580,12 +550,7 @@ Public Class ScriptsDB
         sqlconn.Open()
 
         Dim dr As SqlDataReader
-        Try
-            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            sqlconn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(sqlComm)
 
 
         Return dr
@@ -612,11 +577,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramIDScriptEvents)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -677,12 +638,7 @@ Public Class ScriptsDB
 
             ' Closing dr below also closes the connection, because of CloseConnection.
             Dim dr As SqlDataReader
-            Try
-                dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                sqlconn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(sqlComm)
             Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
@@ -973,11 +929,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramRelease)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             Return CType(paramRelease.Value, Integer)
         Catch ex As Exception
@@ -1012,11 +964,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramNew_IDScriptEvents)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             Return CType(paramNew_IDScriptEvents.Value, Integer)
         Catch ex As Exception
@@ -1047,12 +995,7 @@ Public Class ScriptsDB
 
         sqlconn.Open()
         Dim dr As SqlDataReader
-        Try
-            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            sqlconn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(sqlComm)
 
 
         Return dr
@@ -1097,12 +1040,7 @@ Public Class ScriptsDB
         sqlconn.Open()
 
         Dim dr As SqlDataReader
-        Try
-            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            sqlconn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(sqlComm)
 
 
         Return dr
@@ -1129,11 +1067,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramIDScripts)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1193,12 +1127,7 @@ Public Class ScriptsDB
 
             ' CloseConnection lets the dr.Close below release the connection as well.
             Dim dr As SqlDataReader
-            Try
-                dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                sqlconn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(sqlComm)
             Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
@@ -1386,11 +1315,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
             ' A NULL output makes CType throw, and the method returns 0.
             Return CType(paramIDScripts.Value, Integer)
         Catch ex As Exception
@@ -1451,11 +1376,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1488,11 +1409,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramRelease)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             Return CType(paramRelease.Value, Integer)
         Catch ex As Exception
@@ -1527,11 +1444,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramNew_IDScripts)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             Return CType(paramNew_IDScripts.Value, Integer)
         Catch ex As Exception
@@ -1561,12 +1474,7 @@ Public Class ScriptsDB
 
         sqlconn.Open()
         Dim dr As SqlDataReader
-        Try
-            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            sqlconn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(sqlComm)
 
 
         Return dr
@@ -1611,12 +1519,7 @@ Public Class ScriptsDB
         sqlconn.Open()
 
         Dim dr As SqlDataReader
-        Try
-            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            sqlconn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(sqlComm)
 
 
         Return dr
@@ -1642,11 +1545,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramIDScriptLinks)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1706,12 +1605,7 @@ Public Class ScriptsDB
 
             ' Closing dr below also closes the connection.
             Dim dr As SqlDataReader
-            Try
-                dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                sqlconn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(sqlComm)
             Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
@@ -1877,11 +1771,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             ' A NULL output makes CType throw, and 0 is returned.
             Return CType(paramIDScriptLinks.Value, Integer)
@@ -1928,11 +1818,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1965,11 +1851,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramRelease)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             Return CType(paramRelease.Value, Integer)
         Catch ex As Exception
@@ -2004,11 +1886,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramNew_IDScriptLinks)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
 
             Return CType(paramNew_IDScriptLinks.Value, Integer)
         Catch ex As Exception
@@ -2044,12 +1922,7 @@ Optional ByVal ShowAll As Boolean = False) As SqlDataReader
 
         sqlconn.Open()
         Dim dr As SqlDataReader
-        Try
-            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            sqlconn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(sqlComm)
 
 
         Return dr
@@ -2099,12 +1972,7 @@ Optional ByVal ShowAll As Boolean = False) As DataSet
         sqlconn.Open()
 
         Dim dr As SqlDataReader
-        Try
-            dr = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            sqlconn.Close()
-            Throw
-        End Try
+        dr = ExecuteReaderOrClose(sqlComm)
 
 
         Return dr

@@ -423,11 +423,7 @@ Namespace Data
                 myCommand.Parameters.Add(ParamBorder)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' If the procedure leaves @IDStatusBar null, it comes back as DBNull and this
                 ' CType fails. That lands in the Catch, so callers see 0. Any result above 0 is a
@@ -523,11 +519,7 @@ Namespace Data
                 myCommand.Parameters.Add(ParamBorder)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1221,11 +1213,7 @@ Namespace Data
                 myCommand.Parameters.Add(ParamShowTitle)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 Return CType(ParamIDStatusItem.Value, Integer)
 
@@ -1397,11 +1385,7 @@ Namespace Data
                 myCommand.Parameters.Add(ParamShowTitle)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1561,11 +1545,7 @@ Namespace Data
             ' Execute the command
             '
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         End Sub
 
         ''' <summary>

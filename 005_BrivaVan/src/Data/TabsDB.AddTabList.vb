@@ -398,13 +398,9 @@ Partial Public Class TabsDB
             ' The connection is opened only after every parameter is built, so it is held just for
             ' the single procedure call.
             mConnect.Open()
-            Try
-                mCommand.ExecuteNonQuery()
-            Finally
-                ' Closing before reading mReturnParam is fine, because the output value is stored on
-                ' the parameter object once execution completes.
-                mConnect.Close()
-            End Try
+            ' Closing before reading mReturnParam is fine, because the output value is stored on
+            ' the parameter object once execution completes.
+            ExecuteNonQueryAndClose(mCommand)
             ' If the procedure leaves @IDTabList as NULL, the value is DBNull. CInt of DBNull
             ' throws, and that also ends in the Catch with a result of 0.
             mReturn = CInt(mReturnParam.Value)

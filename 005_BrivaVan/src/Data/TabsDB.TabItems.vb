@@ -568,13 +568,9 @@ Namespace Data
                 'Open connection.
                 cn.Open()
 
-                Try
-                    'Execute query.
-                    cmdToExecute.ExecuteNonQuery()
-                Finally
-                    'Close connection.
-                    cn.Close()
-                End Try
+                'Execute query.
+                'Close connection.
+                ExecuteNonQueryAndClose(cmdToExecute)
 
                 ' The Object is converted to Integer inside the Try, so a NULL output also ends in
                 ' the Catch. A result of 0 can mean either failure or a real Release value of 0.
@@ -620,13 +616,9 @@ Namespace Data
                 'Open connection.
                 cn.Open()
 
-                Try
-                    'Execute query.
-                    cmdToExecute.ExecuteNonQuery()
-                Finally
-                    'Close connection.
-                    cn.Close()
-                End Try
+                'Execute query.
+                'Close connection.
+                ExecuteNonQueryAndClose(cmdToExecute)
 
                 ' The Object is converted to Integer inside the Try, so a NULL output is caught
                 ' and turned into 0.
@@ -668,12 +660,7 @@ Namespace Data
 
                 cn.Open()
                 Dim myD As SqlDataReader
-                Try
-                    myD = cmdTemp.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    cn.Close()
-                    Throw
-                End Try
+                myD = ExecuteReaderOrClose(cmdTemp)
                 Return myD
 
             Catch ex As Exception
@@ -751,12 +738,7 @@ Namespace Data
 
                 cn.Open()
                 Dim myR As SqlDataReader
-                Try
-                    myR = cmdTemp.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    cn.Close()
-                    Throw
-                End Try
+                myR = ExecuteReaderOrClose(cmdTemp)
                 Return myR
 
             Catch ex As Exception

@@ -316,11 +316,7 @@ Namespace Data
 
                 objConnection.Open()
 
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' If the procedure leaves the ID unset, CInt fails on DBNull and the catch returns
                 ' 0, the same as any other failure.
@@ -414,11 +410,7 @@ Namespace Data
 
                 ' The affected row count is not checked, so an ID that matches no row still
                 ' returns True.
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -451,11 +443,7 @@ Namespace Data
 
                 objConnection.Open()
 
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' This is the Release value the procedure reports after the flip. An error also
                 ' returns 0, so a 0 result alone does not tell success from failure.
@@ -490,11 +478,7 @@ Namespace Data
 
                 objConnection.Open()
 
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' This is the ID of the new copy from the procedure. The catch below returns 0
                 ' when the copy fails.
@@ -531,11 +515,7 @@ Namespace Data
 
             objConnection.Open()
 
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         End Sub
 
         ''' <summary>
@@ -557,12 +537,7 @@ Namespace Data
             ' The connection stays open and is closed only when the caller closes the returned
             ' reader, so the caller owns it.
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             Return result
         End Function
@@ -605,12 +580,7 @@ Namespace Data
 
             ' The caller must close the returned reader, and that also closes the connection.
             Dim results As SqlDataReader
-            Try
-                results = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            results = ExecuteReaderOrClose(myCommand)
 
             Return results
         End Function
@@ -657,12 +627,7 @@ Namespace Data
                 ' This returns an open reader that the caller must close to release the
                 ' connection. If an error is only published, Nothing comes back instead.
                 Dim result As SqlDataReader
-                Try
-                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                result = ExecuteReaderOrClose(myCommand)
 
                 Return result
 
@@ -696,11 +661,7 @@ Namespace Data
 
             objConnection.Open()
 
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         End Sub
 
         ''' <summary>
@@ -724,11 +685,7 @@ Namespace Data
 
                 ' The row count is not checked, so deleting an ID that does not exist still
                 ' returns True.
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then

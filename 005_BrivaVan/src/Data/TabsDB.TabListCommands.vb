@@ -366,12 +366,8 @@ Inherits beldaVan.Data.Base
 
             ' Execute the Command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                ' Close the Connection
-                myConnection.Close()
-            End Try
+            ' Close the Connection
+            ExecuteNonQueryAndClose(myCommand)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -409,12 +405,8 @@ Inherits beldaVan.Data.Base
 
             ' Execute the Command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                ' Close the Connection
-                myConnection.Close()
-            End Try
+            ' Close the Connection
+            ExecuteNonQueryAndClose(myCommand)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -451,12 +443,8 @@ Inherits beldaVan.Data.Base
 
             ' Execute the Command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                ' Close the Connection
-                myConnection.Close()
-            End Try
+            ' Close the Connection
+            ExecuteNonQueryAndClose(myCommand)
 
             retVal = CInt(parameterNew_IDTabList.Value)
 
@@ -492,12 +480,7 @@ Inherits beldaVan.Data.Base
             ' Execute the command
             myConnection.Open()
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
 
             ' Return to caller
@@ -574,12 +557,7 @@ Inherits beldaVan.Data.Base
             ' Execute the command
             myConnection.Open()
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             ' Return to caller
             Return result

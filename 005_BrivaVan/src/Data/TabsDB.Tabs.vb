@@ -526,12 +526,7 @@ ByVal RequireLogin As Integer) As Boolean
             myConn.Open()
             ' With CommandBehavior.CloseConnection the caller owns the open connection through
             ' this reader and must close the reader to release it.
-            Try
-                rsReturn = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConn.Close()
-                Throw
-            End Try
+            rsReturn = ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             ' On error the caller receives Nothing and must check for it before calling Read.
@@ -593,12 +588,7 @@ ByVal RequireLogin As Integer) As Boolean
             myConn.Open()
             ' The caller must close this reader, and that also closes its connection. On error the
             ' method returns Nothing.
-            Try
-                rsReturn = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConn.Close()
-                Throw
-            End Try
+            rsReturn = ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             rsReturn = Nothing

@@ -65,11 +65,7 @@ Namespace Data
       myCommand.Parameters.Add(paramReturnOut)
 
       cn.Open()
-      Try
-        myCommand.ExecuteNonQuery()
-      Finally
-        cn.Close()
-      End Try
+      ExecuteNonQueryAndClose(myCommand)
       ' Output parameters hold their value once ExecuteNonQuery returns, so reading it after Close
       ' is fine. If the procedure leaves @IDTabList unset, the value is DBNull and this conversion
       ' throws.
@@ -173,12 +169,7 @@ Namespace Data
         ' CloseConnection ties the connection to the reader. The dr.Close below is what releases
         ' the connection.
         Dim dr As SqlDataReader
-        Try
-          dr = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-          cn.Close()
-          Throw
-        End Try
+        dr = ExecuteReaderOrClose(myCommand)
         Try
         If Not dr Is Nothing Then
           If dr.Read Then

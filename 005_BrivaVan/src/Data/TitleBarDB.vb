@@ -45,11 +45,7 @@ Namespace Data
             paramIDTitleBar.Value = IDTitleBar
             myCommand.Parameters.Add(paramIDTitleBar)
             conn.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
         Catch ex As Exception
             ' When ThrowErrors is False the exception is published and the method falls through to
@@ -103,12 +99,7 @@ Namespace Data
             ' With CloseConnection, closing the reader also closes the connection, so once it is
             ' made the reader is the only thing that has to be closed.
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Try
 
             If Not myReader Is Nothing Then
@@ -359,11 +350,7 @@ Namespace Data
             myCommand.Parameters.Add(paramShowTitle)
 
             conn.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             ' The procedure fills @IDTitleBar with the new key. If it leaves it as DBNull, the
             ' conversion to Integer throws inside the Try and the method returns 0.
             Return paramIDTitleBar.Value
@@ -474,11 +461,7 @@ Namespace Data
             myCommand.Parameters.Add(paramShowTitle)
 
             conn.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors = True Then
                 RaiseError(Me, ex)
@@ -529,11 +512,7 @@ Namespace Data
 
 
             conn.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors = True Then
                 RaiseError(Me, ex)
@@ -564,11 +543,7 @@ Namespace Data
             myCommand.Parameters.Add(paramRelease)
 
             conn.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return paramRelease.Value
 
         Catch ex As Exception
@@ -596,11 +571,7 @@ Namespace Data
             myCommand.Parameters.Add(paramNew_IDTitleBar)
 
             conn.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             ' @New_IDTitleBar carries the ID of the copy that the procedure creates.
             Return paramNew_IDTitleBar.Value
 
@@ -629,12 +600,7 @@ Namespace Data
 
             conn.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             ' The caller owns this open reader and must close it, which also closes the
             ' connection. Nothing is returned on failure.
             Return myReader
@@ -693,12 +659,7 @@ Namespace Data
 
             conn.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             ' The caller owns this open reader and must close it, which also closes the
             ' connection. Nothing is returned on failure.
             Return myReader

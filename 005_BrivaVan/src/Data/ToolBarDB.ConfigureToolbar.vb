@@ -135,11 +135,7 @@ Partial Public Class ToolBarDB
         param7.Value = SortOrder
         cmd2.Parameters.Add(param7)
         cn2.Open()
-        Try
-            cmd2.ExecuteNonQuery()
-        Finally
-            cn2.Close()
-        End Try
+        ExecuteNonQueryAndClose(cmd2)
     End Sub
 
     ''' <summary>
@@ -156,11 +152,7 @@ Partial Public Class ToolBarDB
         param7.Value = SortOrder
         cmd2.Parameters.Add(param7)
         cn2.Open()
-        Try
-            cmd2.ExecuteNonQuery()
-        Finally
-            cn2.Close()
-        End Try
+        ExecuteNonQueryAndClose(cmd2)
     End Sub
 
     Public Function ConfigureToolbar(ByVal IsParent As Boolean, ByRef TheMenu As ASPnetMenu, ByVal TheID As Integer, ByRef objPageUtils As beldaVan.Support.Utilities, Optional ByRef aDataset As DataSet = Nothing, Optional ByRef overrideCSS As String = Nothing) As Boolean

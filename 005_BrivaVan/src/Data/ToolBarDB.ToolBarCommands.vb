@@ -204,11 +204,7 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramCssClass)
             
             Con.Open()
-            Try
-                Cmd.ExecuteNonQuery()
-            Finally
-                Con.Close()
-            End Try
+            ExecuteNonQueryAndClose(Cmd)
             
             ' Output values are filled in only after ExecuteNonQuery completes, so this read must
             ' stay after the call. If the procedure leaves @IDToolBar as NULL, CInt throws on
@@ -405,11 +401,7 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramCssClass)
             
             Con.Open()
-            Try
-                Cmd.ExecuteNonQuery()
-            Finally
-                Con.Close()
-            End Try
+            ExecuteNonQueryAndClose(Cmd)
                 
         Catch ex As Exception
             If ThrowErrors Then
@@ -440,11 +432,7 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramRelease)
             
             Con.Open()
-            Try
-                Cmd.ExecuteNonQuery()
-            Finally
-                Con.Close()
-            End Try
+            ExecuteNonQueryAndClose(Cmd)
             
             Return CInt(paramRelease.Value)
                 
@@ -477,11 +465,7 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramNew_IDToolBar)
             
             Con.Open()
-            Try
-                Cmd.ExecuteNonQuery()
-            Finally
-                Con.Close()
-            End Try
+            ExecuteNonQueryAndClose(Cmd)
             
             ' This read must stay after execution, because SqlClient fills the output parameter
             ' only then.
@@ -652,11 +636,7 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramIDToolItem)
             
             Con.Open()
-            Try
-                Cmd.ExecuteNonQuery()
-            Finally
-                Con.Close()
-            End Try
+            ExecuteNonQueryAndClose(Cmd)
             
             Return True                
         Catch ex As Exception            

@@ -270,11 +270,7 @@ Namespace Data
 
                 'execute the command
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
 
             Catch ex As Exception
 
@@ -322,11 +318,7 @@ Namespace Data
 
                 'execute the command
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
 
                 ' The output value is only filled in after ExecuteNonQuery. If the procedure
                 ' leaves @Release null, CInt of DBNull throws and the Catch path below is taken.
@@ -372,11 +364,7 @@ Namespace Data
 
                 'execute the command
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
 
                 ' If the procedure leaves @New_IDToolItem null, CInt of DBNull throws and the
                 ' method ends in the Catch path with 0.
@@ -557,11 +545,7 @@ Namespace Data
 
                 'execute the command
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
 
             Catch ex As Exception
 

@@ -18,11 +18,7 @@ Partial Public Class ToolBarDB
             prmIDToolSubItem.Value = IDToolSubItem
             MyCommand.Parameters.Add(prmIDToolSubItem)
             myConnection.Open()
-            Try
-                MyCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(MyCommand)
 
             ' True is set only after the procedure runs. On failure the function keeps its default
             ' False.
@@ -53,11 +49,7 @@ Partial Public Class ToolBarDB
             prmIDToolItem.Value = IDToolItem
             MyCommand.Parameters.Add(prmIDToolItem)
             myConnection.Open()
-            Try
-                MyCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(MyCommand)
 
         Catch ex As Exception
             If ThrowErrors Then

@@ -70,6 +70,28 @@ Namespace Data
             End Get
         End Property
         Private Shared _Utilities As beldaVan.Core.Support.Utilities
+        ''' <summary>
+        ''' Runs the command's reader with CloseConnection, so closing the reader closes the
+        ''' connection, and closes the command's connection itself when ExecuteReader throws.
+        ''' </summary>
+        Protected Shared Function ExecuteReaderOrClose(ByVal command As SqlClient.SqlCommand) As SqlClient.SqlDataReader
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                command.Connection.Close()
+                Throw
+            End Try
+        End Function
+        ''' <summary>
+        ''' Runs the command and closes its connection afterwards, also when the command throws.
+        ''' </summary>
+        Protected Shared Sub ExecuteNonQueryAndClose(ByVal command As SqlClient.SqlCommand)
+            Try
+                command.ExecuteNonQuery()
+            Finally
+                command.Connection.Close()
+            End Try
+        End Sub
         Public Property ThrowErrors() As Boolean
             Get
                 Return _ThrowErrors

@@ -447,12 +447,7 @@ Namespace Data
 
             ' update the data reader with current results
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             ' Errors are passed on to the caller without being published. The caller
             ' owns the reader and must close it, which also closes the connection.

@@ -296,11 +296,7 @@ Namespace Data
                 objCommand.Parameters.Add(prmManageType)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 ' Reads the key assigned by the procedure. Reading it before execution would give
                 ' no value.
                 NewIDConfigFields = CType(prmIDConfigFields.Value, Integer)
@@ -410,11 +406,7 @@ Namespace Data
                 objCommand.Parameters.Add(prmManageType)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -446,11 +438,7 @@ Namespace Data
                 prmRelease.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(prmRelease)
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 ' The output value is available only after execution, so it is read after
                 ' ExecuteNonQuery.
                 NewRelease = CType(prmRelease.Value, Integer)
@@ -484,11 +472,7 @@ Namespace Data
                 prmNew_IDConfigFields.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(prmNew_IDConfigFields)
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 New_IDConfigFields = CType(prmNew_IDConfigFields.Value, Integer)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -518,12 +502,7 @@ Namespace Data
                 prmIDConfigFields.Value = IDConfigFields
                 objCommand.Parameters.Add(prmIDConfigFields)
                 objConnection.Open()
-                Try
-                    objDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                objDataReader = ExecuteReaderOrClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -551,12 +530,7 @@ Namespace Data
             objCommand.Parameters.Add(prmTableName)
             objConnection.Open()
             Dim objDataReader As SqlDataReader
-            Try
-                objDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            objDataReader = ExecuteReaderOrClose(objCommand)
 
             Return objDataReader
 
@@ -598,12 +572,7 @@ Namespace Data
             objCommand.Parameters.Add(prmConfigTablesID)
             objConnection.Open()
             Dim objDataReader As SqlDataReader
-            Try
-                objDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            objDataReader = ExecuteReaderOrClose(objCommand)
 
             Return objDataReader
 
@@ -646,11 +615,7 @@ Namespace Data
                 prmIDConfigFile.Value = IDConfigFile
                 objCommand.Parameters.Add(prmIDConfigFile)
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)

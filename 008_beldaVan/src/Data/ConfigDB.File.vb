@@ -256,11 +256,7 @@ Namespace Data
                 myCommand.Parameters.Add(parRelease)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' The new key comes only from the output parameter, read after the command has
                 ' run. 0 means the insert failed or raised an error.
@@ -364,11 +360,7 @@ Namespace Data
                 myCommand.Parameters.Add(parRelease)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -399,11 +391,7 @@ Namespace Data
                 myCommand.Parameters.Add(parNewIDConfigFile)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 result = parNewIDConfigFile.Value
 
@@ -444,11 +432,7 @@ Namespace Data
                 myCommand.Parameters.Add(parIDConfigFile)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' If the procedure leaves the output NULL, its value is DBNull, which cannot
                 ' convert to Integer. That goes to the Catch and the method returns 0, the same as
@@ -483,12 +467,7 @@ Namespace Data
 
             myConnection.Open()
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             Return result
 
@@ -572,12 +551,7 @@ Namespace Data
 
             myConnection.Open()
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             Return result
 
@@ -603,12 +577,7 @@ Namespace Data
 
             myConnection.Open()
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             Return result
 
@@ -634,11 +603,7 @@ Namespace Data
                 myCommand.Parameters.Add(parIDConfigDepend)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then

@@ -80,11 +80,7 @@ Partial Public Class ConfigDB
 
             'Open the Connection and Execute Command
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
 
         Catch exp As Exception
             ' With ThrowErrors off, the exception is only published and the method returns its
@@ -120,11 +116,7 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(paramRelease)
 
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
             ' Output values are filled in only after ExecuteNonQuery, so the new Release value is
             ' read here. 0 is also the value returned on failure.
             retVal = CInt(paramRelease.Value)
@@ -160,11 +152,7 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(param_New_IDConfigMenu)
 
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
             ' The ID of the new copy comes back through @New_IDConfigMenu. 0 means the copy did
             ' not complete.
             retVal = CInt(param_New_IDConfigMenu.Value)
@@ -209,12 +197,7 @@ Partial Public Class ConfigDB
             ' CloseConnection ties the connection to the reader. It stays open until the caller
             ' closes the reader, so every caller must close it.
             Dim objDR As SqlDataReader
-            Try
-                objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCMD)
             Return (objDR)
 
         Catch exp As Exception
@@ -323,12 +306,7 @@ Partial Public Class ConfigDB
             objCN.Open()
             ' The returned reader owns the connection, and closing the reader is what releases it.
             Dim objDR As SqlDataReader
-            Try
-                objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCMD)
             Return (objDR)
 
         Catch exp As Exception
@@ -367,11 +345,7 @@ Partial Public Class ConfigDB
 
             'Open the Connection and Execute Command
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
 
         Catch exp As Exception
             If ThrowErrors Then
@@ -403,11 +377,7 @@ Partial Public Class ConfigDB
 
             'Open the Connection and Execute Command
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
 
         Catch exp As Exception
             If ThrowErrors Then
@@ -611,11 +581,7 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(paramLastUpdated)
 
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
             ' A DBNull output cannot convert and lands in the catch, giving 0.
             retVal = CInt(paramIDConfigRoles.Value)
 
@@ -673,11 +639,7 @@ Partial Public Class ConfigDB
 
             'Open the Connection and Execute Command
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
 
         Catch exp As Exception
             If ThrowErrors Then
@@ -710,11 +672,7 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(paramRelease)
 
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
             ' The flipped Release value is read from the output parameter after execution. 0 is
             ' also returned on failure.
             retVal = CInt(paramRelease.Value)
@@ -750,11 +708,7 @@ Partial Public Class ConfigDB
             objCMD.Parameters.Add(param_New_IDConfigRoles)
 
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
             ' The new copy's ID comes back through @New_IDConfigRoles. 0 means the copy did not
             ' complete.
             retVal = CInt(param_New_IDConfigRoles.Value)

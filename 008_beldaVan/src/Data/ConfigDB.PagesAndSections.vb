@@ -99,12 +99,7 @@ Namespace Data
             ' CommandBehavior.CloseConnection ties the connection to the reader: the caller owns
             ' the returned reader and must close it to release the connection.
             Dim dr As SqlDataReader
-            Try
-                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(objCommand)
             Return dr
         End Function
 
@@ -169,12 +164,7 @@ Namespace Data
                 Dim dr As SqlDataReader
                 ' The connection closes only when the caller closes the returned reader. On an
                 ' error the handler returns Nothing instead of a reader.
-                Try
-                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(objCommand)
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then

@@ -40,12 +40,7 @@ Partial Public Class ConfigDB
             ' closes only when the caller closes the returned reader. A caller that never closes
             ' the reader keeps the connection open.
             Dim SqlR As SqlDataReader
-            Try
-                SqlR = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                SqlC.Close()
-                Throw
-            End Try
+            SqlR = ExecuteReaderOrClose(SqlM)
             Return SqlR
 
         Catch Ex As Exception
@@ -165,12 +160,7 @@ Partial Public Class ConfigDB
             ' The returned reader owns the open connection, and closing it closes the connection
             ' too.
             Dim SqlR As SqlDataReader
-            Try
-                SqlR = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                SqlC.Close()
-                Throw
-            End Try
+            SqlR = ExecuteReaderOrClose(SqlM)
             Return SqlR
 
         Catch Ex As Exception
@@ -208,11 +198,7 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' The number of rows deleted is ignored, so deleting an ID that does not exist still
             ' returns True.
-            Try
-                SqlM.ExecuteNonQuery()
-            Finally
-                SqlC.Close()
-            End Try
+            ExecuteNonQueryAndClose(SqlM)
 
         Catch Ex As Exception
             If ThrowErrors Then
@@ -454,11 +440,7 @@ Partial Public Class ConfigDB
             SqlM.Parameters.Add(prmLastUpdated)
 
             SqlC.Open()
-            Try
-                SqlM.ExecuteNonQuery()
-            Finally
-                SqlC.Close()
-            End Try
+            ExecuteNonQueryAndClose(SqlM)
 
             ' If the procedure leaves the output NULL, CInt throws and the handler sets 0, so 0
             ' means no new ID was obtained.
@@ -534,11 +516,7 @@ Partial Public Class ConfigDB
 
             SqlC.Open()
             ' The affected-row count is ignored, so an ID with no matching row still returns True.
-            Try
-                SqlM.ExecuteNonQuery()
-            Finally
-                SqlC.Close()
-            End Try
+            ExecuteNonQueryAndClose(SqlM)
 
         Catch Ex As Exception
             If ThrowErrors Then
@@ -580,11 +558,7 @@ Partial Public Class ConfigDB
             SqlM.Parameters.Add(prmRelease)
 
             SqlC.Open()
-            Try
-                SqlM.ExecuteNonQuery()
-            Finally
-                SqlC.Close()
-            End Try
+            ExecuteNonQueryAndClose(SqlM)
 
             ' 0 is returned both on error and when the procedure reports a Release of 0, so the
             ' return value alone cannot tell the two apart.
@@ -632,11 +606,7 @@ Partial Public Class ConfigDB
             SqlM.Parameters.Add(prmNew_IDConfigStyles)
 
             SqlC.Open()
-            Try
-                SqlM.ExecuteNonQuery()
-            Finally
-                SqlC.Close()
-            End Try
+            ExecuteNonQueryAndClose(SqlM)
 
             ' A NULL output makes CInt throw, and the method then returns 0. The new ID is
             ' readable only after ExecuteNonQuery has finished.
@@ -679,12 +649,7 @@ Partial Public Class ConfigDB
             ' The caller owns the returned reader, and closing it is the only thing that closes
             ' this connection.
             Dim SqlR As SqlDataReader
-            Try
-                SqlR = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                SqlC.Close()
-                Throw
-            End Try
+            SqlR = ExecuteReaderOrClose(SqlM)
             Return SqlR
 
         Catch Ex As Exception
@@ -796,12 +761,7 @@ Partial Public Class ConfigDB
             ' The connection stays open until the caller closes this reader, because of
             ' CloseConnection.
             Dim SqlR As SqlDataReader
-            Try
-                SqlR = SqlM.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                SqlC.Close()
-                Throw
-            End Try
+            SqlR = ExecuteReaderOrClose(SqlM)
             Return SqlR
 
         Catch Ex As Exception
@@ -837,11 +797,7 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' An ID with no matching row still reports success, because the affected-row count is
             ' not checked.
-            Try
-                SqlM.ExecuteNonQuery()
-            Finally
-                SqlC.Close()
-            End Try
+            ExecuteNonQueryAndClose(SqlM)
 
         Catch Ex As Exception
             If ThrowErrors Then

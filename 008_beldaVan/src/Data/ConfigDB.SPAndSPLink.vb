@@ -35,12 +35,7 @@ Namespace Data
             ' CloseConnection ties the connection's lifetime to the reader. A caller that drops
             ' the reader without closing it keeps the connection open.
             Dim myDR As SqlDataReader
-            Try
-                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myDR = ExecuteReaderOrClose(myCommand)
 
             Return myDR
 
@@ -66,11 +61,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDConfigSP)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -139,12 +130,7 @@ Namespace Data
 
                 myConnection.Open()
 
-                Try
-                    myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                myDR = ExecuteReaderOrClose(myCommand)
 
                 If Not myDR Is Nothing Then
 
@@ -324,11 +310,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramspBody)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' The output value converts implicitly to Integer. If the procedure leaves it
                 ' NULL, the conversion throws and the catch returns 0.
@@ -402,11 +384,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramspBody)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -438,11 +416,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramNewIDConfigSP)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 Return paramNewIDConfigSP.Value
 
@@ -475,12 +449,7 @@ Namespace Data
             myConnection.Open()
 
             Dim myDR As SqlDataReader
-            Try
-                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myDR = ExecuteReaderOrClose(myCommand)
 
             Return myDR
         End Function
@@ -567,12 +536,7 @@ Namespace Data
             myConnection.Open()
 
             Dim myDR As SqlDataReader
-            Try
-                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myDR = ExecuteReaderOrClose(myCommand)
 
             Return myDR
         End Function
@@ -594,12 +558,7 @@ Namespace Data
             myConnection.Open()
 
             Dim myDR As SqlDataReader
-            Try
-                myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myDR = ExecuteReaderOrClose(myCommand)
 
             Return myDR
         End Function
@@ -624,11 +583,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDConfigSPLink)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors = True Then
@@ -659,11 +614,7 @@ Namespace Data
             myCommand.Parameters.Add(paramIDConfigSP)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
         End Sub
 
@@ -718,12 +669,7 @@ Namespace Data
 
                 myConnection.Open()
 
-                Try
-                    myDR = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                myDR = ExecuteReaderOrClose(myCommand)
 
                 If Not myDR Is Nothing Then
                     If myDR.Read Then
@@ -866,11 +812,7 @@ Namespace Data
             myCommand.Parameters.Add(paramRelease)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             ' A NULL output value fails the implicit Integer conversion and throws to the caller.
             Return paramIDConfigSPLink.Value

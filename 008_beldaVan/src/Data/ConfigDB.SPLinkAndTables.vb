@@ -45,11 +45,7 @@ Namespace Data
                 paramRelease.Value = Release
                 objCmd.Parameters.Add(paramRelease)
                 objCN.Open()
-                Try
-                    objCmd.ExecuteNonQuery()
-                Finally
-                    objCN.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCmd)
             Catch ex As System.Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -76,11 +72,7 @@ Namespace Data
                 paramRelease.Direction = ParameterDirection.Output
                 objCmd.Parameters.Add(paramRelease)
                 objCN.Open()
-                Try
-                    objCmd.ExecuteNonQuery()
-                Finally
-                    objCN.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCmd)
                 ' Output values are filled in only after ExecuteNonQuery returns, so this read
                 ' must follow the call. If the procedure leaves @Release as DBNull, CInt throws
                 ' and the method returns 0.
@@ -109,11 +101,7 @@ Namespace Data
             param_newIDConfigSPLink.Direction = ParameterDirection.Output
             objCmd.Parameters.Add(param_newIDConfigSPLink)
             objCN.Open()
-            Try
-                objCmd.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCmd)
             Return CInt(param_newIDConfigSPLink.Value)
         End Function
 
@@ -128,12 +116,7 @@ Namespace Data
             objCmd.CommandType = CommandType.StoredProcedure
             objCN.Open()
             Dim objDR As SqlDataReader
-            Try
-                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCmd)
             Return objDR
         End Function
 
@@ -227,11 +210,7 @@ Namespace Data
             param1.Value = Math.Abs(CInt(IsTable))
             objCmd.Parameters.Add(param1)
             objCN.Open()
-            Try
-                objCmd.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCmd)
         End Sub
 
         ''' <summary>
@@ -251,11 +230,7 @@ Namespace Data
             param1.Value = Math.Abs(CInt(IsTable))
             objCmd.Parameters.Add(param1)
             objCN.Open()
-            Try
-                objCmd.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCmd)
         End Sub
 
 #End Region
@@ -299,12 +274,7 @@ Namespace Data
             objCmd.Parameters.Add(paramFlipOff)
             objCN.Open()
             Dim objDR As SqlDataReader
-            Try
-                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCmd)
             Return objDR
         End Function
 
@@ -320,11 +290,7 @@ Namespace Data
             paramConfigSPID.Value = ConfigSPID
             objCmd.Parameters.Add(paramConfigSPID)
             objCN.Open()
-            Try
-                objCmd.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCmd)
         End Sub
 #End Region
 
@@ -344,12 +310,7 @@ Namespace Data
             objCmd.Parameters.Add(paramConfigTablesID)
             objCN.Open()
             Dim objDR As SqlDataReader
-            Try
-                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCmd)
             Return objDR
         End Function
 
@@ -366,12 +327,7 @@ Namespace Data
             objCmd.Parameters.Add(paramIDConfigSPLink)
             objCN.Open()
             Dim objDR As SqlDataReader
-            Try
-                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCmd)
             Return objDR
         End Function
 
@@ -393,12 +349,7 @@ Namespace Data
             objCmd.Parameters.Add(paramConfigID)
             objCN.Open()
             Dim objDR As SqlDataReader
-            Try
-                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCmd)
             Return objDR
         End Function
 
@@ -472,12 +423,7 @@ Namespace Data
             objCmd.Parameters.Add(paramTablename)
             objCN.Open()
             Dim objDR As SqlDataReader
-            Try
-                objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCmd)
             Return objDR
         End Function
 
@@ -524,11 +470,7 @@ Namespace Data
                 paramIDConfigTables.Value = IDConfigTables
                 objCmd.Parameters.Add(paramIDConfigTables)
                 objCN.Open()
-                Try
-                    objCmd.ExecuteNonQuery()
-                Finally
-                    objCN.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCmd)
             Catch ex As System.Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -583,12 +525,7 @@ Namespace Data
                 objCmd.Parameters.Add(paramIDConfigTables)
                 objCN.Open()
                 Dim objDR As SqlDataReader
-                Try
-                    objDR = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    objCN.Close()
-                    Throw
-                End Try
+                objDR = ExecuteReaderOrClose(objCmd)
                 If Not objDR Is Nothing Then
                     Try
                         If objDR.Read Then

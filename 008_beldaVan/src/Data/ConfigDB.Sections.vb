@@ -169,11 +169,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramEditLink)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' If the procedure leaves the output NULL, CInt fails on DBNull. The catch below
                 ' then turns that into the same 0 as any other failure.
@@ -348,11 +344,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramEditLink)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -394,11 +386,7 @@ Namespace Data
 
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' ConfigName is assigned before the ID is converted. If the ID output is NULL, the
                 ' caller's ConfigName may already be changed even though 0 is returned. A NULL
@@ -435,11 +423,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramRelease)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 Return CInt(paramRelease.Value)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -466,11 +450,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramenumValue)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 ' A NULL output, for example when the procedure finds nothing to report, makes
                 ' CInt throw. The catch then gives 0 instead of 1.
                 Return CInt(paramenumValue.Value) + 1
@@ -503,11 +483,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramNew_IDConfigSections)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 Return CInt(paramNew_IDConfigSections.Value)
             Catch ex As Exception
@@ -536,12 +512,7 @@ Namespace Data
 
             myConnection.Open()
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
             Return result
         End Function
 
@@ -561,12 +532,7 @@ Namespace Data
 
             myConnection.Open()
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
             Return result
         End Function
 

@@ -45,12 +45,7 @@ Namespace Data
 			Dim dr As SqlDataReader
 			' With CloseConnection the caller owns the reader. The connection stays open until the
 			' caller closes the reader, so every caller must close it.
-			Try
-				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-			Catch
-				cn.Close()
-				Throw
-			End Try
+			dr = ExecuteReaderOrClose(cmd)
 
 			Return dr
 		End Function
@@ -82,12 +77,7 @@ Namespace Data
 
 			cn.Open()
 			Dim dr As SqlDataReader
-			Try
-				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-			Catch
-				cn.Close()
-				Throw
-			End Try
+			dr = ExecuteReaderOrClose(cmd)
 
 			Return dr
 		End Function
@@ -110,11 +100,7 @@ Namespace Data
 			cmd.Parameters.Add(paramConfigID)
 
 			cn.Open()
-			Try
-				cmd.ExecuteNonQuery()
-			Finally
-				cn.Close()
-			End Try
+			ExecuteNonQueryAndClose(cmd)
 
 			' The output value is read only after ExecuteNonQuery has finished, once the procedure
 			' has filled it. Both a missing value and DBNull fall through to the 0 result.
@@ -150,11 +136,7 @@ Namespace Data
 			cmd.Parameters.Add(paramIsUnique)
 
 			cn.Open()
-			Try
-				cmd.ExecuteNonQuery()
-			Finally
-				cn.Close()
-			End Try
+			ExecuteNonQueryAndClose(cmd)
 
 			' There is no handler here. Connection or procedure errors, and a null @IsUnique (CInt
 			' of DBNull throws), reach the caller whatever ThrowErrors says.
@@ -173,11 +155,7 @@ Namespace Data
 				cmd.Parameters.Add(param)
 
 				cn.Open()
-				Try
-					cmd.ExecuteNonQuery()
-				Finally
-					cn.Close()
-				End Try
+				ExecuteNonQueryAndClose(cmd)
 			Catch ex As Exception
 				If ThrowErrors Then
 					RaiseError(Me, ex)
@@ -404,11 +382,7 @@ Namespace Data
 				cmd.Parameters.Add(paramSectionPortalID)
 
 				cn.Open()
-				Try
-					cmd.ExecuteNonQuery()
-				Finally
-					cn.Close()
-				End Try
+				ExecuteNonQueryAndClose(cmd)
 
 				' The new ID comes from the @IDConfigSettings output. A handled failure returns 0,
 				' which SaveConfigSettings reads as not saved.
@@ -487,11 +461,7 @@ Namespace Data
 				cmd.Parameters.Add(paramSectionPortalID)
 
 				cn.Open()
-				Try
-					cmd.ExecuteNonQuery()
-				Finally
-					cn.Close()
-				End Try
+				ExecuteNonQueryAndClose(cmd)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -522,11 +492,7 @@ Namespace Data
 				cmd.Parameters.Add(paramrelease)
 
 				cn.Open()
-				Try
-					cmd.ExecuteNonQuery()
-				Finally
-					cn.Close()
-				End Try
+				ExecuteNonQueryAndClose(cmd)
 
 				' This returns the release value the procedure reports after flipping. A handled
 				' error also returns 0, the same as a flag of 0.
@@ -556,11 +522,7 @@ Namespace Data
 				cmd.Parameters.Add(paramNew_IDConfigSettings)
 
 				cn.Open()
-				Try
-					cmd.ExecuteNonQuery()
-				Finally
-					cn.Close()
-				End Try
+				ExecuteNonQueryAndClose(cmd)
 
 				' This is the ID of the new copy. A handled failure returns 0.
 				Return CInt(paramNew_IDConfigSettings.Value)
@@ -585,12 +547,7 @@ Namespace Data
 
 			cn.Open()
 			Dim dr As SqlDataReader
-			Try
-				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-			Catch
-				cn.Close()
-				Throw
-			End Try
+			dr = ExecuteReaderOrClose(cmd)
 
 			Return dr
 		End Function
@@ -655,12 +612,7 @@ Namespace Data
 
 				cn.Open()
 				Dim dr As SqlDataReader
-				Try
-					dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					cn.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cmd)
 
 				' As with GetSingleConfig, the caller must close the returned reader to release
 				' the connection.

@@ -24,11 +24,7 @@ Namespace Data
                 sqlComm.Parameters.Add(paramRelease)
 
                 sqlConn.Open()
-                Try
-                    sqlComm.ExecuteNonQuery()
-                Finally
-                    sqlConn.Close()
-                End Try
+                ExecuteNonQueryAndClose(sqlComm)
 
                 ' Output parameters are filled only once the command has finished, so this read
                 ' must come after ExecuteNonQuery.
@@ -64,11 +60,7 @@ Namespace Data
                 sqlComm.Parameters.Add(paramNew_IDConfigStyleAttr)
 
                 sqlConn.Open()
-                Try
-                    sqlComm.ExecuteNonQuery()
-                Finally
-                    sqlConn.Close()
-                End Try
+                ExecuteNonQueryAndClose(sqlComm)
 
                 ' This is the ID of the new copy made by the procedure, not the ID passed in.
                 Return CInt(paramNew_IDConfigStyleAttr.Value)
@@ -94,12 +86,7 @@ Namespace Data
                 sqlConn.Open()
                 ' CommandBehavior.CloseConnection ties the connection to the reader, so the caller
                 ' must close the returned reader to release the connection.
-                Try
-                    Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    sqlConn.Close()
-                    Throw
-                End Try
+                Return ExecuteReaderOrClose(sqlComm)
             Catch e As Exception
                 If ThrowErrors Then
                     RaiseError(Me, e)
@@ -198,12 +185,7 @@ Namespace Data
 
                 sqlConn.Open()
                 ' As above, the connection stays open until the caller closes this reader.
-                Try
-                    Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    sqlConn.Close()
-                    Throw
-                End Try
+                Return ExecuteReaderOrClose(sqlComm)
 
             Catch e As Exception
                 If ThrowErrors Then

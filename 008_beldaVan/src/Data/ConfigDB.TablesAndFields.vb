@@ -86,11 +86,7 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             ' If the procedure leaves the output NULL, CInt throws on DBNull and the catch path
             ' returns 0.
@@ -179,11 +175,7 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             isSuccessful = False
@@ -213,11 +205,7 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             Return CInt(myParmRelease.Value)
 
@@ -255,11 +243,7 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             Return CInt(myParmIDConfigFields.Value)
 
@@ -292,11 +276,7 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             Return CInt(myParmIDConfigTables.Value)
 
@@ -332,11 +312,7 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             ' If the procedure leaves @TableName as NULL, CStr throws on DBNull and the catch path
             ' returns "" instead.
@@ -370,11 +346,7 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             Return CInt(myParmTotalRecords.Value)
 
@@ -406,11 +378,7 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             Return CInt(myParmNew_IDConfigTables.Value)
 
@@ -446,12 +414,7 @@ Partial Public Class ConfigDB
             ' must close it, and closing it is what closes the connection. On failure Nothing is
             ' returned, so callers check for it before reading.
             Dim result As SqlDataReader = Nothing
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             ' Return the DataReader
             Return result
@@ -485,12 +448,7 @@ Partial Public Class ConfigDB
         myConnection.Open()
 
         Dim result As SqlDataReader = Nothing
-        Try
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        result = ExecuteReaderOrClose(myCommand)
 
         ' Return the DataReader
         Return result
@@ -550,12 +508,7 @@ Partial Public Class ConfigDB
         myConnection.Open()
 
         Dim result As SqlDataReader = Nothing
-        Try
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        result = ExecuteReaderOrClose(myCommand)
 
         ' Return the DataReader
         Return result
@@ -612,11 +565,7 @@ Partial Public Class ConfigDB
 
         ' Execute the command.
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
     End Sub
 
@@ -636,11 +585,7 @@ Partial Public Class ConfigDB
 
         ' Execute the command.
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
     End Sub
 
@@ -660,11 +605,7 @@ Partial Public Class ConfigDB
 
         ' Execute the command.
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
     End Sub
 
@@ -684,11 +625,7 @@ Partial Public Class ConfigDB
 
         ' Execute the command.
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
     End Sub
 
@@ -718,12 +655,7 @@ Partial Public Class ConfigDB
         myConnection.Open()
 
         Dim result As SqlDataReader = Nothing
-        Try
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        result = ExecuteReaderOrClose(myCommand)
 
         ' Return the DataReader
         Return result
@@ -823,11 +755,7 @@ Partial Public Class ConfigDB
 
             ' Execute the command.
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             isSuccessful = False

@@ -72,11 +72,7 @@ ByVal PortalID As Integer, ByVal ParentTaskID As Integer, ByVal ConfigTasksID As
             cmd.Parameters.Add(pmLastUpdated)
 
             cn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             ' The output value is read only after ExecuteNonQuery has run. If the procedure leaves
             ' it NULL, the implicit conversion to Integer throws.
@@ -141,11 +137,7 @@ ByVal IDConfigTaskLink As Integer, ByVal PortalID As Integer, ByVal ParentTaskID
                 cmd.Parameters.Add(pmLastUpdated)
 
                 cn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch exp As Exception
                 ' ThrowErrors selects between RaiseError and publishing through ExceptionManager.
@@ -181,11 +173,7 @@ ByVal IDConfigTaskLink As Integer, ByVal PortalID As Integer, ByVal ParentTaskID
             cmd.Parameters.Add(pmRelease)
 
             cn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             Return pmRelease.Value
 
@@ -206,11 +194,7 @@ ByVal IDConfigTaskLink As Integer, ByVal PortalID As Integer, ByVal ParentTaskID
             cmd.Parameters.Add(pmNewIDConfigTaskLink)
 
             cn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             Return pmNewIDConfigTaskLink.Value
 
@@ -246,12 +230,7 @@ ByVal IDConfigTaskLink As Integer, ByVal PortalID As Integer, ByVal ParentTaskID
             cn.Open()
 
             Dim dr As SqlClient.SqlDataReader
-            Try
-                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmd)
 
             Return dr
 
@@ -345,12 +324,7 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
             cn.Open()
 
             Dim dr As SqlClient.SqlDataReader
-            Try
-                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmd)
 
             Return dr
 
@@ -401,11 +375,7 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
             cmd.Parameters.Add(pmIsUnique)
 
             cn.Open()
-            Try
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
 
             Return pmIsUnique.Value
 
@@ -431,11 +401,7 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
                 cmd.Parameters.Add(pmIDConfigPages)
 
                 cn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch exp As Exception
                 If ThrowErrors Then
@@ -685,11 +651,7 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
                 cmd.Parameters.Add(pmIsValid)
 
                 cn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
                 ReturnValue = pmRetVal.Value
 
@@ -770,11 +732,7 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
                 cmd.Parameters.Add(pmIsValid)
 
                 cn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch exp As Exception
                 If ThrowErrors Then

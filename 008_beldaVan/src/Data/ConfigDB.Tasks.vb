@@ -42,11 +42,7 @@ Namespace Data
 
 
                 connection.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    connection.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch ex As Exception
                 ' ThrowErrors picks the error route: the exception is either handed to RaiseError
@@ -366,11 +362,7 @@ Namespace Data
                 ' The connection is opened only after every parameter is in place and closed right
                 ' after the call. It is held only while the procedure runs.
                 connection.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    connection.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
                 ' SQL Server fills the output parameter only once ExecuteNonQuery has finished, so
                 ' it must be read after the call. If the procedure leaves it NULL, converting
@@ -521,11 +513,7 @@ Namespace Data
                 cmd.Parameters.Add(paramConfigFileID)
 
                 connection.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    connection.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -582,11 +570,7 @@ Namespace Data
                 cmd.Parameters.Add(paramNew_IDConfigTasks)
 
                 connection.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    connection.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
                 ' The new record's id is only available from the output parameter after execution.
                 ' A NULL there fails the conversion to Integer, and the catch turns it into the
@@ -661,12 +645,7 @@ Namespace Data
             ' The reader is returned still open, and it holds the open connection. The caller must
             ' close the reader, which also closes the connection through CloseConnection. Until
             ' then the connection stays in use.
-            Try
-                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmd)
             Return dr
 
         End Function
@@ -803,12 +782,7 @@ Namespace Data
             Dim dr As SqlDataReader
             ' The reader goes back to the caller with the connection still open. Closing the
             ' reader closes the connection. The result holds zero rows or the matching row.
-            Try
-                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                connection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmd)
 
             Return dr
         End Function
@@ -879,11 +853,7 @@ Namespace Data
                 cmd.Parameters.Add(paramIDConfigTaskLink)
 
                 connection.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    connection.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
 
             Catch ex As Exception
                 If ThrowErrors Then

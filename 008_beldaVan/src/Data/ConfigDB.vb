@@ -70,11 +70,7 @@ Namespace Data
 
                 'Executing the Command
                 cn.Open()
-                Try
-                    cm.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cm)
 
                 Return True
             Catch ex As Exception
@@ -165,12 +161,7 @@ Namespace Data
                 cn.Open()
                 ' CloseConnection ties the connection to the reader. The connection stays open
                 ' after return and is released only when the caller closes the returned reader.
-                Try
-                    dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    cn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(cm)
 
                 Return dr
             Catch e As Exception
@@ -245,12 +236,7 @@ Namespace Data
             cn.Open()
             ' The returned reader owns an open connection; the caller must close it to release
             ' that connection.
-            Try
-                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cm)
 
             Return dr
 
@@ -307,12 +293,7 @@ Namespace Data
             cn.Open()
             ' The returned reader owns an open connection; the caller must close it to release
             ' that connection.
-            Try
-                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cm)
 
             Return dr
 
@@ -352,11 +333,7 @@ Namespace Data
 
             'Executing the transaction
             cn.Open()
-            Try
-                cm.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cm)
 
             ' The result is whatever lgk_IsConfigUnique writes to @IsUnique. A DBNull there makes
             ' the conversion to Integer throw.
@@ -415,12 +392,7 @@ Namespace Data
             cn.Open()
             ' The returned reader owns an open connection; the caller must close it to release
             ' that connection.
-            Try
-                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cm)
 
             Return dr
 
@@ -466,11 +438,7 @@ Namespace Data
 
             'Executing the Command
             cn.Open()
-            Try
-                cm.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cm)
 
         End Sub
         ''' <summary>
@@ -498,11 +466,7 @@ Namespace Data
 
             'Executing the Command
             cn.Open()
-            Try
-                cm.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cm)
 
         End Sub
         ''' <summary>
@@ -531,11 +495,7 @@ Namespace Data
                 End With
 
                 cn.Open()
-                Try
-                    cm.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cm)
 
                 Return True
             Catch e As Exception
@@ -755,11 +715,7 @@ Namespace Data
 
             'Executing the transaction
             cn.Open()
-            Try
-                cm.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cm)
 
             ' @IDConfig is an output parameter filled by lgk_AddConfig. If it comes back as
             ' DBNull, the conversion to Integer throws.
@@ -860,11 +816,7 @@ Namespace Data
                 End With
 
                 cn.Open()
-                Try
-                    cm.ExecuteNonQuery()
-                Finally
-                    cn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cm)
 
                 Return True
             Catch e As Exception
@@ -906,11 +858,7 @@ Namespace Data
 
             'Executing the transaction
             cn.Open()
-            Try
-                cm.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cm)
 
             ' Returns whatever lgk_FlipConfigRelease writes to @Release. A DBNull there makes the
             ' conversion to Integer throw.
@@ -947,11 +895,7 @@ Namespace Data
 
             'Executing the transaction
             cn.Open()
-            Try
-                cm.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cm)
 
             ' A DBNull in @ConfigID, for example when nothing matches, makes the conversion to
             ' Integer throw.

@@ -270,11 +270,7 @@ Namespace Data
                 ' The connection is opened only after every parameter is built, so it is held just
                 ' for the execute.
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
@@ -343,11 +339,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramElStatus)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
@@ -379,11 +371,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramPortalID)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 ' When ThrowErrors is set, the exception goes to RaiseError instead of being
@@ -418,11 +406,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramDoesExists)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' CBool throws on DBNull.Value, so a NULL output lands in the catch block. The
                 ' result is then False, or a RaiseError call.
@@ -457,11 +441,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramRelease)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' A NULL @Release makes CInt throw, so it is handled as a failure.
                 ReturnVal = CInt(paramRelease.Value)
@@ -506,11 +486,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramtheCount)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' A NULL @theCount makes CInt throw, so it is handled as a failure and not as zero
                 ' rows.
@@ -550,11 +526,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramNewIDElements)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' A NULL new ID makes CInt throw, so it is handled as a failure and 0 is returned.
                 ReturnVal = CInt(paramNewIDElements.Value)
@@ -605,12 +577,7 @@ Namespace Data
                 ' closes the reader, and closing the reader also closes the connection. The
                 ' connection is therefore closed here only if ExecuteReader fails.
                 Dim result As SqlDataReader
-                Try
-                    result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                result = ExecuteReaderOrClose(myCommand)
                 ReturnVal = result
 
             Catch ex As Exception

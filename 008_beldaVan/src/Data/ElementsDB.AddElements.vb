@@ -333,11 +333,7 @@ Namespace Data
                 ' Nothing reaches the database before ExecuteNonQuery. An exception while building
                 ' the parameters therefore writes no row and still returns zero.
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' If the procedure leaves the output unset, its value is DBNull and CInt throws
                 ' InvalidCastException. That exception is caught below, so the method then returns

@@ -430,11 +430,7 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -472,11 +468,7 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -512,11 +504,7 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -552,11 +540,7 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -592,11 +576,7 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam3)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)

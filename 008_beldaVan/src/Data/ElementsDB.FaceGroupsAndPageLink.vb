@@ -86,11 +86,7 @@ Namespace Data
                 ocm.Parameters.Add(parameterSkinsID)
 
                 ocn.Open()
-                Try
-                    ocm.ExecuteNonQuery()
-                Finally
-                    ocn.Close()
-                End Try
+                ExecuteNonQueryAndClose(ocm)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -125,11 +121,7 @@ Namespace Data
                 ocm.Parameters.Add(parameterRelease)
 
                 ocn.Open()
-                Try
-                    ocm.ExecuteNonQuery()
-                Finally
-                    ocn.Close()
-                End Try
+                ExecuteNonQueryAndClose(ocm)
                 ' If the procedure leaves @Release NULL, CInt of DBNull throws. The Catch block
                 ' then turns that into the 0 failure result.
                 intReturn = CInt(parameterRelease.Value)
@@ -169,11 +161,7 @@ Namespace Data
                 ocm.Parameters.Add(parameterIDFaceGroups)
 
                 ocn.Open()
-                Try
-                    ocm.ExecuteNonQuery()
-                Finally
-                    ocn.Close()
-                End Try
+                ExecuteNonQueryAndClose(ocm)
                 ' A NULL output ID makes CInt throw. That lands in the Catch block and yields 0,
                 ' the same as a failed call.
                 intReturn = CInt(parameterIDFaceGroups.Value)
@@ -204,11 +192,7 @@ Namespace Data
                 ocm.Parameters.Add(parameterNew_IDFaceGroups)
 
                 ocn.Open()
-                Try
-                    ocm.ExecuteNonQuery()
-                Finally
-                    ocn.Close()
-                End Try
+                ExecuteNonQueryAndClose(ocm)
                 intReturn = CInt(parameterNew_IDFaceGroups.Value)
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -245,12 +229,7 @@ Namespace Data
 
                 ocn.Open()
                 Dim dr As SqlDataReader
-                Try
-                    dr = ocm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    ocn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(ocm)
                 Return dr
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -357,12 +336,7 @@ Namespace Data
 
                 ocn.Open()
                 Dim dr As SqlDataReader
-                Try
-                    dr = ocm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    ocn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(ocm)
                 Return dr
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -393,11 +367,7 @@ Namespace Data
                 parameterIDPageLink.Value = IDPageLink
                 ocm.Parameters.Add(parameterIDPageLink)
                 ocn.Open()
-                Try
-                    ocm.ExecuteNonQuery()
-                Finally
-                    ocn.Close()
-                End Try
+                ExecuteNonQueryAndClose(ocm)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -628,11 +598,7 @@ Namespace Data
                 ocm.Parameters.Add(parameterLastUpdated)
 
                 ocn.Open()
-                Try
-                    ocm.ExecuteNonQuery()
-                Finally
-                    ocn.Close()
-                End Try
+                ExecuteNonQueryAndClose(ocm)
                 ' A NULL output ID makes the conversion throw, which the Catch block turns into 0.
                 intReturn = CType(parameterIDPageLink.Value, Integer)
             Catch ex As Exception
@@ -686,11 +652,7 @@ Namespace Data
                 ocm.Parameters.Add(parameterLastUpdated)
 
                 ocn.Open()
-                Try
-                    ocm.ExecuteNonQuery()
-                Finally
-                    ocn.Close()
-                End Try
+                ExecuteNonQueryAndClose(ocm)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -722,11 +684,7 @@ Namespace Data
                 ocm.Parameters.Add(parameterRelease)
 
                 ocn.Open()
-                Try
-                    ocm.ExecuteNonQuery()
-                Finally
-                    ocn.Close()
-                End Try
+                ExecuteNonQueryAndClose(ocm)
                 ' A NULL @Release makes CInt throw. That exception lands in the Catch block and
                 ' gives the 0 result.
                 intReturn = CInt(parameterRelease.Value)

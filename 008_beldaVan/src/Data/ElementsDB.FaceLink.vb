@@ -171,11 +171,7 @@ Namespace Data
                 comm.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
                 ' The new ID comes from the output parameter set by the procedure. If the
                 ' procedure leaves it null, the conversion to Integer fails and the catch returns
                 ' 0.
@@ -242,11 +238,7 @@ Namespace Data
                 comm.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -276,11 +268,7 @@ Namespace Data
                 comm.Parameters.Add(paramRelease)
 
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
                 ' The procedure decides the new release value and returns it here. A failure also
                 ' returns 0, so a result of 0 alone does not show success.
                 Return paramRelease.Value
@@ -311,11 +299,7 @@ Namespace Data
                 comm.Parameters.Add(paramNew_IDFaceLink)
 
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
                 ' Returns the ID of the copy made by the procedure, or 0 on failure.
                 Return paramNew_IDFaceLink.Value
 
@@ -360,12 +344,7 @@ Namespace Data
                 ' CommandBehavior.CloseConnection, closing the reader also releases the
                 ' connection. On error the caller gets Nothing.
                 Dim dtr As SqlClient.SqlDataReader
-                Try
-                    dtr = comm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                dtr = ExecuteReaderOrClose(comm)
                 Return dtr
 
             Catch ex As Exception
@@ -461,12 +440,7 @@ Namespace Data
                 ' The caller owns this reader, as in GetFaceLinkSR, and closing it also closes the
                 ' connection.
                 Dim dtr As SqlClient.SqlDataReader
-                Try
-                    dtr = comm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                dtr = ExecuteReaderOrClose(comm)
                 Return dtr
 
             Catch ex As Exception
@@ -499,11 +473,7 @@ Namespace Data
                 comm.Parameters.Add(paramIDFaceLayout)
 
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
 
             Catch ex As Exception
                 If ThrowErrors Then

@@ -30,11 +30,7 @@ Partial Public Class ElementsDB
 
 
 			myConnection.Open()
-			Try
-				myCommand.ExecuteNonQuery()
-			Finally
-				myConnection.Close()
-			End Try
+			ExecuteNonQueryAndClose(myCommand)
 		Catch ex As Exception
 			If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
 			blnSuccess = False
@@ -287,11 +283,7 @@ Partial Public Class ElementsDB
 			myCommand.Parameters.Add(parimgFile)
 
 			myConnection.Open()
-			Try
-				myCommand.ExecuteNonQuery()
-			Finally
-				myConnection.Close()
-			End Try
+			ExecuteNonQueryAndClose(myCommand)
 			' If the procedure leaves @IDFaces NULL, CInt throws and the Catch returns 0.
 			Return CInt(parIDFaces.Value)
 		Catch ex As Exception
@@ -400,11 +392,7 @@ Partial Public Class ElementsDB
 			myCommand.Parameters.Add(parimgFile)
 
 			myConnection.Open()
-			Try
-				myCommand.ExecuteNonQuery()
-			Finally
-				myConnection.Close()
-			End Try
+			ExecuteNonQueryAndClose(myCommand)
 		Catch ex As Exception
 			If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
 			blnSuccess = False
@@ -431,11 +419,7 @@ Partial Public Class ElementsDB
 		myCommand.Parameters.Add(parRelease)
 
 		myConnection.Open()
-		Try
-			myCommand.ExecuteNonQuery()
-		Finally
-			myConnection.Close()
-		End Try
+		ExecuteNonQueryAndClose(myCommand)
 
 		' The procedure sets @Release to the new value. If it is left NULL, CInt throws.
 		Return CInt(parRelease.Value)
@@ -486,11 +470,7 @@ Partial Public Class ElementsDB
 		myCommand.Parameters.Add(parnew_IDFaces)
 
 		myConnection.Open()
-		Try
-			myCommand.ExecuteNonQuery()
-		Finally
-			myConnection.Close()
-		End Try
+		ExecuteNonQueryAndClose(myCommand)
 
 		Return CInt(parnew_IDFaces.Value)
 
@@ -525,12 +505,7 @@ Partial Public Class ElementsDB
 
 		myConnection.Open()
 		Dim myReader As SqlDataReader
-		Try
-			myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-		Catch
-			myConnection.Close()
-			Throw
-		End Try
+		myReader = ExecuteReaderOrClose(myCommand)
 		Return myReader
 	End Function
 
@@ -610,12 +585,7 @@ Partial Public Class ElementsDB
 
 		myConnection.Open()
 		Dim myReader As SqlDataReader
-		Try
-			myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-		Catch
-			myConnection.Close()
-			Throw
-		End Try
+		myReader = ExecuteReaderOrClose(myCommand)
 
 		Return myReader
 
@@ -638,12 +608,7 @@ Partial Public Class ElementsDB
 
 		myConnection.Open()
 		Dim myReader As SqlDataReader
-		Try
-			myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-		Catch
-			myConnection.Close()
-			Throw
-		End Try
+		myReader = ExecuteReaderOrClose(myCommand)
 
 		Return myReader
 
@@ -672,11 +637,7 @@ Partial Public Class ElementsDB
 			myCommand.Parameters.Add(parIDFaceLink)
 
 			myConnection.Open()
-			Try
-				myCommand.ExecuteNonQuery()
-			Finally
-				myConnection.Close()
-			End Try
+			ExecuteNonQueryAndClose(myCommand)
 		Catch ex As Exception
 			If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
 			blnSuccess = False

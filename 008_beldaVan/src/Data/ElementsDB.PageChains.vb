@@ -31,11 +31,7 @@ Partial Public Class ElementsDB
 
 
             objCN.Open()
-            Try
-                objCMD.ExecuteNonQuery()
-            Finally
-                objCN.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCMD)
             ' The output parameter carries the ID of the copy; 0 is returned on any error.
             CopyPageLink = CInt(pNewIDPageLink.Value)
         Catch ex As Exception
@@ -64,12 +60,7 @@ Partial Public Class ElementsDB
             Dim objDR As SqlDataReader
             ' CloseConnection ties the connection to the reader, so the caller must close the
             ' returned reader or the connection stays open.
-            Try
-                objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCMD)
             GetPageLinkSR = objDR
             objDR = Nothing
         Catch ex As Exception
@@ -132,12 +123,7 @@ Partial Public Class ElementsDB
 
             ' The caller owns this reader; closing it also closes the connection because of
             ' CloseConnection.
-            Try
-                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmd)
             Return dr
         Catch ex As Exception
             If Me.ThrowErrors Then
@@ -166,12 +152,8 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Try
-                ' Execute the command
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ' Execute the command
+            ExecuteNonQueryAndClose(cmd)
         Catch ex As Exception
             ' Errors here are always published, whatever ThrowErrors says; False is the only sign
             ' of failure, and True does not prove a row existed.
@@ -239,12 +221,7 @@ Partial Public Class ElementsDB
             cn.Open()
 
             Dim dr As SqlDataReader
-            Try
-                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmd)
             Try
                 If Not dr Is Nothing Then
                     ' Without a row the function returns Nothing, so callers must check for Nothing.
@@ -448,12 +425,8 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Try
-                ' Execute the command
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ' Execute the command
+            ExecuteNonQueryAndClose(cmd)
             ' The output parameter carries the new ID; if the procedure leaves it unset, CInt
             ' fails and the catch path returns 0.
             AddPageChains = CInt(paramIDPageChains.Value)
@@ -520,12 +493,8 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Try
-                ' Execute the command
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ' Execute the command
+            ExecuteNonQueryAndClose(cmd)
         Catch ex As Exception
             If Me.ThrowErrors Then
                 Me.RaiseError(Me, ex)
@@ -562,12 +531,8 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Try
-                ' Execute the command
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ' Execute the command
+            ExecuteNonQueryAndClose(cmd)
             ' The procedure reports the Release value after the flip through the output parameter.
             FlipPageChainsRelease = CInt(paramRelease.Value)
         Catch ex As Exception
@@ -598,12 +563,8 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Try
-                ' Execute the command
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ' Execute the command
+            ExecuteNonQueryAndClose(cmd)
             ' The output parameter carries the ID of the copy; 0 is returned on any error.
             CopyPageChains = CInt(pNewIDPageChains.Value)
         Catch ex As Exception
@@ -633,12 +594,7 @@ Partial Public Class ElementsDB
             Dim objDR As SqlDataReader
             ' The caller owns this reader; closing it also closes the connection because of
             ' CloseConnection.
-            Try
-                objDR = objCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objCN.Close()
-                Throw
-            End Try
+            objDR = ExecuteReaderOrClose(objCMD)
             Return objDR
         Catch ex As Exception
             ' This method always publishes errors and never passes them to RaiseError.
@@ -695,12 +651,7 @@ Partial Public Class ElementsDB
             Dim dr As SqlDataReader
             ' The caller owns this reader; closing it also closes the connection because of
             ' CloseConnection.
-            Try
-                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmd)
             Return dr
         Catch ex As Exception
             ' This method always publishes errors and never passes them to RaiseError.
@@ -726,12 +677,8 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Try
-                ' Execute the command
-                cmd.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ' Execute the command
+            ExecuteNonQueryAndClose(cmd)
         Catch ex As Exception
             If Me.ThrowErrors Then
                 Me.RaiseError(Me, ex)
@@ -807,12 +754,7 @@ Partial Public Class ElementsDB
             cn.Open()
 
             Dim dr As SqlDataReader
-            Try
-                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmd)
             Try
                 If Not dr Is Nothing Then
                     ' Without a row the function returns Nothing, so callers must check for Nothing.

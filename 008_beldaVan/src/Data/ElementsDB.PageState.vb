@@ -79,11 +79,7 @@ Namespace Data
                 cmd.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
             Catch ex As Exception
                 ' ThrowErrors defaults to True, which raises the ErrorMessage event. Otherwise the
                 ' exception goes to the central log through ExceptionManager. The caller gets no
@@ -118,11 +114,7 @@ Namespace Data
                 cmd.Parameters.Add(paramRelease)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
                 ' The output value is read only after execution. A NULL output cannot convert to
                 ' Integer, so it ends in the Catch and yields 0.
                 _result = paramRelease.Value
@@ -153,11 +145,7 @@ Namespace Data
                 cmd.Parameters.Add(paramNewIDPageState)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
                 _result = paramNewIDPageState.Value
             Catch ex As Exception
                 If ThrowErrors Then

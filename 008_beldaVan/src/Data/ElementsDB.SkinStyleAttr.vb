@@ -43,11 +43,7 @@ Namespace Data
                 cmd.Parameters.Add(paramNew_IDSkinStyles)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
                 ' The new key is returned. A failure below returns 0 instead.
                 Return paramNew_IDSkinStyles.Value
             Catch ex As Exception
@@ -86,12 +82,7 @@ Namespace Data
                 ' CloseConnection ties the connection to the reader. The caller must close the
                 ' returned reader, or the connection stays open.
                 Dim dr As SqlDataReader
-                Try
-                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(cmd)
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then
@@ -180,12 +171,7 @@ Namespace Data
                 conn.Open()
                 '   Execute Command
                 Dim dr As SqlDataReader
-                Try
-                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(cmd)
                 '   Return Reader
                 Return dr
             Catch ex As Exception
@@ -215,11 +201,7 @@ Namespace Data
                 cmd.Parameters.Add(paramIDSkinStyleAttr)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
                 ' True means only that the procedure ran without an exception. It is also True if
                 ' no row had that key.
                 Return returnValue
@@ -292,12 +274,7 @@ Namespace Data
                 conn.Open()
                 '   Execute Command
                 Dim dr As SqlDataReader
-                Try
-                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(cmd)
                 If dr Is Nothing Then
                     Return returnObject
                 End If
@@ -499,11 +476,7 @@ Namespace Data
                 cmd.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
                 ' Return Nothing in an Integer function yields 0, so a failed add returns key 0.
                 Return paramIDSkinStyleAttr.Value
             Catch ex As Exception
@@ -574,11 +547,7 @@ Namespace Data
                 cmd.Parameters.Add(paramLastUpdated)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
                 ' True means only that the procedure ran without an exception. It does not depend
                 ' on how many rows were changed.
                 Return returnValue
@@ -620,11 +589,7 @@ Namespace Data
                 cmd.Parameters.Add(paramRelease)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
                 ' The output value is readable only after ExecuteNonQuery has finished.
                 Return paramRelease.Value
             Catch ex As Exception
@@ -667,11 +632,7 @@ Namespace Data
                 cmd.Parameters.Add(paramNew_IDSkinStyleAttr)
 
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
                 ' The new key is returned. On failure the caller gets 0.
                 Return paramNew_IDSkinStyleAttr.Value
             Catch ex As Exception
@@ -706,12 +667,7 @@ Namespace Data
                 conn.Open()
                 ' The caller owns the returned reader and must close it to release the connection.
                 Dim dr As SqlDataReader
-                Try
-                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(cmd)
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then
@@ -889,12 +845,7 @@ Namespace Data
                 conn.Open()
                 '   Execute Command
                 Dim dr As SqlDataReader
-                Try
-                    dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(cmd)
                 '   Return Reader
                 Return dr
             Catch ex As Exception

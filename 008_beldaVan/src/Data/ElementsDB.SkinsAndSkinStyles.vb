@@ -112,11 +112,7 @@ Namespace Data
                 paramimgFile.Value = imgFile
                 comm.Parameters.Add(paramimgFile)
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
                 ' The output parameter is only filled after ExecuteNonQuery, so it must be read
                 ' after the call. A failure returns Nothing, which becomes 0 for this Integer
                 ' result.
@@ -188,11 +184,7 @@ Namespace Data
                 paramimgFile.Value = imgFile
                 comm.Parameters.Add(paramimgFile)
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 blnUpdateSkins = False
@@ -215,11 +207,7 @@ Namespace Data
             paramRelease.Direction = ParameterDirection.Output
             comm.Parameters.Add(paramRelease)
             conn.Open()
-            Try
-                comm.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(comm)
             Return paramRelease.Value
         End Function
 
@@ -234,11 +222,7 @@ Namespace Data
             paramNEW_IDSkins.Direction = ParameterDirection.Output
             comm.Parameters.Add(paramNEW_IDSkins)
             conn.Open()
-            Try
-                comm.ExecuteNonQuery()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(comm)
             Return paramNEW_IDSkins.Value
         End Function
 
@@ -261,12 +245,7 @@ Namespace Data
             comm.Parameters.Add(paramShowAll)
             conn.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(comm)
             Return dr
         End Function
 
@@ -305,12 +284,7 @@ Namespace Data
             comm.Parameters.Add(paramIDSkins)
             conn.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(comm)
             Return dr
         End Function
 #End Region
@@ -330,11 +304,7 @@ Namespace Data
                 paramIDSkinStyles.Value = IDSkinStyles
                 comm.Parameters.Add(paramIDSkinStyles)
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 blnDeleteSkinStyles = False
@@ -379,12 +349,7 @@ Namespace Data
                 Dim dr As SqlDataReader
                 ' CommandBehavior.CloseConnection means closing the reader below also closes the
                 ' connection.
-                Try
-                    dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(comm)
                 Try
                     ' Only the first row is read. Any further rows with the same key are ignored.
                     If Not dr Is Nothing Then
@@ -488,11 +453,7 @@ Namespace Data
                 paramLastUpdated.Value = Now()
                 comm.Parameters.Add(paramLastUpdated)
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
                 Return paramIDSkinStyles.Value
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
@@ -532,11 +493,7 @@ Namespace Data
                 paramLastUpdated.Value = Now()
                 comm.Parameters.Add(paramLastUpdated)
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 blnUpdateSkinStyles = False
@@ -560,11 +517,7 @@ Namespace Data
                 paramRelease.Direction = ParameterDirection.Output
                 comm.Parameters.Add(paramRelease)
                 conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
                 Return paramRelease.Value
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)

@@ -169,11 +169,7 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramLastUpdated)
 
             sqlConnection.Open()
-            Try
-                sqlCMD.ExecuteNonQuery()
-            Finally
-                sqlConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCMD)
             ' The output ID is converted to Integer here. If the procedure leaves it NULL, the
             ' conversion throws and 0 is returned from the catch.
             Return paramIDUserChains.Value
@@ -245,11 +241,7 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramLastUpdated)
 
             sqlConnection.Open()
-            Try
-                sqlCMD.ExecuteNonQuery()
-            Finally
-                sqlConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCMD)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -282,11 +274,7 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramRelease)
 
             sqlConnection.Open()
-            Try
-                sqlCMD.ExecuteNonQuery()
-            Finally
-                sqlConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCMD)
 
             ' Returns the release value the procedure sets after flipping it. 0 also comes back on
             ' any error.
@@ -319,11 +307,7 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramNewTasksID)
 
             sqlConnection.Open()
-            Try
-                sqlCMD.ExecuteNonQuery()
-            Finally
-                sqlConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCMD)
 
             ' The copy's ID comes back through the output parameter @New_IDUserChains. 0 is
             ' returned on error.
@@ -351,12 +335,7 @@ Partial Public Class ElementsDB
             ' CommandBehavior.CloseConnection ties the connection to the reader. The connection
             ' stays open until the caller closes the returned reader.
             Dim drUserChains As SqlDataReader
-            Try
-                drUserChains = sqlCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                sqlConnection.Close()
-                Throw
-            End Try
+            drUserChains = ExecuteReaderOrClose(sqlCMD)
             Return drUserChains
         Catch ex As Exception
             If ThrowErrors Then
@@ -406,12 +385,7 @@ Partial Public Class ElementsDB
 
             sqlConnection.Open()
             Dim drUserChains As SqlDataReader
-            Try
-                drUserChains = sqlCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                sqlConnection.Close()
-                Throw
-            End Try
+            drUserChains = ExecuteReaderOrClose(sqlCMD)
             Return drUserChains
         Catch ex As Exception
             If ThrowErrors Then
@@ -441,11 +415,7 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramIDPageState)
 
             sqlConnection.Open()
-            Try
-                sqlCMD.ExecuteNonQuery()
-            Finally
-                sqlConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCMD)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -482,11 +452,7 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramElementsID)
 
             sqlConnection.Open()
-            Try
-                sqlCMD.ExecuteNonQuery()
-            Finally
-                sqlConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCMD)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -546,12 +512,7 @@ Partial Public Class ElementsDB
             sqlConnection.Open()
             ' With CloseConnection, closing this reader below also closes the connection.
             Dim dr As SqlDataReader
-            Try
-                dr = sqlCMD.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                sqlConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(sqlCMD)
             If Not (dr Is Nothing) Then
 
                 Dim objPageState As PageState
@@ -762,11 +723,7 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramLastUpdated)
 
             sqlConnection.Open()
-            Try
-                sqlCMD.ExecuteNonQuery()
-            Finally
-                sqlConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCMD)
             ' The output ID is converted to Integer on return. If the procedure leaves it NULL,
             ' the conversion throws and the catch below returns 0.
             Return paramIDPageState.Value

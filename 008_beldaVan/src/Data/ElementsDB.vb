@@ -70,11 +70,7 @@ Namespace Data
 
             ' Execute the command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
         End Sub
         Public Function GetTabByElementsID(ByVal IDElements As Integer) As Integer
@@ -99,11 +95,7 @@ Namespace Data
 
             ' Execute the command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             ' Return Value
             ' Read the output value only after ExecuteNonQuery has returned. It is kept after
@@ -135,11 +127,7 @@ Namespace Data
 
             ' Execute the command
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
         End Sub
         ''' <summary>
@@ -163,11 +151,7 @@ Namespace Data
 
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch ex As Exception
                 ' With ThrowErrors set, the error goes to RaiseError. Otherwise it is published
                 ' and swallowed. In both cases False is returned if control reaches the next line.
@@ -229,12 +213,7 @@ Namespace Data
                 myConnection.Open()
                 ' With CloseConnection, closing the reader also closes myConnection, so it is
                 ' closed here only if ExecuteReader fails.
-                Try
-                    dreader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                dreader = ExecuteReaderOrClose(myCommand)
 
                 If dreader IsNot Nothing Then
                     If dreader.Read Then
@@ -339,11 +318,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterTitleBarID)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 ' Finished. Return
 
             Catch ex As Exception
@@ -406,11 +381,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterPageTypeID)
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 ' Finished. Return
                 ' An output parameter keeps its value after Close. If the procedure leaves
                 ' @IDElements NULL, converting DBNull to Integer on assignment throws, the catch

@@ -79,11 +79,7 @@ Public Class ModulesDB
             param0.Value = IDModuleDef
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -126,12 +122,7 @@ Public Class ModulesDB
             param0.Value = IDModuleDef
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Try
-                GetSingleModuleDefReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            GetSingleModuleDefReader = ExecuteReaderOrClose(myCommand)
             If GetSingleModuleDefReader IsNot Nothing Then
                 If GetSingleModuleDefReader.Read Then
                     objModuleDef = New Transport.ModuleDef
@@ -431,11 +422,7 @@ Public Class ModulesDB
             param24.Value = ReleaseVal
             myCommand.Parameters.Add(param24)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -560,11 +547,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param25)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -587,11 +570,7 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -617,11 +596,7 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -647,12 +622,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param2)
             myConnection.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -700,12 +670,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param0)
             myConnection.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -725,12 +690,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param0)
             myConnection.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -768,12 +728,7 @@ Public Class ModulesDB
         myCommand.Parameters.Add(param2)
         myConnection.Open()
         Dim myReader As SqlDataReader
-        Try
-            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        myReader = ExecuteReaderOrClose(myCommand)
         Return myReader
     End Function
     Public Function GetModuleDefByMasterSR(ByVal MasterDefID As Integer) As SqlDataReader
@@ -785,12 +740,7 @@ Public Class ModulesDB
         myCommand.Parameters.Add(param0)
         myConnection.Open()
         Dim myReader As SqlDataReader
-        Try
-            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        myReader = ExecuteReaderOrClose(myCommand)
         Return myReader
     End Function
     Public Function GetMasterDefByModuleID(ByVal ModuleID As Integer, Optional ByRef ModuleDefID As Integer = 0) As Integer
@@ -807,11 +757,7 @@ Public Class ModulesDB
         paramReturningModuleDefID.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(paramReturningModuleDefID)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
         If paramReturningModuleDefID.Value IsNot Nothing And paramReturningModuleDefID.Value IsNot DBNull.Value Then
             ModuleDefID = CType(paramReturningModuleDefID.Value, Integer)
         End If
@@ -833,11 +779,7 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, String)
@@ -858,11 +800,7 @@ Public Class ModulesDB
         myCommand.Parameters.Add(retParm)
 
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
@@ -882,11 +820,7 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -907,11 +841,7 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -929,11 +859,7 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -951,11 +877,7 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -989,12 +911,7 @@ Public Class ModulesDB
         myCommand.Parameters.Add(param2)
         myConnection.Open()
         Dim myReader As SqlDataReader
-        Try
-            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        myReader = ExecuteReaderOrClose(myCommand)
         Return myReader
     End Function
     Public Sub SetModuleView(ByVal moduleId As Integer, ByVal ElementID As Integer)
@@ -1008,11 +925,7 @@ Public Class ModulesDB
         param1.Value = ElementID
         myCommand.Parameters.Add(param1)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
     End Sub
     Public Sub UpdateModuleItem(ByVal ModuleId As Integer, ByVal ModItemID As Integer)
         Dim myConnection As New SqlConnection(ConnectionString)
@@ -1025,11 +938,7 @@ Public Class ModulesDB
         param1.Value = ModItemID
         myCommand.Parameters.Add(param1)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
     End Sub
     Public Function CopyModules(ByVal SourceElementID As Integer, ByVal DestElementID As Integer, ByVal DestTabID As Integer) As Boolean
         Dim rdrModules As SqlDataReader = GetModulesByElementIDSR(SourceElementID, DestTabID)
@@ -1091,12 +1000,7 @@ Public Class ModulesDB
         myCommand.Parameters.Add(param0)
         myConnection.Open()
         Dim myReader As SqlDataReader
-        Try
-            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        myReader = ExecuteReaderOrClose(myCommand)
         Return myReader
     End Function
     Public Function GetModulesByFacesIDDS(ByVal FacesID As Integer) As DataSet
@@ -1159,12 +1063,7 @@ Public Class ModulesDB
         myCommand.Parameters.Add(param0)
         myConnection.Open()
         Dim myReader As SqlDataReader
-        Try
-            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        myReader = ExecuteReaderOrClose(myCommand)
         Return myReader
     End Function
     Public Function GetModulesByDefIDDS(ByVal ModuleDefID As Integer) As DataSet
@@ -1189,12 +1088,7 @@ Public Class ModulesDB
         myCommand.Parameters.Add(param0)
         myConnection.Open()
         Dim myReader As SqlDataReader
-        Try
-            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        myReader = ExecuteReaderOrClose(myCommand)
         Return myReader
     End Function
     Public Sub UpdateModuleOrder(ByVal ModuleId As Integer, ByVal ModuleOrder As Integer, ByVal pane As String)
@@ -1211,11 +1105,7 @@ Public Class ModulesDB
         param5.Value = pane
         myCommand.Parameters.Add(param5)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
     End Sub
     Public Function DeleteAllModules(ByVal ElementID As Integer) As Boolean
         Dim myConnection As New SqlConnection(ConnectionString)
@@ -1225,11 +1115,7 @@ Public Class ModulesDB
         param0.Value = ElementID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
         Return True
     End Function
     Public Function SwitchAllModules(ByVal ElementID As Integer, Optional ByVal Release As Integer = 2) As Boolean
@@ -1243,11 +1129,7 @@ Public Class ModulesDB
         param1.Value = Release
         myCommand.Parameters.Add(param1)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
         Return True
     End Function
     Public Function DeleteModules(ByVal IDModules As Integer) As Boolean
@@ -1260,11 +1142,7 @@ Public Class ModulesDB
             param0.Value = IDModules
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1307,12 +1185,7 @@ Public Class ModulesDB
             param0.Value = IDModules
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Try
-                GetSingleModulesReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            GetSingleModulesReader = ExecuteReaderOrClose(myCommand)
             If GetSingleModulesReader IsNot Nothing Then
                 If GetSingleModulesReader.Read Then
                     objModules = New Transport.Modules
@@ -1650,11 +1523,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(v24)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -1798,11 +1667,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(v24)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1828,11 +1693,7 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -1855,11 +1716,7 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -1879,12 +1736,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param0)
             myConnection.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -1926,12 +1778,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param0)
             myConnection.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -1953,12 +1800,7 @@ Public Class ModulesDB
         myCommand.Parameters.Add(param1)
         myConnection.Open()
         Dim myReader As SqlDataReader
-        Try
-            myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        myReader = ExecuteReaderOrClose(myCommand)
         Return myReader
     End Function
     Public Function VerifyRequiredModule(ByVal requiredModule As Integer, ByVal ElementsID As Integer) As Boolean
@@ -1981,11 +1823,7 @@ Public Class ModulesDB
                 retParm.Direction = ParameterDirection.Output
                 myCommand.Parameters.Add(retParm)
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 retVal = CBool(retParm.Value)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -2013,11 +1851,7 @@ Public Class ModulesDB
         retParm.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(retParm)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
         If retParm.Value IsNot Nothing And retParm.Value IsNot DBNull.Value Then
             Return CType(retParm.Value, Integer)
         Else
@@ -2068,12 +1902,7 @@ Public Class ModulesDB
                 End If
                 myCommand.Parameters.Add(sqlParam)
                 myConnection.Open()
-                Try
-                    thereader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                thereader = ExecuteReaderOrClose(myCommand)
                 If thereader.Read Then
                     If fldPortal.Length <> 0 Then
                         retPortalID = CInt(thereader(1))
@@ -2115,11 +1944,7 @@ Public Class ModulesDB
             param0.Value = IDModuleLink
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2162,12 +1987,7 @@ Public Class ModulesDB
             param0.Value = IDModuleLink
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Try
-                GetSingleModuleLinkReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            GetSingleModuleLinkReader = ExecuteReaderOrClose(myCommand)
             If GetSingleModuleLinkReader IsNot Nothing Then
                 If GetSingleModuleLinkReader.Read Then
                     objModuleLink = New Transport.ModuleLink
@@ -2330,11 +2150,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param7)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -2391,11 +2207,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param7)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2421,11 +2233,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(retParm)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -2449,11 +2257,7 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -2470,12 +2274,7 @@ Public Class ModulesDB
             myCommand.CommandType = CommandType.StoredProcedure
             myConnection.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -2514,12 +2313,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param0)
             myConnection.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -2544,11 +2338,7 @@ Public Class ModulesDB
             param0.Value = IDModuleList
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2589,12 +2379,7 @@ Public Class ModulesDB
             param0.Value = IDModuleList
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Try
-                GetSingleModuleListReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            GetSingleModuleListReader = ExecuteReaderOrClose(myCommand)
             If GetSingleModuleListReader IsNot Nothing Then
                 If GetSingleModuleListReader.Read Then
                     objModuleList = New Transport.ModuleList
@@ -2822,11 +2607,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(v12)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -2918,11 +2699,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(v12)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2945,11 +2722,7 @@ Public Class ModulesDB
             retParm.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(retParm)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             Return CType(retParm.Value, Integer)
         Catch ex As Exception
             If ThrowErrors Then
@@ -2969,12 +2742,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param0)
             myConnection.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then
@@ -3016,12 +2784,7 @@ Public Class ModulesDB
             myCommand.Parameters.Add(param0)
             myConnection.Open()
             Dim myReader As SqlDataReader
-            Try
-                myReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            myReader = ExecuteReaderOrClose(myCommand)
             Return myReader
         Catch ex As Exception
             If ThrowErrors Then

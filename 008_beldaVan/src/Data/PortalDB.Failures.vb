@@ -183,11 +183,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramLastUpdated)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' The output value is converted to Integer on return. If the procedure leaves it
                 ' as DBNull, the conversion throws, the catch below runs, and the caller gets 0.
@@ -319,11 +315,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramLastUpdated)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -352,11 +344,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramRelease)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 Return paramRelease.Value
             Catch ex As Exception
@@ -388,11 +376,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramNew_IDFailures)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 Return paramNew_IDFailures.Value
             Catch ex As Exception
@@ -567,11 +551,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDTasks)
 
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -634,12 +614,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDTasks)
 
                 myConnection.Open()
-                Try
-                    dr = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(myCommand)
 
                 ' A row is mapped only if Read returns True, so an IDTasks with no row leaves
                 ' objTasks as Nothing.

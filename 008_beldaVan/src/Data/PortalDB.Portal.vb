@@ -126,11 +126,7 @@ Partial Public Class PortalDB
             parametericonPortal.Value = iconPortal
             myCommand.Parameters.Add(parametericonPortal)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             ' With ThrowErrors set, the exception is handed to RaiseError. Otherwise it is only
             ' published to the exception log. In both cases success becomes False if control comes
@@ -233,11 +229,7 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterptGUID)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             ' If the procedure leaves @IDPortal NULL, converting DBNull to Integer throws. The
             ' catch block then handles it like any other failure.
@@ -339,11 +331,7 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterptGUID)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             success = False
@@ -368,11 +356,7 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterRelease)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             Return CType(parameterRelease.Value, Integer)
         Catch ex As Exception
@@ -396,11 +380,7 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterNewIDPortal)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             Return CType(parameterNewIDPortal.Value, Integer)
         Catch ex As Exception
@@ -426,12 +406,7 @@ Partial Public Class PortalDB
             ' open until the caller closes the reader. The caller owns the reader and must close
             ' it.
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             Return result
 
@@ -489,12 +464,7 @@ Partial Public Class PortalDB
             myConnection.Open()
 
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             Return result
 
@@ -547,11 +517,7 @@ Partial Public Class PortalDB
             myCommand.Parameters.Add(parameterIDLanguage)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             success = False
@@ -605,12 +571,7 @@ Partial Public Class PortalDB
             'Execute the command
             myConnection.Open()
             ' Because of CloseConnection, closing this reader also closes the connection.
-            Try
-                reader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            reader = ExecuteReaderOrClose(myCommand)
 
             If Not reader Is Nothing AndAlso reader.Read Then
                 result = New beldaVan.Transport.Language

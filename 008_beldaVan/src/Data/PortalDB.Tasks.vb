@@ -306,12 +306,8 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                'clean up
-                myConnection.Close()
-            End Try
+            'clean up
+            ExecuteNonQueryAndClose(myCommand)
 
             ' The output parameter is filled by lgk_AddTasks only after ExecuteNonQuery; CInt
             ' throws if the procedure leaves it DBNull.
@@ -446,12 +442,8 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                'clean up
-                myConnection.Close()
-            End Try
+            'clean up
+            ExecuteNonQueryAndClose(myCommand)
 
         Catch e As Exception
 
@@ -503,12 +495,8 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                'clean up
-                myConnection.Close()
-            End Try
+            'clean up
+            ExecuteNonQueryAndClose(myCommand)
 
             ' The procedure reports the release value after the flip; 0 is also returned on
             ' failure, so a caller cannot tell the two apart.
@@ -563,12 +551,8 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                'clean up
-                myConnection.Close()
-            End Try
+            'clean up
+            ExecuteNonQueryAndClose(myCommand)
 
             ' Returns the ID the procedure assigned to the copy; on failure Return Nothing gives
             ' 0.
@@ -620,12 +604,7 @@ Partial Public Class PortalDB
             ' CloseConnection ties the connection to the reader: the caller must close the reader,
             ' or the connection stays open.
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             'Return DataReader
             Return result
@@ -723,12 +702,7 @@ Partial Public Class PortalDB
             ' As in GetTasksSR, the caller owns the reader and closing it also closes the
             ' connection.
             Dim result As SqlDataReader
-            Try
-                result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            result = ExecuteReaderOrClose(myCommand)
 
             'Return DataReader
             Return result
@@ -779,12 +753,8 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                'clean up
-                myConnection.Close()
-            End Try
+            'clean up
+            ExecuteNonQueryAndClose(myCommand)
 
         Catch e As Exception
 
@@ -885,12 +855,7 @@ Partial Public Class PortalDB
             'Execute the query
             myConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(myCommand)
 
             Dim returnValue As TaskState
             Try

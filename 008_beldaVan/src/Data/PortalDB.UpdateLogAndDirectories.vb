@@ -29,11 +29,7 @@ Namespace Data
                 comm.Parameters.Add(returnValue)
 
                 Conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    Conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
 
                 ' CInt throws if the procedure leaves @Release as DBNull. The Catch below then
                 ' turns that into 0.
@@ -63,11 +59,7 @@ Namespace Data
                 comm.Parameters.Add(returnValue)
 
                 Conn.Open()
-                Try
-                    comm.ExecuteNonQuery()
-                Finally
-                    Conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(comm)
 
                 Return CInt(returnValue.Value)
 
@@ -89,12 +81,7 @@ Namespace Data
                 Conn.Open()
 
                 Dim dr As SqlDataReader = Nothing
-                Try
-                    dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    Conn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(comm)
                 Return dr
             Catch Exp As Exception
                 If ThrowErrors Then RaiseError(Me, Exp) Else Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(Exp)
@@ -142,12 +129,7 @@ Namespace Data
                 Conn.Open()
 
                 Dim dr As SqlDataReader = Nothing
-                Try
-                    dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    Conn.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(comm)
                 Return dr
 
             Catch Exp As Exception

@@ -265,11 +265,7 @@ Namespace Data
                 myConnection.Open()
                 ' The affected row count is not checked, so deleting an IDPortal that does not
                 ' exist still returns True.
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
             Catch e As Exception
                 ' Handle the Error
                 If ThrowErrors Then
@@ -654,11 +650,7 @@ Namespace Data
                 paramiconPortal.Value = iconPortal
                 myCommand.Parameters.Add(paramiconPortal)
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 ' The procedure must set @IDPortal. If it leaves it null, the CType on DBNull
                 ' throws and the catch returns 0, so 0 always means no portal was added.
                 Return CType(paramIDPortal.Value, Integer)

@@ -54,11 +54,7 @@ Namespace Data
         myCommand.Parameters.Add(paramStatus)
 
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
     End Sub
     Public Function DeleteReviewer(ByVal IDReviewer As Integer) As Boolean
         Dim blnSuccess = True
@@ -72,11 +68,7 @@ Namespace Data
             myCommand.Parameters.Add(paramIDReviewer)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             ' Depending on ThrowErrors the error is passed to RaiseError or published, then False
             ' is returned.
@@ -277,11 +269,7 @@ Namespace Data
             myCommand.Parameters.Add(paramModulesID)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             ' Option Strict Off converts the output Object to Integer here. If the procedure
             ' leaves it NULL, the DBNull conversion throws and the catch returns 0.
@@ -342,11 +330,7 @@ Namespace Data
             myCommand.Parameters.Add(paramModulesID)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             blnSuccess = False
@@ -374,11 +358,7 @@ Namespace Data
             myCommand.Parameters.Add(paramRelease)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             Return paramRelease.Value
         Catch ex As Exception
@@ -404,11 +384,7 @@ Namespace Data
             myCommand.Parameters.Add(paramNew_IDReviewer)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
             Return paramNew_IDReviewer.Value
         Catch ex As Exception

@@ -74,13 +74,9 @@ Namespace Data
 				cm.Parameters.Add(pRating)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -363,13 +359,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				' Output values are filled in only after ExecuteNonQuery returns, so this read
 				' must stay below it. If the procedure leaves @IDSearchRating NULL, the DBNull
@@ -429,13 +421,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -472,13 +460,9 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				' Read after ExecuteNonQuery, once the output value has arrived. A NULL here fails
 				' the Integer conversion and the catch sets 0.
@@ -515,13 +499,9 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -554,12 +534,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -626,12 +601,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -666,13 +636,9 @@ Namespace Data
 				cm.Parameters.Add(pRelation)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -933,13 +899,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				' Valid only after ExecuteNonQuery. A NULL output fails the Integer conversion and
 				' the method returns 0.
@@ -997,13 +959,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -1040,13 +998,9 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
 
@@ -1081,13 +1035,9 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -1120,12 +1070,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -1192,12 +1137,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -1231,12 +1171,8 @@ Namespace Data
 				cm.Parameters.Add(pWord)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					objCN.Close()
-				End Try
+				' execute the data command
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -1492,13 +1428,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				' Read after the command has run; until then the output parameter holds no value.
 				Id = pID.Value
@@ -1555,13 +1487,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -1597,13 +1525,9 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
 
@@ -1638,13 +1562,9 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -1676,12 +1596,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -1746,12 +1661,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -1785,13 +1695,9 @@ Namespace Data
 				cm.Parameters.Add(pData)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2040,13 +1946,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				' A NULL output fails the Integer conversion, which gives 0.
 				Id = pID.Value
@@ -2102,13 +2004,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2144,13 +2042,9 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
 
@@ -2185,13 +2079,9 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -2223,12 +2113,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -2290,12 +2175,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -2329,13 +2209,9 @@ Namespace Data
 				cm.Parameters.Add(pLink)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2579,13 +2455,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -2635,13 +2507,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -2677,13 +2545,9 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
 
@@ -2718,13 +2582,9 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -2757,12 +2617,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -2821,12 +2676,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -2860,13 +2710,9 @@ Namespace Data
 				cm.Parameters.Add(pMatch)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -3204,13 +3050,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				' A NULL output fails the Integer conversion, and the catch returns 0.
 				Id = pID.Value
@@ -3319,13 +3161,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -3361,13 +3199,9 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
 
@@ -3402,13 +3236,9 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -3444,12 +3274,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -3514,12 +3339,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -3553,13 +3373,9 @@ Namespace Data
 				cm.Parameters.Add(pPage)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -3823,13 +3639,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -3896,13 +3708,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -3938,13 +3746,9 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
 
@@ -3979,13 +3783,9 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -4017,12 +3817,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -4081,12 +3876,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -4120,13 +3910,9 @@ Namespace Data
 				cm.Parameters.Add(pIDSearchPattern)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -4373,13 +4159,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -4437,13 +4219,9 @@ Namespace Data
 
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
 				If ThrowErrors Then
@@ -4479,13 +4257,9 @@ Namespace Data
 				cm.Parameters.Add(pRelease)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
 
@@ -4520,13 +4294,9 @@ Namespace Data
 				cm.Parameters.Add(pID)
 				' open the connection
 				objCN.Open()
-				Try
-					' execute the data command
-					cm.ExecuteNonQuery()
-				Finally
-					' close the data connection
-					objCN.Close()
-				End Try
+				' execute the data command
+				' close the data connection
+				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
 
@@ -4558,12 +4328,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -4626,12 +4391,7 @@ Namespace Data
 				objCN.Open()
 				' obtain a data reader
 				Dim dr As SqlDataReader
-				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					objCN.Close()
-					Throw
-				End Try
+				dr = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 

@@ -107,12 +107,7 @@ Namespace Data
             ' The caller owns the reader and must close it. The @UsersCount output value can be
             ' read only after the reader has been closed, not while rows are still being read.
             Dim dr As SqlDataReader
-            Try
-                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(objCommand)
 
             Return dr
         End Function
@@ -134,11 +129,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDPageHistory)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -382,11 +373,7 @@ Namespace Data
                 s_IncludeCount.Value = Math.Abs(CInt(IncludeCount))
                 objCommand.Parameters.Add(s_IncludeCount)
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 ' The output key is read only after ExecuteNonQuery. A NULL key makes this cast
                 ' throw, which is caught and reported as 0.
                 intRetVal = CType(s_IDPageHistory.Value, Int32)
@@ -449,11 +436,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_LastUpdated)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
 
                 ' This method publishes every failure and never consults ThrowErrors. Callers
@@ -479,11 +462,7 @@ Namespace Data
                 s_New_IDPageHistory.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_New_IDPageHistory)
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 intRetval = CType(s_New_IDPageHistory.Value, Int32)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -522,12 +501,7 @@ Namespace Data
 
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(objCommand)
             Return dr
         End Function
 
@@ -572,12 +546,7 @@ Namespace Data
 
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(objCommand)
             Return dr
         End Function
 
@@ -600,11 +569,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_RELEASE)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -650,11 +615,7 @@ Namespace Data
             s_Total.Direction = ParameterDirection.Output
             objCommand.Parameters.Add(s_Total)
             objConnection.Open()
-            Try
-                objCommand.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCommand)
 
             ' The output is NULL when the procedure sets no total, and that case is mapped to 0. A
             ' missing row and a real total of zero therefore both return 0. Both tests use Is, so
@@ -705,11 +666,7 @@ Namespace Data
             objCommand.Parameters.Add(s_oTotal)
 
             objConnection.Open()
-            Try
-                objCommand.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCommand)
 
             ' Each of the four outputs is checked on its own, and any output left NULL by the
             ' procedure comes back as 0. If the procedure finds nothing, the caller gets 0 for
@@ -760,11 +717,7 @@ Namespace Data
             End With
 
             objConnection.Open()
-            Try
-                objCommand.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCommand)
         End Sub
 
 #End Region
@@ -786,11 +739,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDPageCounts)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1004,11 +953,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_aHour)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 ' The output key is read only after ExecuteNonQuery. A NULL key makes this cast
                 ' throw, and 0 is returned.
                 intRetVal = CType(s_IDPageCounts.Value, Int32)
@@ -1061,11 +1006,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_aHour)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1092,11 +1033,7 @@ Namespace Data
                 s_New_IDPageCounts.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_New_IDPageCounts)
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 intRetval = CType(s_New_IDPageCounts.Value, Int32)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1123,12 +1060,7 @@ Namespace Data
 
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(objCommand)
             Return dr
         End Function
 
@@ -1160,12 +1092,7 @@ Namespace Data
 
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(objCommand)
             Return dr
         End Function
 
@@ -1206,11 +1133,7 @@ Namespace Data
             End With
 
             objConnection.Open()
-            Try
-                objCommand.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(objCommand)
         End Sub
 
         ''' <summary>
@@ -1228,11 +1151,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDSectionCounts)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1447,11 +1366,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_aHour)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 ' The output key is read only after ExecuteNonQuery. A NULL key makes this cast
                 ' throw, and 0 is returned.
                 intRetVal = CType(s_IDSectionCounts.Value, Int32)
@@ -1507,11 +1422,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_aHour)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1538,11 +1449,7 @@ Namespace Data
                 s_New_IDSectionCounts.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_New_IDSectionCounts)
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 intRetval = CType(s_New_IDSectionCounts.Value, Int32)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1572,12 +1479,7 @@ Namespace Data
 
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(objCommand)
             Return dr
         End Function
 
@@ -1611,12 +1513,7 @@ Namespace Data
 
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(objCommand)
             Return dr
         End Function
 
@@ -1639,11 +1536,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDSectionIgnore)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1859,11 +1752,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_LastUpdated)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 ' The output key is read only after ExecuteNonQuery. A NULL key makes this cast
                 ' throw, and 0 is returned.
                 intRetVal = CType(s_IDSectionIgnore.Value, Int32)
@@ -1910,11 +1799,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_LastUpdated)
 
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1944,11 +1829,7 @@ Namespace Data
                 s_Release.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_Release)
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 ' A NULL Release from the procedure makes this cast throw, and the method returns
                 ' 0.
                 intRetVal = CType(s_Release.Value, Int32)
@@ -1978,11 +1859,7 @@ Namespace Data
                 s_New_IDSectionIgnore.Direction = ParameterDirection.Output
                 objCommand.Parameters.Add(s_New_IDSectionIgnore)
                 objConnection.Open()
-                Try
-                    objCommand.ExecuteNonQuery()
-                Finally
-                    objConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(objCommand)
                 intRetval = CType(s_New_IDSectionIgnore.Value, Int32)
             Catch ex As Exception
                 If ThrowErrors Then
@@ -2015,12 +1892,7 @@ Namespace Data
 
                 objConnection.Open()
                 Dim dr As SqlDataReader
-                Try
-                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(objCommand)
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then
@@ -2081,12 +1953,7 @@ Namespace Data
 
                 objConnection.Open()
                 Dim dr As SqlDataReader
-                Try
-                    dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                dr = ExecuteReaderOrClose(objCommand)
                 Return dr
             Catch ex As Exception
                 If ThrowErrors Then

@@ -367,11 +367,7 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -404,11 +400,7 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -449,11 +441,7 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramResult)
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
             If Not paramResult.Value Is Nothing And paramResult.Value IsNot System.DBNull.Value Then
                 Return_value = paramResult.Value
@@ -494,11 +482,7 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPassword)
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -531,11 +515,7 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -568,11 +548,7 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -605,11 +581,7 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
         Catch ex As System.Exception
             If ThrowErrors Then
@@ -645,11 +617,7 @@ Partial Public Class UsersDB
 
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
         Catch ex As System.Exception
             If ThrowErrors Then

@@ -41,11 +41,7 @@ Namespace Data
 			command.Parameters.Add(parameterIDUsers)
 
 			connection.Open()
-			Try
-				command.ExecuteNonQuery()
-			Finally
-				connection.Close()
-			End Try
+			ExecuteNonQueryAndClose(command)
 
 			If Not parameterIDUsers.Value Is Nothing And Not parameterIDUsers.Value Is DBNull.Value Then
 				Return CInt(parameterIDUsers.Value)
@@ -70,11 +66,7 @@ Namespace Data
 			command.Parameters.Add(parameterIDUsers)
 
 			connection.Open()
-			Try
-				command.ExecuteNonQuery()
-			Finally
-				connection.Close()
-			End Try
+			ExecuteNonQueryAndClose(command)
 
 			If Not parameterIDUsers.Value Is Nothing And Not parameterIDUsers.Value Is DBNull.Value Then
 				Return CInt(parameterIDUsers.Value)
@@ -109,11 +101,7 @@ Namespace Data
 			command.Parameters.Add(parameterIDUsers)
 
 			connection.Open()
-			Try
-				command.ExecuteNonQuery()
-			Finally
-				connection.Close()
-			End Try
+			ExecuteNonQueryAndClose(command)
 
 			If Not parameterIDUsers.Value Is Nothing And Not parameterIDUsers.Value Is DBNull.Value Then
 				Return CInt(parameterIDUsers.Value)
@@ -141,11 +129,7 @@ Namespace Data
 			command.Parameters.Add(parameterAttemptDate)
 
 			connection.Open()
-			Try
-				command.ExecuteNonQuery()
-			Finally
-				connection.Close()
-			End Try
+			ExecuteNonQueryAndClose(command)
 
 			If Not parameterUserAttempts.Value Is Nothing And Not parameterUserAttempts.Value Is DBNull.Value Then
 				UserAttempts = CInt(parameterUserAttempts.Value)
@@ -199,11 +183,7 @@ Namespace Data
 				command.Parameters.Add(parameterePassword)
 
 				connection.Open()
-				Try
-					command.ExecuteNonQuery()
-				Finally
-					connection.Close()
-				End Try
+				ExecuteNonQueryAndClose(command)
 
 				If Not parameterUserAttempts.Value Is Nothing And Not parameterUserAttempts.Value Is DBNull.Value Then
 					UserAttempts = CInt(parameterUserAttempts.Value)
@@ -244,11 +224,7 @@ Namespace Data
 				command.Parameters.Add(parameterIDCustomers)
 
 				connection.Open()
-				Try
-					command.ExecuteNonQuery()
-				Finally
-					connection.Close()
-				End Try
+				ExecuteNonQueryAndClose(command)
 			Catch ex As Exception
 				If ThrowErrors Then
 					RaiseError(Me, ex)
@@ -440,11 +416,7 @@ Namespace Data
 				command.Parameters.Add(parametertempName)
 
 				connection.Open()
-				Try
-					command.ExecuteNonQuery()
-				Finally
-					connection.Close()
-				End Try
+				ExecuteNonQueryAndClose(command)
 
 				returnValue = CInt(parameterIDCustomers.Value)
 			Catch ex As Exception
@@ -509,11 +481,7 @@ Namespace Data
 				command.Parameters.Add(parametertempName)
 
 				connection.Open()
-				Try
-					command.ExecuteNonQuery()
-				Finally
-					connection.Close()
-				End Try
+				ExecuteNonQueryAndClose(command)
 			Catch ex As Exception
 				If ThrowErrors Then
 					RaiseError(Me, ex)
@@ -541,11 +509,7 @@ Namespace Data
 				command.Parameters.Add(parameterNew_IDCustomers)
 
 				connection.Open()
-				Try
-					command.ExecuteNonQuery()
-				Finally
-					connection.Close()
-				End Try
+				ExecuteNonQueryAndClose(command)
 
 				returnValue = CInt(parameterNew_IDCustomers.Value)
 			Catch ex As Exception
@@ -572,12 +536,7 @@ Namespace Data
 
 				connection.Open()
 				Dim result As SqlClient.SqlDataReader = Nothing
-				Try
-					result = command.ExecuteReader(CommandBehavior.CloseConnection)
-				Catch
-					connection.Close()
-					Throw
-				End Try
+				result = ExecuteReaderOrClose(command)
 				Return result
 
 			Catch ex As Exception

@@ -141,12 +141,7 @@ Partial Public Class UsersDB
         lgkConnection.Open()
 
         ' return datareader 
-        Try
-            lgkDataReader = lgkCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            lgkConnection.Close()
-            Throw
-        End Try
+        lgkDataReader = ExecuteReaderOrClose(lgkCommand)
         Return lgkDataReader
     End Function
 
@@ -227,11 +222,7 @@ Partial Public Class UsersDB
 
         ' There is no Catch in this method, so database errors go straight to the caller, unlike the
         ' methods with ThrowErrors handling.
-        Try
-            lgkCommand.ExecuteNonQuery()
-        Finally
-            lgkConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(lgkCommand)
         Return CBool(paramIsOnline.Value)
     End Function
     ''' -----------------------------------------------------------------------------

@@ -63,11 +63,7 @@ Namespace Data
 
                 End With
                 MyConnection.Open()
-                Try
-                    sp.ExecuteNonQuery()
-                Finally
-                    MyConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(sp)
                 UpdateContactInfo = True
 
             Catch ex As Exception
@@ -109,11 +105,7 @@ Namespace Data
 
                 End With
                 MyConnection.Open()
-                Try
-                    sp.ExecuteNonQuery()
-                Finally
-                    MyConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(sp)
                 UpdatePersonalInfo = True
             Catch ex As Exception
                 If ThrowErrors Then
@@ -173,11 +165,7 @@ Namespace Data
                 sp.Parameters.Add(ProfileApprovedParam)
 
                 MyConnection.Open()
-                Try
-                    sp.ExecuteNonQuery()
-                Finally
-                    MyConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(sp)
 
                 Return CInt(IDUsersParam.Value)
 
@@ -214,11 +202,7 @@ Namespace Data
                 sp.Parameters.Add(UserNameParam)
 
                 MyConnection.Open()
-                Try
-                    sp.ExecuteNonQuery()
-                Finally
-                    MyConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(sp)
 
                 If Not UserNameParam.Value Is Nothing And Not UserNameParam.Value Is System.DBNull.Value Then
                     Return CType(UserNameParam.Value, String).Trim
@@ -252,11 +236,7 @@ Namespace Data
                 sp.Parameters.Add(CustomersIDParam)
 
                 MyConnection.Open()
-                Try
-                    sp.ExecuteNonQuery()
-                Finally
-                    MyConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(sp)
                 Return True
 
             Catch ex As Exception
@@ -288,11 +268,7 @@ Namespace Data
 
                 End With
                 MyConnection.Open()
-                Try
-                    sp.ExecuteNonQuery()
-                Finally
-                    MyConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(sp)
                 Return True
             Catch ex As Exception
                 If ThrowErrors Then
@@ -318,11 +294,7 @@ Namespace Data
                 sp.Parameters.Add(IDUsersParam)
 
                 MyConnection.Open()
-                Try
-                    sp.ExecuteNonQuery()
-                Finally
-                    MyConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(sp)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -495,11 +467,7 @@ Namespace Data
                 sp.Parameters.Add(MessageFormatParam)
 
                 MyConnection.Open()
-                Try
-                    sp.ExecuteNonQuery()
-                Finally
-                    MyConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(sp)
 
                 Return CInt(IDUsersParam.Value)
 

@@ -86,11 +86,7 @@ Partial Public Class UsersDB
             myCommand.Parameters.Add(paramIDRoles)
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -342,11 +338,7 @@ Partial Public Class UsersDB
             paramAuthorizedRoles.Value = AuthorizedRoles
             myCommand.Parameters.Add(paramAuthorizedRoles)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             ' The output value can be read only after ExecuteNonQuery has run. If the procedure
             ' leaves it NULL, the cast fails and 0 is returned through the catch.
             AddRoles = CType(paramIDRoles.Value, Integer)
@@ -403,11 +395,7 @@ Partial Public Class UsersDB
             paramAuthorizedRoles.Value = AuthorizedRoles
             myCommand.Parameters.Add(paramAuthorizedRoles)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -431,11 +419,7 @@ Partial Public Class UsersDB
             paramNewCopy_IDRoles.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(paramNewCopy_IDRoles)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             ' Returns the ID of the new copy, or 0 when the copy failed.
             CopyRoles = CType(paramNewCopy_IDRoles.Value, Integer)
         Catch ex As Exception
@@ -463,11 +447,7 @@ Partial Public Class UsersDB
         paramRelease.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(paramRelease)
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
         ' A NULL output value makes this cast throw.
         FlipRolesRelease = CType(paramRelease.Value, Integer)
     End Function

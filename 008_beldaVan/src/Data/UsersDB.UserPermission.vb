@@ -133,11 +133,7 @@ Partial Public Class UsersDB
 
 
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
         Catch ex As Exception
             ' catch any exceptions and publish the error to the exception block
@@ -178,11 +174,7 @@ Partial Public Class UsersDB
         ' The output parameter is filled only after the command has run. The value must therefore
         ' be read after ExecuteNonQuery, never before.
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
         ' This is the Release value the procedure sets after flipping it, not the value sent in.
         Return CType(myParam.Value, Integer)
@@ -211,11 +203,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
         ' This is the ID of the newly created copy. The original IDUserPermission row is left in
         ' place.
@@ -266,12 +254,7 @@ Partial Public Class UsersDB
         ' must close the returned reader, or the connection stays open. This method closes it
         ' itself only when the reader cannot be created.
         Dim result As SqlDataReader
-        Try
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        result = ExecuteReaderOrClose(myCommand)
 
         Return result
     End Function
@@ -382,12 +365,7 @@ Partial Public Class UsersDB
 
         myConnection.Open()
         Dim result As SqlDataReader
-        Try
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        result = ExecuteReaderOrClose(myCommand)
 
         Return result
 
@@ -422,12 +400,7 @@ Partial Public Class UsersDB
 
         myConnection.Open()
         Dim result As SqlDataReader
-        Try
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        result = ExecuteReaderOrClose(myCommand)
 
         Return result
 
@@ -548,12 +521,7 @@ Partial Public Class UsersDB
 
         myConnection.Open()
         Dim result As SqlDataReader
-        Try
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        result = ExecuteReaderOrClose(myCommand)
 
         Return result
 
@@ -587,12 +555,7 @@ Partial Public Class UsersDB
 
         myConnection.Open()
         Dim result As SqlDataReader
-        Try
-            result = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Catch
-            myConnection.Close()
-            Throw
-        End Try
+        result = ExecuteReaderOrClose(myCommand)
 
         Return result
 
@@ -856,11 +819,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
         ' A positive @IsExist means the customer was verified. When an identity string was given,
         ' that same value is written back into the caller's UsersID. -1 clears IDCustomers to 0

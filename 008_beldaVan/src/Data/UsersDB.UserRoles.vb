@@ -29,11 +29,7 @@ Namespace Data
             parameterUsersID.Value = UsersID
             myCommand.Parameters.Add(parameterUsersID)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
 
         End Sub
@@ -54,11 +50,7 @@ Namespace Data
             parameterRolesID.Value = RolesID
             myCommand.Parameters.Add(parameterRolesID)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
 
         End Sub
@@ -72,11 +64,7 @@ Namespace Data
             parameterUsersID.Value = UsersID
             myCommand.Parameters.Add(parameterUsersID)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
 
         End Sub
@@ -97,11 +85,7 @@ Namespace Data
             parameterRolesID.Value = RolesID
             myCommand.Parameters.Add(parameterRolesID)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
         End Sub
 
@@ -173,11 +157,7 @@ Namespace Data
 				parameterIDUserRoles.Value = IDUserRoles
 				myCommand.Parameters.Add(parameterIDUserRoles)
 				myConnection.Open()
-				Try
-					myCommand.ExecuteNonQuery()
-				Finally
-					myConnection.Close()
-				End Try
+				ExecuteNonQueryAndClose(myCommand)
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
 					MyBase.RaiseError(Me, ex)
@@ -374,11 +354,7 @@ Namespace Data
                 parameterRequestMessage.Value = RequestMessage
                 myCommand.Parameters.Add(parameterRequestMessage)
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
                 ' Assigning to the function name sets the return value. It happens only after the
                 ' connection is closed and the output parameter is filled.
@@ -429,11 +405,7 @@ Namespace Data
                 parameterRequestMessage.Value = RequestMessage
                 myCommand.Parameters.Add(parameterRequestMessage)
                 myConnection.Open()
-                Try
-                    myCommand.ExecuteNonQuery()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
 
             Catch ex As Exception
                 If Me.ThrowErrors = True Then
@@ -460,11 +432,7 @@ Namespace Data
 			parameterRelease.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(parameterRelease)
             myConnection.Open()
-            Try
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
 
 			Return CType(parameterRelease.Value, Integer)
 
@@ -628,11 +596,7 @@ Namespace Data
 				parameterIDUserPreference.Value = IDUserPreference
 				myCommand.Parameters.Add(parameterIDUserPreference)
 				myConnection.Open()
-				Try
-					myCommand.ExecuteNonQuery()
-				Finally
-					myConnection.Close()
-				End Try
+				ExecuteNonQueryAndClose(myCommand)
 			Catch ex As Exception
 				If Me.ThrowErrors = True Then
 					MyBase.RaiseError(Me, ex)

@@ -210,11 +210,7 @@ Partial Public Class UsersDB
 
             ' Execute the command
             cn.Open()
-            Try
-                cm.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cm)
 
         Catch ex As Exception
             ' With ThrowErrors set, the error goes to RaiseError. Otherwise it is published
@@ -252,11 +248,7 @@ Partial Public Class UsersDB
 
             ' Execute the command
             cn.Open()
-            Try
-                cm.ExecuteNonQuery()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cm)
 
             ' Value is an Object and is converted implicitly to Integer. A DBNull output throws
             ' InvalidCastException inside the Try, so the caller gets 0.
@@ -580,11 +572,7 @@ Partial Public Class UsersDB
 
         ' Execute the command
         cn.Open()
-        Try
-            cm.ExecuteNonQuery()
-        Finally
-            cn.Close()
-        End Try
+        ExecuteNonQueryAndClose(cm)
 
         ' A DBNull output makes this CType throw InvalidCastException in the caller's context.
         Return CType(prmApproved.Value, Integer)
@@ -623,11 +611,7 @@ Partial Public Class UsersDB
 
         ' Execute the command
         cn.Open()
-        Try
-            cm.ExecuteNonQuery()
-        Finally
-            cn.Close()
-        End Try
+        ExecuteNonQueryAndClose(cm)
 
     End Sub
 
@@ -655,11 +639,7 @@ Partial Public Class UsersDB
 
         ' Execute the command
         cn.Open()
-        Try
-            cm.ExecuteNonQuery()
-        Finally
-            cn.Close()
-        End Try
+        ExecuteNonQueryAndClose(cm)
 
         ' A DBNull count makes this CType throw InvalidCastException.
         Return CType(prmtheCount.Value, Integer)

@@ -53,12 +53,7 @@ Namespace Data
             Dim results As SqlDataReader
             ' CloseConnection ties the connection to the returned reader. The caller must close
             ' the reader, or the pooled connection stays open.
-            Try
-                results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                conn.Close()
-                Throw
-            End Try
+            results = ExecuteReaderOrClose(cmd)
             Return results
         End Function
         ''' <summary>
@@ -79,11 +74,7 @@ Namespace Data
                 paramEmail.Direction = ParameterDirection.Output
                 cmd.Parameters.Add(paramEmail)
                 conn.Open()
-                Try
-                    cmd.ExecuteNonQuery()
-                Finally
-                    conn.Close()
-                End Try
+                ExecuteNonQueryAndClose(cmd)
                 If Not paramEmail.Value Is Nothing And Not paramEmail.Value Is DBNull.Value Then
                     Return CStr(paramEmail.Value).Trim
                 Else
@@ -281,12 +272,7 @@ Namespace Data
                 conn.Open()
                 ' The reader owns the connection from here on. Closing the reader below also
                 ' closes the connection.
-                Try
-                    results = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                results = ExecuteReaderOrClose(cmd)
 
                 If Not results Is Nothing Then
                     If results.Read Then

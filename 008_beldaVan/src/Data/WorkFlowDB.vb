@@ -69,12 +69,8 @@ Namespace Data
 
             'Execute DELETE SProc
             objConnection.Open()
-            Try
-                ' The affected-row count is discarded, so success does not mean a row was removed.
-                cmdDelete.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ' The affected-row count is discarded, so success does not mean a row was removed.
+            ExecuteNonQueryAndClose(cmdDelete)
         Catch ex As Exception
             ' When ThrowErrors is set, the error goes to RaiseError. Otherwise it is published and
             ' the method returns False.
@@ -382,11 +378,7 @@ Namespace Data
 
             'Execute INSERT SProc
             objConnection.Open()
-            Try
-                cmdInsert.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdInsert)
 
             'Return ID of newly created object
             Return CType(parameterIDWorkFlow.Value, Integer)
@@ -463,12 +455,8 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            Try
-                ' The row count from ExecuteNonQuery is ignored.
-                cmdInsert.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ' The row count from ExecuteNonQuery is ignored.
+            ExecuteNonQueryAndClose(cmdInsert)
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -505,11 +493,7 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            Try
-                cmdUpdate.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdUpdate)
 
             'Return new Release value to calling code
             intLastUpdated = CType(parameterRelease.Value, Integer)
@@ -550,11 +534,7 @@ Namespace Data
 
             'Execute COPY SProc
             objConnection.Open()
-            Try
-                cmdUpdate.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdUpdate)
 
             'Return ID of the copy to calling code
             intNewID = CType(parameterNewIDWorkFlow.Value, Integer)
@@ -587,12 +567,7 @@ Namespace Data
             ' CloseConnection passes responsibility for the connection to whoever closes this
             ' reader.
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -665,12 +640,7 @@ Namespace Data
             objConnection.Open()
             ' SingleRow is not set, so every row the procedure returns can be read.
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -707,11 +677,7 @@ Namespace Data
 
             'Execute DELETE SProc
             objConnection.Open()
-            Try
-                cmdDelete.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdDelete)
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -994,11 +960,7 @@ Namespace Data
 
             'Execute INSERT SProc
             objConnection.Open()
-            Try
-                cmdInsert.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdInsert)
 
             'Return ID of newly created object
             Return CType(parameterIDWorkUser.Value, Integer)
@@ -1071,11 +1033,7 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            Try
-                cmdInsert.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdInsert)
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1111,11 +1069,7 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            Try
-                cmdUpdate.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdUpdate)
 
             'Return new Release value to calling code
             intLastUpdated = CType(parameterRelease.Value, Integer)
@@ -1152,11 +1106,7 @@ Namespace Data
 
             'Execute COPY SProc
             objConnection.Open()
-            Try
-                cmdUpdate.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdUpdate)
 
             'Return ID of the copy to calling code
             intNewID = CType(parameterNewIDWorkUser.Value, Integer)
@@ -1187,12 +1137,7 @@ Namespace Data
             'Execute reader
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -1260,12 +1205,7 @@ Namespace Data
             'Execute reader
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -1302,11 +1242,7 @@ Namespace Data
 
             'Execute DELETE SProc
             objConnection.Open()
-            Try
-                cmdDelete.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdDelete)
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1590,11 +1526,7 @@ Namespace Data
 
             'Execute INSERT SProc
             objConnection.Open()
-            Try
-                cmdInsert.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdInsert)
 
             'Return ID of newly created object
             Return CType(parameterIDWorkStep.Value, Integer)
@@ -1673,11 +1605,7 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            Try
-                cmdInsert.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdInsert)
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1716,11 +1644,7 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            Try
-                cmdUpdate.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdUpdate)
 
             'Return new Release value to calling code
             intLastUpdated = CType(parameterRelease.Value, Integer)
@@ -1757,11 +1681,7 @@ Namespace Data
 
             'Execute COPY SProc
             objConnection.Open()
-            Try
-                cmdUpdate.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdUpdate)
 
             'Return ID of the copy to calling code
             intNewID = CType(parameterNewIDWorkStep.Value, Integer)
@@ -1791,12 +1711,7 @@ Namespace Data
             'Execute reader
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -1865,12 +1780,7 @@ Namespace Data
             'Execute reader
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -1907,11 +1817,7 @@ Namespace Data
 
             'Execute DELETE SProc
             objConnection.Open()
-            Try
-                cmdDelete.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdDelete)
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2257,11 +2163,7 @@ Namespace Data
 
             'Execute INSERT SProc
             objConnection.Open()
-            Try
-                cmdInsert.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdInsert)
 
             'Return ID of newly created object
             Return CType(parameterIDWorkList.Value, Integer)
@@ -2391,11 +2293,7 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            Try
-                cmdInsert.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdInsert)
         Catch ex As Exception
             If MyBase.ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2431,11 +2329,7 @@ Namespace Data
 
             'Execute UPDATE SProc
             objConnection.Open()
-            Try
-                cmdUpdate.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdUpdate)
 
             'Return new Release value to calling code
             intLastUpdated = CType(parameterRelease.Value, Integer)
@@ -2472,11 +2366,7 @@ Namespace Data
 
             'Execute COPY SProc
             objConnection.Open()
-            Try
-                cmdUpdate.ExecuteNonQuery()
-            Finally
-                objConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdUpdate)
 
             'Return ID of the copy to calling code
             intNewID = CType(parameterNewIDWorkList.Value, Integer)
@@ -2507,12 +2397,7 @@ Namespace Data
             'Execute reader
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -2581,12 +2466,7 @@ Namespace Data
             'Execute reader
             objConnection.Open()
             Dim dr As SqlDataReader
-            Try
-                dr = cmdGet.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                objConnection.Close()
-                Throw
-            End Try
+            dr = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
