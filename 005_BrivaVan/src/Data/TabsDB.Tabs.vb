@@ -27,12 +27,8 @@ Partial Public Class TabsDB
         Dim paramVisNew As SqlParameter = New SqlParameter("@Visible", SqlDbType.Int, 4)
         paramVisNew.Direction = ParameterDirection.Output
         myCommand.Parameters.Add(paramVisNew)
-        Try
-            myConn.Open()
-            myCommand.ExecuteNonQuery()
-        Finally
-            myConn.Close()
-        End Try
+        myConn.Open()
+        ExecuteNonQueryAndClose(myCommand)
 
         ' The procedure reports the tab's new visibility through the output parameter. If it
         ' leaves that value null, this cast throws.
@@ -57,12 +53,8 @@ Partial Public Class TabsDB
             paramIDTab.Value = IDTab
             myCommand.Parameters.Add(paramIDTab)
             'run query
-            Try
-                myConn.Open()
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConn.Close()
-            End Try
+            myConn.Open()
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             ' When ThrowErrors is off, the exception is published through the Exception Management
             ' Application Block and the method reports failure through its return value.
@@ -351,12 +343,8 @@ Partial Public Class TabsDB
             paramRequireLogin.Value = RequireLogin
             myCommand.Parameters.Add(paramRequireLogin)
             'run query
-            Try
-                myConn.Open()
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConn.Close()
-            End Try
+            myConn.Open()
+            ExecuteNonQueryAndClose(myCommand)
             ' If the procedure leaves @IDTab null, this cast throws and the method returns 0, the
             ' same failure value SaveTab checks for.
             iReturn = CType(paramIDTab.Value, Integer)
@@ -451,12 +439,8 @@ ByVal RequireLogin As Integer) As Boolean
             myCommand.Parameters.Add(paramRequireLogin)
 
             'run query
-            Try
-                myConn.Open()
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConn.Close()
-            End Try
+            myConn.Open()
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             blnReturn = False
@@ -486,12 +470,8 @@ ByVal RequireLogin As Integer) As Boolean
             paramnewIDTab.Direction = ParameterDirection.Output
             myCommand.Parameters.Add(paramnewIDTab)
             'run query
-            Try
-                myConn.Open()
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConn.Close()
-            End Try
+            myConn.Open()
+            ExecuteNonQueryAndClose(myCommand)
             ' If the procedure returns no new ID, this cast throws and the caller gets 0.
             iReturn = CType(paramnewIDTab.Value, Integer)
         Catch ex As Exception
@@ -615,12 +595,8 @@ ByVal RequireLogin As Integer) As Boolean
             paramIDTabLink.Value = IDTabLink
             myCommand.Parameters.Add(paramIDTabLink)
             'run query
-            Try
-                myConn.Open()
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConn.Close()
-            End Try
+            myConn.Open()
+            ExecuteNonQueryAndClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             blnReturn = False

@@ -343,12 +343,8 @@ Partial Public Class ToolBarDB
             myCommand.Parameters.Add(parameteriWidth)
             ' The connection is opened only after every parameter is built, so it is held just for
             ' the single ExecuteNonQuery call.
-            Try
-                myConnection.Open()
-                myCommand.ExecuteNonQuery()
-            Finally
-                myConnection.Close()
-            End Try
+            myConnection.Open()
+            ExecuteNonQueryAndClose(myCommand)
             ' The output value is filled in only after ExecuteNonQuery has returned. If the
             ' procedure leaves it NULL, CInt of DBNull throws, which lands in the Catch and yields
             ' 0 instead of a number.
