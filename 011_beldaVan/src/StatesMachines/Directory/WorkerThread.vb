@@ -543,16 +543,14 @@ Public Class WorkerThread
             End If
             basePath = pathLocal
 
-            Dim boolUpdating As Boolean = False
-            ' An existing set is refilled in place, so the grid is bound on the first call or
-            ' when it currently shows another set.
-            If Not Machine.DirectoryDS Is Nothing Then boolUpdating = True
+            ' An existing set is refilled in place, so the grid is bound only when it shows another
+            ' set (or none yet).
 
             Machine.DirectoryGrid.BeginUpdate()
 
             BuildFilesDS(Machine.DirectoryDS, curPath, Machine.xmlDirectory)
 
-            If Not boolUpdating OrElse Machine.DirectoryGrid.DataSource IsNot Machine.DirectoryDS Then
+            If Machine.DirectoryGrid.DataSource IsNot Machine.DirectoryDS Then
                 Machine.DirectoryGrid.DataSource = Machine.DirectoryDS
                 Machine.DirectoryGrid.DataBind()
 
@@ -873,12 +871,7 @@ Public Class WorkerThread
     ''' </summary>
     Public Function BuildQueueDS(ByVal curPath As String, ByRef xmlDoc As XmlDocument, Optional ByVal Force As Boolean = False) As DataSet
         'assume if AutoClear then user wants to be notified when a transfer begins
-        Dim boolUpdating As Boolean = False
-        If Machine.QueueDS Is Nothing Then
-            Machine.QueueDS = BuildQueueStructure()
-        Else
-            boolUpdating = True
-        End If
+        If Machine.QueueDS Is Nothing Then Machine.QueueDS = BuildQueueStructure()
 
         Try
             If xmlDoc Is Nothing Then
@@ -898,7 +891,7 @@ Public Class WorkerThread
 
             Machine.SendDisable()
 
-            If Not boolUpdating OrElse Machine.DirectoryGrid.DataSource IsNot Machine.QueueDS Then
+            If Machine.DirectoryGrid.DataSource IsNot Machine.QueueDS Then
                 Machine.DirectoryGrid.BeginUpdate()
 
                 Machine.DirectoryGrid.DataSource = Machine.QueueDS
