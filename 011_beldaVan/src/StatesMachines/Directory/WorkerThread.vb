@@ -1308,7 +1308,8 @@ TheEnd:
         Machine.Logger.AddEntry(ex)
     End Sub
 
-    Private Function XPathLiteral(ByVal value As String) As String
+    Friend Shared Function XPathLiteral(ByVal value As String) As String
+        If value Is Nothing Then value = ""
         If value.IndexOf("'") < 0 Then Return "'" & value & "'"
         If value.IndexOf("""") < 0 Then Return """" & value & """"
         Return "concat('" & value.Replace("'", "',""'"",'") & "')"

@@ -343,7 +343,7 @@ Public Class DirectoryManager
                                     Dim theElement As XmlElement
                                     If CType(e.Cell.Row.Cells("isDir").Value, Boolean) Then
                                         Dim dirInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(theValue)
-                                        theElement = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name=" & XPathLiteral(dirInfo.Name.ToLower) & "]")
+                                        theElement = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name=" & StatesMachines.Directory.WorkerThread.XPathLiteral(dirInfo.Name.ToLower) & "]")
 
                                         dirInfo.MoveTo(dirInfo.Parent.FullName & "\" & e.NewValue)
 
@@ -358,7 +358,7 @@ Public Class DirectoryManager
                                         End If
                                     Else
                                         Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo(theValue)
-                                        theElement = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & XPathLiteral(fileInfo.Name.ToLower) & "]")
+                                        theElement = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & StatesMachines.Directory.WorkerThread.XPathLiteral(fileInfo.Name.ToLower) & "]")
 
                                         ' The file is moved on disk before the XML node changes.
                                         ' Name and path are stored in lower case, status becomes
@@ -485,7 +485,7 @@ Public Class DirectoryManager
                         If theFile.Exists Then
                             ' The name is checked against the current folder's entries before anything is copied.
                             ' An existing entry stops the add, and nothing is written to disk.
-                            Dim theNode As XmlElement = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & XPathLiteral(theFile.Name.ToLower) & "]")
+                            Dim theNode As XmlElement = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & StatesMachines.Directory.WorkerThread.XPathLiteral(theFile.Name.ToLower) & "]")
 
                             If theNode Is Nothing Then
                                 theFile = theFile.CopyTo(_DirectorySM.aWorkerThread.BuildPath(_DirectorySM.CurrentNode) & "\" & theFile.Name)
@@ -539,11 +539,11 @@ Public Class DirectoryManager
                                         Dim theNode As XmlElement
 
                                         If CType(theRow.Cells("isDir").Value, Boolean) Then
-                                            theNode = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name=" & XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
+                                            theNode = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name=" & StatesMachines.Directory.WorkerThread.XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
 
                                             Logger.AddEntry("Directory has been deleted.", EventLogEntryType.SuccessAudit, theNode.GetAttribute("path"), False)
                                         Else
-                                            theNode = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
+                                            theNode = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & StatesMachines.Directory.WorkerThread.XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
 
                                             Logger.AddEntry("File has been deleted.", EventLogEntryType.SuccessAudit, theNode.GetAttribute("path"), False)
                                         End If
@@ -598,7 +598,7 @@ Public Class DirectoryManager
                             ' Folders are queued with their whole subtree through QueueTree; for
                             ' files only the queue attribute is set.
                             If CType(theRow.Cells("isDir").Value, Boolean) Then
-                                theNode = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name=" & XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
+                                theNode = _DirectorySM.CurrentNode.SelectSingleNode("Directory[@name=" & StatesMachines.Directory.WorkerThread.XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
                                 If Not theNode.HasAttribute("queue") OrElse theNode.GetAttribute("queue") <> "1" Then
                                     theNode.SetAttribute("queue", CStr(0))
                                 End If
@@ -607,7 +607,7 @@ Public Class DirectoryManager
 
                                 _DirectorySM.aWorkerThread.QueueTree(theNode)
                             Else
-                                theNode = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
+                                theNode = _DirectorySM.CurrentNode.SelectSingleNode("File[@name=" & StatesMachines.Directory.WorkerThread.XPathLiteral(CStr(theRow.Cells("name").Value)) & "]")
                                 If Not theNode.HasAttribute("queue") OrElse theNode.GetAttribute("queue") <> "1" Then
                                     theNode.SetAttribute("queue", CStr(0))
                                 End If
@@ -649,13 +649,6 @@ Public Class DirectoryManager
 
 #End Region
 
-
-    Private Shared Function XPathLiteral(ByVal value As String) As String
-        If value Is Nothing Then value = ""
-        If value.IndexOf("'"c) < 0 Then Return "'" & value & "'"
-        If value.IndexOf(""""c) < 0 Then Return """" & value & """"
-        Return "concat('" & value.Replace("'", "', ""'"", '") & "')"
-    End Function
 
     Private Sub ToolbarState(ByVal Enable As Boolean, Optional ByVal toolIndex As Integer = 0)
         Try
