@@ -35,7 +35,7 @@ Namespace Support.Controls
         ''' True while the mouse is over a column header or a scrollbar.
         ''' </summary>
         Private _gridDoubleClickFlag As Boolean
-        Private WithEvents _Timer As System.Timers.Timer
+        Private WithEvents _Timer As New System.Timers.Timer(500)
         ''' <summary>
         ''' Holds the last reported percentage. It starts at -1, outside 0 to 100, so the first
         ''' report counts as a change.
@@ -208,7 +208,6 @@ Namespace Support.Controls
                         If Success And DirectCast(tbMain.Tools.Item("Pause"), StateButtonTool).Checked Then
                             'Small pause in between
                             If _DirectorySM.QueueLength > 0 Then
-                                If _Timer Is Nothing Then _Timer = New System.Timers.Timer(500)
                                 _Timer.Enabled = True
                             End If
                         End If
@@ -220,7 +219,6 @@ Namespace Support.Controls
                 ' LoadData set this flag because it was called while the machine was still
                 ' running. The deferred reload runs now that the machine has finished.
                 If reScan Then
-                    If _Timer Is Nothing Then _Timer = New System.Timers.Timer(500)
                     _Timer.Enabled = True
                 End If
             Catch ex As Exception
