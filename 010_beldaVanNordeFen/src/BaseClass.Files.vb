@@ -222,7 +222,6 @@ Public Partial Class BaseClass
                     ndeModuleDefs.AppendChild(child)
                 End While
             End If
-            dr.Close()
             Return True
         Catch ex As Exception
             ' Call the publish method on the exception manager class
@@ -346,9 +345,6 @@ Public Partial Class BaseClass
                     End If
                 End While
             End If
-
-            'close the file reader for the configuration
-            dr.Close()
 
             Return True
         Catch ex As Exception

@@ -47,7 +47,6 @@ Partial Public Class BaseClass
                     nde = _xmlDoc.CreateElement("Setting")
                 Loop
             End If
-            dtrSettings.Close()
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
@@ -83,7 +82,6 @@ Partial Public Class BaseClass
                     nde = _xmlDoc.CreateElement("Menu")
                 Loop
             End If
-            dtrMenus.Close()
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
@@ -114,8 +112,6 @@ Partial Public Class BaseClass
                     nde = _xmlDoc.CreateElement("Role")
                 Loop
             End If
-            dtrRoles.Close()
-
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
@@ -245,8 +241,6 @@ Partial Public Class BaseClass
                 Loop
             End If
 
-            dtrTaskLinks.Close()
-
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
@@ -290,7 +284,6 @@ Partial Public Class BaseClass
                     nde = _xmlDoc.CreateElement("Task")
                 Loop
             End If
-            dtrTasks.Close()
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
@@ -395,7 +388,6 @@ Partial Public Class BaseClass
 
             End If
 
-            dtrTables.Close()
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
@@ -477,7 +469,6 @@ Partial Public Class BaseClass
                     ndeSPs.AppendChild(ndeSP)
                 Loop
             End If
-            dtrSPs.Close()
             Return True
         Catch ex As System.Exception
             ExceptionManager.Publish(ex)
