@@ -291,8 +291,6 @@ Public Class UnpackLibrary
             For Each aElement As XmlElement In aNodeList
                 If aElement.HasAttribute(primaryField) AndAlso IsNumeric(aElement.GetAttribute(primaryField)) Then
                     If Not IsInSection(tableID, CInt(aElement.GetAttribute(primaryField)), True) Then
-                        Dim comparisonHash As New Hashtable
-                        Dim rowHash As Hashtable = CType(fieldHash.Clone(), Hashtable)
                         fieldList = ""
                         paramList = ""
                         For Each fieldName In fieldHash.Keys
@@ -301,13 +299,7 @@ Public Class UnpackLibrary
                                     fieldList = fieldList & fieldName & ", "
                                     paramList = paramList & "@" & fieldName & ", "
                                 End If
-                            Else
-                                comparisonHash.Add(fieldName, "")
                             End If
-                        Next
-
-                        For Each fieldName In comparisonHash.Keys
-                            rowHash(fieldName) = ""
                         Next
 
                         If fieldList.EndsWith(", ") Then
@@ -324,7 +316,7 @@ Public Class UnpackLibrary
 
                         'create params
                         For Each fieldName In fieldHash.Keys
-                            If (Not fieldName = "" And Not primaryField = fieldName.ToLower()) And Not rowHash(fieldName) = "" Then
+                            If (Not fieldName = "" And Not primaryField = fieldName.ToLower()) And aElement.HasAttribute(fieldName.ToLower()) Then
                                 If remapFields.ContainsKey(fieldName.ToLower()) Then
                                     Select Case remapFields(fieldName.ToLower())
                                         Case 3
