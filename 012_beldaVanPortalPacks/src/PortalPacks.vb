@@ -341,17 +341,7 @@ Public Class ConfigItems
     ''' </summary>
     <System.Runtime.CompilerServices.IndexerName("Config")> Default Public ReadOnly Property Config(ByVal EnumValue As Integer) As ConfigItem
         Get
-            Try
-                If _Value.ContainsKey(CStr(EnumValue)) Then
-                    ' _Value holds the item's 1-based position in _Items as recorded at Add,
-                    ' but the key itself is used as the Collection index.
-                    Return (CType(_Items(CStr(EnumValue)), ConfigItem))
-                Else
-                    Return Nothing
-                End If
-            Catch ex As Exception
-                Return Nothing
-            End Try
+            Return Config(CStr(EnumValue))
         End Get
     End Property
 
