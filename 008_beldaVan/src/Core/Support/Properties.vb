@@ -405,7 +405,7 @@ Namespace Core.Support
 
 		''' <summary>
 		''' Entries with the same name replace earlier ones, so a second read overrides the first. A
-		''' missing table node throws on ChildNodes and ends up returning False.
+		''' missing table node throws and ends up returning False.
 		''' </summary>
 		Public Overloads Function ReadXML(ByVal afilename As String) As Boolean
 			If _table.Length = 0 Then
@@ -416,15 +416,12 @@ Namespace Core.Support
 					xmldoc.XmlResolver = Nothing
 					xmldoc.Load(afilename)
 					Dim element As XmlElement
-					Dim NodeList As XmlNodeList = xmldoc.SelectSingleNode("/configuration/appSettings/objectDefinitions/" & _table).ChildNodes
+					Dim NodeList As XmlNodeList = xmldoc.SelectSingleNode("/configuration/appSettings/objectDefinitions/" & _table).SelectNodes("*")
 					If NodeList Is Nothing Then
 						Return False
 					ElseIf Not NodeList Is Nothing Then
-						For Each child As XmlNode In NodeList
-							element = TryCast(child, XmlElement)
-							If Not element Is Nothing Then
-								MyClass.Add(element.Name, New PropertyDefinition(element.Name, AttributeOrNothing(element, "title"), AttributeOrNothing(element, "description"), AttributeOrNothing(element, "category")))
-							End If
+						For Each element In NodeList
+							MyClass.Add(element.Name, New PropertyDefinition(element.Name, AttributeOrNothing(element, "title"), AttributeOrNothing(element, "description"), AttributeOrNothing(element, "category")))
 						Next
 						Return True
 					End If
