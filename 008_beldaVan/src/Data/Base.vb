@@ -74,7 +74,7 @@ Namespace Data
         ''' Runs the command's reader with CloseConnection, so closing the reader closes the
         ''' connection, and closes the command's connection itself when ExecuteReader throws.
         ''' </summary>
-        Protected Shared Function ExecuteReaderOrClose(ByVal command As SqlClient.SqlCommand) As SqlClient.SqlDataReader
+        Protected Friend Shared Function ExecuteReaderOrClose(ByVal command As SqlClient.SqlCommand) As SqlClient.SqlDataReader
             Try
                 Return command.ExecuteReader(CommandBehavior.CloseConnection)
             Catch
@@ -85,7 +85,7 @@ Namespace Data
         ''' <summary>
         ''' Runs the command and closes its connection afterwards, also when the command throws.
         ''' </summary>
-        Protected Shared Sub ExecuteNonQueryAndClose(ByVal command As SqlClient.SqlCommand)
+        Protected Friend Shared Sub ExecuteNonQueryAndClose(ByVal command As SqlClient.SqlCommand)
             Try
                 command.ExecuteNonQuery()
             Finally

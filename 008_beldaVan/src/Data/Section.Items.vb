@@ -159,12 +159,7 @@ Partial Public Class Section
 
             'Now return the reader.
             TheDConnection.Open()
-            Try
-                Return TheCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Catch
-                TheDConnection.Close()
-                Throw
-            End Try
+            Return Base.ExecuteReaderOrClose(TheCommand)
 
         Catch te As Exception
             ExceptionManager.Publish(te)

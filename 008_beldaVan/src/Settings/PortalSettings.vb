@@ -1604,9 +1604,8 @@ EndItAll:
         ''' Calls the stored procedure for this user. Errors are published and swallowed.
         ''' </summary>
         Public Sub FlipViewModule(ByVal IDUsers As Integer, ByVal ViewModules As Integer)
-            Dim thecn As SqlConnection = Nothing
             Try
-                thecn = New SqlConnection(_Connection)
+                Dim thecn As New SqlConnection(_Connection)
                 Dim thecm As New SqlCommand("lgk_FlipViewModules", thecn)
                 thecm.CommandType = CommandType.StoredProcedure
                 Dim theIDUsers As New SqlParameter("@IDUsers", SqlDbType.Int, 4)
@@ -1616,18 +1615,15 @@ EndItAll:
                 theViewModules.Value = ViewModules
                 thecm.Parameters.Add(theViewModules)
                 thecn.Open()
-                thecm.ExecuteNonQuery()
+                beldaVan.Data.Base.ExecuteNonQueryAndClose(thecm)
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
-            Finally
-                If Not thecn Is Nothing Then thecn.Close()
             End Try
         End Sub
 
         Public Sub FlipStateModule(ByVal IDUsers As Integer, ByVal StateModule As Integer)
-            Dim thecn As SqlConnection = Nothing
             Try
-                thecn = New SqlConnection(_Connection)
+                Dim thecn As New SqlConnection(_Connection)
                 Dim thecm As New SqlCommand("lgk_FlipStateModule", thecn)
                 thecm.CommandType = CommandType.StoredProcedure
                 Dim theIDUsers As New SqlParameter("@IDUsers", SqlDbType.Int, 4)
@@ -1637,11 +1633,9 @@ EndItAll:
                 theStateModule.Value = StateModule
                 thecm.Parameters.Add(theStateModule)
                 thecn.Open()
-                thecm.ExecuteNonQuery()
+                beldaVan.Data.Base.ExecuteNonQueryAndClose(thecm)
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
-            Finally
-                If Not thecn Is Nothing Then thecn.Close()
             End Try
         End Sub
 

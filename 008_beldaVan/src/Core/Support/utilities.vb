@@ -3662,11 +3662,7 @@ AppendAmb:      If removedVar.EndsWith("&") And Not AppendAmber Then
 
                 ' Open the connection, execute command
                 aSqlConnection.Open()
-                Try
-                    aSqlCommand.ExecuteNonQuery()
-                Finally
-                    aSqlConnection.Close()
-                End Try
+                beldaVan.Data.Base.ExecuteNonQueryAndClose(aSqlCommand)
 
                 ' verify there is no error Message coming back from SQL
                 If Not paramDescription.Value Is Nothing And Not paramDescription.Value Is DBNull.Value Then
