@@ -455,9 +455,7 @@ Public Class FlashDB
         comm.Parameters.Add(paramPortalID)
 
         conn.Open()
-        Dim results As SqlDataReader
-        results = ExecuteReaderOrClose(comm)
-        Return results
+        Return ExecuteReaderOrClose(comm)
 
     End Function
 #End Region
@@ -491,9 +489,7 @@ Public Class FlashDB
         comm.Parameters.Add(paramIDFlash)
 
         conn.Open()
-        Dim results As SqlDataReader
-        results = ExecuteReaderOrClose(comm)
-        Return results
+        Return ExecuteReaderOrClose(comm)
 
     End Function
 #End Region
@@ -514,9 +510,7 @@ Public Class FlashDB
         comm.Parameters.Add(paramGroupType)
 
         conn.Open()
-        Dim results As SqlDataReader
-        results = ExecuteReaderOrClose(comm)
-        Return results
+        Return ExecuteReaderOrClose(comm)
 
     End Function
 #End Region

@@ -94,9 +94,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(param1)
 
                 connectionGlossary.Open()
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(cmdGlossary)
-                Return dr
+                Return ExecuteReaderOrClose(cmdGlossary)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -157,9 +155,7 @@ Namespace Data
                 cmdGlossary.Parameters.Add(param1)
 
                 connectionGlossary.Open()
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(cmdGlossary)
-                Return dr
+                Return ExecuteReaderOrClose(cmdGlossary)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -1093,9 +1089,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(param1)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGlossary)
-            Return dr
+            Return ExecuteReaderOrClose(cmdGlossary)
 
 
         End Function
@@ -1551,9 +1545,7 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pTreeItemID)
 
             connectionGlossaryLink.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGlossaryLink)
-            Return dr
+            Return ExecuteReaderOrClose(cmdGlossaryLink)
 
         End Function
 
@@ -1610,9 +1602,7 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pPortalID)
 
             connectionGlossaryLink.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGlossaryLink)
-            Return dr
+            Return ExecuteReaderOrClose(cmdGlossaryLink)
 
         End Function
 
@@ -1639,9 +1629,7 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(pTreeItemID)
 
             connectionGlossaryLink.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGlossaryLink)
-            Return dr
+            Return ExecuteReaderOrClose(cmdGlossaryLink)
 
         End Function
 
@@ -1656,9 +1644,7 @@ Namespace Data
             cmdGlossaryLink.Parameters.Add(param1)
 
             connectionGlossaryLink.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGlossaryLink)
-            Return dr
+            Return ExecuteReaderOrClose(cmdGlossaryLink)
 
         End Function
 #End Region
@@ -2207,12 +2193,7 @@ Namespace Data
 
             'Execute query
             connectionObject.Open()
-            Try
-                Dim IDGlossaryTypeValue As Integer = commandObject.ExecuteNonQuery
-                IDGlossaryTypeValue.ToString()
-            Finally
-                connectionObject.Close()
-            End Try
+            ExecuteNonQueryAndClose(commandObject)
             ' Output parameter values are set once ExecuteNonQuery returns and are still held
             ' after Close.
             If Not commandObject.Parameters("@GlossaryTypeID").Value Is Nothing And Not commandObject.Parameters("@GlossaryTypeID").Value Is DBNull.Value Then
@@ -2285,9 +2266,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(pGroupType)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGlossary)
-            Return dr
+            Return ExecuteReaderOrClose(cmdGlossary)
 
         End Function
 
@@ -2305,12 +2284,7 @@ Namespace Data
 
             'Execute query
             connectionObject.Open()
-            Try
-                Dim StartItemValue As Integer = commandObject.ExecuteNonQuery
-                StartItemValue.ToString()
-            Finally
-                connectionObject.Close()
-            End Try
+            ExecuteNonQueryAndClose(commandObject)
             If Not commandObject.Parameters("@StartItemID").Value Is Nothing And Not commandObject.Parameters("@StartItemID").Value Is DBNull.Value Then
                 Return CInt(commandObject.Parameters("@StartItemID").Value)
             Else
@@ -2333,12 +2307,7 @@ Namespace Data
 
             'Execute query
             connectionObject.Open()
-            Try
-                Dim GlossaryListValue As Integer = commandObject.ExecuteNonQuery
-                GlossaryListValue.ToString()
-            Finally
-                connectionObject.Close()
-            End Try
+            ExecuteNonQueryAndClose(commandObject)
             If Not commandObject.Parameters("@IDGlossaryList").Value Is Nothing And Not commandObject.Parameters("@IDGlossaryList").Value Is DBNull.Value Then
                 Return CInt(commandObject.Parameters("@IDGlossaryList").Value)
             Else
@@ -2374,11 +2343,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(pRelease)
 
             connectionGlossary.Open()
-            Try
-                cmdGlossary.ExecuteNonQuery().ToString()
-            Finally
-                connectionGlossary.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmdGlossary)
 
         End Sub
 
@@ -2440,9 +2405,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(pShowAll)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGlossary)
-            Return dr
+            Return ExecuteReaderOrClose(cmdGlossary)
 
         End Function
 
@@ -2461,9 +2424,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(pPortalID)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGlossary)
-            Return dr
+            Return ExecuteReaderOrClose(cmdGlossary)
 
         End Function
 
@@ -2481,9 +2442,7 @@ Namespace Data
             cmdGlossary.Parameters.Add(pPortalID)
 
             connectionGlossary.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGlossary)
-            Return dr
+            Return ExecuteReaderOrClose(cmdGlossary)
 
         End Function
 

@@ -577,10 +577,7 @@ Namespace Data
             myConnection.Open()
             ' The returned reader holds the connection open until the caller closes it. Errors
             ' always reach the caller.
-            Dim result As SqlClient.SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
         End Function
         ' Delete a GraphSeries from the system
         Public Function DeleteGraphSeries(ByVal IDGraphSeries As Integer) As Boolean
@@ -1082,10 +1079,7 @@ Namespace Data
                 myConnection.Open()
                 ' The caller must close this reader, which also closes the connection because of
                 ' CloseConnection.
-                Dim result As SqlClient.SqlDataReader
-                result = ExecuteReaderOrClose(myCommand)
-
-                Return result
+                Return ExecuteReaderOrClose(myCommand)
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 ' On failure the caller gets Nothing and must test for it before reading.
@@ -1134,10 +1128,7 @@ Namespace Data
                 myConnection.Open()
                 ' Closing the returned reader also closes the connection, so the caller is
                 ' responsible for closing it.
-                Dim result As SqlClient.SqlDataReader
-                result = ExecuteReaderOrClose(myCommand)
-
-                Return result
+                Return ExecuteReaderOrClose(myCommand)
             Catch ex As Exception
                 If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
                 ' Nothing is returned when the query fails, so callers must check before calling

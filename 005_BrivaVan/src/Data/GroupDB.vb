@@ -1049,9 +1049,7 @@ Namespace Data
                 myConnection.Open()
                 ' The connection stays open after this method returns. It is released only when
                 ' the reader is closed.
-                Dim result As SqlDataReader
-                result = ExecuteReaderOrClose(myCommand)
-                Return result
+                Return ExecuteReaderOrClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1119,9 +1117,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroups)
                 ' Execute the command
                 myConnection.Open()
-                Dim result As SqlDataReader
-                result = ExecuteReaderOrClose(myCommand)
-                Return result
+                Return ExecuteReaderOrClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1849,9 +1845,7 @@ Namespace Data
                 ' Execute the query, returning the DataReader
                 myConnection.Open()
                 ' CloseConnection keeps the connection open until the caller closes the reader.
-                Dim result As SqlDataReader
-                result = ExecuteReaderOrClose(myCommand)
-                Return result
+                Return ExecuteReaderOrClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1915,9 +1909,7 @@ Namespace Data
                 myCommand.Parameters.Add(parameterIDGroupLink)
                 ' Execute the command
                 myConnection.Open()
-                Dim result As SqlDataReader
-                result = ExecuteReaderOrClose(myCommand)
-                Return result
+                Return ExecuteReaderOrClose(myCommand)
             Catch myException As Exception
                 ' Otherwise just swallow the exception and re-throw
                 If ThrowErrors Then
@@ -1969,13 +1961,9 @@ Namespace Data
             myCommand.Parameters.Add(parameterFileGroupID)
             ' Execute the command
             myConnection.Open()
-            Try
-                ' The row count is converted to a string and then discarded. Only the output parameter
-                ' is used.
-                myCommand.ExecuteNonQuery().ToString()
-            Finally
-                myConnection.Close()
-            End Try
+            ' The row count is converted to a string and then discarded. Only the output parameter
+            ' is used.
+            ExecuteNonQueryAndClose(myCommand)
             ' Return the FileGroupID returned from the SPROC
             If Not parameterFileGroupID.Value Is Nothing And Not parameterFileGroupID.Value Is DBNull.Value Then Return CType(parameterFileGroupID.Value, Integer)
             ' Reached when @FileGroupID came back as DBNull. The test above uses And, so both
@@ -2298,9 +2286,7 @@ Namespace Data
             myCommand.Parameters.Add(parameterGroupItemID)
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
         End Function
 
         ''' <summary>
@@ -2342,9 +2328,7 @@ Namespace Data
             myCommand.Parameters.Add(parameterGroupItems)
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
         End Function
 
         ' Get all the Groups, filtered by portal, type and title

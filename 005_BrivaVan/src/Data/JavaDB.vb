@@ -554,10 +554,7 @@ Public Function GetAppletSR(Optional ByVal PortalID As Integer = -1) As SqlDataR
     objConnection.Open()
     ' The caller owns this reader and must close it. Because of CloseConnection, that also closes
     ' the connection, which otherwise stays open.
-    Dim dr As SqlDataReader
-    dr = ExecuteReaderOrClose(objCommand)
-
-    Return dr
+    Return ExecuteReaderOrClose(objCommand)
 End Function
 
 ''' <summary>
@@ -590,10 +587,7 @@ Public Function GetSingleApplet(ByVal IDApplet As Integer) As SqlDataReader
 
     objConnection.Open()
     ' The caller must close the reader, and that also closes the connection.
-    Dim dr As SqlDataReader
-    dr = ExecuteReaderOrClose(objCommand)
-
-    Return dr
+    Return ExecuteReaderOrClose(objCommand)
 End Function
 
 #End Region
@@ -953,10 +947,7 @@ Public Function GetAppParamSR(ByVal AppletID As Integer) As SqlDataReader
 
     objConnection.Open()
     ' The caller closes this reader, and the connection closes with it.
-    Dim dr As SqlDataReader
-    dr = ExecuteReaderOrClose(objCommand)
-
-    Return dr
+    Return ExecuteReaderOrClose(objCommand)
 End Function
 
 ''' <summary>
@@ -989,10 +980,7 @@ Public Function GetSingleAppParam(ByVal IDAppParam As Integer) As SqlDataReader
 
     objConnection.Open()
     ' Closing the returned reader also closes its connection.
-    Dim dr As SqlDataReader
-    dr = ExecuteReaderOrClose(objCommand)
-
-    Return dr
+    Return ExecuteReaderOrClose(objCommand)
 End Function
 
 #End Region
@@ -1015,10 +1003,7 @@ End Function
 
         objConnection.Open()
         ' Closing the returned reader also closes its connection.
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(objCommand)
-
-        Return dr
+        Return ExecuteReaderOrClose(objCommand)
     End Function
 
     Public Function GetAllApplet(ByVal GroupTypeValue As Integer, Optional ByVal NumberofRecs As Integer = 0, Optional ByVal [Partial] As String = "", Optional ByVal PortalID As Integer = -1, Optional ByVal ListTypeID As Integer = -1, Optional ByVal ShowStatus As Boolean = False, Optional ByVal ShowAll As Boolean = False) As DataSet

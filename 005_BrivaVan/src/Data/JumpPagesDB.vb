@@ -640,9 +640,7 @@ Namespace Data
         paramShowAll.Value = Math.Abs(CInt(ShowAll))
         cmdSelect.Parameters.Add(paramShowAll)
         conn.Open()
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(cmdSelect)
-        Return dr
+        Return ExecuteReaderOrClose(cmdSelect)
     End Function
 #End Region
 
@@ -680,9 +678,7 @@ Namespace Data
         paramIDJumpPages.Value = IDJumpPages
         cmdSelect.Parameters.Add(paramIDJumpPages)
         conn.Open()
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(cmdSelect)
-        Return dr
+        Return ExecuteReaderOrClose(cmdSelect)
     End Function
 #End Region
 
@@ -705,9 +701,7 @@ Namespace Data
         paramPortalID.Value = PortalID
         cmdSelect.Parameters.Add(paramPortalID)
         conn.Open()
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(cmdSelect)
-        Return dr
+        Return ExecuteReaderOrClose(cmdSelect)
     End Function
 
 #End Region

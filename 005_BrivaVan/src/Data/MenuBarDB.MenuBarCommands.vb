@@ -583,7 +583,6 @@ Namespace Data
         Public Function GetMenuBarByMenuItem(ByVal MenuItemID As Int32) As Integer
             Dim cn As New SqlConnection(mConnection)
             Dim cm As New SqlCommand("lgk_GetMenuBarByMenuItem", cn)
-            Dim RowsAffected As Integer
 
             With cm
                 .CommandType = CommandType.StoredProcedure
@@ -598,12 +597,7 @@ Namespace Data
             End With
 
             cn.Open()
-            Try
-                RowsAffected = cm.ExecuteNonQuery()
-                RowsAffected.ToString()
-            Finally
-                cn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cm)
 
             ' The value is checked for both Nothing and DBNull because an output the procedure
             ' never sets comes back as DBNull, and CInt would throw on it. Both sides of And are
@@ -639,13 +633,7 @@ Namespace Data
                 cn.Open()
                 ' CloseConnection ties the connection's life to the reader. The caller must close
                 ' or dispose the reader, or the connection stays in use.
-                Try
-                    Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
-                    Return dr
-                Catch
-                    cn.Close()
-                    Throw
-                End Try
+                Return ExecuteReaderOrClose(cm)
 
             Catch ex As Exception
                 If Me.ThrowErrors Then

@@ -28,11 +28,7 @@ Partial Public Class MenuBarDB : Inherits beldaVan.Data.Base
         ' The connection stays open after this method returns and is closed only when the caller
         ' closes the returned reader, because of CommandBehavior.CloseConnection. A caller that
         ' drops the reader unclosed holds a pooled connection.
-        Dim objDataReader As SqlDataReader
-        objDataReader = ExecuteReaderOrClose(objCommand)
-
-
-        Return objDataReader
+        Return ExecuteReaderOrClose(objCommand)
 
         Catch ex As Exception
             ' When ThrowErrors is off, the error is published through the Exception Management

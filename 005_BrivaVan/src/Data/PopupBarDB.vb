@@ -886,13 +886,7 @@ Public Class PopupBarDB
             myCommand.Parameters.Add(paramPortalID)
 
             myConnection.Open()
-            Try
-                Dim dtrResult As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dtrResult
-            Catch
-                myConnection.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(myCommand)
 
         Catch ex As Exception
             If ThrowErrors Then

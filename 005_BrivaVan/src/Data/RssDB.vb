@@ -45,13 +45,9 @@ Namespace Data
             IDRSSFeedsParam.Value = IDRSSFeeds
             theCMD.Parameters.Add(IDRSSFeedsParam)
             theConn.Open()
-            Try
-                theCMD.ExecuteNonQuery()
-                ' True only means the procedure ran without an exception. The number of rows affected
-                ' is not checked, so an ID with no row still returns True.
-            Finally
-                theConn.Close()
-            End Try
+            ' True only means the procedure ran without an exception. The number of rows affected
+            ' is not checked, so an ID with no row still returns True.
+            ExecuteNonQueryAndClose(theCMD)
         Catch ex As Exception
             ' When ThrowErrors is set, the error goes to RaiseError. Otherwise it is published
             ' through the Exception Management Application Block and the method carries on to its
@@ -101,8 +97,7 @@ Namespace Data
             theConn.Open()
             ' With CloseConnection, closing the reader also closes theConn, so the reader's Close
             ' below is what releases the connection.
-            Dim objReader As SqlClient.SqlDataReader
-            objReader = ExecuteReaderOrClose(theCMD)
+            Dim objReader As SqlClient.SqlDataReader = ExecuteReaderOrClose(theCMD)
             Try
             If Not objReader Is Nothing Then
                 ' Only the first row is read. With no row the method returns Nothing, the same as
@@ -425,13 +420,9 @@ Namespace Data
             SuggestedFlagParam.Value = SuggestedFlag
             theCMD.Parameters.Add(SuggestedFlagParam)
             theConn.Open()
-            Try
-                theCMD.ExecuteNonQuery()
-                ' True means the procedure ran without an exception. It does not confirm that a row
-                ' with this ID existed.
-            Finally
-                theConn.Close()
-            End Try
+            ' True means the procedure ran without an exception. It does not confirm that a row
+            ' with this ID existed.
+            ExecuteNonQueryAndClose(theCMD)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -598,12 +589,8 @@ Namespace Data
             IDRSSGUIDParam.Value = IDRSSGUID
             theCMD.Parameters.Add(IDRSSGUIDParam)
             theConn.Open()
-            Try
-                theCMD.ExecuteNonQuery()
-                ' True means the call completed. The number of rows deleted is not checked.
-            Finally
-                theConn.Close()
-            End Try
+            ' True means the call completed. The number of rows deleted is not checked.
+            ExecuteNonQueryAndClose(theCMD)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -644,8 +631,7 @@ Namespace Data
             IDRSSGUIDParam.Value = IDRSSGUID
             theCMD.Parameters.Add(IDRSSGUIDParam)
             theConn.Open()
-            Dim objReader As SqlClient.SqlDataReader
-            objReader = ExecuteReaderOrClose(theCMD)
+            Dim objReader As SqlClient.SqlDataReader = ExecuteReaderOrClose(theCMD)
             Try
             If Not objReader Is Nothing Then
                 If objReader.Read Then

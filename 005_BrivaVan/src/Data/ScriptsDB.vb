@@ -145,8 +145,7 @@ Public Class ScriptsDB
 
             ' CloseConnection binds the connection to the reader, so closing dr below also closes
             ' the connection.
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(sqlComm)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(sqlComm)
             Try
             If Not dr Is Nothing Then
                 ' Only the first row is read. Any further rows from the procedure are ignored.
@@ -502,11 +501,7 @@ Public Class ScriptsDB
         sqlComm.Parameters.Add(paramScriptsID)
 
         sqlconn.Open()
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(sqlComm)
-
-
-        Return dr
+        Return ExecuteReaderOrClose(sqlComm)
     End Function
 
 
@@ -549,11 +544,7 @@ Public Class ScriptsDB
 
         sqlconn.Open()
 
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(sqlComm)
-
-
-        Return dr
+        Return ExecuteReaderOrClose(sqlComm)
     End Function
 
 #End Region
@@ -637,8 +628,7 @@ Public Class ScriptsDB
             sqlconn.Open()
 
             ' Closing dr below also closes the connection, because of CloseConnection.
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(sqlComm)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(sqlComm)
             Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
@@ -827,11 +817,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
             ' A NULL output makes CType throw, and the catch returns 0.
             Return CType(paramIDScriptEvents.Value, Integer)
         Catch ex As Exception
@@ -892,11 +878,7 @@ Public Class ScriptsDB
             sqlComm.Parameters.Add(paramLastUpdated)
 
             sqlconn.Open()
-            Try
-                sqlComm.ExecuteNonQuery()
-            Finally
-                sqlconn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlComm)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -994,11 +976,7 @@ Public Class ScriptsDB
         sqlComm.Parameters.Add(paramPortalID)
 
         sqlconn.Open()
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(sqlComm)
-
-
-        Return dr
+        Return ExecuteReaderOrClose(sqlComm)
     End Function
 
 
@@ -1039,11 +1017,7 @@ Public Class ScriptsDB
 
         sqlconn.Open()
 
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(sqlComm)
-
-
-        Return dr
+        Return ExecuteReaderOrClose(sqlComm)
     End Function
 
 #End Region
@@ -1126,8 +1100,7 @@ Public Class ScriptsDB
             sqlconn.Open()
 
             ' CloseConnection lets the dr.Close below release the connection as well.
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(sqlComm)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(sqlComm)
             Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
@@ -1473,11 +1446,7 @@ Public Class ScriptsDB
         sqlComm.Parameters.Add(paramPortalID)
 
         sqlconn.Open()
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(sqlComm)
-
-
-        Return dr
+        Return ExecuteReaderOrClose(sqlComm)
     End Function
 
 
@@ -1518,11 +1487,7 @@ Public Class ScriptsDB
 
         sqlconn.Open()
 
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(sqlComm)
-
-
-        Return dr
+        Return ExecuteReaderOrClose(sqlComm)
     End Function
 #End Region
 #Region "ScriptLinks"
@@ -1604,8 +1569,7 @@ Public Class ScriptsDB
             sqlconn.Open()
 
             ' Closing dr below also closes the connection.
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(sqlComm)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(sqlComm)
             Try
             If Not dr Is Nothing Then
                 If dr.Read() Then
@@ -1921,11 +1885,7 @@ Optional ByVal ShowAll As Boolean = False) As SqlDataReader
         sqlComm.Parameters.Add(paramShowAll)
 
         sqlconn.Open()
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(sqlComm)
-
-
-        Return dr
+        Return ExecuteReaderOrClose(sqlComm)
     End Function
 
 
@@ -1971,11 +1931,7 @@ Optional ByVal ShowAll As Boolean = False) As DataSet
 
         sqlconn.Open()
 
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(sqlComm)
-
-
-        Return dr
+        Return ExecuteReaderOrClose(sqlComm)
     End Function
 #End Region
 

@@ -1481,7 +1481,6 @@ Namespace Data
             Dim myConnection As New SqlConnection(mConnection)
             Dim myCommand As New SqlCommand("lgk_GetStatusBarByStatusItem", myConnection)
 
-            Dim result As Integer
             ' Mark the Command as a SPROC
             ' Add Parameters to SPROC
             With myCommand
@@ -1497,12 +1496,7 @@ Namespace Data
             myConnection.Open()
             ' ExecuteNonQuery returns a row count, not the bar key. The key comes only from the
             ' @StatusBarID output parameter.
-            Try
-                result = myCommand.ExecuteNonQuery
-                result.ToString()
-            Finally
-                myConnection.Close()
-            End Try
+            ExecuteNonQueryAndClose(myCommand)
             ' This treats both Nothing and DBNull in the output as "no bar found" and returns 0.
             ' Both sides of And are evaluated, which is harmless here because neither comparison
             ' can throw. The output value is already filled in once ExecuteNonQuery returns, so

@@ -349,13 +349,8 @@ Namespace Data
                 'Open connection.
                 cn.Open()
 
-                Try
-                    'Execute query.
-                    cmdToExecute.ExecuteNonQuery()
-                Finally
-                    'Close connection.
-                    cn.Close()
-                End Try
+                'Execute query.
+                ExecuteNonQueryAndClose(cmdToExecute)
 
                 ' The output value is readable only after ExecuteNonQuery has run. If the
                 ' procedure leaves it NULL, CInt fails, the Catch publishes the error and 0 is
@@ -518,13 +513,8 @@ Namespace Data
                 'Open connection.
                 cn.Open()
 
-                Try
-                    'Execute query.
-                    cmdToExecute.ExecuteNonQuery()
-                Finally
-                    'Close connection.
-                    cn.Close()
-                End Try
+                'Execute query.
+                ExecuteNonQueryAndClose(cmdToExecute)
 
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
@@ -569,7 +559,6 @@ Namespace Data
                 cn.Open()
 
                 'Execute query.
-                'Close connection.
                 ExecuteNonQueryAndClose(cmdToExecute)
 
                 ' The Object is converted to Integer inside the Try, so a NULL output also ends in
@@ -617,7 +606,6 @@ Namespace Data
                 cn.Open()
 
                 'Execute query.
-                'Close connection.
                 ExecuteNonQueryAndClose(cmdToExecute)
 
                 ' The Object is converted to Integer inside the Try, so a NULL output is caught
@@ -659,9 +647,7 @@ Namespace Data
                 End With
 
                 cn.Open()
-                Dim myD As SqlDataReader
-                myD = ExecuteReaderOrClose(cmdTemp)
-                Return myD
+                Return ExecuteReaderOrClose(cmdTemp)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -737,9 +723,7 @@ Namespace Data
                 End With
 
                 cn.Open()
-                Dim myR As SqlDataReader
-                myR = ExecuteReaderOrClose(cmdTemp)
-                Return myR
+                Return ExecuteReaderOrClose(cmdTemp)
 
             Catch ex As Exception
                 If ThrowErrors Then

@@ -536,10 +536,7 @@ Namespace Data
 
             ' The connection stays open and is closed only when the caller closes the returned
             ' reader, so the caller owns it.
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
         End Function
 
         Function GetTabLinkDetailsDS(ByVal TabListID As Integer) As DataSet
@@ -579,10 +576,7 @@ Namespace Data
             objConnection.Open()
 
             ' The caller must close the returned reader, and that also closes the connection.
-            Dim results As SqlDataReader
-            results = ExecuteReaderOrClose(myCommand)
-
-            Return results
+            Return ExecuteReaderOrClose(myCommand)
         End Function
 
         Function GetTabLinkDS(ByVal TabListID As Integer, Optional ByVal ShowAll As Boolean = False) As DataSet
@@ -626,10 +620,7 @@ Namespace Data
 
                 ' This returns an open reader that the caller must close to release the
                 ' connection. If an error is only published, Nothing comes back instead.
-                Dim result As SqlDataReader
-                result = ExecuteReaderOrClose(myCommand)
-
-                Return result
+                Return ExecuteReaderOrClose(myCommand)
 
             Catch ex As Exception
                 If ThrowErrors Then

@@ -366,7 +366,6 @@ Inherits beldaVan.Data.Base
 
             ' Execute the Command
             myConnection.Open()
-            ' Close the Connection
             ExecuteNonQueryAndClose(myCommand)
 
         Catch ex As Exception
@@ -405,7 +404,6 @@ Inherits beldaVan.Data.Base
 
             ' Execute the Command
             myConnection.Open()
-            ' Close the Connection
             ExecuteNonQueryAndClose(myCommand)
 
         Catch ex As Exception
@@ -443,7 +441,6 @@ Inherits beldaVan.Data.Base
 
             ' Execute the Command
             myConnection.Open()
-            ' Close the Connection
             ExecuteNonQueryAndClose(myCommand)
 
             retVal = CInt(parameterNew_IDTabList.Value)
@@ -479,8 +476,7 @@ Inherits beldaVan.Data.Base
 
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
+            Dim result As SqlDataReader = ExecuteReaderOrClose(myCommand)
 
 
             ' Return to caller
@@ -556,8 +552,7 @@ Inherits beldaVan.Data.Base
 
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
+            Dim result As SqlDataReader = ExecuteReaderOrClose(myCommand)
 
             ' Return to caller
             Return result

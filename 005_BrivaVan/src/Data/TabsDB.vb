@@ -168,8 +168,7 @@ Namespace Data
         cn.Open()
         ' CloseConnection ties the connection to the reader. The dr.Close below is what releases
         ' the connection.
-        Dim dr As SqlDataReader
-        dr = ExecuteReaderOrClose(myCommand)
+        Dim dr As SqlDataReader = ExecuteReaderOrClose(myCommand)
         Try
         If Not dr Is Nothing Then
           If dr.Read Then

@@ -98,8 +98,7 @@ Namespace Data
             conn.Open()
             ' With CloseConnection, closing the reader also closes the connection, so once it is
             ' made the reader is the only thing that has to be closed.
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
+            Dim myReader As SqlDataReader = ExecuteReaderOrClose(myCommand)
             Try
 
             If Not myReader Is Nothing Then
@@ -599,8 +598,7 @@ Namespace Data
             myCommand.Parameters.Add(paramPortalID)
 
             conn.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
+            Dim myReader As SqlDataReader = ExecuteReaderOrClose(myCommand)
             ' The caller owns this open reader and must close it, which also closes the
             ' connection. Nothing is returned on failure.
             Return myReader
@@ -658,8 +656,7 @@ Namespace Data
             myCommand.Parameters.Add(paramIDTitleBar)
 
             conn.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
+            Dim myReader As SqlDataReader = ExecuteReaderOrClose(myCommand)
             ' The caller owns this open reader and must close it, which also closes the
             ' connection. Nothing is returned on failure.
             Return myReader

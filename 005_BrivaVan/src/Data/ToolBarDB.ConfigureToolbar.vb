@@ -52,13 +52,7 @@ Partial Public Class ToolBarDB
             param7.Value = ToolItemID
             cmd.Parameters.Add(param7)
             cn.Open()
-            Try
-                Dim dr As SqlClient.SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(cmd)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             Return Nothing
@@ -105,13 +99,7 @@ Partial Public Class ToolBarDB
             param7.Value = IDToolSubItem
             cmd.Parameters.Add(param7)
             cn.Open()
-            Try
-                Dim dr As SqlClient.SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(cmd)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             Return Nothing

@@ -501,13 +501,7 @@ Inherits beldaVan.Data.Base
             ' open after this method returns and closes only when the caller closes the reader, so
             ' callers must close or dispose it. On the failure path they receive Nothing instead
             ' of a reader.
-            Try
-                Dim Reader As SqlDataReader = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Return Reader
-            Catch
-                Con.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(Cmd)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -571,13 +565,7 @@ Inherits beldaVan.Data.Base
             Cmd.Parameters.Add(paramIDToolBar)
                 
             Con.Open()
-            Try
-                Dim Reader As SqlDataReader = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Return Reader
-            Catch
-                Con.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(Cmd)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)

@@ -409,13 +409,7 @@ Namespace Data
                 ' connection stays open after this method returns and is closed only when the
                 ' caller closes the reader, so every caller must close it, even when reading
                 ' fails.
-                Try
-                    Dim sr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                    Return sr
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                Return ExecuteReaderOrClose(objCommand)
 
             Catch ex As Exception
 
@@ -500,13 +494,7 @@ Namespace Data
                 objConnection.Open()
                 ' The connection stays open until the caller closes this reader, as in
                 ' GetToolItemSR.
-                Try
-                    Dim sr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                    Return sr
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                Return ExecuteReaderOrClose(objCommand)
 
             Catch ex As Exception
 

@@ -122,14 +122,8 @@ Namespace Data
                 ' procedure returns are ignored.
                 .Parameters.Add(New SqlParameter("@ToolBarID", SqlDbType.Int, 4)).Direction = ParameterDirection.Output
             End With
-            Dim rowCount As Integer
             conn.Open()
-            Try
-                rowCount = cmd.ExecuteNonQuery()
-                rowCount.ToString()
-            Finally
-                conn.Close()
-            End Try
+            ExecuteNonQueryAndClose(cmd)
             ' Output parameter values are available once ExecuteNonQuery has run, so reading them
             ' after the connection is closed still works. A NULL from the procedure arrives as
             ' DBNull and maps to 0.

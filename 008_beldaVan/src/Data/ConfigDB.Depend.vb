@@ -446,8 +446,7 @@ Namespace Data
             myConnection.Open()
 
             ' update the data reader with current results
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
+            Dim result As SqlDataReader = ExecuteReaderOrClose(myCommand)
 
             ' Errors are passed on to the caller without being published. The caller
             ' owns the reader and must close it, which also closes the connection.

@@ -529,10 +529,7 @@ Namespace Data
             prmTableName.Value = TableName
             objCommand.Parameters.Add(prmTableName)
             objConnection.Open()
-            Dim objDataReader As SqlDataReader
-            objDataReader = ExecuteReaderOrClose(objCommand)
-
-            Return objDataReader
+            Return ExecuteReaderOrClose(objCommand)
 
         End Function
 
@@ -571,10 +568,7 @@ Namespace Data
             prmConfigTablesID.Value = ConfigTablesID
             objCommand.Parameters.Add(prmConfigTablesID)
             objConnection.Open()
-            Dim objDataReader As SqlDataReader
-            objDataReader = ExecuteReaderOrClose(objCommand)
-
-            Return objDataReader
+            Return ExecuteReaderOrClose(objCommand)
 
         End Function
 

@@ -466,10 +466,7 @@ Namespace Data
             myCommand.Parameters.Add(parConfigID)
 
             myConnection.Open()
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
 
         End Function
 
@@ -550,10 +547,7 @@ Namespace Data
             myCommand.Parameters.Add(parIDConfigFile)
 
             myConnection.Open()
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
 
         End Function
         ''' <summary>
@@ -576,10 +570,7 @@ Namespace Data
             myCommand.Parameters.Add(parConfig)
 
             myConnection.Open()
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
 
         End Function
 

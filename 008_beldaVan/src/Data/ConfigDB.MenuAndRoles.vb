@@ -196,8 +196,7 @@ Partial Public Class ConfigDB
             objCN.Open()
             ' CloseConnection ties the connection to the reader. It stays open until the caller
             ' closes the reader, so every caller must close it.
-            Dim objDR As SqlDataReader
-            objDR = ExecuteReaderOrClose(objCMD)
+            Dim objDR As SqlDataReader = ExecuteReaderOrClose(objCMD)
             Return (objDR)
 
         Catch exp As Exception
@@ -305,8 +304,7 @@ Partial Public Class ConfigDB
 
             objCN.Open()
             ' The returned reader owns the connection, and closing the reader is what releases it.
-            Dim objDR As SqlDataReader
-            objDR = ExecuteReaderOrClose(objCMD)
+            Dim objDR As SqlDataReader = ExecuteReaderOrClose(objCMD)
             Return (objDR)
 
         Catch exp As Exception

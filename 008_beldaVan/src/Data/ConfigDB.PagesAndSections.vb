@@ -98,9 +98,7 @@ Namespace Data
             objConnection.Open()
             ' CommandBehavior.CloseConnection ties the connection to the reader: the caller owns
             ' the returned reader and must close it to release the connection.
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(objCommand)
-            Return dr
+            Return ExecuteReaderOrClose(objCommand)
         End Function
 
         Public Function GetConfigPagesOBJ(ByVal ConfigID As Integer) As Transport.ConfigPages()

@@ -39,9 +39,7 @@ Partial Public Class ConfigDB
             ' Because of CloseConnection, the connection stays open after this method returns and
             ' closes only when the caller closes the returned reader. A caller that never closes
             ' the reader keeps the connection open.
-            Dim SqlR As SqlDataReader
-            SqlR = ExecuteReaderOrClose(SqlM)
-            Return SqlR
+            Return ExecuteReaderOrClose(SqlM)
 
         Catch Ex As Exception
             If ThrowErrors Then
@@ -159,9 +157,7 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' The returned reader owns the open connection, and closing it closes the connection
             ' too.
-            Dim SqlR As SqlDataReader
-            SqlR = ExecuteReaderOrClose(SqlM)
-            Return SqlR
+            Return ExecuteReaderOrClose(SqlM)
 
         Catch Ex As Exception
             If ThrowErrors Then
@@ -648,9 +644,7 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' The caller owns the returned reader, and closing it is the only thing that closes
             ' this connection.
-            Dim SqlR As SqlDataReader
-            SqlR = ExecuteReaderOrClose(SqlM)
-            Return SqlR
+            Return ExecuteReaderOrClose(SqlM)
 
         Catch Ex As Exception
             If ThrowErrors Then
@@ -760,9 +754,7 @@ Partial Public Class ConfigDB
             SqlC.Open()
             ' The connection stays open until the caller closes this reader, because of
             ' CloseConnection.
-            Dim SqlR As SqlDataReader
-            SqlR = ExecuteReaderOrClose(SqlM)
-            Return SqlR
+            Return ExecuteReaderOrClose(SqlM)
 
         Catch Ex As Exception
             If ThrowErrors Then

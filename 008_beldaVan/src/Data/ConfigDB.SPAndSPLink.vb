@@ -34,10 +34,7 @@ Namespace Data
 
             ' CloseConnection ties the connection's lifetime to the reader. A caller that drops
             ' the reader without closing it keeps the connection open.
-            Dim myDR As SqlDataReader
-            myDR = ExecuteReaderOrClose(myCommand)
-
-            Return myDR
+            Return ExecuteReaderOrClose(myCommand)
 
         End Function
 
@@ -448,10 +445,7 @@ Namespace Data
 
             myConnection.Open()
 
-            Dim myDR As SqlDataReader
-            myDR = ExecuteReaderOrClose(myCommand)
-
-            Return myDR
+            Return ExecuteReaderOrClose(myCommand)
         End Function
 
         ''' <summary>
@@ -535,10 +529,7 @@ Namespace Data
 
             myConnection.Open()
 
-            Dim myDR As SqlDataReader
-            myDR = ExecuteReaderOrClose(myCommand)
-
-            Return myDR
+            Return ExecuteReaderOrClose(myCommand)
         End Function
 
         ''' <summary>
@@ -557,10 +548,7 @@ Namespace Data
 
             myConnection.Open()
 
-            Dim myDR As SqlDataReader
-            myDR = ExecuteReaderOrClose(myCommand)
-
-            Return myDR
+            Return ExecuteReaderOrClose(myCommand)
         End Function
 
 

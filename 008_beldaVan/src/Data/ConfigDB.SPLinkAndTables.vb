@@ -115,9 +115,7 @@ Namespace Data
             ' set up command object for stored procedure
             objCmd.CommandType = CommandType.StoredProcedure
             objCN.Open()
-            Dim objDR As SqlDataReader
-            objDR = ExecuteReaderOrClose(objCmd)
-            Return objDR
+            Return ExecuteReaderOrClose(objCmd)
         End Function
 
         ''' <summary>
@@ -273,9 +271,7 @@ Namespace Data
             paramFlipOff.Value = Math.Abs(CInt(FlipOff))
             objCmd.Parameters.Add(paramFlipOff)
             objCN.Open()
-            Dim objDR As SqlDataReader
-            objDR = ExecuteReaderOrClose(objCmd)
-            Return objDR
+            Return ExecuteReaderOrClose(objCmd)
         End Function
 
         ''' <summary>
@@ -309,9 +305,7 @@ Namespace Data
             paramConfigTablesID.Value = ConfigTablesID
             objCmd.Parameters.Add(paramConfigTablesID)
             objCN.Open()
-            Dim objDR As SqlDataReader
-            objDR = ExecuteReaderOrClose(objCmd)
-            Return objDR
+            Return ExecuteReaderOrClose(objCmd)
         End Function
 
         ''' <summary>
@@ -326,9 +320,7 @@ Namespace Data
             paramIDConfigSPLink.Value = IDConfigSPLink
             objCmd.Parameters.Add(paramIDConfigSPLink)
             objCN.Open()
-            Dim objDR As SqlDataReader
-            objDR = ExecuteReaderOrClose(objCmd)
-            Return objDR
+            Return ExecuteReaderOrClose(objCmd)
         End Function
 
 
@@ -348,9 +340,7 @@ Namespace Data
             paramConfigID.Value = ConfigID
             objCmd.Parameters.Add(paramConfigID)
             objCN.Open()
-            Dim objDR As SqlDataReader
-            objDR = ExecuteReaderOrClose(objCmd)
-            Return objDR
+            Return ExecuteReaderOrClose(objCmd)
         End Function
 
         ''' <summary>
@@ -422,9 +412,7 @@ Namespace Data
             paramTablename.Value = Tablename
             objCmd.Parameters.Add(paramTablename)
             objCN.Open()
-            Dim objDR As SqlDataReader
-            objDR = ExecuteReaderOrClose(objCmd)
-            Return objDR
+            Return ExecuteReaderOrClose(objCmd)
         End Function
 
         Public Function GetConfigCompleteSPDS(ByVal ConfigID As Integer) As DataSet
@@ -524,8 +512,7 @@ Namespace Data
                 paramIDConfigTables.Value = IDConfigTables
                 objCmd.Parameters.Add(paramIDConfigTables)
                 objCN.Open()
-                Dim objDR As SqlDataReader
-                objDR = ExecuteReaderOrClose(objCmd)
+                Dim objDR As SqlDataReader = ExecuteReaderOrClose(objCmd)
                 If Not objDR Is Nothing Then
                     Try
                         If objDR.Read Then

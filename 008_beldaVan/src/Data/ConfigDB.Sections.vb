@@ -511,9 +511,7 @@ Namespace Data
             myCommand.Parameters.Add(paramConfigID)
 
             myConnection.Open()
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
         End Function
 
         ''' <summary>
@@ -531,9 +529,7 @@ Namespace Data
             myCommand.Parameters.Add(paramShowAll)
 
             myConnection.Open()
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
         End Function
 
         ''' <summary>

@@ -76,10 +76,7 @@ Namespace Data
 			cmd.Parameters.Add(param)
 
 			cn.Open()
-			Dim dr As SqlDataReader
-			dr = ExecuteReaderOrClose(cmd)
-
-			Return dr
+			Return ExecuteReaderOrClose(cmd)
 		End Function
 
 		Public Function GetSingleConfigByMaster(ByVal MasterConfigID As Integer, Optional ByVal PortalID As Integer = -1) As Integer
@@ -215,7 +212,7 @@ Namespace Data
 
 				' With no matching row the result stays Nothing.
 				Try
-					dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+					dr = ExecuteReaderOrClose(cmd)
 					If Not dr Is Nothing AndAlso dr.Read Then
 						objConfigSettings = New beldaVan.Transport.ConfigSettings()
 
@@ -236,7 +233,7 @@ Namespace Data
 					End If
 				Finally
 					' Because of CloseConnection, closing the reader also closes the connection.
-					If Not dr Is Nothing Then dr.Close() Else cn.Close()
+					If Not dr Is Nothing Then dr.Close()
 				End Try
 
 				Return objConfigSettings
@@ -546,10 +543,7 @@ Namespace Data
 			cmd.Parameters.Add(param)
 
 			cn.Open()
-			Dim dr As SqlDataReader
-			dr = ExecuteReaderOrClose(cmd)
-
-			Return dr
+			Return ExecuteReaderOrClose(cmd)
 		End Function
 
 		Public Function GetConfigSettingsOBJ(ByVal ConfigID As Integer) As beldaVan.Transport.ConfigSettings()
@@ -611,8 +605,7 @@ Namespace Data
 				cmd.Parameters.Add(param)
 
 				cn.Open()
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cmd)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cmd)
 
 				' As with GetSingleConfig, the caller must close the returned reader to release
 				' the connection.

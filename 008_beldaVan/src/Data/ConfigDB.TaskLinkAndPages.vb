@@ -229,10 +229,7 @@ ByVal IDConfigTaskLink As Integer, ByVal PortalID As Integer, ByVal ParentTaskID
 
             cn.Open()
 
-            Dim dr As SqlClient.SqlDataReader
-            dr = ExecuteReaderOrClose(cmd)
-
-            Return dr
+            Return ExecuteReaderOrClose(cmd)
 
         End Function
 
@@ -323,10 +320,7 @@ CType(drv("IDConfigTaskLink"), Integer), CType(drv("PortalID"), Integer), CType(
 
             cn.Open()
 
-            Dim dr As SqlClient.SqlDataReader
-            dr = ExecuteReaderOrClose(cmd)
-
-            Return dr
+            Return ExecuteReaderOrClose(cmd)
 
         End Function
 

@@ -552,7 +552,7 @@ Namespace Data
                 Dim dr As SqlClient.SqlDataReader = Nothing
 
                 Try
-                    dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+                    dr = ExecuteReaderOrClose(cm)
                     ' Only the first row is read. With no row, the function returns Nothing.
                     If Not dr Is Nothing AndAlso dr.Read Then
                         objConfig = New Transport.Config()
@@ -572,7 +572,7 @@ Namespace Data
 
                 Finally
                     ' Because of CloseConnection, closing the reader also closes the connection.
-                    If Not dr Is Nothing Then dr.Close() Else cn.Close()
+                    If Not dr Is Nothing Then dr.Close()
                 End Try
             Catch e As Exception
                 If ThrowErrors = True Then
@@ -935,13 +935,7 @@ Namespace Data
             cn.Open()
             ' The returned reader owns an open connection; the caller must close it to release
             ' that connection.
-            Try
-                Dim dr As SqlClient.SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(cm)
 
         End Function
         Public Function GetConfigOBJ(Optional ByVal PortalID As Integer = -1, Optional ByVal OnlyValue As Boolean = 0) As Transport.Config()

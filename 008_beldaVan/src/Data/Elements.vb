@@ -576,8 +576,7 @@ Namespace Data
                 ' With CommandBehavior.CloseConnection, the connection stays open until the caller
                 ' closes the reader, and closing the reader also closes the connection. The
                 ' connection is therefore closed here only if ExecuteReader fails.
-                Dim result As SqlDataReader
-                result = ExecuteReaderOrClose(myCommand)
+                Dim result As SqlDataReader = ExecuteReaderOrClose(myCommand)
                 ReturnVal = result
 
             Catch ex As Exception

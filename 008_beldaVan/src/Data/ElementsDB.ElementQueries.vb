@@ -184,13 +184,7 @@ Namespace Data
                 objConnection.Open()
                 ' CloseConnection ties the connection to the reader: closing or disposing the
                 ' reader is what closes this connection, so the caller owns that step.
-                Try
-                    Dim dataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                    Return dataReader
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                Return ExecuteReaderOrClose(objCommand)
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -319,13 +313,7 @@ Namespace Data
                 objConnection.Open()
                 ' The caller owns the returned reader and must close it to release the connection;
                 ' Nothing comes back when the command failed without raising.
-                Try
-                    Dim dataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                    Return dataReader
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                Return ExecuteReaderOrClose(objCommand)
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)
@@ -388,13 +376,7 @@ Namespace Data
                 objCommand.Parameters.Add(mySelectParam1)
 
                 objConnection.Open()
-                Try
-                    Dim dataReader As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                    Return dataReader
-                Catch
-                    objConnection.Close()
-                    Throw
-                End Try
+                Return ExecuteReaderOrClose(objCommand)
             Catch exc As Exception
                 If ThrowErrors Then
                     RaiseError(Me, exc)

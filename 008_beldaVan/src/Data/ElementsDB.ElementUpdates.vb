@@ -17,7 +17,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySkinsID(ByVal PortalID As Integer, ByVal SkinsID As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -44,7 +44,7 @@ Namespace Data
 
                 sqlConnection.Open()
                 ' The affected-row count returned by ExecuteNonQuery is discarded.
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 ' With ThrowErrors set, the exception goes to RaiseError on the base class.
@@ -57,7 +57,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -71,7 +70,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByFacesID(ByVal PortalID As Integer, ByVal FacesID As Integer) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -90,7 +89,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -100,7 +99,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -115,7 +113,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCHeader(ByVal PortalID As Integer, ByVal ElColHeader As String, ByVal ElColAHeader As Integer, ByVal ElColVHeader As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -146,7 +144,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -156,7 +154,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -170,7 +167,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCCenter(ByVal PortalID As Integer, ByVal ElColCenter As String, ByVal ElColACenter As Integer, ByVal ElColVCenter As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -201,7 +198,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -211,7 +208,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -224,7 +220,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCLeft(ByVal PortalID As Integer, ByVal ElColLeft As String, ByVal ElColALeft As Integer, ByVal ElColVLeft As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -255,7 +251,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -265,7 +261,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -278,7 +273,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCRight(ByVal PortalID As Integer, ByVal ElColRight As String, ByVal ElColARight As Integer, ByVal ElColVRight As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -309,7 +304,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -319,7 +314,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -333,7 +327,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsByCFooter(ByVal PortalID As Integer, ByVal ElColFooter As String, ByVal ElColAFooter As Integer, ByVal ElColVFooter As Integer, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -364,7 +358,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -374,7 +368,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -388,7 +381,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySHeader(ByVal PortalID As Integer, ByVal ElCSSHeader As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -417,7 +410,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -427,7 +420,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -441,7 +433,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySFooter(ByVal PortalID As Integer, ByVal ElCSSFooter As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -464,7 +456,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -474,7 +466,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -488,7 +479,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySLeft(ByVal PortalID As Integer, ByVal ElCSSLeft As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -511,7 +502,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -521,7 +512,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -535,7 +525,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySCenter(ByVal PortalID As Integer, ByVal ElCSSCenter As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -558,7 +548,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -568,7 +558,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -582,7 +571,7 @@ Namespace Data
         ''' </summary>
         Public Function UpdateElementsBySRight(ByVal PortalID As Integer, ByVal ElCSSRight As String, Optional ByVal FacesID As Integer = -2) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -605,7 +594,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramFacesID)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -615,7 +604,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 
@@ -631,7 +619,7 @@ Namespace Data
             ByVal IDSkins As Integer _
             ) As Boolean
 
-            Dim sqlCmd As SqlCommand = Nothing
+            Dim sqlCmd As SqlCommand
 
             Dim returncode As Boolean = True
 
@@ -646,7 +634,7 @@ Namespace Data
                 sqlCmd.Parameters.Add(paramIDSkins)
 
                 sqlConnection.Open()
-                sqlCmd.ExecuteNonQuery()
+                ExecuteNonQueryAndClose(sqlCmd)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -656,7 +644,6 @@ Namespace Data
                 End If
                 returncode = False
             Finally
-                If Not sqlCmd Is Nothing Then sqlCmd.Connection.Close()
 
             End Try
 

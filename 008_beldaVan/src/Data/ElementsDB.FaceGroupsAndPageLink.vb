@@ -228,9 +228,7 @@ Namespace Data
                 ocm.Parameters.Add(parameterShowAll)
 
                 ocn.Open()
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(ocm)
-                Return dr
+                Return ExecuteReaderOrClose(ocm)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -335,9 +333,7 @@ Namespace Data
                 ocm.Parameters.Add(parameterIDFaceGroups)
 
                 ocn.Open()
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(ocm)
-                Return dr
+                Return ExecuteReaderOrClose(ocm)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     Me.RaiseError(Me, ex)
@@ -428,7 +424,7 @@ Namespace Data
                 ocn.Open()
                 Dim dr As SqlDataReader = Nothing
                 Try
-                    dr = ocm.ExecuteReader(CommandBehavior.CloseConnection)
+                    dr = ExecuteReaderOrClose(ocm)
                     If Not dr Is Nothing Then
                         If dr.Read() Then
                             objReturn = New beldaVan.Transport.PageLink
@@ -444,8 +440,7 @@ Namespace Data
                     End If
                 Finally
                     ' Closing the reader also closes the connection because of CloseConnection.
-                    ' Without a reader (ExecuteReader failed) the connection is closed directly.
-                    If Not dr Is Nothing Then dr.Close() Else ocn.Close()
+                    If Not dr Is Nothing Then dr.Close()
                 End Try
             Catch ex As Exception
                 objReturn = Nothing

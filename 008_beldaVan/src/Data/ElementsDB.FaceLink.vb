@@ -28,7 +28,7 @@ Namespace Data
                 ' down also closes the connection.
                 Dim dtr As SqlClient.SqlDataReader = Nothing
                 Try
-                    dtr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                    dtr = ExecuteReaderOrClose(comm)
                     If Not dtr Is Nothing Then
                         ' Only the first row is read, and any further rows are ignored.
                         If dtr.Read Then
@@ -46,8 +46,7 @@ Namespace Data
                         End If
                     End If
                 Finally
-                    ' Without a reader (ExecuteReader failed) the connection is closed directly.
-                    If Not dtr Is Nothing Then dtr.Close() Else conn.Close()
+                    If Not dtr Is Nothing Then dtr.Close()
                 End Try
             Catch ex As Exception
                 objFaceLink = Nothing
@@ -343,9 +342,7 @@ Namespace Data
                 ' The open reader goes back to the caller, who must close it. Because of
                 ' CommandBehavior.CloseConnection, closing the reader also releases the
                 ' connection. On error the caller gets Nothing.
-                Dim dtr As SqlClient.SqlDataReader
-                dtr = ExecuteReaderOrClose(comm)
-                Return dtr
+                Return ExecuteReaderOrClose(comm)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -439,9 +436,7 @@ Namespace Data
                 conn.Open()
                 ' The caller owns this reader, as in GetFaceLinkSR, and closing it also closes the
                 ' connection.
-                Dim dtr As SqlClient.SqlDataReader
-                dtr = ExecuteReaderOrClose(comm)
-                Return dtr
+                Return ExecuteReaderOrClose(comm)
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -527,7 +522,7 @@ Namespace Data
                 conn.Open()
                 Dim dtr As SqlClient.SqlDataReader = Nothing
                 Try
-                    dtr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+                    dtr = ExecuteReaderOrClose(comm)
                     ' Same single-row rule as GetSingleFaceLinkOBJ: Nothing when there is no row or an
                     ' error was handled.
                     If Not dtr Is Nothing Then
@@ -550,8 +545,7 @@ Namespace Data
                         End If
                     End If
                 Finally
-                    ' Without a reader (ExecuteReader failed) the connection is closed directly.
-                    If Not dtr Is Nothing Then dtr.Close() Else conn.Close()
+                    If Not dtr Is Nothing Then dtr.Close()
                 End Try
             Catch ex As Exception
                 objFaceLayout = Nothing

@@ -436,14 +436,8 @@ Partial Public Class ElementsDB
 		myCommand.Parameters.Add(New SqlParameter("@IDModules", SqlDbType.Int))
 		myCommand.Parameters("@IDModules").Value = IDModules
 		myCommand.Parameters.Add(New SqlParameter("@FacesID", SqlDbType.Int, 4)).Direction = ParameterDirection.Output
-		Dim retValue As Integer
 		myConnection.Open()
-		Try
-			retValue = myCommand.ExecuteNonQuery
-			retValue.ToString()
-		Finally
-			myConnection.Close()
-		End Try
+		ExecuteNonQueryAndClose(myCommand)
 
 		If Not myCommand.Parameters("@FacesID").Value Is Nothing And Not myCommand.Parameters("@FacesID").Value Is System.DBNull.Value Then
 			Return CType(myCommand.Parameters("@FacesID").Value, Integer)
@@ -504,9 +498,7 @@ Partial Public Class ElementsDB
 
 
 		myConnection.Open()
-		Dim myReader As SqlDataReader
-		myReader = ExecuteReaderOrClose(myCommand)
-		Return myReader
+		Return ExecuteReaderOrClose(myCommand)
 	End Function
 
 
@@ -584,10 +576,7 @@ Partial Public Class ElementsDB
 		myCommand.Parameters.Add(parIDFaces)
 
 		myConnection.Open()
-		Dim myReader As SqlDataReader
-		myReader = ExecuteReaderOrClose(myCommand)
-
-		Return myReader
+		Return ExecuteReaderOrClose(myCommand)
 
 	End Function
 
@@ -607,10 +596,7 @@ Partial Public Class ElementsDB
 		myCommand.Parameters.Add(parIDFaces)
 
 		myConnection.Open()
-		Dim myReader As SqlDataReader
-		myReader = ExecuteReaderOrClose(myCommand)
-
-		Return myReader
+		Return ExecuteReaderOrClose(myCommand)
 
 	End Function
 

@@ -220,8 +220,7 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmd)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmd)
             Try
                 If Not dr Is Nothing Then
                     ' Without a row the function returns Nothing, so callers must check for Nothing.
@@ -753,8 +752,7 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmd)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmd)
             Try
                 If Not dr Is Nothing Then
                     ' Without a row the function returns Nothing, so callers must check for Nothing.

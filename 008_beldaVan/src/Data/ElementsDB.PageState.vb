@@ -184,13 +184,7 @@ Namespace Data
                 cmd.Parameters.Add(paramShowAll)
 
                 conn.Open()
-                Try
-                    Dim result As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                    GetPageStateSR = result
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                GetPageStateSR = ExecuteReaderOrClose(cmd)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -256,13 +250,7 @@ Namespace Data
                 cmd.Parameters.Add(paramIDPageState)
 
                 conn.Open()
-                Try
-                    Dim result As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                    GetSinglePageState = result
-                Catch
-                    conn.Close()
-                    Throw
-                End Try
+                GetSinglePageState = ExecuteReaderOrClose(cmd)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)

@@ -81,9 +81,7 @@ Namespace Data
                 conn.Open()
                 ' CloseConnection ties the connection to the reader. The caller must close the
                 ' returned reader, or the connection stays open.
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(cmd)
-                Return dr
+                Return ExecuteReaderOrClose(cmd)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -170,8 +168,7 @@ Namespace Data
 
                 conn.Open()
                 '   Execute Command
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(cmd)
+                Dim dr As SqlDataReader = ExecuteReaderOrClose(cmd)
                 '   Return Reader
                 Return dr
             Catch ex As Exception
@@ -273,8 +270,7 @@ Namespace Data
 
                 conn.Open()
                 '   Execute Command
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(cmd)
+                Dim dr As SqlDataReader = ExecuteReaderOrClose(cmd)
                 If dr Is Nothing Then
                     Return returnObject
                 End If
@@ -666,9 +662,7 @@ Namespace Data
                 cmd.CommandType = CommandType.StoredProcedure
                 conn.Open()
                 ' The caller owns the returned reader and must close it to release the connection.
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(cmd)
-                Return dr
+                Return ExecuteReaderOrClose(cmd)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -844,8 +838,7 @@ Namespace Data
 
                 conn.Open()
                 '   Execute Command
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(cmd)
+                Dim dr As SqlDataReader = ExecuteReaderOrClose(cmd)
                 '   Return Reader
                 Return dr
             Catch ex As Exception

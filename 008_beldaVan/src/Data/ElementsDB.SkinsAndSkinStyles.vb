@@ -244,9 +244,7 @@ Namespace Data
             paramShowAll.Value = Math.Abs(CInt(ShowAll))
             comm.Parameters.Add(paramShowAll)
             conn.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(comm)
-            Return dr
+            Return ExecuteReaderOrClose(comm)
         End Function
 
         ''' <summary>
@@ -283,9 +281,7 @@ Namespace Data
             paramIDSkins.Value = IDSkins
             comm.Parameters.Add(paramIDSkins)
             conn.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(comm)
-            Return dr
+            Return ExecuteReaderOrClose(comm)
         End Function
 #End Region
 

@@ -334,9 +334,7 @@ Partial Public Class ElementsDB
             sqlConnection.Open()
             ' CommandBehavior.CloseConnection ties the connection to the reader. The connection
             ' stays open until the caller closes the returned reader.
-            Dim drUserChains As SqlDataReader
-            drUserChains = ExecuteReaderOrClose(sqlCMD)
-            Return drUserChains
+            Return ExecuteReaderOrClose(sqlCMD)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -384,9 +382,7 @@ Partial Public Class ElementsDB
             sqlCMD.Parameters.Add(paramIDUserChains)
 
             sqlConnection.Open()
-            Dim drUserChains As SqlDataReader
-            drUserChains = ExecuteReaderOrClose(sqlCMD)
-            Return drUserChains
+            Return ExecuteReaderOrClose(sqlCMD)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -511,8 +507,7 @@ Partial Public Class ElementsDB
 
             sqlConnection.Open()
             ' With CloseConnection, closing this reader below also closes the connection.
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(sqlCMD)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(sqlCMD)
             If Not (dr Is Nothing) Then
 
                 Dim objPageState As PageState

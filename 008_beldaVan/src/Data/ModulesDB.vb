@@ -154,7 +154,6 @@ Public Class ModulesDB
                     objModuleDef.ReleaseVal = CType(GetSingleModuleDefReader("ReleaseVal"), Integer)
                 End If
             End If
-            If GetSingleModuleDefReader IsNot Nothing Then GetSingleModuleDefReader.Close()
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -621,9 +620,7 @@ Public Class ModulesDB
             param2.Value = Math.Abs(CInt(ShowAll))
             myCommand.Parameters.Add(param2)
             myConnection.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -669,9 +666,7 @@ Public Class ModulesDB
             param0.Value = IDModuleDef
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -689,9 +684,7 @@ Public Class ModulesDB
             param0.Value = mdGUID
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -727,9 +720,7 @@ Public Class ModulesDB
         param2.Value = Math.Abs(CInt(ShowAll))
         myCommand.Parameters.Add(param2)
         myConnection.Open()
-        Dim myReader As SqlDataReader
-        myReader = ExecuteReaderOrClose(myCommand)
-        Return myReader
+        Return ExecuteReaderOrClose(myCommand)
     End Function
     Public Function GetModuleDefByMasterSR(ByVal MasterDefID As Integer) As SqlDataReader
         Dim myConnection As New SqlConnection(ConnectionString)
@@ -739,9 +730,7 @@ Public Class ModulesDB
         param0.Value = MasterDefID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        Dim myReader As SqlDataReader
-        myReader = ExecuteReaderOrClose(myCommand)
-        Return myReader
+        Return ExecuteReaderOrClose(myCommand)
     End Function
     Public Function GetMasterDefByModuleID(ByVal ModuleID As Integer, Optional ByRef ModuleDefID As Integer = 0) As Integer
         Dim myConnection As New SqlConnection(ConnectionString)
@@ -910,9 +899,7 @@ Public Class ModulesDB
         param2.Value = Math.Abs(CInt(ShowAll))
         myCommand.Parameters.Add(param2)
         myConnection.Open()
-        Dim myReader As SqlDataReader
-        myReader = ExecuteReaderOrClose(myCommand)
-        Return myReader
+        Return ExecuteReaderOrClose(myCommand)
     End Function
     Public Sub SetModuleView(ByVal moduleId As Integer, ByVal ElementID As Integer)
         Dim myConnection As New SqlConnection(ConnectionString)
@@ -999,9 +986,7 @@ Public Class ModulesDB
         param0.Value = FacesID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        Dim myReader As SqlDataReader
-        myReader = ExecuteReaderOrClose(myCommand)
-        Return myReader
+        Return ExecuteReaderOrClose(myCommand)
     End Function
     Public Function GetModulesByFacesIDDS(ByVal FacesID As Integer) As DataSet
         Try
@@ -1062,9 +1047,7 @@ Public Class ModulesDB
         param0.Value = ElementID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        Dim myReader As SqlDataReader
-        myReader = ExecuteReaderOrClose(myCommand)
-        Return myReader
+        Return ExecuteReaderOrClose(myCommand)
     End Function
     Public Function GetModulesByDefIDDS(ByVal ModuleDefID As Integer) As DataSet
         Dim myConnection As New SqlConnection(ConnectionString)
@@ -1087,9 +1070,7 @@ Public Class ModulesDB
         param0.Value = ModuleDefID
         myCommand.Parameters.Add(param0)
         myConnection.Open()
-        Dim myReader As SqlDataReader
-        myReader = ExecuteReaderOrClose(myCommand)
-        Return myReader
+        Return ExecuteReaderOrClose(myCommand)
     End Function
     Public Sub UpdateModuleOrder(ByVal ModuleId As Integer, ByVal ModuleOrder As Integer, ByVal pane As String)
         Dim myConnection As New SqlConnection(ConnectionString)
@@ -1222,7 +1203,6 @@ Public Class ModulesDB
                     objModules.ModuleVAlign = CType(GetSingleModulesReader("ModuleVAlign"), Integer)
                 End If
             End If
-            If GetSingleModulesReader IsNot Nothing Then GetSingleModulesReader.Close()
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1735,9 +1715,7 @@ Public Class ModulesDB
             param0.Value = ConfigID
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1777,9 +1755,7 @@ Public Class ModulesDB
             param0.Value = IDModules
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -1799,9 +1775,7 @@ Public Class ModulesDB
         param1.Value = PortalID
         myCommand.Parameters.Add(param1)
         myConnection.Open()
-        Dim myReader As SqlDataReader
-        myReader = ExecuteReaderOrClose(myCommand)
-        Return myReader
+        Return ExecuteReaderOrClose(myCommand)
     End Function
     Public Function VerifyRequiredModule(ByVal requiredModule As Integer, ByVal ElementsID As Integer) As Boolean
         Dim thereader As SqlClient.SqlDataReader
@@ -1914,7 +1888,6 @@ Public Class ModulesDB
                     retPortalID = -1
                     retVal = ""
                 End If
-                thereader.Close()
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -2001,7 +1974,6 @@ Public Class ModulesDB
                     objModuleLink.ModuleListID = CType(GetSingleModuleLinkReader("ModuleListID"), Integer)
                 End If
             End If
-            If GetSingleModuleLinkReader IsNot Nothing Then GetSingleModuleLinkReader.Close()
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2273,9 +2245,7 @@ Public Class ModulesDB
             Dim myCommand As New SqlCommand("lgk_GetModuleLink", myConnection)
             myCommand.CommandType = CommandType.StoredProcedure
             myConnection.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2312,9 +2282,7 @@ Public Class ModulesDB
             param0.Value = IDModuleLink
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2400,7 +2368,6 @@ Public Class ModulesDB
                     objModuleList.igFilter = CType(GetSingleModuleListReader("igFilter"), Integer)
                 End If
             End If
-            If GetSingleModuleListReader IsNot Nothing Then GetSingleModuleListReader.Close()
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2741,9 +2708,7 @@ Public Class ModulesDB
             param0.Value = PortalID
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -2783,9 +2748,7 @@ Public Class ModulesDB
             param0.Value = IDModuleList
             myCommand.Parameters.Add(param0)
             myConnection.Open()
-            Dim myReader As SqlDataReader
-            myReader = ExecuteReaderOrClose(myCommand)
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)

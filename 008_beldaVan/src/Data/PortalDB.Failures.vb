@@ -516,14 +516,7 @@ Namespace Data
                 myCommand.Parameters.Add(paramIDFailures)
 
                 myConnection.Open()
-                Try
-                    Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-
-                    Return dr
-                Catch
-                    myConnection.Close()
-                    Throw
-                End Try
+                Return ExecuteReaderOrClose(myCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)

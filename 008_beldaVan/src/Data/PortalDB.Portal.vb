@@ -405,10 +405,7 @@ Partial Public Class PortalDB
             ' The reader is opened with CommandBehavior.CloseConnection, so the connection stays
             ' open until the caller closes the reader. The caller owns the reader and must close
             ' it.
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
 
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
@@ -463,10 +460,7 @@ Partial Public Class PortalDB
 
             myConnection.Open()
 
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
-
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
 
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)

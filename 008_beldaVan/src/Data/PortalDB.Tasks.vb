@@ -306,7 +306,6 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            'clean up
             ExecuteNonQueryAndClose(myCommand)
 
             ' The output parameter is filled by lgk_AddTasks only after ExecuteNonQuery; CInt
@@ -442,7 +441,6 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            'clean up
             ExecuteNonQueryAndClose(myCommand)
 
         Catch e As Exception
@@ -495,7 +493,6 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            'clean up
             ExecuteNonQueryAndClose(myCommand)
 
             ' The procedure reports the release value after the flip; 0 is also returned on
@@ -551,7 +548,6 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            'clean up
             ExecuteNonQueryAndClose(myCommand)
 
             ' Returns the ID the procedure assigned to the copy; on failure Return Nothing gives
@@ -603,8 +599,7 @@ Partial Public Class PortalDB
             myConnection.Open()
             ' CloseConnection ties the connection to the reader: the caller must close the reader,
             ' or the connection stays open.
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
+            Dim result As SqlDataReader = ExecuteReaderOrClose(myCommand)
 
             'Return DataReader
             Return result
@@ -701,8 +696,7 @@ Partial Public Class PortalDB
             myConnection.Open()
             ' As in GetTasksSR, the caller owns the reader and closing it also closes the
             ' connection.
-            Dim result As SqlDataReader
-            result = ExecuteReaderOrClose(myCommand)
+            Dim result As SqlDataReader = ExecuteReaderOrClose(myCommand)
 
             'Return DataReader
             Return result
@@ -753,7 +747,6 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            'clean up
             ExecuteNonQueryAndClose(myCommand)
 
         Catch e As Exception
@@ -854,8 +847,7 @@ Partial Public Class PortalDB
 
             'Execute the query
             myConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(myCommand)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(myCommand)
 
             Dim returnValue As TaskState
             Try

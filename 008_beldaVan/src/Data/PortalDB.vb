@@ -176,12 +176,7 @@ Namespace Data
                 End With
                 ' Execute the command
                 myConnection.Open()
-                Try
-                    Dim result As Integer = myCommand.ExecuteNonQuery()
-                    result.ToString()
-                Finally
-                    myConnection.Close()
-                End Try
+                ExecuteNonQueryAndClose(myCommand)
                 ' An output parameter that the procedure never assigns comes back as DBNull.
                 ' CDBNull maps it to a string, so a null or empty title becomes "Unknown".
                 If Not myCommand.Parameters("@Title").Value Is Nothing AndAlso CDBNull(myCommand.Parameters("@Title").Value, DBDataTypes.DBString) <> "" Then

@@ -75,7 +75,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -145,7 +144,7 @@ Namespace Data
 
 				Try
 					' Because of CloseConnection, closing the reader below also closes objCN.
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					dr = ExecuteReaderOrClose(cm)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -164,7 +163,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+					If Not dr Is Nothing Then dr.Close()
 				End Try
 
 			Catch ex As Exception
@@ -360,7 +359,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				' Output values are filled in only after ExecuteNonQuery returns, so this read
@@ -422,7 +420,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -461,7 +458,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				' Read after ExecuteNonQuery, once the output value has arrived. A NULL here fails
@@ -500,7 +496,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -533,8 +528,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -600,8 +594,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -637,7 +630,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -704,7 +696,7 @@ Namespace Data
 
 				Try
 					' Closing this reader below also closes objCN, because of CloseConnection.
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					dr = ExecuteReaderOrClose(cm)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -723,7 +715,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+					If Not dr Is Nothing Then dr.Close()
 				End Try
 
 			Catch ex As Exception
@@ -900,7 +892,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				' Valid only after ExecuteNonQuery. A NULL output fails the Integer conversion and
@@ -960,7 +951,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -999,7 +989,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
@@ -1036,7 +1025,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -1069,8 +1057,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -1136,8 +1123,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -1238,7 +1224,7 @@ Namespace Data
 
 				Try
 					' CloseConnection: closing dr below closes the connection as well.
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					dr = ExecuteReaderOrClose(cm)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -1255,7 +1241,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+					If Not dr Is Nothing Then dr.Close()
 				End Try
 
 			Catch ex As Exception
@@ -1429,7 +1415,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				' Read after the command has run; until then the output parameter holds no value.
@@ -1488,7 +1473,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -1526,7 +1510,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
@@ -1563,7 +1546,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -1595,8 +1577,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -1660,8 +1641,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -1696,7 +1676,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -1762,7 +1741,7 @@ Namespace Data
 				objCN.Open()
 
 				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					dr = ExecuteReaderOrClose(cm)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -1779,7 +1758,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+					If Not dr Is Nothing Then dr.Close()
 				End Try
 
 			Catch ex As Exception
@@ -1947,7 +1926,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				' A NULL output fails the Integer conversion, which gives 0.
@@ -2005,7 +1983,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -2043,7 +2020,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
@@ -2080,7 +2056,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -2112,8 +2087,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -2174,8 +2148,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -2210,7 +2183,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -2275,7 +2247,7 @@ Namespace Data
 
 				Try
 					' Closing this reader closes the connection too, because of CloseConnection.
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					dr = ExecuteReaderOrClose(cm)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -2291,7 +2263,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+					If Not dr Is Nothing Then dr.Close()
 				End Try
 
 			Catch ex As Exception
@@ -2456,7 +2428,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -2508,7 +2479,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -2546,7 +2516,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
@@ -2583,7 +2552,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -2616,8 +2584,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -2675,8 +2642,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -2711,7 +2677,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -2777,7 +2742,7 @@ Namespace Data
 				objCN.Open()
 
 				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					dr = ExecuteReaderOrClose(cm)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -2808,7 +2773,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+					If Not dr Is Nothing Then dr.Close()
 				End Try
 
 			Catch ex As Exception
@@ -3051,7 +3016,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				' A NULL output fails the Integer conversion, and the catch returns 0.
@@ -3162,7 +3126,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -3200,7 +3163,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
@@ -3237,7 +3199,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -3273,8 +3234,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -3338,8 +3298,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -3374,7 +3333,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -3438,7 +3396,7 @@ Namespace Data
 				objCN.Open()
 
 				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					dr = ExecuteReaderOrClose(cm)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -3458,7 +3416,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+					If Not dr Is Nothing Then dr.Close()
 				End Try
 
 			Catch ex As Exception
@@ -3640,7 +3598,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -3709,7 +3666,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -3747,7 +3703,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
@@ -3784,7 +3739,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -3816,8 +3770,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -3875,8 +3828,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 
@@ -3911,7 +3863,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -3975,7 +3926,7 @@ Namespace Data
 				objCN.Open()
 
 				Try
-					dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+					dr = ExecuteReaderOrClose(cm)
 					If Not dr Is Nothing Then
 						If dr.Read Then
 
@@ -3993,7 +3944,7 @@ Namespace Data
 					End If
 
 				Finally
-					If Not dr Is Nothing Then dr.Close() Else objCN.Close()
+					If Not dr Is Nothing Then dr.Close()
 				End Try
 
 			Catch ex As Exception
@@ -4160,7 +4111,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -4220,7 +4170,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 			Catch ex As Exception
@@ -4258,7 +4207,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Rel = pRelease.Value
@@ -4295,7 +4243,6 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' execute the data command
-				' close the data connection
 				ExecuteNonQueryAndClose(cm)
 
 				Id = pID.Value
@@ -4327,8 +4274,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return dr
 
@@ -4390,8 +4336,7 @@ Namespace Data
 				' open the connection
 				objCN.Open()
 				' obtain a data reader
-				Dim dr As SqlDataReader
-				dr = ExecuteReaderOrClose(cm)
+				Dim dr As SqlDataReader = ExecuteReaderOrClose(cm)
 				' return reader
 				Return (dr)
 

@@ -106,10 +106,7 @@ Namespace Data
             ' below if ExecuteReader fails.
             ' The caller owns the reader and must close it. The @UsersCount output value can be
             ' read only after the reader has been closed, not while rows are still being read.
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(objCommand)
-
-            Return dr
+            Return ExecuteReaderOrClose(objCommand)
         End Function
 #End Region
 
@@ -500,9 +497,7 @@ Namespace Data
             objCommand.Parameters.Add(s_ShowAll)
 
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(objCommand)
-            Return dr
+            Return ExecuteReaderOrClose(objCommand)
         End Function
 
         ''' <summary>
@@ -545,9 +540,7 @@ Namespace Data
             objCommand.Parameters.Add(s_IDPageHistory)
 
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(objCommand)
-            Return dr
+            Return ExecuteReaderOrClose(objCommand)
         End Function
 
         ''' <summary>
@@ -1059,9 +1052,7 @@ Namespace Data
             objCommand.Parameters.Add(s_ElementsID)
 
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(objCommand)
-            Return dr
+            Return ExecuteReaderOrClose(objCommand)
         End Function
 
         Public Function GetPageCountsDS(ByVal ElementsID As Integer) As System.Data.DataSet
@@ -1091,9 +1082,7 @@ Namespace Data
             objCommand.Parameters.Add(s_IDPageCounts)
 
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(objCommand)
-            Return dr
+            Return ExecuteReaderOrClose(objCommand)
         End Function
 
 #End Region
@@ -1478,9 +1467,7 @@ Namespace Data
             objCommand.Parameters.Add(s_ItemID)
 
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(objCommand)
-            Return dr
+            Return ExecuteReaderOrClose(objCommand)
         End Function
 
         Public Function GetSectionCountsDS(ByVal SectionID As Integer, Optional ByVal ItemID As Integer = -1) As System.Data.DataSet
@@ -1512,9 +1499,7 @@ Namespace Data
             objCommand.Parameters.Add(s_IDSectionCounts)
 
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(objCommand)
-            Return dr
+            Return ExecuteReaderOrClose(objCommand)
         End Function
 
 #End Region
@@ -1891,9 +1876,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_ShowAll)
 
                 objConnection.Open()
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(objCommand)
-                Return dr
+                Return ExecuteReaderOrClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
@@ -1952,9 +1935,7 @@ Namespace Data
                 objCommand.Parameters.Add(s_IDSectionIgnore)
 
                 objConnection.Open()
-                Dim dr As SqlDataReader
-                dr = ExecuteReaderOrClose(objCommand)
-                Return dr
+                Return ExecuteReaderOrClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)

@@ -107,11 +107,7 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramRemember)
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery().ToString()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
             If Not paramRemember.Value Is Nothing And paramRemember.Value IsNot System.DBNull.Value Then
                 UsersID = paramUsersID.Value
@@ -169,11 +165,7 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPassword)
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery().ToString()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
             If Not paramPassword.Value Is Nothing And paramPassword.Value IsNot System.DBNull.Value Then
                 Dim enc As Encoding = New UTF8Encoding
@@ -222,11 +214,7 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPassword)
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery().ToString()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
             If Not paramPassword.Value Is Nothing And paramPassword.Value IsNot System.DBNull.Value Then
                 Dim enc As Encoding = New UTF8Encoding
@@ -271,11 +259,7 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPhotoURL)
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery().ToString()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
             If Not paramPhotoURL.Value Is Nothing And paramPhotoURL.Value IsNot System.DBNull.Value Then
                 strReturnUserPhotoImage = paramPhotoURL.Value
@@ -323,11 +307,7 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramPhotoURL)
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery().ToString()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
             If Not paramPhotoURL.Value Is Nothing And paramPhotoURL.Value IsNot System.DBNull.Value Then
                 strGetUserHomepage = paramPhotoURL.Value
@@ -655,11 +635,7 @@ Partial Public Class UsersDB
             sqlCmd.Parameters.Add(paramSignature)
 
             sqlConn.Open()
-            Try
-                sqlCmd.ExecuteNonQuery().ToString()
-            Finally
-                sqlConn.Close()
-            End Try
+            ExecuteNonQueryAndClose(sqlCmd)
 
             If Not paramSignature.Value Is Nothing And paramSignature.Value IsNot System.DBNull.Value Then
                 Return CType(paramSignature.Value, String)

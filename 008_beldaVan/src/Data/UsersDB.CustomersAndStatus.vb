@@ -149,7 +149,6 @@ Partial Public Class UsersDB
         ' checks if user is approved
         Dim lgkConnection As New SqlConnection(ConnectionString)
         Dim lgkCommand As New SqlCommand("lgk_IsUserApproved", lgkConnection)
-        Dim rowsAffected As Integer
 
         With lgkCommand
             .CommandType = CommandType.StoredProcedure
@@ -164,14 +163,9 @@ Partial Public Class UsersDB
         End With
 
         lgkConnection.Open()
-        Try
-            rowsAffected = lgkCommand.ExecuteNonQuery()
-            rowsAffected.ToString()
-        Finally
-            ' Output parameters are already filled once ExecuteNonQuery returns, so they can be read
-            ' after the connection is closed.
-            lgkConnection.Close()
-        End Try
+        ' Output parameters are already filled once ExecuteNonQuery returns, so they can be read
+        ' after the connection is closed.
+        ExecuteNonQueryAndClose(lgkCommand)
 
         If Not lgkCommand.Parameters("@Approved").Value Is Nothing Then
             ' Only a positive @Approved counts as approved. Zero and negative values return False.

@@ -253,10 +253,7 @@ Partial Public Class UsersDB
         ' CommandBehavior.CloseConnection ties the connection's life to the reader. The caller
         ' must close the returned reader, or the connection stays open. This method closes it
         ' itself only when the reader cannot be created.
-        Dim result As SqlDataReader
-        result = ExecuteReaderOrClose(myCommand)
-
-        Return result
+        Return ExecuteReaderOrClose(myCommand)
     End Function
 
     ''' <summary>
@@ -364,10 +361,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Dim result As SqlDataReader
-        result = ExecuteReaderOrClose(myCommand)
-
-        Return result
+        Return ExecuteReaderOrClose(myCommand)
 
     End Function
 
@@ -399,10 +393,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Dim result As SqlDataReader
-        result = ExecuteReaderOrClose(myCommand)
-
-        Return result
+        Return ExecuteReaderOrClose(myCommand)
 
     End Function
 
@@ -431,11 +422,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery().ToString()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
     End Function
 
@@ -469,11 +456,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery().ToString()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
     End Sub
 
@@ -493,11 +476,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery().ToString()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
     End Sub
 
@@ -520,10 +499,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Dim result As SqlDataReader
-        result = ExecuteReaderOrClose(myCommand)
-
-        Return result
+        Return ExecuteReaderOrClose(myCommand)
 
     End Function
 
@@ -554,10 +530,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Dim result As SqlDataReader
-        result = ExecuteReaderOrClose(myCommand)
-
-        Return result
+        Return ExecuteReaderOrClose(myCommand)
 
     End Function
 
@@ -596,11 +569,7 @@ Partial Public Class UsersDB
         myCommand.Parameters.Add(myParam)
 
         myConnection.Open()
-        Try
-            myCommand.ExecuteNonQuery().ToString()
-        Finally
-            myConnection.Close()
-        End Try
+        ExecuteNonQueryAndClose(myCommand)
 
         ' The ByRef counts are assigned only when an output value is present. Otherwise the
         ' caller's own values are kept, so callers should initialise them.
@@ -637,13 +606,7 @@ Partial Public Class UsersDB
         'Open Connection
         oConn.Open()
         'Execute Command
-        Dim intReturnValue As Integer
-        Try
-            intReturnValue = oCmd.ExecuteNonQuery
-            intReturnValue.ToString()
-        Finally
-            oConn.Close()
-        End Try
+        ExecuteNonQueryAndClose(oCmd)
 
         ' A missing or DBNull name is turned into "" through CDBNull. After this, Username is
         ' always a string, never Nothing.
@@ -686,13 +649,7 @@ Partial Public Class UsersDB
         'Open Connection
         oConn.Open()
         'Execute Command
-        Dim intReturnValue As Integer
-        Try
-            intReturnValue = oCmd.ExecuteNonQuery
-            intReturnValue.ToString()
-        Finally
-            oConn.Close()
-        End Try
+        ExecuteNonQueryAndClose(oCmd)
 
         ' An empty or DBNull name returns "", so callers cannot tell an unknown user from a user
         ' with no name.
@@ -720,13 +677,7 @@ Partial Public Class UsersDB
         'Open Connection
         oConn.Open()
         'Execute Command
-        Dim intReturnValue As Integer
-        Try
-            intReturnValue = oCmd.ExecuteNonQuery
-            intReturnValue.ToString()
-        Finally
-            oConn.Close()
-        End Try
+        ExecuteNonQueryAndClose(oCmd)
 
         'If Email exists, set the email
         If Not oCmd.Parameters("@TheEmail").Value Is Nothing AndAlso Not CDBNull(oCmd.Parameters("@TheEmail").Value, PriteLix.Support.DBConvertNulls.DBDataTypes.DBString) = "" Then

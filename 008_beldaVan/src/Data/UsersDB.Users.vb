@@ -293,14 +293,7 @@ Partial Public Class UsersDB
             cn.Open()
             ' CloseConnection ties the connection to the reader, so the caller must close the
             ' reader to release the connection.
-            Try
-                Dim sr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
-
-                Return sr
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(cm)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -434,14 +427,7 @@ Partial Public Class UsersDB
             ' Execute the Query
             cn.Open()
             ' The caller must close the reader; that is what closes the connection here.
-            Try
-                Dim sr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
-
-                Return sr
-            Catch
-                cn.Close()
-                Throw
-            End Try
+            Return ExecuteReaderOrClose(cm)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -541,14 +527,7 @@ Partial Public Class UsersDB
         ' Execute the Query
         cn.Open()
         ' Once the reader is returned, the connection closes only when the caller closes it.
-        Try
-            Dim sr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
-
-            Return sr
-        Catch
-            cn.Close()
-            Throw
-        End Try
+        Return ExecuteReaderOrClose(cm)
 
     End Function
 
@@ -664,12 +643,7 @@ Partial Public Class UsersDB
         End With
 
         cn.Open()
-        Try
-            Dim i As Integer = cm.ExecuteNonQuery
-            i.ToString()
-        Finally
-            cn.Close()
-        End Try
+        ExecuteNonQueryAndClose(cm)
 
         ' Both tests always run because And does not short-circuit. This is harmless here, since
         ' Is comparisons cannot throw.

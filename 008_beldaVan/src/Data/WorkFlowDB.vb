@@ -566,8 +566,7 @@ Namespace Data
             objConnection.Open()
             ' CloseConnection passes responsibility for the connection to whoever closes this
             ' reader.
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGet)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -639,8 +638,7 @@ Namespace Data
             'Execute reader
             objConnection.Open()
             ' SingleRow is not set, so every row the procedure returns can be read.
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGet)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -1136,8 +1134,7 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGet)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -1204,8 +1201,7 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGet)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -1710,8 +1706,7 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGet)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -1779,8 +1774,7 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGet)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -2396,8 +2390,7 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGet)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
@@ -2465,8 +2458,7 @@ Namespace Data
 
             'Execute reader
             objConnection.Open()
-            Dim dr As SqlDataReader
-            dr = ExecuteReaderOrClose(cmdGet)
+            Dim dr As SqlDataReader = ExecuteReaderOrClose(cmdGet)
 
             'Return Results
             Return dr
