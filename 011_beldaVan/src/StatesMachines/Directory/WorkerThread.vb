@@ -231,7 +231,7 @@ Public Class WorkerThread
 
             Return BuildXPath(xmlNode.ParentNode) & "/" & xmlNode.Name & "[@name=" & XPathLiteral(xmlNode.GetAttribute("name")) & "]"
         Else
-            Return "/" & xmlNode.Name & "[@name=" & XPathLiteral(xmlNode.GetAttribute("name")) & "]"
+            Return "/*/" & xmlNode.Name & "[@name=" & XPathLiteral(xmlNode.GetAttribute("name")) & "]"
         End If
     End Function
 
@@ -249,7 +249,7 @@ Public Class WorkerThread
             path = path.Replace("\", "/").ToLower
             If path.StartsWith("/") Then path = path.Substring(1)
 
-            BuildXPath = "/"
+            BuildXPath = "/*/"
             If path.IndexOfAny("/") > -1 Then
                 Dim temp() As String = path.Split("/")
                 Dim pos As Integer = 0
@@ -367,13 +367,12 @@ Public Class WorkerThread
             Dim aDirInfo As New DirectoryInfo(curPath)
             Dim aMD5 As New MD5CryptoServiceProvider
             If Not aDirInfo Is Nothing Then
-                ' The XPath already starts with "/", so the "/*" added below makes it a path
-                ' from the document element.
+                ' The XPath starts with "/*", so it is a path from the document element.
                 Dim xpath As String = BuildXPath(curPath.ToLower, basePath, True)
 
                 Dim newDirNode As XmlElement
                 If xpath.Length > 0 Then
-                    newDirNode = xmlDoc.SelectSingleNode("/*" & xpath)
+                    newDirNode = xmlDoc.SelectSingleNode(xpath)
                     If newDirNode Is Nothing Then
                         newDirNode = xmlDoc.CreateElement("Directory")
                         newDirNode.SetAttribute("path", aDirInfo.FullName.ToLower)
@@ -420,7 +419,7 @@ Public Class WorkerThread
 
                 For Each aFileInfo As FileInfo In aDirInfo.GetFiles
                     Dim newNode As XmlElement = Nothing
-                    newNode = xmlDoc.SelectSingleNode("/*" & BuildXPath(aFileInfo.FullName.ToLower, basePath, False))
+                    newNode = xmlDoc.SelectSingleNode(BuildXPath(aFileInfo.FullName.ToLower, basePath, False))
                     If newNode Is Nothing Then
                         newNode = xmlDoc.CreateElement("File")
                         newNode.SetAttribute("name", aFileInfo.Name.ToLower)
@@ -611,7 +610,7 @@ Public Class WorkerThread
             If xpath.Length = 0 Then
                 Machine.CurrentNode = xmlDoc.DocumentElement
             Else
-                Machine.CurrentNode = xmlDoc.SelectSingleNode("/*" & xpath)
+                Machine.CurrentNode = xmlDoc.SelectSingleNode(xpath)
             End If
 
             If Machine.CurrentNode Is Nothing Then Return aDS
@@ -882,7 +881,7 @@ Public Class WorkerThread
             If xpath.Length = 0 Then
                 Machine.CurrentNode = xmlDoc.DocumentElement
             Else
-                Machine.CurrentNode = xmlDoc.SelectSingleNode("/*" & xpath)
+                Machine.CurrentNode = xmlDoc.SelectSingleNode(xpath)
             End If
 
             If Not Machine.CurrentNode Is Nothing Then
@@ -1042,7 +1041,7 @@ Public Class WorkerThread
 
                 If CStr(aDRV("xpath")).Length > 0 Then
                     Try
-                        Machine.CurrentNode = Machine.xmlDirectory.SelectSingleNode("/*" & CStr(aDRV("xpath")).Replace("\", "/"))
+                        Machine.CurrentNode = Machine.xmlDirectory.SelectSingleNode(CStr(aDRV("xpath")).Replace("\", "/"))
                         If Not Machine.CurrentNode Is Nothing Then
                             ' Removing queue means ScanQueue picks the item again only after it is
                             ' selected anew.
@@ -1236,7 +1235,7 @@ TheEnd:
 
                 'update the row status on the server side and auto clear/uncheck if selected..
                 If CStr(aDR("xpath")).Length > 0 Then
-                    Machine.CurrentNode = Machine.xmlDirectory.SelectSingleNode("/*" & aDR("xpath"))
+                    Machine.CurrentNode = Machine.xmlDirectory.SelectSingleNode(aDR("xpath"))
                     If Not Machine.CurrentNode Is Nothing Then
                         ' Only a completed row (status 2) resets the node's status to 0. A failed
                         ' row leaves the compared status, so the item still shows as out of step.

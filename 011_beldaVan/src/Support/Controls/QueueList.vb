@@ -389,12 +389,11 @@ any:
                                 ' row is still selected.
                                 If CStr(theRow.Cells("xpath").Value).Length > 0 Then
                                     Try
-                                        ' The row stores its path below the document element. It
-                                        ' is turned into an absolute XPath, so "/a/b" becomes
-                                        ' "/*/a/b".
+                                        ' The row stores its XPath from the document element,
+                                        ' e.g. "/*/a/b".
                                         ' Dropping the "queue" attribute takes the node out of the
                                         ' queue in the directory XML.
-                                        _DirectorySM.CurrentNode = _DirectorySM.xmlDirectory.SelectSingleNode("/*" & CType(theRow.Cells("xpath").Value, String).Replace("\", "/"))
+                                        _DirectorySM.CurrentNode = _DirectorySM.xmlDirectory.SelectSingleNode(CType(theRow.Cells("xpath").Value, String).Replace("\", "/"))
                                         If _DirectorySM.CurrentNode IsNot Nothing Then
                                             _DirectorySM.CurrentNode.RemoveAttribute("queue")
                                             _DirectorySM.CurrentNode = Nothing
