@@ -7,14 +7,6 @@ Imports Xunit
 ''' <summary>ActivateData called without its optional argument, as the interface allows.</summary>
 Public Class ActivateDataTests
 
-    Private Shared Function NewHub() As Hub
-        Dim settings As New AppSettings()
-        settings.setConfigFile(Core.Support.ConfigFileTypes.UserPreferences, False, Path.Combine(Path.GetTempPath(), "t011-" & Guid.NewGuid().ToString("N") & ".config"))
-        Dim hub As New Hub()
-        hub.Settings = settings
-        Return hub
-    End Function
-
     <Fact>
     Public Sub PreferenceManagerActivatedWithoutArgumentsOpensItsAboutPage()
         Dim hub As Hub = NewHub()

@@ -14,12 +14,6 @@ Imports Xunit
 ''' </summary>
 Public Class DirectoryMergeTests
 
-    Private Shared Function Temp() As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "t011-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     Private Shared Function Md5Of(ByVal text As String) As String
         Using md5 As New MD5CryptoServiceProvider()
             Return Convert.ToBase64String(md5.ComputeHash(System.Text.Encoding.UTF8.GetBytes(text)))
@@ -128,14 +122,7 @@ Public Class DirectoryMergeTests
         Dim m As StatesMachines.Users.UsersStateMachine = DirectCast(FormatterServices.GetUninitializedObject(GetType(StatesMachines.Users.UsersStateMachine)), StatesMachines.Users.UsersStateMachine)
         m.aWorkerThread = New StatesMachines.Users.WorkerThread(m)
         m.CurrentOperation = StatesMachines.Users.CurrentTask.LoadUsers
-        Dim initial As State = Nothing
-        For Each a As ContainsStateAttribute In m.GetType().GetCustomAttributes(GetType(ContainsStateAttribute), False)
-            Dim kind As Integer = 0
-            Dim s As State = a.LoadStateObject(kind, m)
-            If kind = 1 Then initial = s
-        Next
-
-        initial.MessageReceived(True, Nothing)
+        States(m)(1).MessageReceived(True, Nothing)
     End Sub
 
 End Class

@@ -10,10 +10,8 @@ Public Class PanelTests
 
     <Fact>
     Public Sub ConfigManagerShowsTheSelectedSettingInItsPropertyPanel()
-        Dim settings As New AppSettings()
-        settings.setConfigFile(Core.Support.ConfigFileTypes.UserPreferences, False, Path.Combine(Path.GetTempPath(), "t011-" & Guid.NewGuid().ToString("N") & ".config"))
-        Dim hub As New Hub()
-        hub.Settings = settings
+        Dim hub As Hub = NewHub()
+        Dim settings As AppSettings = hub.Settings
         Dim ds As New DataSet()
         Dim dt As DataTable = ds.Tables.Add("ConfigSettings")
         For Each column As String In New String() {"IDConfigSettings", "ConfigID", "Title", "Name", "Description", "cType", "aValue", "Release", "LastUpdated", "Required", "IsNew", "SectionID", "SectionType", "SectionPortalID"}

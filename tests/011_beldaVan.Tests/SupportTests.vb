@@ -20,31 +20,12 @@ Imports Xunit
 ''' </summary>
 Public Class SupportTests
 
-    Private Shared Function Temp() As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "t011-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     ''' <summary>Runs the machine's initial state, then its final state.</summary>
     Private Shared Sub RunStates(ByVal machine As StateMachine)
-        Dim states(2) As State
-        For Each a As ContainsStateAttribute In machine.GetType().GetCustomAttributes(GetType(ContainsStateAttribute), False)
-            Dim kind As Integer = 0
-            Dim s As State = a.LoadStateObject(kind, machine)
-            states(kind) = s
-        Next
+        Dim states() As State = TestSupport.States(machine)
         states(1).MessageReceived(True, Nothing)
         states(2).EnterState()
     End Sub
-
-    Private Shared Function NewHub(ByVal configFile As String) As Hub
-        Dim settings As New AppSettings()
-        settings.setConfigFile(Core.Support.ConfigFileTypes.UserPreferences, False, configFile)
-        Dim hub As New Hub()
-        hub.Settings = settings
-        Return hub
-    End Function
 
     <Fact>
     Public Sub FtpClientUploadsListsDownloadsAndDeletesAFile()

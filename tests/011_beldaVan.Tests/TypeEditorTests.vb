@@ -10,10 +10,8 @@ Public Class TypeEditorTests
 
     <Fact>
     Public Sub TypeManagerLetsItsPropertyPanelBeEdited()
-        Dim settings As New AppSettings()
-        settings.setConfigFile(Core.Support.ConfigFileTypes.UserPreferences, False, Path.Combine(Path.GetTempPath(), "t011-" & Guid.NewGuid().ToString("N") & ".config"))
-        Dim hub As New Hub()
-        hub.Settings = settings
+        Dim hub As Hub = NewHub()
+        Dim settings As AppSettings = hub.Settings
         hub.Cache.Add("GlobalTypes:5", New Transport.GlobalTypes(5, "Colour", "", 1, 0, "red", 3, Now, 0, "", 0, 2, "", 0, 0, "", 0, 0, 0).ToDataSet())
 
         Using logger As New AppLogger(), form As New TypeManager()
