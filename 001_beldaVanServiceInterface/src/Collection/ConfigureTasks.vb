@@ -287,7 +287,7 @@ Namespace Controls
             MyBase.New(text)
         End Sub
         Protected Overrides Function CalculateSize(ByVal graphics As System.Drawing.Graphics, ByVal font As System.Drawing.Font, ByVal format As System.Drawing.StringFormat) As System.Drawing.Size
-            Return MyBase.CalculateSize(CType(graphics, Graphics), CType(font, Font), CType(format, StringFormat))
+            Return MyBase.CalculateSize(graphics, font, format)
         End Function
 
         Protected Overloads Overrides Sub PaintForeground(ByVal e As Xceed.SmartUI.SmartItemPaintEventArgs)
@@ -321,8 +321,8 @@ Namespace Controls
         ''' </summary>
         Protected Function PointFromForm(ByVal x As Integer, ByVal y As Integer) As Point
             Dim p As New Point(x, y)
-            p.Offset(0 - CType(Me, Xceed.SmartUI.Controls.OptionList.OptionItem).RootSmartControl.DisplayRectangle.X, 0 - CType(Me, Xceed.SmartUI.Controls.OptionList.OptionItem).RootSmartControl.DisplayRectangle.Y)
-            p.Offset(0 - CType(Me, Xceed.SmartUI.Controls.OptionList.OptionItem).DisplayRectangle.X, 0 - CType(Me, Xceed.SmartUI.Controls.OptionList.OptionItem).DisplayRectangle.Y)
+            p.Offset(0 - Me.RootSmartControl.DisplayRectangle.X, 0 - Me.RootSmartControl.DisplayRectangle.Y)
+            p.Offset(0 - Me.DisplayRectangle.X, 0 - Me.DisplayRectangle.Y)
             Return p
         End Function
 
