@@ -31,12 +31,12 @@ Partial Public Class Master
                     Dim masterItem As Xceed.SmartUI.SmartItem
                     ' The last matching menu item is kept and removed after the loop, because
                     ' removing items while enumerating them would break the For Each.
-                    For Each objItem In CType(mnuWorkspace, Xceed.SmartUI.Controls.MenuBar.PopupMenuItem).Items
+                    For Each objItem In mnuWorkspace.Items
                         If objItem.Tag Is e.documentWindow.Tag Then masterItem = objItem
                     Next
 
                     If Not masterItem Is Nothing Then _
-                        CType(mnuWorkspace, Xceed.SmartUI.Controls.MenuBar.PopupMenuItem).Items.Remove(masterItem)
+                        mnuWorkspace.Items.Remove(masterItem)
 
                     If clsHelper.RemoveDocuCollection(e.documentWindow.Tag, objDocumentWindowForm) Then
                         objDocumentWindowForm.Form = Nothing
@@ -75,7 +75,7 @@ Partial Public Class Master
                 Dim objItem As Xceed.SmartUI.Controls.MenuBar.MenuItem
                 ' Every workspace entry that holds a document object gets image 37, and only the
                 ' entry for obj gets 36, so exactly one entry shows as current.
-                For Each objItem In CType(mnuWorkspace, Xceed.SmartUI.Controls.MenuBar.PopupMenuItem).Items
+                For Each objItem In mnuWorkspace.Items
                     If TypeOf objItem.Tag Is String Then
                     ElseIf objItem.Tag Is Nothing Then
                     Else
@@ -89,7 +89,7 @@ Partial Public Class Master
                     ' The key is recomputed because the object's parent chain may have changed
                     ' since it was first opened.
                     _hashObjects(obj) = strNodeKey
-                    For Each objItem In CType(mnuWorkspace, Xceed.SmartUI.Controls.MenuBar.PopupMenuItem).Items
+                    For Each objItem In mnuWorkspace.Items
                         If objItem.Tag Is obj Then
                             objItem.ImageIndex = 36
                         End If
@@ -101,7 +101,7 @@ Partial Public Class Master
                     ' title.
                     AddHandler objItem.Click, AddressOf ItemSelect_Click
                     objItem.Tag = obj
-                    CType(mnuWorkspace, Xceed.SmartUI.Controls.MenuBar.PopupMenuItem).Items.Add(objItem)
+                    mnuWorkspace.Items.Add(objItem)
                 End If
                 ' lastObject is the Tag of the most recently activated document window.
                 Dim NewForm As BrileRix.DocumentWindowForm = clsHelper.AddDocuCollection(objWorker, objAppEvents, obj, Title, lastObject, OverriteCurrent)
@@ -132,11 +132,11 @@ Partial Public Class Master
                         var = objList(i)
                         Dim objItem As Xceed.SmartUI.SmartItem
                         Dim masterItem As Xceed.SmartUI.SmartItem
-                        For Each objItem In CType(mnuWorkspace, Xceed.SmartUI.Controls.MenuBar.PopupMenuItem).Items
+                        For Each objItem In mnuWorkspace.Items
                             If objItem.Tag Is var Then masterItem = objItem
                         Next
                         If Not masterItem Is Nothing Then _
-                            CType(mnuWorkspace, Xceed.SmartUI.Controls.MenuBar.PopupMenuItem).Items.Remove(masterItem)
+                            mnuWorkspace.Items.Remove(masterItem)
 
                         Dim objDocumentWindowForm As BrileRix.DocumentWindowForm
                         If clsHelper.RemoveDocuCollection(var, objDocumentWindowForm) Then
