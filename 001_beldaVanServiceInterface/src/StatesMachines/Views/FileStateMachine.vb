@@ -372,7 +372,7 @@ Namespace StatesMachines.Views
         Public Sub New()
             ' The state code touches toolbar items and message boxes. Windows Forms controls must
             ' be used from the thread that created them.
-            MyBase.New(CType(Ralnorix.StateCoder.StateMachineFlags.ExecuteOnSourceThread, Ralnorix.StateCoder.StateMachineFlags))
+            MyBase.New(Ralnorix.StateCoder.StateMachineFlags.ExecuteOnSourceThread)
             ' TimeSpan(0, 0, 1) is one second and TimeSpan(0, 0, 5) is five seconds.
             ActiveMessageSource = New Ralnorix.StateCoder.AlarmMessageSource(New TimeSpan(0, 0, 1), New TimeSpan(0, 0, 5))
         End Sub

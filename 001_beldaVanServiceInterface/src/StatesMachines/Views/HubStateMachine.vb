@@ -107,7 +107,7 @@ Namespace StatesMachines.Views
             ' This has its own Try so that a toolbar failure does not stop the hub from loading.
             Try
                 ' temporarily disable any tools from the toolbar
-                For Each i As Xceed.SmartUI.SmartItem In CType(Machine.smtMain, Xceed.SmartUI.Controls.ToolBar.SmartToolBar).Items
+                For Each i As Xceed.SmartUI.SmartItem In Machine.smtMain.Items
                     i.Enabled = False
                 Next
             Catch ex As Exception
@@ -140,7 +140,7 @@ Namespace StatesMachines.Views
             ' including any that were already disabled before this state ran.
             Try
                 ' now re-enable the toolbar
-                For Each i As Xceed.SmartUI.SmartItem In CType(Machine.smtMain, Xceed.SmartUI.Controls.ToolBar.SmartToolBar).Items
+                For Each i As Xceed.SmartUI.SmartItem In Machine.smtMain.Items
                     i.Enabled = True
                 Next
             Catch ex As Exception
