@@ -72,8 +72,8 @@ namespace ALSARO.WebControls.Navigation
 			mouseOver = "aspnm_groupMsOver('" + ClientSideID + "')";
 			// The readyState test keeps handlers inert until the page has fully loaded.
 			mouseOut = "if (document.readyState == 'complete') aspnm_groupMsOut('" + ClientSideID + "', '"; 
-			mouseOut += ((XmlNode)((XmlNode)GroupNode).ParentNode.Attributes["ClientSideID"]).Value + "', '";
-			mouseOut += ((XmlNode)((XmlNode)GroupNode).ParentNode.ParentNode.Attributes["ClientSideID"]).Value + "', ";
+			mouseOut += GroupNode.ParentNode.Attributes["ClientSideID"].Value + "', '";
+			mouseOut += GroupNode.ParentNode.ParentNode.Attributes["ClientSideID"].Value + "', ";
 			mouseOut += Menu.ExpandDelay.ToString() + ", ";
 			mouseOut += getCollapseEffect();
 			mouseOut += ");";

@@ -102,8 +102,8 @@ namespace ALSARO.WebControls.Navigation
                 // A sub-group's XML parent is its owning item, and that item's parent is the
                 // item's group. Both must carry a ClientSideID attribute, otherwise the Value
                 // lookup on a null attribute throws.
-                elementMsOut += ((XmlNode)GroupNode.ParentNode.Attributes["ClientSideID"]).Value + "', '";
-                elementMsOut += ((XmlNode)GroupNode.ParentNode.ParentNode.Attributes["ClientSideID"]).Value + "', ";
+                elementMsOut += GroupNode.ParentNode.Attributes["ClientSideID"].Value + "', '";
+                elementMsOut += GroupNode.ParentNode.ParentNode.Attributes["ClientSideID"].Value + "', ";
                 elementMsOut += Menu.ExpandDelay.ToString() + ", event)";
                 // The div starts hidden at 0,0, and the client script positions and reveals it
                 // when its item expands it.

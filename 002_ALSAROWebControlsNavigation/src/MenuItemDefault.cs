@@ -119,9 +119,9 @@ namespace ALSARO.WebControls.Navigation
 					output.Write("<td style=\"padding:0;\" width=\"" + ParentGroup.MaxLeftIconWidth + "\"></td>");
 
 			if (LeftIcon != null) {
-				if ( ((XmlNode)ItemNode).Attributes["LeftIconWidth"] !=null)
+				if ( ItemNode.Attributes["LeftIconWidth"] !=null)
 					output.Write(" width=\"" + LeftIconWidth.ToString() + "\"");
-				if ( ((XmlNode)ItemNode).Attributes["LeftIconHeight"] !=null)
+				if ( ItemNode.Attributes["LeftIconHeight"] !=null)
 					output.Write(" height=\"" + LeftIconHeight.ToString() + "\"");
 				
 				output.Write(" /></td>");
@@ -137,9 +137,9 @@ namespace ALSARO.WebControls.Navigation
 			if (RightIcon != null) {
 				output.Write("<td style=\"padding:0;\" width=\"" + ParentGroup.MaxRightIconWidth + "\"><img src=\"" + RightIcon + "\" border=\"0\" alt=\"\"");
 
-				if ( ((XmlNode)ItemNode).Attributes["RightIconWidth"] !=null)
+				if ( ItemNode.Attributes["RightIconWidth"] !=null)
 					output.Write(" width=\"" + RightIconWidth.ToString() + "\"");
-				if ( ((XmlNode)ItemNode).Attributes["RightIconHeight"] !=null)
+				if ( ItemNode.Attributes["RightIconHeight"] !=null)
 					output.Write(" height=\"" + RightIconHeight.ToString() + "\"");
 				
 				output.Write(" /></td>");

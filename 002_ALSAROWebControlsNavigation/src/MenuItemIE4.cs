@@ -249,9 +249,9 @@ namespace ALSARO.WebControls.Navigation
 				// Icon img tags carry the ids computed above so updateCell can swap their sources.
 				output.Write("<td style=\"padding:0;\" width=\"" + ParentGroup.MaxLeftIconWidth +"\"><img id=\"" + leftIconImageId + "\" src=\"" + LeftIcon +"\" border=\"0\" alt=\"\"");
 
-				if ( ((XmlNode)ItemNode).Attributes["LeftIconWidth"] !=null)
+				if ( ItemNode.Attributes["LeftIconWidth"] !=null)
 					output.Write(" width=\"" + LeftIconWidth.ToString() + "\"");
-				if ( ((XmlNode)ItemNode).Attributes["LeftIconHeight"] !=null)
+				if ( ItemNode.Attributes["LeftIconHeight"] !=null)
 					output.Write(" height=\"" + LeftIconHeight.ToString() + "\"");
 				
 				output.Write(" /></td>");
@@ -277,9 +277,9 @@ namespace ALSARO.WebControls.Navigation
 			{
 				output.Write("<td align=\"right\" style=\"padding:0;\" width=\"" + ParentGroup.MaxRightIconWidth + "\"><img id=\"" + rightIconImageId + "\" src=\"" + RightIcon +"\" border=\"0\" alt=\"\"");
 
-				if ( ((XmlNode)ItemNode).Attributes["RightIconWidth"] !=null)
+				if ( ItemNode.Attributes["RightIconWidth"] !=null)
 					output.Write(" width=\"" + RightIconWidth.ToString() + "\"");
-				if ( ((XmlNode)ItemNode).Attributes["RightIconHeight"] !=null)
+				if ( ItemNode.Attributes["RightIconHeight"] !=null)
 					output.Write(" height=\"" + RightIconHeight.ToString() + "\"");
 					
 				output.Write(" /></td>");
@@ -423,7 +423,7 @@ namespace ALSARO.WebControls.Navigation
 			// An explicit ExpandDirection is honoured only in FreeStyle and is lowercased before
 			// use.
 			if ( ( Util.FindChildGroupNode( ItemNode ).Attributes["ExpandDirection"] != null )	&& ( Menu.MenuStyle == ASPnetMenuStyle.FreeStyle ) ) 
-			    leftOrUp = ((XmlNode)Util.FindChildGroupNode( ItemNode ).Attributes["ExpandDirection"]).Value.ToLower();
+			    leftOrUp = Util.FindChildGroupNode( ItemNode ).Attributes["ExpandDirection"].Value.ToLower();
 			else {
 				// Top-level items of a horizontal menu open below; all others open to the right.
 				if ( ( ItemNode.ParentNode == Menu.StartGroupNode ) && 
@@ -439,15 +439,15 @@ namespace ALSARO.WebControls.Navigation
 			// Offsets are copied verbatim into the script, so they must be numeric text; default
 			// 0.
 			if ( Util.FindChildGroupNode( ItemNode ).Attributes["ExpandOffsetX"] != null ) 
-				offsetX = ((XmlNode)Util.FindChildGroupNode( ItemNode ).Attributes["ExpandOffsetX"]).Value;
+				offsetX = Util.FindChildGroupNode( ItemNode ).Attributes["ExpandOffsetX"].Value;
 			if ( Util.FindChildGroupNode( ItemNode ).Attributes["ExpandOffsetY"] != null ) 
-				offsetY = ((XmlNode)Util.FindChildGroupNode( ItemNode ).Attributes["ExpandOffsetY"]).Value;
+				offsetY = Util.FindChildGroupNode( ItemNode ).Attributes["ExpandOffsetY"].Value;
 
 			string expandEffect = getExpandEffect();
 				groupExpand = "if (document.readyState == 'complete') aspnm_itemMsOver('" + this.ClientSideID + "', '";
 				// The child group must carry a ClientSideID attribute, or reading its Value
 				// throws.
-				groupExpand += ( (XmlNode)Util.FindChildGroupNode( ItemNode ).Attributes["ClientSideID"] ).Value + "', '";
+				groupExpand += Util.FindChildGroupNode( ItemNode ).Attributes["ClientSideID"].Value + "', '";
 				groupExpand += leftOrUp + "', ";
 				groupExpand += offsetX + ", ";
 				groupExpand += offsetY + ", ";
@@ -470,7 +470,7 @@ namespace ALSARO.WebControls.Navigation
 				// Passes the item's own group id so the script can tell whether the pointer moved
 				// within that group.
 				groupCollapse += ParentGroup.ClientSideID + "', '";
-				groupCollapse += ( (XmlNode)Util.FindChildGroupNode( ItemNode ).Attributes["ClientSideID"] ).Value + "', ";
+				groupCollapse += Util.FindChildGroupNode( ItemNode ).Attributes["ClientSideID"].Value + "', ";
 				groupCollapse += Menu.ExpandDelay.ToString() + ", ";
 				groupCollapse += getCollapseEffect();
 				groupCollapse +=");";

@@ -194,9 +194,9 @@ namespace ALSARO.WebControls.Navigation
                 output.Write("<td style=\"padding:0;\" width=\"" + ParentGroup.MaxLeftIconWidth + "\">" +
                     "<img id=\"" + leftIconID+"\" "+
                     "src=\"" + LeftIcon + "\" border=\"0\" alt=\"\"");
-                if(((XmlNode)ItemNode).Attributes["LeftIconWidth"]!=null)
+                if(ItemNode.Attributes["LeftIconWidth"]!=null)
                     output.Write(" width=\"" + LeftIconWidth.ToString()+"\"");
-                if(((XmlNode)ItemNode).Attributes["LeftIconHeight"]!=null)
+                if(ItemNode.Attributes["LeftIconHeight"]!=null)
                     output.Write(" height=\"" + LeftIconHeight.ToString()+"\"");
                 output.Write(" /></td>");
             }
@@ -225,9 +225,9 @@ namespace ALSARO.WebControls.Navigation
                 output.Write("<td align=\"right\" style=\"padding:0;\" width=\"" + ParentGroup.MaxRightIconWidth + "\">" +
                     "<img id=\"" + rightIconID+"\" "+
                     "src=\"" + RightIcon + "\" border=\"0\" alt=\"\"");
-                if(((XmlNode)ItemNode).Attributes["RightIconWidth"]!=null)
+                if(ItemNode.Attributes["RightIconWidth"]!=null)
                     output.Write(" width=\"" + RightIconWidth.ToString()+"\"");
-                if(((XmlNode)ItemNode).Attributes["RightIconHeight"]!=null)
+                if(ItemNode.Attributes["RightIconHeight"]!=null)
                     output.Write(" height=\"" + RightIconHeight.ToString()+"\"");
                 output.Write(" /></td>");
             }
@@ -350,7 +350,7 @@ namespace ALSARO.WebControls.Navigation
                 // tree, and all other items open rightdown.
                 if (Util.FindChildGroupNode(ItemNode).Attributes["ExpandDirection"]!=null && Menu.MenuStyle == ASPnetMenuStyle.FreeStyle)
                     expandDirection = Util.FindChildGroupNode( ItemNode ).Attributes["ExpandDirection"].Value.ToLower();
-                else if (((XmlNode)ItemNode).ParentNode == Menu.StartGroupNode
+                else if (ItemNode.ParentNode == Menu.StartGroupNode
                     && Menu.MenuStyle == ASPnetMenuStyle.ClassicHorizontal)
                     expandDirection = "belowleft";
                 else if (Menu.MenuStyle == ASPnetMenuStyle.Icons)
