@@ -366,13 +366,13 @@ Partial Public Class pView
                     ' XmlDocument allows one root element. If the file's root is not
                     ' "configuration", this append throws, and the function reports False
                     ' through the catch.
-                    CType(webConfig, Xml.XmlNode).AppendChild(Configuration)
+                    webConfig.AppendChild(Configuration)
                 End If
 
                 appSettings = CType(Configuration.SelectSingleNode("appSettings"), Xml.XmlElement)
                 If appSettings Is Nothing Then
                     appSettings = webConfig.CreateElement("appSettings")
-                    CType(Configuration, Xml.XmlNode).AppendChild(appSettings)
+                    Configuration.AppendChild(appSettings)
                 End If
 
                 newXMLSettings = CType(appSettings.SelectSingleNode("add[@key='XMLSettings']"), Xml.XmlElement)
@@ -380,7 +380,7 @@ Partial Public Class pView
                     newXMLSettings = webConfig.CreateElement("add")
                     newXMLSettings.SetAttribute("key", "XMLSettings")
                     newXMLSettings.SetAttribute("value", aPortal.Parent.Parent.Parent.xmlFilename)
-                    CType(appSettings, Xml.XmlNode).AppendChild(newXMLSettings)
+                    appSettings.AppendChild(newXMLSettings)
                 End If
 
             End If
