@@ -104,8 +104,7 @@ Partial Public Class Master
                     mnuWorkspace.Items.Add(objItem)
                 End If
                 ' lastObject is the Tag of the most recently activated document window.
-                Dim NewForm As BrileRix.DocumentWindowForm = clsHelper.AddDocuCollection(objWorker, objAppEvents, obj, Title, lastObject, OverriteCurrent)
-                Return NewForm
+                Return clsHelper.AddDocuCollection(objWorker, objAppEvents, obj, Title, lastObject, OverriteCurrent)
             Catch eX As Exception
                 ExceptionManager.Publish(eX)
                 Return Nothing
