@@ -49,7 +49,7 @@ AddressOf Me.OnPreSendRequestHeaders
         ' write the error to the log:
         If logix = True And LogName.Length > 0 Then
           Try
-            Entry = "URL: " & Args.URL.AbsoluteUri.ToString & vbCrLf
+            Entry = "URL: " & Args.URL.AbsoluteUri & vbCrLf
             Entry &= "Status Code: " & Args.StatusCode & vbCrLf
             ' Requests without a referrer leave it Nothing.
             If Not Args.URLReferrer Is Nothing Then
