@@ -165,7 +165,7 @@ Public Class PDF
 
                     ' The thumbnail sits next to the PDF under the same name. The extension is
                     ' always .png, whatever ExportFormat holds.
-                    pdfThumb = Path.ChangeExtension(pdfFiles(i).ToString, ".png")
+                    pdfThumb = Path.ChangeExtension(pdfFiles(i), ".png")
                     ' One failed export does not stop the loop; it only makes the overall result
                     ' False. A file that fails to Open is skipped without affecting the result.
                     If Not ExportThumbnail(pdfThumb, 1, tWidth, tHeight, ForceIfExists, True) Then returnValue = False
