@@ -117,7 +117,7 @@ namespace ALSARO.WebControls.Navigation
 		{
 			get
 			{
-				return Properties.ContainsKey("Alignment")?(ASPnetMenuAlignment)Properties["Alignment"]:(ASPnetMenuAlignment)0;
+				return Properties.ContainsKey("Alignment")?(ASPnetMenuAlignment)Properties["Alignment"]:ASPnetMenuAlignment.None;
 			}
 			set
 			{
@@ -437,7 +437,7 @@ namespace ALSARO.WebControls.Navigation
 		{
 			get
 			{
-				return Properties.ContainsKey("ExpandEffect")?(ASPnetMenuEffect)Properties["ExpandEffect"]:(ASPnetMenuEffect)0;
+				return Properties.ContainsKey("ExpandEffect")?(ASPnetMenuEffect)Properties["ExpandEffect"]:ASPnetMenuEffect.None;
 			}
 			set
 			{
@@ -450,7 +450,7 @@ namespace ALSARO.WebControls.Navigation
 		{
 			get
 			{
-				return Properties.ContainsKey("FloatingAlignment")?(ASPnetMenuAlignment)Properties["FloatingAlignment"]:(ASPnetMenuAlignment)0;
+				return Properties.ContainsKey("FloatingAlignment")?(ASPnetMenuAlignment)Properties["FloatingAlignment"]:ASPnetMenuAlignment.None;
 			}
 			set
 			{
@@ -637,7 +637,7 @@ namespace ALSARO.WebControls.Navigation
 		{
 			get
 			{
-				return Properties.ContainsKey("MenuStyle")?(ASPnetMenuStyle)Properties["MenuStyle"]:(ASPnetMenuStyle)0;
+				return Properties.ContainsKey("MenuStyle")?(ASPnetMenuStyle)Properties["MenuStyle"]:ASPnetMenuStyle.ClassicHorizontal;
 			}
 			set
 			{
@@ -1015,7 +1015,7 @@ namespace ALSARO.WebControls.Navigation
 			output = new HtmlTextWriter(output);
 			// Floating, aligned and context menus start hidden and absolutely placed. Their
 			// scripts later position them and make them visible.
-			if (FloatingAlignment != 0 || Alignment != 0 || IsContextMenu)
+			if (FloatingAlignment != ASPnetMenuAlignment.None || Alignment != ASPnetMenuAlignment.None || IsContextMenu)
 				Attributes["style"] = "position:absolute;visibility:hidden;z-index:111;";
 			base.Render(output);
 		}
@@ -1455,7 +1455,7 @@ namespace ALSARO.WebControls.Navigation
 			{				
 				menuMoveScript = Util.ScriptBegin;
 				menuMoveScript += getResourceContent("ALSARO.WebControls.Navigation.client_scripts.IE4move.js");
-				if (FloatingAlignment != 0)
+				if (FloatingAlignment != ASPnetMenuAlignment.None)
 					menuMoveScript = menuMoveScript.Replace("_is_floating_menu_","true");
 				else
 					menuMoveScript = menuMoveScript.Replace("_is_floating_menu_","false");
@@ -1498,7 +1498,7 @@ namespace ALSARO.WebControls.Navigation
 			// render floating code
 			string floatingAlign;
 			string floatingCode;
-			if (FloatingAlignment != 0 && !Page.IsClientScriptBlockRegistered("aspnm_menu_float"))
+			if (FloatingAlignment != ASPnetMenuAlignment.None && !Page.IsClientScriptBlockRegistered("aspnm_menu_float"))
 			{
 				floatingAlign = getAlignmentString(FloatingAlignment);			
 				floatingCode = Util.ScriptBegin;
@@ -1514,7 +1514,7 @@ namespace ALSARO.WebControls.Navigation
 				output.Write(floatingCode);
 				Page.RegisterClientScriptBlock("aspnm_menu_float",floatingCode);
 			}
-			else if (Alignment != 0)
+			else if (Alignment != ASPnetMenuAlignment.None)
 			{
 				String AlignmentStr = getAlignmentString(Alignment);
 				string menuAlignmentCode = "aspnm_positionMenu(document.all['" + this.ClientID +
@@ -1608,7 +1608,7 @@ namespace ALSARO.WebControls.Navigation
 			{				
 				menuMoveScript = Util.ScriptBegin;
 				menuMoveScript += getResourceContent("ALSARO.WebControls.Navigation.client_scripts.NN6move.js");
-				if (FloatingAlignment != 0)
+				if (FloatingAlignment != ASPnetMenuAlignment.None)
 					menuMoveScript = menuMoveScript.Replace("_is_floating_menu_","true");
 				else
 					menuMoveScript = menuMoveScript.Replace("_is_floating_menu_","false");
@@ -1651,7 +1651,7 @@ namespace ALSARO.WebControls.Navigation
 			// render floating code
 			string floatingAlign;
 			string floatingCode;
-			if (FloatingAlignment != 0 && !Page.IsClientScriptBlockRegistered("aspnm_menu_float"))
+			if (FloatingAlignment != ASPnetMenuAlignment.None && !Page.IsClientScriptBlockRegistered("aspnm_menu_float"))
 			{
 				floatingAlign = getAlignmentString(FloatingAlignment);			
 				floatingCode = Util.ScriptBegin;
@@ -1667,7 +1667,7 @@ namespace ALSARO.WebControls.Navigation
 			}
 			// Unlike the IE path, this check is not an else-if, so a floating menu can also get
 			// static alignment here.
-			if (Alignment != 0)
+			if (Alignment != ASPnetMenuAlignment.None)
 			{
 				String AlignmentStr = getAlignmentString(Alignment);
 				string scriptOut = Util.ScriptBegin;
