@@ -367,7 +367,7 @@ general:
                 End If
 
                 If Not elmHub Is Nothing Then
-                    Dim elmConnectionString As XmlElement = xmlHubs.SelectSingleNode("//root/Hubs/Hub[@id='" & CStr(elmHub.InnerText.Trim) & "']")
+                    Dim elmConnectionString As XmlElement = xmlHubs.SelectSingleNode("//root/Hubs/Hub[@id='" & elmHub.InnerText.Trim & "']")
 
                     If Not elmConnectionString Is Nothing Then
                         strConnectionString = elmConnectionString.GetAttribute("connectionstring")

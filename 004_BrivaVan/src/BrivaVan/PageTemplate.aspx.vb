@@ -155,7 +155,7 @@ Namespace BrivaVan
                                 Else
                                     Response.Redirect(CType(Context.Items("System.Address"), String) & CType(Context.Items("System.CurrentRoot"), String) & _portalSettings.ActiveFace.FilePath & _portalSettings.ActiveFace.MobileSrc & Request.Url.Query)
                                 End If
-                            ElseIf CType(_portalSettings.ActiveFace.MobileSrc.ToLower, String) <> CType(Context.Items("System.CurrentFile"), String).ToLower() Then
+                            ElseIf _portalSettings.ActiveFace.MobileSrc.ToLower <> CType(Context.Items("System.CurrentFile"), String).ToLower() Then
                                 ' Tries MobileSrc as a bare path without the face folder, and
                                 ' moves only when that file exists.
                                 If _portalSettings.ValidateFile(_portalSettings.ActiveFace.MobileSrc) Then
@@ -212,7 +212,7 @@ defaultDesktop:
                                     Else
                                         Response.Redirect(CType(Context.Items("System.Address"), String) & CType(Context.Items("System.CurrentRoot"), String) & _portalSettings.ActiveFace.FilePath & _portalSettings.ActiveFace.DesktopSrc & Request.Url.Query)
                                     End If
-                                ElseIf CType(_portalSettings.ActiveFace.DesktopSrc.ToLower, String) <> CType(Context.Items("System.CurrentFile"), String).ToLower() Then
+                                ElseIf _portalSettings.ActiveFace.DesktopSrc.ToLower <> CType(Context.Items("System.CurrentFile"), String).ToLower() Then
                                     If _portalSettings.ValidateFile(_portalSettings.ActiveFace.DesktopSrc) Then
                                         _portalSettings.SetContext("System.CurrentFile", _portalSettings.ActiveFace.DesktopSrc, False)
                                         _portalSettings.SetContext("Start.Desktop", _portalSettings.ActiveFace.DesktopSrc, False)
@@ -276,9 +276,9 @@ defaultDesktop:
                     If _portalSettings.ActiveElement.IsSecure And Not Request.IsSecureConnection And Context.Items("Return.Address") <> Context.Items("Secure.Address") And Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host <> Context.Items("Secure.Address") Then
                         ' Swaps the plain address for the secure one wherever it appears in the
                         ' absolute URI; path and query are kept.
-                        Response.Redirect(CType(Request.Url.AbsoluteUri, String).Replace(Context.Items("Return.Address"), Context.Items("Secure.Address")))
+                        Response.Redirect(Request.Url.AbsoluteUri.Replace(Context.Items("Return.Address"), Context.Items("Secure.Address")))
                     ElseIf Not _portalSettings.ActiveElement.IsSecure And Request.IsSecureConnection And Context.Items("Return.Address") <> Context.Items("Secure.Address") And Request.Url.Scheme & Uri.SchemeDelimiter & Request.Url.Host <> Context.Items("Return.Address") Then
-                        Response.Redirect(CType(Request.Url.AbsoluteUri, String).Replace(Context.Items("Secure.Address"), Context.Items("Return.Address")))
+                        Response.Redirect(Request.Url.AbsoluteUri.Replace(Context.Items("Secure.Address"), Context.Items("Return.Address")))
                     End If
                 End If
 

@@ -262,7 +262,7 @@ Public MustInherit Class DeskTopGenBanner
     Private Sub ddStyle_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddStyle.SelectedIndexChanged
         ' Stored per user under "<User section value>:<UserID>:skin", for example "…:42:skin" for
         ' user 42. The value must be numeric, or CInt throws.
-        objPageUtils.StoreAnyCache(CType(_portalSettings.SectionTypes("User").Value, String) & ":" & CType(_portalSettings.CurrentUser.UserID, String) & ":skin", CInt(CType(ddStyle.SelectedValue, String)))
+        objPageUtils.StoreAnyCache(CType(_portalSettings.SectionTypes("User").Value, String) & ":" & CType(_portalSettings.CurrentUser.UserID, String) & ":skin", CInt(ddStyle.SelectedValue))
     End Sub
 
 

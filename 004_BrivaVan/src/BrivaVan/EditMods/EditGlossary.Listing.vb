@@ -192,7 +192,7 @@ Partial Public Class EditGlossary
                 If itemFilter.SelectedItem Is Nothing Then
                     itemFilter.Items(0).Selected = True
                 End If
-                dbRead = objHub.Glossary.GetGlossaryByTreeItem(CType(curGlossaryFocus.SelectedValue, Integer), CType(theSelectedItem, Integer), CType(itemFilter.SelectedValue, Integer))
+                dbRead = objHub.Glossary.GetGlossaryByTreeItem(CType(curGlossaryFocus.SelectedValue, Integer), theSelectedItem, CType(itemFilter.SelectedValue, Integer))
 
                 If Not dbRead Is Nothing AndAlso dbRead.HasRows Then
                     While dbRead.Read

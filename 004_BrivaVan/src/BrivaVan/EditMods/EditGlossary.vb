@@ -303,7 +303,7 @@ Namespace BrivaVan.EditMods
 		Private Sub SetGlossaryPreview(ByVal IDGlossary As Integer)
 			Try
 				Dim theSection As SqlDataReader
-				theSection = objHub.Glossary.GetSingleGlossaryShort(CInt(IDGlossary), portalModule.SectionTypes.Section("Glossary").GlobalType)
+				theSection = objHub.Glossary.GetSingleGlossaryShort(IDGlossary, portalModule.SectionTypes.Section("Glossary").GlobalType)
 				Me.tGlossaryID.Text = IDGlossary
 
 				If Not theSection Is Nothing AndAlso theSection.Read Then

@@ -516,7 +516,7 @@ Namespace BrivaVan.Search
                         FormatTag.Clear()
                         FormatTag.Add("title", "Word(s) occured " & DataBinder.Eval(e.Item.DataItem, "Occurence") & " time(s)")
                         FormatTag.Add("class", "searchwords")
-                        Definition = HTMLManipulator.TagIt("a", theSearch(i).Trim(" "c), CStr(Definition), New String() {"a", "option"}, FormatTag)
+                        Definition = HTMLManipulator.TagIt("a", theSearch(i).Trim(" "c), Definition, New String() {"a", "option"}, FormatTag)
                     Next
 
                     resultSearch.SetSearch(StartNumber, _

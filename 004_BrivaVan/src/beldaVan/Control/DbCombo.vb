@@ -119,7 +119,7 @@ Namespace beldaVan.Control
                 Me.AddServerState("ReleaseVal", CType(ReleaseVal, String))
                 Me.AddServerState("ShowStatus", CType(ShowStatus, String))
                 Me.AddServerState("ShowAll", CType(ShowAll, String))
-                Me.AddServerState("OrderBy", CType(OrderBy, String))
+                Me.AddServerState("OrderBy", OrderBy)
 
 
                 Me.SaveServerState()
@@ -147,11 +147,11 @@ Namespace beldaVan.Control
                 If SearchField.Length = 0 Then
                     Me.AddServerState("fldTitle", CType(Me.Context.Items("System.Sections"), beldaVan.Data.Sections).Section(theSection).SearchField)
                 Else
-                    Me.AddServerState("fldTitle", CStr(SearchField))
+                    Me.AddServerState("fldTitle", SearchField)
                 End If
 
                 Me.AddServerState("SectionID", CStr(theSection))
-                Me.AddServerState("SuggestedFlag", CStr(SuggestedFlag))
+                Me.AddServerState("SuggestedFlag", SuggestedFlag)
                 Me.AddServerState("CurrentType", CStr(CurrentType))
                 Me.AddServerState("ListType", CStr(ListType))
                 Me.AddServerState("ShowStatus", CStr(ShowStatus))

@@ -224,9 +224,9 @@ Namespace beldaVan.Control
                     ' Mouseout restores the style of the row's own kind, so plain and alternating
                     ' rows keep their colours.
                     If e.Item.ItemType = ListItemType.Item Then
-                        e.Item.Attributes.Add("onmouseout", "this.className='" & CStr(sectionGrid.ItemStyle.CssClass) & "'")
+                        e.Item.Attributes.Add("onmouseout", "this.className='" & sectionGrid.ItemStyle.CssClass & "'")
                     Else ' if alter row
-                        e.Item.Attributes.Add("onmouseout", "this.className='" & CStr(sectionGrid.AlternatingItemStyle.CssClass) & "'")
+                        e.Item.Attributes.Add("onmouseout", "this.className='" & sectionGrid.AlternatingItemStyle.CssClass & "'")
                     End If
 
 					If Not cbIgnore Is Nothing Then

@@ -474,9 +474,9 @@ Namespace beldaVan.EditMods
             'Added to display the count of the results - Start                                                      
             If ResultCount > 0 Then
                 If ResultCount = 1 Then
-                    RecordCount.Text = CInt(TotalPages) & " definition found"
+                    RecordCount.Text = TotalPages & " definition found"
                 Else
-                    RecordCount.Text = CInt(TotalPages) & " definitions found"
+                    RecordCount.Text = TotalPages & " definitions found"
                 End If
             End If
             'Added to display the count of the results - End

@@ -36,9 +36,9 @@ Partial Public Class EditUsers
                 ' An empty or "0" ID means the user-role link is new, and the ID returned by Add
                 ' is kept for the preview.
                 If curUserID.Text = "" Or curUserID.Text = "0" Then
-                    curUserID.Text = objHub.User.AddUserRoles(CInt(luUser.Value), CInt(RoleIndex.SelectedValue), CInt(luRelease.Text), CInt(luRequest.SelectedValue), CStr(luRequestMessage.Text))
+                    curUserID.Text = objHub.User.AddUserRoles(CInt(luUser.Value), CInt(RoleIndex.SelectedValue), CInt(luRelease.Text), CInt(luRequest.SelectedValue), luRequestMessage.Text)
                 Else
-                    objHub.User.UpdateUserRoles(CInt(curUserID.Text), CInt(luUser.Value), CInt(RoleIndex.SelectedValue), CInt(luRelease.Text), CInt(luRequest.SelectedValue), CStr(luRequestMessage.Text))
+                    objHub.User.UpdateUserRoles(CInt(curUserID.Text), CInt(luUser.Value), CInt(RoleIndex.SelectedValue), CInt(luRelease.Text), CInt(luRequest.SelectedValue), luRequestMessage.Text)
                 End If
                 ' Clearing luState stops luUser_SelectedItemChanged from reloading the user,
                 ' because it only acts when luState is "1".

@@ -709,7 +709,7 @@ Inherits System.Web.UI.UserControl
                         If sqdr("aNumber") = -1 Then lRelease = 2
                         ' Roles, sort, stats, extended and master ID are copied from the stored row,
                         ' so an update keeps fields the form does not show.
-                        objHub.GlobalType.UpdateGlobalTypes(CInt(GlobalTypeID.Text), gTitle.Text, CStr(sqdr("AuthorizedRoles")), CInt(sqdr("Sort")), lRelease, gValue.Text, CInt(gNumber.Text), CInt(PortalID), gDescription.Text, CInt(sqdr("DisplayStats")), GroupType, CStr(gImgIcon.Text), CInt(sqdr("Extended")), CInt(sqdr("MasterTypeID")), CStr(gImgMedIcon.Text), CInt(Me.igRatingType.SelectedValue), CInt(Me.igSubGlobalType.SelectedValue), CDec(igBaseValue.Text))
+                        objHub.GlobalType.UpdateGlobalTypes(CInt(GlobalTypeID.Text), gTitle.Text, CStr(sqdr("AuthorizedRoles")), CInt(sqdr("Sort")), lRelease, gValue.Text, CInt(gNumber.Text), PortalID, gDescription.Text, CInt(sqdr("DisplayStats")), GroupType, CStr(gImgIcon.Text), CInt(sqdr("Extended")), CInt(sqdr("MasterTypeID")), CStr(gImgMedIcon.Text), CInt(Me.igRatingType.SelectedValue), CInt(Me.igSubGlobalType.SelectedValue), CDec(igBaseValue.Text))
                         theMessage.TextMessage = "Type has been updated."
                     Else
                         theMessage.TextMessage = "Unable to locate type in database - please try again."
