@@ -161,7 +161,7 @@ Public Class RSS
 
                 BuildChannel(xmlDoc, channelNode, CStr(dReader("Title")), desc, _
                         CStr(dReader("Description")), CStr(dReader("Copyright")), CInt(dReader("LanguageID")), CInt(dReader("ttlNumber")), _
-                        CStr(dReader("Email")), CStr(Context.Items("Common.SupportEmail")), objPageUtils.BuildImagePath(CStr(dReader("rssImage")), False, CType(0, beldaVan.Core.Support.NothingTypes), False, ""), _
+                        CStr(dReader("Email")), CStr(Context.Items("Common.SupportEmail")), objPageUtils.BuildImagePath(CStr(dReader("rssImage")), False, beldaVan.Core.Support.NothingTypes.None, False, ""), _
                         _portalSettings.SectionTypes.Section("RSS").Title)
 
                 dr = _portalSettings.SectionTypes.Section(CInt(dReader("SectionType"))).GetAllItems( _

@@ -166,8 +166,8 @@ Public MustInherit Class DesktopModule
             ' 1-pixel-wide spacer image, so 10 gives a 1x10 gif.
             Select Case ModuleConfiguration.hrSep
                 Case 0 : theSep.Visible = False
-                Case Is < 0 : theSep.Text = "<img src=""" & _portalSettings.Utilities.BuildImagePath("1x1.gif", False, CType(0, NothingTypes), False, "") & """ width=""" & CType(Math.Abs(ModuleConfiguration.hrSep), String) & """ height=""1"">"
-                Case Is > 0 : theSep.Text = "<img src=""" & _portalSettings.Utilities.BuildImagePath("1x1.gif", False, CType(0, NothingTypes), False, "") & """ height=""" & CType(ModuleConfiguration.hrSep, String) & """ width=""1"">"
+                Case Is < 0 : theSep.Text = "<img src=""" & _portalSettings.Utilities.BuildImagePath("1x1.gif", False, NothingTypes.None, False, "") & """ width=""" & CType(Math.Abs(ModuleConfiguration.hrSep), String) & """ height=""1"">"
+                Case Is > 0 : theSep.Text = "<img src=""" & _portalSettings.Utilities.BuildImagePath("1x1.gif", False, NothingTypes.None, False, "") & """ height=""" & CType(ModuleConfiguration.hrSep, String) & """ width=""1"">"
             End Select
             ModuleType.text = ModuleConfiguration.FriendlyName
             ' A Release of 2 marks the module as released. DelMod_Click sets it to 0, so a deleted
@@ -189,7 +189,7 @@ Public MustInherit Class DesktopModule
                         ManageMod.Visible = ModuleConfiguration.AllowEdit
                         ManageMod.NavigateUrl = _portalSettings.Utilities.BuildLink(ModuleConfiguration.DefInternal, 0, 0, ModuleConfiguration.DefElementsID, ModuleConfiguration.DefTabID, "", ModuleConfiguration.DefPortalID, "", False) & "&ModID=" & ModuleConfiguration.IDModules
                         ManageMod.ToolTip = "Manage the item"
-                        ManageMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/modmanage.gif", False, CType(0, NothingTypes), False, "")
+                        ManageMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/modmanage.gif", False, NothingTypes.None, False, "")
                     End If
                 End If
                 ' Deleting needs a ViewModules level of at least 2. Editing, help and configuring,
@@ -198,7 +198,7 @@ Public MustInherit Class DesktopModule
                     DelMod.ToolTip = "Delete the module"
                     DelMod.Attributes.Add("onClick", "javascript:return confirm('Are you sure?');")
                     DelMod.Visible = ModuleConfiguration.AllowDelete
-                    DelMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/moddel.gif", False, CType(0, NothingTypes), False, "")
+                    DelMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/moddel.gif", False, NothingTypes.None, False, "")
                     ' DelMod_Click reads the module ID back from here, so the ID reaches the click
                     ' handler only when this branch ran.
                     DelMod.CommandArgument = IDModules.ToString
@@ -209,7 +209,7 @@ Public MustInherit Class DesktopModule
                     If ModuleConfiguration.MobileSrc.Trim.Length > 0 Then
                         MobileMod.ToolTip = "Mobile version offered"
                         MobileMod.Visible = True
-                        MobileMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/modmobile.gif", False, CType(0, NothingTypes), False, "")
+                        MobileMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/modmobile.gif", False, NothingTypes.None, False, "")
                     End If
                     If _portalSettings.CurrentUser.ViewModules >= 1 Then
                         If objPageUtils.ReturnHelpLink(HelpMod, ModuleConfiguration.mdGUID) Then
@@ -223,11 +223,11 @@ Public MustInherit Class DesktopModule
                                 EditMod.NavigateUrl = Core.Support.Utilities.prepPath(ModuleConfiguration.EditSrc, CType(Me.Context.Items("System.Address"), String), "/") & "&mid=" & IDModules.ToString
                             End If
                             EditMod.ToolTip = "Edit the item"
-                            EditMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/modedit.gif", False, CType(0, NothingTypes), False, "")
+                            EditMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/modedit.gif", False, NothingTypes.None, False, "")
                         End If
                         ConfigMod.ToolTip = "Configure the module"
                         ConfigMod.Visible = ModuleConfiguration.AllowConfig
-                        ConfigMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/command.gif", False, CType(0, NothingTypes), False, "")
+                        ConfigMod.ImageUrl = _portalSettings.Utilities.BuildImagePath("admin/command.gif", False, NothingTypes.None, False, "")
                         ' Calls launchWindowMOD, which comes from the script registered under
                         ' launchScriptMOD.
                         ConfigMod.NavigateUrl = "javascript:launchWindowMOD('" & Me.Context.Items("System.Address") & "EditModules/EditModule.aspx?ID=" & IDModules.ToString & "','" & IDModules.ToString & "');"
@@ -250,7 +250,7 @@ Public MustInherit Class DesktopModule
                 ' the class and ALIGN attributes.
                 If TypeOf BodyMod Is HtmlTableCell Then
                     If ModuleConfiguration.ModuleImgBody.Length > 0 Then
-                        Dim bodyback As String = _portalSettings.BuildImagePath(ModuleConfiguration.ModuleImgBody, False, CType(2, NothingTypes), False, "")
+                        Dim bodyback As String = _portalSettings.BuildImagePath(ModuleConfiguration.ModuleImgBody, False, NothingTypes.EmptyString, False, "")
                         If bodyback.Length > 0 Then Me.BodyMod.Attributes.Add("BACKGROUND", bodyback)
                     End If
                 End If

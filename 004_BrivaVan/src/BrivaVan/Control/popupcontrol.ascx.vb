@@ -178,7 +178,7 @@ Namespace BrivaVan.Control
                                 beldaVan.Core.Support.Utilities.SetWebColor(_portalSettings.CSS.Classes(CStr(srPopup("popupCSS")))("backcolor").Value, PopupWin1.BackColor)
                             End If
                             If _portalSettings.CSS.Classes(CStr(srPopup("popupCSS"))).ContainsAttribute("BackgroundImage") Then
-                                PopupWin1.BackgroundImage = objPageUtils.BuildImagePath(_portalSettings.CSS.Classes(CStr(srPopup("popupCSS")))("backgroundimage").Value, False, CType(0, beldaVan.Core.Support.NothingTypes), False, "")
+                                PopupWin1.BackgroundImage = objPageUtils.BuildImagePath(_portalSettings.CSS.Classes(CStr(srPopup("popupCSS")))("backgroundimage").Value, False, beldaVan.Core.Support.NothingTypes.None, False, "")
                             End If
                             If _portalSettings.CSS.Classes(CStr(srPopup("popupCSS"))).ContainsAttribute("BodyDark") Then
                                 beldaVan.Core.Support.Utilities.SetWebColor(_portalSettings.CSS.Classes(CStr(srPopup("popupCSS")))("bodydark").Value, PopupWin1.BodyDark)

@@ -148,7 +148,7 @@ Public Class GroupInfo
 
                 ' If access is denied the group is still shown, but both buttons keep their off
                 ' state.
-                If Me.portalModule.CurrentUser.AllowAccess(GroupData.Tables(0), "AuthorizedViewRoles", CInt(Me.portalModule.SectionTypes.Section("Group").Value), "IDGroups", False, CType(-1, beldaVan.Security.AccessScan), CType(-2, beldaVan.Security.AccessResults), True) Then
+                If Me.portalModule.CurrentUser.AllowAccess(GroupData.Tables(0), "AuthorizedViewRoles", CInt(Me.portalModule.SectionTypes.Section("Group").Value), "IDGroups", False, beldaVan.Security.AccessScan.ASCAN_MAKEVALID, beldaVan.Security.AccessResults.ARSLT_HIDEBAD_KEEPMINIMUM, True) Then
                     ' Rows are scanned in the order the table returns them. Before the current
                     ' group is seen, each other row overwrites the previous button, so it ends on
                     ' the row just before it. After the current group, the first other row becomes
