@@ -57,10 +57,10 @@ Namespace BrivaVan.Manage
                 Dim eDelImg As ImageButton
                 Dim eLayout As HyperLink
                 Dim eReview As HyperLink
-                Dim eSelert As HyperLink = e.Item.FindControl("eSelect")
-                Dim eReleasert As Label = e.Item.FindControl("eStatus")
-                Dim eStatusert As Label = e.Item.FindControl("eState")
-                Dim eTitlert As HyperLink = e.Item.FindControl("eTitle")
+                Dim eSelect As HyperLink = e.Item.FindControl("eSelect")
+                Dim eStatus As Label = e.Item.FindControl("eStatus")
+                Dim eState As Label = e.Item.FindControl("eState")
+                Dim eTitle As HyperLink = e.Item.FindControl("eTitle")
                 eImg = e.Item.FindControl("eDate")
                 eEditImg = e.Item.FindControl("eEdit")
                 eLayout = e.Item.FindControl("eLayout")
@@ -68,24 +68,24 @@ Namespace BrivaVan.Manage
                 eDelImg = e.Item.FindControl("eDelete")
 
                 Select DataBinder.Eval(e.Item.DataItem, "Release")
-                    Case 1 : eReleasert.Text = "Internal"
-                    Case 0 : eReleasert.Text = "Not Released"
-                    Case Else : eReleasert.Text = "External"
+                    Case 1 : eStatus.Text = "Internal"
+                    Case 0 : eStatus.Text = "Not Released"
+                    Case Else : eStatus.Text = "External"
                 End Select
 
-                eReleasert.ToolTip = DataBinder.Eval(e.Item.DataItem, "IDElements")
+                eStatus.ToolTip = DataBinder.Eval(e.Item.DataItem, "IDElements")
 
                 'Multiedit handler
                 If mMultiEdit.EnableFunctions Then
                     eCkBox.Visible = True
-                    eSelert.Visible = False
+                    eSelect.Visible = False
                 Else
                     eCkBox.Visible = False
-                    eSelert.Visible = True
+                    eSelect.Visible = True
                     ' Marks the row of the page currently selected in this module with a star.
                     ' Multi-edit mode shows checkboxes instead.
                     If IDElements = DataBinder.Eval(e.Item.DataItem, "IDElements") Then
-                        eSelert.ImageUrl = objPageUtils.BuildImagePath("admin/star.gif", False, beldaVan.Core.Support.NothingTypes.NoImage, False, "")
+                        eSelect.ImageUrl = objPageUtils.BuildImagePath("admin/star.gif", False, beldaVan.Core.Support.NothingTypes.NoImage, False, "")
                     End If
                 End If
 
@@ -99,12 +99,12 @@ Namespace BrivaVan.Manage
                     e.Item.Attributes.Add("onmouseout", "this.className='" & EnumGrid.AlternatingItemStyle.CssClass.ToString & "'")
                 End If
 
-                eTitlert.Text = DataBinder.Eval(e.Item.DataItem, "ElName")
-                eTitlert.ToolTip = DataBinder.Eval(e.Item.DataItem, "ElName")
+                eTitle.Text = DataBinder.Eval(e.Item.DataItem, "ElName")
+                eTitle.ToolTip = DataBinder.Eval(e.Item.DataItem, "ElName")
 
-                eTitlert.NavigateUrl = objPageUtils.SectionTypes.Section("Element", True).PrintLink(DataBinder.Eval(e.Item.DataItem, "IDElements"), -1, -1, False)
-                eReleasert.Text = beldaVan.Core.Support.DropDowns.ReleasePrint(DataBinder.Eval(e.Item.DataItem, "Release"))
-                eStatusert.Text = beldaVan.Core.Support.DropDowns.ReviewStatusPrint(DataBinder.Eval(e.Item.DataItem, "ElStatus"))
+                eTitle.NavigateUrl = objPageUtils.SectionTypes.Section("Element", True).PrintLink(DataBinder.Eval(e.Item.DataItem, "IDElements"), -1, -1, False)
+                eStatus.Text = beldaVan.Core.Support.DropDowns.ReleasePrint(DataBinder.Eval(e.Item.DataItem, "Release"))
+                eState.Text = beldaVan.Core.Support.DropDowns.ReviewStatusPrint(DataBinder.Eval(e.Item.DataItem, "ElStatus"))
                 eImg.Text = DataBinder.Eval(e.Item.DataItem, "LastUpdated")
 
                 eEditImg.ImageUrl = objPageUtils.BuildImagePath("admin/open.gif", False, beldaVan.Core.Support.NothingTypes.NoImage, False, "")
