@@ -87,16 +87,16 @@ Public Class User
 
             ' A Utilities object already stored in the portal settings under "System.Utilities" is
             ' reused, and a new one is built and stored only when none is found.
-            If CType(_portalSettings, PortalSettings).ReadObject("System.Utilities", GetType(beldaVan.Support.Utilities), objPageUtils, 0) = False Then _
+            If _portalSettings.ReadObject("System.Utilities", GetType(beldaVan.Support.Utilities), objPageUtils, 0) = False Then _
                 objPageUtils = CType( _
-                CType(_portalSettings, PortalSettings).SetObject("System.Utilities", _
+                _portalSettings.SetObject("System.Utilities", _
                 New beldaVan.Support.Utilities(CType(Context.Items("connectionString"), String), Context, Context.Request, Context.Application, Context.Server), 0), beldaVan.Support.Utilities)
 
             ' The Hub is cached the same way under "System.Hub", built from the same connection
             ' string.
-            If CType(_portalSettings, PortalSettings).ReadObject("System.Hub", GetType(BrivaVan.Data.Hub), objHub, 0) = False Then _
+            If _portalSettings.ReadObject("System.Hub", GetType(BrivaVan.Data.Hub), objHub, 0) = False Then _
                 objHub = CType( _
-                CType(_portalSettings, PortalSettings).SetObject("System.Hub", _
+                _portalSettings.SetObject("System.Hub", _
                 New BrivaVan.Data.Hub(CType(Context.Items("connectionString"), String)), 0), BrivaVan.Data.Hub)
         End If
 
@@ -114,7 +114,7 @@ Public Class User
         ' False.
         If IDUsers <> 0 Then
             ' The cached user section is tried first; on a miss the row is read from the database.
-            If CType(_portalSettings, PortalSettings).SectionTypes("User").ReadSection( _
+            If _portalSettings.SectionTypes("User").ReadSection( _
                     IDUsers, drUser) = True Then
                 ReturnValue = LoadCompany(drUser)
             Else

@@ -238,7 +238,7 @@ Namespace BrivaVan.Desktop
                         End If
 
                         If oSeries("GraphStyle") = tdeDetailStyles.tdsCrossTab Then
-                            aSeriesDS = portalModule.SectionTypes(oSeries("ChartType")).GetSectionRequest(srGraph("ChartPeriod"), CType(GraphDate, DateTime), oSeries("ChartItemID"), oSeries("ObeyIgnore"))
+                            aSeriesDS = portalModule.SectionTypes(oSeries("ChartType")).GetSectionRequest(srGraph("ChartPeriod"), GraphDate, oSeries("ChartItemID"), oSeries("ObeyIgnore"))
                         Else
                             ' Only non-crosstab series are passed to BuildDateDS as fuzzy.
                             bFuzzy = True

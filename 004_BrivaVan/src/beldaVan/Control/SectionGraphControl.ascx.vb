@@ -82,7 +82,7 @@ Namespace beldaVan.Control
 
 		Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 			If Not Page.IsPostBack Then
-				CType(objPageUtils, Support.Utilities).ScanExistingImages(Me.Controls)
+				objPageUtils.ScanExistingImages(Me.Controls)
 
 				' The chart stays visible only if a LoadGraph overload ran before this control's
 				' Load.

@@ -300,10 +300,10 @@ Namespace beldaVan.EditMods
                         ' sections, but for settings and pages only when the list is narrowed to
                         ' one configuration.
                         If CType(cfFocus.SelectedValue, Integer) = 0 Or CType(cfFocus.SelectedValue, Integer) <> 0 And ReturnInt(artFilter.SelectedValue, -1) <> -1 Then
-                            CType(tmpLbl, Label).ForeColor = Color.Red
-                            CType(Name, Label).ForeColor = Color.Red
-                            CType(tmpLbl, Label).ToolTip = "Names can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Name.Text
-                            CType(Name, Label).ToolTip = "Names can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Name.Text
+                            tmpLbl.ForeColor = Color.Red
+                            Name.ForeColor = Color.Red
+                            tmpLbl.ToolTip = "Names can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Name.Text
+                            Name.ToolTip = "Names can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Name.Text
                         End If
                     End If
 
@@ -365,10 +365,10 @@ Namespace beldaVan.EditMods
                             Else
                                 Dim dgi As DataGridItem = CType(UniqueCode.Item(CType(DataBinder.Eval(e.Item.DataItem, "Code"), String)), Global.System.Web.UI.WebControls.DataGridItem)
                                 Dim tmpLbl As Label = CType(dgi.FindControl("eCode"), Label)
-                                CType(tmpLbl, Label).ForeColor = Color.Red
-                                CType(Code, Label).ForeColor = Color.Red
-                                CType(tmpLbl, Label).ToolTip = "Codes can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Code.Text
-                                CType(Code, Label).ToolTip = "Codes can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Code.Text
+                                tmpLbl.ForeColor = Color.Red
+                                Code.ForeColor = Color.Red
+                                tmpLbl.ToolTip = "Codes can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Code.Text
+                                Code.ToolTip = "Codes can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Code.Text
                             End If
                             Value.Text = CType(DataBinder.Eval(e.Item.DataItem, "EnumValue"), String)
                             ' Duplicate enum values are marked the same way, on the value
@@ -378,10 +378,10 @@ Namespace beldaVan.EditMods
                             Else
                                 Dim dgi As DataGridItem = CType(UniqueVal.Item(CType(DataBinder.Eval(e.Item.DataItem, "EnumValue"), String)), Global.System.Web.UI.WebControls.DataGridItem)
                                 Dim tmpLbl As HyperLink = CType(dgi.FindControl("eValue"), HyperLink)
-                                CType(tmpLbl, HyperLink).ForeColor = Color.Red
-                                CType(Value, HyperLink).ForeColor = Color.Red
-                                CType(tmpLbl, HyperLink).ToolTip = "Values can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Value.Text
-                                CType(Value, HyperLink).ToolTip = "Values can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Value.Text
+                                tmpLbl.ForeColor = Color.Red
+                                Value.ForeColor = Color.Red
+                                tmpLbl.ToolTip = "Values can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Value.Text
+                                Value.ToolTip = "Values can not overlap in the system. " & tmpLbl.Text & " conflicts with " & Value.Text
                             End If
                             Section.Text = CType(DataBinder.Eval(e.Item.DataItem, "ConfigTitle"), String)
                             ConfigID.Text = CType(DataBinder.Eval(e.Item.DataItem, "ConfigLink"), String)

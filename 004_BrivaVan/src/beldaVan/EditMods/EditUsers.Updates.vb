@@ -102,7 +102,7 @@ Partial Public Class EditUsers
                     uLastLoginDate.Text = uJoinDate.Text
                     uAttemptDate.Text = uJoinDate.Text
 
-                    curUserID.Text = objHub.User.AddUsers(uFullName.Text, uScreenName.Text, uUsername.Text, uPassword.Text, uURL.Text, uLocation.Text, uOccupation.Text, uInterests.Text, uEmail.Text, uMSNIM.Text, uYahoo.Text, uICQ.Text, uAIM.Text, CDate(uJoinDate.Text), CDate(uFirstPageDate.Text), CDate(uLastPageDate.Text), CDate(uLastLoginDate.Text), uBiography.Text, uSignature.Text, uPhotoURL.Text, ReturnInt(uApproved.SelectedValue, -1), uStyle.Text, uDateFormat.Text, CInt(uTimeZone.SelectedValue), uFakeEmail.Text, CBool(uProfileApproved.Checked), _
+                    curUserID.Text = objHub.User.AddUsers(uFullName.Text, uScreenName.Text, uUsername.Text, uPassword.Text, uURL.Text, uLocation.Text, uOccupation.Text, uInterests.Text, uEmail.Text, uMSNIM.Text, uYahoo.Text, uICQ.Text, uAIM.Text, CDate(uJoinDate.Text), CDate(uFirstPageDate.Text), CDate(uLastPageDate.Text), CDate(uLastLoginDate.Text), uBiography.Text, uSignature.Text, uPhotoURL.Text, ReturnInt(uApproved.SelectedValue, -1), uStyle.Text, uDateFormat.Text, CInt(uTimeZone.SelectedValue), uFakeEmail.Text, uProfileApproved.Checked, _
                     CInt(uPortal.SelectedValue), CInt(uLoginAttempt.Text), CDate(uAttemptDate.Text), uIsAnonymous.Checked, CInt(uPossibleMatch.SelectedValue), _
                     upxcGUID.Text, CInt(uPreferredContact.SelectedValue), CInt(uSystemContact.SelectedValue), uRememberMe.Checked, CInt(uViewModules.SelectedValue), CInt(uStateModule.SelectedValue), "", "", uUserTypeID.IDGlobalType, CInt(uLanguageID.SelectedValue), uFirstName.Text, ReturnInt(uMessageFormat.SelectedValue, 0))
                 Else
@@ -149,7 +149,7 @@ Partial Public Class EditUsers
                         uAttemptDate.Text = uJoinDate.Text
                     End If
 
-                    objHub.User.UpdateUsers(CInt(curUserID.Text), uFullName.Text, uScreenName.Text, uUsername.Text, uURL.Text, uLocation.Text, uOccupation.Text, uInterests.Text, uEmail.Text, uMSNIM.Text, uYahoo.Text, uICQ.Text, uAIM.Text, CDate(uJoinDate.Text), CDate(uFirstPageDate.Text), CDate(uLastPageDate.Text), CDate(uLastLoginDate.Text), uBiography.Text, uSignature.Text, uPhotoURL.Text, ReturnInt(uApproved.SelectedValue, -1), uStyle.Text, uDateFormat.Text, CInt(uTimeZone.SelectedValue), uFakeEmail.Text, CBool(uProfileApproved.Checked), _
+                    objHub.User.UpdateUsers(CInt(curUserID.Text), uFullName.Text, uScreenName.Text, uUsername.Text, uURL.Text, uLocation.Text, uOccupation.Text, uInterests.Text, uEmail.Text, uMSNIM.Text, uYahoo.Text, uICQ.Text, uAIM.Text, CDate(uJoinDate.Text), CDate(uFirstPageDate.Text), CDate(uLastPageDate.Text), CDate(uLastLoginDate.Text), uBiography.Text, uSignature.Text, uPhotoURL.Text, ReturnInt(uApproved.SelectedValue, -1), uStyle.Text, uDateFormat.Text, CInt(uTimeZone.SelectedValue), uFakeEmail.Text, uProfileApproved.Checked, _
                     CInt(uPortal.SelectedValue), CInt(uLoginAttempt.Text), CDate(uAttemptDate.Text), uIsAnonymous.Checked, CInt(uPossibleMatch.SelectedValue), _
                     upxcGUID.Text, CInt(uPreferredContact.SelectedValue), CInt(uSystemContact.SelectedValue), uRememberMe.Checked, CInt(uViewModules.SelectedValue), CInt(uStateModule.SelectedValue), "", "", uUserTypeID.IDGlobalType, CInt(uLanguageID.SelectedValue), uFirstName.Text, ReturnInt(uMessageFormat.SelectedValue, 0))
                 Else
