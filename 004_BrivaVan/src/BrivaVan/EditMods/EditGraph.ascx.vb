@@ -388,7 +388,7 @@ Namespace BrivaVan.EditMods
             Me.IDGraph = 0
             Me.sTitle.Text = ""
             Me.sCSSHighlight.Text = ""
-            Me.objControlUtils.PortalDropdown(Me.sPortalID, CType(portalModule.PortalID, Integer), "No Portals", True, ReturnInt(Me.Context.Items("Common.PortalID"), -1))
+            Me.objControlUtils.PortalDropdown(Me.sPortalID, portalModule.PortalID, "No Portals", True, ReturnInt(Me.Context.Items("Common.PortalID"), -1))
             Me.sHeader.Text = ""
             Me.sFooter.Text = ""
             ' The same default of 10 is reapplied in updateStats when the count is not numeric.

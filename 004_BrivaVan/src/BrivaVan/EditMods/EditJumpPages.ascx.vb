@@ -165,7 +165,7 @@ Public Class EditJumpPages
         ' Because curjPageID was just set from theID, this branch is normally taken. The error
         ' text appears only for a non-numeric, non-empty ID.
         If IsNumeric(curjPageID.Text) Then
-            Dim dr As SqlDataReader = CType(objHub.JumpPages.GetJumpPagesSR(CType(PortalList.SelectedValue, Integer), True), SqlDataReader)
+            Dim dr As SqlDataReader = objHub.JumpPages.GetJumpPagesSR(CType(PortalList.SelectedValue, Integer), True)
 
             If Not dr Is Nothing AndAlso dr.HasRows Then
                 Do While dr.Read
@@ -340,7 +340,7 @@ Public Class EditJumpPages
 
         If Not jPageList.SelectedItem Is Nothing AndAlso IsNumeric(jPageList.SelectedValue) Then
 
-            Dim dr As SqlDataReader = CType(objHub.JumpPages.GetSingleJumpPages(CType(jPageList.SelectedValue, Integer)), SqlDataReader)
+            Dim dr As SqlDataReader = objHub.JumpPages.GetSingleJumpPages(CType(jPageList.SelectedValue, Integer))
 
 
             ' A missing or empty reader is reported as a read failure, and the edit pane is
@@ -474,7 +474,7 @@ Public Class EditJumpPages
 
             ' This lists every entry of the owning portal whose key equals the entered key, so the
             ' message shows all current holders of that key.
-            Dim dr As SqlDataReader = CType(objHub.JumpPages.GetJumpPagesSR(CType(mgPortalID.Text, Integer), True), SqlDataReader)
+            Dim dr As SqlDataReader = objHub.JumpPages.GetJumpPagesSR(CType(mgPortalID.Text, Integer), True)
             Dim isConflict As String = ""
             Do While dr.Read
                 If dr("JumpKey") = jpKey.Text Then

@@ -1085,7 +1085,7 @@ Public Class EditStatusBar
                                             Me.siSelectType.SectionType, _
                                             Me.siSelectType.SectionID, _
                                             CType(Me.siSelected.SelectedValue, Int32), _
-                                            CType(Me.siPageType.Internal, Int32), _
+                                            Me.siPageType.Internal, _
                                             Me.siPageType.TabID, _
                                             Me.siPageType.ElementsID, _
                                             Me.siPageType.PortalID, _
@@ -1119,7 +1119,7 @@ Public Class EditStatusBar
                                     Me.siSelectType.SectionType, _
                                     Me.siSelectType.SectionID, _
                                     CType(Me.siSelected.SelectedValue, Int32), _
-                                    CType(Me.siPageType.Internal, Int32), _
+                                    Me.siPageType.Internal, _
                                     Me.siPageType.TabID, _
                                     Me.siPageType.ElementsID, _
                                     Me.siPageType.PortalID, _

@@ -79,9 +79,9 @@ Namespace BrivaVan.EditMods
                 miSelectType.SectionID, _
                 CType(miSelected.SelectedValue, Integer), _
                 CBool(miPageType.Internal), _
-                CType(miPageType.TabID, Integer), _
-                CType(miPageType.ElementsID, Integer), _
-                CType(miPageType.PortalID, Integer), _
+                miPageType.TabID, _
+                miPageType.ElementsID, _
+                miPageType.PortalID, _
                 CType(miEnableCount.SelectedValue, Integer), _
                 mispCountType.Text, _
                 sRoles, _
@@ -150,9 +150,9 @@ Namespace BrivaVan.EditMods
                 miSelectType.SectionID, _
                 CType(miSelected.SelectedValue, Integer), _
                 CBool(miPageType.Internal), _
-                CType(miPageType.TabID, Integer), _
-                CType(miPageType.ElementsID, Integer), _
-                CType(miPageType.PortalID, Integer), _
+                miPageType.TabID, _
+                miPageType.ElementsID, _
+                miPageType.PortalID, _
                 CType(miEnableCount.SelectedValue, Integer), _
                 mispCountType.Text, _
                 sRoles, _
@@ -275,9 +275,9 @@ Namespace BrivaVan.EditMods
                 msSelectType.SectionID, _
                 CType(msSelected.SelectedValue, Integer), _
                 CBool(msPageType.Internal), _
-                CType(msPageType.TabID, Integer), _
-                CType(msPageType.ElementsID, Integer), _
-                CType(msPageType.PortalID, Integer), _
+                msPageType.TabID, _
+                msPageType.ElementsID, _
+                msPageType.PortalID, _
                 CType(msEnableCount.SelectedValue, Integer), _
                 msspCountType.Text, _
                 sRoles, _
@@ -338,9 +338,9 @@ Namespace BrivaVan.EditMods
                 msSelectType.SectionID, _
                 CType(msSelected.SelectedValue, Integer), _
                 CBool(msPageType.Internal), _
-                CType(msPageType.TabID, Integer), _
-                CType(msPageType.ElementsID, Integer), _
-                CType(msPageType.PortalID, Integer), _
+                msPageType.TabID, _
+                msPageType.ElementsID, _
+                msPageType.PortalID, _
                 CType(msEnableCount.SelectedValue, Integer), _
                 msspCountType.Text, _
                 sRoles, _

@@ -235,9 +235,9 @@ Partial Public Class Group
             If e.Item.ItemType = ListItemType.Item Then
                 ' Mouseout restores the row's own style, which differs between normal and
                 ' alternating rows.
-                e.Item.Attributes.Add("onmouseout", "this.className='" + CType(EnumGrid.ItemStyle, TableItemStyle).CssClass.ToString + "'")
+                e.Item.Attributes.Add("onmouseout", "this.className='" + EnumGrid.ItemStyle.CssClass.ToString + "'")
             Else
-                e.Item.Attributes.Add("onmouseout", "this.className='" + CType(EnumGrid.AlternatingItemStyle, TableItemStyle).CssClass.ToString + "'")
+                e.Item.Attributes.Add("onmouseout", "this.className='" + EnumGrid.AlternatingItemStyle.CssClass.ToString + "'")
             End If
 
             If Not eSection Is Nothing Then

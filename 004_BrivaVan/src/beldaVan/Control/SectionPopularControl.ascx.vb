@@ -146,9 +146,9 @@ Public Class SectionPopularControl
                 'Read contents of the datareader returned by the SP
                 If Not objDR Is Nothing AndAlso objDR.Read Then
                     currentEnum = CType(objDR("EnumValue"), Integer)
-                    Title = CType(Me._portalSettings.SectionTypes.Section(currentEnum), beldaVan.Data.Section).Title
+                    Title = Me._portalSettings.SectionTypes.Section(currentEnum).Title
 
-                    If Not CType(Me._portalSettings.SectionTypes.Section(currentEnum), beldaVan.Data.Section).RecordStats Then
+                    If Not Me._portalSettings.SectionTypes.Section(currentEnum).RecordStats Then
                         ' The note is added only for editors. The title goes back through the
                         ' ByRef argument even when False is returned.
                         If _portalSettings.EditMode(Me, False) Then
@@ -158,7 +158,7 @@ Public Class SectionPopularControl
                     End If
 
                     ' PageSize limits the fetch to one grid page of rows.
-                    DefineDS = CType(Me._portalSettings.SectionTypes.Section(currentEnum), beldaVan.Data.Section).GetSectionPopular(Me.sectionGrid.PageSize, True, ObeyIgnore)
+                    DefineDS = Me._portalSettings.SectionTypes.Section(currentEnum).GetSectionPopular(Me.sectionGrid.PageSize, True, ObeyIgnore)
 
                     If Not DefineDS Is Nothing AndAlso DefineDS.Tables.Count > 0 AndAlso DefineDS.Tables(0).Rows.Count > 0 Then
 
@@ -208,10 +208,10 @@ Public Class SectionPopularControl
             HasLoaded = True
             currentEnum = enumID
             bObeyIgnore = ObeyIgnore
-            Title = CType(Me._portalSettings.SectionTypes.Section(currentEnum), beldaVan.Data.Section).Title
+            Title = Me._portalSettings.SectionTypes.Section(currentEnum).Title
             ' Sections that do not record stats return False without binding, just as in the ID
             ' overload.
-            If Not CType(Me._portalSettings.SectionTypes.Section(currentEnum), beldaVan.Data.Section).RecordStats Then
+            If Not Me._portalSettings.SectionTypes.Section(currentEnum).RecordStats Then
                 If _portalSettings.EditMode(Me, False) Then
                     Title &= "(not recorded)"
                 End If
@@ -284,7 +284,7 @@ Public Class SectionPopularControl
 
                 If Not mTitle Is Nothing Then
                     mTitle.Text = DataBinder.Eval(e.Item.DataItem, Me._portalSettings.SectionTypes.Section(currentEnum).TitleField)
-                    mTitle.NavigateUrl = (CType(Me._portalSettings.SectionTypes.Section(currentEnum), beldaVan.Data.Section).PrintLink(CType(DataBinder.Eval(e.Item.DataItem, Me._portalSettings.SectionTypes.Section(currentEnum).IDField), Integer), -1, -1, False))
+                    mTitle.NavigateUrl = (Me._portalSettings.SectionTypes.Section(currentEnum).PrintLink(CType(DataBinder.Eval(e.Item.DataItem, Me._portalSettings.SectionTypes.Section(currentEnum).IDField), Integer), -1, -1, False))
                 End If
 
                 If Not mCount Is Nothing Then
@@ -298,7 +298,7 @@ Public Class SectionPopularControl
                     If Not editLink Is Nothing Then
                         ' The query part is the section code, "=" and the item ID; for example,
                         ' code "art" and ID 42 give "art=42".
-                        editLink.NavigateUrl = CType(objPageUtils.BuildLink(CType(Me._portalSettings.SectionTypes.Section(currentEnum), beldaVan.Data.Section).EditLink, CType(Me._portalSettings.SectionTypes.Section(currentEnum), beldaVan.Data.Section).Code & "=" & DataBinder.Eval(e.Item.DataItem, Me._portalSettings.SectionTypes.Section(currentEnum).IDField)), String)
+                        editLink.NavigateUrl = CType(objPageUtils.BuildLink(Me._portalSettings.SectionTypes.Section(currentEnum).EditLink, Me._portalSettings.SectionTypes.Section(currentEnum).Code & "=" & DataBinder.Eval(e.Item.DataItem, Me._portalSettings.SectionTypes.Section(currentEnum).IDField)), String)
                     End If
                 End If
             End If

@@ -363,7 +363,7 @@ Namespace beldaVan.EditMods
                     If Not theValue.EndsWith("\") Then theValue = theValue & "\"
                     Return Directory.Exists(theValue)
                 Case 4
-                    Return CType(objPageUtils.ValidateSyntax(theValue), Boolean)
+                    Return objPageUtils.ValidateSyntax(theValue)
                 Case 5
                     Return True
                 Case 6
@@ -465,9 +465,9 @@ Namespace beldaVan.EditMods
             If curSettingsID.Text <> "" And curSettingsID.Text <> "0" Then
                 ' The required flag is converted to 1 or 0 the same way, since CType(True,
                 ' Integer) is -1.
-                objHub.Config.UpdateConfigSettings(CType(curSettingsID.Text, Integer), CType(curcfID.Text, Integer), sTitle.Text, sName.Text, sDescription.Text, CType(sType.SelectedValue, Integer), sValue.Text, CType(sRelease.SelectedValue, Integer), Math.Abs(CType(sRequired.Checked, Integer)), 0, CType(sSelectType.SectionID, Integer), CType(sSelectType.SectionType, Integer), CType(sSelectType.PortalID, Integer))
+                objHub.Config.UpdateConfigSettings(CType(curSettingsID.Text, Integer), CType(curcfID.Text, Integer), sTitle.Text, sName.Text, sDescription.Text, CType(sType.SelectedValue, Integer), sValue.Text, CType(sRelease.SelectedValue, Integer), Math.Abs(CType(sRequired.Checked, Integer)), 0, sSelectType.SectionID, sSelectType.SectionType, sSelectType.PortalID)
             Else
-                curSettingsID.Text = objHub.Config.AddConfigSettings(CType(curcfID.Text, Integer), sTitle.Text, sName.Text, sDescription.Text, CType(sType.SelectedValue, Integer), sValue.Text, CType(sRelease.SelectedValue, Integer), Math.Abs(CType(sRequired.Checked, Integer)), 0, CType(sSelectType.SectionID, Integer), CType(sSelectType.SectionType, Integer), CType(sSelectType.PortalID, Integer))
+                curSettingsID.Text = objHub.Config.AddConfigSettings(CType(curcfID.Text, Integer), sTitle.Text, sName.Text, sDescription.Text, CType(sType.SelectedValue, Integer), sValue.Text, CType(sRelease.SelectedValue, Integer), Math.Abs(CType(sRequired.Checked, Integer)), 0, sSelectType.SectionID, sSelectType.SectionType, sSelectType.PortalID)
             End If
             EditSettingsPane.Visible = False
             theMessage.MessageType = TypMessages.Success
