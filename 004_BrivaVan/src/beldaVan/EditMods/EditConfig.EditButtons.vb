@@ -198,8 +198,7 @@ Namespace beldaVan.EditMods
             Catch ex As Exception
                 ' Errors are published and not rethrown. The panel is hidden and an error
                 ' message is shown.
-                Dim objError As Exception = ex
-                ExceptionManager.Publish(objError, BrivaVan.AdditionalInfo.SetInfo(Context))
+                ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
                 theMessage.MessageType = TypMessages.Err
                 theMessage.TextMessage = "Error reading the setting."
                 theMessage2.MessageType = TypMessages.Err
@@ -294,8 +293,7 @@ Namespace beldaVan.EditMods
                 End If
 
             Catch ex As Exception
-                Dim objError As Exception = ex
-                ExceptionManager.Publish(objError, BrivaVan.AdditionalInfo.SetInfo(Context))
+                ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
             Finally
                 If Not (editDR Is Nothing) Then editDR.Close()
             End Try
@@ -429,8 +427,7 @@ Namespace beldaVan.EditMods
                     EditPagesPane.Visible = False
                 End If
             Catch ex As Exception
-                Dim objError As Exception = ex
-                ExceptionManager.Publish(objError, BrivaVan.AdditionalInfo.SetInfo(Context))
+                ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Context))
             Finally
                 If Not (editDR Is Nothing) Then editDR.Close()
             End Try

@@ -207,8 +207,7 @@ Partial Class EditPage
 
             End If
         Catch ex As Exception
-            Dim objError As System.Exception = ex
-            ExceptionManager.Publish(objError, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
+            ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
         End Try
     End Sub
     ''' <summary>
@@ -327,8 +326,7 @@ Partial Class EditPage
         Catch ex As Exception
             ' Errors are published and not rethrown. Lists filled before the failure stay as they
             ' are.
-            Dim objError As System.Exception = ex
-            ExceptionManager.Publish(objError, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
+            ExceptionManager.Publish(ex, BrivaVan.AdditionalInfo.SetInfo(Me.Context))
         End Try
     End Sub
 #End Region
