@@ -158,7 +158,7 @@ Public Class Applet
             ' validation updated; a vetoed change leaves the record exactly as it was.
             If Value <> Me._IDApplet Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "IDApplet", Value, Me._IDApplet, Cancel)
+                PropertyChange(Me, "IDApplet", Value, Me._IDApplet, Cancel)
                 If Not Cancel Then
                     ' _IsDirty is only ever set, never cleared, in this class. The constructors,
                     ' Fill, FromDataSet and the field-level branch of FromPropertyBag bypass the
@@ -196,7 +196,7 @@ Public Class Applet
         Set(ByVal Value As Integer)
             If Value <> Me._CreatedByUsersID Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "CreatedByUsersID", Value, Me._CreatedByUsersID, Cancel)
+                PropertyChange(Me, "CreatedByUsersID", Value, Me._CreatedByUsersID, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._CreatedByUsersID = Value
@@ -214,7 +214,7 @@ Public Class Applet
         Set(ByVal Value As Date)
             If Value <> Me._CreatedDate Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "CreatedDate", Value, Me._CreatedDate, Cancel)
+                PropertyChange(Me, "CreatedDate", Value, Me._CreatedDate, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._CreatedDate = Value
@@ -235,7 +235,7 @@ Public Class Applet
             ' setter below.
             If Value <> Me._Title Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "Title", Value, Me._Title, Cancel)
+                PropertyChange(Me, "Title", Value, Me._Title, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._Title = Value
@@ -253,7 +253,7 @@ Public Class Applet
         Set(ByVal Value As String)
             If Value <> Me._Code Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "Code", Value, Me._Code, Cancel)
+                PropertyChange(Me, "Code", Value, Me._Code, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._Code = Value
@@ -271,7 +271,7 @@ Public Class Applet
         Set(ByVal Value As String)
             If Value <> Me._Codebase Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "Codebase", Value, Me._Codebase, Cancel)
+                PropertyChange(Me, "Codebase", Value, Me._Codebase, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._Codebase = Value
@@ -289,7 +289,7 @@ Public Class Applet
         Set(ByVal Value As String)
             If Value <> Me._Archive Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "Archive", Value, Me._Archive, Cancel)
+                PropertyChange(Me, "Archive", Value, Me._Archive, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._Archive = Value
@@ -307,7 +307,7 @@ Public Class Applet
         Set(ByVal Value As String)
             If Value <> Me._AltText Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "AltText", Value, Me._AltText, Cancel)
+                PropertyChange(Me, "AltText", Value, Me._AltText, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._AltText = Value
@@ -325,7 +325,7 @@ Public Class Applet
         Set(ByVal Value As Integer)
             If Value <> Me._Align Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "Align", Value, Me._Align, Cancel)
+                PropertyChange(Me, "Align", Value, Me._Align, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._Align = Value
@@ -343,7 +343,7 @@ Public Class Applet
         Set(ByVal Value As String)
             If Value <> Me._aHeight Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "aHeight", Value, Me._aHeight, Cancel)
+                PropertyChange(Me, "aHeight", Value, Me._aHeight, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._aHeight = Value
@@ -361,7 +361,7 @@ Public Class Applet
         Set(ByVal Value As String)
             If Value <> Me._aWidth Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "aWidth", Value, Me._aWidth, Cancel)
+                PropertyChange(Me, "aWidth", Value, Me._aWidth, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._aWidth = Value
@@ -379,7 +379,7 @@ Public Class Applet
         Set(ByVal Value As Integer)
             If Value <> Me._hSpace Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "hSpace", Value, Me._hSpace, Cancel)
+                PropertyChange(Me, "hSpace", Value, Me._hSpace, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._hSpace = Value
@@ -397,7 +397,7 @@ Public Class Applet
         Set(ByVal Value As Integer)
             If Value <> Me._vSpace Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "vSpace", Value, Me._vSpace, Cancel)
+                PropertyChange(Me, "vSpace", Value, Me._vSpace, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._vSpace = Value
@@ -415,7 +415,7 @@ Public Class Applet
         Set(ByVal Value As Boolean)
             If Value <> Me._MayScript Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "MayScript", Value, Me._MayScript, Cancel)
+                PropertyChange(Me, "MayScript", Value, Me._MayScript, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._MayScript = Value
@@ -433,7 +433,7 @@ Public Class Applet
         Set(ByVal Value As String)
             If Value <> Me._aName Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "aName", Value, Me._aName, Cancel)
+                PropertyChange(Me, "aName", Value, Me._aName, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._aName = Value
@@ -451,7 +451,7 @@ Public Class Applet
         Set(ByVal Value As Integer)
             If Value <> Me._PortalID Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "PortalID", Value, Me._PortalID, Cancel)
+                PropertyChange(Me, "PortalID", Value, Me._PortalID, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._PortalID = Value
@@ -469,7 +469,7 @@ Public Class Applet
         Set(ByVal Value As Integer)
             If Value <> Me._Release Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "Release", Value, Me._Release, Cancel)
+                PropertyChange(Me, "Release", Value, Me._Release, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._Release = Value
@@ -491,7 +491,7 @@ Public Class Applet
         Set(ByVal Value As Date)
             If Value <> Me._LastUpdated Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "LastUpdated", Value, Me._LastUpdated, Cancel)
+                PropertyChange(Me, "LastUpdated", Value, Me._LastUpdated, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._LastUpdated = Value
@@ -509,7 +509,7 @@ Public Class Applet
         Set(ByVal Value As Integer)
             If Value <> Me._JavaTypeID Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "JavaTypeID", Value, Me._JavaTypeID, Cancel)
+                PropertyChange(Me, "JavaTypeID", Value, Me._JavaTypeID, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._JavaTypeID = Value
@@ -527,7 +527,7 @@ Public Class Applet
         Set(ByVal Value As Integer)
             If Value <> Me._SuggestedFlag Then
                 Dim Cancel As Boolean = False
-                PropertyChange(CType(Me, beldaVan.Transport.Baseface), "SuggestedFlag", Value, Me._SuggestedFlag, Cancel)
+                PropertyChange(Me, "SuggestedFlag", Value, Me._SuggestedFlag, Cancel)
                 If Not Cancel Then
                     Me._IsDirty = True
                     Me._SuggestedFlag = Value

@@ -338,7 +338,7 @@ Namespace Transport
                     Dim handled As Boolean = False
                     ' The old value is still in the field at this point, so handlers can compare
                     ' the two values before anything changes.
-                    PropertyChange(CType(Me, CalendarBar), "IDCalendarBar", Value, _IDCalendarBar, handled)
+                    PropertyChange(Me, "IDCalendarBar", Value, _IDCalendarBar, handled)
                     ' A handler that sets handled keeps the old value and leaves the dirty flag as
                     ' it was.
                     If Not handled Then
@@ -389,7 +389,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _CreatedByUsersID Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "CreatedByUsersID", Value, _CreatedByUsersID, handled)
+                    PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, handled)
                     If Not handled Then
                         _IsDirty = True
                         _CreatedByUsersID = Value
@@ -418,7 +418,7 @@ Namespace Transport
                 ' counts as a change and marks the object dirty.
                 If Not Value = _CreatedDate Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "CreatedDate", Value, _CreatedDate, handled)
+                    PropertyChange(Me, "CreatedDate", Value, _CreatedDate, handled)
                     If Not handled Then
                         _IsDirty = True
                         _CreatedDate = Value
@@ -449,7 +449,7 @@ Namespace Transport
                 ' comparison is case-sensitive under the default Option Compare Binary.
                 If Not Value = _iName Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "iName", Value, _iName, handled)
+                    PropertyChange(Me, "iName", Value, _iName, handled)
                     If Not handled Then
                         _IsDirty = True
                         _iName = Value
@@ -477,7 +477,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _Title Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "Title", Value, _Title, handled)
+                    PropertyChange(Me, "Title", Value, _Title, handled)
                     If Not handled Then
                         _IsDirty = True
                         _Title = Value
@@ -504,7 +504,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _PortalID Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "PortalID", Value, _PortalID, handled)
+                    PropertyChange(Me, "PortalID", Value, _PortalID, handled)
                     If Not handled Then
                         _IsDirty = True
                         _PortalID = Value
@@ -532,7 +532,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _CalendarTypeID Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "CalendarTypeID", Value, _CalendarTypeID, handled)
+                    PropertyChange(Me, "CalendarTypeID", Value, _CalendarTypeID, handled)
                     If Not handled Then
                         _IsDirty = True
                         _CalendarTypeID = Value
@@ -560,7 +560,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _ShowTitle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "ShowTitle", Value, _ShowTitle, handled)
+                    PropertyChange(Me, "ShowTitle", Value, _ShowTitle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _ShowTitle = Value
@@ -588,7 +588,7 @@ Namespace Transport
             Set(ByVal Value As DateTime)
                 If Not Value = _startDate Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "startDate", Value, _startDate, handled)
+                    PropertyChange(Me, "startDate", Value, _startDate, handled)
                     If Not handled Then
                         _IsDirty = True
                         _startDate = Value
@@ -616,7 +616,7 @@ Namespace Transport
             Set(ByVal Value As DateTime)
                 If Not Value = _endDate Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "endDate", Value, _endDate, handled)
+                    PropertyChange(Me, "endDate", Value, _endDate, handled)
                     If Not handled Then
                         _IsDirty = True
                         _endDate = Value
@@ -644,7 +644,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _dayOfWeek Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "dayOfWeek", Value, _dayOfWeek, handled)
+                    PropertyChange(Me, "dayOfWeek", Value, _dayOfWeek, handled)
                     If Not handled Then
                         _IsDirty = True
                         _dayOfWeek = Value
@@ -672,7 +672,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _cGridLines Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "cGridLines", Value, _cGridLines, handled)
+                    PropertyChange(Me, "cGridLines", Value, _cGridLines, handled)
                     If Not handled Then
                         _IsDirty = True
                         _cGridLines = Value
@@ -699,7 +699,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _cVisibleDay Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "cVisibleDay", Value, _cVisibleDay, handled)
+                    PropertyChange(Me, "cVisibleDay", Value, _cVisibleDay, handled)
                     If Not handled Then
                         _IsDirty = True
                         _cVisibleDay = Value
@@ -727,7 +727,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _cNextPrev Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "cNextPrev", Value, _cNextPrev, handled)
+                    PropertyChange(Me, "cNextPrev", Value, _cNextPrev, handled)
                     If Not handled Then
                         _IsDirty = True
                         _cNextPrev = Value
@@ -755,7 +755,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _cTitle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "cTitle", Value, _cTitle, handled)
+                    PropertyChange(Me, "cTitle", Value, _cTitle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _cTitle = Value
@@ -783,7 +783,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _cPreset Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "cPreset", Value, _cPreset, handled)
+                    PropertyChange(Me, "cPreset", Value, _cPreset, handled)
                     If Not handled Then
                         _IsDirty = True
                         _cPreset = Value
@@ -811,7 +811,7 @@ Namespace Transport
             Set(ByVal Value As Boolean)
                 If Value <> _DisplayTitle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "DisplayTitle", Value, _DisplayTitle, handled)
+                    PropertyChange(Me, "DisplayTitle", Value, _DisplayTitle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _DisplayTitle = Value
@@ -839,7 +839,7 @@ Namespace Transport
             Set(ByVal Value As Boolean)
                 If Value <> _DisplayFooter Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "DisplayFooter", Value, _DisplayFooter, handled)
+                    PropertyChange(Me, "DisplayFooter", Value, _DisplayFooter, handled)
                     If Not handled Then
                         _IsDirty = True
                         _DisplayFooter = Value
@@ -867,7 +867,7 @@ Namespace Transport
             Set(ByVal Value As Boolean)
                 If Value <> _DisplayNextPrev Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "DisplayNextPrev", Value, _DisplayNextPrev, handled)
+                    PropertyChange(Me, "DisplayNextPrev", Value, _DisplayNextPrev, handled)
                     If Not handled Then
                         _IsDirty = True
                         _DisplayNextPrev = Value
@@ -895,7 +895,7 @@ Namespace Transport
             Set(ByVal Value As Boolean)
                 If Value <> _DisplayMonth Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "DisplayMonth", Value, _DisplayMonth, handled)
+                    PropertyChange(Me, "DisplayMonth", Value, _DisplayMonth, handled)
                     If Not handled Then
                         _IsDirty = True
                         _DisplayMonth = Value
@@ -923,7 +923,7 @@ Namespace Transport
             Set(ByVal Value As Boolean)
                 If Value <> _DisplayYear Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "DisplayYear", Value, _DisplayYear, handled)
+                    PropertyChange(Me, "DisplayYear", Value, _DisplayYear, handled)
                     If Not handled Then
                         _IsDirty = True
                         _DisplayYear = Value
@@ -951,7 +951,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _WeekendDayStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "WeekendDayStyle", Value, _WeekendDayStyle, handled)
+                    PropertyChange(Me, "WeekendDayStyle", Value, _WeekendDayStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _WeekendDayStyle = Value
@@ -978,7 +978,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _DayStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "DayStyle", Value, _DayStyle, handled)
+                    PropertyChange(Me, "DayStyle", Value, _DayStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _DayStyle = Value
@@ -1006,7 +1006,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _OtherMonthDayStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "OtherMonthDayStyle", Value, _OtherMonthDayStyle, handled)
+                    PropertyChange(Me, "OtherMonthDayStyle", Value, _OtherMonthDayStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _OtherMonthDayStyle = Value
@@ -1034,7 +1034,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _TitleStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "TitleStyle", Value, _TitleStyle, handled)
+                    PropertyChange(Me, "TitleStyle", Value, _TitleStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _TitleStyle = Value
@@ -1062,7 +1062,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _FooterStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "FooterStyle", Value, _FooterStyle, handled)
+                    PropertyChange(Me, "FooterStyle", Value, _FooterStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _FooterStyle = Value
@@ -1090,7 +1090,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _TodayDayStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "TodayDayStyle", Value, _TodayDayStyle, handled)
+                    PropertyChange(Me, "TodayDayStyle", Value, _TodayDayStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _TodayDayStyle = Value
@@ -1118,7 +1118,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _SelectedDayStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "SelectedDayStyle", Value, _SelectedDayStyle, handled)
+                    PropertyChange(Me, "SelectedDayStyle", Value, _SelectedDayStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _SelectedDayStyle = Value
@@ -1146,7 +1146,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _NextPrevStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "NextPrevStyle", Value, _NextPrevStyle, handled)
+                    PropertyChange(Me, "NextPrevStyle", Value, _NextPrevStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _NextPrevStyle = Value
@@ -1174,7 +1174,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _DayHeaderStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "DayHeaderStyle", Value, _DayHeaderStyle, handled)
+                    PropertyChange(Me, "DayHeaderStyle", Value, _DayHeaderStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _DayHeaderStyle = Value
@@ -1202,7 +1202,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _DropDownStyle Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "DropDownStyle", Value, _DropDownStyle, handled)
+                    PropertyChange(Me, "DropDownStyle", Value, _DropDownStyle, handled)
                     If Not handled Then
                         _IsDirty = True
                         _DropDownStyle = Value
@@ -1230,7 +1230,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _AppendVars Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "AppendVars", Value, _AppendVars, handled)
+                    PropertyChange(Me, "AppendVars", Value, _AppendVars, handled)
                     If Not handled Then
                         _IsDirty = True
                         _AppendVars = Value
@@ -1258,7 +1258,7 @@ Namespace Transport
             Set(ByVal Value As String)
                 If Not Value = _LinkURL Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "LinkURL", Value, _LinkURL, handled)
+                    PropertyChange(Me, "LinkURL", Value, _LinkURL, handled)
                     If Not handled Then
                         _IsDirty = True
                         _LinkURL = Value
@@ -1286,7 +1286,7 @@ Namespace Transport
             Set(ByVal Value As Boolean)
                 If Value <> _LinkInternal Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "LinkInternal", Value, _LinkInternal, handled)
+                    PropertyChange(Me, "LinkInternal", Value, _LinkInternal, handled)
                     If Not handled Then
                         _IsDirty = True
                         _LinkInternal = Value
@@ -1314,7 +1314,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _LinktabID Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "LinktabID", Value, _LinktabID, handled)
+                    PropertyChange(Me, "LinktabID", Value, _LinktabID, handled)
                     If Not handled Then
                         _IsDirty = True
                         _LinktabID = Value
@@ -1342,7 +1342,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _LinkElementsID Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "LinkElementsID", Value, _LinkElementsID, handled)
+                    PropertyChange(Me, "LinkElementsID", Value, _LinkElementsID, handled)
                     If Not handled Then
                         _IsDirty = True
                         _LinkElementsID = Value
@@ -1370,7 +1370,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _LinkPortalID Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "LinkPortalID", Value, _LinkPortalID, handled)
+                    PropertyChange(Me, "LinkPortalID", Value, _LinkPortalID, handled)
                     If Not handled Then
                         _IsDirty = True
                         _LinkPortalID = Value
@@ -1398,7 +1398,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _Release Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "Release", Value, _Release, handled)
+                    PropertyChange(Me, "Release", Value, _Release, handled)
                     If Not handled Then
                         _IsDirty = True
                         _Release = Value
@@ -1428,7 +1428,7 @@ Namespace Transport
                 ' updates it when other properties change.
                 If Not Value = _LastUpdated Then
                     Dim handled As Boolean = False
-                    PropertyChange(CType(Me, CalendarBar), "LastUpdated", Value, _LastUpdated, handled)
+                    PropertyChange(Me, "LastUpdated", Value, _LastUpdated, handled)
                     If Not handled Then
                         _IsDirty = True
                         _LastUpdated = Value

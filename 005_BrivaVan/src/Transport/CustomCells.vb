@@ -1179,7 +1179,7 @@ Public Class CustomCells
                 Dim handled As Boolean = False
                 ' Listeners receive the new value and then the old one. If handled comes back
                 ' True, the field, the dirty flag and validation are all left untouched.
-                PropertyChange(CType(Me, Baseface), "IDCustomCells", Value, Me._IDCustomCells, handled)
+                PropertyChange(Me, "IDCustomCells", Value, Me._IDCustomCells, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._IDCustomCells = Value
@@ -1216,7 +1216,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._CustomTablesID) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "CustomTablesID", Value, Me._CustomTablesID, handled)
+                PropertyChange(Me, "CustomTablesID", Value, Me._CustomTablesID, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._CustomTablesID = Value
@@ -1235,7 +1235,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._CustomRowsID) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "CustomRowsID", Value, Me._CustomRowsID, handled)
+                PropertyChange(Me, "CustomRowsID", Value, Me._CustomRowsID, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._CustomRowsID = Value
@@ -1256,7 +1256,7 @@ Public Class CustomCells
             ' as no change and the field stays "". The same holds for every String property below.
             If (Value <> Me._Title) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "Title", Value, Me._Title, handled)
+                PropertyChange(Me, "Title", Value, Me._Title, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._Title = Value
@@ -1275,7 +1275,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._Tooltip) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "Tooltip", Value, Me._Tooltip, handled)
+                PropertyChange(Me, "Tooltip", Value, Me._Tooltip, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._Tooltip = Value
@@ -1294,7 +1294,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._Align) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "Align", Value, Me._Align, handled)
+                PropertyChange(Me, "Align", Value, Me._Align, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._Align = Value
@@ -1313,7 +1313,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._vAlign) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "vAlign", Value, Me._vAlign, handled)
+                PropertyChange(Me, "vAlign", Value, Me._vAlign, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._vAlign = Value
@@ -1332,7 +1332,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._rowSpan) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "rowSpan", Value, Me._rowSpan, handled)
+                PropertyChange(Me, "rowSpan", Value, Me._rowSpan, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._rowSpan = Value
@@ -1351,7 +1351,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._cellSpan) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "cellSpan", Value, Me._cellSpan, handled)
+                PropertyChange(Me, "cellSpan", Value, Me._cellSpan, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._cellSpan = Value
@@ -1370,7 +1370,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._xWidth) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "xWidth", Value, Me._xWidth, handled)
+                PropertyChange(Me, "xWidth", Value, Me._xWidth, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._xWidth = Value
@@ -1389,7 +1389,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._xHeight) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "xHeight", Value, Me._xHeight, handled)
+                PropertyChange(Me, "xHeight", Value, Me._xHeight, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._xHeight = Value
@@ -1408,7 +1408,7 @@ Public Class CustomCells
         Set(ByVal Value As Boolean)
             If (Value <> Me._NoWrap) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "NoWrap", Value, Me._NoWrap, handled)
+                PropertyChange(Me, "NoWrap", Value, Me._NoWrap, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._NoWrap = Value
@@ -1427,7 +1427,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._BorderColor) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "BorderColor", Value, Me._BorderColor, handled)
+                PropertyChange(Me, "BorderColor", Value, Me._BorderColor, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._BorderColor = Value
@@ -1446,7 +1446,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._BorderlColor) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "BorderlColor", Value, Me._BorderlColor, handled)
+                PropertyChange(Me, "BorderlColor", Value, Me._BorderlColor, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._BorderlColor = Value
@@ -1465,7 +1465,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._BorderdColor) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "BorderdColor", Value, Me._BorderdColor, handled)
+                PropertyChange(Me, "BorderdColor", Value, Me._BorderdColor, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._BorderdColor = Value
@@ -1484,7 +1484,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._BGColor) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "BGColor", Value, Me._BGColor, handled)
+                PropertyChange(Me, "BGColor", Value, Me._BGColor, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._BGColor = Value
@@ -1503,7 +1503,7 @@ Public Class CustomCells
         Set(ByVal Value As Boolean)
             If (Value <> Me._UsePicture) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "UsePicture", Value, Me._UsePicture, handled)
+                PropertyChange(Me, "UsePicture", Value, Me._UsePicture, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._UsePicture = Value
@@ -1522,7 +1522,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._bgImage) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "bgImage", Value, Me._bgImage, handled)
+                PropertyChange(Me, "bgImage", Value, Me._bgImage, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._bgImage = Value
@@ -1541,7 +1541,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._cellImage) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "cellImage", Value, Me._cellImage, handled)
+                PropertyChange(Me, "cellImage", Value, Me._cellImage, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._cellImage = Value
@@ -1560,7 +1560,7 @@ Public Class CustomCells
         Set(ByVal Value As Boolean)
             If (Value <> Me._cellHeader) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "cellHeader", Value, Me._cellHeader, handled)
+                PropertyChange(Me, "cellHeader", Value, Me._cellHeader, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._cellHeader = Value
@@ -1579,7 +1579,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._cellType) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "cellType", Value, Me._cellType, handled)
+                PropertyChange(Me, "cellType", Value, Me._cellType, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._cellType = Value
@@ -1598,7 +1598,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._cellItemID) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "cellItemID", Value, Me._cellItemID, handled)
+                PropertyChange(Me, "cellItemID", Value, Me._cellItemID, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._cellItemID = Value
@@ -1617,7 +1617,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._cellCSS) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "cellCSS", Value, Me._cellCSS, handled)
+                PropertyChange(Me, "cellCSS", Value, Me._cellCSS, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._cellCSS = Value
@@ -1636,7 +1636,7 @@ Public Class CustomCells
         Set(ByVal Value As Boolean)
             If (Value <> Me._cellHighlight) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "cellHighlight", Value, Me._cellHighlight, handled)
+                PropertyChange(Me, "cellHighlight", Value, Me._cellHighlight, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._cellHighlight = Value
@@ -1655,7 +1655,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._Sort) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "Sort", Value, Me._Sort, handled)
+                PropertyChange(Me, "Sort", Value, Me._Sort, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._Sort = Value
@@ -1676,7 +1676,7 @@ Public Class CustomCells
             ' counts as a change.
             If (Value <> Me._LastUpdated) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "LastUpdated", Value, Me._LastUpdated, handled)
+                PropertyChange(Me, "LastUpdated", Value, Me._LastUpdated, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._LastUpdated = Value
@@ -1695,7 +1695,7 @@ Public Class CustomCells
         Set(ByVal Value As Boolean)
             If (Value <> Me._Internal) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "Internal", Value, Me._Internal, handled)
+                PropertyChange(Me, "Internal", Value, Me._Internal, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._Internal = Value
@@ -1714,7 +1714,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._TabID) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "TabID", Value, Me._TabID, handled)
+                PropertyChange(Me, "TabID", Value, Me._TabID, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._TabID = Value
@@ -1733,7 +1733,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._ElementsID) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "ElementsID", Value, Me._ElementsID, handled)
+                PropertyChange(Me, "ElementsID", Value, Me._ElementsID, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._ElementsID = Value
@@ -1752,7 +1752,7 @@ Public Class CustomCells
         Set(ByVal Value As Integer)
             If (Value <> Me._PortalID) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "PortalID", Value, Me._PortalID, handled)
+                PropertyChange(Me, "PortalID", Value, Me._PortalID, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._PortalID = Value
@@ -1771,7 +1771,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._AppendVars) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "AppendVars", Value, Me._AppendVars, handled)
+                PropertyChange(Me, "AppendVars", Value, Me._AppendVars, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._AppendVars = Value
@@ -1790,7 +1790,7 @@ Public Class CustomCells
         Set(ByVal Value As String)
             If (Value <> Me._cURL) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "cURL", Value, Me._cURL, handled)
+                PropertyChange(Me, "cURL", Value, Me._cURL, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._cURL = Value
@@ -1809,7 +1809,7 @@ Public Class CustomCells
         Set(ByVal Value As Boolean)
             If (Value <> Me._AutoActivate) Then
                 Dim handled As Boolean = False
-                PropertyChange(CType(Me, Baseface), "AutoActivate", Value, Me._AutoActivate, handled)
+                PropertyChange(Me, "AutoActivate", Value, Me._AutoActivate, handled)
                 If (handled = False) Then
                     _IsDirty = True
                     Me._AutoActivate = Value

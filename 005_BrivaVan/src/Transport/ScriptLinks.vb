@@ -104,7 +104,7 @@ Namespace Transport
                     ' The change is reported as IDScriptLinks whichever of the two properties was
                     ' set. If cancel comes back True, the field and the dirty flag stay as they
                     ' were.
-                    PropertyChange(CType(Me, beldaVan.Transport.Baseface), "IDScriptLinks", Value, _IDScriptLinks, cancel)
+                    PropertyChange(Me, "IDScriptLinks", Value, _IDScriptLinks, cancel)
                     If Not (cancel) Then
                         _IsDirty = True
                         _IDScriptLinks = Value
@@ -130,7 +130,7 @@ Namespace Transport
             Set(ByVal Value As Int32)
                 If (Value <> _ScriptLinksID) Then
                     Dim cancel As Boolean = False
-                    PropertyChange(CType(Me, beldaVan.Transport.Baseface), "ScriptLinksID", Value, _ScriptLinksID, cancel)
+                    PropertyChange(Me, "ScriptLinksID", Value, _ScriptLinksID, cancel)
                     If Not (cancel) Then
                         _IsDirty = True
                         _ScriptLinksID = Value
@@ -147,7 +147,7 @@ Namespace Transport
             Set(ByVal Value As Int32)
                 If (Value <> _ElementsID) Then
                     Dim cancel As Boolean = False
-                    PropertyChange(CType(Me, beldaVan.Transport.Baseface), "ElementsID", Value, _ElementsID, cancel)
+                    PropertyChange(Me, "ElementsID", Value, _ElementsID, cancel)
                     If Not (cancel) Then
                         _IsDirty = True
                         _ElementsID = Value
@@ -164,7 +164,7 @@ Namespace Transport
             Set(ByVal Value As Int32)
                 If (Value <> _Release) Then
                     Dim cancel As Boolean = False
-                    PropertyChange(CType(Me, beldaVan.Transport.Baseface), "Release", Value, _Release, cancel)
+                    PropertyChange(Me, "Release", Value, _Release, cancel)
                     If Not (cancel) Then
                         _IsDirty = True
                         _Release = Value
@@ -183,7 +183,7 @@ Namespace Transport
                 ' still counts as a change.
                 If (Value <> _LastUpdated) Then
                     Dim cancel As Boolean = False
-                    PropertyChange(CType(Me, beldaVan.Transport.Baseface), "LastUpdated", Value, _LastUpdated, cancel)
+                    PropertyChange(Me, "LastUpdated", Value, _LastUpdated, cancel)
                     If Not (cancel) Then
                         _IsDirty = True
                         _LastUpdated = Value

@@ -291,7 +291,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
         Dim cancel As Boolean = False
         ' The name reported is "IDToolSubItem", not "ID". Listeners see the serialized name
         ' whichever of the two properties was used.
-        PropertyChange(CType(Me, Baseface), "IDToolSubItem", Value, _IDToolSubItem, cancel)
+        PropertyChange(Me, "IDToolSubItem", Value, _IDToolSubItem, cancel)
         If Not cancel Then
           _IsDirty = True
           _IDToolSubItem = Value
@@ -327,7 +327,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _ToolItemID Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "ToolItemID", Value, _ToolItemID, cancel)
+        PropertyChange(Me, "ToolItemID", Value, _ToolItemID, cancel)
         If Not cancel Then
           _IsDirty = True
           _ToolItemID = Value
@@ -347,7 +347,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       ' case alone counts as a change.
       If Value <> _iName Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "iName", Value, _iName, cancel)
+        PropertyChange(Me, "iName", Value, _iName, cancel)
         If Not cancel Then
           _IsDirty = True
           _iName = Value
@@ -365,7 +365,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As String)
       If Value <> _Title Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "Title", Value, _Title, cancel)
+        PropertyChange(Me, "Title", Value, _Title, cancel)
         If Not cancel Then
           _IsDirty = True
           _Title = Value
@@ -382,7 +382,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As String)
       If Value <> _iAlt Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "iAlt", Value, _iAlt, cancel)
+        PropertyChange(Me, "iAlt", Value, _iAlt, cancel)
         If Not cancel Then
           _IsDirty = True
           _iAlt = Value
@@ -400,7 +400,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _Sort Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "Sort", Value, _Sort, cancel)
+        PropertyChange(Me, "Sort", Value, _Sort, cancel)
         If Not cancel Then
           _IsDirty = True
           _Sort = Value
@@ -418,7 +418,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As String)
       If Value <> _AppendVars Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "AppendVars", Value, _AppendVars, cancel)
+        PropertyChange(Me, "AppendVars", Value, _AppendVars, cancel)
         If Not cancel Then
           _IsDirty = True
           _AppendVars = Value
@@ -437,7 +437,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _tabType Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "tabType", Value, _tabType, cancel)
+        PropertyChange(Me, "tabType", Value, _tabType, cancel)
         If Not cancel Then
           _IsDirty = True
           _tabType = Value
@@ -455,7 +455,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _tabItemID Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "tabItemID", Value, _tabItemID, cancel)
+        PropertyChange(Me, "tabItemID", Value, _tabItemID, cancel)
         If Not cancel Then
           _IsDirty = True
           _tabItemID = Value
@@ -473,7 +473,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _Selected Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "Selected", Value, _Selected, cancel)
+        PropertyChange(Me, "Selected", Value, _Selected, cancel)
         If Not cancel Then
           _IsDirty = True
           _Selected = Value
@@ -493,7 +493,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       ' Boolean fields follow the same pattern. Those without an initializer start as False.
       If Value <> _Internal Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "Internal", Value, _Internal, cancel)
+        PropertyChange(Me, "Internal", Value, _Internal, cancel)
         If Not cancel Then
           _IsDirty = True
           _Internal = Value
@@ -511,7 +511,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _TabID Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "TabID", Value, _TabID, cancel)
+        PropertyChange(Me, "TabID", Value, _TabID, cancel)
         If Not cancel Then
           _IsDirty = True
           _TabID = Value
@@ -529,7 +529,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _ElementsID Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "ElementsID", Value, _ElementsID, cancel)
+        PropertyChange(Me, "ElementsID", Value, _ElementsID, cancel)
         If Not cancel Then
           _IsDirty = True
           _ElementsID = Value
@@ -547,7 +547,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _PortalID Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "PortalID", Value, _PortalID, cancel)
+        PropertyChange(Me, "PortalID", Value, _PortalID, cancel)
         If Not cancel Then
           _IsDirty = True
           _PortalID = Value
@@ -565,7 +565,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _EnableCounts Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "EnableCounts", Value, _EnableCounts, cancel)
+        PropertyChange(Me, "EnableCounts", Value, _EnableCounts, cancel)
         If Not cancel Then
           _IsDirty = True
           _EnableCounts = Value
@@ -583,7 +583,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As String)
       If Value <> _spCountType Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "spCountType", Value, _spCountType, cancel)
+        PropertyChange(Me, "spCountType", Value, _spCountType, cancel)
         If Not cancel Then
           _IsDirty = True
           _spCountType = Value
@@ -605,7 +605,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As String)
       If Value <> _AuthorizedRoles Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "AuthorizedRoles", Value, _AuthorizedRoles, cancel)
+        PropertyChange(Me, "AuthorizedRoles", Value, _AuthorizedRoles, cancel)
         If Not cancel Then
           _IsDirty = True
           _AuthorizedRoles = Value
@@ -626,7 +626,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _RequireLogin Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "RequireLogin", Value, _RequireLogin, cancel)
+        PropertyChange(Me, "RequireLogin", Value, _RequireLogin, cancel)
         If Not cancel Then
           _IsDirty = True
           _RequireLogin = Value
@@ -644,7 +644,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As Integer)
       If Value <> _Release Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "Release", Value, _Release, cancel)
+        PropertyChange(Me, "Release", Value, _Release, cancel)
         If Not cancel Then
           _IsDirty = True
           _Release = Value
@@ -666,7 +666,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
     Set(ByVal Value As DateTime)
       If Value <> _LastUpdated Then
         Dim cancel As Boolean = False
-        PropertyChange(CType(Me, Baseface), "LastUpdated", Value, _LastUpdated, cancel)
+        PropertyChange(Me, "LastUpdated", Value, _LastUpdated, cancel)
         If Not cancel Then
           _IsDirty = True
           _LastUpdated = Value
@@ -685,7 +685,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       Set(ByVal Value As String)
          If Value <> _iURL Then
             Dim cancel As Boolean = False
-            PropertyChange(CType(Me, Baseface), "iURL", Value, _iURL, cancel)
+            PropertyChange(Me, "iURL", Value, _iURL, cancel)
             If Not cancel Then
                _IsDirty = True
                _iURL = Value
@@ -704,7 +704,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       Set(ByVal Value As Boolean)
          If Value <> _ShowTitle Then
             Dim cancel As Boolean = False
-            PropertyChange(CType(Me, Baseface), "ShowTitle", Value, _ShowTitle, cancel)
+            PropertyChange(Me, "ShowTitle", Value, _ShowTitle, cancel)
             If Not cancel Then
                _IsDirty = True
                _ShowTitle = Value
@@ -723,7 +723,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       Set(ByVal Value As Boolean)
          If Value <> _ShowImage Then
             Dim cancel As Boolean = False
-            PropertyChange(CType(Me, Baseface), "ShowImage", Value, _ShowImage, cancel)
+            PropertyChange(Me, "ShowImage", Value, _ShowImage, cancel)
             If Not cancel Then
                _IsDirty = True
                _ShowImage = Value
@@ -742,7 +742,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       Set(ByVal Value As Boolean)
          If Value <> _iCausesValidation Then
             Dim cancel As Boolean = False
-            PropertyChange(CType(Me, Baseface), "iCausesValidation", Value, _iCausesValidation, cancel)
+            PropertyChange(Me, "iCausesValidation", Value, _iCausesValidation, cancel)
             If Not cancel Then
                _IsDirty = True
                _iCausesValidation = Value
@@ -761,7 +761,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       Set(ByVal Value As String)
          If Value <> _iClientSideOnClick Then
             Dim cancel As Boolean = False
-            PropertyChange(CType(Me, Baseface), "iClientSideOnClick", Value, _iClientSideOnClick, cancel)
+            PropertyChange(Me, "iClientSideOnClick", Value, _iClientSideOnClick, cancel)
             If Not cancel Then
                _IsDirty = True
                _iClientSideOnClick = Value
@@ -780,7 +780,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       Set(ByVal Value As String)
          If Value <> _iCssDown Then
             Dim cancel As Boolean = False
-            PropertyChange(CType(Me, Baseface), "iCssDown", Value, _iCssDown, cancel)
+            PropertyChange(Me, "iCssDown", Value, _iCssDown, cancel)
             If Not cancel Then
                _IsDirty = True
                _iCssDown = Value
@@ -798,7 +798,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       Set(ByVal Value As String)
          If Value <> _iCssOver Then
             Dim cancel As Boolean = False
-            PropertyChange(CType(Me, Baseface), "iCssOver", Value, _iCssOver, cancel)
+            PropertyChange(Me, "iCssOver", Value, _iCssOver, cancel)
             If Not cancel Then
                _IsDirty = True
                _iCssOver = Value
@@ -820,7 +820,7 @@ Partial Public Class ToolSubItem : Inherits beldaVan.Transport.Base : Implements
       Set(ByVal Value As String)
          If Value <> _iHeight Then
             Dim cancel As Boolean = False
-            PropertyChange(CType(Me, Baseface), "iHeight", Value, _iHeight, cancel)
+            PropertyChange(Me, "iHeight", Value, _iHeight, cancel)
             If Not cancel Then
                _IsDirty = True
                _iHeight = Value
