@@ -530,8 +530,7 @@ Partial Public Class MenuBarDB
 
         ' CloseConnection ties the connection's lifetime to the reader. The caller must close the
         ' reader, or the connection stays open.
-        Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-        Return dr
+        Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
 
     End Function
 
@@ -620,8 +619,7 @@ Partial Public Class MenuBarDB
             sqlCon.Open()
             ' If Open or ExecuteReader throws, no reader is returned, and the handler below
             ' decides between raising and publishing.
-            Dim dr As SqlDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
-            Return dr
+            Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If ThrowErrors Then

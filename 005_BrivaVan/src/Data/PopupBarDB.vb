@@ -951,9 +951,8 @@ Public Class PopupBarDB
             myCommand.Parameters.Add(paramIDPopupBar)
 
             myConnection.Open()
-            Dim dtrResult As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-            Return dtrResult
+            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -1373,8 +1372,7 @@ Public Class PopupBarDB
             myCommand.CommandType = CommandType.StoredProcedure
 
             myConnection.Open()
-            Dim dtrResult As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Return dtrResult
+            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -1430,9 +1428,8 @@ Public Class PopupBarDB
             myCommand.Parameters.Add(paramIDPopupState)
 
             myConnection.Open()
-            Dim dtrResult As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-            Return dtrResult
+            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If ThrowErrors Then

@@ -644,11 +644,10 @@ Namespace Data
             myConnection.Open()
             ' The caller owns this reader and must close it. Because of CloseConnection, closing
             ' it also closes the connection. There is no Try, so errors propagate.
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             '
             ' Return the datareader 
             '
-            Return result
+            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
         End Function
         '*******************************************************************************
         '*******************************************************************************
@@ -734,11 +733,10 @@ Namespace Data
             myConnection.Open()
             ' The caller must close the reader, which also closes the connection. An unknown key
             ' yields a reader with no rows.
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             '
             ' Return the datareader 
             '
-            Return result
+            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
         End Function
 
 #End Region
@@ -1573,11 +1571,10 @@ Namespace Data
             '
             myConnection.Open()
             ' The caller owns the open reader and must close it to release the connection.
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             '
             ' Return the datareader 
             '
-            Return result
+            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
         End Function
 
         ''' <summary>
@@ -1639,11 +1636,10 @@ Namespace Data
             myConnection.Open()
             ' The caller closes the reader, and that closes the connection. An unknown key gives
             ' an empty reader.
-            Dim result As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             '
             ' Return the datareader 
             '
-            Return result
+            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
         End Function
 
         ''' <summary>

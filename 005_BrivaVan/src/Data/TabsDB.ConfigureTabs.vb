@@ -41,9 +41,8 @@ Namespace Data
                 cn.Open()
                 ' CloseConnection ties the connection to the reader. The caller must close the
                 ' reader, or the pooled connection stays open.
-                Dim results As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
-                Return results
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Catch ex As Exception
                 If Not cn Is Nothing Then cn.Close()
                 If ThrowErrors Then

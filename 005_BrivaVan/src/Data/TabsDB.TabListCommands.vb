@@ -476,11 +476,10 @@ Inherits beldaVan.Data.Base
 
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader = ExecuteReaderOrClose(myCommand)
 
 
             ' Return to caller
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
 
         Catch ex As Exception
             If ThrowErrors Then
@@ -552,10 +551,9 @@ Inherits beldaVan.Data.Base
 
             ' Execute the command
             myConnection.Open()
-            Dim result As SqlDataReader = ExecuteReaderOrClose(myCommand)
 
             ' Return to caller
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
 
         Catch ex As Exception
             If ThrowErrors Then

@@ -598,10 +598,9 @@ Namespace Data
             myCommand.Parameters.Add(paramPortalID)
 
             conn.Open()
-            Dim myReader As SqlDataReader = ExecuteReaderOrClose(myCommand)
             ' The caller owns this open reader and must close it, which also closes the
             ' connection. Nothing is returned on failure.
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors = True Then
                 RaiseError(Me, ex)
@@ -656,10 +655,9 @@ Namespace Data
             myCommand.Parameters.Add(paramIDTitleBar)
 
             conn.Open()
-            Dim myReader As SqlDataReader = ExecuteReaderOrClose(myCommand)
             ' The caller owns this open reader and must close it, which also closes the
             ' connection. Nothing is returned on failure.
-            Return myReader
+            Return ExecuteReaderOrClose(myCommand)
         Catch ex As Exception
             If ThrowErrors = True Then
                 RaiseError(Me, ex)
