@@ -992,12 +992,10 @@ Public Class CalendarBarDB
 
             objConnection.Open()
 
-            Dim reader As SqlDataReader
             ' The reader is returned still open, and its connection closes only when the caller
             ' closes the reader, so every caller must close it. After an error the result is
             ' Nothing.
-            reader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Return reader
+            Return objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If Not objConnection Is Nothing Then
@@ -1080,11 +1078,9 @@ Public Class CalendarBarDB
 
             objConnection.Open()
 
-            Dim reader As SqlDataReader
             ' The caller owns the open reader and must close it, which also closes the connection.
             ' After an error the result is Nothing.
-            reader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Return reader
+            Return objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If Not objConnection Is Nothing Then
@@ -1840,11 +1836,9 @@ Public Class CalendarBarDB
 
             objConnection.Open()
 
-            Dim reader As SqlDataReader
             ' The reader is returned open. Closing it releases the connection. After an error the
             ' caller gets Nothing.
-            reader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Return reader
+            Return objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If Not objConnection Is Nothing Then
@@ -1932,11 +1926,9 @@ Public Class CalendarBarDB
 
             objConnection.Open()
 
-            Dim reader As SqlDataReader
             ' The caller must close this reader to close its connection. After an error the result
             ' is Nothing.
-            reader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Return reader
+            Return objCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If Not objConnection Is Nothing Then

@@ -839,12 +839,10 @@ Namespace Data
             cmd.Parameters.Add(PortalIDParam)
 
             conn.Open()
-            Dim results As SqlDataReader
             ' The reader is returned open. CloseConnection ties the connection to it, so the
             ' caller owns the reader and closing it is what closes the connection. A reader left
             ' open keeps its connection open.
-            results = ExecuteReaderOrClose(cmd)
-            Return results
+            Return ExecuteReaderOrClose(cmd)
         End Function
 
         ''' <summary>
@@ -880,10 +878,8 @@ Namespace Data
             cmd.Parameters.Add(IDCustomTablesParam)
 
             conn.Open()
-            Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            results = ExecuteReaderOrClose(cmd)
-            Return results
+            Return ExecuteReaderOrClose(cmd)
         End Function
 
         ''' <summary>
@@ -1458,11 +1454,9 @@ Namespace Data
             cmd.Parameters.Add(ShowAllParam)
 
             conn.Open()
-            Dim results As SqlDataReader
             ' Same ownership as the other readers: the caller must close it to release the
             ' connection.
-            results = ExecuteReaderOrClose(cmd)
-            Return results
+            Return ExecuteReaderOrClose(cmd)
         End Function
 
         ''' <summary>
@@ -1500,10 +1494,8 @@ Namespace Data
             cmd.Parameters.Add(IDCustomRowsParam)
 
             conn.Open()
-            Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            results = ExecuteReaderOrClose(cmd)
-            Return results
+            Return ExecuteReaderOrClose(cmd)
         End Function
 
 #End Region
@@ -2291,10 +2283,8 @@ Namespace Data
             cmd.Parameters.Add(CustomRowsIDParam)
 
             conn.Open()
-            Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            results = ExecuteReaderOrClose(cmd)
-            Return results
+            Return ExecuteReaderOrClose(cmd)
         End Function
 
         ''' <summary>
@@ -2330,10 +2320,8 @@ Namespace Data
             cmd.Parameters.Add(IDCustomCellsParam)
 
             conn.Open()
-            Dim results As SqlDataReader
             ' The caller owns the returned reader. Closing it closes the connection.
-            results = ExecuteReaderOrClose(cmd)
-            Return results
+            Return ExecuteReaderOrClose(cmd)
         End Function
 
 #End Region

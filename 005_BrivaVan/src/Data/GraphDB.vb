@@ -541,10 +541,8 @@ Namespace Data
             ' The caller owns the returned reader and must close it; because of CloseConnection,
             ' that also closes the connection opened here. Any error still reaches the caller
             ' whatever ThrowErrors is set to.
-            Dim result As SqlClient.SqlDataReader = Nothing
-            result = ExecuteReaderOrClose(myCommand)
 
-            Return result
+            Return ExecuteReaderOrClose(myCommand)
         End Function
         ''' <summary>
         ''' Fill opens the connection itself when it is closed and closes it again afterwards. There

@@ -512,9 +512,7 @@ Namespace Data
             ' The reader is returned open and owns the connection through CloseConnection, so the
             ' caller must close the reader to release the connection. Nothing is returned when the
             ' call fails and the error is published.
-            Dim objReader As SqlClient.SqlDataReader = Nothing
-            objReader = ExecuteReaderOrClose(theCMD)
-            Return objReader
+            Return ExecuteReaderOrClose(theCMD)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -564,9 +562,7 @@ Namespace Data
             theConn.Open()
             ' The reader is returned open and the caller must close it, which also closes the
             ' connection. Nothing is returned when the error is published.
-            Dim objReader As SqlClient.SqlDataReader = Nothing
-            objReader = ExecuteReaderOrClose(theCMD)
-            Return objReader
+            Return ExecuteReaderOrClose(theCMD)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -857,9 +853,7 @@ Namespace Data
             theConn.Open()
             ' The caller must close the returned reader, which also closes its connection. Nothing
             ' is returned if the call fails and the error is published.
-            Dim objReader As SqlClient.SqlDataReader = Nothing
-            objReader = ExecuteReaderOrClose(theCMD)
-            Return objReader
+            Return ExecuteReaderOrClose(theCMD)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)
@@ -905,9 +899,7 @@ Namespace Data
             theConn.Open()
             ' The caller must close the returned reader, which also closes its connection. Nothing
             ' is returned when the error is published.
-            Dim objReader As SqlClient.SqlDataReader = Nothing
-            objReader = ExecuteReaderOrClose(theCMD)
-            Return objReader
+            Return ExecuteReaderOrClose(theCMD)
         Catch ex As Exception
             If ThrowErrors Then
                 RaiseError(Me, ex)

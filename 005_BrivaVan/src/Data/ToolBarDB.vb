@@ -54,12 +54,10 @@ Namespace Data
                 param1.Value = IDToolbar
                 DDLCmd.Parameters.Add(param1)
                 DDLCon.Open()
-                Dim myReader As SqlDataReader
                 ' CommandBehavior.CloseConnection ties the connection's lifetime to the reader.
                 ' The caller owns the returned reader and must close it, or the pooled connection
                 ' stays open.
-                myReader = DDLCmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Return myReader
+                Return DDLCmd.ExecuteReader(CommandBehavior.CloseConnection)
             Catch ex As Exception
                 If Not (DDLCon Is Nothing) Then DDLCon.Close()
                 If Me.ThrowErrors Then

@@ -113,14 +113,12 @@ Namespace Data
             objConn.Open()
 
             ' Return the reader object
-            Dim dr As SqlDataReader
             ' CommandBehavior.CloseConnection ties the connection to the returned reader. The
             ' connection stays open after this method returns, and it closes only when the caller
             ' closes the reader. The caller owns the reader and must close it, even when it reads
             ' no rows.
-            dr = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
-            Return dr
+            Return objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
         End Function
 
@@ -197,11 +195,9 @@ Namespace Data
             objConn.Open()
 
             ' Return the reader object
-            Dim dr As SqlDataReader
             ' The connection stays open until the returned reader is closed.
-            dr = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
-            Return dr
+            Return objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
         End Function
 
@@ -309,10 +305,8 @@ Namespace Data
             ' Open the connection
             objConn.Open()
 
-            Dim dr As SqlDataReader
-            dr = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
-            Return dr
+            Return objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
         End Function
 
@@ -1344,11 +1338,9 @@ Namespace Data
             objConn.Open()
 
             ' Return the reader object
-            Dim dr As SqlDataReader
             ' The connection stays open until the caller closes this reader.
-            dr = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
-            Return dr
+            Return objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
         End Function
 
@@ -1432,11 +1424,9 @@ Namespace Data
             objConn.Open()
 
             ' Return the reader object
-            Dim dr As SqlDataReader
             ' The connection closes only when the returned reader is closed.
-            dr = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
-            Return dr
+            Return objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
         End Function
 
@@ -2244,11 +2234,9 @@ Namespace Data
                 objConn.Open()
 
                 ' Return the reader object
-                Dim dr As SqlDataReader
                 ' The reader owns the connection from this point on.
-                dr = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
-                Return dr
+                Return objCmd.ExecuteReader(CommandBehavior.CloseConnection)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)
