@@ -638,7 +638,7 @@ Namespace Transport
 
         ' 32-bit signed integer
         Function ToInt32(ByVal provider As IFormatProvider) As Int32 Implements IConvertible.ToInt32
-            Return CType(_IDScriptLinks, Int32)
+            Return _IDScriptLinks
         End Function
 
         ' 64-bit signed integer

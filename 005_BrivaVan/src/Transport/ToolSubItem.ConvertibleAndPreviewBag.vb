@@ -31,7 +31,7 @@ Partial Public Class ToolSubItem
         ' This is the only conversion that does not use the id. If LastUpdated has never been
         ' assigned, it still holds Date's default, Date.MinValue (1/1/0001 00:00:00), and that
         ' value is returned.
-        Return CType(Me._LastUpdated, Date)
+        Return Me._LastUpdated
     End Function
     Public Function ToDecimal(ByVal provider As IFormatProvider) As Decimal Implements IConvertible.ToDecimal
         ' This is a widening conversion and is exact for every Int32 id.
@@ -46,7 +46,7 @@ Partial Public Class ToolSubItem
         Return CType(Me._IDToolSubItem, Short)
     End Function
     Public Function ToInt32(ByVal provider As IFormatProvider) As Integer Implements IConvertible.ToInt32
-        Return CType(Me._IDToolSubItem, Integer)
+        Return Me._IDToolSubItem
     End Function
     Public Function ToInt64(ByVal provider As IFormatProvider) As Long Implements IConvertible.ToInt64
         ' This is a widening conversion, so it cannot overflow.
