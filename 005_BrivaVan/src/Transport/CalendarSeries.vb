@@ -246,12 +246,12 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _IDCalendarSeries Then
-                    Dim oldVal As Boolean = False
-                    ' The value is stored only if oldVal is still False after PropertyChange
+                    Dim cancel As Boolean = False
+                    ' The value is stored only if cancel is still False after PropertyChange
                     ' returns. An equal value skips both the notification and the dirty flag.
                     ' Every setter below follows this pattern.
-                    PropertyChange(Me, "IDCalendarSeries", Value, _IDCalendarSeries, oldVal)
-                    If oldVal = False Then
+                    PropertyChange(Me, "IDCalendarSeries", Value, _IDCalendarSeries, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         ' Equals compares this value, so changing it changes which records this
                         ' one is equal to.
@@ -284,9 +284,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _CreatedByUsersID Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _CreatedByUsersID = Value
                         Validate()
@@ -304,9 +304,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Date)
                 If Not Value = _CreatedDate Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "CreatedDate", Value, _CreatedDate, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "CreatedDate", Value, _CreatedDate, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _CreatedDate = Value
                         Validate()
@@ -324,9 +324,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _CalendarBarID Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "CalendarBarID", Value, _CalendarBarID, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "CalendarBarID", Value, _CalendarBarID, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _CalendarBarID = Value
                         Validate()
@@ -347,9 +347,9 @@ Namespace Transport
                 ' over an empty value therefore counts as no change: no notification and no dirty
                 ' flag. The same holds for every String setter in this class.
                 If Not Value = _iName Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "iName", Value, _iName, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "iName", Value, _iName, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _iName = Value
                         Validate()
@@ -367,9 +367,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _CalendarType Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "CalendarType", Value, _CalendarType, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "CalendarType", Value, _CalendarType, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _CalendarType = Value
                         Validate()
@@ -387,9 +387,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _UserFilter Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "UserFilter", Value, _UserFilter, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "UserFilter", Value, _UserFilter, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _UserFilter = Value
                         Validate()
@@ -407,9 +407,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _numElements Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "numElements", Value, _numElements, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "numElements", Value, _numElements, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _numElements = Value
                         Validate()
@@ -427,9 +427,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _Filter Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "Filter", Value, _Filter, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "Filter", Value, _Filter, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _Filter = Value
                         Validate()
@@ -447,9 +447,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _ListType Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "ListType", Value, _ListType, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "ListType", Value, _ListType, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _ListType = Value
                         Validate()
@@ -467,9 +467,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Not Value = _cssHighlight Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "cssHighlight", Value, _cssHighlight, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "cssHighlight", Value, _cssHighlight, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _cssHighlight = Value
                         Validate()
@@ -487,9 +487,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Not Value = _AppendVars Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "AppendVars", Value, _AppendVars, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "AppendVars", Value, _AppendVars, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _AppendVars = Value
                         Validate()
@@ -507,9 +507,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Not Value = _LinkURL Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "LinkURL", Value, _LinkURL, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "LinkURL", Value, _LinkURL, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _LinkURL = Value
                         Validate()
@@ -527,9 +527,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _LinkType Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "LinkType", Value, _LinkType, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "LinkType", Value, _LinkType, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _LinkType = Value
                         Validate()
@@ -547,9 +547,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _LinkItemID Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "LinkItemID", Value, _LinkItemID, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "LinkItemID", Value, _LinkItemID, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _LinkItemID = Value
                         Validate()
@@ -567,9 +567,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Boolean)
                 If Not Value = _LinkInternal Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "LinkInternal", Value, _LinkInternal, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "LinkInternal", Value, _LinkInternal, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _LinkInternal = Value
                         Validate()
@@ -587,9 +587,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _LinktabID Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "LinktabID", Value, _LinktabID, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "LinktabID", Value, _LinktabID, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _LinktabID = Value
                         Validate()
@@ -607,9 +607,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _LinkElementsID Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "LinkElementsID", Value, _LinkElementsID, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "LinkElementsID", Value, _LinkElementsID, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _LinkElementsID = Value
                         Validate()
@@ -627,9 +627,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _LinkPortalID Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "LinkPortalID", Value, _LinkPortalID, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "LinkPortalID", Value, _LinkPortalID, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _LinkPortalID = Value
                         Validate()
@@ -647,9 +647,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _ShowIcon Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "ShowIcon", Value, _ShowIcon, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "ShowIcon", Value, _ShowIcon, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _ShowIcon = Value
                         Validate()
@@ -667,9 +667,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Not Value = _DefaultIcon Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "DefaultIcon", Value, _DefaultIcon, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "DefaultIcon", Value, _DefaultIcon, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _DefaultIcon = Value
                         Validate()
@@ -687,9 +687,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _Release Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "Release", Value, _Release, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "Release", Value, _Release, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _Release = Value
                         Validate()
@@ -707,9 +707,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Date)
                 If Not Value = _LastUpdated Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "LastUpdated", Value, _LastUpdated, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "LastUpdated", Value, _LastUpdated, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _LastUpdated = Value
                         Validate()
@@ -727,9 +727,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Not Value = _CalendarStyle Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "CalendarStyle", Value, _CalendarStyle, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "CalendarStyle", Value, _CalendarStyle, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _CalendarStyle = Value
                         Validate()
@@ -747,9 +747,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Not Value = _DateField Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "DateField", Value, _DateField, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "DateField", Value, _DateField, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _DateField = Value
                         Validate()
@@ -767,9 +767,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Not Value = _CalColor Then
-                    Dim oldVal As Boolean = False
-                    PropertyChange(Me, "CalColor", Value, _CalColor, oldVal)
-                    If oldVal = False Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "CalColor", Value, _CalColor, cancel)
+                    If cancel = False Then
                         _IsDirty = True
                         _CalColor = Value
                         Validate()

@@ -179,12 +179,12 @@ Namespace Transport
             ' Setting the current value again does nothing: no PropertyChange is raised and the
             ' dirty flag is not set.
             If Value <> _IDGraphSeries Then
-                Dim e As Boolean = False
-                ' PropertyChange receives the new value, the old value and the flag e. Only when e
-                ' is still False afterwards is the value stored, the record marked dirty and
-                ' Validate run, so a handler vetoes the change by setting e.
-                PropertyChange(Me, "IDGraphSeries", Value, _IDGraphSeries, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                ' PropertyChange receives the new value, the old value and the flag cancel. Only when
+                ' cancel is still False afterwards is the value stored, the record marked dirty and
+                ' Validate run, so a handler vetoes the change by setting cancel.
+                PropertyChange(Me, "IDGraphSeries", Value, _IDGraphSeries, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _IDGraphSeries = Value
                     Validate()
@@ -210,9 +210,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _CreatedByUsersID Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _CreatedByUsersID = Value
                     Validate()
@@ -229,9 +229,9 @@ Namespace Transport
             ' Dates are compared to the tick, so a value that differs only in milliseconds still
             ' counts as a change.
             If Value <> _CreatedDate Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "CreatedDate", Value, _CreatedDate, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "CreatedDate", Value, _CreatedDate, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _CreatedDate = Value
                     Validate()
@@ -246,9 +246,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _GraphID Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "GraphID", Value, _GraphID, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "GraphID", Value, _GraphID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _GraphID = Value
                     Validate()
@@ -265,9 +265,9 @@ Namespace Transport
             ' VB string comparison treats Nothing and "" as equal. Setting Nothing on an empty
             ' Title therefore counts as no change, and the field keeps "".
             If Value <> _Title Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "Title", Value, _Title, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Title", Value, _Title, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Title = Value
                     Validate()
@@ -282,9 +282,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _ChartType Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "ChartType", Value, _ChartType, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ChartType", Value, _ChartType, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ChartType = Value
                     Validate()
@@ -299,9 +299,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _ChartItemID Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "ChartItemID", Value, _ChartItemID, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ChartItemID", Value, _ChartItemID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ChartItemID = Value
                     Validate()
@@ -316,9 +316,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Date)
             If Value <> _theDate Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "theDate", Value, _theDate, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "theDate", Value, _theDate, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _theDate = Value
                     Validate()
@@ -333,9 +333,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _Filter Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "Filter", Value, _Filter, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Filter", Value, _Filter, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Filter = Value
                     Validate()
@@ -350,9 +350,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As String)
             If Value <> _AppendVars Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "AppendVars", Value, _AppendVars, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "AppendVars", Value, _AppendVars, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _AppendVars = Value
                     Validate()
@@ -367,9 +367,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As String)
             If Value <> _LinkURL Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "LinkURL", Value, _LinkURL, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "LinkURL", Value, _LinkURL, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _LinkURL = Value
                     Validate()
@@ -384,9 +384,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _LinkType Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "LinkType", Value, _LinkType, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "LinkType", Value, _LinkType, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _LinkType = Value
                     Validate()
@@ -401,9 +401,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _LinkItemID Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "LinkItemID", Value, _LinkItemID, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "LinkItemID", Value, _LinkItemID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _LinkItemID = Value
                     Validate()
@@ -418,9 +418,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Boolean)
             If Value <> _LinkInternal Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "LinkInternal", Value, _LinkInternal, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "LinkInternal", Value, _LinkInternal, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _LinkInternal = Value
                     Validate()
@@ -435,9 +435,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _LinktabID Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "LinktabID", Value, _LinktabID, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "LinktabID", Value, _LinktabID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _LinktabID = Value
                     Validate()
@@ -452,9 +452,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _LinkElementsID Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "LinkElementsID", Value, _LinkElementsID, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "LinkElementsID", Value, _LinkElementsID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _LinkElementsID = Value
                     Validate()
@@ -469,9 +469,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _LinkPortalID Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "LinkPortalID", Value, _LinkPortalID, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "LinkPortalID", Value, _LinkPortalID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _LinkPortalID = Value
                     Validate()
@@ -486,9 +486,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _ListType Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "ListType", Value, _ListType, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ListType", Value, _ListType, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ListType = Value
                     Validate()
@@ -503,9 +503,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _Release Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "Release", Value, _Release, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Release", Value, _Release, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Release = Value
                     Validate()
@@ -522,9 +522,9 @@ Namespace Transport
             ' The other setters do not stamp LastUpdated; it changes only when set here or loaded
             ' in bulk.
             If Value <> _LastUpdated Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "LastUpdated", Value, _LastUpdated, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "LastUpdated", Value, _LastUpdated, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _LastUpdated = Value
                     Validate()
@@ -539,9 +539,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _ObeyIgnore Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "ObeyIgnore", Value, _ObeyIgnore, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ObeyIgnore", Value, _ObeyIgnore, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ObeyIgnore = Value
                     Validate()
@@ -556,9 +556,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _GraphStyle Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "GraphStyle", Value, _GraphStyle, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "GraphStyle", Value, _GraphStyle, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _GraphStyle = Value
                     Validate()
@@ -573,9 +573,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As String)
             If Value <> _DateField Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "DateField", Value, _DateField, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "DateField", Value, _DateField, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _DateField = Value
                     Validate()
@@ -590,9 +590,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _GraphType Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "GraphType", Value, _GraphType, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "GraphType", Value, _GraphType, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _GraphType = Value
                     Validate()
@@ -607,9 +607,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _DataFormat Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "DataFormat", Value, _DataFormat, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "DataFormat", Value, _DataFormat, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _DataFormat = Value
                     Validate()
@@ -624,9 +624,9 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             If Value <> _Sort Then
-                Dim e As Boolean = False
-                PropertyChange(Me, "Sort", Value, _Sort, e)
-                If Not e Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Sort", Value, _Sort, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Sort = Value
                     Validate()

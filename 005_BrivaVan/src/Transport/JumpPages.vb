@@ -218,12 +218,12 @@ Namespace Transport
                 ' Only a different value goes through change tracking. Setting the current ID
                 ' again raises nothing and leaves _IsDirty alone.
                 If Value <> _IDJumpPages Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     ' PropertyChange gets the property name, the new value, the old value and
-                    ' bChanged. When bChanged comes back True, the new value is dropped, _IsDirty
+                    ' cancel. When cancel comes back True, the new value is dropped, _IsDirty
                     ' is not set and Validate is skipped.
-                    Me.PropertyChange(Me, "IDJumpPages", Value, _IDJumpPages, bChanged)
-                    If Not bChanged Then
+                    Me.PropertyChange(Me, "IDJumpPages", Value, _IDJumpPages, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _IDJumpPages = Value
                         Validate()
@@ -252,9 +252,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Int32)
                 If Value <> _CreatedByUsersID Then
-                    Dim bChanged As Boolean = False
-                    Me.PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, bChanged)
-                    If Not bChanged Then
+                    Dim cancel As Boolean = False
+                    Me.PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _CreatedByUsersID = Value
                         Validate()
@@ -270,14 +270,14 @@ Namespace Transport
             Set(ByVal Value As Date)
                 If Value <> _CreatedDate Then
                     Dim _
-                        bChanged _
+                        cancel _
                             As _
                             Boolean = _
                             False
                     Me.PropertyChange(Me, _
                         "CreatedDate", Value, _
-                        _CreatedDate, bChanged)
-                    If Not bChanged Then
+                        _CreatedDate, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _CreatedDate = Value
                         Validate()
@@ -295,9 +295,9 @@ Namespace Transport
                 ' VB string comparison treats Nothing as equal to "", so assigning Nothing over an
                 ' empty title is ignored and the field keeps "".
                 If Value <> _Title Then
-                    Dim bChanged As Boolean = False
-                    Me.PropertyChange(Me, "Title", Value, _Title, bChanged)
-                    If Not bChanged Then
+                    Dim cancel As Boolean = False
+                    Me.PropertyChange(Me, "Title", Value, _Title, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _Title = Value
                         Validate()
@@ -312,10 +312,10 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _JumpKey Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     Me.PropertyChange(Me, "JumpKey", Value, _JumpKey, _
-                        bChanged)
-                    If Not bChanged Then
+                        cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _JumpKey = Value
                         Validate()
@@ -330,10 +330,10 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _JumpPass Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     Me.PropertyChange(Me, "JumpPass", Value, _JumpPass, _
-                        bChanged)
-                    If Not bChanged Then
+                        cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _JumpPass = Value
                         Validate()
@@ -348,10 +348,10 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _Description Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     Me.PropertyChange(Me, "Description", Value, _
-                        _Description, bChanged)
-                    If Not bChanged Then
+                        _Description, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _Description = Value
                         Validate()
@@ -366,9 +366,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _URL Then
-                    Dim bChanged As Boolean = False
-                    Me.PropertyChange(Me, "URL", Value, _URL, bChanged)
-                    If Not bChanged Then
+                    Dim cancel As Boolean = False
+                    Me.PropertyChange(Me, "URL", Value, _URL, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _URL = Value
                         Validate()
@@ -383,10 +383,10 @@ Namespace Transport
             End Get
             Set(ByVal Value As Boolean)
                 If Value <> _Internal Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     Me.PropertyChange(Me, "Internal", Value, _
-                        _Internal, bChanged)
-                    If Not bChanged Then
+                        _Internal, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _Internal = Value
                         Validate()
@@ -401,9 +401,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Int32)
                 If Value <> _TabID Then
-                    Dim bChanged As Boolean = False
-                    Me.PropertyChange(Me, "TabID", Value, _TabID, bChanged)
-                    If Not bChanged Then
+                    Dim cancel As Boolean = False
+                    Me.PropertyChange(Me, "TabID", Value, _TabID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _TabID = Value
                         Validate()
@@ -418,10 +418,10 @@ Namespace Transport
             End Get
             Set(ByVal Value As Int32)
                 If Value <> _ElementsID Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     Me.PropertyChange(Me, "ElementsID", Value, _
-                        _ElementsID, bChanged)
-                    If Not bChanged Then
+                        _ElementsID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _ElementsID = Value
                         Validate()
@@ -436,10 +436,10 @@ Namespace Transport
             End Get
             Set(ByVal Value As Int32)
                 If Value <> _jPortalID Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     Me.PropertyChange(Me, "jPortalID", Value, _
-                        _jPortalID, bChanged)
-                    If Not bChanged Then
+                        _jPortalID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _jPortalID = Value
                         Validate()
@@ -454,10 +454,10 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _AppendVars Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     Me.PropertyChange(Me, "AppendVars", Value, _
-                        _AppendVars, bChanged)
-                    If Not bChanged Then
+                        _AppendVars, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _AppendVars = Value
                         Validate()
@@ -472,10 +472,10 @@ Namespace Transport
             End Get
             Set(ByVal Value As Int32)
                 If Value <> _jumpType Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     Me.PropertyChange(Me, "jumpType", Value, _
-                        _jumpType, bChanged)
-                    If Not bChanged Then
+                        _jumpType, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _jumpType = Value
                         Validate()
@@ -490,10 +490,10 @@ Namespace Transport
             End Get
             Set(ByVal Value As Int32)
                 If Value <> _jumpItemID Then
-                    Dim bChanged As Boolean = False
+                    Dim cancel As Boolean = False
                     Me.PropertyChange(Me, "jumpItemID", Value, _
-                        _jumpItemID, bChanged)
-                    If Not bChanged Then
+                        _jumpItemID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _jumpItemID = Value
                         Validate()
@@ -508,9 +508,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Int32)
                 If Value <> _PortalID Then
-                    Dim bChanged As Boolean = False
-                    Me.PropertyChange(Me, "PortalID", Value, _PortalID, bChanged)
-                    If Not bChanged Then
+                    Dim cancel As Boolean = False
+                    Me.PropertyChange(Me, "PortalID", Value, _PortalID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _PortalID = Value
                         Validate()
@@ -525,9 +525,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Int32)
                 If Value <> _Release Then
-                    Dim bChanged As Boolean = False
-                    Me.PropertyChange(Me, "Release", Value, _Release, bChanged)
-                    If Not bChanged Then
+                    Dim cancel As Boolean = False
+                    Me.PropertyChange(Me, "Release", Value, _Release, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _Release = Value
                         Validate()
@@ -545,9 +545,9 @@ Namespace Transport
                 ' equality compares ticks, so a value that differs by a fraction of a second still
                 ' counts as a change.
                 If Not Value = _LastUpdated Then
-                    Dim bChanged As Boolean = False
-                    Me.PropertyChange(Me, "LastUpdated", Value, _LastUpdated, bChanged)
-                    If Not bChanged Then
+                    Dim cancel As Boolean = False
+                    Me.PropertyChange(Me, "LastUpdated", Value, _LastUpdated, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _LastUpdated = Value
                         Validate()
@@ -562,9 +562,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _AuthorizedRoles Then
-                    Dim bChanged As Boolean = False
-                    Me.PropertyChange(Me, "AuthorizedRoles", Value, _AuthorizedRoles, bChanged)
-                    If Not bChanged Then
+                    Dim cancel As Boolean = False
+                    Me.PropertyChange(Me, "AuthorizedRoles", Value, _AuthorizedRoles, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _AuthorizedRoles = Value
                         Validate()

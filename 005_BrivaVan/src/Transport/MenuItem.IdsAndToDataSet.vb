@@ -29,9 +29,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _IDMenuItem Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "IDMenuItem", Value, _IDMenuItem, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "IDMenuItem", Value, _IDMenuItem, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _IDMenuItem = Value
                     Me.Validate()
@@ -57,9 +57,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iName Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iName", Value, _iName, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iName", Value, _iName, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iName = Value
                     Me.Validate()
@@ -75,9 +75,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As String)
             If Value <> _Title Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "Title", Value, _Title, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Title", Value, _Title, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Title = Value
                     Me.Validate()
@@ -93,9 +93,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _StartItemID Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "StartItemID", Value, _StartItemID, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "StartItemID", Value, _StartItemID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _StartItemID = Value
                     Me.Validate()
@@ -111,9 +111,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _ParentItemID Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "ParentItemID", Value, _ParentItemID, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ParentItemID", Value, _ParentItemID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ParentItemID = Value
                     Me.Validate()
@@ -129,9 +129,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _Sort Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "Sort", Value, _Sort, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Sort", Value, _Sort, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Sort = Value
                     Me.Validate()
@@ -147,9 +147,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As String)
             If Value <> _AppendVars Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "AppendVars", Value, _AppendVars, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "AppendVars", Value, _AppendVars, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _AppendVars = Value
                     Me.Validate()
@@ -165,9 +165,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _tabType Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "tabType", Value, _tabType, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "tabType", Value, _tabType, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _tabType = Value
                     Me.Validate()
@@ -183,9 +183,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _tabItemID Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "tabItemID", Value, _tabItemID, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "tabItemID", Value, _tabItemID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _tabItemID = Value
                     Me.Validate()
@@ -201,9 +201,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _Selected Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "Selected", Value, _Selected, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Selected", Value, _Selected, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Selected = Value
                     Me.Validate()
@@ -219,9 +219,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Boolean)
             If Value <> _Internal Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "Internal", Value, _Internal, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Internal", Value, _Internal, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Internal = Value
                     Me.Validate()
@@ -237,9 +237,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _TabID Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "TabID", Value, _TabID, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "TabID", Value, _TabID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _TabID = Value
                     Me.Validate()
@@ -255,9 +255,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _ElementsID Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "ElementsID", Value, _ElementsID, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ElementsID", Value, _ElementsID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ElementsID = Value
                     Me.Validate()
@@ -273,9 +273,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _PortalID Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "PortalID", Value, _PortalID, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "PortalID", Value, _PortalID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _PortalID = Value
                     Me.Validate()
@@ -291,9 +291,9 @@ Partial Public Class MenuItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _EnableCounts Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "EnableCounts", Value, _EnableCounts, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "EnableCounts", Value, _EnableCounts, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _EnableCounts = Value
                     Me.Validate()

@@ -173,12 +173,12 @@ Namespace Transport
         End Get
         Set(ByVal Value As Integer)
             ' Assigning the current value does nothing: no notice, no dirty flag. The new value is
-            ' stored only when Changing is still False after PropertyChange, so a listener that
+            ' stored only when cancel is still False after PropertyChange, so a listener that
             ' sets it keeps the old value.
             If Not Value = _IDTabLink Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "IDTabLink", Value, _IDTabLink, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "IDTabLink", Value, _IDTabLink, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _IDTabLink = Value
                     Validate()
@@ -204,9 +204,9 @@ Namespace Transport
 		End Get
 		Set(Value As Integer)
             If Not Value = _TabID Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "TabID", Value, _TabID, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "TabID", Value, _TabID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _TabID = Value
                     Validate()
@@ -221,9 +221,9 @@ Namespace Transport
 		End Get
 		Set(Value As Integer)
             If Not Value = _TabListID Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "TabListID", Value, _TabListID, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "TabListID", Value, _TabListID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _TabListID = Value
                     Validate()
@@ -240,9 +240,9 @@ Namespace Transport
             ' VB string equality treats Nothing and "" as equal, so replacing "" with Nothing
             ' counts as no change and raises no notice.
             If Not Value = _AltTitle Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "AltTitle", Value, _AltTitle, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "AltTitle", Value, _AltTitle, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _AltTitle = Value
                     Validate()
@@ -257,9 +257,9 @@ Namespace Transport
 		End Get
 		Set(Value As Integer)
             If Not Value = _Sort Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "Sort", Value, _Sort, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Sort", Value, _Sort, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Sort = Value
                     Validate()
@@ -274,9 +274,9 @@ Namespace Transport
 		End Get
 		Set(Value As Integer)
             If Not Value = _Release Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "Release", Value, _Release, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Release", Value, _Release, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Release = Value
                     Validate()
@@ -291,9 +291,9 @@ Namespace Transport
 		End Get
 		Set(Value As Date)
             If Not Value = _LastUpdated Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "LastUpdated", Value, _LastUpdated, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "LastUpdated", Value, _LastUpdated, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _LastUpdated = Value
                     Validate()
@@ -308,9 +308,9 @@ Namespace Transport
 		End Get
 		Set(Value As Integer)
             If Not Value = _DividerHeight Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "DividerHeight", Value, _DividerHeight, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "DividerHeight", Value, _DividerHeight, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _DividerHeight = Value
                     Validate()
@@ -325,9 +325,9 @@ Namespace Transport
 		End Get
 		Set(Value As String)
             If Not Value = _DividerColor Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "DividerColor", Value, _DividerColor, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "DividerColor", Value, _DividerColor, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _DividerColor = Value
                     Validate()
@@ -342,9 +342,9 @@ Namespace Transport
 		End Get
 		Set(Value As String)
             If Not Value = _preHTML Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "preHTML", Value, _preHTML, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "preHTML", Value, _preHTML, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _preHTML = Value
                     Validate()
@@ -359,9 +359,9 @@ Namespace Transport
 		End Get
 		Set(Value As String)
             If Not Value = _postHTML Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "postHTML", Value, _postHTML, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "postHTML", Value, _postHTML, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _postHTML = Value
                     Validate()
@@ -376,9 +376,9 @@ Namespace Transport
 		End Get
 		Set(Value As String)
             If Not Value = _TabCssOff Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "TabCssOff", Value, _TabCssOff, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "TabCssOff", Value, _TabCssOff, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _TabCssOff = Value
                     Validate()
@@ -393,9 +393,9 @@ Namespace Transport
 		End Get
 		Set(Value As String)
             If Not Value = _TabCssOn Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "TabCssOn", Value, _TabCssOn, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "TabCssOn", Value, _TabCssOn, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _TabCssOn = Value
                     Validate()
@@ -410,9 +410,9 @@ Namespace Transport
 		End Get
 		Set(Value As String)
             If Not Value = _DefaultItemCssOff Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "DefaultItemCssOff", Value, _DefaultItemCssOff, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "DefaultItemCssOff", Value, _DefaultItemCssOff, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _DefaultItemCssOff = Value
                     Validate()
@@ -427,9 +427,9 @@ Namespace Transport
 		End Get
 		Set(Value As String)
             If Not Value = _DefaultItemCssOn Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "DefaultItemCssOn", Value, _DefaultItemCssOn, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "DefaultItemCssOn", Value, _DefaultItemCssOn, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _DefaultItemCssOn = Value
                     Validate()

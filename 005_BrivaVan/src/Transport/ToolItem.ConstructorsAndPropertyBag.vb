@@ -60,9 +60,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _IDToolItem Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "IDToolItem", Value, _IDToolItem, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "IDToolItem", Value, _IDToolItem, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _IDToolItem = Value
                         Me.Validate()
@@ -88,9 +88,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _ToolBarID Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "ToolBarID", Value, _ToolBarID, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "ToolBarID", Value, _ToolBarID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _ToolBarID = Value
                         Me.Validate()
@@ -106,9 +106,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _iName Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "iName", Value, _iName, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "iName", Value, _iName, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _iName = Value
                         Me.Validate()
@@ -124,9 +124,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _Title Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "Title", Value, _Title, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "Title", Value, _Title, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _Title = Value
                         Me.Validate()
@@ -142,9 +142,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _iAlt Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "iAlt", Value, _iAlt, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "iAlt", Value, _iAlt, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _iAlt = Value
                         Me.Validate()
@@ -160,9 +160,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _Sort Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "Sort", Value, _Sort, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "Sort", Value, _Sort, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _Sort = Value
                         Me.Validate()
@@ -178,9 +178,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _AppendVars Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "AppendVars", Value, _AppendVars, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "AppendVars", Value, _AppendVars, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _AppendVars = Value
                         Me.Validate()
@@ -196,9 +196,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _tabType Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "tabType", Value, _tabType, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "tabType", Value, _tabType, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _tabType = Value
                         Me.Validate()
@@ -214,9 +214,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _tabItemID Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "tabItemID", Value, _tabItemID, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "tabItemID", Value, _tabItemID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _tabItemID = Value
                         Me.Validate()
@@ -232,9 +232,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _Selected Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "Selected", Value, _Selected, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "Selected", Value, _Selected, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _Selected = Value
                         Me.Validate()
@@ -250,9 +250,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Boolean)
                 If Value <> _Internal Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "Internal", Value, _Internal, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "Internal", Value, _Internal, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _Internal = Value
                         Me.Validate()
@@ -268,9 +268,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _TabID Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "TabID", Value, _TabID, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "TabID", Value, _TabID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _TabID = Value
                         Me.Validate()
@@ -286,9 +286,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _ElementsID Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "ElementsID", Value, _ElementsID, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "ElementsID", Value, _ElementsID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _ElementsID = Value
                         Me.Validate()
@@ -304,9 +304,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _PortalID Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "PortalID", Value, _PortalID, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "PortalID", Value, _PortalID, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _PortalID = Value
                         Me.Validate()
@@ -322,9 +322,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _EnableCounts Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "EnableCounts", Value, _EnableCounts, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "EnableCounts", Value, _EnableCounts, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _EnableCounts = Value
                         Me.Validate()
@@ -340,9 +340,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _spCountType Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "spCountType", Value, _spCountType, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "spCountType", Value, _spCountType, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _spCountType = Value
                         Me.Validate()
@@ -358,9 +358,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _AuthorizedRoles Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "AuthorizedRoles", Value, _AuthorizedRoles, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "AuthorizedRoles", Value, _AuthorizedRoles, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _AuthorizedRoles = Value
                         Me.Validate()
@@ -376,9 +376,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _RequireLogin Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "RequireLogin", Value, _RequireLogin, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "RequireLogin", Value, _RequireLogin, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _RequireLogin = Value
                         Me.Validate()
@@ -394,9 +394,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _Release Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "Release", Value, _Release, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "Release", Value, _Release, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _Release = Value
                         Me.Validate()
@@ -412,9 +412,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Date)
                 If Value <> _LastUpdated Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "LastUpdated", Value, _LastUpdated, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "LastUpdated", Value, _LastUpdated, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _LastUpdated = Value
                         Me.Validate()
@@ -430,9 +430,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _iURL Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "iURL", Value, _iURL, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "iURL", Value, _iURL, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _iURL = Value
                         Me.Validate()
@@ -448,9 +448,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Boolean)
                 If Value <> _ShowTitle Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "ShowTitle", Value, _ShowTitle, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "ShowTitle", Value, _ShowTitle, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _ShowTitle = Value
                         Me.Validate()
@@ -466,9 +466,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Boolean)
                 If Value <> _ShowImage Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "ShowImage", Value, _ShowImage, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "ShowImage", Value, _ShowImage, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _ShowImage = Value
                         Me.Validate()
@@ -484,9 +484,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _gCss Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "gCss", Value, _gCss, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "gCss", Value, _gCss, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _gCss = Value
                         Me.Validate()
@@ -502,9 +502,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _gHeight Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "gHeight", Value, _gHeight, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "gHeight", Value, _gHeight, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _gHeight = Value
                         Me.Validate()
@@ -520,9 +520,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As Integer)
                 If Value <> _gItemSpacing Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "gItemSpacing", Value, _gItemSpacing, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "gItemSpacing", Value, _gItemSpacing, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _gItemSpacing = Value
                         Me.Validate()
@@ -538,9 +538,9 @@ Namespace Transport
             End Get
             Set(ByVal Value As String)
                 If Value <> _gSelectedCss Then
-                    Dim internalChange As Boolean = False
-                    PropertyChange(Me, "gSelectedCss", Value, _gSelectedCss, internalChange)
-                    If Not internalChange Then
+                    Dim cancel As Boolean = False
+                    PropertyChange(Me, "gSelectedCss", Value, _gSelectedCss, cancel)
+                    If Not cancel Then
                         _IsDirty = True
                         _gSelectedCss = Value
                         Me.Validate()

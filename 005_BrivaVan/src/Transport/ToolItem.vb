@@ -76,16 +76,16 @@ Partial Public Class ToolItem
             ' counts as no change. An empty attribute gwidth="" is read back into a fresh item as
             ' no change, and the field stays Nothing.
             If Value <> _gWidth Then
-                ' internalChange starts False, so the change is applied unless PropertyChange sets
+                ' cancel starts False, so the change is applied unless PropertyChange sets
                 ' the flag. When it comes back True, the field, the dirty flag and validation are
                 ' all left as they were.
-                Dim internalChange As Boolean = False
+                Dim cancel As Boolean = False
                 ' The name string, the new value and the old value are passed before the field is
                 ' written, so PropertyChange can still read the old value here. If a property is
                 ' renamed, the string must be renamed with it so that PropertyChange receives the
                 ' right name.
-                PropertyChange(Me, "gWidth", Value, _gWidth, internalChange)
-                If Not internalChange Then
+                PropertyChange(Me, "gWidth", Value, _gWidth, cancel)
+                If Not cancel Then
                     ' Only an accepted change sets _IsDirty, and no setter here ever clears it. A
                     ' change from "a" to "b" and back to "a" leaves the item dirty even though it
                     ' matches its starting state.
@@ -110,9 +110,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As Boolean)
             If Value <> _iCausesValidation Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iCausesValidation", Value, _iCausesValidation, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iCausesValidation", Value, _iCausesValidation, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iCausesValidation = Value
                     Me.Validate()
@@ -131,9 +131,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iClientSideOnClick Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iClientSideOnClick", Value, _iClientSideOnClick, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iClientSideOnClick", Value, _iClientSideOnClick, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iClientSideOnClick = Value
                     Me.Validate()
@@ -148,9 +148,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iCssDown Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iCssDown", Value, _iCssDown, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iCssDown", Value, _iCssDown, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iCssDown = Value
                     Me.Validate()
@@ -165,9 +165,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iCssOver Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iCssOver", Value, _iCssOver, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iCssOver", Value, _iCssOver, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iCssOver = Value
                     Me.Validate()
@@ -186,9 +186,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iHeight Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iHeight", Value, _iHeight, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iHeight", Value, _iHeight, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iHeight = Value
                     Me.Validate()
@@ -207,9 +207,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _GroupID Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "GroupID", Value, _GroupID, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "GroupID", Value, _GroupID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _GroupID = Value
                     Me.Validate()
@@ -228,9 +228,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iID Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iID", Value, _iID, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iID", Value, _iID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iID = Value
                     Me.Validate()
@@ -245,9 +245,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iImage Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iImage", Value, _iImage, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iImage", Value, _iImage, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iImage = Value
                     Me.Validate()
@@ -262,9 +262,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iImageDown Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iImageDown", Value, _iImageDown, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iImageDown", Value, _iImageDown, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iImageDown = Value
                     Me.Validate()
@@ -279,9 +279,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iImageOver Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iImageOver", Value, _iImageOver, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iImageOver", Value, _iImageOver, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iImageOver = Value
                     Me.Validate()
@@ -296,9 +296,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As Boolean)
             If Value <> _iIsDisabled Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iIsDisabled", Value, _iIsDisabled, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iIsDisabled", Value, _iIsDisabled, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iIsDisabled = Value
                     Me.Validate()
@@ -317,9 +317,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _iItemType Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iItemType", Value, _iItemType, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iItemType", Value, _iItemType, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iItemType = Value
                     Me.Validate()
@@ -334,9 +334,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iShortCut Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iShortCut", Value, _iShortCut, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iShortCut", Value, _iShortCut, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iShortCut = Value
                     Me.Validate()
@@ -351,9 +351,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iLIcon Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iLIcon", Value, _iLIcon, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iLIcon", Value, _iLIcon, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iLIcon = Value
                     Me.Validate()
@@ -368,9 +368,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iLIconDown Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iLIconDown", Value, _iLIconDown, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iLIconDown", Value, _iLIconDown, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iLIconDown = Value
                     Me.Validate()
@@ -385,9 +385,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iLIconOver Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iLIconOver", Value, _iLIconOver, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iLIconOver", Value, _iLIconOver, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iLIconOver = Value
                     Me.Validate()
@@ -406,9 +406,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _iLIconWidth Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iLIconWidth", Value, _iLIconWidth, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iLIconWidth", Value, _iLIconWidth, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iLIconWidth = Value
                     Me.Validate()
@@ -427,9 +427,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _iLIconHeight Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iLIconHeight", Value, _iLIconHeight, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iLIconHeight", Value, _iLIconHeight, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iLIconHeight = Value
                     Me.Validate()
@@ -449,9 +449,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iRIcon Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iRIcon", Value, _iRIcon, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iRIcon", Value, _iRIcon, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iRIcon = Value
                     Me.Validate()
@@ -466,9 +466,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iRIconDown Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iRIconDown", Value, _iRIconDown, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iRIconDown", Value, _iRIconDown, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iRIconDown = Value
                     Me.Validate()
@@ -483,9 +483,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iRIconOver Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iRIconOver", Value, _iRIconOver, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iRIconOver", Value, _iRIconOver, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iRIconOver = Value
                     Me.Validate()
@@ -504,9 +504,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _iRIconWidth Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iRIconWidth", Value, _iRIconWidth, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iRIconWidth", Value, _iRIconWidth, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iRIconWidth = Value
                     Me.Validate()
@@ -521,9 +521,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _iRIconHeight Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iRIconHeight", Value, _iRIconHeight, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iRIconHeight", Value, _iRIconHeight, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iRIconHeight = Value
                     Me.Validate()
@@ -542,9 +542,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As Boolean)
             If Value <> _NoWrap Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "NoWrap", Value, _NoWrap, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "NoWrap", Value, _NoWrap, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _NoWrap = Value
                     Me.Validate()
@@ -563,9 +563,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSearchText Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSearchText", Value, _iSearchText, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSearchText", Value, _iSearchText, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSearchText = Value
                     Me.Validate()
@@ -580,9 +580,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSCssDown Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSCssDown", Value, _iSCssDown, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSCssDown", Value, _iSCssDown, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSCssDown = Value
                     Me.Validate()
@@ -597,9 +597,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSCssOver Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSCssOver", Value, _iSCssOver, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSCssOver", Value, _iSCssOver, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSCssOver = Value
                     Me.Validate()
@@ -614,9 +614,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSImage Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSImage", Value, _iSImage, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSImage", Value, _iSImage, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSImage = Value
                     Me.Validate()
@@ -631,9 +631,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSImageDown Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSImageDown", Value, _iSImageDown, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSImageDown", Value, _iSImageDown, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSImageDown = Value
                     Me.Validate()
@@ -648,9 +648,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSImageOver Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSImageOver", Value, _iSImageOver, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSImageOver", Value, _iSImageOver, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSImageOver = Value
                     Me.Validate()
@@ -665,9 +665,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSLIcon Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSLIcon", Value, _iSLIcon, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSLIcon", Value, _iSLIcon, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSLIcon = Value
                     Me.Validate()
@@ -682,9 +682,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSLIconDown Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSLIconDown", Value, _iSLIconDown, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSLIconDown", Value, _iSLIconDown, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSLIconDown = Value
                     Me.Validate()
@@ -699,9 +699,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSLIconOver Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSLIconOver", Value, _iSLIconOver, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSLIconOver", Value, _iSLIconOver, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSLIconOver = Value
                     Me.Validate()
@@ -716,9 +716,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSRIcon Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSRIcon", Value, _iSRIcon, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSRIcon", Value, _iSRIcon, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSRIcon = Value
                     Me.Validate()
@@ -733,9 +733,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSRIconDown Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSRIconDown", Value, _iSRIconDown, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSRIconDown", Value, _iSRIconDown, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSRIconDown = Value
                     Me.Validate()
@@ -750,9 +750,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSRIconOver Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSRIconOver", Value, _iSRIconOver, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSRIconOver", Value, _iSRIconOver, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSRIconOver = Value
                     Me.Validate()
@@ -770,9 +770,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iURLTarget Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iURLTarget", Value, _iURLTarget, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iURLTarget", Value, _iURLTarget, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iURLTarget = Value
                     Me.Validate()
@@ -787,9 +787,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iCss Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iCss", Value, _iCss, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iCss", Value, _iCss, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iCss = Value
                     Me.Validate()
@@ -804,9 +804,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iSCss Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iSCss", Value, _iSCss, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iSCss", Value, _iSCss, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iSCss = Value
                     Me.Validate()
@@ -825,9 +825,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As Integer)
             If Value <> _iTextAlign Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iTextAlign", Value, _iTextAlign, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iTextAlign", Value, _iTextAlign, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iTextAlign = Value
                     Me.Validate()
@@ -846,9 +846,9 @@ Partial Public Class ToolItem
         End Get
         Set(ByVal Value As String)
             If Value <> _iWidth Then
-                Dim internalChange As Boolean = False
-                PropertyChange(Me, "iWidth", Value, _iWidth, internalChange)
-                If Not internalChange Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iWidth", Value, _iWidth, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iWidth = Value
                     Me.Validate()

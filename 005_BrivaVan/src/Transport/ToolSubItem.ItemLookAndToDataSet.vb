@@ -22,12 +22,12 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 			' marked dirty and the field keeps its old value. Text is compared under the project's
 			' Option Compare setting.
 			If Not Value = _iID Then
-                Dim rv As Boolean = False
-                ' The old value is read from the field before it changes. rv starts False and is
+                Dim cancel As Boolean = False
+                ' The old value is read from the field before it changes. cancel starts False and is
                 ' only read back afterwards, so if PropertyChange sets it to True, the field,
                 ' _IsDirty and validation are all left untouched.
-                MyBase.PropertyChange(Me, "iID", Value, _iID, rv)
-                If rv = False Then
+                MyBase.PropertyChange(Me, "iID", Value, _iID, cancel)
+                If cancel = False Then
                     ' The dirty flag is set only for an accepted change and is never cleared in
                     ' this class. Setting a property back to its first value therefore still
                     ' leaves the item dirty.
@@ -47,9 +47,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iImage Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iImage", Value, _iImage, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iImage", Value, _iImage, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iImage = Value
                     Me.Validate()
@@ -64,9 +64,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iImageDown Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iImageDown", Value, _iImageDown, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iImageDown", Value, _iImageDown, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iImageDown = Value
                     Me.Validate()
@@ -81,9 +81,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iImageOver Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iImageOver", Value, _iImageOver, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iImageOver", Value, _iImageOver, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iImageOver = Value
                     Me.Validate()
@@ -101,9 +101,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 			' only when the flag really changes. Rewriting it as (Not Value) = _iIsDisabled would
 			' invert the test.
 			If Not Value = _iIsDisabled Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iIsDisabled", Value, _iIsDisabled, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iIsDisabled", Value, _iIsDisabled, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iIsDisabled = Value
                     Me.Validate()
@@ -122,9 +122,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 			' with Value 3 and a stored 3 nothing happens here, but (Not 3) = 3 would compare -4
 			' with 3 and be wrong.
 			If Not Value = _iItemType Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iItemType", Value, _iItemType, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iItemType", Value, _iItemType, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iItemType = Value
                     Me.Validate()
@@ -139,9 +139,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iShortCut Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iShortCut", Value, _iShortCut, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iShortCut", Value, _iShortCut, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iShortCut = Value
                     Me.Validate()
@@ -156,9 +156,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iLIcon Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iLIcon", Value, _iLIcon, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iLIcon", Value, _iLIcon, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iLIcon = Value
                     Me.Validate()
@@ -173,9 +173,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iLIconDown Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iLIconDown", Value, _iLIconDown, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iLIconDown", Value, _iLIconDown, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iLIconDown = Value
                     Me.Validate()
@@ -190,9 +190,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iLIconOver Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iLIconOver", Value, _iLIconOver, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iLIconOver", Value, _iLIconOver, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iLIconOver = Value
                     Me.Validate()
@@ -207,9 +207,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As Integer)
 			If Not Value = _iLIconWidth Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iLIconWidth", Value, _iLIconWidth, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iLIconWidth", Value, _iLIconWidth, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iLIconWidth = Value
                     Me.Validate()
@@ -224,9 +224,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As Integer)
 			If Not Value = _iLIconHeight Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iLIconHeight", Value, _iLIconHeight, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iLIconHeight", Value, _iLIconHeight, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iLIconHeight = Value
                     Me.Validate()
@@ -241,9 +241,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iRIcon Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iRIcon", Value, _iRIcon, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iRIcon", Value, _iRIcon, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iRIcon = Value
                     Me.Validate()
@@ -258,9 +258,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iRIconDown Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iRIconDown", Value, _iRIconDown, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iRIconDown", Value, _iRIconDown, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iRIconDown = Value
                     Me.Validate()
@@ -275,9 +275,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iRIconOver Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iRIconOver", Value, _iRIconOver, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iRIconOver", Value, _iRIconOver, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iRIconOver = Value
                     Me.Validate()
@@ -292,9 +292,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As Integer)
 			If Not Value = _iRIconWidth Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iRIconWidth", Value, _iRIconWidth, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iRIconWidth", Value, _iRIconWidth, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iRIconWidth = Value
                     Me.Validate()
@@ -309,9 +309,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As Integer)
 			If Not Value = _iRIconHeight Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iRIconHeight", Value, _iRIconHeight, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iRIconHeight", Value, _iRIconHeight, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iRIconHeight = Value
                     Me.Validate()
@@ -326,9 +326,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As Boolean)
 			If Not Value = _NoWrap Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "NoWrap", Value, _NoWrap, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "NoWrap", Value, _NoWrap, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _NoWrap = Value
                     Me.Validate()
@@ -343,9 +343,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSearchText Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSearchText", Value, _iSearchText, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSearchText", Value, _iSearchText, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSearchText = Value
                     Me.Validate()
@@ -360,9 +360,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSCssDown Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSCssDown", Value, _iSCssDown, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSCssDown", Value, _iSCssDown, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSCssDown = Value
                     Me.Validate()
@@ -377,9 +377,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSCssOver Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSCssOver", Value, _iSCssOver, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSCssOver", Value, _iSCssOver, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSCssOver = Value
                     Me.Validate()
@@ -394,9 +394,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSImage Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSImage", Value, _iSImage, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSImage", Value, _iSImage, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSImage = Value
                     Me.Validate()
@@ -411,9 +411,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSImageDown Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSImageDown", Value, _iSImageDown, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSImageDown", Value, _iSImageDown, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSImageDown = Value
                     Me.Validate()
@@ -428,9 +428,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSImageOver Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSImageOver", Value, _iSImageOver, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSImageOver", Value, _iSImageOver, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSImageOver = Value
                     Me.Validate()
@@ -445,9 +445,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSLIcon Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSLIcon", Value, _iSLIcon, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSLIcon", Value, _iSLIcon, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSLIcon = Value
                     Me.Validate()
@@ -462,9 +462,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSLIconDown Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSLIconDown", Value, _iSLIconDown, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSLIconDown", Value, _iSLIconDown, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSLIconDown = Value
                     Me.Validate()
@@ -479,9 +479,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSLIconOver Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSLIconOver", Value, _iSLIconOver, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSLIconOver", Value, _iSLIconOver, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSLIconOver = Value
                     Me.Validate()
@@ -496,9 +496,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSRIcon Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSRIcon", Value, _iSRIcon, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSRIcon", Value, _iSRIcon, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSRIcon = Value
                     Me.Validate()
@@ -513,9 +513,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSRIconDown Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSRIconDown", Value, _iSRIconDown, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSRIconDown", Value, _iSRIconDown, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSRIconDown = Value
                     Me.Validate()
@@ -530,9 +530,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSRIconOver Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSRIconOver", Value, _iSRIconOver, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSRIconOver", Value, _iSRIconOver, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSRIconOver = Value
                     Me.Validate()
@@ -547,9 +547,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iURLTarget Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iURLTarget", Value, _iURLTarget, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iURLTarget", Value, _iURLTarget, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iURLTarget = Value
                     Me.Validate()
@@ -564,9 +564,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iCss Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iCss", Value, _iCss, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iCss", Value, _iCss, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iCss = Value
                     Me.Validate()
@@ -581,9 +581,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As String)
 			If Not Value = _iSCss Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iSCss", Value, _iSCss, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iSCss", Value, _iSCss, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iSCss = Value
                     Me.Validate()
@@ -598,9 +598,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 		End Get
 		Set(ByVal Value As Integer)
 			If Not Value = _iTextAlign Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iTextAlign", Value, _iTextAlign, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iTextAlign", Value, _iTextAlign, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iTextAlign = Value
                     Me.Validate()
@@ -618,9 +618,9 @@ Partial Public Class ToolSubItem : Inherits Base : Implements IConvertible
 			' Going from "10" to "010" counts as a change and goes through PropertyChange and
 			' Validate.
 			If Not Value = _iWidth Then
-                Dim rv As Boolean = False
-                MyBase.PropertyChange(Me, "iWidth", Value, _iWidth, rv)
-                If rv = False Then
+                Dim cancel As Boolean = False
+                MyBase.PropertyChange(Me, "iWidth", Value, _iWidth, cancel)
+                If cancel = False Then
                     _IsDirty = True
                     _iWidth = Value
                     Me.Validate()

@@ -174,11 +174,11 @@ Public Class glossaryList
             ' A value equal to the current one is ignored: no PropertyChange, no dirty flag and no
             ' Validate. Every setter below follows the same pattern.
             If Not Value = _IDglossaryList Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "IDglossaryList", Value, _IDglossaryList, Changing)
-                ' Changing starts False, and the new value is stored only if it is still False
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "IDglossaryList", Value, _IDglossaryList, cancel)
+                ' cancel starts False, and the new value is stored only if it is still False
                 ' after PropertyChange. Otherwise the field and _IsDirty stay as they were.
-                If Not Changing Then
+                If Not cancel Then
                     _IsDirty = True
                     _IDglossaryList = Value
                     Validate()
@@ -206,9 +206,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _CreatedByUsersID Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "CreatedByUsersID", Value, _CreatedByUsersID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _CreatedByUsersID = Value
                     Validate()
@@ -226,9 +226,9 @@ Public Class glossaryList
             ' Date equality compares the full date and time, so a difference in the time part
             ' alone counts as a change.
             If Not Value = _CreatedDate Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "CreatedDate", Value, _CreatedDate, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "CreatedDate", Value, _CreatedDate, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _CreatedDate = Value
                     Validate()
@@ -247,9 +247,9 @@ Public Class glossaryList
             ' field keeps "". Under the default binary Option Compare, a change of case alone
             ' counts as a change.
             If Not Value = _Title Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "Title", Value, _Title, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Title", Value, _Title, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Title = Value
                     Validate()
@@ -265,9 +265,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _PortalID Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "PortalID", Value, _PortalID, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "PortalID", Value, _PortalID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _PortalID = Value
                     Validate()
@@ -283,9 +283,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _Filter Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "Filter", Value, _Filter, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Filter", Value, _Filter, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Filter = Value
                     Validate()
@@ -301,9 +301,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _numElements Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "numElements", Value, _numElements, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "numElements", Value, _numElements, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _numElements = Value
                     Validate()
@@ -319,9 +319,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Boolean)
             If Not Value = _ShowPaging Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "ShowPaging", Value, _ShowPaging, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ShowPaging", Value, _ShowPaging, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ShowPaging = Value
                     Validate()
@@ -337,9 +337,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _GlossaryTypeID Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "GlossaryTypeID", Value, _GlossaryTypeID, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "GlossaryTypeID", Value, _GlossaryTypeID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _GlossaryTypeID = Value
                     Validate()
@@ -355,9 +355,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Boolean)
             If Not Value = _ForceTitle Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "ForceTitle", Value, _ForceTitle, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ForceTitle", Value, _ForceTitle, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ForceTitle = Value
                     Validate()
@@ -373,9 +373,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As String)
             If Not Value = _KeyValue Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "KeyValue", Value, _KeyValue, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "KeyValue", Value, _KeyValue, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _KeyValue = Value
                     Validate()
@@ -391,9 +391,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As String)
             If Not Value = _Description Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "Description", Value, _Description, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "Description", Value, _Description, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _Description = Value
                     Validate()
@@ -409,9 +409,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _StartItemID Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "StartItemID", Value, _StartItemID, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "StartItemID", Value, _StartItemID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _StartItemID = Value
                     Validate()
@@ -427,9 +427,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _ListType Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "ListType", Value, _ListType, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ListType", Value, _ListType, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ListType = Value
                     Validate()
@@ -445,9 +445,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _ShowChar Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "ShowChar", Value, _ShowChar, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ShowChar", Value, _ShowChar, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ShowChar = Value
                     Validate()
@@ -463,9 +463,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _igFilter Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "igFilter", Value, _igFilter, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "igFilter", Value, _igFilter, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _igFilter = Value
                     Validate()
@@ -481,9 +481,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As String)
             If Not Value = _cssHighlight Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "cssHighlight", Value, _cssHighlight, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "cssHighlight", Value, _cssHighlight, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _cssHighlight = Value
                     Validate()
@@ -499,9 +499,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _ListFocus Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "ListFocus", Value, _ListFocus, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "ListFocus", Value, _ListFocus, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _ListFocus = Value
                     Validate()
@@ -517,9 +517,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Boolean)
             If Not Value = _wrdInternal Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "wrdInternal", Value, _wrdInternal, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "wrdInternal", Value, _wrdInternal, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _wrdInternal = Value
                     Validate()
@@ -535,9 +535,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _wrdTabID Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "wrdTabID", Value, _wrdTabID, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "wrdTabID", Value, _wrdTabID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _wrdTabID = Value
                     Validate()
@@ -553,9 +553,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _wrdElementsID Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "wrdElementsID", Value, _wrdElementsID, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "wrdElementsID", Value, _wrdElementsID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _wrdElementsID = Value
                     Validate()
@@ -571,9 +571,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As Integer)
             If Not Value = _wrdPortalID Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "wrdPortalID", Value, _wrdPortalID, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "wrdPortalID", Value, _wrdPortalID, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _wrdPortalID = Value
                     Validate()
@@ -589,9 +589,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As String)
             If Not Value = _AppendVars Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "AppendVars", Value, _AppendVars, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "AppendVars", Value, _AppendVars, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _AppendVars = Value
                     Validate()
@@ -607,9 +607,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As String)
             If Not Value = _CommonURL Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "CommonURL", Value, _CommonURL, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "CommonURL", Value, _CommonURL, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _CommonURL = Value
                     Validate()
@@ -625,9 +625,9 @@ Public Class glossaryList
         End Get
         Set(ByVal Value As String)
             If Not Value = _iName Then
-                Dim Changing As Boolean = False
-                PropertyChange(Me, "iName", Value, _iName, Changing)
-                If Not Changing Then
+                Dim cancel As Boolean = False
+                PropertyChange(Me, "iName", Value, _iName, cancel)
+                If Not cancel Then
                     _IsDirty = True
                     _iName = Value
                     Validate()
