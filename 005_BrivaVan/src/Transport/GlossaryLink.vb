@@ -693,28 +693,28 @@ Public Class GlossaryLink
 
             If objGlossaryLink Is Nothing Then 'Fill object model from the bag
                 _IDGlossaryLink = CType(pbGlossaryLink.Properties("IDGlossaryLink").Value, Integer)
-                _GlossaryID = CType(pbGlossaryLink.Properties("GlossaryID").RawValue.ToInt32, Integer)
-                _TreeItemID = CType(pbGlossaryLink.Properties("TreeItemID").RawValue.ToInt32, Integer)
+                _GlossaryID = pbGlossaryLink.Properties("GlossaryID").RawValue.ToInt32
+                _TreeItemID = pbGlossaryLink.Properties("TreeItemID").RawValue.ToInt32
                 _AltTitle = CType(pbGlossaryLink.Properties("AltTitle").Value, String)
                 _Sort = CType(pbGlossaryLink.Properties("Sort").Value, Integer)
                 _Release = CType(pbGlossaryLink.Properties("Release").Value, Integer)
                 _LastUpdated = CType(pbGlossaryLink.Properties("LastUpdated").Value, DateTime)
-                _GlossaryListID = CType(pbGlossaryLink.Properties("GlossaryListID").RawValue.ToInt32, Integer)
-                _GlossaryTypeID = CType(pbGlossaryLink.Properties("GlossaryTypeID").RawValue.ToInt32, Integer)
+                _GlossaryListID = pbGlossaryLink.Properties("GlossaryListID").RawValue.ToInt32
+                _GlossaryTypeID = pbGlossaryLink.Properties("GlossaryTypeID").RawValue.ToInt32
                 _IsHome = CType(pbGlossaryLink.Properties("IsHome").Value, Integer)
             Else 'Fill object collection from the bag
                 ' Setters run in this order. A PropertyChange handler for a later field already
                 ' sees the earlier fields updated, and a handler that sets Handled keeps that one
                 ' field's old value.
                 objGlossaryLink.IDGlossaryLink = CType(pbGlossaryLink.Properties("IDGlossaryLink").Value, Integer)
-                objGlossaryLink.GlossaryID = CType(pbGlossaryLink.Properties("GlossaryID").RawValue.ToInt32, Integer)
-                objGlossaryLink.TreeItemID = CType(pbGlossaryLink.Properties("TreeItemID").RawValue.ToInt32, Integer)
+                objGlossaryLink.GlossaryID = pbGlossaryLink.Properties("GlossaryID").RawValue.ToInt32
+                objGlossaryLink.TreeItemID = pbGlossaryLink.Properties("TreeItemID").RawValue.ToInt32
                 objGlossaryLink.AltTitle = CType(pbGlossaryLink.Properties("AltTitle").Value, String)
                 objGlossaryLink.Sort = CType(pbGlossaryLink.Properties("Sort").Value, Integer)
                 objGlossaryLink.Release = CType(pbGlossaryLink.Properties("Release").Value, Integer)
                 objGlossaryLink.LastUpdated = CType(pbGlossaryLink.Properties("LastUpdated").Value, DateTime)
-                objGlossaryLink.GlossaryListID = CType(pbGlossaryLink.Properties("GlossaryListID").RawValue.ToInt32, Integer)
-                objGlossaryLink.GlossaryTypeID = CType(pbGlossaryLink.Properties("GlossaryTypeID").RawValue.ToInt32, Integer)
+                objGlossaryLink.GlossaryListID = pbGlossaryLink.Properties("GlossaryListID").RawValue.ToInt32
+                objGlossaryLink.GlossaryTypeID = pbGlossaryLink.Properties("GlossaryTypeID").RawValue.ToInt32
                 objGlossaryLink.IsHome = CType(pbGlossaryLink.Properties("IsHome").Value, Integer)
             End If
 

@@ -1157,22 +1157,22 @@ Namespace Transport
                 ' and LinkPortalID are read through RawValue.ToInt32, while the other fields use
                 ' Value. The target branch below repeats the same split field for field, so both
                 ' branches must be kept alike.
-                _CreatedByUsersID = CType(pbGraphSeries.Properties("CreatedByUsersID").RawValue.ToInt32, Integer)
+                _CreatedByUsersID = pbGraphSeries.Properties("CreatedByUsersID").RawValue.ToInt32
                 _CreatedDate = CType(pbGraphSeries.Properties("CreatedDate").Value, Date)
-                _GraphID = CType(pbGraphSeries.Properties("GraphID").RawValue.ToInt32, Integer)
+                _GraphID = pbGraphSeries.Properties("GraphID").RawValue.ToInt32
                 _Title = CType(pbGraphSeries.Properties("Title").Value, String)
                 _ChartType = CType(pbGraphSeries.Properties("ChartType").Value, Integer)
-                _ChartItemID = CType(pbGraphSeries.Properties("ChartItemID").RawValue.ToInt32, Integer)
+                _ChartItemID = pbGraphSeries.Properties("ChartItemID").RawValue.ToInt32
                 _theDate = CType(pbGraphSeries.Properties("theDate").Value, Date)
                 _Filter = CType(pbGraphSeries.Properties("Filter").Value, Integer)
                 _AppendVars = CType(pbGraphSeries.Properties("AppendVars").Value, String)
                 _LinkURL = CType(pbGraphSeries.Properties("LinkURL").Value, String)
                 _LinkType = CType(pbGraphSeries.Properties("LinkType").Value, Integer)
-                _LinkItemID = CType(pbGraphSeries.Properties("LinkItemID").RawValue.ToInt32, Integer)
+                _LinkItemID = pbGraphSeries.Properties("LinkItemID").RawValue.ToInt32
                 _LinkInternal = CType(pbGraphSeries.Properties("LinkInternal").Value, Boolean)
-                _LinktabID = CType(pbGraphSeries.Properties("LinktabID").RawValue.ToInt32, Integer)
-                _LinkElementsID = CType(pbGraphSeries.Properties("LinkElementsID").RawValue.ToInt32, Integer)
-                _LinkPortalID = CType(pbGraphSeries.Properties("LinkPortalID").RawValue.ToInt32, Integer)
+                _LinktabID = pbGraphSeries.Properties("LinktabID").RawValue.ToInt32
+                _LinkElementsID = pbGraphSeries.Properties("LinkElementsID").RawValue.ToInt32
+                _LinkPortalID = pbGraphSeries.Properties("LinkPortalID").RawValue.ToInt32
                 _ListType = CType(pbGraphSeries.Properties("ListType").Value, Integer)
                 _Release = CType(pbGraphSeries.Properties("Release").Value, Integer)
                 _LastUpdated = CType(pbGraphSeries.Properties("LastUpdated").Value, Date)
@@ -1189,22 +1189,22 @@ Namespace Transport
                 ' fields already see the new ID. An exception partway leaves the earlier fields
                 ' updated and returns False.
                 objGraphSeries.IDGraphSeries = CType(pbGraphSeries.Properties("IDGraphSeries").Value, Integer)
-                objGraphSeries.CreatedByUsersID = CType(pbGraphSeries.Properties("CreatedByUsersID").RawValue.ToInt32, Integer)
+                objGraphSeries.CreatedByUsersID = pbGraphSeries.Properties("CreatedByUsersID").RawValue.ToInt32
                 objGraphSeries.CreatedDate = CType(pbGraphSeries.Properties("CreatedDate").Value, Date)
-                objGraphSeries.GraphID = CType(pbGraphSeries.Properties("GraphID").RawValue.ToInt32, Integer)
+                objGraphSeries.GraphID = pbGraphSeries.Properties("GraphID").RawValue.ToInt32
                 objGraphSeries.Title = CType(pbGraphSeries.Properties("Title").Value, String)
                 objGraphSeries.ChartType = CType(pbGraphSeries.Properties("ChartType").Value, Integer)
-                objGraphSeries.ChartItemID = CType(pbGraphSeries.Properties("ChartItemID").RawValue.ToInt32, Integer)
+                objGraphSeries.ChartItemID = pbGraphSeries.Properties("ChartItemID").RawValue.ToInt32
                 objGraphSeries.theDate = CType(pbGraphSeries.Properties("theDate").Value, Date)
                 objGraphSeries.Filter = CType(pbGraphSeries.Properties("Filter").Value, Integer)
                 objGraphSeries.AppendVars = CType(pbGraphSeries.Properties("AppendVars").Value, String)
                 objGraphSeries.LinkURL = CType(pbGraphSeries.Properties("LinkURL").Value, String)
                 objGraphSeries.LinkType = CType(pbGraphSeries.Properties("LinkType").Value, Integer)
-                objGraphSeries.LinkItemID = CType(pbGraphSeries.Properties("LinkItemID").RawValue.ToInt32, Integer)
+                objGraphSeries.LinkItemID = pbGraphSeries.Properties("LinkItemID").RawValue.ToInt32
                 objGraphSeries.LinkInternal = CType(pbGraphSeries.Properties("LinkInternal").Value, Boolean)
-                objGraphSeries.LinktabID = CType(pbGraphSeries.Properties("LinktabID").RawValue.ToInt32, Integer)
-                objGraphSeries.LinkElementsID = CType(pbGraphSeries.Properties("LinkElementsID").RawValue.ToInt32, Integer)
-                objGraphSeries.LinkPortalID = CType(pbGraphSeries.Properties("LinkPortalID").RawValue.ToInt32, Integer)
+                objGraphSeries.LinktabID = pbGraphSeries.Properties("LinktabID").RawValue.ToInt32
+                objGraphSeries.LinkElementsID = pbGraphSeries.Properties("LinkElementsID").RawValue.ToInt32
+                objGraphSeries.LinkPortalID = pbGraphSeries.Properties("LinkPortalID").RawValue.ToInt32
                 objGraphSeries.ListType = CType(pbGraphSeries.Properties("ListType").Value, Integer)
                 objGraphSeries.Release = CType(pbGraphSeries.Properties("Release").Value, Integer)
                 objGraphSeries.LastUpdated = CType(pbGraphSeries.Properties("LastUpdated").Value, Date)

@@ -1555,7 +1555,7 @@ Public Class Groups
             ' CreatedByUsersID, GroupItemID and PortalID are read through RawValue.ToInt32(),
             ' while every other field is read through Value. Keep the two branches alike when
             ' changing how any field is read.
-            _CreatedByUsersID = CInt(pbGroups.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32())
+            _CreatedByUsersID = pbGroups.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32()
             _iName = CStr(pbGroups.Properties.Blubber("iName").Value)
             _Title = CStr(pbGroups.Properties.Blubber("Title").Value)
             _imgName = CStr(pbGroups.Properties.Blubber("imgName").Value)
@@ -1564,7 +1564,7 @@ Public Class Groups
             _LastUpdated = CType(pbGroups.Properties.Blubber("LastUpdated").Value, DateTime)
             _GroupSection = CInt(pbGroups.Properties.Blubber("GroupSection").Value)
             _GroupType = CInt(pbGroups.Properties.Blubber("GroupType").Value)
-            _GroupItemID = CInt(pbGroups.Properties.Blubber("GroupItemID").RawValue.ToInt32())
+            _GroupItemID = pbGroups.Properties.Blubber("GroupItemID").RawValue.ToInt32()
             _gIcon = CStr(pbGroups.Properties.Blubber("gIcon").Value)
             _GroupElements = CBool(pbGroups.Properties.Blubber("GroupElements").Value)
             _Sort = CInt(pbGroups.Properties.Blubber("Sort").Value)
@@ -1575,7 +1575,7 @@ Public Class Groups
             _NameField = CStr(pbGroups.Properties.Blubber("NameField").Value)
             _NameWidth = CInt(pbGroups.Properties.Blubber("NameWidth").Value)
             _DescWidth = CInt(pbGroups.Properties.Blubber("DescWidth").Value)
-            _PortalID = CInt(pbGroups.Properties.Blubber("PortalID").RawValue.ToInt32())
+            _PortalID = pbGroups.Properties.Blubber("PortalID").RawValue.ToInt32()
             _numElements = CInt(pbGroups.Properties.Blubber("numElements").Value)
             _ShowPaging = CBool(pbGroups.Properties.Blubber("ShowPaging").Value)
             _cssHighlight = CStr(pbGroups.Properties.Blubber("cssHighlight").Value)
@@ -1595,7 +1595,7 @@ Public Class Groups
             ' what objGroups already holds are skipped by the setters' equality test. IDGroups is
             ' routed through ID.
             objGroups.IDGroups = CInt(pbGroups.Properties.Blubber("IDGroups").Value)
-            objGroups.CreatedByUsersID = CInt(pbGroups.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32())
+            objGroups.CreatedByUsersID = pbGroups.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32()
             objGroups.iName = CStr(pbGroups.Properties.Blubber("iName").Value)
             objGroups.Title = CStr(pbGroups.Properties.Blubber("Title").Value)
             objGroups.imgName = CStr(pbGroups.Properties.Blubber("imgName").Value)
@@ -1604,7 +1604,7 @@ Public Class Groups
             objGroups.LastUpdated = CType(pbGroups.Properties.Blubber("LastUpdated").Value, DateTime)
             objGroups.GroupSection = CInt(pbGroups.Properties.Blubber("GroupSection").Value)
             objGroups.GroupType = CInt(pbGroups.Properties.Blubber("GroupType").Value)
-            objGroups.GroupItemID = CInt(pbGroups.Properties.Blubber("GroupItemID").RawValue.ToInt32())
+            objGroups.GroupItemID = pbGroups.Properties.Blubber("GroupItemID").RawValue.ToInt32()
             objGroups.gIcon = CStr(pbGroups.Properties.Blubber("gIcon").Value)
             objGroups.GroupElements = CBool(pbGroups.Properties.Blubber("GroupElements").Value)
             objGroups.Sort = CInt(pbGroups.Properties.Blubber("Sort").Value)
@@ -1615,7 +1615,7 @@ Public Class Groups
             objGroups.NameField = CStr(pbGroups.Properties.Blubber("NameField").Value)
             objGroups.NameWidth = CInt(pbGroups.Properties.Blubber("NameWidth").Value)
             objGroups.DescWidth = CInt(pbGroups.Properties.Blubber("DescWidth").Value)
-            objGroups.PortalID = CInt(pbGroups.Properties.Blubber("PortalID").RawValue.ToInt32())
+            objGroups.PortalID = pbGroups.Properties.Blubber("PortalID").RawValue.ToInt32()
             objGroups.numElements = CInt(pbGroups.Properties.Blubber("numElements").Value)
             objGroups.ShowPaging = CBool(pbGroups.Properties.Blubber("ShowPaging").Value)
             objGroups.cssHighlight = CStr(pbGroups.Properties.Blubber("cssHighlight").Value)

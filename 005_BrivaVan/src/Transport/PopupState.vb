@@ -620,16 +620,16 @@ Public Class PopupState
 				' Filling Me writes the fields directly with no change events or dirty marking. A
 				' failure part way through leaves the earlier fields assigned and returns False.
 				_IDPopupState = CType(pbPopupState.Properties.Blubber("IDPopupState").Value, Integer)
-				_PopupBarID = CType(pbPopupState.Properties.Blubber("PopupBarID").RawValue.toInt32, Integer)
-				_UsersID = CType(pbPopupState.Properties.Blubber("UsersID").RawValue.toInt32, Integer)
-				_CustomersID = CType(pbPopupState.Properties.Blubber("CustomersID").RawValue.toInt32, Integer)
+				_PopupBarID = pbPopupState.Properties.Blubber("PopupBarID").RawValue.toInt32
+				_UsersID = pbPopupState.Properties.Blubber("UsersID").RawValue.toInt32
+				_CustomersID = pbPopupState.Properties.Blubber("CustomersID").RawValue.toInt32
 				_Release = CType(pbPopupState.Properties.Blubber("Release").Value, Integer)
 				_LastUpdated = CType(pbPopupState.Properties.Blubber("LastUpdated").Value, Date)
 			Else
 				objPopupState.IDPopupState = CType(pbPopupState.Properties.Blubber("IDPopupState").Value, Integer)
-				objPopupState.PopupBarID = CType(pbPopupState.Properties.Blubber("PopupBarID").RawValue.toInt32, Integer)
-				objPopupState.UsersID = CType(pbPopupState.Properties.Blubber("UsersID").RawValue.toInt32, Integer)
-				objPopupState.CustomersID = CType(pbPopupState.Properties.Blubber("CustomersID").RawValue.toInt32, Integer)
+				objPopupState.PopupBarID = pbPopupState.Properties.Blubber("PopupBarID").RawValue.toInt32
+				objPopupState.UsersID = pbPopupState.Properties.Blubber("UsersID").RawValue.toInt32
+				objPopupState.CustomersID = pbPopupState.Properties.Blubber("CustomersID").RawValue.toInt32
 				objPopupState.Release = CType(pbPopupState.Properties.Blubber("Release").Value, Integer)
 				objPopupState.LastUpdated = CType(pbPopupState.Properties.Blubber("LastUpdated").Value, Date)
 		    End If

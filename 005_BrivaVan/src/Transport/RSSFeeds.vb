@@ -1002,14 +1002,14 @@ Namespace Transport
 					' CreatedByUsersID, PortalID, UseGUID, LanguageID and OwnerUsersID are read
 					' through RawValue.ToInt32, and the rest through Value. Both branches must use
 					' the same accessor for each field.
-					_CreatedByUsersID = CType(pbRSSFeeds.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32, Integer)
+					_CreatedByUsersID = pbRSSFeeds.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
 					_CreatedDate = CType(pbRSSFeeds.Properties.Blubber("CreatedDate").Value, Date)
-					_PortalID = CType(pbRSSFeeds.Properties.Blubber("PortalID").RawValue.ToInt32, Integer)
+					_PortalID = pbRSSFeeds.Properties.Blubber("PortalID").RawValue.ToInt32
 					_Title = CType(pbRSSFeeds.Properties.Blubber("Title").Value, String)
 					_numElements = CType(pbRSSFeeds.Properties.Blubber("numElements").Value, Integer)
 					_Description = CType(pbRSSFeeds.Properties.Blubber("Description").Value, String)
 					_ListType = CType(pbRSSFeeds.Properties.Blubber("ListType").Value, Integer)
-					_UseGUID = CType(pbRSSFeeds.Properties.Blubber("UseGUID").RawValue.ToInt32, Integer)
+					_UseGUID = pbRSSFeeds.Properties.Blubber("UseGUID").RawValue.ToInt32
 					_Release = CType(pbRSSFeeds.Properties.Blubber("Release").Value, Integer)
 					_LastUpdated = CType(pbRSSFeeds.Properties.Blubber("LastUpdated").Value, Date)
 					_SectionType = CType(pbRSSFeeds.Properties.Blubber("SectionType").Value, Integer)
@@ -1017,8 +1017,8 @@ Namespace Transport
 					_Copyright = CType(pbRSSFeeds.Properties.Blubber("Copyright").Value, String)
 					_ttlNumber = CType(pbRSSFeeds.Properties.Blubber("ttlNumber").Value, Integer)
 					_filterResponses = CType(pbRSSFeeds.Properties.Blubber("filterResponses").Value, Integer)
-					_LanguageID = CType(pbRSSFeeds.Properties.Blubber("LanguageID").RawValue.ToInt32, Integer)
-					_OwnerUsersID = CType(pbRSSFeeds.Properties.Blubber("OwnerUsersID").RawValue.ToInt32, Integer)
+					_LanguageID = pbRSSFeeds.Properties.Blubber("LanguageID").RawValue.ToInt32
+					_OwnerUsersID = pbRSSFeeds.Properties.Blubber("OwnerUsersID").RawValue.ToInt32
 					_rssImage = CType(pbRSSFeeds.Properties.Blubber("rssImage").Value, String)
 					_altTitle = CType(pbRSSFeeds.Properties.Blubber("altTitle").Value, String)
 					_SuggestedFlag = CType(pbRSSFeeds.Properties.Blubber("SuggestedFlag").Value, String)
@@ -1027,14 +1027,14 @@ Namespace Transport
 					' PropertyChange and marks the target dirty. A cancelled change leaves that
 					' one field as it was, while the rest still load.
 					objRSSFeeds.IDRSSFeeds = CType(pbRSSFeeds.Properties.Blubber("IDRSSFeeds").Value, Integer)
-					objRSSFeeds.CreatedByUsersID = CType(pbRSSFeeds.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32, Integer)
+					objRSSFeeds.CreatedByUsersID = pbRSSFeeds.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
 					objRSSFeeds.CreatedDate = CType(pbRSSFeeds.Properties.Blubber("CreatedDate").Value, Date)
-					objRSSFeeds.PortalID = CType(pbRSSFeeds.Properties.Blubber("PortalID").RawValue.ToInt32, Integer)
+					objRSSFeeds.PortalID = pbRSSFeeds.Properties.Blubber("PortalID").RawValue.ToInt32
 					objRSSFeeds.Title = CType(pbRSSFeeds.Properties.Blubber("Title").Value, String)
 					objRSSFeeds.numElements = CType(pbRSSFeeds.Properties.Blubber("numElements").Value, Integer)
 					objRSSFeeds.Description = CType(pbRSSFeeds.Properties.Blubber("Description").Value, String)
 					objRSSFeeds.ListType = CType(pbRSSFeeds.Properties.Blubber("ListType").Value, Integer)
-					objRSSFeeds.UseGUID = CType(pbRSSFeeds.Properties.Blubber("UseGUID").RawValue.ToInt32, Integer)
+					objRSSFeeds.UseGUID = pbRSSFeeds.Properties.Blubber("UseGUID").RawValue.ToInt32
 					objRSSFeeds.Release = CType(pbRSSFeeds.Properties.Blubber("Release").Value, Integer)
 					objRSSFeeds.LastUpdated = CType(pbRSSFeeds.Properties.Blubber("LastUpdated").Value, Date)
 					objRSSFeeds.SectionType = CType(pbRSSFeeds.Properties.Blubber("SectionType").Value, Integer)
@@ -1042,8 +1042,8 @@ Namespace Transport
 					objRSSFeeds.Copyright = CType(pbRSSFeeds.Properties.Blubber("Copyright").Value, String)
 					objRSSFeeds.ttlNumber = CType(pbRSSFeeds.Properties.Blubber("ttlNumber").Value, Integer)
 					objRSSFeeds.filterResponses = CType(pbRSSFeeds.Properties.Blubber("filterResponses").Value, Integer)
-					objRSSFeeds.LanguageID = CType(pbRSSFeeds.Properties.Blubber("LanguageID").RawValue.ToInt32, Integer)
-					objRSSFeeds.OwnerUsersID = CType(pbRSSFeeds.Properties.Blubber("OwnerUsersID").RawValue.ToInt32, Integer)
+					objRSSFeeds.LanguageID = pbRSSFeeds.Properties.Blubber("LanguageID").RawValue.ToInt32
+					objRSSFeeds.OwnerUsersID = pbRSSFeeds.Properties.Blubber("OwnerUsersID").RawValue.ToInt32
 					objRSSFeeds.rssImage = CType(pbRSSFeeds.Properties.Blubber("rssImage").Value, String)
 					objRSSFeeds.altTitle = CType(pbRSSFeeds.Properties.Blubber("altTitle").Value, String)
 					objRSSFeeds.SuggestedFlag = CType(pbRSSFeeds.Properties.Blubber("SuggestedFlag").Value, String)

@@ -535,7 +535,7 @@ Namespace Transport
                 ' partway, the fields assigned before the failure keep their new values.
                 If objScriptBlocks Is Nothing Then
                     _IDScriptBlocks = CType(pbScriptBlocks.Properties("IDScriptBlocks").Value, Integer)
-                    _ScriptsID = CType(pbScriptBlocks.Properties("ScriptsID").RawValue.ToInt32, Integer)
+                    _ScriptsID = pbScriptBlocks.Properties("ScriptsID").RawValue.ToInt32
                     _Title = CType(pbScriptBlocks.Properties("Title").Value, String)
                     _ScriptType = CType(pbScriptBlocks.Properties("ScriptType").Value, Integer)
                     _ScriptBody = CType(pbScriptBlocks.Properties("ScriptBody").Value, String)
@@ -546,7 +546,7 @@ Namespace Transport
                     ' PropertyChange and marks that record dirty. A rolled-back change keeps the
                     ' old value, and the method still returns True.
                     objScriptBlocks.IDScriptBlocks = CType(pbScriptBlocks.Properties("IDScriptBlocks").Value, Integer)
-                    objScriptBlocks.ScriptsID = CType(pbScriptBlocks.Properties("ScriptsID").RawValue.ToInt32, Integer)
+                    objScriptBlocks.ScriptsID = pbScriptBlocks.Properties("ScriptsID").RawValue.ToInt32
                     objScriptBlocks.Title = CType(pbScriptBlocks.Properties("Title").Value, String)
                     objScriptBlocks.ScriptType = CType(pbScriptBlocks.Properties("ScriptType").Value, Integer)
                     objScriptBlocks.ScriptBody = CType(pbScriptBlocks.Properties("ScriptBody").Value, String)

@@ -724,26 +724,26 @@ Namespace Transport
                     _IDScriptEvents = CType(pbScriptEvents.Properties.Blubber("IDScriptEvents").Value, Integer)
                     ' CreatedByUsersID and PortalID are read through RawValue.ToInt32, unlike the
                     ' other fields, which are read through Value.
-                    _CreatedByUsersID = CType(pbScriptEvents.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32, Integer)
+                    _CreatedByUsersID = pbScriptEvents.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
                     _CreatedDate = CType(pbScriptEvents.Properties.Blubber("CreatedDate").Value, DateTime)
                     _Title = CType(pbScriptEvents.Properties.Blubber("Title").Value, String)
                     _ScriptName = CType(pbScriptEvents.Properties.Blubber("ScriptName").Value, String)
                     _ScriptFunction = CType(pbScriptEvents.Properties.Blubber("ScriptFunction").Value, String)
                     _ScriptType = CType(pbScriptEvents.Properties.Blubber("ScriptType").Value, Integer)
-                    _PortalID = CType(pbScriptEvents.Properties.Blubber("PortalID").RawValue.ToInt32, Integer)
+                    _PortalID = pbScriptEvents.Properties.Blubber("PortalID").RawValue.ToInt32
                     _Release = CType(pbScriptEvents.Properties.Blubber("Release").Value, Integer)
                     _LastUpdated = CType(pbScriptEvents.Properties.Blubber("LastUpdated").Value, DateTime)
                 Else
                     ' Each assignment runs its setter, which may raise a change event and calls
                     ' Validate. A failure partway leaves the earlier fields already updated.
                     objScriptEvents.IDScriptEvents = CType(pbScriptEvents.Properties.Blubber("IDScriptEvents").Value, Integer)
-                    objScriptEvents.CreatedByUsersID = CType(pbScriptEvents.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32, Integer)
+                    objScriptEvents.CreatedByUsersID = pbScriptEvents.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
                     objScriptEvents.CreatedDate = CType(pbScriptEvents.Properties.Blubber("CreatedDate").Value, DateTime)
                     objScriptEvents.Title = CType(pbScriptEvents.Properties.Blubber("Title").Value, String)
                     objScriptEvents.ScriptName = CType(pbScriptEvents.Properties.Blubber("ScriptName").Value, String)
                     objScriptEvents.ScriptFunction = CType(pbScriptEvents.Properties.Blubber("ScriptFunction").Value, String)
                     objScriptEvents.ScriptType = CType(pbScriptEvents.Properties.Blubber("ScriptType").Value, Integer)
-                    objScriptEvents.PortalID = CType(pbScriptEvents.Properties.Blubber("PortalID").RawValue.ToInt32, Integer)
+                    objScriptEvents.PortalID = pbScriptEvents.Properties.Blubber("PortalID").RawValue.ToInt32
                     objScriptEvents.Release = CType(pbScriptEvents.Properties.Blubber("Release").Value, Integer)
                     objScriptEvents.LastUpdated = CType(pbScriptEvents.Properties.Blubber("LastUpdated").Value, DateTime)
                 End If

@@ -763,13 +763,13 @@ Namespace Transport
                     ' CreatedByUsersID and PortalID are read through RawValue.ToInt32, while the
                     ' other fields use Value. CreatedByUsersID is built as a PropertyUserSpec in
                     ' both bag builders.
-                    _CreatedByUsersID = CType(pbScripts.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32, Integer)
+                    _CreatedByUsersID = pbScripts.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
                     _CreatedDate = CType(pbScripts.Properties.Blubber("CreatedDate").Value, Date)
                     _Title = CType(pbScripts.Properties.Blubber("Title").Value, String)
                     _ScriptLang = CType(pbScripts.Properties.Blubber("ScriptLang").Value, String)
                     _ScriptSrc = CType(pbScripts.Properties.Blubber("ScriptSrc").Value, String)
                     _ScriptType = CType(pbScripts.Properties.Blubber("ScriptType").Value, String)
-                    _PortalID = CType(pbScripts.Properties.Blubber("PortalID").RawValue.ToInt32, Integer)
+                    _PortalID = pbScripts.Properties.Blubber("PortalID").RawValue.ToInt32
                     _Release = CType(pbScripts.Properties.Blubber("Release").Value, Integer)
                     _LastUpdated = CType(pbScripts.Properties.Blubber("LastUpdated").Value, Date)
                 Else
@@ -777,13 +777,13 @@ Namespace Transport
                     ' be cancelled on its own by a listener and marks the target dirty. The direct
                     ' field writes in the other branch do none of that.
                     objScripts.IDScripts = CType(pbScripts.Properties.Blubber("IDScripts").Value, Integer)
-                    objScripts.CreatedByUsersID = CType(pbScripts.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32, Integer)
+                    objScripts.CreatedByUsersID = pbScripts.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
                     objScripts.CreatedDate = CType(pbScripts.Properties.Blubber("CreatedDate").Value, Date)
                     objScripts.Title = CType(pbScripts.Properties.Blubber("Title").Value, String)
                     objScripts.ScriptLang = CType(pbScripts.Properties.Blubber("ScriptLang").Value, String)
                     objScripts.ScriptSrc = CType(pbScripts.Properties.Blubber("ScriptSrc").Value, String)
                     objScripts.ScriptType = CType(pbScripts.Properties.Blubber("ScriptType").Value, String)
-                    objScripts.PortalID = CType(pbScripts.Properties.Blubber("PortalID").RawValue.ToInt32, Integer)
+                    objScripts.PortalID = pbScripts.Properties.Blubber("PortalID").RawValue.ToInt32
                     objScripts.Release = CType(pbScripts.Properties.Blubber("Release").Value, Integer)
                     objScripts.LastUpdated = CType(pbScripts.Properties.Blubber("LastUpdated").Value, Date)
                 End If

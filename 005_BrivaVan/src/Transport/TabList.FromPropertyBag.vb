@@ -56,13 +56,13 @@ Namespace Transport
 					_IDTabList = CType(pbTabList.Properties("IDTabList").Value, Integer)
 					' CreatedByUsersID and PortalID are read through RawValue.ToInt32 rather than
 					' Value, unlike every other key. Keep this matching the Else branch.
-					_CreatedByUsersID = CType(pbTabList.Properties("CreatedByUsersID").RawValue.ToInt32, Integer)
+					_CreatedByUsersID = pbTabList.Properties("CreatedByUsersID").RawValue.ToInt32
 					' CreatedDate must convert to Date. A string goes through the current
 					' culture's date parsing, so the same text can fail or differ between
 					' cultures.
 					_CreatedDate = CType(pbTabList.Properties("CreatedDate").Value, Date)
 					_Title = CType(pbTabList.Properties("Title").Value, String)
-					_PortalID = CType(pbTabList.Properties("PortalID").RawValue.ToInt32, Integer)
+					_PortalID = pbTabList.Properties("PortalID").RawValue.ToInt32
 					_BackgroundColor = CType(pbTabList.Properties("BackgroundColor").Value, String)
 					_BackgroundImage = CType(pbTabList.Properties("BackgroundImage").Value, String)
 					_ButtonColor = CType(pbTabList.Properties("ButtonColor").Value, String)
@@ -155,10 +155,10 @@ Namespace Transport
 					' made the object, it is the new instance; otherwise it is the caller's own
 					' object, which is changed in place.
 					objTabList.IDTabList = CType(pbTabList.Properties("IDTabList").Value, Integer)
-					objTabList.CreatedByUsersID = CType(pbTabList.Properties("CreatedByUsersID").RawValue.ToInt32, Integer)
+					objTabList.CreatedByUsersID = pbTabList.Properties("CreatedByUsersID").RawValue.ToInt32
 					objTabList.CreatedDate = CType(pbTabList.Properties("CreatedDate").Value, Date)
 					objTabList.Title = CType(pbTabList.Properties("Title").Value, String)
-					objTabList.PortalID = CType(pbTabList.Properties("PortalID").RawValue.ToInt32, Integer)
+					objTabList.PortalID = pbTabList.Properties("PortalID").RawValue.ToInt32
 					objTabList.BackgroundColor = CType(pbTabList.Properties("BackgroundColor").Value, String)
 					objTabList.BackgroundImage = CType(pbTabList.Properties("BackgroundImage").Value, String)
 					objTabList.ButtonColor = CType(pbTabList.Properties("ButtonColor").Value, String)

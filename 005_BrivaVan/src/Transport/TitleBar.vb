@@ -1122,9 +1122,9 @@ Namespace Transport
                     _IDTitleBar = CType(pbTitleBar.Properties.Blubber("IDTitleBar").Value, Integer)
                     ' CreatedByUsersID, TitleTypeID and PortalID are read from RawValue, not
                     ' Value. Use the same accessor for a field in both branches.
-                    _CreatedByUsersID = CType(pbTitleBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32, Integer)
+                    _CreatedByUsersID = pbTitleBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
                     _CreatedDate = CType(pbTitleBar.Properties.Blubber("CreatedDate").Value, DateTime)
-                    _TitleTypeID = CType(pbTitleBar.Properties.Blubber("TitleTypeID").RawValue.ToInt32, Integer)
+                    _TitleTypeID = pbTitleBar.Properties.Blubber("TitleTypeID").RawValue.ToInt32
                     _Title = CType(pbTitleBar.Properties.Blubber("Title").Value, String)
                     _txtAlign = CType(pbTitleBar.Properties.Blubber("txtAlign").Value, Integer)
                     _imageFile = CType(pbTitleBar.Properties.Blubber("imageFile").Value, String)
@@ -1138,7 +1138,7 @@ Namespace Transport
                     _imgWidth = CType(pbTitleBar.Properties.Blubber("imgWidth").Value, Integer)
                     _tURL = CType(pbTitleBar.Properties.Blubber("tURL").Value, String)
                     _Release = CType(pbTitleBar.Properties.Blubber("Release").Value, Integer)
-                    _PortalID = CType(pbTitleBar.Properties.Blubber("PortalID").RawValue.ToInt32, Integer)
+                    _PortalID = pbTitleBar.Properties.Blubber("PortalID").RawValue.ToInt32
                     _LastUpdated = CType(pbTitleBar.Properties.Blubber("LastUpdated").Value, DateTime)
                     _ShowTitle = CType(pbTitleBar.Properties.Blubber("ShowTitle").Value, Boolean)
                 Else
@@ -1147,9 +1147,9 @@ Namespace Transport
                     ' while unchanged values raise nothing. On an exception, properties set before
                     ' it keep their new values.
                     objTitleBar.IDTitleBar = CType(pbTitleBar.Properties.Blubber("IDTitleBar").Value, Integer)
-                    objTitleBar.CreatedByUsersID = CType(pbTitleBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32, Integer)
+                    objTitleBar.CreatedByUsersID = pbTitleBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
                     objTitleBar.CreatedDate = CType(pbTitleBar.Properties.Blubber("CreatedDate").Value, DateTime)
-                    objTitleBar.TitleTypeID = CType(pbTitleBar.Properties.Blubber("TitleTypeID").RawValue.ToInt32, Integer)
+                    objTitleBar.TitleTypeID = pbTitleBar.Properties.Blubber("TitleTypeID").RawValue.ToInt32
                     objTitleBar.Title = CType(pbTitleBar.Properties.Blubber("Title").Value, String)
                     objTitleBar.txtAlign = CType(pbTitleBar.Properties.Blubber("txtAlign").Value, Integer)
                     objTitleBar.imageFile = CType(pbTitleBar.Properties.Blubber("imageFile").Value, String)
@@ -1163,7 +1163,7 @@ Namespace Transport
                     objTitleBar.imgWidth = CType(pbTitleBar.Properties.Blubber("imgWidth").Value, Integer)
                     objTitleBar.tURL = CType(pbTitleBar.Properties.Blubber("tURL").Value, String)
                     objTitleBar.Release = CType(pbTitleBar.Properties.Blubber("Release").Value, Integer)
-                    objTitleBar.PortalID = CType(pbTitleBar.Properties.Blubber("PortalID").RawValue.ToInt32, Integer)
+                    objTitleBar.PortalID = pbTitleBar.Properties.Blubber("PortalID").RawValue.ToInt32
                     objTitleBar.LastUpdated = CType(pbTitleBar.Properties.Blubber("LastUpdated").Value, DateTime)
                     objTitleBar.ShowTitle = CType(pbTitleBar.Properties.Blubber("ShowTitle").Value, Boolean)
                 End If

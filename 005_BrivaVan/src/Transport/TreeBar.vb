@@ -1416,13 +1416,13 @@ Namespace Transport
 				    _IDTreeBar = CType(pbTreeBar.Properties("IDTreeBar").Value, Integer)
 				    ' These fields are read through RawValue.ToInt32 rather than Value; keep each
 				    ' field on the same accessor in both branches.
-				    _CreatedByUsersID = CType(pbTreeBar.Properties("CreatedByUsersID").RawValue.ToInt32, Integer)
+				    _CreatedByUsersID = pbTreeBar.Properties("CreatedByUsersID").RawValue.ToInt32
 				    _CreatedDate = CType(pbTreeBar.Properties("CreatedDate").Value, Date)
 				    _Title = CType(pbTreeBar.Properties("Title").Value, String)
 				    _cssClass = CType(pbTreeBar.Properties("cssClass").Value, String)
-				    _StartItemID = CType(pbTreeBar.Properties("StartItemID").RawValue.ToInt32, Integer)
+				    _StartItemID = pbTreeBar.Properties("StartItemID").RawValue.ToInt32
 				    _Filter = CType(pbTreeBar.Properties("Filter").Value, Integer)
-				    _PortalID = CType(pbTreeBar.Properties("PortalID").RawValue.ToInt32, Integer)
+				    _PortalID = pbTreeBar.Properties("PortalID").RawValue.ToInt32
 				    _NodeIcon = CType(pbTreeBar.Properties("NodeIcon").Value, String)
 				    _NodeClose = CType(pbTreeBar.Properties("NodeClose").Value, String)
 				    _NodeOpen = CType(pbTreeBar.Properties("NodeOpen").Value, String)
@@ -1446,20 +1446,20 @@ Namespace Transport
 				    _Internal = CType(pbTreeBar.Properties("Internal").Value, Boolean)
 				    _tabid = CType(pbTreeBar.Properties("tabid").Value, Integer)
 				    _elid = CType(pbTreeBar.Properties("elid").Value, Integer)
-				    _NodePortalID = CType(pbTreeBar.Properties("NodePortalID").RawValue.ToInt32, Integer)
-				    _UsersID = CType(pbTreeBar.Properties("UsersID").RawValue.ToInt32, Integer)
+				    _NodePortalID = pbTreeBar.Properties("NodePortalID").RawValue.ToInt32
+				    _UsersID = pbTreeBar.Properties("UsersID").RawValue.ToInt32
 			    Else
 				    ' Here the values go through the public setters, so each value that differs
 				    ' raises PropertyChange, may be cancelled by a listener, and marks the target
 				    ' dirty.
 				    objTreeBar.IDTreeBar = CType(pbTreeBar.Properties("IDTreeBar").Value, Integer)
-				    objTreeBar.CreatedByUsersID = CType(pbTreeBar.Properties("CreatedByUsersID").RawValue.ToInt32, Integer)
+				    objTreeBar.CreatedByUsersID = pbTreeBar.Properties("CreatedByUsersID").RawValue.ToInt32
 				    objTreeBar.CreatedDate = CType(pbTreeBar.Properties("CreatedDate").Value, Date)
 				    objTreeBar.Title = CType(pbTreeBar.Properties("Title").Value, String)
 				    objTreeBar.cssClass = CType(pbTreeBar.Properties("cssClass").Value, String)
-				    objTreeBar.StartItemID = CType(pbTreeBar.Properties("StartItemID").RawValue.ToInt32, Integer)
+				    objTreeBar.StartItemID = pbTreeBar.Properties("StartItemID").RawValue.ToInt32
 				    objTreeBar.Filter = CType(pbTreeBar.Properties("Filter").Value, Integer)
-				    objTreeBar.PortalID = CType(pbTreeBar.Properties("PortalID").RawValue.ToInt32, Integer)
+				    objTreeBar.PortalID = pbTreeBar.Properties("PortalID").RawValue.ToInt32
 				    objTreeBar.NodeIcon = CType(pbTreeBar.Properties("NodeIcon").Value, String)
 				    objTreeBar.NodeClose = CType(pbTreeBar.Properties("NodeClose").Value, String)
 				    objTreeBar.NodeOpen = CType(pbTreeBar.Properties("NodeOpen").Value, String)
@@ -1483,8 +1483,8 @@ Namespace Transport
 				    objTreeBar.Internal = CType(pbTreeBar.Properties("Internal").Value, Boolean)
 				    objTreeBar.tabid = CType(pbTreeBar.Properties("tabid").Value, Integer)
 				    objTreeBar.elid = CType(pbTreeBar.Properties("elid").Value, Integer)
-				    objTreeBar.NodePortalID = CType(pbTreeBar.Properties("NodePortalID").RawValue.ToInt32, Integer)
-				    objTreeBar.UsersID = CType(pbTreeBar.Properties("UsersID").RawValue.ToInt32, Integer)
+				    objTreeBar.NodePortalID = pbTreeBar.Properties("NodePortalID").RawValue.ToInt32
+				    objTreeBar.UsersID = pbTreeBar.Properties("UsersID").RawValue.ToInt32
 			    End If
 			Catch ex As Exception
 			    If ThrowErrors Then
