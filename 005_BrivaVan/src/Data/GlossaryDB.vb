@@ -1672,15 +1672,15 @@ Namespace Data
                     If dr.HasRows Then
                         ' One attribute table is reused for every word. It must be cleared after
                         ' each TagIt call, because Hashtable.Add throws on a key already present.
-                        Dim alpha As New Hashtable
+                        Dim attributes As New Hashtable
                         While dr.Read
-                            alpha.Add("href", SectionTypes.Section("Glossary").PrintLink(CInt(dr.Item("IDGlossary"))))
-                            alpha.Add("title", dr.Item("Define"))
-                            alpha.Add("class", CSSClass)
+                            attributes.Add("href", SectionTypes.Section("Glossary").PrintLink(CInt(dr.Item("IDGlossary"))))
+                            attributes.Add("title", dr.Item("Define"))
+                            attributes.Add("class", CSSClass)
                             ' Words are applied in the order the reader returns them. Each call
                             ' works on the text already changed by the earlier words.
-                            TheString = _hTML.TagIt(TagName, dr.Item("Word"), TheString, EscapeChars, alpha)
-                            alpha.Clear()
+                            TheString = _hTML.TagIt(TagName, dr.Item("Word"), TheString, EscapeChars, attributes)
+                            attributes.Clear()
 
                         End While
                     End If
@@ -2061,16 +2061,16 @@ Namespace Data
                     Dim ctr1 As Integer
                     ' Maps each hit ID to its running score, starting at 0. Hashtable.Add throws
                     ' if the ID query returns the same IDGlossary twice, so the hit list must hold
-                    ' each ID once. Beta builds the same IDs as a comma list, e.g. "4, 9, 15", and
-                    ' the last ", " is cut off.
-                    Dim alpha As New Hashtable(dsObject.Tables(0).Rows.Count)
-                    Dim Beta As New System.Text.StringBuilder
+                    ' each ID once. idListBuilder builds the same IDs as a comma list, e.g.
+                    ' "4, 9, 15", and the last ", " is cut off.
+                    Dim scores As New Hashtable(dsObject.Tables(0).Rows.Count)
+                    Dim idListBuilder As New System.Text.StringBuilder
                     For ctr1 = 0 To dsObject.Tables(0).Rows.Count - 1
-                        alpha.Add(dsObject.Tables(0).Rows(ctr1)("IDGlossary"), 0)
-                        Beta.Append(dsObject.Tables(0).Rows(ctr1)("IDGlossary") & ", ")
+                        scores.Add(dsObject.Tables(0).Rows(ctr1)("IDGlossary"), 0)
+                        idListBuilder.Append(dsObject.Tables(0).Rows(ctr1)("IDGlossary") & ", ")
                     Next
                     Dim idList As String
-                    idList = Left(Beta.ToString, Beta.ToString.Length - 2)
+                    idList = Left(idListBuilder.ToString, idListBuilder.ToString.Length - 2)
 
                     If IsTitle Then
                         'Search Fields
@@ -2099,7 +2099,7 @@ Namespace Data
                                         ' equal, by value, the keys stored from the DataTable, so
                                         ' each count lands on the right entry. Title and Define
                                         ' counts for every word add into one score.
-                                        alpha.Item(drObject.Item("IDGlossary")) += drObject.Item("theCount")
+                                        scores.Item(drObject.Item("IDGlossary")) += drObject.Item("theCount")
                                     End While
                                 End If
                             End If
@@ -2129,7 +2129,7 @@ Namespace Data
                             If Not (drObject Is Nothing) Then
                                 If drObject.HasRows Then
                                     While drObject.Read
-                                        alpha.Item(drObject.Item("IDGlossary")) += drObject.Item("theCount")
+                                        scores.Item(drObject.Item("IDGlossary")) += drObject.Item("theCount")
                                     End While
                                 End If
                             End If
@@ -2156,8 +2156,8 @@ Namespace Data
                         theConn1.Close()
 
                         For ctr1 = 0 To ds1.Tables(0).Rows.Count - 1
-                            ' Copies each row's score from alpha, looked up by IDGlossary.
-                            ds1.Tables(0).Rows(ctr1).Item("Occurence") = alpha(ds1.Tables(0).Rows(ctr1).Item("IDGlossary"))
+                            ' Copies each row's score from scores, looked up by IDGlossary.
+                            ds1.Tables(0).Rows(ctr1).Item("Occurence") = scores(ds1.Tables(0).Rows(ctr1).Item("IDGlossary"))
                         Next
                         Return ds1
                     End With
