@@ -113,17 +113,17 @@ Public Class CalendarBarDB
 
         ' Saves each dirty CalendarBar in the array. The result is -1 when the array itself is
         ' Nothing; otherwise it is the number of elements that SaveCalendarBar reported as stored.
-        Dim objContentAgent As CalendarBar
+        Dim objSingleCalendarBar As CalendarBar
         Dim lCount As Integer = 0
 
         Try
-            For Each objContentAgent In objCalendarBar
+            For Each objSingleCalendarBar In objCalendarBar
                 ' Elements not marked dirty are skipped and are not counted. An element that is
                 ' Nothing throws here, and the loop ends in the Catch.
-                If objContentAgent.IsDirty Then
+                If objSingleCalendarBar.IsDirty Then
                     ' Only a positive key counts as saved, so a failed insert or update returns 0
                     ' and is left out of the count.
-                    If SaveCalendarBar(objContentAgent) > 0 Then
+                    If SaveCalendarBar(objSingleCalendarBar) > 0 Then
                         ' Keep track of how many actually get saved
                         lCount += 1
                     End If
@@ -1142,15 +1142,15 @@ Public Class CalendarBarDB
 
         ' Saves each dirty CalendarSeries in the array. The result is -1 for a Nothing array;
         ' otherwise it is the number that SaveCalendarSeries stored.
-        Dim objContentAgent As CalendarSeries
+        Dim objSingleCalendarSeries As CalendarSeries
         Dim lCount As Integer = 0
 
         Try
-            For Each objContentAgent In objCalendarSeries
+            For Each objSingleCalendarSeries In objCalendarSeries
                 ' Non-dirty elements are skipped. A Nothing element throws here and ends the loop
                 ' through the Catch.
-                If objContentAgent.IsDirty Then
-                    If SaveCalendarSeries(objContentAgent) > 0 Then
+                If objSingleCalendarSeries.IsDirty Then
+                    If SaveCalendarSeries(objSingleCalendarSeries) > 0 Then
                         ' Keep track of how many actually get saved
                         lCount += 1
                     End If
