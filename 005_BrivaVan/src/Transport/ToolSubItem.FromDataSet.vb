@@ -30,9 +30,9 @@ Namespace Transport
 
                 ' The TableIndex must be in range. Otherwise the lookup throws and the method
                 ' returns False through the Catch block.
-                Dim drvToolSubItem As DataView = New DataView(dsToolSubItem.Tables(TableIndex))
+                Dim dvToolSubItem As DataView = New DataView(dsToolSubItem.Tables(TableIndex))
 
-                If drvToolSubItem.Count > 0 Then
+                If dvToolSubItem.Count > 0 Then
                     Dim intRow As Integer = 0
 
                     ' Passing Nothing for the array fills this instance from the first row only
@@ -42,7 +42,7 @@ Namespace Transport
                     If objToolSubItem Is Nothing Then
                         ' Only row 0 is read. If the view has more rows, they are not used in this
                         ' mode.
-                        Dim drwToolSubItem As DataRowView = drvToolSubItem(0)
+                        Dim drwToolSubItem As DataRowView = dvToolSubItem(0)
                         ' Each column name read here must match one created in CreateDataset, so a
                         ' table built there can be filled and read back without a missing-column
                         ' error.
@@ -113,12 +113,12 @@ Namespace Transport
                         ' ReDim without Preserve discards whatever the caller's array held. Three
                         ' rows give bounds 0 to 2. The parameter is ByRef, so the new array
                         ' reaches the caller.
-                        ReDim objToolSubItem(drvToolSubItem.Count - 1)
+                        ReDim objToolSubItem(dvToolSubItem.Count - 1)
 
                         ' The DataView has no sort or filter, so objects come out in table order.
                         ' By default the view shows only current rows, so rows marked deleted are
                         ' skipped.
-                        For Each drwToolSubItem As DataRowView In drvToolSubItem
+                        For Each drwToolSubItem As DataRowView In dvToolSubItem
                             objToolSubItem(intRow) = New ToolSubItem
                             ' The arguments are positional, so their order must match the
                             ' parameter list of Fill exactly. A swap between two parameters of the

@@ -796,17 +796,17 @@ Public Class TreeItem
         Try
             ' A TableIndex beyond the table count throws inside the Try and ends as a False
             ' return.
-            Dim ds As New DataView(dsTreeItem.Tables(TableIndex))
+            Dim dv As New DataView(dsTreeItem.Tables(TableIndex))
             Dim i As Integer
             ' An empty table is treated as failure. Any array passed in is cleared and this
             ' instance is left untouched.
-            If ds.Count > 0 Then
+            If dv.Count > 0 Then
                 i = 0
                 If objTreeItem Is Nothing Then
                     Dim dr As DataRowView
                     ' Only the first row reaches this instance when no array is passed. Any
                     ' further rows are ignored.
-                    dr = ds.Item(0)
+                    dr = dv.Item(0)
                     ' Each cell is converted implicitly to the field's type. A DBNull in any
                     ' column makes the conversion throw, and the catch then returns False. Fields
                     ' assigned before the failing column keep their new values, so the instance
@@ -839,10 +839,10 @@ Public Class TreeItem
 
                     ' The caller's array is replaced by one sized to the row count. For example, 3
                     ' rows give indexes 0 to 2, and previous contents are lost.
-                    ReDim objTreeItem(ds.Count - 1)
+                    ReDim objTreeItem(dv.Count - 1)
                     Dim dr As DataRowView
                     ' The view has no sort or filter, so the array follows the table's row order.
-                    For Each dr In ds
+                    For Each dr In dv
                         objTreeItem(i) = New TreeItem()
                         ' Fill also bypasses PropertyChange, so the new items start clean rather
                         ' than dirty. A DBNull here stops the loop, and the array keeps Nothing in
@@ -1032,14 +1032,14 @@ Public Class TreeItem
 
         Try
             If CreatePropertyBag(pbTreeItem, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-            Dim ds As New DataView(dsTreeItem.Tables(TableIndex))
+            Dim dv As New DataView(dsTreeItem.Tables(TableIndex))
             ' When RowIndex is past the last row, the bag is returned with its specs but no
             ' initialised values, not Nothing. For example, RowIndex 3 on a two-row table gives an
-            ' empty bag. A negative RowIndex passes this test, makes ds.Item throw, and ends with
+            ' empty bag. A negative RowIndex passes this test, makes dv.Item throw, and ends with
             ' Nothing.
-            If ds.Count > RowIndex Then
+            If dv.Count > RowIndex Then
 
-                drView = ds.Item(RowIndex)
+                drView = dv.Item(RowIndex)
                 pbTreeItem.Properties.Blubber("IDTreeItem").InitializeValues(drView("IDTreeItem"))
                 pbTreeItem.Properties.Blubber("NodeName").InitializeValues(drView("NodeName"))
                 pbTreeItem.Properties.Blubber("StartItemID").InitializeValues(drView("StartItemID"))
@@ -1092,12 +1092,12 @@ Public Class TreeItem
 
         Try
             If CreatePreviewBag(pbTreeItem, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-            Dim ds As New DataView(dsTreeItem.Tables(TableIndex))
+            Dim dv As New DataView(dsTreeItem.Tables(TableIndex))
             ' A RowIndex past the end returns a read-only bag without values. A negative RowIndex
             ' ends with Nothing.
-            If ds.Count > RowIndex Then
+            If dv.Count > RowIndex Then
 
-                drView = ds.Item(RowIndex)
+                drView = dv.Item(RowIndex)
                 pbTreeItem.Properties.Blubber("IDTreeItem").InitializeValues(drView("IDTreeItem"))
                 pbTreeItem.Properties.Blubber("NodeName").InitializeValues(drView("NodeName"))
                 pbTreeItem.Properties.Blubber("StartItemID").InitializeValues(drView("StartItemID"))
@@ -1147,10 +1147,10 @@ Public Class TreeItem
         If dsTreeItem Is Nothing Then Return aIDs
 
         Try
-            Dim ds As New DataView(dsTreeItem.Tables(TableIndex))
+            Dim dv As New DataView(dsTreeItem.Tables(TableIndex))
             Dim drView As DataRowView
             Dim pBag As PropertyBag
-            For Each drView In ds
+            For Each drView In dv
                 ' If a preview bag cannot be built, the whole call returns Nothing. Any bags made
                 ' for earlier rows are dropped. Callers must handle both Nothing and an empty
                 ' Hashtable.
