@@ -110,7 +110,7 @@ Namespace Transport
                     Dim iCancel As Boolean = False
                     ' The notice names "IDConfigSPLink" rather than "ID", so listeners see one
                     ' name whichever of the two id properties was set.
-                    PropertyChange(DirectCast(Me, Baseface), "IDConfigSPLink", Value, _IDConfigSPLink, iCancel)
+                    PropertyChange(Me, "IDConfigSPLink", Value, _IDConfigSPLink, iCancel)
                     If Not iCancel Then
                         _IsDirty = True
                         _IDConfigSPLink = Value
@@ -137,7 +137,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _ConfigTablesID Then
                     Dim iCancel As Boolean = False
-                    PropertyChange(DirectCast(Me, Baseface), "ConfigTablesID", Value, _ConfigTablesID, iCancel)
+                    PropertyChange(Me, "ConfigTablesID", Value, _ConfigTablesID, iCancel)
                     If Not iCancel Then
                         _IsDirty = True
                         _ConfigTablesID = Value
@@ -153,7 +153,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _ConfigSPID Then
                     Dim iCancel As Boolean = False
-                    PropertyChange(DirectCast(Me, Baseface), "ConfigSPID", Value, _ConfigSPID, iCancel)
+                    PropertyChange(Me, "ConfigSPID", Value, _ConfigSPID, iCancel)
                     If Not iCancel Then
                         _IsDirty = True
                         _ConfigSPID = Value
@@ -169,7 +169,7 @@ Namespace Transport
             Set(ByVal Value As Date)
                 If Value <> _LastUpdated Then
                     Dim iCancel As Boolean = False
-                    PropertyChange(DirectCast(Me, Baseface), "LastUpdated", Value, _LastUpdated, iCancel)
+                    PropertyChange(Me, "LastUpdated", Value, _LastUpdated, iCancel)
                     If Not iCancel Then
                         _IsDirty = True
                         _LastUpdated = Value
@@ -185,7 +185,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _Force Then
                     Dim iCancel As Boolean = False
-                    PropertyChange(DirectCast(Me, Baseface), "Force", Value, _Force, iCancel)
+                    PropertyChange(Me, "Force", Value, _Force, iCancel)
                     If Not iCancel Then
                         _IsDirty = True
                         _Force = Value
@@ -201,7 +201,7 @@ Namespace Transport
             Set(ByVal Value As Integer)
                 If Value <> _Release Then
                     Dim iCancel As Boolean = False
-                    PropertyChange(DirectCast(Me, Baseface), "Release", Value, _Release, iCancel)
+                    PropertyChange(Me, "Release", Value, _Release, iCancel)
                     If Not iCancel Then
                         _IsDirty = True
                         _Release = Value
