@@ -1215,7 +1215,7 @@ Namespace Transport
 		End Function
 
 		Public Function ToInt32(ByVal provider As System.IFormatProvider) As Integer Implements System.IConvertible.ToInt32
-			Return CType(_IDConfigTasks, Integer)
+			Return _IDConfigTasks
 		End Function
 
 		Public Function ToInt64(ByVal provider As System.IFormatProvider) As Long Implements System.IConvertible.ToInt64

@@ -1409,7 +1409,7 @@ Namespace Transport
         End Function
         Public Function ToInt32(ByVal provider As System.IFormatProvider) As Int32 Implements System.IConvertible.ToInt32
 
-            Return CInt(_IDModuleList)
+            Return _IDModuleList
 
         End Function
         Public Function ToInt64(ByVal provider As System.IFormatProvider) As Int64 Implements System.IConvertible.ToInt64

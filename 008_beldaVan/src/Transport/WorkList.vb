@@ -133,25 +133,25 @@ Namespace Transport
 #End Region
 
 #Region "Public Properties"
-    Private _IDWorkList As Integer = CType(0, Integer)
-    Private _WorkFlowID As Integer = CType(0, Integer)
-    Private _wStep As Integer = CType(0, Integer)
+    Private _IDWorkList As Integer = 0
+    Private _WorkFlowID As Integer = 0
+    Private _wStep As Integer = 0
     Private _Title As String = ""
     Private _Summary As String = ""
     Private _ToValue As String = ""
     Private _FromValue As String = ""
     Private _Approx As String = ""
-    Private _Sort As Integer = CType(0, Integer)
+    Private _Sort As Integer = 0
     Private _WholeStep As Boolean
     Private _updateRoles As String = ""
     Private _wrkInternal As Boolean
-    Private _wrkTabIndex As Integer = CType(0, Integer)
-    Private _wrkTabID As Integer = CType(0, Integer)
-    Private _wrkElementsID As Integer = CType(0, Integer)
-    Private _wrkPortalID As Integer = CType(0, Integer)
+    Private _wrkTabIndex As Integer = 0
+    Private _wrkTabID As Integer = 0
+    Private _wrkElementsID As Integer = 0
+    Private _wrkPortalID As Integer = 0
     Private _wrkURL As String = ""
     Private _AppendVars As String = ""
-    Private _Release As Integer = CType(0, Integer)
+    Private _Release As Integer = 0
     ''' <summary>
     ''' Taken when the object is created. A new record that is never loaded reports its construction
     ''' time as LastUpdated.
@@ -159,7 +159,7 @@ Namespace Transport
     Private _LastUpdated As Date = Now
     Private _listImage As String = ""
     Private _listIcon As String = ""
-    Private _AllowBack As Integer = CType(0, Integer)
+    Private _AllowBack As Integer = 0
 
     ''' <summary>
     ''' Hidden from the property grid and from XML, so the key is shown and serialized only once, as
