@@ -428,7 +428,7 @@ Namespace Transport
             Dim drvTaskState As DataRowView
             Dim rtn As Boolean = True
 
-            If CType(dsTaskState, DataSet) Is Nothing Then
+            If dsTaskState Is Nothing Then
                 Return False
             End If
 
@@ -596,7 +596,7 @@ Namespace Transport
             ' A missing dataset yields a bag with every property defined but no values. It is
             ' built without DefaultProperty or DisplayProperty, so IDTaskState is the default
             ' property.
-            If CType(dsTaskState, DataSet) Is Nothing Then
+            If dsTaskState Is Nothing Then
                 Return CreatePropertyBag(Nothing, Nothing, Nothing)
             End If
 
@@ -646,7 +646,7 @@ Namespace Transport
 
             ' A missing dataset returns a bag from CreatePropertyBag, not CreatePreviewBag, so its
             ' spec types and read-only state follow that method.
-            If CType(dsTaskState, DataSet) Is Nothing Then
+            If dsTaskState Is Nothing Then
                 Return CreatePropertyBag(Nothing, Nothing, Nothing)
             End If
 
@@ -695,7 +695,7 @@ Namespace Transport
 
             Dim rtn As New Hashtable
 
-            If CType(dsTaskState, DataSet) Is Nothing Then
+            If dsTaskState Is Nothing Then
                 Return rtn
             End If
 
