@@ -109,15 +109,13 @@ Namespace Core.Support
         ''' A Unit built from an Integer is in pixels.
         ''' </summary>
         Function SetUnit(ByVal aInt As Integer) As System.Web.UI.WebControls.Unit
-            Dim aUnit As New System.Web.UI.WebControls.Unit(aInt)
-            Return aUnit
+            Return New System.Web.UI.WebControls.Unit(aInt)
         End Function
         ''' <summary>
         ''' A string such as "50%" or "10px" is parsed, and an unparseable string throws.
         ''' </summary>
         Function SetUnit(ByVal aString As String) As System.Web.UI.WebControls.Unit
-            Dim aUnit As New System.Web.UI.WebControls.Unit(aString)
-            Return aUnit
+            Return New System.Web.UI.WebControls.Unit(aString)
         End Function
 
         ''' <summary>
