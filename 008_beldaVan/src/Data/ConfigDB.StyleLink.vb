@@ -254,8 +254,7 @@ Partial Public Class ConfigDB
             cn.Open()
             ' CloseConnection ties the connection to the reader. The caller owns the returned
             ' reader and must close it, or the connection stays open.
-            Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
-            Return dr
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             Return Nothing
@@ -330,8 +329,7 @@ Partial Public Class ConfigDB
             cn.Open()
             ' As with GetConfigStyleLinkSR, closing the returned reader is what closes the
             ' connection. Nothing is returned on error.
-            Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
-            Return dr
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
             Return Nothing

@@ -319,8 +319,7 @@ Namespace Data
                 m_Conexion.Open()
                 ' CloseConnection ties the connection to the reader: the caller must close the
                 ' reader, and that also closes the connection.
-                Dim dr As SqlDataReader = cmdToExecute.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
+                Return cmdToExecute.ExecuteReader(CommandBehavior.CloseConnection)
 
             Catch ex As Exception
                 If Not m_Conexion Is Nothing Then m_Conexion.Close()
@@ -462,8 +461,7 @@ Namespace Data
                 m_Conexion.Open()
                 ' The open reader is handed to the caller; closing it also closes the connection
                 ' because of CloseConnection.
-                Dim dr As SqlDataReader = cmdToExecute.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
+                Return cmdToExecute.ExecuteReader(CommandBehavior.CloseConnection)
 
             Catch ex As Exception
                 If Not m_Conexion Is Nothing Then m_Conexion.Close()

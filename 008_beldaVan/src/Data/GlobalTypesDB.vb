@@ -78,8 +78,7 @@ Public Class GlobalTypesDB
         ' CommandBehavior.CloseConnection hands the open connection to the reader. The connection
         ' is released only when the caller closes or disposes the returned reader, so every caller
         ' of the SR methods must do so.
-        Dim rtnDr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Return rtnDr
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
     End Function
 
     ''' <summary>
@@ -153,8 +152,7 @@ Public Class GlobalTypesDB
 
 
         myConnection.Open()
-        Dim rtnDr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Return rtnDr
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
     End Function
 
@@ -208,8 +206,7 @@ Public Class GlobalTypesDB
         myCommand.Parameters.Add(parameterIDGlobalTypes)
 
         myConnection.Open()
-        Dim rtnDr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Return rtnDr
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
     End Function
 
     ''' <summary>
@@ -554,8 +551,7 @@ Public Class GlobalTypesDB
 
         myConnection.Open()
 
-        Dim rtnDr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Return rtnDr
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
     End Function
 
     Public Function GetGlobalTypes(ByVal GroupType As Integer, Optional ByVal PortalId As Integer = -1, Optional ByVal IsSort As Boolean = False, Optional ByVal ReleaseOnly As Boolean = True) As DataSet
@@ -606,8 +602,7 @@ Public Class GlobalTypesDB
 
         myConnection.Open()
 
-        Dim rtnDr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Return rtnDr
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
     End Function
 
     ''' <summary>
@@ -1203,9 +1198,7 @@ Public Class GlobalTypesDB
         myCommand.Parameters.Add(parameterReleaseOnly)
 
         myConnection.Open()
-        Dim rtnDr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-
-        Return rtnDr
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
     End Function
 

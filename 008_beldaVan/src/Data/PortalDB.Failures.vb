@@ -409,9 +409,7 @@ Namespace Data
                 Try
                     ' CommandBehavior.CloseConnection hands the open connection to the reader. The
                     ' caller must close the reader, or the connection stays open.
-                    Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-
-                    Return dr
+                    Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
                 Catch
                     myConnection.Close()
                     Throw

@@ -251,8 +251,7 @@ Namespace Data
                 Conn.Open()
                 ' CloseConnection ties the connection to the reader. The caller owns the reader
                 ' and must close it, or the connection stays open.
-                Dim dr As SqlClient.SqlDataReader = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
+                Return Cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Catch ex As Exception
                 If Me.ThrowErrors Then
                     RaiseError(Me, ex)

@@ -67,8 +67,7 @@ Namespace Data
                 myConnection.Open()
                 ' CloseConnection hands ownership of the connection to the caller. Closing the
                 ' returned reader is the only thing that closes the connection.
-                Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
+                Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
             Catch e As Exception
                 ' Handle the Error
                 If ThrowErrors Then

@@ -406,8 +406,7 @@ Namespace Data
         myCommand.Parameters.Add(paramElementsID)
 
         myConnection.Open()
-        Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Return dr
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
     End Function
     ''' <summary>
     ''' No errors are caught here; they propagate to the caller.
@@ -441,8 +440,7 @@ Namespace Data
         myCommand.Parameters.Add(paramIDReviewer)
 
         myConnection.Open()
-        Dim dr As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Return dr
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
     End Function
 
 

@@ -279,8 +279,7 @@ Namespace Data
                 ' With CloseConnection the reader owns the connection, and the connection is
                 ' released only when the caller closes the reader. On failure the caller gets
                 ' Nothing instead.
-                Dim dr As SqlDataReader = objApply_cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
+                Return objApply_cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Catch ex As Exception
                 If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then
@@ -380,8 +379,7 @@ Namespace Data
                 objCn.Open()
                 ' The caller must close the returned reader, because closing it is what closes the
                 ' connection. On failure Nothing is returned.
-                Dim dr As SqlDataReader = objApply_cmd.ExecuteReader(CommandBehavior.CloseConnection)
-                Return dr
+                Return objApply_cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Catch ex As Exception
                 If Not (objCn Is Nothing) Then objCn.Close()
                 If ThrowErrors Then

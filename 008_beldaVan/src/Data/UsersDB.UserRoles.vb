@@ -455,8 +455,7 @@ Namespace Data
 			parameterShowAll.Value = Math.Abs(CInt(ShowAll))
 			myCommand.Parameters.Add(parameterShowAll)
 			myConnection.Open()
-			Dim myDataReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-			Return myDataReader
+			Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
 		End Function
 
@@ -533,8 +532,7 @@ Namespace Data
             parameterIDUserRoles.Value = IDUserRoles
             myCommand.Parameters.Add(parameterIDUserRoles)
             myConnection.Open()
-            Dim myDataReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Return myDataReader
+            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         End Function
 
@@ -553,8 +551,7 @@ Namespace Data
             parameterShowAll.Value = Math.Abs(CInt(ShowAll))
             myCommand.Parameters.Add(parameterShowAll)
             myConnection.Open()
-            Dim myDataReader As SqlDataReader = myCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Return myDataReader
+            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         End Function
 
