@@ -159,11 +159,9 @@ Namespace Data
                 objCommand.CommandType = CommandType.StoredProcedure
                 objCommand.Parameters.Add(New SqlParameter("@IDConfigPages", SqlDbType.Int, 4)).Value = IDConfigPages
                 objConnection.Open()
-                Dim dr As SqlDataReader
                 ' The connection closes only when the caller closes the returned reader. On an
                 ' error the handler returns Nothing instead of a reader.
-                dr = ExecuteReaderOrClose(objCommand)
-                Return dr
+                Return ExecuteReaderOrClose(objCommand)
             Catch ex As Exception
                 If ThrowErrors Then
                     RaiseError(Me, ex)

@@ -42,12 +42,10 @@ Namespace Data
 			cmd.Parameters.Add(param)
 
 			cn.Open()
-			Dim dr As SqlDataReader
 			' With CloseConnection the caller owns the reader. The connection stays open until the
 			' caller closes the reader, so every caller must close it.
-			dr = ExecuteReaderOrClose(cmd)
+			Return ExecuteReaderOrClose(cmd)
 
-			Return dr
 		End Function
 
 		Public Function GetSingleConfigDS(ByVal IDConfig As Integer) As DataSet

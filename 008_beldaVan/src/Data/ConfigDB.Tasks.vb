@@ -641,12 +641,10 @@ Namespace Data
             cmd.Parameters.Add(paramConfigID)
 
             connection.Open()
-            Dim dr As SqlDataReader
             ' The reader is returned still open, and it holds the open connection. The caller must
             ' close the reader, which also closes the connection through CloseConnection. Until
             ' then the connection stays in use.
-            dr = ExecuteReaderOrClose(cmd)
-            Return dr
+            Return ExecuteReaderOrClose(cmd)
 
         End Function
 
@@ -779,12 +777,10 @@ Namespace Data
             cmd.Parameters.Add(paramIDConfigTasks)
 
             connection.Open()
-            Dim dr As SqlDataReader
             ' The reader goes back to the caller with the connection still open. Closing the
             ' reader closes the connection. The result holds zero rows or the matching row.
-            dr = ExecuteReaderOrClose(cmd)
+            Return ExecuteReaderOrClose(cmd)
 
-            Return dr
         End Function
 
         ''' <summary>

@@ -119,12 +119,9 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Dim dr As SqlDataReader
-
             ' The caller owns this reader; closing it also closes the connection because of
             ' CloseConnection.
-            dr = ExecuteReaderOrClose(cmd)
-            Return dr
+            Return ExecuteReaderOrClose(cmd)
         Catch ex As Exception
             If Me.ThrowErrors Then
                 Me.RaiseError(Me, ex)
@@ -590,11 +587,9 @@ Partial Public Class ElementsDB
 
             objCN.Open()
 
-            Dim objDR As SqlDataReader
             ' The caller owns this reader; closing it also closes the connection because of
             ' CloseConnection.
-            objDR = ExecuteReaderOrClose(objCMD)
-            Return objDR
+            Return ExecuteReaderOrClose(objCMD)
         Catch ex As Exception
             ' This method always publishes errors and never passes them to RaiseError.
             ExceptionManager.Publish(ex)
@@ -647,11 +642,9 @@ Partial Public Class ElementsDB
 
             cn.Open()
 
-            Dim dr As SqlDataReader
             ' The caller owns this reader; closing it also closes the connection because of
             ' CloseConnection.
-            dr = ExecuteReaderOrClose(cmd)
-            Return dr
+            Return ExecuteReaderOrClose(cmd)
         Catch ex As Exception
             ' This method always publishes errors and never passes them to RaiseError.
             ExceptionManager.Publish(ex)

@@ -298,13 +298,10 @@ Partial Public Class PortalDB
             cmd.Parameters.Add(prmPortalID)
             cnn.Open()
             'Execute the Command
-            Dim dr As SqlDataReader
             ' CloseConnection ties the connection to the reader, so the caller owns it and must
             ' close the reader to release the connection. On failure Nothing is returned, so test
             ' for it before reading.
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-
-            Return dr
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
@@ -371,12 +368,9 @@ Partial Public Class PortalDB
             cmd.Parameters.Add(prmIDTaskState)
             cnn.Open()
             'Execute the Command
-            Dim dr As SqlDataReader
             ' The caller must close this reader, which also closes its connection. Nothing comes
             ' back on failure.
-            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-
-            Return dr
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)

@@ -50,11 +50,9 @@ Namespace Data
             cmd.Parameters.Add(paramKey)
             conn.Open()
 
-            Dim results As SqlDataReader
             ' CloseConnection ties the connection to the returned reader. The caller must close
             ' the reader, or the pooled connection stays open.
-            results = ExecuteReaderOrClose(cmd)
-            Return results
+            Return ExecuteReaderOrClose(cmd)
         End Function
         ''' <summary>
         ''' Looks up the e-mail for a login key through an output parameter. An unknown key, a NULL
