@@ -1196,7 +1196,7 @@ Namespace Transport
 		''' This is the only conversion not based on the ID: it returns the LastUpdated timestamp.
 		''' </summary>
 		Public Function ToDateTime(ByVal provider As System.IFormatProvider) As Date Implements System.IConvertible.ToDateTime
-			Return CType(_LastUpdated, Date)
+			Return _LastUpdated
 		End Function
 
 		Public Function ToDecimal(ByVal provider As System.IFormatProvider) As Decimal Implements System.IConvertible.ToDecimal
