@@ -29,7 +29,7 @@ Namespace Data
                 Dim theData as DataSet
                 ' The cache key holds DateFilter, theDate, ItemID and ObeyIgnore. On a hit the
                 ' database is not queried.
-                If ReadOtherSection("SectionRequest:" & CInt(DateFilter) & ":" & theDate & ":" & ItemID & ":" & ObeyIgnore, theData) = False Then
+                If ReadOtherSection("SectionRequest:" & DateFilter & ":" & theDate & ":" & ItemID & ":" & ObeyIgnore, theData) = False Then
                     Dim cnn As New SqlConnection(_Connection)
                     ' SQLCommandData stays empty for a single item, so only one table comes back
                     ' in that case.
@@ -137,7 +137,7 @@ Namespace Data
                         cnn.Close()
                         ' The result is cached only after Fill succeeds, so a failed query is run
                         ' again on the next request.
-                        StoreOtherSections("SectionRequest:" & CInt(DateFilter) & ":" & theDate & ":" & ItemID & ":" & ObeyIgnore, theData, True, 2)
+                        StoreOtherSections("SectionRequest:" & DateFilter & ":" & theDate & ":" & ItemID & ":" & ObeyIgnore, theData, True, 2)
                     Catch ex As Exception
                         ExceptionManager.Publish(ex)
                     End Try
