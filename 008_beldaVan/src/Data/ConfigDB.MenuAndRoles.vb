@@ -196,8 +196,7 @@ Partial Public Class ConfigDB
             objCN.Open()
             ' CloseConnection ties the connection to the reader. It stays open until the caller
             ' closes the reader, so every caller must close it.
-            Dim objDR As SqlDataReader = ExecuteReaderOrClose(objCMD)
-            Return (objDR)
+            Return ExecuteReaderOrClose(objCMD)
 
         Catch exp As Exception
             If ThrowErrors Then
@@ -304,8 +303,7 @@ Partial Public Class ConfigDB
 
             objCN.Open()
             ' The returned reader owns the connection, and closing the reader is what releases it.
-            Dim objDR As SqlDataReader = ExecuteReaderOrClose(objCMD)
-            Return (objDR)
+            Return ExecuteReaderOrClose(objCMD)
 
         Catch exp As Exception
             If ThrowErrors Then
