@@ -722,9 +722,7 @@ Partial Public Class UsersDB
 
             ' The new customer's ID comes only from the output parameter, read after the command
             ' has run.
-            Dim IDCustomers As Integer = CType(myParam.Value, Integer)
-
-            Return IDCustomers
+            Return CType(myParam.Value, Integer)
         Catch
 
             ' Any failure, including one while opening the connection, is reported as -1 and no
