@@ -720,7 +720,7 @@ Namespace beldaVan.Connector
             Dim aRole As String
             Try
                 If Not roles = "" Then
-                    For Each aRole In CStr(roles).Split(";")
+                    For Each aRole In roles.Split(";")
                         If Not aRole Is Nothing AndAlso Not aRole = "" And (aRole.ToLower = "all" Or IsInRole(aRole)) Then Return True
                     Next
                 End If
