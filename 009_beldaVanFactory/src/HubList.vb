@@ -578,7 +578,7 @@ Public Class HubList
                         ' Daily file layout is pathLog\ID\<month>\<year><day>.xml with month
                         ' and day not zero-padded, so day 7 of month 3 goes into folder 3 as
                         ' the four-digit year followed by 7, e.g. 20247.xml.
-                        aFile = Hubs(HubID).pathLog & "\" & Hubs(HubID).ID & "\" & CInt(Now.Month) & "\" & Now.Year & Now.Day & ".xml"
+                        aFile = Hubs(HubID).pathLog & "\" & Hubs(HubID).ID & "\" & Now.Month & "\" & Now.Year & Now.Day & ".xml"
 
                         If Directory.Exists(Hubs(HubID).pathLog & "\" & Hubs(HubID).ID) = False Then
                             Directory.CreateDirectory(Hubs(HubID).pathLog & "\" & Hubs(HubID).ID)

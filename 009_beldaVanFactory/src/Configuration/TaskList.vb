@@ -125,7 +125,7 @@ Namespace Configuration
                                                         aTaskDef.Culture, _
                                                         aTaskDef.PublicKeyToken, _
                                                         aTaskDef.ClassName, _
-                                                        CInt(aTaskDef.ClassType), _
+                                                        aTaskDef.ClassType, _
                                                         aTaskDef.IgnoreDB, _
                                                         aTaskDef.Enable, _
                                                         aTaskDef.ConfigFileID)
@@ -181,7 +181,7 @@ Namespace Configuration
                                                         aTask.Culture, _
                                                         aTask.PublicKeyToken, _
                                                         aTask.ClassName, _
-                                                        CInt(aTask.ClassType), _
+                                                        aTask.ClassType, _
                                                         aTask.IgnoreDB, _
                                                         aTask.Enable, _
                                                         aTask.ConfigFileID)
