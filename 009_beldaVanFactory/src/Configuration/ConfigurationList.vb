@@ -1043,7 +1043,7 @@ Namespace Configuration
         Private Function CopyTable(ByRef aTable As Table) As Boolean
             Dim aSQL, cSQL As String, aField As Field
             Dim aReader As SqlClient.SqlDataReader, bReader As SqlClient.SqlDataReader, bTable As Table
-            Dim htField As String = "", valuesField As String = "", primaryField As String = "", hasPortalField As Boolean = False
+            Dim aPortalField As String = "", valuesField As String = "", primaryField As String = "", hasPortalField As Boolean = False
             Dim UTF As System.Text.UTF8Encoding
             Dim bResult As Boolean = True
 
@@ -1065,7 +1065,7 @@ Namespace Configuration
                         If (aField.Name.ToLower = "portalid" And aField.Primary = 0) Or _
                         (aField.ConfigFieldsID = _PortalField And aField.CloneType = 0) Then
                             hasPortalField = True
-                            htField = aField.Name
+                            aPortalField = aField.Name
                         End If
                     Next
 
@@ -1074,7 +1074,7 @@ Namespace Configuration
                         ' Their keys are only mapped to themselves below.
                         If aTable.Clone > 0 Then ' Only copy if the table is copy indicated, NEVER CLONE SKIP!
                             'Read the data from the table to be copied
-                            If hasPortalField Then aSQL = "SELECT * FROM " & aTable.Name & " WHERE " & htField & "=" & _CopyPortalID Else aSQL = "SELECT * FROM " & aTable.Name
+                            If hasPortalField Then aSQL = "SELECT * FROM " & aTable.Name & " WHERE " & aPortalField & "=" & _CopyPortalID Else aSQL = "SELECT * FROM " & aTable.Name
 
                             For Each aField In aTable
                                 If aField.Primary = 0 And aField.DataType <> SqlDbType.NText And aField.DataType <> SqlDbType.Text Then valuesField &= "[" & aField.Name & "], "
@@ -1114,7 +1114,7 @@ Namespace Configuration
                             End If
                         Else 'Used only to key tables together where synchronization necessary
                             If hasPortalField Then
-                                aSQL = "SELECT Count(" & primaryField & ") AS Count FROM " & aTable.Name & " WHERE " & htField & "=" & _CopyPortalID & "; SELECT " & primaryField & " FROM " & aTable.Name & " WHERE " & htField & "=" & _CopyPortalID
+                                aSQL = "SELECT Count(" & primaryField & ") AS Count FROM " & aTable.Name & " WHERE " & aPortalField & "=" & _CopyPortalID & "; SELECT " & primaryField & " FROM " & aTable.Name & " WHERE " & aPortalField & "=" & _CopyPortalID
                             Else
                                 aSQL = "SELECT Count(" & primaryField & ") AS Count FROM " & aTable.Name & "; SELECT " & primaryField & " FROM " & aTable.Name
                             End If
