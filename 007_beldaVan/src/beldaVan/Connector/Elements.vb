@@ -1894,7 +1894,7 @@ Public Class Elements
                         ' for ShowAll). If a default or the parameter order of GetFaceLinkDS
                         ' changes, this call has to change with it, because nothing matches them
                         ' by name.
-                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetFaceLinkDS(Parameters(0, CInt(-1)).Value, Parameters(1, CInt(-1)).Value, Parameters(2, False).Value), expInfo)
+                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetFaceLinkDS(Parameters(0, -1).Value, Parameters(1, -1).Value, Parameters(2, False).Value), expInfo)
                     Case Else
                         ' Not supported
                 End Select
@@ -1904,7 +1904,7 @@ Public Class Elements
                         ' Position 0 is PortalID and position 1 is ShowAll. The -1 and True given
                         ' with them are the values GetFacesDS uses when those optional arguments
                         ' are left out.
-                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetFacesDS(Parameters(0, CInt(-1)).Value, Parameters(1, True).Value), expInfo)
+                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetFacesDS(Parameters(0, -1).Value, Parameters(1, True).Value), expInfo)
                     Case Else
                         ' Not supported
                 End Select
@@ -1913,7 +1913,7 @@ Public Class Elements
                     Case "getskinsds"
                         ' Same shape as the faces case: -1 and True match the optional defaults of
                         ' GetSkinsDS for PortalID and ShowAll.
-                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetSkinsDS(Parameters(0, CInt(-1)).Value, Parameters(1, True).Value), expInfo)
+                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetSkinsDS(Parameters(0, -1).Value, Parameters(1, True).Value), expInfo)
                     Case Else
                         ' Not supported
                 End Select
@@ -1941,7 +1941,7 @@ Public Class Elements
                         ' order. -1, -1, True and False match the defaults of GetElementsDS. The
                         ' first three are all Integer or Boolean neighbours, so reordering the
                         ' method's parameters would still compile and pass the wrong value here.
-                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetElementsDS(Parameters(0, CInt(-1)).Value, Parameters(1, CInt(-1)).Value, Parameters(2, True).Value, Parameters(3, False).Value), expInfo)
+                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetElementsDS(Parameters(0, -1).Value, Parameters(1, -1).Value, Parameters(2, True).Value, Parameters(3, False).Value), expInfo)
                     Case Else
                         ' Not supported
                 End Select
@@ -1950,7 +1950,7 @@ Public Class Elements
                     Case "getfacegroupsds"
                         ' -1 and True match the defaults of GetFaceGroupsDS for PortalID and
                         ' ShowAll.
-                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetFaceGroupsDS(Parameters(0, CInt(-1)).Value, Parameters(1, True).Value), expInfo)
+                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetFaceGroupsDS(Parameters(0, -1).Value, Parameters(1, True).Value), expInfo)
                     Case Else
                         ' Not supported
                 End Select
@@ -1960,7 +1960,7 @@ Public Class Elements
                         ' Position 0 is FacesID, which GetFaceLayoutDS requires and gives no
                         ' default. Positions 1 and 2 carry ElementsID and ShowAll, and their -1
                         ' and False match that method's defaults.
-                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetFaceLayoutDS(Parameters(0, CInt(-1)).Value, Parameters(1, CInt(-1)).Value, Parameters(2, False).Value), expInfo)
+                        Me.Cache.Add(beldaVan.Cache.CacheManager.ReturnKey(FunctionName, Table, Parameters), Me.GetFaceLayoutDS(Parameters(0, -1).Value, Parameters(1, -1).Value, Parameters(2, False).Value), expInfo)
                     Case Else
                         ' Not supported
                 End Select
