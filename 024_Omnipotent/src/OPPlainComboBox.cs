@@ -213,7 +213,7 @@ namespace Omnipotent
         public bool Unselected
         {
             get {return (bool)ViewState["Unselected"];}
-            set {ViewState["Unselected"] = (bool)value;}
+            set {ViewState["Unselected"] = value;}
         }
 
         public override string SelectedValue

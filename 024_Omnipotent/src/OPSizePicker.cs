@@ -70,8 +70,8 @@ namespace Omnipotent
 		{
 			// Unboxes the ViewState entry, so reading this before it is ever set throws because
 			// the entry is null.
-			get{ return (System.Boolean)((object)this.ViewState["IncludeDefault"]); }
-			set{ this.ViewState["IncludeDefault"] = (System.Boolean)value; }
+			get{ return (System.Boolean)this.ViewState["IncludeDefault"]; }
+			set{ this.ViewState["IncludeDefault"] = value; }
 		}
 		[Bindable(true), Category("Behavior")]
 		public OPSizeSource SizeSource
@@ -79,13 +79,13 @@ namespace Omnipotent
 			// The cast throws if SizeSource has never been set, and Text, SelectedItem and
 			// SelectedIndex all read it.
 			get{ return (Omnipotent.OPSizeSource)this.ViewState["SizeSource"]; }
-			set{ this.ViewState["SizeSource"] = (Omnipotent.OPSizeSource)value; }
+			set{ this.ViewState["SizeSource"] = value; }
 		}
 		[Bindable(true), Category("Appearance")]
 		public Omnipotent.OPDisplayStyle DisplayStyle
 		{
 			get{ return (Omnipotent.OPDisplayStyle)this.ViewState["DisplayStyle"]; }
-			set{ this.ViewState["DisplayStyle"] = (Omnipotent.OPDisplayStyle)value; }
+			set{ this.ViewState["DisplayStyle"] = value; }
 		}
 		[Bindable(true)]
 		[Category("Behavior") , RefreshProperties(RefreshProperties.Repaint)]

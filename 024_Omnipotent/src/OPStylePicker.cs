@@ -82,32 +82,32 @@ namespace Omnipotent
 		{
 			// Unboxes the ViewState entry, so it throws until set. The same holds for
 			// IncludeBlockFormats, IncludeCSSStyles and IncludeList.
-			get{ return (System.Boolean)((object)this.ViewState["IncludeDefault"]); }
-			set{ this.ViewState["IncludeDefault"] = (System.Boolean)value; }
+			get{ return (System.Boolean)this.ViewState["IncludeDefault"]; }
+			set{ this.ViewState["IncludeDefault"] = value; }
 		}
 		[Bindable(true), Category("Behavior")]
 		public bool IncludeBlockFormats
 		{
-			get{ return (System.Boolean)((object)this.ViewState["IncludeBlockFormats"]); }
-			set{ this.ViewState["IncludeBlockFormats"] = (System.Boolean)value; }
+			get{ return (System.Boolean)this.ViewState["IncludeBlockFormats"]; }
+			set{ this.ViewState["IncludeBlockFormats"] = value; }
 		}
 		[Bindable(true), Category("Behavior")]
 		public bool IncludeCSSStyles
 		{
-			get{ return (System.Boolean)((object)this.ViewState["IncludeCSSStyles"]); }
-			set{ this.ViewState["IncludeCSSStyles"] = (System.Boolean)value; }
+			get{ return (System.Boolean)this.ViewState["IncludeCSSStyles"]; }
+			set{ this.ViewState["IncludeCSSStyles"] = value; }
 		}
 		[Bindable(true), Category("Behavior")]
 		public bool IncludeList
 		{
-			get{ return (System.Boolean)((object)this.ViewState["IncludeList"]); }
-			set{ this.ViewState["IncludeList"] = (System.Boolean)value; }
+			get{ return (System.Boolean)this.ViewState["IncludeList"]; }
+			set{ this.ViewState["IncludeList"] = value; }
 		}
 		[Bindable(true), Category("Appearance")]
 		public Omnipotent.OPDisplayStyle DisplayStyle
 		{
 			get{ return (Omnipotent.OPDisplayStyle)this.ViewState["DisplayStyle"]; }
-			set{ this.ViewState["DisplayStyle"] = (Omnipotent.OPDisplayStyle)value; }
+			set{ this.ViewState["DisplayStyle"] = value; }
 		}
 		[Bindable(true)]
 		[Category("Behavior") , RefreshProperties(RefreshProperties.Repaint)]
