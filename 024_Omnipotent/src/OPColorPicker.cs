@@ -443,8 +443,7 @@ namespace Omnipotent
       /// <returns>Hexidecimal string representation of the color</returns>
 		private string Argb2Hex(Color Color)
 		{
-			string myhex = "#" + (Color.ToArgb() & 0xFFFFFF).ToString("X6");
-			return myhex;
+			return "#" + (Color.ToArgb() & 0xFFFFFF).ToString("X6");
 		}                                                               
   	}
 }
