@@ -1311,8 +1311,7 @@ namespace Infragistics.WebUI.WebSchedule
 			get
 			{
 				string fileName = Path.GetFileName(this.JavaScriptFileName);
-				string js = this.JavaScriptFileName.Replace(fileName, "");
-				return js;
+				return this.JavaScriptFileName.Replace(fileName, "");
 			}
 		}
 
