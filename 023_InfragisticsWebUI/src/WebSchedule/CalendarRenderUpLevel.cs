@@ -62,7 +62,7 @@ namespace Infragistics.WebUI.WebSchedule
 				return;
 			while(i-- > 0){
 				if(!Char.IsDigit(a[i])) return;
-				e+= f*(int)(a[i] - s[0]);
+				e+= f*(a[i] - s[0]);
 				f*=10;
 			}
 			str.Append(',').Append(e - Sel.Year); 
