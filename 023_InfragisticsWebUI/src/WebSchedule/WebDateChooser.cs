@@ -802,7 +802,7 @@ namespace Infragistics.WebUI.WebSchedule
 					return NullDateLabel;
 				else
 				{
-					if (this.Format != 0)
+					if (this.Format != DateFormat.Short)
 						return ((DateTime)Value).ToLongDateString();
 					else
 						return ((DateTime)Value).ToShortDateString();
