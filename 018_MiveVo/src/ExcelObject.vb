@@ -236,9 +236,7 @@ Public Class ExcelObject
             ' CloseConnection ties the connection to the returned reader: the caller owns the
             ' reader, and closing it closes the connection. For the same reason cn is closed
             ' only on failure and is otherwise just released in Finally.
-            Dim DR As OleDbDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-
-            Return DR
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
         Catch ex As Exception
             If Not cn Is Nothing Then cn.Close()
             If _RasieErrors = True Then
