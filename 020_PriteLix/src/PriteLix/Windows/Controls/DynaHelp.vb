@@ -512,7 +512,7 @@ Public Class DynaHelp
     Private Sub cboSearch_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboSearch.KeyPress
         ' Handled stops the Enter key from reaching the editor. Unlike the other triggers, this
         ' searches even when the box is empty.
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             e.Handled = True
             ExecuteSearch()
         End If
