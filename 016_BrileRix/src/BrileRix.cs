@@ -26,7 +26,7 @@ namespace BrileRix
 			UCOMIConnectionPoint tmpConnectionPoint = null;
 			Guid guid = new Guid(new byte[] { 0x45, 0x8e, 0xea, 0xc1, 0x81, 0xac, 0x88, 0x49, 0xa1, 0x1e, 0xc2, 0x67, 0x00, 0x53, 0xb6, 0x82 });
 			m_ConnectionPointContainer.FindConnectionPoint(ref guid, out tmpConnectionPoint);
-			m_ConnectionPoint = (UCOMIConnectionPoint)tmpConnectionPoint;
+			m_ConnectionPoint = tmpConnectionPoint;
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 		public void add_LostFocus(_ICommandEditEvents_LostFocusEventHandler handler) {
@@ -519,7 +519,7 @@ namespace BrileRix
 			UCOMIConnectionPoint tmpConnectionPoint = null;
 			Guid guid = new Guid(new byte[] { 0x91, 0xb6, 0x90, 0xc8, 0xc8, 0x58, 0xf8, 0x46, 0x9d, 0x8c, 0xeb, 0x67, 0xae, 0x69, 0xb0, 0x7e });
 			m_ConnectionPointContainer.FindConnectionPoint(ref guid, out tmpConnectionPoint);
-			m_ConnectionPoint = (UCOMIConnectionPoint)tmpConnectionPoint;
+			m_ConnectionPoint = tmpConnectionPoint;
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 		/// <summary>
@@ -605,7 +605,7 @@ namespace BrileRix
 			UCOMIConnectionPoint tmpConnectionPoint = null;
 			Guid guid = new Guid(new byte[] { 0xcc, 0x4e, 0xd0, 0x52, 0xa7, 0x09, 0xf6, 0x4d, 0xb0, 0x08, 0xe8, 0x74, 0xae, 0x56, 0xad, 0x4e });
 			m_ConnectionPointContainer.FindConnectionPoint(ref guid, out tmpConnectionPoint);
-			m_ConnectionPoint = (UCOMIConnectionPoint)tmpConnectionPoint;
+			m_ConnectionPoint = tmpConnectionPoint;
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 		/// <summary>

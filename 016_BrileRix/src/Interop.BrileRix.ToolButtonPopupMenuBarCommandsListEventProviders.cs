@@ -25,7 +25,7 @@ namespace BrileRix {
       // on the container.
       Guid tmpIID = new Guid(new byte[] {0xce,0x7f,0x2b,0x8e,0xd8,0x76,0x98,0x40,0xa3,0xf8,0x25,0xc6,0x3a,0x9c,0xad,0x7c});
       m_ConnectionPointContainer.FindConnectionPoint(ref tmpIID, out tmpConnectionPoint);
-      m_ConnectionPoint = ((UCOMIConnectionPoint)(tmpConnectionPoint));
+      m_ConnectionPoint = tmpConnectionPoint;
       m_aEventSinkHelpers = new ArrayList();
     }
 
@@ -246,7 +246,7 @@ namespace BrileRix {
       // These bytes are the IID of this provider's outgoing event interface.
       Guid tmpIID = new Guid(new byte[] {0x2f,0xef,0xfc,0xc7,0xee,0x40,0x7d,0x41,0x86,0x2b,0xa8,0x56,0xd4,0x85,0x0e,0xe5});
       m_ConnectionPointContainer.FindConnectionPoint(ref tmpIID, out tmpConnectionPoint);
-      m_ConnectionPoint = ((UCOMIConnectionPoint)(tmpConnectionPoint));
+      m_ConnectionPoint = tmpConnectionPoint;
       m_aEventSinkHelpers = new ArrayList();
     }
 
@@ -325,7 +325,7 @@ namespace BrileRix {
       // These bytes are the IID of this provider's outgoing event interface.
       Guid tmpIID = new Guid(new byte[] {0x93,0x6e,0x99,0xf4,0xec,0x4d,0x06,0x41,0x84,0x38,0x54,0xd8,0x97,0xdf,0xdb,0x5b});
       m_ConnectionPointContainer.FindConnectionPoint(ref tmpIID, out tmpConnectionPoint);
-      m_ConnectionPoint = ((UCOMIConnectionPoint)(tmpConnectionPoint));
+      m_ConnectionPoint = tmpConnectionPoint;
       m_aEventSinkHelpers = new ArrayList();
     }
 

@@ -38,7 +38,7 @@ namespace BrileRix
             // the next add call retries the lookup.
             m_ConnectionPointContainer.FindConnectionPoint(ref g, out tmp);
 
-            m_ConnectionPoint = (UCOMIConnectionPoint) tmp;
+            m_ConnectionPoint = tmp;
             // The list is recreated together with the connection point, so the two are always set
             // or null as a pair.
             m_aEventSinkHelpers = new ArrayList();
@@ -121,9 +121,9 @@ namespace BrileRix
                         // m_ConnectionPoint and m_aEventSinkHelpers are both nulled here, so the
                         // next add call runs Init again and starts from a fresh connection point
                         // and an empty list.
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
-                        m_ConnectionPoint = (UCOMIConnectionPoint)null;
-                        m_aEventSinkHelpers = (ArrayList)null;
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
+                        m_ConnectionPoint = null;
+                        m_aEventSinkHelpers = null;
                     }
                 }
             }
@@ -185,9 +185,9 @@ namespace BrileRix
                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
-                        m_ConnectionPoint = (UCOMIConnectionPoint)null;
-                        m_aEventSinkHelpers = (ArrayList)null;
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
+                        m_ConnectionPoint = null;
+                        m_aEventSinkHelpers = null;
                     }
                 }
             }
@@ -250,9 +250,9 @@ namespace BrileRix
                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
-                        m_ConnectionPoint = (UCOMIConnectionPoint)null;
-                        m_aEventSinkHelpers = (ArrayList)null;
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
+                        m_ConnectionPoint = null;
+                        m_aEventSinkHelpers = null;
                     }
                 }
             }
@@ -314,9 +314,9 @@ namespace BrileRix
                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
-                        m_ConnectionPoint = (UCOMIConnectionPoint)null;
-                        m_aEventSinkHelpers = (ArrayList)null;
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
+                        m_ConnectionPoint = null;
+                        m_aEventSinkHelpers = null;
                     }
                 }
             }
@@ -378,9 +378,9 @@ namespace BrileRix
                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
-                        m_ConnectionPoint = (UCOMIConnectionPoint)null;
-                        m_aEventSinkHelpers = (ArrayList)null;
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
+                        m_ConnectionPoint = null;
+                        m_aEventSinkHelpers = null;
                     }
                 }
             }
@@ -442,9 +442,9 @@ namespace BrileRix
                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
-                        m_ConnectionPoint = (UCOMIConnectionPoint)null;
-                        m_aEventSinkHelpers = (ArrayList)null;
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
+                        m_ConnectionPoint = null;
+                        m_aEventSinkHelpers = null;
                     }
                 }
             }
@@ -506,9 +506,9 @@ namespace BrileRix
                     m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
-                        m_ConnectionPoint = (UCOMIConnectionPoint)null;
-                        m_aEventSinkHelpers = (ArrayList)null;
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
+                        m_ConnectionPoint = null;
+                        m_aEventSinkHelpers = null;
                     }
                 }
             }
