@@ -46,7 +46,7 @@ namespace BrileRix
 			// The lookup result is kept whatever it is. A failed lookup surfaces as an exception
 			// from the interop call.
 			m_ConnectionPointContainer.FindConnectionPoint(ref tmpGuid, out tmp);
-			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)tmp;
+			m_ConnectionPoint = tmp;
 			// Starts a fresh list each time. Init only runs when m_ConnectionPoint is null, so
 			// helpers from an earlier connection are never carried over.
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -633,7 +633,7 @@ namespace BrileRix
             // split popup sink helper implements.
             System.Guid tmpGuid = new System.Guid(0x11E96E89, 0x23D2, 0x4152, 0x96, 0x37, 0xFA, 0x2B, 0xF5, 0x81, 0x18, 0xCD);
             m_ConnectionPointContainer.FindConnectionPoint(ref tmpGuid, out tmp);
-            m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)tmp;
+            m_ConnectionPoint = tmp;
             // A fresh list on every Init. Earlier helpers were already unadvised when the list was
             // dropped.
             m_aEventSinkHelpers = new System.Collections.ArrayList();

@@ -54,7 +54,7 @@ namespace BrileRix
     		// The interop signature turns a failing HRESULT into an exception. If the container
     		// rejects the IID, m_ConnectionPoint stays null and the list is not created.
     		m_ConnectionPointContainer.FindConnectionPoint(ref tmp2, out tmp);
-    		m_ConnectionPoint = ((System.Runtime.InteropServices.UCOMIConnectionPoint)(tmp));
+    		m_ConnectionPoint = tmp;
     		m_aEventSinkHelpers = new System.Collections.ArrayList();
 	    }
 
@@ -572,7 +572,7 @@ namespace BrileRix
                                                             0xC0 });
     		// A failing HRESULT surfaces as an exception and leaves m_ConnectionPoint null.
     		m_ConnectionPointContainer.FindConnectionPoint(ref tmp2, out tmp);
-    		m_ConnectionPoint = ((System.Runtime.InteropServices.UCOMIConnectionPoint)(tmp));
+    		m_ConnectionPoint = tmp;
     		m_aEventSinkHelpers = new System.Collections.ArrayList();
 	    }
 
@@ -794,7 +794,7 @@ namespace BrileRix
                                                             0x20,
                                                             0xC3 });
     		m_ConnectionPointContainer.FindConnectionPoint(ref tmp2, out tmp);
-    		m_ConnectionPoint = ((System.Runtime.InteropServices.UCOMIConnectionPoint)(tmp));
+    		m_ConnectionPoint = tmp;
     		m_aEventSinkHelpers = new System.Collections.ArrayList();
 	    }
 

@@ -38,7 +38,7 @@ namespace BrileRix
             // A failing HRESULT surfaces here as an exception, which leaves m_ConnectionPoint
             // null, so the next add simply tries again.
             m_ConnectionPointContainer.FindConnectionPoint(ref tmp_guid, out tp_ConnectionPoint);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.UCOMIConnectionPoint)(tp_ConnectionPoint));
+            m_ConnectionPoint = tp_ConnectionPoint;
             // The list is created only after the lookup has succeeded, so the list and the
             // connection point are set together or not at all.
             m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -442,7 +442,7 @@ namespace BrileRix
                 0x4c20,
                 new byte[8] { 0x8d, 0xc4, 0x93, 0xb5, 0x2c, 0x8b, 0x8c, 0x57});
             m_ConnectionPointContainer.FindConnectionPoint(ref tmp_guid, out tp_ConnectionPoint);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.UCOMIConnectionPoint)(tp_ConnectionPoint));
+            m_ConnectionPoint = tp_ConnectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 

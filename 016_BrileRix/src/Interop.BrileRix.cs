@@ -54,7 +54,7 @@ namespace BrileRix {
             // Init sets no field before this call returns. If the lookup fails, the provider stays
             // unconnected and the next add_ tries again.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref tmpUUID, out tmpConnectionPoint);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.UCOMIConnectionPoint)(tmpConnectionPoint));
+            this.m_ConnectionPoint = tmpConnectionPoint;
             // The list is created only here, so it exists exactly while the connection point is
             // held.
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();

@@ -22,7 +22,7 @@ namespace BrileRix
             // container.
             System.Guid IID_ICommandCustomPopupEvents = new System.Guid(0x54a706d5, 0x62b6, 0x4776, 0xa1, 0xef, 0x5e, 0x58, 0xf0 ,0xcf, 0xa8, 0xaa);
             this.m_ConnectionPointContainer.FindConnectionPoint(ref IID_ICommandCustomPopupEvents, out tmp);
-            this.m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)tmp;
+            this.m_ConnectionPoint = tmp;
 
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
