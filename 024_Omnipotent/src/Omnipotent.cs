@@ -666,8 +666,8 @@ namespace Omnipotent
 			else
 			{
 				string _sid = this.ID;
-				string _smt = (string)Style["TOP"];
-				string _sml = (string)Style["LEFT"];				
+				string _smt = Style["TOP"];
+				string _sml = Style["LEFT"];				
 				// render the items as the content element
 				ID = ID + "_content";
 				// hide the content by default
