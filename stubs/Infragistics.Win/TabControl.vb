@@ -315,8 +315,7 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
         Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
             MyBase.OnSelectedIndexChanged(e)
             If _syncing Then Return
-            Dim current As UltraTab = SelectedTab
-            RaiseEvent SelectedTabChanged(Me, New SelectedTabChangedEventArgs(current))
+            RaiseEvent SelectedTabChanged(Me, New SelectedTabChangedEventArgs(SelectedTab))
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

@@ -148,8 +148,7 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
         ''' <summary>The tool that holds the shared state: the one with this key in the manager's Tools.</summary>
         Friend Function Root() As ToolBase
             If IsRoot OrElse Manager Is Nothing Then Return Me
-            Dim r As ToolBase = Manager.Tools.Find(_key)
-            Return If(r, Me)
+            Return If(Manager.Tools.Find(_key), Me)
         End Function
 
         ''' <summary>Called when shared state changes: every shown copy is brought up to date.</summary>
