@@ -56,7 +56,7 @@ Public Class PortalUnpackTests
                 New Object() {form.sbPack, New Infragistics.Win.UltraWinStatusBar.PanelEventArgs(form.sbPack.Panels("OK"))})
 
             Assert.Same(portal.Configuration, unpack.ConfigurationList)
-            Assert.Equal(2, CInt(unpack.Configuration.IncludePages))
+            Assert.Equal(2, unpack.Configuration.IncludePages)
             Assert.Equal(pack.PortalPack, unpack.Configuration.PortalPack)
             Assert.True(Directory.Exists(unpack.Configuration.InstallDirectory))
             Assert.Equal(5, unpack.Configuration.PortalID)
