@@ -332,7 +332,7 @@ Partial Public Class BaseClass
                             ' The stored number is cast to SqlDbType and written as the enum
                             ' member name. For example, 8 becomes "Int". A number outside the
                             ' enum is written as its digits.
-                            ndeTBField.SetAttribute("type", CType(CType(dtrTBField("fdtype"), SqlDbType).ToString, String))
+                            ndeTBField.SetAttribute("type", CType(dtrTBField("fdtype"), SqlDbType).ToString)
                             ndeTBField.SetAttribute("ordinal", CType(dtrTBField("fdsort"), String))
                             ndeTBField.SetAttribute("default", CType(dtrTBField("fddefault"), String))
                             ndeTBField.SetAttribute("null", CType(dtrTBField("fdnull"), String))

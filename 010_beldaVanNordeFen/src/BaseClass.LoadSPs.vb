@@ -150,7 +150,7 @@ Partial Public Class BaseClass
                         'Update procedure id with new SP's id,  sp.Text holds value of new procedure text
                       Case Else
                         'Load data from database - master in case of a conflict
-                        If CStr(CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).Text) <> CStr(DecompressZLibText(CDBNull(dvSP(0).Item("spBody"), DBDataTypes.DBString))) Then
+                        If CType(_SPValues(_SPNames(strSPLast)), StoredProcedure).Text <> CStr(DecompressZLibText(CDBNull(dvSP(0).Item("spBody"), DBDataTypes.DBString))) Then
                           ChangeMajor = True
                           ' Only the stored major number is raised; the in-memory sp.Major keeps
                           ' its loaded value.
