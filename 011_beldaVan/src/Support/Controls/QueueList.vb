@@ -513,7 +513,7 @@ any:
                     Dim nuevoOrder As Integer
                     If data.GetDataPresent(GetType(Selected)) Then
 
-                        Dim sRows As SelectedRowsCollection = CType(CType(e.Data.GetData(GetType(Selected)), Selected).Rows, Infragistics.Win.UltraWinGrid.SelectedRowsCollection)
+                        Dim sRows As SelectedRowsCollection = CType(e.Data.GetData(GetType(Selected)), Selected).Rows
                         Dim theRowAfter As UltraGridRow = sRows.Item(0)
                         Dim dups As Hashtable = New Hashtable()
                         For Each rxsel As UltraGridRow In sRows
