@@ -258,11 +258,11 @@ Public Class DirectoryManager
             IsInitialize = True
             If CType(e.Row.Cells("isDir").Value, Boolean) Then
                 Select Case CType(e.Row.Cells("Status").Value, Integer)
-                    Case 1
+                    Case Core.Support.FileStatus.NewServer
                         e.Row.Cells("Name").Appearance.Image = 1
-                    Case 2
+                    Case Core.Support.FileStatus.NewLocal
                         e.Row.Cells("Name").Appearance.Image = 2
-                    Case 5
+                    Case Core.Support.FileStatus.ChangedBoth
                         e.Row.Cells("Name").Appearance.Image = 3
                     Case Else
                         e.Row.Cells("Name").Appearance.Image = 0
@@ -271,13 +271,13 @@ Public Class DirectoryManager
                 e.Row.Cells("fsize").Value = ""
             Else
                 Select Case CType(e.Row.Cells("Status").Value, Integer)
-                    Case 1
+                    Case Core.Support.FileStatus.NewServer
                         e.Row.Cells("Name").Appearance.Image = 5
-                    Case 2
+                    Case Core.Support.FileStatus.NewLocal
                         e.Row.Cells("Name").Appearance.Image = 6
-                    Case 3
+                    Case Core.Support.FileStatus.ChangedServer
                         e.Row.Cells("Name").Appearance.Image = 7
-                    Case 4
+                    Case Core.Support.FileStatus.ChangedLocal
                         e.Row.Cells("Name").Appearance.Image = 8
                     Case Else
                         e.Row.Cells("Name").Appearance.Image = 4
@@ -334,7 +334,7 @@ Public Class DirectoryManager
                         Select Case CType(e.Cell.Row.Cells("status").Value, Integer)
                             ' Status 1 and 3 mark items with no local copy, so there is no file to
                             ' move.
-                            Case 1, 3
+                            Case Core.Support.FileStatus.NewServer, Core.Support.FileStatus.ChangedServer
                                 Logger.AddEntry("The file must exist locally before renaming.  Sync first", EventLogEntryType.Warning, True, "Directory Manager", MessageBoxButtons.OK, MessageBoxIcon.Information, False, "", False)
                                 e.Cancel = True
                             Case Else
@@ -349,7 +349,7 @@ Public Class DirectoryManager
 
                                         theElement.SetAttribute("name", CType(e.NewValue, String).ToLower)
                                         theElement.SetAttribute("path", dirInfo.FullName.ToLower)
-                                        If CType(theElement.GetAttribute("status"), Integer) <> 2 Then
+                                        If CType(theElement.GetAttribute("status"), Integer) <> Core.Support.FileStatus.NewLocal Then
                                             theElement.SetAttribute("status", CStr(-2))
                                         End If
 
@@ -368,7 +368,7 @@ Public Class DirectoryManager
 
                                         theElement.SetAttribute("name", CType(e.NewValue, String).ToLower)
                                         theElement.SetAttribute("path", fileInfo.FullName.ToLower)
-                                        If CType(theElement.GetAttribute("status"), Integer) <> 2 Then
+                                        If CType(theElement.GetAttribute("status"), Integer) <> Core.Support.FileStatus.NewLocal Then
                                             theElement.SetAttribute("status", CStr(-2))
                                         End If
 
@@ -501,7 +501,7 @@ Public Class DirectoryManager
 
                                 ' A new file gets status 2 and queue 0 so that it is picked up by
                                 ' a later sync.
-                                theNode.SetAttribute("status", CStr(2))
+                                theNode.SetAttribute("status", CStr(Core.Support.FileStatus.NewLocal))
 
                                 _DirectorySM.CurrentNode.AppendChild(theNode)
 
