@@ -13,7 +13,7 @@ Namespace Alter
         Inherits Ralnorix.StateCoder.StateMachine
 
         Public Sub New()
-            MyBase.New(CType(1, Ralnorix.StateCoder.StateMachineFlags))
+            MyBase.New(Ralnorix.StateCoder.StateMachineFlags.CreateInNewThread)
 
             MyBase.ActiveMessageSource = New Ralnorix.StateCoder.AlarmMessageSource(New TimeSpan(0, 0, 1), New TimeSpan(0, 0, 5))
         End Sub

@@ -15,7 +15,7 @@ Public Class PackStateMachine
     Inherits Ralnorix.StateCoder.StateMachine
 
     Public Sub New()
-        MyBase.New(CType(0, Ralnorix.StateCoder.StateMachineFlags))
+        MyBase.New(Ralnorix.StateCoder.StateMachineFlags.None)
 
         MyBase.ActiveMessageSource = New AlwaysTrueMessageSource
         Me.Configuration = New PackLibrary
