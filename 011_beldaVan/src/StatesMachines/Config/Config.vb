@@ -117,8 +117,8 @@ Namespace StatesMachines.Config
                                 ByVal type As System.Diagnostics.EventLogEntryType, _
                                 Optional ByVal ShowMessageBox As Boolean = False, _
                                 Optional ByVal aCaption As String = "", _
-                                Optional ByVal aButtons As MessageBoxButtons = 0, _
-                                Optional ByVal anIcon As MessageBoxIcon = 64, _
+                                Optional ByVal aButtons As MessageBoxButtons = MessageBoxButtons.OK, _
+                                Optional ByVal anIcon As MessageBoxIcon = MessageBoxIcon.Information, _
                                 Optional ByVal Sticky As Boolean = False)
 
 

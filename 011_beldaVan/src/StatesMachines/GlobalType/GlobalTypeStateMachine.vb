@@ -69,7 +69,7 @@ Public Class GlobalTypeStateMachine
     ''' Defaults are no message box, an empty caption, buttons 0 (OK), the Information icon and not
     ''' sticky.
     ''' </summary>
-    Friend Sub SetCaptionBar(ByVal aTitle As String, ByVal type As System.Diagnostics.EventLogEntryType, Optional ByVal ShowMessageBox As Boolean = False, Optional ByVal aCaption As String = "", Optional ByVal aButtons As MessageBoxButtons = 0, Optional ByVal anIcon As System.Windows.Forms.MessageBoxIcon = System.Windows.Forms.MessageBoxIcon.Information, Optional ByVal Sticky As Boolean = False)
+    Friend Sub SetCaptionBar(ByVal aTitle As String, ByVal type As System.Diagnostics.EventLogEntryType, Optional ByVal ShowMessageBox As Boolean = False, Optional ByVal aCaption As String = "", Optional ByVal aButtons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal anIcon As System.Windows.Forms.MessageBoxIcon = System.Windows.Forms.MessageBoxIcon.Information, Optional ByVal Sticky As Boolean = False)
         RaiseEvent SetResponse(aTitle, type, ShowMessageBox, aCaption, aButtons, anIcon, Sticky)
     End Sub
     Public Event SetProgress(ByVal Record As Integer, ByVal aMessage As String, ByVal Total As Integer, ByRef Cancel As Boolean)
