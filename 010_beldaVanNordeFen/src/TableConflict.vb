@@ -259,7 +259,7 @@ Public Class TableConflict
                 NewTableName = InputBox("Enter the new table name - we will take care of renaming it to the correct name in the end.", "Manual Table Creation")
 
                 If NewTableName.Length = 0 Then
-                    Me.SetCaptionBar("Table can not be blank - exiting procedure", EventLogEntryType.Error, True, "Table Manager", 0, MessageBoxIcon.Error)
+                    Me.SetCaptionBar("Table can not be blank - exiting procedure", EventLogEntryType.Error, True, "Table Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     sbMain.Panels("Close").Enabled = True
                     sbMain.Panels("Alter").Enabled = True
                     Exit Sub
@@ -270,7 +270,7 @@ Public Class TableConflict
                 ' second, with no padding. The suffix length therefore varies from run to run.
                 NewTableName = Tablename & "_NEW" & Format(Now, "mdyyMs")
                 If Not Configuration.LoadATable(Tablename, NewTableName) Then
-                    Me.SetCaptionBar("Error creating temp table.", EventLogEntryType.Error, True, "Table Manager", 0, MessageBoxIcon.Error)
+                    Me.SetCaptionBar("Error creating temp table.", EventLogEntryType.Error, True, "Table Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     sbMain.Panels("Close").Enabled = True
                     sbMain.Panels("Alter").Enabled = True
                     Exit Sub
