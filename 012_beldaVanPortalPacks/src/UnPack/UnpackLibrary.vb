@@ -999,9 +999,8 @@ Public Class UnpackLibrary
                                     'make sure this is for the correct portal
                                     'rolecode + portalid is the unique
                                     myDV.RowFilter = "RoleCode='" & myDR("RoleCode") & "'"
-                                    Dim iInt As Integer = myDV.Count
                                     'replace parents with the parent child key combo from the config
-                                    Select Case iInt
+                                    Select Case myDV.Count
                                         Case 0
                                             'add role, regardless
                                             'the roleid is 0 for add, but that role ID has to be differentiated for the portal
@@ -1418,9 +1417,7 @@ Public Class UnpackLibrary
                 If Not myMDDV Is Nothing Then
                     myMDDV.RowFilter = "ConfigID=" & myConfig & " AND DesktopSrc='" & desktopsrc & "'"
 
-                    Dim t3 As Integer = myMDDV.Count
-
-                    Select Case t3
+                    Select Case myMDDV.Count
                         Case 0
                             Me.SendMsgInfo(Me, New PortalPackEventArgs("Module Definition not found for DesktopSrc:" & desktopsrc))
                         Case Else
@@ -1557,9 +1554,7 @@ Public Class UnpackLibrary
                                         If Not myTasks.HasAttribute("qpignore") And Not myTasks.HasAttribute("qpreplace") Then
                                             myDV.RowFilter = "taskGUID='" & myTasks.GetAttribute("taskguid") & "'"
 
-                                            Dim i3 As Integer = myDV.Count
-
-                                            If i3 > 0 AndAlso Not _Upgrade Then
+                                            If myDV.Count > 0 AndAlso Not _Upgrade Then
                                                 myTasks.SetAttribute("error", "Task already exists in system")
                                             End If
                                             myDV.RowFilter = ""
@@ -1592,9 +1587,7 @@ Public Class UnpackLibrary
                                         If Not myTasks.HasAttribute("qpignore") And Not myTasks.HasAttribute("qpreplace") Then
                                             myDV.RowFilter = "taskGUID='" & myTasks.GetAttribute("taskguid") & "'"
 
-                                            Dim i3 As Integer = myDV.Count
-
-                                            If i3 > 0 Then
+                                            If myDV.Count > 0 Then
                                                 myTasks.SetAttribute("error", "Top level task chain already exists in system")
                                             End If
                                             myDV.RowFilter = ""
