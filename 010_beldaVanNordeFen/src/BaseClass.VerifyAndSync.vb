@@ -485,8 +485,7 @@ Partial Public Class BaseClass
                     If IgnoreOthers Or (Not nonMasterTables.ContainsKey(aSR2("name")) And IgnoreOthers = False) Then
                         If aDV IsNot Nothing Then
                             aDV.RowFilter = "Name='" & Replace(CStr(aSR2("Name")), "'", "''") & "'"
-                            Dim Tempcount As Integer = aDV.Count
-                            If Tempcount = 0 Then
+                            If aDV.Count = 0 Then
                                 'add because not here
                                 objConfig.AddConfigTables(_ConfigID, CStr(aSR2("Name")), CStr(aSR2("Name")), 0, 0, -1, 1, "", True, "[PRIMARY]", 3)
                             End If
