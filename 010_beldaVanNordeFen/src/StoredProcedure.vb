@@ -80,8 +80,8 @@ Public Class StoredProcedure
         Try
             ' Only a bare word followed by whitespace or the end of text is matched, so dotted or
             ' bracketed names are not recorded.
-            Dim install1 As String = "INSERT INTO\s+(\w+(?:\s+|$))"
-            Dim install2 As String = "UPDATE\s+(\w+(?:\s+|$))"
+            Dim InsertPattern As String = "INSERT INTO\s+(\w+(?:\s+|$))"
+            Dim UpdatePattern As String = "UPDATE\s+(\w+(?:\s+|$))"
 
             ' This also hits the FROM of DELETE FROM, so tables deleted from are recorded too.
             Dim FromPattern As String = "FROM\s+(\w+(?:\s+|$))"
@@ -94,7 +94,7 @@ Public Class StoredProcedure
                 Return (False)
             End If
 
-            Dim r As Regex = New Regex(install1, RegexOptions.IgnoreCase)
+            Dim r As Regex = New Regex(InsertPattern, RegexOptions.IgnoreCase)
             Dim m As MatchCollection = r.Matches(_Text)
             For Each tMatch As Match In m
                 ' Group 0 repeats the whole match and is skipped by the comparison. The Length
@@ -107,7 +107,7 @@ Public Class StoredProcedure
                     Next
                 Next
             Next
-            r = New Regex(install2, RegexOptions.IgnoreCase)
+            r = New Regex(UpdatePattern, RegexOptions.IgnoreCase)
             m = r.Matches(_Text)
             For Each tMatch As Match In m
                 For Each g As Group In tMatch.Groups
