@@ -1808,87 +1808,87 @@ Namespace Transport
                         ' The names used here are the same names added to the bag in
                         ' CreatePropertyBag. A property added there must also be initialized here
                         ' and in the other bag methods.
-                        ToPropertyBag.Properties.Blubber("IDCalendarBar").InitializeValues(_IDCalendarBar)
-                        ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
-                        ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(_CreatedDate)
-                        ToPropertyBag.Properties.Blubber("iName").InitializeValues(_iName)
-                        ToPropertyBag.Properties.Blubber("Title").InitializeValues(_Title)
-                        ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(_PortalID)
-                        ToPropertyBag.Properties.Blubber("CalendarTypeID").InitializeValues(_CalendarTypeID)
-                        ToPropertyBag.Properties.Blubber("ShowTitle").InitializeValues(_ShowTitle)
-                        ToPropertyBag.Properties.Blubber("startDate").InitializeValues(_startDate)
-                        ToPropertyBag.Properties.Blubber("endDate").InitializeValues(_endDate)
-                        ToPropertyBag.Properties.Blubber("dayOfWeek").InitializeValues(_dayOfWeek)
-                        ToPropertyBag.Properties.Blubber("cGridLines").InitializeValues(_cGridLines)
-                        ToPropertyBag.Properties.Blubber("cVisibleDay").InitializeValues(_cVisibleDay)
-                        ToPropertyBag.Properties.Blubber("cNextPrev").InitializeValues(_cNextPrev)
-                        ToPropertyBag.Properties.Blubber("cTitle").InitializeValues(_cTitle)
-                        ToPropertyBag.Properties.Blubber("cPreset").InitializeValues(_cPreset)
-                        ToPropertyBag.Properties.Blubber("DisplayTitle").InitializeValues(_DisplayTitle)
-                        ToPropertyBag.Properties.Blubber("DisplayFooter").InitializeValues(_DisplayFooter)
-                        ToPropertyBag.Properties.Blubber("DisplayNextPrev").InitializeValues(_DisplayNextPrev)
-                        ToPropertyBag.Properties.Blubber("DisplayMonth").InitializeValues(_DisplayMonth)
-                        ToPropertyBag.Properties.Blubber("DisplayYear").InitializeValues(_DisplayYear)
-                        ToPropertyBag.Properties.Blubber("WeekendDayStyle").InitializeValues(_WeekendDayStyle)
-                        ToPropertyBag.Properties.Blubber("DayStyle").InitializeValues(_DayStyle)
-                        ToPropertyBag.Properties.Blubber("OtherMonthDayStyle").InitializeValues(_OtherMonthDayStyle)
-                        ToPropertyBag.Properties.Blubber("TitleStyle").InitializeValues(_TitleStyle)
-                        ToPropertyBag.Properties.Blubber("FooterStyle").InitializeValues(_FooterStyle)
-                        ToPropertyBag.Properties.Blubber("TodayDayStyle").InitializeValues(_TodayDayStyle)
-                        ToPropertyBag.Properties.Blubber("SelectedDayStyle").InitializeValues(_SelectedDayStyle)
-                        ToPropertyBag.Properties.Blubber("NextPrevStyle").InitializeValues(_NextPrevStyle)
-                        ToPropertyBag.Properties.Blubber("DayHeaderStyle").InitializeValues(_DayHeaderStyle)
-                        ToPropertyBag.Properties.Blubber("DropDownStyle").InitializeValues(_DropDownStyle)
-                        ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(_AppendVars)
-                        ToPropertyBag.Properties.Blubber("LinkURL").InitializeValues(_LinkURL)
-                        ToPropertyBag.Properties.Blubber("LinkInternal").InitializeValues(_LinkInternal)
-                        ToPropertyBag.Properties.Blubber("LinktabID").InitializeValues(_LinktabID)
-                        ToPropertyBag.Properties.Blubber("LinkElementsID").InitializeValues(_LinkElementsID)
-                        ToPropertyBag.Properties.Blubber("LinkPortalID").InitializeValues(_LinkPortalID)
-                        ToPropertyBag.Properties.Blubber("Release").InitializeValues(_Release)
-                        ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
+                        ToPropertyBag.Properties.Item("IDCalendarBar").InitializeValues(_IDCalendarBar)
+                        ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
+                        ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(_CreatedDate)
+                        ToPropertyBag.Properties.Item("iName").InitializeValues(_iName)
+                        ToPropertyBag.Properties.Item("Title").InitializeValues(_Title)
+                        ToPropertyBag.Properties.Item("PortalID").InitializeValues(_PortalID)
+                        ToPropertyBag.Properties.Item("CalendarTypeID").InitializeValues(_CalendarTypeID)
+                        ToPropertyBag.Properties.Item("ShowTitle").InitializeValues(_ShowTitle)
+                        ToPropertyBag.Properties.Item("startDate").InitializeValues(_startDate)
+                        ToPropertyBag.Properties.Item("endDate").InitializeValues(_endDate)
+                        ToPropertyBag.Properties.Item("dayOfWeek").InitializeValues(_dayOfWeek)
+                        ToPropertyBag.Properties.Item("cGridLines").InitializeValues(_cGridLines)
+                        ToPropertyBag.Properties.Item("cVisibleDay").InitializeValues(_cVisibleDay)
+                        ToPropertyBag.Properties.Item("cNextPrev").InitializeValues(_cNextPrev)
+                        ToPropertyBag.Properties.Item("cTitle").InitializeValues(_cTitle)
+                        ToPropertyBag.Properties.Item("cPreset").InitializeValues(_cPreset)
+                        ToPropertyBag.Properties.Item("DisplayTitle").InitializeValues(_DisplayTitle)
+                        ToPropertyBag.Properties.Item("DisplayFooter").InitializeValues(_DisplayFooter)
+                        ToPropertyBag.Properties.Item("DisplayNextPrev").InitializeValues(_DisplayNextPrev)
+                        ToPropertyBag.Properties.Item("DisplayMonth").InitializeValues(_DisplayMonth)
+                        ToPropertyBag.Properties.Item("DisplayYear").InitializeValues(_DisplayYear)
+                        ToPropertyBag.Properties.Item("WeekendDayStyle").InitializeValues(_WeekendDayStyle)
+                        ToPropertyBag.Properties.Item("DayStyle").InitializeValues(_DayStyle)
+                        ToPropertyBag.Properties.Item("OtherMonthDayStyle").InitializeValues(_OtherMonthDayStyle)
+                        ToPropertyBag.Properties.Item("TitleStyle").InitializeValues(_TitleStyle)
+                        ToPropertyBag.Properties.Item("FooterStyle").InitializeValues(_FooterStyle)
+                        ToPropertyBag.Properties.Item("TodayDayStyle").InitializeValues(_TodayDayStyle)
+                        ToPropertyBag.Properties.Item("SelectedDayStyle").InitializeValues(_SelectedDayStyle)
+                        ToPropertyBag.Properties.Item("NextPrevStyle").InitializeValues(_NextPrevStyle)
+                        ToPropertyBag.Properties.Item("DayHeaderStyle").InitializeValues(_DayHeaderStyle)
+                        ToPropertyBag.Properties.Item("DropDownStyle").InitializeValues(_DropDownStyle)
+                        ToPropertyBag.Properties.Item("AppendVars").InitializeValues(_AppendVars)
+                        ToPropertyBag.Properties.Item("LinkURL").InitializeValues(_LinkURL)
+                        ToPropertyBag.Properties.Item("LinkInternal").InitializeValues(_LinkInternal)
+                        ToPropertyBag.Properties.Item("LinktabID").InitializeValues(_LinktabID)
+                        ToPropertyBag.Properties.Item("LinkElementsID").InitializeValues(_LinkElementsID)
+                        ToPropertyBag.Properties.Item("LinkPortalID").InitializeValues(_LinkPortalID)
+                        ToPropertyBag.Properties.Item("Release").InitializeValues(_Release)
+                        ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
                     Else
                         ' With an object passed, the values come from that object's getters, and
                         ' this object only supplies the property definitions.
-                        ToPropertyBag.Properties.Blubber("IDCalendarBar").InitializeValues(objCalendarBar.IDCalendarBar)
-                        ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(objCalendarBar.CreatedByUsersID)
-                        ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(objCalendarBar.CreatedDate)
-                        ToPropertyBag.Properties.Blubber("iName").InitializeValues(objCalendarBar.iName)
-                        ToPropertyBag.Properties.Blubber("Title").InitializeValues(objCalendarBar.Title)
-                        ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(objCalendarBar.PortalID)
-                        ToPropertyBag.Properties.Blubber("CalendarTypeID").InitializeValues(objCalendarBar.CalendarTypeID)
-                        ToPropertyBag.Properties.Blubber("ShowTitle").InitializeValues(objCalendarBar.ShowTitle)
-                        ToPropertyBag.Properties.Blubber("startDate").InitializeValues(objCalendarBar.startDate)
-                        ToPropertyBag.Properties.Blubber("endDate").InitializeValues(objCalendarBar.endDate)
-                        ToPropertyBag.Properties.Blubber("dayOfWeek").InitializeValues(objCalendarBar.dayOfWeek)
-                        ToPropertyBag.Properties.Blubber("cGridLines").InitializeValues(objCalendarBar.cGridLines)
-                        ToPropertyBag.Properties.Blubber("cVisibleDay").InitializeValues(objCalendarBar.cVisibleDay)
-                        ToPropertyBag.Properties.Blubber("cNextPrev").InitializeValues(objCalendarBar.cNextPrev)
-                        ToPropertyBag.Properties.Blubber("cTitle").InitializeValues(objCalendarBar.cTitle)
-                        ToPropertyBag.Properties.Blubber("cPreset").InitializeValues(objCalendarBar.cPreset)
-                        ToPropertyBag.Properties.Blubber("DisplayTitle").InitializeValues(objCalendarBar.DisplayTitle)
-                        ToPropertyBag.Properties.Blubber("DisplayFooter").InitializeValues(objCalendarBar.DisplayFooter)
-                        ToPropertyBag.Properties.Blubber("DisplayNextPrev").InitializeValues(objCalendarBar.DisplayNextPrev)
-                        ToPropertyBag.Properties.Blubber("DisplayMonth").InitializeValues(objCalendarBar.DisplayMonth)
-                        ToPropertyBag.Properties.Blubber("DisplayYear").InitializeValues(objCalendarBar.DisplayYear)
-                        ToPropertyBag.Properties.Blubber("WeekendDayStyle").InitializeValues(objCalendarBar.WeekendDayStyle)
-                        ToPropertyBag.Properties.Blubber("DayStyle").InitializeValues(objCalendarBar.DayStyle)
-                        ToPropertyBag.Properties.Blubber("OtherMonthDayStyle").InitializeValues(objCalendarBar.OtherMonthDayStyle)
-                        ToPropertyBag.Properties.Blubber("TitleStyle").InitializeValues(objCalendarBar.TitleStyle)
-                        ToPropertyBag.Properties.Blubber("FooterStyle").InitializeValues(objCalendarBar.FooterStyle)
-                        ToPropertyBag.Properties.Blubber("TodayDayStyle").InitializeValues(objCalendarBar.TodayDayStyle)
-                        ToPropertyBag.Properties.Blubber("SelectedDayStyle").InitializeValues(objCalendarBar.SelectedDayStyle)
-                        ToPropertyBag.Properties.Blubber("NextPrevStyle").InitializeValues(objCalendarBar.NextPrevStyle)
-                        ToPropertyBag.Properties.Blubber("DayHeaderStyle").InitializeValues(objCalendarBar.DayHeaderStyle)
-                        ToPropertyBag.Properties.Blubber("DropDownStyle").InitializeValues(objCalendarBar.DropDownStyle)
-                        ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(objCalendarBar.AppendVars)
-                        ToPropertyBag.Properties.Blubber("LinkURL").InitializeValues(objCalendarBar.LinkURL)
-                        ToPropertyBag.Properties.Blubber("LinkInternal").InitializeValues(objCalendarBar.LinkInternal)
-                        ToPropertyBag.Properties.Blubber("LinktabID").InitializeValues(objCalendarBar.LinktabID)
-                        ToPropertyBag.Properties.Blubber("LinkElementsID").InitializeValues(objCalendarBar.LinkElementsID)
-                        ToPropertyBag.Properties.Blubber("LinkPortalID").InitializeValues(objCalendarBar.LinkPortalID)
-                        ToPropertyBag.Properties.Blubber("Release").InitializeValues(objCalendarBar.Release)
-                        ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(objCalendarBar.LastUpdated)
+                        ToPropertyBag.Properties.Item("IDCalendarBar").InitializeValues(objCalendarBar.IDCalendarBar)
+                        ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(objCalendarBar.CreatedByUsersID)
+                        ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(objCalendarBar.CreatedDate)
+                        ToPropertyBag.Properties.Item("iName").InitializeValues(objCalendarBar.iName)
+                        ToPropertyBag.Properties.Item("Title").InitializeValues(objCalendarBar.Title)
+                        ToPropertyBag.Properties.Item("PortalID").InitializeValues(objCalendarBar.PortalID)
+                        ToPropertyBag.Properties.Item("CalendarTypeID").InitializeValues(objCalendarBar.CalendarTypeID)
+                        ToPropertyBag.Properties.Item("ShowTitle").InitializeValues(objCalendarBar.ShowTitle)
+                        ToPropertyBag.Properties.Item("startDate").InitializeValues(objCalendarBar.startDate)
+                        ToPropertyBag.Properties.Item("endDate").InitializeValues(objCalendarBar.endDate)
+                        ToPropertyBag.Properties.Item("dayOfWeek").InitializeValues(objCalendarBar.dayOfWeek)
+                        ToPropertyBag.Properties.Item("cGridLines").InitializeValues(objCalendarBar.cGridLines)
+                        ToPropertyBag.Properties.Item("cVisibleDay").InitializeValues(objCalendarBar.cVisibleDay)
+                        ToPropertyBag.Properties.Item("cNextPrev").InitializeValues(objCalendarBar.cNextPrev)
+                        ToPropertyBag.Properties.Item("cTitle").InitializeValues(objCalendarBar.cTitle)
+                        ToPropertyBag.Properties.Item("cPreset").InitializeValues(objCalendarBar.cPreset)
+                        ToPropertyBag.Properties.Item("DisplayTitle").InitializeValues(objCalendarBar.DisplayTitle)
+                        ToPropertyBag.Properties.Item("DisplayFooter").InitializeValues(objCalendarBar.DisplayFooter)
+                        ToPropertyBag.Properties.Item("DisplayNextPrev").InitializeValues(objCalendarBar.DisplayNextPrev)
+                        ToPropertyBag.Properties.Item("DisplayMonth").InitializeValues(objCalendarBar.DisplayMonth)
+                        ToPropertyBag.Properties.Item("DisplayYear").InitializeValues(objCalendarBar.DisplayYear)
+                        ToPropertyBag.Properties.Item("WeekendDayStyle").InitializeValues(objCalendarBar.WeekendDayStyle)
+                        ToPropertyBag.Properties.Item("DayStyle").InitializeValues(objCalendarBar.DayStyle)
+                        ToPropertyBag.Properties.Item("OtherMonthDayStyle").InitializeValues(objCalendarBar.OtherMonthDayStyle)
+                        ToPropertyBag.Properties.Item("TitleStyle").InitializeValues(objCalendarBar.TitleStyle)
+                        ToPropertyBag.Properties.Item("FooterStyle").InitializeValues(objCalendarBar.FooterStyle)
+                        ToPropertyBag.Properties.Item("TodayDayStyle").InitializeValues(objCalendarBar.TodayDayStyle)
+                        ToPropertyBag.Properties.Item("SelectedDayStyle").InitializeValues(objCalendarBar.SelectedDayStyle)
+                        ToPropertyBag.Properties.Item("NextPrevStyle").InitializeValues(objCalendarBar.NextPrevStyle)
+                        ToPropertyBag.Properties.Item("DayHeaderStyle").InitializeValues(objCalendarBar.DayHeaderStyle)
+                        ToPropertyBag.Properties.Item("DropDownStyle").InitializeValues(objCalendarBar.DropDownStyle)
+                        ToPropertyBag.Properties.Item("AppendVars").InitializeValues(objCalendarBar.AppendVars)
+                        ToPropertyBag.Properties.Item("LinkURL").InitializeValues(objCalendarBar.LinkURL)
+                        ToPropertyBag.Properties.Item("LinkInternal").InitializeValues(objCalendarBar.LinkInternal)
+                        ToPropertyBag.Properties.Item("LinktabID").InitializeValues(objCalendarBar.LinktabID)
+                        ToPropertyBag.Properties.Item("LinkElementsID").InitializeValues(objCalendarBar.LinkElementsID)
+                        ToPropertyBag.Properties.Item("LinkPortalID").InitializeValues(objCalendarBar.LinkPortalID)
+                        ToPropertyBag.Properties.Item("Release").InitializeValues(objCalendarBar.Release)
+                        ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(objCalendarBar.LastUpdated)
 
                     End If
                 End If
@@ -1929,45 +1929,45 @@ Namespace Transport
                         drv = dv.Item(RowIndex)
                         ' The cells are passed through unconverted, so a DBNull cell reaches the
                         ' bag as DBNull, unlike FromDataSet, which throws on it.
-                        ToPropertyBag.Properties.Blubber("IDCalendarBar").InitializeValues(drv("IDCalendarBar"))
-                        ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(drv("CreatedByUsersID"))
-                        ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(drv("CreatedDate"))
-                        ToPropertyBag.Properties.Blubber("iName").InitializeValues(drv("iName"))
-                        ToPropertyBag.Properties.Blubber("Title").InitializeValues(drv("Title"))
-                        ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(drv("PortalID"))
-                        ToPropertyBag.Properties.Blubber("CalendarTypeID").InitializeValues(drv("CalendarTypeID"))
-                        ToPropertyBag.Properties.Blubber("ShowTitle").InitializeValues(drv("ShowTitle"))
-                        ToPropertyBag.Properties.Blubber("startDate").InitializeValues(drv("startDate"))
-                        ToPropertyBag.Properties.Blubber("endDate").InitializeValues(drv("endDate"))
-                        ToPropertyBag.Properties.Blubber("dayOfWeek").InitializeValues(drv("dayOfWeek"))
-                        ToPropertyBag.Properties.Blubber("cGridLines").InitializeValues(drv("cGridLines"))
-                        ToPropertyBag.Properties.Blubber("cVisibleDay").InitializeValues(drv("cVisibleDay"))
-                        ToPropertyBag.Properties.Blubber("cNextPrev").InitializeValues(drv("cNextPrev"))
-                        ToPropertyBag.Properties.Blubber("cTitle").InitializeValues(drv("cTitle"))
-                        ToPropertyBag.Properties.Blubber("cPreset").InitializeValues(drv("cPreset"))
-                        ToPropertyBag.Properties.Blubber("DisplayTitle").InitializeValues(drv("DisplayTitle"))
-                        ToPropertyBag.Properties.Blubber("DisplayFooter").InitializeValues(drv("DisplayFooter"))
-                        ToPropertyBag.Properties.Blubber("DisplayNextPrev").InitializeValues(drv("DisplayNextPrev"))
-                        ToPropertyBag.Properties.Blubber("DisplayMonth").InitializeValues(drv("DisplayMonth"))
-                        ToPropertyBag.Properties.Blubber("DisplayYear").InitializeValues(drv("DisplayYear"))
-                        ToPropertyBag.Properties.Blubber("WeekendDayStyle").InitializeValues(drv("WeekendDayStyle"))
-                        ToPropertyBag.Properties.Blubber("DayStyle").InitializeValues(drv("DayStyle"))
-                        ToPropertyBag.Properties.Blubber("OtherMonthDayStyle").InitializeValues(drv("OtherMonthDayStyle"))
-                        ToPropertyBag.Properties.Blubber("TitleStyle").InitializeValues(drv("TitleStyle"))
-                        ToPropertyBag.Properties.Blubber("FooterStyle").InitializeValues(drv("FooterStyle"))
-                        ToPropertyBag.Properties.Blubber("TodayDayStyle").InitializeValues(drv("TodayDayStyle"))
-                        ToPropertyBag.Properties.Blubber("SelectedDayStyle").InitializeValues(drv("SelectedDayStyle"))
-                        ToPropertyBag.Properties.Blubber("NextPrevStyle").InitializeValues(drv("NextPrevStyle"))
-                        ToPropertyBag.Properties.Blubber("DayHeaderStyle").InitializeValues(drv("DayHeaderStyle"))
-                        ToPropertyBag.Properties.Blubber("DropDownStyle").InitializeValues(drv("DropDownStyle"))
-                        ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(drv("AppendVars"))
-                        ToPropertyBag.Properties.Blubber("LinkURL").InitializeValues(drv("LinkURL"))
-                        ToPropertyBag.Properties.Blubber("LinkInternal").InitializeValues(drv("LinkInternal"))
-                        ToPropertyBag.Properties.Blubber("LinktabID").InitializeValues(drv("LinktabID"))
-                        ToPropertyBag.Properties.Blubber("LinkElementsID").InitializeValues(drv("LinkElementsID"))
-                        ToPropertyBag.Properties.Blubber("LinkPortalID").InitializeValues(drv("LinkPortalID"))
-                        ToPropertyBag.Properties.Blubber("Release").InitializeValues(drv("Release"))
-                        ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(drv("LastUpdated"))
+                        ToPropertyBag.Properties.Item("IDCalendarBar").InitializeValues(drv("IDCalendarBar"))
+                        ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(drv("CreatedByUsersID"))
+                        ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(drv("CreatedDate"))
+                        ToPropertyBag.Properties.Item("iName").InitializeValues(drv("iName"))
+                        ToPropertyBag.Properties.Item("Title").InitializeValues(drv("Title"))
+                        ToPropertyBag.Properties.Item("PortalID").InitializeValues(drv("PortalID"))
+                        ToPropertyBag.Properties.Item("CalendarTypeID").InitializeValues(drv("CalendarTypeID"))
+                        ToPropertyBag.Properties.Item("ShowTitle").InitializeValues(drv("ShowTitle"))
+                        ToPropertyBag.Properties.Item("startDate").InitializeValues(drv("startDate"))
+                        ToPropertyBag.Properties.Item("endDate").InitializeValues(drv("endDate"))
+                        ToPropertyBag.Properties.Item("dayOfWeek").InitializeValues(drv("dayOfWeek"))
+                        ToPropertyBag.Properties.Item("cGridLines").InitializeValues(drv("cGridLines"))
+                        ToPropertyBag.Properties.Item("cVisibleDay").InitializeValues(drv("cVisibleDay"))
+                        ToPropertyBag.Properties.Item("cNextPrev").InitializeValues(drv("cNextPrev"))
+                        ToPropertyBag.Properties.Item("cTitle").InitializeValues(drv("cTitle"))
+                        ToPropertyBag.Properties.Item("cPreset").InitializeValues(drv("cPreset"))
+                        ToPropertyBag.Properties.Item("DisplayTitle").InitializeValues(drv("DisplayTitle"))
+                        ToPropertyBag.Properties.Item("DisplayFooter").InitializeValues(drv("DisplayFooter"))
+                        ToPropertyBag.Properties.Item("DisplayNextPrev").InitializeValues(drv("DisplayNextPrev"))
+                        ToPropertyBag.Properties.Item("DisplayMonth").InitializeValues(drv("DisplayMonth"))
+                        ToPropertyBag.Properties.Item("DisplayYear").InitializeValues(drv("DisplayYear"))
+                        ToPropertyBag.Properties.Item("WeekendDayStyle").InitializeValues(drv("WeekendDayStyle"))
+                        ToPropertyBag.Properties.Item("DayStyle").InitializeValues(drv("DayStyle"))
+                        ToPropertyBag.Properties.Item("OtherMonthDayStyle").InitializeValues(drv("OtherMonthDayStyle"))
+                        ToPropertyBag.Properties.Item("TitleStyle").InitializeValues(drv("TitleStyle"))
+                        ToPropertyBag.Properties.Item("FooterStyle").InitializeValues(drv("FooterStyle"))
+                        ToPropertyBag.Properties.Item("TodayDayStyle").InitializeValues(drv("TodayDayStyle"))
+                        ToPropertyBag.Properties.Item("SelectedDayStyle").InitializeValues(drv("SelectedDayStyle"))
+                        ToPropertyBag.Properties.Item("NextPrevStyle").InitializeValues(drv("NextPrevStyle"))
+                        ToPropertyBag.Properties.Item("DayHeaderStyle").InitializeValues(drv("DayHeaderStyle"))
+                        ToPropertyBag.Properties.Item("DropDownStyle").InitializeValues(drv("DropDownStyle"))
+                        ToPropertyBag.Properties.Item("AppendVars").InitializeValues(drv("AppendVars"))
+                        ToPropertyBag.Properties.Item("LinkURL").InitializeValues(drv("LinkURL"))
+                        ToPropertyBag.Properties.Item("LinkInternal").InitializeValues(drv("LinkInternal"))
+                        ToPropertyBag.Properties.Item("LinktabID").InitializeValues(drv("LinktabID"))
+                        ToPropertyBag.Properties.Item("LinkElementsID").InitializeValues(drv("LinkElementsID"))
+                        ToPropertyBag.Properties.Item("LinkPortalID").InitializeValues(drv("LinkPortalID"))
+                        ToPropertyBag.Properties.Item("Release").InitializeValues(drv("Release"))
+                        ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(drv("LastUpdated"))
                     End If
                 End If
             Catch ex As Exception
@@ -2004,45 +2004,45 @@ Namespace Transport
                     Dim dv As New DataView(dsCalendarBar.Tables(TableIndex))
                     If dv.Count > RowIndex Then
                         drv = dv.Item(RowIndex)
-                        ToPreviewBag.Properties.Blubber("IDCalendarBar").InitializeValues(drv("IDCalendarBar"))
-                        ToPreviewBag.Properties.Blubber("CreatedByUsersID").InitializeValues(drv("CreatedByUsersID"))
-                        ToPreviewBag.Properties.Blubber("CreatedDate").InitializeValues(drv("CreatedDate"))
-                        ToPreviewBag.Properties.Blubber("iName").InitializeValues(drv("iName"))
-                        ToPreviewBag.Properties.Blubber("Title").InitializeValues(drv("Title"))
-                        ToPreviewBag.Properties.Blubber("PortalID").InitializeValues(drv("PortalID"))
-                        ToPreviewBag.Properties.Blubber("CalendarTypeID").InitializeValues(drv("CalendarTypeID"))
-                        ToPreviewBag.Properties.Blubber("ShowTitle").InitializeValues(drv("ShowTitle"))
-                        ToPreviewBag.Properties.Blubber("startDate").InitializeValues(drv("startDate"))
-                        ToPreviewBag.Properties.Blubber("endDate").InitializeValues(drv("endDate"))
-                        ToPreviewBag.Properties.Blubber("dayOfWeek").InitializeValues(drv("dayOfWeek"))
-                        ToPreviewBag.Properties.Blubber("cGridLines").InitializeValues(drv("cGridLines"))
-                        ToPreviewBag.Properties.Blubber("cVisibleDay").InitializeValues(drv("cVisibleDay"))
-                        ToPreviewBag.Properties.Blubber("cNextPrev").InitializeValues(drv("cNextPrev"))
-                        ToPreviewBag.Properties.Blubber("cTitle").InitializeValues(drv("cTitle"))
-                        ToPreviewBag.Properties.Blubber("cPreset").InitializeValues(drv("cPreset"))
-                        ToPreviewBag.Properties.Blubber("DisplayTitle").InitializeValues(drv("DisplayTitle"))
-                        ToPreviewBag.Properties.Blubber("DisplayFooter").InitializeValues(drv("DisplayFooter"))
-                        ToPreviewBag.Properties.Blubber("DisplayNextPrev").InitializeValues(drv("DisplayNextPrev"))
-                        ToPreviewBag.Properties.Blubber("DisplayMonth").InitializeValues(drv("DisplayMonth"))
-                        ToPreviewBag.Properties.Blubber("DisplayYear").InitializeValues(drv("DisplayYear"))
-                        ToPreviewBag.Properties.Blubber("WeekendDayStyle").InitializeValues(drv("WeekendDayStyle"))
-                        ToPreviewBag.Properties.Blubber("DayStyle").InitializeValues(drv("DayStyle"))
-                        ToPreviewBag.Properties.Blubber("OtherMonthDayStyle").InitializeValues(drv("OtherMonthDayStyle"))
-                        ToPreviewBag.Properties.Blubber("TitleStyle").InitializeValues(drv("TitleStyle"))
-                        ToPreviewBag.Properties.Blubber("FooterStyle").InitializeValues(drv("FooterStyle"))
-                        ToPreviewBag.Properties.Blubber("TodayDayStyle").InitializeValues(drv("TodayDayStyle"))
-                        ToPreviewBag.Properties.Blubber("SelectedDayStyle").InitializeValues(drv("SelectedDayStyle"))
-                        ToPreviewBag.Properties.Blubber("NextPrevStyle").InitializeValues(drv("NextPrevStyle"))
-                        ToPreviewBag.Properties.Blubber("DayHeaderStyle").InitializeValues(drv("DayHeaderStyle"))
-                        ToPreviewBag.Properties.Blubber("DropDownStyle").InitializeValues(drv("DropDownStyle"))
-                        ToPreviewBag.Properties.Blubber("AppendVars").InitializeValues(drv("AppendVars"))
-                        ToPreviewBag.Properties.Blubber("LinkURL").InitializeValues(drv("LinkURL"))
-                        ToPreviewBag.Properties.Blubber("LinkInternal").InitializeValues(drv("LinkInternal"))
-                        ToPreviewBag.Properties.Blubber("LinktabID").InitializeValues(drv("LinktabID"))
-                        ToPreviewBag.Properties.Blubber("LinkElementsID").InitializeValues(drv("LinkElementsID"))
-                        ToPreviewBag.Properties.Blubber("LinkPortalID").InitializeValues(drv("LinkPortalID"))
-                        ToPreviewBag.Properties.Blubber("Release").InitializeValues(drv("Release"))
-                        ToPreviewBag.Properties.Blubber("LastUpdated").InitializeValues(drv("LastUpdated"))
+                        ToPreviewBag.Properties.Item("IDCalendarBar").InitializeValues(drv("IDCalendarBar"))
+                        ToPreviewBag.Properties.Item("CreatedByUsersID").InitializeValues(drv("CreatedByUsersID"))
+                        ToPreviewBag.Properties.Item("CreatedDate").InitializeValues(drv("CreatedDate"))
+                        ToPreviewBag.Properties.Item("iName").InitializeValues(drv("iName"))
+                        ToPreviewBag.Properties.Item("Title").InitializeValues(drv("Title"))
+                        ToPreviewBag.Properties.Item("PortalID").InitializeValues(drv("PortalID"))
+                        ToPreviewBag.Properties.Item("CalendarTypeID").InitializeValues(drv("CalendarTypeID"))
+                        ToPreviewBag.Properties.Item("ShowTitle").InitializeValues(drv("ShowTitle"))
+                        ToPreviewBag.Properties.Item("startDate").InitializeValues(drv("startDate"))
+                        ToPreviewBag.Properties.Item("endDate").InitializeValues(drv("endDate"))
+                        ToPreviewBag.Properties.Item("dayOfWeek").InitializeValues(drv("dayOfWeek"))
+                        ToPreviewBag.Properties.Item("cGridLines").InitializeValues(drv("cGridLines"))
+                        ToPreviewBag.Properties.Item("cVisibleDay").InitializeValues(drv("cVisibleDay"))
+                        ToPreviewBag.Properties.Item("cNextPrev").InitializeValues(drv("cNextPrev"))
+                        ToPreviewBag.Properties.Item("cTitle").InitializeValues(drv("cTitle"))
+                        ToPreviewBag.Properties.Item("cPreset").InitializeValues(drv("cPreset"))
+                        ToPreviewBag.Properties.Item("DisplayTitle").InitializeValues(drv("DisplayTitle"))
+                        ToPreviewBag.Properties.Item("DisplayFooter").InitializeValues(drv("DisplayFooter"))
+                        ToPreviewBag.Properties.Item("DisplayNextPrev").InitializeValues(drv("DisplayNextPrev"))
+                        ToPreviewBag.Properties.Item("DisplayMonth").InitializeValues(drv("DisplayMonth"))
+                        ToPreviewBag.Properties.Item("DisplayYear").InitializeValues(drv("DisplayYear"))
+                        ToPreviewBag.Properties.Item("WeekendDayStyle").InitializeValues(drv("WeekendDayStyle"))
+                        ToPreviewBag.Properties.Item("DayStyle").InitializeValues(drv("DayStyle"))
+                        ToPreviewBag.Properties.Item("OtherMonthDayStyle").InitializeValues(drv("OtherMonthDayStyle"))
+                        ToPreviewBag.Properties.Item("TitleStyle").InitializeValues(drv("TitleStyle"))
+                        ToPreviewBag.Properties.Item("FooterStyle").InitializeValues(drv("FooterStyle"))
+                        ToPreviewBag.Properties.Item("TodayDayStyle").InitializeValues(drv("TodayDayStyle"))
+                        ToPreviewBag.Properties.Item("SelectedDayStyle").InitializeValues(drv("SelectedDayStyle"))
+                        ToPreviewBag.Properties.Item("NextPrevStyle").InitializeValues(drv("NextPrevStyle"))
+                        ToPreviewBag.Properties.Item("DayHeaderStyle").InitializeValues(drv("DayHeaderStyle"))
+                        ToPreviewBag.Properties.Item("DropDownStyle").InitializeValues(drv("DropDownStyle"))
+                        ToPreviewBag.Properties.Item("AppendVars").InitializeValues(drv("AppendVars"))
+                        ToPreviewBag.Properties.Item("LinkURL").InitializeValues(drv("LinkURL"))
+                        ToPreviewBag.Properties.Item("LinkInternal").InitializeValues(drv("LinkInternal"))
+                        ToPreviewBag.Properties.Item("LinktabID").InitializeValues(drv("LinktabID"))
+                        ToPreviewBag.Properties.Item("LinkElementsID").InitializeValues(drv("LinkElementsID"))
+                        ToPreviewBag.Properties.Item("LinkPortalID").InitializeValues(drv("LinkPortalID"))
+                        ToPreviewBag.Properties.Item("Release").InitializeValues(drv("Release"))
+                        ToPreviewBag.Properties.Item("LastUpdated").InitializeValues(drv("LastUpdated"))
                     End If
                 End If
             Catch ex As Exception
@@ -2079,45 +2079,45 @@ Namespace Transport
                     ' If a preview bag cannot be built the method returns Nothing, not an empty
                     ' table. Callers that loop over the result must allow for both.
                     If CreatePreviewBag(aProp, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-                    aProp.Properties.Blubber("IDCalendarBar").InitializeValues(drv("IDCalendarBar"))
-                    aProp.Properties.Blubber("CreatedByUsersID").InitializeValues(drv("CreatedByUsersID"))
-                    aProp.Properties.Blubber("CreatedDate").InitializeValues(drv("CreatedDate"))
-                    aProp.Properties.Blubber("iName").InitializeValues(drv("iName"))
-                    aProp.Properties.Blubber("Title").InitializeValues(drv("Title"))
-                    aProp.Properties.Blubber("PortalID").InitializeValues(drv("PortalID"))
-                    aProp.Properties.Blubber("CalendarTypeID").InitializeValues(drv("CalendarTypeID"))
-                    aProp.Properties.Blubber("ShowTitle").InitializeValues(drv("ShowTitle"))
-                    aProp.Properties.Blubber("startDate").InitializeValues(drv("startDate"))
-                    aProp.Properties.Blubber("endDate").InitializeValues(drv("endDate"))
-                    aProp.Properties.Blubber("dayOfWeek").InitializeValues(drv("dayOfWeek"))
-                    aProp.Properties.Blubber("cGridLines").InitializeValues(drv("cGridLines"))
-                    aProp.Properties.Blubber("cVisibleDay").InitializeValues(drv("cVisibleDay"))
-                    aProp.Properties.Blubber("cNextPrev").InitializeValues(drv("cNextPrev"))
-                    aProp.Properties.Blubber("cTitle").InitializeValues(drv("cTitle"))
-                    aProp.Properties.Blubber("cPreset").InitializeValues(drv("cPreset"))
-                    aProp.Properties.Blubber("DisplayTitle").InitializeValues(drv("DisplayTitle"))
-                    aProp.Properties.Blubber("DisplayFooter").InitializeValues(drv("DisplayFooter"))
-                    aProp.Properties.Blubber("DisplayNextPrev").InitializeValues(drv("DisplayNextPrev"))
-                    aProp.Properties.Blubber("DisplayMonth").InitializeValues(drv("DisplayMonth"))
-                    aProp.Properties.Blubber("DisplayYear").InitializeValues(drv("DisplayYear"))
-                    aProp.Properties.Blubber("WeekendDayStyle").InitializeValues(drv("WeekendDayStyle"))
-                    aProp.Properties.Blubber("DayStyle").InitializeValues(drv("DayStyle"))
-                    aProp.Properties.Blubber("OtherMonthDayStyle").InitializeValues(drv("OtherMonthDayStyle"))
-                    aProp.Properties.Blubber("TitleStyle").InitializeValues(drv("TitleStyle"))
-                    aProp.Properties.Blubber("FooterStyle").InitializeValues(drv("FooterStyle"))
-                    aProp.Properties.Blubber("TodayDayStyle").InitializeValues(drv("TodayDayStyle"))
-                    aProp.Properties.Blubber("SelectedDayStyle").InitializeValues(drv("SelectedDayStyle"))
-                    aProp.Properties.Blubber("NextPrevStyle").InitializeValues(drv("NextPrevStyle"))
-                    aProp.Properties.Blubber("DayHeaderStyle").InitializeValues(drv("DayHeaderStyle"))
-                    aProp.Properties.Blubber("DropDownStyle").InitializeValues(drv("DropDownStyle"))
-                    aProp.Properties.Blubber("AppendVars").InitializeValues(drv("AppendVars"))
-                    aProp.Properties.Blubber("LinkURL").InitializeValues(drv("LinkURL"))
-                    aProp.Properties.Blubber("LinkInternal").InitializeValues(drv("LinkInternal"))
-                    aProp.Properties.Blubber("LinktabID").InitializeValues(drv("LinktabID"))
-                    aProp.Properties.Blubber("LinkElementsID").InitializeValues(drv("LinkElementsID"))
-                    aProp.Properties.Blubber("LinkPortalID").InitializeValues(drv("LinkPortalID"))
-                    aProp.Properties.Blubber("Release").InitializeValues(drv("Release"))
-                    aProp.Properties.Blubber("LastUpdated").InitializeValues(drv("LastUpdated"))
+                    aProp.Properties.Item("IDCalendarBar").InitializeValues(drv("IDCalendarBar"))
+                    aProp.Properties.Item("CreatedByUsersID").InitializeValues(drv("CreatedByUsersID"))
+                    aProp.Properties.Item("CreatedDate").InitializeValues(drv("CreatedDate"))
+                    aProp.Properties.Item("iName").InitializeValues(drv("iName"))
+                    aProp.Properties.Item("Title").InitializeValues(drv("Title"))
+                    aProp.Properties.Item("PortalID").InitializeValues(drv("PortalID"))
+                    aProp.Properties.Item("CalendarTypeID").InitializeValues(drv("CalendarTypeID"))
+                    aProp.Properties.Item("ShowTitle").InitializeValues(drv("ShowTitle"))
+                    aProp.Properties.Item("startDate").InitializeValues(drv("startDate"))
+                    aProp.Properties.Item("endDate").InitializeValues(drv("endDate"))
+                    aProp.Properties.Item("dayOfWeek").InitializeValues(drv("dayOfWeek"))
+                    aProp.Properties.Item("cGridLines").InitializeValues(drv("cGridLines"))
+                    aProp.Properties.Item("cVisibleDay").InitializeValues(drv("cVisibleDay"))
+                    aProp.Properties.Item("cNextPrev").InitializeValues(drv("cNextPrev"))
+                    aProp.Properties.Item("cTitle").InitializeValues(drv("cTitle"))
+                    aProp.Properties.Item("cPreset").InitializeValues(drv("cPreset"))
+                    aProp.Properties.Item("DisplayTitle").InitializeValues(drv("DisplayTitle"))
+                    aProp.Properties.Item("DisplayFooter").InitializeValues(drv("DisplayFooter"))
+                    aProp.Properties.Item("DisplayNextPrev").InitializeValues(drv("DisplayNextPrev"))
+                    aProp.Properties.Item("DisplayMonth").InitializeValues(drv("DisplayMonth"))
+                    aProp.Properties.Item("DisplayYear").InitializeValues(drv("DisplayYear"))
+                    aProp.Properties.Item("WeekendDayStyle").InitializeValues(drv("WeekendDayStyle"))
+                    aProp.Properties.Item("DayStyle").InitializeValues(drv("DayStyle"))
+                    aProp.Properties.Item("OtherMonthDayStyle").InitializeValues(drv("OtherMonthDayStyle"))
+                    aProp.Properties.Item("TitleStyle").InitializeValues(drv("TitleStyle"))
+                    aProp.Properties.Item("FooterStyle").InitializeValues(drv("FooterStyle"))
+                    aProp.Properties.Item("TodayDayStyle").InitializeValues(drv("TodayDayStyle"))
+                    aProp.Properties.Item("SelectedDayStyle").InitializeValues(drv("SelectedDayStyle"))
+                    aProp.Properties.Item("NextPrevStyle").InitializeValues(drv("NextPrevStyle"))
+                    aProp.Properties.Item("DayHeaderStyle").InitializeValues(drv("DayHeaderStyle"))
+                    aProp.Properties.Item("DropDownStyle").InitializeValues(drv("DropDownStyle"))
+                    aProp.Properties.Item("AppendVars").InitializeValues(drv("AppendVars"))
+                    aProp.Properties.Item("LinkURL").InitializeValues(drv("LinkURL"))
+                    aProp.Properties.Item("LinkInternal").InitializeValues(drv("LinkInternal"))
+                    aProp.Properties.Item("LinktabID").InitializeValues(drv("LinktabID"))
+                    aProp.Properties.Item("LinkElementsID").InitializeValues(drv("LinkElementsID"))
+                    aProp.Properties.Item("LinkPortalID").InitializeValues(drv("LinkPortalID"))
+                    aProp.Properties.Item("Release").InitializeValues(drv("Release"))
+                    aProp.Properties.Item("LastUpdated").InitializeValues(drv("LastUpdated"))
                     ' The label stored for each bag comes from aHash when aHash has an entry under
                     ' the row's ID as text, so ID 42 is looked up as "42". Otherwise the raw Title
                     ' cell is used, which can be DBNull.
@@ -2167,108 +2167,108 @@ Namespace Transport
                 ' PropertyChange is raised, the dirty flag is not set and Validate is not called.
                 If objCalendarBar Is Nothing Then
                     'fill this object
-                    _IDCalendarBar = pbCalendarBar.Properties.Blubber("IDCalendarBar").Value
+                    _IDCalendarBar = pbCalendarBar.Properties.Item("IDCalendarBar").Value
                     ' CreatedByUsersID, PortalID, CalendarTypeID and the three Link ids are read
                     ' through RawValue.ToInt32, and everything else through Value. The
                     ' reference-object branch below uses the same split, so a change to one branch
                     ' belongs in the other as well.
-                    _CreatedByUsersID = pbCalendarBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    _CreatedDate = pbCalendarBar.Properties.Blubber("CreatedDate").Value
-                    _iName = pbCalendarBar.Properties.Blubber("iName").Value
-                    _Title = pbCalendarBar.Properties.Blubber("Title").Value
-                    _PortalID = pbCalendarBar.Properties.Blubber("PortalID").RawValue.ToInt32
-                    _CalendarTypeID = pbCalendarBar.Properties.Blubber("CalendarTypeID").RawValue.ToInt32
+                    _CreatedByUsersID = pbCalendarBar.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    _CreatedDate = pbCalendarBar.Properties.Item("CreatedDate").Value
+                    _iName = pbCalendarBar.Properties.Item("iName").Value
+                    _Title = pbCalendarBar.Properties.Item("Title").Value
+                    _PortalID = pbCalendarBar.Properties.Item("PortalID").RawValue.ToInt32
+                    _CalendarTypeID = pbCalendarBar.Properties.Item("CalendarTypeID").RawValue.ToInt32
                     ' ShowTitle is an Integer field although DisplayTitle is a Boolean. Each keeps
                     ' its own type in the data set columns as well.
-                    _ShowTitle = pbCalendarBar.Properties.Blubber("ShowTitle").Value
-                    _startDate = pbCalendarBar.Properties.Blubber("startDate").Value
-                    _endDate = pbCalendarBar.Properties.Blubber("endDate").Value
+                    _ShowTitle = pbCalendarBar.Properties.Item("ShowTitle").Value
+                    _startDate = pbCalendarBar.Properties.Item("startDate").Value
+                    _endDate = pbCalendarBar.Properties.Item("endDate").Value
                     ' dayOfWeek and the c-prefixed integers are taken without any range check. Any
                     ' Integer the bag yields is stored.
-                    _dayOfWeek = pbCalendarBar.Properties.Blubber("dayOfWeek").Value
-                    _cGridLines = pbCalendarBar.Properties.Blubber("cGridLines").Value
-                    _cVisibleDay = pbCalendarBar.Properties.Blubber("cVisibleDay").Value
-                    _cNextPrev = pbCalendarBar.Properties.Blubber("cNextPrev").Value
-                    _cTitle = pbCalendarBar.Properties.Blubber("cTitle").Value
-                    _cPreset = pbCalendarBar.Properties.Blubber("cPreset").Value
-                    _DisplayTitle = pbCalendarBar.Properties.Blubber("DisplayTitle").Value
-                    _DisplayFooter = pbCalendarBar.Properties.Blubber("DisplayFooter").Value
-                    _DisplayNextPrev = pbCalendarBar.Properties.Blubber("DisplayNextPrev").Value
-                    _DisplayMonth = pbCalendarBar.Properties.Blubber("DisplayMonth").Value
-                    _DisplayYear = pbCalendarBar.Properties.Blubber("DisplayYear").Value
-                    _WeekendDayStyle = pbCalendarBar.Properties.Blubber("WeekendDayStyle").Value
-                    _DayStyle = pbCalendarBar.Properties.Blubber("DayStyle").Value
-                    _OtherMonthDayStyle = pbCalendarBar.Properties.Blubber("OtherMonthDayStyle").Value
-                    _TitleStyle = pbCalendarBar.Properties.Blubber("TitleStyle").Value
-                    _FooterStyle = pbCalendarBar.Properties.Blubber("FooterStyle").Value
-                    _TodayDayStyle = pbCalendarBar.Properties.Blubber("TodayDayStyle").Value
-                    _SelectedDayStyle = pbCalendarBar.Properties.Blubber("SelectedDayStyle").Value
-                    _NextPrevStyle = pbCalendarBar.Properties.Blubber("NextPrevStyle").Value
-                    _DayHeaderStyle = pbCalendarBar.Properties.Blubber("DayHeaderStyle").Value
-                    _DropDownStyle = pbCalendarBar.Properties.Blubber("DropDownStyle").Value
-                    _AppendVars = pbCalendarBar.Properties.Blubber("AppendVars").Value
-                    _LinkURL = pbCalendarBar.Properties.Blubber("LinkURL").Value
+                    _dayOfWeek = pbCalendarBar.Properties.Item("dayOfWeek").Value
+                    _cGridLines = pbCalendarBar.Properties.Item("cGridLines").Value
+                    _cVisibleDay = pbCalendarBar.Properties.Item("cVisibleDay").Value
+                    _cNextPrev = pbCalendarBar.Properties.Item("cNextPrev").Value
+                    _cTitle = pbCalendarBar.Properties.Item("cTitle").Value
+                    _cPreset = pbCalendarBar.Properties.Item("cPreset").Value
+                    _DisplayTitle = pbCalendarBar.Properties.Item("DisplayTitle").Value
+                    _DisplayFooter = pbCalendarBar.Properties.Item("DisplayFooter").Value
+                    _DisplayNextPrev = pbCalendarBar.Properties.Item("DisplayNextPrev").Value
+                    _DisplayMonth = pbCalendarBar.Properties.Item("DisplayMonth").Value
+                    _DisplayYear = pbCalendarBar.Properties.Item("DisplayYear").Value
+                    _WeekendDayStyle = pbCalendarBar.Properties.Item("WeekendDayStyle").Value
+                    _DayStyle = pbCalendarBar.Properties.Item("DayStyle").Value
+                    _OtherMonthDayStyle = pbCalendarBar.Properties.Item("OtherMonthDayStyle").Value
+                    _TitleStyle = pbCalendarBar.Properties.Item("TitleStyle").Value
+                    _FooterStyle = pbCalendarBar.Properties.Item("FooterStyle").Value
+                    _TodayDayStyle = pbCalendarBar.Properties.Item("TodayDayStyle").Value
+                    _SelectedDayStyle = pbCalendarBar.Properties.Item("SelectedDayStyle").Value
+                    _NextPrevStyle = pbCalendarBar.Properties.Item("NextPrevStyle").Value
+                    _DayHeaderStyle = pbCalendarBar.Properties.Item("DayHeaderStyle").Value
+                    _DropDownStyle = pbCalendarBar.Properties.Item("DropDownStyle").Value
+                    _AppendVars = pbCalendarBar.Properties.Item("AppendVars").Value
+                    _LinkURL = pbCalendarBar.Properties.Item("LinkURL").Value
                     ' LinkInternal is stored next to LinkURL and the Link ids, and nothing here
                     ' checks them against each other.
-                    _LinkInternal = pbCalendarBar.Properties.Blubber("LinkInternal").Value
-                    _LinktabID = pbCalendarBar.Properties.Blubber("LinktabID").RawValue.ToInt32
-                    _LinkElementsID = pbCalendarBar.Properties.Blubber("LinkElementsID").RawValue.ToInt32
-                    _LinkPortalID = pbCalendarBar.Properties.Blubber("LinkPortalID").RawValue.ToInt32
+                    _LinkInternal = pbCalendarBar.Properties.Item("LinkInternal").Value
+                    _LinktabID = pbCalendarBar.Properties.Item("LinktabID").RawValue.ToInt32
+                    _LinkElementsID = pbCalendarBar.Properties.Item("LinkElementsID").RawValue.ToInt32
+                    _LinkPortalID = pbCalendarBar.Properties.Item("LinkPortalID").RawValue.ToInt32
                     ' Release is carried through unchanged, like the other integers. Nothing in
                     ' this class increments it.
-                    _Release = pbCalendarBar.Properties.Blubber("Release").Value
+                    _Release = pbCalendarBar.Properties.Item("Release").Value
                     ' Nothing here checks the loaded values against each other, for example
                     ' startDate against endDate.
-                    _LastUpdated = pbCalendarBar.Properties.Blubber("LastUpdated").Value
+                    _LastUpdated = pbCalendarBar.Properties.Item("LastUpdated").Value
                 Else
                     'fill the reference object
-                    objCalendarBar.IDCalendarBar = pbCalendarBar.Properties.Blubber("IDCalendarBar").Value
+                    objCalendarBar.IDCalendarBar = pbCalendarBar.Properties.Item("IDCalendarBar").Value
                     ' This branch goes through the public setters. Only values that differ raise
                     ' PropertyChange and mark the target dirty, and a handler may refuse a value.
                     ' IDCalendarBar is assigned first, so handlers for the later properties
                     ' already see the new ID.
-                    objCalendarBar.CreatedByUsersID = pbCalendarBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    objCalendarBar.CreatedDate = pbCalendarBar.Properties.Blubber("CreatedDate").Value
-                    objCalendarBar.iName = pbCalendarBar.Properties.Blubber("iName").Value
-                    objCalendarBar.Title = pbCalendarBar.Properties.Blubber("Title").Value
-                    objCalendarBar.PortalID = pbCalendarBar.Properties.Blubber("PortalID").RawValue.ToInt32
-                    objCalendarBar.CalendarTypeID = pbCalendarBar.Properties.Blubber("CalendarTypeID").RawValue.ToInt32
-                    objCalendarBar.ShowTitle = pbCalendarBar.Properties.Blubber("ShowTitle").Value
-                    objCalendarBar.startDate = pbCalendarBar.Properties.Blubber("startDate").Value
-                    objCalendarBar.endDate = pbCalendarBar.Properties.Blubber("endDate").Value
+                    objCalendarBar.CreatedByUsersID = pbCalendarBar.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    objCalendarBar.CreatedDate = pbCalendarBar.Properties.Item("CreatedDate").Value
+                    objCalendarBar.iName = pbCalendarBar.Properties.Item("iName").Value
+                    objCalendarBar.Title = pbCalendarBar.Properties.Item("Title").Value
+                    objCalendarBar.PortalID = pbCalendarBar.Properties.Item("PortalID").RawValue.ToInt32
+                    objCalendarBar.CalendarTypeID = pbCalendarBar.Properties.Item("CalendarTypeID").RawValue.ToInt32
+                    objCalendarBar.ShowTitle = pbCalendarBar.Properties.Item("ShowTitle").Value
+                    objCalendarBar.startDate = pbCalendarBar.Properties.Item("startDate").Value
+                    objCalendarBar.endDate = pbCalendarBar.Properties.Item("endDate").Value
                     ' Values that equal the target's current ones raise no event and leave its
                     ' dirty flag alone, so filling an unchanged object keeps it clean.
-                    objCalendarBar.dayOfWeek = pbCalendarBar.Properties.Blubber("dayOfWeek").Value
-                    objCalendarBar.cGridLines = pbCalendarBar.Properties.Blubber("cGridLines").Value
-                    objCalendarBar.cVisibleDay = pbCalendarBar.Properties.Blubber("cVisibleDay").Value
-                    objCalendarBar.cNextPrev = pbCalendarBar.Properties.Blubber("cNextPrev").Value
-                    objCalendarBar.cTitle = pbCalendarBar.Properties.Blubber("cTitle").Value
-                    objCalendarBar.cPreset = pbCalendarBar.Properties.Blubber("cPreset").Value
-                    objCalendarBar.DisplayTitle = pbCalendarBar.Properties.Blubber("DisplayTitle").Value
-                    objCalendarBar.DisplayFooter = pbCalendarBar.Properties.Blubber("DisplayFooter").Value
-                    objCalendarBar.DisplayNextPrev = pbCalendarBar.Properties.Blubber("DisplayNextPrev").Value
-                    objCalendarBar.DisplayMonth = pbCalendarBar.Properties.Blubber("DisplayMonth").Value
-                    objCalendarBar.DisplayYear = pbCalendarBar.Properties.Blubber("DisplayYear").Value
-                    objCalendarBar.WeekendDayStyle = pbCalendarBar.Properties.Blubber("WeekendDayStyle").Value
-                    objCalendarBar.DayStyle = pbCalendarBar.Properties.Blubber("DayStyle").Value
-                    objCalendarBar.OtherMonthDayStyle = pbCalendarBar.Properties.Blubber("OtherMonthDayStyle").Value
-                    objCalendarBar.TitleStyle = pbCalendarBar.Properties.Blubber("TitleStyle").Value
-                    objCalendarBar.FooterStyle = pbCalendarBar.Properties.Blubber("FooterStyle").Value
-                    objCalendarBar.TodayDayStyle = pbCalendarBar.Properties.Blubber("TodayDayStyle").Value
-                    objCalendarBar.SelectedDayStyle = pbCalendarBar.Properties.Blubber("SelectedDayStyle").Value
-                    objCalendarBar.NextPrevStyle = pbCalendarBar.Properties.Blubber("NextPrevStyle").Value
-                    objCalendarBar.DayHeaderStyle = pbCalendarBar.Properties.Blubber("DayHeaderStyle").Value
-                    objCalendarBar.DropDownStyle = pbCalendarBar.Properties.Blubber("DropDownStyle").Value
-                    objCalendarBar.AppendVars = pbCalendarBar.Properties.Blubber("AppendVars").Value
-                    objCalendarBar.LinkURL = pbCalendarBar.Properties.Blubber("LinkURL").Value
-                    objCalendarBar.LinkInternal = pbCalendarBar.Properties.Blubber("LinkInternal").Value
-                    objCalendarBar.LinktabID = pbCalendarBar.Properties.Blubber("LinktabID").RawValue.ToInt32
-                    objCalendarBar.LinkElementsID = pbCalendarBar.Properties.Blubber("LinkElementsID").RawValue.ToInt32
-                    objCalendarBar.LinkPortalID = pbCalendarBar.Properties.Blubber("LinkPortalID").RawValue.ToInt32
-                    objCalendarBar.Release = pbCalendarBar.Properties.Blubber("Release").Value
+                    objCalendarBar.dayOfWeek = pbCalendarBar.Properties.Item("dayOfWeek").Value
+                    objCalendarBar.cGridLines = pbCalendarBar.Properties.Item("cGridLines").Value
+                    objCalendarBar.cVisibleDay = pbCalendarBar.Properties.Item("cVisibleDay").Value
+                    objCalendarBar.cNextPrev = pbCalendarBar.Properties.Item("cNextPrev").Value
+                    objCalendarBar.cTitle = pbCalendarBar.Properties.Item("cTitle").Value
+                    objCalendarBar.cPreset = pbCalendarBar.Properties.Item("cPreset").Value
+                    objCalendarBar.DisplayTitle = pbCalendarBar.Properties.Item("DisplayTitle").Value
+                    objCalendarBar.DisplayFooter = pbCalendarBar.Properties.Item("DisplayFooter").Value
+                    objCalendarBar.DisplayNextPrev = pbCalendarBar.Properties.Item("DisplayNextPrev").Value
+                    objCalendarBar.DisplayMonth = pbCalendarBar.Properties.Item("DisplayMonth").Value
+                    objCalendarBar.DisplayYear = pbCalendarBar.Properties.Item("DisplayYear").Value
+                    objCalendarBar.WeekendDayStyle = pbCalendarBar.Properties.Item("WeekendDayStyle").Value
+                    objCalendarBar.DayStyle = pbCalendarBar.Properties.Item("DayStyle").Value
+                    objCalendarBar.OtherMonthDayStyle = pbCalendarBar.Properties.Item("OtherMonthDayStyle").Value
+                    objCalendarBar.TitleStyle = pbCalendarBar.Properties.Item("TitleStyle").Value
+                    objCalendarBar.FooterStyle = pbCalendarBar.Properties.Item("FooterStyle").Value
+                    objCalendarBar.TodayDayStyle = pbCalendarBar.Properties.Item("TodayDayStyle").Value
+                    objCalendarBar.SelectedDayStyle = pbCalendarBar.Properties.Item("SelectedDayStyle").Value
+                    objCalendarBar.NextPrevStyle = pbCalendarBar.Properties.Item("NextPrevStyle").Value
+                    objCalendarBar.DayHeaderStyle = pbCalendarBar.Properties.Item("DayHeaderStyle").Value
+                    objCalendarBar.DropDownStyle = pbCalendarBar.Properties.Item("DropDownStyle").Value
+                    objCalendarBar.AppendVars = pbCalendarBar.Properties.Item("AppendVars").Value
+                    objCalendarBar.LinkURL = pbCalendarBar.Properties.Item("LinkURL").Value
+                    objCalendarBar.LinkInternal = pbCalendarBar.Properties.Item("LinkInternal").Value
+                    objCalendarBar.LinktabID = pbCalendarBar.Properties.Item("LinktabID").RawValue.ToInt32
+                    objCalendarBar.LinkElementsID = pbCalendarBar.Properties.Item("LinkElementsID").RawValue.ToInt32
+                    objCalendarBar.LinkPortalID = pbCalendarBar.Properties.Item("LinkPortalID").RawValue.ToInt32
+                    objCalendarBar.Release = pbCalendarBar.Properties.Item("Release").Value
                     ' A failure on any line leaves the target with the earlier properties already
                     ' updated. The catch then reports False without undoing them.
-                    objCalendarBar.LastUpdated = pbCalendarBar.Properties.Blubber("LastUpdated").Value
+                    objCalendarBar.LastUpdated = pbCalendarBar.Properties.Item("LastUpdated").Value
                 End If
             Catch ex As Exception
                 If ThrowErrors Then

@@ -1046,59 +1046,59 @@ Namespace Transport
                 If objCalendarSeries Is Nothing Then
                     ' The names looked up here must match the spec names added in
                     ' CreatePropertyBag.
-                    ToPropertyBag.Properties.Blubber("IDCalendarSeries").InitializeValues(_IDCalendarSeries)
-                    ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
-                    ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(_CreatedDate)
-                    ToPropertyBag.Properties.Blubber("CalendarBarID").InitializeValues(_CalendarBarID)
-                    ToPropertyBag.Properties.Blubber("iName").InitializeValues(_iName)
-                    ToPropertyBag.Properties.Blubber("CalendarType").InitializeValues(_CalendarType)
-                    ToPropertyBag.Properties.Blubber("UserFilter").InitializeValues(_UserFilter)
-                    ToPropertyBag.Properties.Blubber("numElements").InitializeValues(_numElements)
-                    ToPropertyBag.Properties.Blubber("Filter").InitializeValues(_Filter)
-                    ToPropertyBag.Properties.Blubber("ListType").InitializeValues(_ListType)
-                    ToPropertyBag.Properties.Blubber("cssHighlight").InitializeValues(_cssHighlight)
-                    ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(_AppendVars)
-                    ToPropertyBag.Properties.Blubber("LinkURL").InitializeValues(_LinkURL)
-                    ToPropertyBag.Properties.Blubber("LinkType").InitializeValues(_LinkType)
-                    ToPropertyBag.Properties.Blubber("LinkItemID").InitializeValues(_LinkItemID)
-                    ToPropertyBag.Properties.Blubber("LinkInternal").InitializeValues(_LinkInternal)
-                    ToPropertyBag.Properties.Blubber("LinktabID").InitializeValues(_LinktabID)
-                    ToPropertyBag.Properties.Blubber("LinkElementsID").InitializeValues(_LinkElementsID)
-                    ToPropertyBag.Properties.Blubber("LinkPortalID").InitializeValues(_LinkPortalID)
-                    ToPropertyBag.Properties.Blubber("ShowIcon").InitializeValues(_ShowIcon)
-                    ToPropertyBag.Properties.Blubber("DefaultIcon").InitializeValues(_DefaultIcon)
-                    ToPropertyBag.Properties.Blubber("Release").InitializeValues(_Release)
-                    ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
-                    ToPropertyBag.Properties.Blubber("CalendarStyle").InitializeValues(_CalendarStyle)
-                    ToPropertyBag.Properties.Blubber("DateField").InitializeValues(_DateField)
-                    ToPropertyBag.Properties.Blubber("CalColor").InitializeValues(_CalColor)
+                    ToPropertyBag.Properties.Item("IDCalendarSeries").InitializeValues(_IDCalendarSeries)
+                    ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
+                    ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(_CreatedDate)
+                    ToPropertyBag.Properties.Item("CalendarBarID").InitializeValues(_CalendarBarID)
+                    ToPropertyBag.Properties.Item("iName").InitializeValues(_iName)
+                    ToPropertyBag.Properties.Item("CalendarType").InitializeValues(_CalendarType)
+                    ToPropertyBag.Properties.Item("UserFilter").InitializeValues(_UserFilter)
+                    ToPropertyBag.Properties.Item("numElements").InitializeValues(_numElements)
+                    ToPropertyBag.Properties.Item("Filter").InitializeValues(_Filter)
+                    ToPropertyBag.Properties.Item("ListType").InitializeValues(_ListType)
+                    ToPropertyBag.Properties.Item("cssHighlight").InitializeValues(_cssHighlight)
+                    ToPropertyBag.Properties.Item("AppendVars").InitializeValues(_AppendVars)
+                    ToPropertyBag.Properties.Item("LinkURL").InitializeValues(_LinkURL)
+                    ToPropertyBag.Properties.Item("LinkType").InitializeValues(_LinkType)
+                    ToPropertyBag.Properties.Item("LinkItemID").InitializeValues(_LinkItemID)
+                    ToPropertyBag.Properties.Item("LinkInternal").InitializeValues(_LinkInternal)
+                    ToPropertyBag.Properties.Item("LinktabID").InitializeValues(_LinktabID)
+                    ToPropertyBag.Properties.Item("LinkElementsID").InitializeValues(_LinkElementsID)
+                    ToPropertyBag.Properties.Item("LinkPortalID").InitializeValues(_LinkPortalID)
+                    ToPropertyBag.Properties.Item("ShowIcon").InitializeValues(_ShowIcon)
+                    ToPropertyBag.Properties.Item("DefaultIcon").InitializeValues(_DefaultIcon)
+                    ToPropertyBag.Properties.Item("Release").InitializeValues(_Release)
+                    ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
+                    ToPropertyBag.Properties.Item("CalendarStyle").InitializeValues(_CalendarStyle)
+                    ToPropertyBag.Properties.Item("DateField").InitializeValues(_DateField)
+                    ToPropertyBag.Properties.Item("CalColor").InitializeValues(_CalColor)
                 Else
-                    ToPropertyBag.Properties.Blubber("IDCalendarSeries").InitializeValues(objCalendarSeries.IDCalendarSeries)
-                    ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(objCalendarSeries.CreatedByUsersID)
-                    ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(objCalendarSeries.CreatedDate)
-                    ToPropertyBag.Properties.Blubber("CalendarBarID").InitializeValues(objCalendarSeries.CalendarBarID)
-                    ToPropertyBag.Properties.Blubber("iName").InitializeValues(objCalendarSeries.iName)
-                    ToPropertyBag.Properties.Blubber("CalendarType").InitializeValues(objCalendarSeries.CalendarType)
-                    ToPropertyBag.Properties.Blubber("UserFilter").InitializeValues(objCalendarSeries.UserFilter)
-                    ToPropertyBag.Properties.Blubber("numElements").InitializeValues(objCalendarSeries.numElements)
-                    ToPropertyBag.Properties.Blubber("Filter").InitializeValues(objCalendarSeries.Filter)
-                    ToPropertyBag.Properties.Blubber("ListType").InitializeValues(objCalendarSeries.ListType)
-                    ToPropertyBag.Properties.Blubber("cssHighlight").InitializeValues(objCalendarSeries.cssHighlight)
-                    ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(objCalendarSeries.AppendVars)
-                    ToPropertyBag.Properties.Blubber("LinkURL").InitializeValues(objCalendarSeries.LinkURL)
-                    ToPropertyBag.Properties.Blubber("LinkType").InitializeValues(objCalendarSeries.LinkType)
-                    ToPropertyBag.Properties.Blubber("LinkItemID").InitializeValues(objCalendarSeries.LinkItemID)
-                    ToPropertyBag.Properties.Blubber("LinkInternal").InitializeValues(objCalendarSeries.LinkInternal)
-                    ToPropertyBag.Properties.Blubber("LinktabID").InitializeValues(objCalendarSeries.LinktabID)
-                    ToPropertyBag.Properties.Blubber("LinkElementsID").InitializeValues(objCalendarSeries.LinkElementsID)
-                    ToPropertyBag.Properties.Blubber("LinkPortalID").InitializeValues(objCalendarSeries.LinkPortalID)
-                    ToPropertyBag.Properties.Blubber("ShowIcon").InitializeValues(objCalendarSeries.ShowIcon)
-                    ToPropertyBag.Properties.Blubber("DefaultIcon").InitializeValues(objCalendarSeries.DefaultIcon)
-                    ToPropertyBag.Properties.Blubber("Release").InitializeValues(objCalendarSeries.Release)
-                    ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(objCalendarSeries.LastUpdated)
-                    ToPropertyBag.Properties.Blubber("CalendarStyle").InitializeValues(objCalendarSeries.CalendarStyle)
-                    ToPropertyBag.Properties.Blubber("DateField").InitializeValues(objCalendarSeries.DateField)
-                    ToPropertyBag.Properties.Blubber("CalColor").InitializeValues(objCalendarSeries.CalColor)
+                    ToPropertyBag.Properties.Item("IDCalendarSeries").InitializeValues(objCalendarSeries.IDCalendarSeries)
+                    ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(objCalendarSeries.CreatedByUsersID)
+                    ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(objCalendarSeries.CreatedDate)
+                    ToPropertyBag.Properties.Item("CalendarBarID").InitializeValues(objCalendarSeries.CalendarBarID)
+                    ToPropertyBag.Properties.Item("iName").InitializeValues(objCalendarSeries.iName)
+                    ToPropertyBag.Properties.Item("CalendarType").InitializeValues(objCalendarSeries.CalendarType)
+                    ToPropertyBag.Properties.Item("UserFilter").InitializeValues(objCalendarSeries.UserFilter)
+                    ToPropertyBag.Properties.Item("numElements").InitializeValues(objCalendarSeries.numElements)
+                    ToPropertyBag.Properties.Item("Filter").InitializeValues(objCalendarSeries.Filter)
+                    ToPropertyBag.Properties.Item("ListType").InitializeValues(objCalendarSeries.ListType)
+                    ToPropertyBag.Properties.Item("cssHighlight").InitializeValues(objCalendarSeries.cssHighlight)
+                    ToPropertyBag.Properties.Item("AppendVars").InitializeValues(objCalendarSeries.AppendVars)
+                    ToPropertyBag.Properties.Item("LinkURL").InitializeValues(objCalendarSeries.LinkURL)
+                    ToPropertyBag.Properties.Item("LinkType").InitializeValues(objCalendarSeries.LinkType)
+                    ToPropertyBag.Properties.Item("LinkItemID").InitializeValues(objCalendarSeries.LinkItemID)
+                    ToPropertyBag.Properties.Item("LinkInternal").InitializeValues(objCalendarSeries.LinkInternal)
+                    ToPropertyBag.Properties.Item("LinktabID").InitializeValues(objCalendarSeries.LinktabID)
+                    ToPropertyBag.Properties.Item("LinkElementsID").InitializeValues(objCalendarSeries.LinkElementsID)
+                    ToPropertyBag.Properties.Item("LinkPortalID").InitializeValues(objCalendarSeries.LinkPortalID)
+                    ToPropertyBag.Properties.Item("ShowIcon").InitializeValues(objCalendarSeries.ShowIcon)
+                    ToPropertyBag.Properties.Item("DefaultIcon").InitializeValues(objCalendarSeries.DefaultIcon)
+                    ToPropertyBag.Properties.Item("Release").InitializeValues(objCalendarSeries.Release)
+                    ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(objCalendarSeries.LastUpdated)
+                    ToPropertyBag.Properties.Item("CalendarStyle").InitializeValues(objCalendarSeries.CalendarStyle)
+                    ToPropertyBag.Properties.Item("DateField").InitializeValues(objCalendarSeries.DateField)
+                    ToPropertyBag.Properties.Item("CalColor").InitializeValues(objCalendarSeries.CalColor)
                 End If
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1137,32 +1137,32 @@ Namespace Transport
                     dr = myView.Item(RowIndex)
                     ' Values go in as they come from the row, without conversion, so a DBNull
                     ' column reaches InitializeValues unchanged.
-                    ToPropertyBag.Properties.Blubber("IDCalendarSeries").InitializeValues(dr.Item("IDCalendarSeries"))
-                    ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(dr.Item("CreatedByUsersID"))
-                    ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(dr.Item("CreatedDate"))
-                    ToPropertyBag.Properties.Blubber("CalendarBarID").InitializeValues(dr.Item("CalendarBarID"))
-                    ToPropertyBag.Properties.Blubber("iName").InitializeValues(dr.Item("iName"))
-                    ToPropertyBag.Properties.Blubber("CalendarType").InitializeValues(dr.Item("CalendarType"))
-                    ToPropertyBag.Properties.Blubber("UserFilter").InitializeValues(dr.Item("UserFilter"))
-                    ToPropertyBag.Properties.Blubber("numElements").InitializeValues(dr.Item("numElements"))
-                    ToPropertyBag.Properties.Blubber("Filter").InitializeValues(dr.Item("Filter"))
-                    ToPropertyBag.Properties.Blubber("ListType").InitializeValues(dr.Item("ListType"))
-                    ToPropertyBag.Properties.Blubber("cssHighlight").InitializeValues(dr.Item("cssHighlight"))
-                    ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(dr.Item("AppendVars"))
-                    ToPropertyBag.Properties.Blubber("LinkURL").InitializeValues(dr.Item("LinkURL"))
-                    ToPropertyBag.Properties.Blubber("LinkType").InitializeValues(dr.Item("LinkType"))
-                    ToPropertyBag.Properties.Blubber("LinkItemID").InitializeValues(dr.Item("LinkItemID"))
-                    ToPropertyBag.Properties.Blubber("LinkInternal").InitializeValues(dr.Item("LinkInternal"))
-                    ToPropertyBag.Properties.Blubber("LinktabID").InitializeValues(dr.Item("LinktabID"))
-                    ToPropertyBag.Properties.Blubber("LinkElementsID").InitializeValues(dr.Item("LinkElementsID"))
-                    ToPropertyBag.Properties.Blubber("LinkPortalID").InitializeValues(dr.Item("LinkPortalID"))
-                    ToPropertyBag.Properties.Blubber("ShowIcon").InitializeValues(dr.Item("ShowIcon"))
-                    ToPropertyBag.Properties.Blubber("DefaultIcon").InitializeValues(dr.Item("DefaultIcon"))
-                    ToPropertyBag.Properties.Blubber("Release").InitializeValues(dr.Item("Release"))
-                    ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(dr.Item("LastUpdated"))
-                    ToPropertyBag.Properties.Blubber("CalendarStyle").InitializeValues(dr.Item("CalendarStyle"))
-                    ToPropertyBag.Properties.Blubber("DateField").InitializeValues(dr.Item("DateField"))
-                    ToPropertyBag.Properties.Blubber("CalColor").InitializeValues(dr.Item("CalColor"))
+                    ToPropertyBag.Properties.Item("IDCalendarSeries").InitializeValues(dr.Item("IDCalendarSeries"))
+                    ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(dr.Item("CreatedByUsersID"))
+                    ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(dr.Item("CreatedDate"))
+                    ToPropertyBag.Properties.Item("CalendarBarID").InitializeValues(dr.Item("CalendarBarID"))
+                    ToPropertyBag.Properties.Item("iName").InitializeValues(dr.Item("iName"))
+                    ToPropertyBag.Properties.Item("CalendarType").InitializeValues(dr.Item("CalendarType"))
+                    ToPropertyBag.Properties.Item("UserFilter").InitializeValues(dr.Item("UserFilter"))
+                    ToPropertyBag.Properties.Item("numElements").InitializeValues(dr.Item("numElements"))
+                    ToPropertyBag.Properties.Item("Filter").InitializeValues(dr.Item("Filter"))
+                    ToPropertyBag.Properties.Item("ListType").InitializeValues(dr.Item("ListType"))
+                    ToPropertyBag.Properties.Item("cssHighlight").InitializeValues(dr.Item("cssHighlight"))
+                    ToPropertyBag.Properties.Item("AppendVars").InitializeValues(dr.Item("AppendVars"))
+                    ToPropertyBag.Properties.Item("LinkURL").InitializeValues(dr.Item("LinkURL"))
+                    ToPropertyBag.Properties.Item("LinkType").InitializeValues(dr.Item("LinkType"))
+                    ToPropertyBag.Properties.Item("LinkItemID").InitializeValues(dr.Item("LinkItemID"))
+                    ToPropertyBag.Properties.Item("LinkInternal").InitializeValues(dr.Item("LinkInternal"))
+                    ToPropertyBag.Properties.Item("LinktabID").InitializeValues(dr.Item("LinktabID"))
+                    ToPropertyBag.Properties.Item("LinkElementsID").InitializeValues(dr.Item("LinkElementsID"))
+                    ToPropertyBag.Properties.Item("LinkPortalID").InitializeValues(dr.Item("LinkPortalID"))
+                    ToPropertyBag.Properties.Item("ShowIcon").InitializeValues(dr.Item("ShowIcon"))
+                    ToPropertyBag.Properties.Item("DefaultIcon").InitializeValues(dr.Item("DefaultIcon"))
+                    ToPropertyBag.Properties.Item("Release").InitializeValues(dr.Item("Release"))
+                    ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(dr.Item("LastUpdated"))
+                    ToPropertyBag.Properties.Item("CalendarStyle").InitializeValues(dr.Item("CalendarStyle"))
+                    ToPropertyBag.Properties.Item("DateField").InitializeValues(dr.Item("DateField"))
+                    ToPropertyBag.Properties.Item("CalColor").InitializeValues(dr.Item("CalColor"))
                 End If
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1195,32 +1195,32 @@ Namespace Transport
                 myView = New DataView(dsCalendarSeries.Tables(TableIndex))
                 If myView.Count > RowIndex Then
                     dr = myView.Item(RowIndex)
-                    ToPreviewBag.Properties.Blubber("IDCalendarSeries").InitializeValues(dr.Item("IDCalendarSeries"))
-                    ToPreviewBag.Properties.Blubber("CreatedByUsersID").InitializeValues(dr.Item("CreatedByUsersID"))
-                    ToPreviewBag.Properties.Blubber("CreatedDate").InitializeValues(dr.Item("CreatedDate"))
-                    ToPreviewBag.Properties.Blubber("CalendarBarID").InitializeValues(dr.Item("CalendarBarID"))
-                    ToPreviewBag.Properties.Blubber("iName").InitializeValues(dr.Item("iName"))
-                    ToPreviewBag.Properties.Blubber("CalendarType").InitializeValues(dr.Item("CalendarType"))
-                    ToPreviewBag.Properties.Blubber("UserFilter").InitializeValues(dr.Item("UserFilter"))
-                    ToPreviewBag.Properties.Blubber("numElements").InitializeValues(dr.Item("numElements"))
-                    ToPreviewBag.Properties.Blubber("Filter").InitializeValues(dr.Item("Filter"))
-                    ToPreviewBag.Properties.Blubber("ListType").InitializeValues(dr.Item("ListType"))
-                    ToPreviewBag.Properties.Blubber("cssHighlight").InitializeValues(dr.Item("cssHighlight"))
-                    ToPreviewBag.Properties.Blubber("AppendVars").InitializeValues(dr.Item("AppendVars"))
-                    ToPreviewBag.Properties.Blubber("LinkURL").InitializeValues(dr.Item("LinkURL"))
-                    ToPreviewBag.Properties.Blubber("LinkType").InitializeValues(dr.Item("LinkType"))
-                    ToPreviewBag.Properties.Blubber("LinkItemID").InitializeValues(dr.Item("LinkItemID"))
-                    ToPreviewBag.Properties.Blubber("LinkInternal").InitializeValues(dr.Item("LinkInternal"))
-                    ToPreviewBag.Properties.Blubber("LinktabID").InitializeValues(dr.Item("LinktabID"))
-                    ToPreviewBag.Properties.Blubber("LinkElementsID").InitializeValues(dr.Item("LinkElementsID"))
-                    ToPreviewBag.Properties.Blubber("LinkPortalID").InitializeValues(dr.Item("LinkPortalID"))
-                    ToPreviewBag.Properties.Blubber("ShowIcon").InitializeValues(dr.Item("ShowIcon"))
-                    ToPreviewBag.Properties.Blubber("DefaultIcon").InitializeValues(dr.Item("DefaultIcon"))
-                    ToPreviewBag.Properties.Blubber("Release").InitializeValues(dr.Item("Release"))
-                    ToPreviewBag.Properties.Blubber("LastUpdated").InitializeValues(dr.Item("LastUpdated"))
-                    ToPreviewBag.Properties.Blubber("CalendarStyle").InitializeValues(dr.Item("CalendarStyle"))
-                    ToPreviewBag.Properties.Blubber("DateField").InitializeValues(dr.Item("DateField"))
-                    ToPreviewBag.Properties.Blubber("CalColor").InitializeValues(dr.Item("CalColor"))
+                    ToPreviewBag.Properties.Item("IDCalendarSeries").InitializeValues(dr.Item("IDCalendarSeries"))
+                    ToPreviewBag.Properties.Item("CreatedByUsersID").InitializeValues(dr.Item("CreatedByUsersID"))
+                    ToPreviewBag.Properties.Item("CreatedDate").InitializeValues(dr.Item("CreatedDate"))
+                    ToPreviewBag.Properties.Item("CalendarBarID").InitializeValues(dr.Item("CalendarBarID"))
+                    ToPreviewBag.Properties.Item("iName").InitializeValues(dr.Item("iName"))
+                    ToPreviewBag.Properties.Item("CalendarType").InitializeValues(dr.Item("CalendarType"))
+                    ToPreviewBag.Properties.Item("UserFilter").InitializeValues(dr.Item("UserFilter"))
+                    ToPreviewBag.Properties.Item("numElements").InitializeValues(dr.Item("numElements"))
+                    ToPreviewBag.Properties.Item("Filter").InitializeValues(dr.Item("Filter"))
+                    ToPreviewBag.Properties.Item("ListType").InitializeValues(dr.Item("ListType"))
+                    ToPreviewBag.Properties.Item("cssHighlight").InitializeValues(dr.Item("cssHighlight"))
+                    ToPreviewBag.Properties.Item("AppendVars").InitializeValues(dr.Item("AppendVars"))
+                    ToPreviewBag.Properties.Item("LinkURL").InitializeValues(dr.Item("LinkURL"))
+                    ToPreviewBag.Properties.Item("LinkType").InitializeValues(dr.Item("LinkType"))
+                    ToPreviewBag.Properties.Item("LinkItemID").InitializeValues(dr.Item("LinkItemID"))
+                    ToPreviewBag.Properties.Item("LinkInternal").InitializeValues(dr.Item("LinkInternal"))
+                    ToPreviewBag.Properties.Item("LinktabID").InitializeValues(dr.Item("LinktabID"))
+                    ToPreviewBag.Properties.Item("LinkElementsID").InitializeValues(dr.Item("LinkElementsID"))
+                    ToPreviewBag.Properties.Item("LinkPortalID").InitializeValues(dr.Item("LinkPortalID"))
+                    ToPreviewBag.Properties.Item("ShowIcon").InitializeValues(dr.Item("ShowIcon"))
+                    ToPreviewBag.Properties.Item("DefaultIcon").InitializeValues(dr.Item("DefaultIcon"))
+                    ToPreviewBag.Properties.Item("Release").InitializeValues(dr.Item("Release"))
+                    ToPreviewBag.Properties.Item("LastUpdated").InitializeValues(dr.Item("LastUpdated"))
+                    ToPreviewBag.Properties.Item("CalendarStyle").InitializeValues(dr.Item("CalendarStyle"))
+                    ToPreviewBag.Properties.Item("DateField").InitializeValues(dr.Item("DateField"))
+                    ToPreviewBag.Properties.Item("CalColor").InitializeValues(dr.Item("CalColor"))
                 End If
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1257,32 +1257,32 @@ Namespace Transport
                     ' CreatePreviewBag assigns a new bag to pb on each pass, so every row gets its
                     ' own bag, and that bag is its key in the result.
                     If CreatePreviewBag(pb, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-                    pb.Properties.Blubber("IDCalendarSeries").InitializeValues(dr.Item("IDCalendarSeries"))
-                    pb.Properties.Blubber("CreatedByUsersID").InitializeValues(dr.Item("CreatedByUsersID"))
-                    pb.Properties.Blubber("CreatedDate").InitializeValues(dr.Item("CreatedDate"))
-                    pb.Properties.Blubber("CalendarBarID").InitializeValues(dr.Item("CalendarBarID"))
-                    pb.Properties.Blubber("iName").InitializeValues(dr.Item("iName"))
-                    pb.Properties.Blubber("CalendarType").InitializeValues(dr.Item("CalendarType"))
-                    pb.Properties.Blubber("UserFilter").InitializeValues(dr.Item("UserFilter"))
-                    pb.Properties.Blubber("numElements").InitializeValues(dr.Item("numElements"))
-                    pb.Properties.Blubber("Filter").InitializeValues(dr.Item("Filter"))
-                    pb.Properties.Blubber("ListType").InitializeValues(dr.Item("ListType"))
-                    pb.Properties.Blubber("cssHighlight").InitializeValues(dr.Item("cssHighlight"))
-                    pb.Properties.Blubber("AppendVars").InitializeValues(dr.Item("AppendVars"))
-                    pb.Properties.Blubber("LinkURL").InitializeValues(dr.Item("LinkURL"))
-                    pb.Properties.Blubber("LinkType").InitializeValues(dr.Item("LinkType"))
-                    pb.Properties.Blubber("LinkItemID").InitializeValues(dr.Item("LinkItemID"))
-                    pb.Properties.Blubber("LinkInternal").InitializeValues(dr.Item("LinkInternal"))
-                    pb.Properties.Blubber("LinktabID").InitializeValues(dr.Item("LinktabID"))
-                    pb.Properties.Blubber("LinkElementsID").InitializeValues(dr.Item("LinkElementsID"))
-                    pb.Properties.Blubber("LinkPortalID").InitializeValues(dr.Item("LinkPortalID"))
-                    pb.Properties.Blubber("ShowIcon").InitializeValues(dr.Item("ShowIcon"))
-                    pb.Properties.Blubber("DefaultIcon").InitializeValues(dr.Item("DefaultIcon"))
-                    pb.Properties.Blubber("Release").InitializeValues(dr.Item("Release"))
-                    pb.Properties.Blubber("LastUpdated").InitializeValues(dr.Item("LastUpdated"))
-                    pb.Properties.Blubber("CalendarStyle").InitializeValues(dr.Item("CalendarStyle"))
-                    pb.Properties.Blubber("DateField").InitializeValues(dr.Item("DateField"))
-                    pb.Properties.Blubber("CalColor").InitializeValues(dr.Item("CalColor"))
+                    pb.Properties.Item("IDCalendarSeries").InitializeValues(dr.Item("IDCalendarSeries"))
+                    pb.Properties.Item("CreatedByUsersID").InitializeValues(dr.Item("CreatedByUsersID"))
+                    pb.Properties.Item("CreatedDate").InitializeValues(dr.Item("CreatedDate"))
+                    pb.Properties.Item("CalendarBarID").InitializeValues(dr.Item("CalendarBarID"))
+                    pb.Properties.Item("iName").InitializeValues(dr.Item("iName"))
+                    pb.Properties.Item("CalendarType").InitializeValues(dr.Item("CalendarType"))
+                    pb.Properties.Item("UserFilter").InitializeValues(dr.Item("UserFilter"))
+                    pb.Properties.Item("numElements").InitializeValues(dr.Item("numElements"))
+                    pb.Properties.Item("Filter").InitializeValues(dr.Item("Filter"))
+                    pb.Properties.Item("ListType").InitializeValues(dr.Item("ListType"))
+                    pb.Properties.Item("cssHighlight").InitializeValues(dr.Item("cssHighlight"))
+                    pb.Properties.Item("AppendVars").InitializeValues(dr.Item("AppendVars"))
+                    pb.Properties.Item("LinkURL").InitializeValues(dr.Item("LinkURL"))
+                    pb.Properties.Item("LinkType").InitializeValues(dr.Item("LinkType"))
+                    pb.Properties.Item("LinkItemID").InitializeValues(dr.Item("LinkItemID"))
+                    pb.Properties.Item("LinkInternal").InitializeValues(dr.Item("LinkInternal"))
+                    pb.Properties.Item("LinktabID").InitializeValues(dr.Item("LinktabID"))
+                    pb.Properties.Item("LinkElementsID").InitializeValues(dr.Item("LinkElementsID"))
+                    pb.Properties.Item("LinkPortalID").InitializeValues(dr.Item("LinkPortalID"))
+                    pb.Properties.Item("ShowIcon").InitializeValues(dr.Item("ShowIcon"))
+                    pb.Properties.Item("DefaultIcon").InitializeValues(dr.Item("DefaultIcon"))
+                    pb.Properties.Item("Release").InitializeValues(dr.Item("Release"))
+                    pb.Properties.Item("LastUpdated").InitializeValues(dr.Item("LastUpdated"))
+                    pb.Properties.Item("CalendarStyle").InitializeValues(dr.Item("CalendarStyle"))
+                    pb.Properties.Item("DateField").InitializeValues(dr.Item("DateField"))
+                    pb.Properties.Item("CalColor").InitializeValues(dr.Item("CalColor"))
                     ' aHash is keyed by the ID as text, so ID 42 is looked up as "42". A matching
                     ' entry's value is stored against the bag in place of the ID. AndAlso skips
                     ' the CStr conversion when no map was given.
@@ -1326,67 +1326,67 @@ Namespace Transport
                 ' notification, no dirty flag, no Validate call. A value that fails to convert
                 ' throws after the earlier fields are already set, and the function returns False.
                 If objCalendarSeries Is Nothing Then
-                    _IDCalendarSeries = pbCalendarSeries.Properties.Blubber("IDCalendarSeries").Value
+                    _IDCalendarSeries = pbCalendarSeries.Properties.Item("IDCalendarSeries").Value
                     ' Six fields are read through RawValue.ToInt32: CreatedByUsersID,
                     ' CalendarBarID, LinkItemID, LinktabID, LinkElementsID and LinkPortalID. The
                     ' others assign Value and rely on run-time conversion. Keep both branches in
                     ' step when adding a field.
-                    _CreatedByUsersID = pbCalendarSeries.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    _CreatedDate = pbCalendarSeries.Properties.Blubber("CreatedDate").Value
-                    _CalendarBarID = pbCalendarSeries.Properties.Blubber("CalendarBarID").RawValue.ToInt32
-                    _iName = pbCalendarSeries.Properties.Blubber("iName").Value
-                    _CalendarType = pbCalendarSeries.Properties.Blubber("CalendarType").Value
-                    _UserFilter = pbCalendarSeries.Properties.Blubber("UserFilter").Value
-                    _numElements = pbCalendarSeries.Properties.Blubber("numElements").Value
-                    _Filter = pbCalendarSeries.Properties.Blubber("Filter").Value
-                    _ListType = pbCalendarSeries.Properties.Blubber("ListType").Value
-                    _cssHighlight = pbCalendarSeries.Properties.Blubber("cssHighlight").Value
-                    _AppendVars = pbCalendarSeries.Properties.Blubber("AppendVars").Value
-                    _LinkURL = pbCalendarSeries.Properties.Blubber("LinkURL").Value
-                    _LinkType = pbCalendarSeries.Properties.Blubber("LinkType").Value
-                    _LinkItemID = pbCalendarSeries.Properties.Blubber("LinkItemID").RawValue.ToInt32
-                    _LinkInternal = pbCalendarSeries.Properties.Blubber("LinkInternal").Value
-                    _LinktabID = pbCalendarSeries.Properties.Blubber("LinktabID").RawValue.ToInt32
-                    _LinkElementsID = pbCalendarSeries.Properties.Blubber("LinkElementsID").RawValue.ToInt32
-                    _LinkPortalID = pbCalendarSeries.Properties.Blubber("LinkPortalID").RawValue.ToInt32
-                    _ShowIcon = pbCalendarSeries.Properties.Blubber("ShowIcon").Value
-                    _DefaultIcon = pbCalendarSeries.Properties.Blubber("DefaultIcon").Value
-                    _Release = pbCalendarSeries.Properties.Blubber("Release").Value
-                    _LastUpdated = pbCalendarSeries.Properties.Blubber("LastUpdated").Value
-                    _CalendarStyle = pbCalendarSeries.Properties.Blubber("CalendarStyle").Value
-                    _DateField = pbCalendarSeries.Properties.Blubber("DateField").Value
-                    _CalColor = pbCalendarSeries.Properties.Blubber("CalColor").Value
+                    _CreatedByUsersID = pbCalendarSeries.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    _CreatedDate = pbCalendarSeries.Properties.Item("CreatedDate").Value
+                    _CalendarBarID = pbCalendarSeries.Properties.Item("CalendarBarID").RawValue.ToInt32
+                    _iName = pbCalendarSeries.Properties.Item("iName").Value
+                    _CalendarType = pbCalendarSeries.Properties.Item("CalendarType").Value
+                    _UserFilter = pbCalendarSeries.Properties.Item("UserFilter").Value
+                    _numElements = pbCalendarSeries.Properties.Item("numElements").Value
+                    _Filter = pbCalendarSeries.Properties.Item("Filter").Value
+                    _ListType = pbCalendarSeries.Properties.Item("ListType").Value
+                    _cssHighlight = pbCalendarSeries.Properties.Item("cssHighlight").Value
+                    _AppendVars = pbCalendarSeries.Properties.Item("AppendVars").Value
+                    _LinkURL = pbCalendarSeries.Properties.Item("LinkURL").Value
+                    _LinkType = pbCalendarSeries.Properties.Item("LinkType").Value
+                    _LinkItemID = pbCalendarSeries.Properties.Item("LinkItemID").RawValue.ToInt32
+                    _LinkInternal = pbCalendarSeries.Properties.Item("LinkInternal").Value
+                    _LinktabID = pbCalendarSeries.Properties.Item("LinktabID").RawValue.ToInt32
+                    _LinkElementsID = pbCalendarSeries.Properties.Item("LinkElementsID").RawValue.ToInt32
+                    _LinkPortalID = pbCalendarSeries.Properties.Item("LinkPortalID").RawValue.ToInt32
+                    _ShowIcon = pbCalendarSeries.Properties.Item("ShowIcon").Value
+                    _DefaultIcon = pbCalendarSeries.Properties.Item("DefaultIcon").Value
+                    _Release = pbCalendarSeries.Properties.Item("Release").Value
+                    _LastUpdated = pbCalendarSeries.Properties.Item("LastUpdated").Value
+                    _CalendarStyle = pbCalendarSeries.Properties.Item("CalendarStyle").Value
+                    _DateField = pbCalendarSeries.Properties.Item("DateField").Value
+                    _CalColor = pbCalendarSeries.Properties.Item("CalColor").Value
                 Else
                     ' A target record is updated through its setters, so each differing value
                     ' raises PropertyChange and marks it dirty, and equal values are skipped. A
                     ' conversion failure here also leaves the earlier fields already set and
                     ' returns False.
-                    objCalendarSeries.IDCalendarSeries = pbCalendarSeries.Properties.Blubber("IDCalendarSeries").Value
-                    objCalendarSeries.CreatedByUsersID = pbCalendarSeries.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    objCalendarSeries.CreatedDate = pbCalendarSeries.Properties.Blubber("CreatedDate").Value
-                    objCalendarSeries.CalendarBarID = pbCalendarSeries.Properties.Blubber("CalendarBarID").RawValue.ToInt32
-                    objCalendarSeries.iName = pbCalendarSeries.Properties.Blubber("iName").Value
-                    objCalendarSeries.CalendarType = pbCalendarSeries.Properties.Blubber("CalendarType").Value
-                    objCalendarSeries.UserFilter = pbCalendarSeries.Properties.Blubber("UserFilter").Value
-                    objCalendarSeries.numElements = pbCalendarSeries.Properties.Blubber("numElements").Value
-                    objCalendarSeries.Filter = pbCalendarSeries.Properties.Blubber("Filter").Value
-                    objCalendarSeries.ListType = pbCalendarSeries.Properties.Blubber("ListType").Value
-                    objCalendarSeries.cssHighlight = pbCalendarSeries.Properties.Blubber("cssHighlight").Value
-                    objCalendarSeries.AppendVars = pbCalendarSeries.Properties.Blubber("AppendVars").Value
-                    objCalendarSeries.LinkURL = pbCalendarSeries.Properties.Blubber("LinkURL").Value
-                    objCalendarSeries.LinkType = pbCalendarSeries.Properties.Blubber("LinkType").Value
-                    objCalendarSeries.LinkItemID = pbCalendarSeries.Properties.Blubber("LinkItemID").RawValue.ToInt32
-                    objCalendarSeries.LinkInternal = pbCalendarSeries.Properties.Blubber("LinkInternal").Value
-                    objCalendarSeries.LinktabID = pbCalendarSeries.Properties.Blubber("LinktabID").RawValue.ToInt32
-                    objCalendarSeries.LinkElementsID = pbCalendarSeries.Properties.Blubber("LinkElementsID").RawValue.ToInt32
-                    objCalendarSeries.LinkPortalID = pbCalendarSeries.Properties.Blubber("LinkPortalID").RawValue.ToInt32
-                    objCalendarSeries.ShowIcon = pbCalendarSeries.Properties.Blubber("ShowIcon").Value
-                    objCalendarSeries.DefaultIcon = pbCalendarSeries.Properties.Blubber("DefaultIcon").Value
-                    objCalendarSeries.Release = pbCalendarSeries.Properties.Blubber("Release").Value
-                    objCalendarSeries.LastUpdated = pbCalendarSeries.Properties.Blubber("LastUpdated").Value
-                    objCalendarSeries.CalendarStyle = pbCalendarSeries.Properties.Blubber("CalendarStyle").Value
-                    objCalendarSeries.DateField = pbCalendarSeries.Properties.Blubber("DateField").Value
-                    objCalendarSeries.CalColor = pbCalendarSeries.Properties.Blubber("CalColor").Value
+                    objCalendarSeries.IDCalendarSeries = pbCalendarSeries.Properties.Item("IDCalendarSeries").Value
+                    objCalendarSeries.CreatedByUsersID = pbCalendarSeries.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    objCalendarSeries.CreatedDate = pbCalendarSeries.Properties.Item("CreatedDate").Value
+                    objCalendarSeries.CalendarBarID = pbCalendarSeries.Properties.Item("CalendarBarID").RawValue.ToInt32
+                    objCalendarSeries.iName = pbCalendarSeries.Properties.Item("iName").Value
+                    objCalendarSeries.CalendarType = pbCalendarSeries.Properties.Item("CalendarType").Value
+                    objCalendarSeries.UserFilter = pbCalendarSeries.Properties.Item("UserFilter").Value
+                    objCalendarSeries.numElements = pbCalendarSeries.Properties.Item("numElements").Value
+                    objCalendarSeries.Filter = pbCalendarSeries.Properties.Item("Filter").Value
+                    objCalendarSeries.ListType = pbCalendarSeries.Properties.Item("ListType").Value
+                    objCalendarSeries.cssHighlight = pbCalendarSeries.Properties.Item("cssHighlight").Value
+                    objCalendarSeries.AppendVars = pbCalendarSeries.Properties.Item("AppendVars").Value
+                    objCalendarSeries.LinkURL = pbCalendarSeries.Properties.Item("LinkURL").Value
+                    objCalendarSeries.LinkType = pbCalendarSeries.Properties.Item("LinkType").Value
+                    objCalendarSeries.LinkItemID = pbCalendarSeries.Properties.Item("LinkItemID").RawValue.ToInt32
+                    objCalendarSeries.LinkInternal = pbCalendarSeries.Properties.Item("LinkInternal").Value
+                    objCalendarSeries.LinktabID = pbCalendarSeries.Properties.Item("LinktabID").RawValue.ToInt32
+                    objCalendarSeries.LinkElementsID = pbCalendarSeries.Properties.Item("LinkElementsID").RawValue.ToInt32
+                    objCalendarSeries.LinkPortalID = pbCalendarSeries.Properties.Item("LinkPortalID").RawValue.ToInt32
+                    objCalendarSeries.ShowIcon = pbCalendarSeries.Properties.Item("ShowIcon").Value
+                    objCalendarSeries.DefaultIcon = pbCalendarSeries.Properties.Item("DefaultIcon").Value
+                    objCalendarSeries.Release = pbCalendarSeries.Properties.Item("Release").Value
+                    objCalendarSeries.LastUpdated = pbCalendarSeries.Properties.Item("LastUpdated").Value
+                    objCalendarSeries.CalendarStyle = pbCalendarSeries.Properties.Item("CalendarStyle").Value
+                    objCalendarSeries.DateField = pbCalendarSeries.Properties.Item("DateField").Value
+                    objCalendarSeries.CalColor = pbCalendarSeries.Properties.Item("CalColor").Value
                 End If
             Catch ex As Exception
                 If ThrowErrors Then

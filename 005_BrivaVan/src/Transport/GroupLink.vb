@@ -725,7 +725,7 @@ Namespace Transport
     End Function
 
     ''' <summary>
-    ''' The bag is built by CreatePropertyBag and then filled by name, so each Blubber key must
+    ''' The bag is built by CreatePropertyBag and then filled by name, so each Item key must
     ''' match a spec added there. Values come from objGroupLink through its properties when it is
     ''' given, and otherwise from this instance's fields. Returns Nothing when the bag cannot be
     ''' built or a value fails.
@@ -738,47 +738,47 @@ Namespace Transport
             End If
 
             If objGroupLink Is Nothing Then
-                pbBag.Properties.Blubber("IDGroupLink").InitializeValues(_IDGroupLink)
-                pbBag.Properties.Blubber("GroupID").InitializeValues(_GroupID)
-                pbBag.Properties.Blubber("GroupType").InitializeValues(_GroupType)
-                pbBag.Properties.Blubber("GroupItemID").InitializeValues(_GroupItemID)
-                pbBag.Properties.Blubber("Sort").InitializeValues(_Sort)
-                pbBag.Properties.Blubber("Release").InitializeValues(_Release)
-                pbBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
-                pbBag.Properties.Blubber("ShortTitle").InitializeValues(_ShortTitle)
-                pbBag.Properties.Blubber("Description").InitializeValues(_Description)
-                pbBag.Properties.Blubber("gIcon").InitializeValues(_gIcon)
-                pbBag.Properties.Blubber("gURL").InitializeValues(_gURL)
-                pbBag.Properties.Blubber("cssHighlight").InitializeValues(_cssHighlight)
-                pbBag.Properties.Blubber("cssName").InitializeValues(_cssName)
-                pbBag.Properties.Blubber("cssDesc").InitializeValues(_cssDesc)
-                pbBag.Properties.Blubber("cssImage").InitializeValues(_cssImage)
-                pbBag.Properties.Blubber("gInternal").InitializeValues(_gInternal)
-                pbBag.Properties.Blubber("gTabID").InitializeValues(_gTabID)
-                pbBag.Properties.Blubber("gElementsID").InitializeValues(_gElementsID)
-                pbBag.Properties.Blubber("gPortalID").InitializeValues(_gPortalID)
-                pbBag.Properties.Blubber("AppendVars").InitializeValues(_AppendVars)
+                pbBag.Properties.Item("IDGroupLink").InitializeValues(_IDGroupLink)
+                pbBag.Properties.Item("GroupID").InitializeValues(_GroupID)
+                pbBag.Properties.Item("GroupType").InitializeValues(_GroupType)
+                pbBag.Properties.Item("GroupItemID").InitializeValues(_GroupItemID)
+                pbBag.Properties.Item("Sort").InitializeValues(_Sort)
+                pbBag.Properties.Item("Release").InitializeValues(_Release)
+                pbBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
+                pbBag.Properties.Item("ShortTitle").InitializeValues(_ShortTitle)
+                pbBag.Properties.Item("Description").InitializeValues(_Description)
+                pbBag.Properties.Item("gIcon").InitializeValues(_gIcon)
+                pbBag.Properties.Item("gURL").InitializeValues(_gURL)
+                pbBag.Properties.Item("cssHighlight").InitializeValues(_cssHighlight)
+                pbBag.Properties.Item("cssName").InitializeValues(_cssName)
+                pbBag.Properties.Item("cssDesc").InitializeValues(_cssDesc)
+                pbBag.Properties.Item("cssImage").InitializeValues(_cssImage)
+                pbBag.Properties.Item("gInternal").InitializeValues(_gInternal)
+                pbBag.Properties.Item("gTabID").InitializeValues(_gTabID)
+                pbBag.Properties.Item("gElementsID").InitializeValues(_gElementsID)
+                pbBag.Properties.Item("gPortalID").InitializeValues(_gPortalID)
+                pbBag.Properties.Item("AppendVars").InitializeValues(_AppendVars)
             Else
-                pbBag.Properties.Blubber("IDGroupLink").InitializeValues(objGroupLink.IDGroupLink)
-                pbBag.Properties.Blubber("GroupID").InitializeValues(objGroupLink.GroupID)
-                pbBag.Properties.Blubber("GroupType").InitializeValues(objGroupLink.GroupType)
-                pbBag.Properties.Blubber("GroupItemID").InitializeValues(objGroupLink.GroupItemID)
-                pbBag.Properties.Blubber("Sort").InitializeValues(objGroupLink.Sort)
-                pbBag.Properties.Blubber("Release").InitializeValues(objGroupLink.Release)
-                pbBag.Properties.Blubber("LastUpdated").InitializeValues(objGroupLink.LastUpdated)
-                pbBag.Properties.Blubber("ShortTitle").InitializeValues(objGroupLink.ShortTitle)
-                pbBag.Properties.Blubber("Description").InitializeValues(objGroupLink.Description)
-                pbBag.Properties.Blubber("gIcon").InitializeValues(objGroupLink.gIcon)
-                pbBag.Properties.Blubber("gURL").InitializeValues(objGroupLink.gURL)
-                pbBag.Properties.Blubber("cssHighlight").InitializeValues(objGroupLink.cssHighlight)
-                pbBag.Properties.Blubber("cssName").InitializeValues(objGroupLink.cssName)
-                pbBag.Properties.Blubber("cssDesc").InitializeValues(objGroupLink.cssDesc)
-                pbBag.Properties.Blubber("cssImage").InitializeValues(objGroupLink.cssImage)
-                pbBag.Properties.Blubber("gInternal").InitializeValues(objGroupLink.gInternal)
-                pbBag.Properties.Blubber("gTabID").InitializeValues(objGroupLink.gTabID)
-                pbBag.Properties.Blubber("gElementsID").InitializeValues(objGroupLink.gElementsID)
-                pbBag.Properties.Blubber("gPortalID").InitializeValues(objGroupLink.gPortalID)
-                pbBag.Properties.Blubber("AppendVars").InitializeValues(objGroupLink.AppendVars)
+                pbBag.Properties.Item("IDGroupLink").InitializeValues(objGroupLink.IDGroupLink)
+                pbBag.Properties.Item("GroupID").InitializeValues(objGroupLink.GroupID)
+                pbBag.Properties.Item("GroupType").InitializeValues(objGroupLink.GroupType)
+                pbBag.Properties.Item("GroupItemID").InitializeValues(objGroupLink.GroupItemID)
+                pbBag.Properties.Item("Sort").InitializeValues(objGroupLink.Sort)
+                pbBag.Properties.Item("Release").InitializeValues(objGroupLink.Release)
+                pbBag.Properties.Item("LastUpdated").InitializeValues(objGroupLink.LastUpdated)
+                pbBag.Properties.Item("ShortTitle").InitializeValues(objGroupLink.ShortTitle)
+                pbBag.Properties.Item("Description").InitializeValues(objGroupLink.Description)
+                pbBag.Properties.Item("gIcon").InitializeValues(objGroupLink.gIcon)
+                pbBag.Properties.Item("gURL").InitializeValues(objGroupLink.gURL)
+                pbBag.Properties.Item("cssHighlight").InitializeValues(objGroupLink.cssHighlight)
+                pbBag.Properties.Item("cssName").InitializeValues(objGroupLink.cssName)
+                pbBag.Properties.Item("cssDesc").InitializeValues(objGroupLink.cssDesc)
+                pbBag.Properties.Item("cssImage").InitializeValues(objGroupLink.cssImage)
+                pbBag.Properties.Item("gInternal").InitializeValues(objGroupLink.gInternal)
+                pbBag.Properties.Item("gTabID").InitializeValues(objGroupLink.gTabID)
+                pbBag.Properties.Item("gElementsID").InitializeValues(objGroupLink.gElementsID)
+                pbBag.Properties.Item("gPortalID").InitializeValues(objGroupLink.gPortalID)
+                pbBag.Properties.Item("AppendVars").InitializeValues(objGroupLink.AppendVars)
             End If
             Return pbBag
         Catch e As Exception
@@ -808,26 +808,26 @@ Namespace Transport
                 If dvGroupLink.Count > RowIndex Then
                     Dim rowView As DataRowView = dvGroupLink(RowIndex)
 
-                    pbBag.Properties.Blubber("IDGroupLink").InitializeValues(rowView("IDGroupLink"))
-                    pbBag.Properties.Blubber("GroupID").InitializeValues(rowView("GroupID"))
-                    pbBag.Properties.Blubber("GroupType").InitializeValues(rowView("GroupType"))
-                    pbBag.Properties.Blubber("GroupItemID").InitializeValues(rowView("GroupItemID"))
-                    pbBag.Properties.Blubber("Sort").InitializeValues(rowView("Sort"))
-                    pbBag.Properties.Blubber("Release").InitializeValues(rowView("Release"))
-                    pbBag.Properties.Blubber("LastUpdated").InitializeValues(rowView("LastUpdated"))
-                    pbBag.Properties.Blubber("ShortTitle").InitializeValues(rowView("ShortTitle"))
-                    pbBag.Properties.Blubber("Description").InitializeValues(rowView("Description"))
-                    pbBag.Properties.Blubber("gIcon").InitializeValues(rowView("gIcon"))
-                    pbBag.Properties.Blubber("gURL").InitializeValues(rowView("gURL"))
-                    pbBag.Properties.Blubber("cssHighlight").InitializeValues(rowView("cssHighlight"))
-                    pbBag.Properties.Blubber("cssName").InitializeValues(rowView("cssName"))
-                    pbBag.Properties.Blubber("cssDesc").InitializeValues(rowView("cssDesc"))
-                    pbBag.Properties.Blubber("cssImage").InitializeValues(rowView("cssImage"))
-                    pbBag.Properties.Blubber("gInternal").InitializeValues(rowView("gInternal"))
-                    pbBag.Properties.Blubber("gTabID").InitializeValues(rowView("gTabID"))
-                    pbBag.Properties.Blubber("gElementsID").InitializeValues(rowView("gElementsID"))
-                    pbBag.Properties.Blubber("gPortalID").InitializeValues(rowView("gPortalID"))
-                    pbBag.Properties.Blubber("AppendVars").InitializeValues(rowView("AppendVars"))
+                    pbBag.Properties.Item("IDGroupLink").InitializeValues(rowView("IDGroupLink"))
+                    pbBag.Properties.Item("GroupID").InitializeValues(rowView("GroupID"))
+                    pbBag.Properties.Item("GroupType").InitializeValues(rowView("GroupType"))
+                    pbBag.Properties.Item("GroupItemID").InitializeValues(rowView("GroupItemID"))
+                    pbBag.Properties.Item("Sort").InitializeValues(rowView("Sort"))
+                    pbBag.Properties.Item("Release").InitializeValues(rowView("Release"))
+                    pbBag.Properties.Item("LastUpdated").InitializeValues(rowView("LastUpdated"))
+                    pbBag.Properties.Item("ShortTitle").InitializeValues(rowView("ShortTitle"))
+                    pbBag.Properties.Item("Description").InitializeValues(rowView("Description"))
+                    pbBag.Properties.Item("gIcon").InitializeValues(rowView("gIcon"))
+                    pbBag.Properties.Item("gURL").InitializeValues(rowView("gURL"))
+                    pbBag.Properties.Item("cssHighlight").InitializeValues(rowView("cssHighlight"))
+                    pbBag.Properties.Item("cssName").InitializeValues(rowView("cssName"))
+                    pbBag.Properties.Item("cssDesc").InitializeValues(rowView("cssDesc"))
+                    pbBag.Properties.Item("cssImage").InitializeValues(rowView("cssImage"))
+                    pbBag.Properties.Item("gInternal").InitializeValues(rowView("gInternal"))
+                    pbBag.Properties.Item("gTabID").InitializeValues(rowView("gTabID"))
+                    pbBag.Properties.Item("gElementsID").InitializeValues(rowView("gElementsID"))
+                    pbBag.Properties.Item("gPortalID").InitializeValues(rowView("gPortalID"))
+                    pbBag.Properties.Item("AppendVars").InitializeValues(rowView("AppendVars"))
                 End If
                 Return pbBag
             Catch e As Exception
@@ -857,26 +857,26 @@ Namespace Transport
                 If dvGroupLink.Count > RowIndex Then
                     Dim rowView As DataRowView = dvGroupLink(RowIndex)
 
-                    pbBag.Properties.Blubber("IDGroupLink").InitializeValues(rowView("IDGroupLink"))
-                    pbBag.Properties.Blubber("GroupID").InitializeValues(rowView("GroupID"))
-                    pbBag.Properties.Blubber("GroupType").InitializeValues(rowView("GroupType"))
-                    pbBag.Properties.Blubber("GroupItemID").InitializeValues(rowView("GroupItemID"))
-                    pbBag.Properties.Blubber("Sort").InitializeValues(rowView("Sort"))
-                    pbBag.Properties.Blubber("Release").InitializeValues(rowView("Release"))
-                    pbBag.Properties.Blubber("LastUpdated").InitializeValues(rowView("LastUpdated"))
-                    pbBag.Properties.Blubber("ShortTitle").InitializeValues(rowView("ShortTitle"))
-                    pbBag.Properties.Blubber("Description").InitializeValues(rowView("Description"))
-                    pbBag.Properties.Blubber("gIcon").InitializeValues(rowView("gIcon"))
-                    pbBag.Properties.Blubber("gURL").InitializeValues(rowView("gURL"))
-                    pbBag.Properties.Blubber("cssHighlight").InitializeValues(rowView("cssHighlight"))
-                    pbBag.Properties.Blubber("cssName").InitializeValues(rowView("cssName"))
-                    pbBag.Properties.Blubber("cssDesc").InitializeValues(rowView("cssDesc"))
-                    pbBag.Properties.Blubber("cssImage").InitializeValues(rowView("cssImage"))
-                    pbBag.Properties.Blubber("gInternal").InitializeValues(rowView("gInternal"))
-                    pbBag.Properties.Blubber("gTabID").InitializeValues(rowView("gTabID"))
-                    pbBag.Properties.Blubber("gElementsID").InitializeValues(rowView("gElementsID"))
-                    pbBag.Properties.Blubber("gPortalID").InitializeValues(rowView("gPortalID"))
-                    pbBag.Properties.Blubber("AppendVars").InitializeValues(rowView("AppendVars"))
+                    pbBag.Properties.Item("IDGroupLink").InitializeValues(rowView("IDGroupLink"))
+                    pbBag.Properties.Item("GroupID").InitializeValues(rowView("GroupID"))
+                    pbBag.Properties.Item("GroupType").InitializeValues(rowView("GroupType"))
+                    pbBag.Properties.Item("GroupItemID").InitializeValues(rowView("GroupItemID"))
+                    pbBag.Properties.Item("Sort").InitializeValues(rowView("Sort"))
+                    pbBag.Properties.Item("Release").InitializeValues(rowView("Release"))
+                    pbBag.Properties.Item("LastUpdated").InitializeValues(rowView("LastUpdated"))
+                    pbBag.Properties.Item("ShortTitle").InitializeValues(rowView("ShortTitle"))
+                    pbBag.Properties.Item("Description").InitializeValues(rowView("Description"))
+                    pbBag.Properties.Item("gIcon").InitializeValues(rowView("gIcon"))
+                    pbBag.Properties.Item("gURL").InitializeValues(rowView("gURL"))
+                    pbBag.Properties.Item("cssHighlight").InitializeValues(rowView("cssHighlight"))
+                    pbBag.Properties.Item("cssName").InitializeValues(rowView("cssName"))
+                    pbBag.Properties.Item("cssDesc").InitializeValues(rowView("cssDesc"))
+                    pbBag.Properties.Item("cssImage").InitializeValues(rowView("cssImage"))
+                    pbBag.Properties.Item("gInternal").InitializeValues(rowView("gInternal"))
+                    pbBag.Properties.Item("gTabID").InitializeValues(rowView("gTabID"))
+                    pbBag.Properties.Item("gElementsID").InitializeValues(rowView("gElementsID"))
+                    pbBag.Properties.Item("gPortalID").InitializeValues(rowView("gPortalID"))
+                    pbBag.Properties.Item("AppendVars").InitializeValues(rowView("AppendVars"))
                 End If
                 Return pbBag
             Catch e As Exception
@@ -907,26 +907,26 @@ Namespace Transport
                         Return Nothing
                     End If
 
-                    pbBag.Properties.Blubber("IDGroupLink").InitializeValues(rowView("IDGroupLink"))
-                    pbBag.Properties.Blubber("GroupID").InitializeValues(rowView("GroupID"))
-                    pbBag.Properties.Blubber("GroupType").InitializeValues(rowView("GroupType"))
-                    pbBag.Properties.Blubber("GroupItemID").InitializeValues(rowView("GroupItemID"))
-                    pbBag.Properties.Blubber("Sort").InitializeValues(rowView("Sort"))
-                    pbBag.Properties.Blubber("Release").InitializeValues(rowView("Release"))
-                    pbBag.Properties.Blubber("LastUpdated").InitializeValues(rowView("LastUpdated"))
-                    pbBag.Properties.Blubber("ShortTitle").InitializeValues(rowView("ShortTitle"))
-                    pbBag.Properties.Blubber("Description").InitializeValues(rowView("Description"))
-                    pbBag.Properties.Blubber("gIcon").InitializeValues(rowView("gIcon"))
-                    pbBag.Properties.Blubber("gURL").InitializeValues(rowView("gURL"))
-                    pbBag.Properties.Blubber("cssHighlight").InitializeValues(rowView("cssHighlight"))
-                    pbBag.Properties.Blubber("cssName").InitializeValues(rowView("cssName"))
-                    pbBag.Properties.Blubber("cssDesc").InitializeValues(rowView("cssDesc"))
-                    pbBag.Properties.Blubber("cssImage").InitializeValues(rowView("cssImage"))
-                    pbBag.Properties.Blubber("gInternal").InitializeValues(rowView("gInternal"))
-                    pbBag.Properties.Blubber("gTabID").InitializeValues(rowView("gTabID"))
-                    pbBag.Properties.Blubber("gElementsID").InitializeValues(rowView("gElementsID"))
-                    pbBag.Properties.Blubber("gPortalID").InitializeValues(rowView("gPortalID"))
-                    pbBag.Properties.Blubber("AppendVars").InitializeValues(rowView("AppendVars"))
+                    pbBag.Properties.Item("IDGroupLink").InitializeValues(rowView("IDGroupLink"))
+                    pbBag.Properties.Item("GroupID").InitializeValues(rowView("GroupID"))
+                    pbBag.Properties.Item("GroupType").InitializeValues(rowView("GroupType"))
+                    pbBag.Properties.Item("GroupItemID").InitializeValues(rowView("GroupItemID"))
+                    pbBag.Properties.Item("Sort").InitializeValues(rowView("Sort"))
+                    pbBag.Properties.Item("Release").InitializeValues(rowView("Release"))
+                    pbBag.Properties.Item("LastUpdated").InitializeValues(rowView("LastUpdated"))
+                    pbBag.Properties.Item("ShortTitle").InitializeValues(rowView("ShortTitle"))
+                    pbBag.Properties.Item("Description").InitializeValues(rowView("Description"))
+                    pbBag.Properties.Item("gIcon").InitializeValues(rowView("gIcon"))
+                    pbBag.Properties.Item("gURL").InitializeValues(rowView("gURL"))
+                    pbBag.Properties.Item("cssHighlight").InitializeValues(rowView("cssHighlight"))
+                    pbBag.Properties.Item("cssName").InitializeValues(rowView("cssName"))
+                    pbBag.Properties.Item("cssDesc").InitializeValues(rowView("cssDesc"))
+                    pbBag.Properties.Item("cssImage").InitializeValues(rowView("cssImage"))
+                    pbBag.Properties.Item("gInternal").InitializeValues(rowView("gInternal"))
+                    pbBag.Properties.Item("gTabID").InitializeValues(rowView("gTabID"))
+                    pbBag.Properties.Item("gElementsID").InitializeValues(rowView("gElementsID"))
+                    pbBag.Properties.Item("gPortalID").InitializeValues(rowView("gPortalID"))
+                    pbBag.Properties.Item("AppendVars").InitializeValues(rowView("AppendVars"))
 
                     ' ContainsKey and Items are both keyed by the ID's string form; the two
                     ' lookups must use the same conversion.
@@ -964,54 +964,54 @@ Namespace Transport
                 ' Direct field writes on this instance: no PropertyChange is raised, the dirty
                 ' flag is not set and Validate does not run.
                 If objGroupLink Is Nothing Then
-                    _IDGroupLink = pbGroupLink.Properties.Blubber("IDGroupLink").Value
+                    _IDGroupLink = pbGroupLink.Properties.Item("IDGroupLink").Value
                     ' GroupID, GroupItemID, gTabID, gElementsID and gPortalID are read through
                     ' RawValue.ToInt32, and the rest through Value. Both branches use the same
                     ' accessor for each field and should stay in step.
-                    _GroupID = pbGroupLink.Properties.Blubber("GroupID").RawValue.ToInt32
-                    _GroupType = pbGroupLink.Properties.Blubber("GroupType").Value
-                    _GroupItemID = pbGroupLink.Properties.Blubber("GroupItemID").RawValue.ToInt32
-                    _Sort = pbGroupLink.Properties.Blubber("Sort").Value
-                    _Release = pbGroupLink.Properties.Blubber("Release").Value
-                    _LastUpdated = pbGroupLink.Properties.Blubber("LastUpdated").Value
-                    _ShortTitle = pbGroupLink.Properties.Blubber("ShortTitle").Value
-                    _Description = pbGroupLink.Properties.Blubber("Description").Value
-                    _gIcon = pbGroupLink.Properties.Blubber("gIcon").Value
-                    _gURL = pbGroupLink.Properties.Blubber("gURL").Value
-                    _cssHighlight = pbGroupLink.Properties.Blubber("cssHighlight").Value
-                    _cssName = pbGroupLink.Properties.Blubber("cssName").Value
-                    _cssDesc = pbGroupLink.Properties.Blubber("cssDesc").Value
-                    _cssImage = pbGroupLink.Properties.Blubber("cssImage").Value
-                    _gInternal = pbGroupLink.Properties.Blubber("gInternal").Value
-                    _gTabID = pbGroupLink.Properties.Blubber("gTabID").RawValue.ToInt32
-                    _gElementsID = pbGroupLink.Properties.Blubber("gElementsID").RawValue.ToInt32
-                    _gPortalID = pbGroupLink.Properties.Blubber("gPortalID").RawValue.ToInt32
-                    _AppendVars = pbGroupLink.Properties.Blubber("AppendVars").Value
+                    _GroupID = pbGroupLink.Properties.Item("GroupID").RawValue.ToInt32
+                    _GroupType = pbGroupLink.Properties.Item("GroupType").Value
+                    _GroupItemID = pbGroupLink.Properties.Item("GroupItemID").RawValue.ToInt32
+                    _Sort = pbGroupLink.Properties.Item("Sort").Value
+                    _Release = pbGroupLink.Properties.Item("Release").Value
+                    _LastUpdated = pbGroupLink.Properties.Item("LastUpdated").Value
+                    _ShortTitle = pbGroupLink.Properties.Item("ShortTitle").Value
+                    _Description = pbGroupLink.Properties.Item("Description").Value
+                    _gIcon = pbGroupLink.Properties.Item("gIcon").Value
+                    _gURL = pbGroupLink.Properties.Item("gURL").Value
+                    _cssHighlight = pbGroupLink.Properties.Item("cssHighlight").Value
+                    _cssName = pbGroupLink.Properties.Item("cssName").Value
+                    _cssDesc = pbGroupLink.Properties.Item("cssDesc").Value
+                    _cssImage = pbGroupLink.Properties.Item("cssImage").Value
+                    _gInternal = pbGroupLink.Properties.Item("gInternal").Value
+                    _gTabID = pbGroupLink.Properties.Item("gTabID").RawValue.ToInt32
+                    _gElementsID = pbGroupLink.Properties.Item("gElementsID").RawValue.ToInt32
+                    _gPortalID = pbGroupLink.Properties.Item("gPortalID").RawValue.ToInt32
+                    _AppendVars = pbGroupLink.Properties.Item("AppendVars").Value
                 Else
                     ' Goes through the public setters in this order, so each value that differs
                     ' raises PropertyChange, can be cancelled on its own, marks the record dirty
                     ' and revalidates. A cancelled field keeps its old value while later fields
                     ' still apply, and the method still returns True.
-                    objGroupLink.IDGroupLink = pbGroupLink.Properties.Blubber("IDGroupLink").Value
-                    objGroupLink.GroupID = pbGroupLink.Properties.Blubber("GroupID").RawValue.ToInt32
-                    objGroupLink.GroupType = pbGroupLink.Properties.Blubber("GroupType").Value
-                    objGroupLink.GroupItemID = pbGroupLink.Properties.Blubber("GroupItemID").RawValue.ToInt32
-                    objGroupLink.Sort = pbGroupLink.Properties.Blubber("Sort").Value
-                    objGroupLink.Release = pbGroupLink.Properties.Blubber("Release").Value
-                    objGroupLink.LastUpdated = pbGroupLink.Properties.Blubber("LastUpdated").Value
-                    objGroupLink.ShortTitle = pbGroupLink.Properties.Blubber("ShortTitle").Value
-                    objGroupLink.Description = pbGroupLink.Properties.Blubber("Description").Value
-                    objGroupLink.gIcon = pbGroupLink.Properties.Blubber("gIcon").Value
-                    objGroupLink.gURL = pbGroupLink.Properties.Blubber("gURL").Value
-                    objGroupLink.cssHighlight = pbGroupLink.Properties.Blubber("cssHighlight").Value
-                    objGroupLink.cssName = pbGroupLink.Properties.Blubber("cssName").Value
-                    objGroupLink.cssDesc = pbGroupLink.Properties.Blubber("cssDesc").Value
-                    objGroupLink.cssImage = pbGroupLink.Properties.Blubber("cssImage").Value
-                    objGroupLink.gInternal = pbGroupLink.Properties.Blubber("gInternal").Value
-                    objGroupLink.gTabID = pbGroupLink.Properties.Blubber("gTabID").RawValue.ToInt32
-                    objGroupLink.gElementsID = pbGroupLink.Properties.Blubber("gElementsID").RawValue.ToInt32
-                    objGroupLink.gPortalID = pbGroupLink.Properties.Blubber("gPortalID").RawValue.ToInt32
-                    objGroupLink.AppendVars = pbGroupLink.Properties.Blubber("AppendVars").Value
+                    objGroupLink.IDGroupLink = pbGroupLink.Properties.Item("IDGroupLink").Value
+                    objGroupLink.GroupID = pbGroupLink.Properties.Item("GroupID").RawValue.ToInt32
+                    objGroupLink.GroupType = pbGroupLink.Properties.Item("GroupType").Value
+                    objGroupLink.GroupItemID = pbGroupLink.Properties.Item("GroupItemID").RawValue.ToInt32
+                    objGroupLink.Sort = pbGroupLink.Properties.Item("Sort").Value
+                    objGroupLink.Release = pbGroupLink.Properties.Item("Release").Value
+                    objGroupLink.LastUpdated = pbGroupLink.Properties.Item("LastUpdated").Value
+                    objGroupLink.ShortTitle = pbGroupLink.Properties.Item("ShortTitle").Value
+                    objGroupLink.Description = pbGroupLink.Properties.Item("Description").Value
+                    objGroupLink.gIcon = pbGroupLink.Properties.Item("gIcon").Value
+                    objGroupLink.gURL = pbGroupLink.Properties.Item("gURL").Value
+                    objGroupLink.cssHighlight = pbGroupLink.Properties.Item("cssHighlight").Value
+                    objGroupLink.cssName = pbGroupLink.Properties.Item("cssName").Value
+                    objGroupLink.cssDesc = pbGroupLink.Properties.Item("cssDesc").Value
+                    objGroupLink.cssImage = pbGroupLink.Properties.Item("cssImage").Value
+                    objGroupLink.gInternal = pbGroupLink.Properties.Item("gInternal").Value
+                    objGroupLink.gTabID = pbGroupLink.Properties.Item("gTabID").RawValue.ToInt32
+                    objGroupLink.gElementsID = pbGroupLink.Properties.Item("gElementsID").RawValue.ToInt32
+                    objGroupLink.gPortalID = pbGroupLink.Properties.Item("gPortalID").RawValue.ToInt32
+                    objGroupLink.AppendVars = pbGroupLink.Properties.Item("AppendVars").Value
                 End If
             Catch e As Exception
                 Microsoft.ApplicationBlocks.ExceptionManagement.ExceptionManager.Publish(e)

@@ -604,37 +604,37 @@ Namespace Transport
                 If Me.CreatePropertyBag(pbReturn, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
                 If objHtmlText Is Nothing Then
                     'Assign value loaded in this object
-                    pbReturn.Properties.Blubber("IDHtmlText").InitializeValues(Me._IDHtmlText)
-                    pbReturn.Properties.Blubber("CreatedByUsersID").InitializeValues(Me._CreatedByUsersID)
-                    pbReturn.Properties.Blubber("OwnerUserID").InitializeValues(Me._OwnerUserID)
-                    pbReturn.Properties.Blubber("CreatedDate").InitializeValues(Me._CreatedDate)
-                    pbReturn.Properties.Blubber("Title").InitializeValues(Me._Title)
-                    pbReturn.Properties.Blubber("DesktopHtml").InitializeValues(Me._DesktopHtml)
-                    pbReturn.Properties.Blubber("MobileSummary").InitializeValues(Me._MobileSummary)
-                    pbReturn.Properties.Blubber("MobileDetails").InitializeValues(Me._MobileDetails)
-                    pbReturn.Properties.Blubber("PortalID").InitializeValues(Me._PortalID)
-                    pbReturn.Properties.Blubber("Release").InitializeValues(Me._Release)
-                    pbReturn.Properties.Blubber("LastUpdated").InitializeValues(Me._LastUpdated)
-                    pbReturn.Properties.Blubber("HTMLTypeID").InitializeValues(Me._HTMLTypeID)
-                    pbReturn.Properties.Blubber("SuggestedFlag").InitializeValues(Me._SuggestedFlag)
-                    pbReturn.Properties.Blubber("AutoActivate").InitializeValues(Me._AutoActivate)
-                    pbReturn.Properties.Blubber("cssContainer").InitializeValues(Me._cssContainer)
+                    pbReturn.Properties.Item("IDHtmlText").InitializeValues(Me._IDHtmlText)
+                    pbReturn.Properties.Item("CreatedByUsersID").InitializeValues(Me._CreatedByUsersID)
+                    pbReturn.Properties.Item("OwnerUserID").InitializeValues(Me._OwnerUserID)
+                    pbReturn.Properties.Item("CreatedDate").InitializeValues(Me._CreatedDate)
+                    pbReturn.Properties.Item("Title").InitializeValues(Me._Title)
+                    pbReturn.Properties.Item("DesktopHtml").InitializeValues(Me._DesktopHtml)
+                    pbReturn.Properties.Item("MobileSummary").InitializeValues(Me._MobileSummary)
+                    pbReturn.Properties.Item("MobileDetails").InitializeValues(Me._MobileDetails)
+                    pbReturn.Properties.Item("PortalID").InitializeValues(Me._PortalID)
+                    pbReturn.Properties.Item("Release").InitializeValues(Me._Release)
+                    pbReturn.Properties.Item("LastUpdated").InitializeValues(Me._LastUpdated)
+                    pbReturn.Properties.Item("HTMLTypeID").InitializeValues(Me._HTMLTypeID)
+                    pbReturn.Properties.Item("SuggestedFlag").InitializeValues(Me._SuggestedFlag)
+                    pbReturn.Properties.Item("AutoActivate").InitializeValues(Me._AutoActivate)
+                    pbReturn.Properties.Item("cssContainer").InitializeValues(Me._cssContainer)
                 Else
-                    pbReturn.Properties.Blubber("IDHtmlText").InitializeValues(objHtmlText.IDHtmlText)
-                    pbReturn.Properties.Blubber("CreatedByUsersID").InitializeValues(objHtmlText.CreatedByUsersID)
-                    pbReturn.Properties.Blubber("OwnerUserID").InitializeValues(objHtmlText.OwnerUserID)
-                    pbReturn.Properties.Blubber("CreatedDate").InitializeValues(objHtmlText.CreatedDate)
-                    pbReturn.Properties.Blubber("Title").InitializeValues(objHtmlText.Title)
-                    pbReturn.Properties.Blubber("DesktopHtml").InitializeValues(objHtmlText.DesktopHtml)
-                    pbReturn.Properties.Blubber("MobileSummary").InitializeValues(objHtmlText.MobileSummary)
-                    pbReturn.Properties.Blubber("MobileDetails").InitializeValues(objHtmlText.MobileDetails)
-                    pbReturn.Properties.Blubber("PortalID").InitializeValues(objHtmlText.PortalID)
-                    pbReturn.Properties.Blubber("Release").InitializeValues(objHtmlText.Release)
-                    pbReturn.Properties.Blubber("LastUpdated").InitializeValues(objHtmlText.LastUpdated)
-                    pbReturn.Properties.Blubber("HTMLTypeID").InitializeValues(objHtmlText.HTMLTypeID)
-                    pbReturn.Properties.Blubber("SuggestedFlag").InitializeValues(objHtmlText.SuggestedFlag)
-                    pbReturn.Properties.Blubber("AutoActivate").InitializeValues(objHtmlText.AutoActivate)
-                    pbReturn.Properties.Blubber("cssContainer").InitializeValues(objHtmlText.cssContainer)
+                    pbReturn.Properties.Item("IDHtmlText").InitializeValues(objHtmlText.IDHtmlText)
+                    pbReturn.Properties.Item("CreatedByUsersID").InitializeValues(objHtmlText.CreatedByUsersID)
+                    pbReturn.Properties.Item("OwnerUserID").InitializeValues(objHtmlText.OwnerUserID)
+                    pbReturn.Properties.Item("CreatedDate").InitializeValues(objHtmlText.CreatedDate)
+                    pbReturn.Properties.Item("Title").InitializeValues(objHtmlText.Title)
+                    pbReturn.Properties.Item("DesktopHtml").InitializeValues(objHtmlText.DesktopHtml)
+                    pbReturn.Properties.Item("MobileSummary").InitializeValues(objHtmlText.MobileSummary)
+                    pbReturn.Properties.Item("MobileDetails").InitializeValues(objHtmlText.MobileDetails)
+                    pbReturn.Properties.Item("PortalID").InitializeValues(objHtmlText.PortalID)
+                    pbReturn.Properties.Item("Release").InitializeValues(objHtmlText.Release)
+                    pbReturn.Properties.Item("LastUpdated").InitializeValues(objHtmlText.LastUpdated)
+                    pbReturn.Properties.Item("HTMLTypeID").InitializeValues(objHtmlText.HTMLTypeID)
+                    pbReturn.Properties.Item("SuggestedFlag").InitializeValues(objHtmlText.SuggestedFlag)
+                    pbReturn.Properties.Item("AutoActivate").InitializeValues(objHtmlText.AutoActivate)
+                    pbReturn.Properties.Item("cssContainer").InitializeValues(objHtmlText.cssContainer)
                 End If
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -664,21 +664,21 @@ Namespace Transport
 				' Item and gives Nothing.
 				If dvHtmlText.Count > RowIndex Then
                     Dim drHtmlText As DataRowView = dvHtmlText.Item(RowIndex)
-                    pbReturn.Properties.Blubber("IDHtmlText").InitializeValues(drHtmlText("IDHtmlText"))
-                    pbReturn.Properties.Blubber("CreatedByUsersID").InitializeValues(drHtmlText("CreatedByUsersID"))
-                    pbReturn.Properties.Blubber("OwnerUserID").InitializeValues(drHtmlText("OwnerUserID"))
-                    pbReturn.Properties.Blubber("CreatedDate").InitializeValues(drHtmlText("CreatedDate"))
-                    pbReturn.Properties.Blubber("Title").InitializeValues(drHtmlText("Title"))
-                    pbReturn.Properties.Blubber("DesktopHtml").InitializeValues(drHtmlText("DesktopHtml"))
-                    pbReturn.Properties.Blubber("MobileSummary").InitializeValues(drHtmlText("MobileSummary"))
-                    pbReturn.Properties.Blubber("MobileDetails").InitializeValues(drHtmlText("MobileDetails"))
-                    pbReturn.Properties.Blubber("PortalID").InitializeValues(drHtmlText("PortalID"))
-                    pbReturn.Properties.Blubber("Release").InitializeValues(drHtmlText("Release"))
-                    pbReturn.Properties.Blubber("LastUpdated").InitializeValues(drHtmlText("LastUpdated"))
-                    pbReturn.Properties.Blubber("HTMLTypeID").InitializeValues(drHtmlText("HTMLTypeID"))
-                    pbReturn.Properties.Blubber("SuggestedFlag").InitializeValues(drHtmlText("SuggestedFlag"))
-                    pbReturn.Properties.Blubber("AutoActivate").InitializeValues(drHtmlText("AutoActivate"))
-                    pbReturn.Properties.Blubber("cssContainer").InitializeValues(drHtmlText("cssContainer"))
+                    pbReturn.Properties.Item("IDHtmlText").InitializeValues(drHtmlText("IDHtmlText"))
+                    pbReturn.Properties.Item("CreatedByUsersID").InitializeValues(drHtmlText("CreatedByUsersID"))
+                    pbReturn.Properties.Item("OwnerUserID").InitializeValues(drHtmlText("OwnerUserID"))
+                    pbReturn.Properties.Item("CreatedDate").InitializeValues(drHtmlText("CreatedDate"))
+                    pbReturn.Properties.Item("Title").InitializeValues(drHtmlText("Title"))
+                    pbReturn.Properties.Item("DesktopHtml").InitializeValues(drHtmlText("DesktopHtml"))
+                    pbReturn.Properties.Item("MobileSummary").InitializeValues(drHtmlText("MobileSummary"))
+                    pbReturn.Properties.Item("MobileDetails").InitializeValues(drHtmlText("MobileDetails"))
+                    pbReturn.Properties.Item("PortalID").InitializeValues(drHtmlText("PortalID"))
+                    pbReturn.Properties.Item("Release").InitializeValues(drHtmlText("Release"))
+                    pbReturn.Properties.Item("LastUpdated").InitializeValues(drHtmlText("LastUpdated"))
+                    pbReturn.Properties.Item("HTMLTypeID").InitializeValues(drHtmlText("HTMLTypeID"))
+                    pbReturn.Properties.Item("SuggestedFlag").InitializeValues(drHtmlText("SuggestedFlag"))
+                    pbReturn.Properties.Item("AutoActivate").InitializeValues(drHtmlText("AutoActivate"))
+                    pbReturn.Properties.Item("cssContainer").InitializeValues(drHtmlText("cssContainer"))
 				End If
 			Catch ex As Exception
 				If Me.ThrowErrors Then
@@ -707,21 +707,21 @@ Namespace Transport
                 ' preview bag rather than Nothing.
                 If dvHtmlText.Count > RowIndex Then
                     Dim drHtmlText As DataRowView = dvHtmlText.Item(RowIndex)
-                    pbReturn.Properties.Blubber("IDHtmlText").InitializeValues(drHtmlText("IDHtmlText"))
-                    pbReturn.Properties.Blubber("CreatedByUsersID").InitializeValues(drHtmlText("CreatedByUsersID"))
-                    pbReturn.Properties.Blubber("OwnerUserID").InitializeValues(drHtmlText("OwnerUserID"))
-                    pbReturn.Properties.Blubber("CreatedDate").InitializeValues(drHtmlText("CreatedDate"))
-                    pbReturn.Properties.Blubber("Title").InitializeValues(drHtmlText("Title"))
-                    pbReturn.Properties.Blubber("DesktopHtml").InitializeValues(drHtmlText("DesktopHtml"))
-                    pbReturn.Properties.Blubber("MobileSummary").InitializeValues(drHtmlText("MobileSummary"))
-                    pbReturn.Properties.Blubber("MobileDetails").InitializeValues(drHtmlText("MobileDetails"))
-                    pbReturn.Properties.Blubber("PortalID").InitializeValues(drHtmlText("PortalID"))
-                    pbReturn.Properties.Blubber("Release").InitializeValues(drHtmlText("Release"))
-                    pbReturn.Properties.Blubber("LastUpdated").InitializeValues(drHtmlText("LastUpdated"))
-                    pbReturn.Properties.Blubber("HTMLTypeID").InitializeValues(drHtmlText("HTMLTypeID"))
-                    pbReturn.Properties.Blubber("SuggestedFlag").InitializeValues(drHtmlText("SuggestedFlag"))
-                    pbReturn.Properties.Blubber("AutoActivate").InitializeValues(drHtmlText("AutoActivate"))
-                    pbReturn.Properties.Blubber("cssContainer").InitializeValues(drHtmlText("cssContainer"))
+                    pbReturn.Properties.Item("IDHtmlText").InitializeValues(drHtmlText("IDHtmlText"))
+                    pbReturn.Properties.Item("CreatedByUsersID").InitializeValues(drHtmlText("CreatedByUsersID"))
+                    pbReturn.Properties.Item("OwnerUserID").InitializeValues(drHtmlText("OwnerUserID"))
+                    pbReturn.Properties.Item("CreatedDate").InitializeValues(drHtmlText("CreatedDate"))
+                    pbReturn.Properties.Item("Title").InitializeValues(drHtmlText("Title"))
+                    pbReturn.Properties.Item("DesktopHtml").InitializeValues(drHtmlText("DesktopHtml"))
+                    pbReturn.Properties.Item("MobileSummary").InitializeValues(drHtmlText("MobileSummary"))
+                    pbReturn.Properties.Item("MobileDetails").InitializeValues(drHtmlText("MobileDetails"))
+                    pbReturn.Properties.Item("PortalID").InitializeValues(drHtmlText("PortalID"))
+                    pbReturn.Properties.Item("Release").InitializeValues(drHtmlText("Release"))
+                    pbReturn.Properties.Item("LastUpdated").InitializeValues(drHtmlText("LastUpdated"))
+                    pbReturn.Properties.Item("HTMLTypeID").InitializeValues(drHtmlText("HTMLTypeID"))
+                    pbReturn.Properties.Item("SuggestedFlag").InitializeValues(drHtmlText("SuggestedFlag"))
+                    pbReturn.Properties.Item("AutoActivate").InitializeValues(drHtmlText("AutoActivate"))
+                    pbReturn.Properties.Item("cssContainer").InitializeValues(drHtmlText("cssContainer"))
                 End If
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -747,21 +747,21 @@ Namespace Transport
 				For Each drHtmlText As DataRowView In dvHtmlText
 					'Create the preview bag for this row
 					If Me.CreatePreviewBag(oPropertyBag, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-                    oPropertyBag.Properties.Blubber("IDHtmlText").InitializeValues(drHtmlText("IDHtmlText"))
-                    oPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(drHtmlText("CreatedByUsersID"))
-                    oPropertyBag.Properties.Blubber("OwnerUserID").InitializeValues(drHtmlText("OwnerUserID"))
-                    oPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(drHtmlText("CreatedDate"))
-                    oPropertyBag.Properties.Blubber("Title").InitializeValues(drHtmlText("Title"))
-                    oPropertyBag.Properties.Blubber("DesktopHtml").InitializeValues(drHtmlText("DesktopHtml"))
-                    oPropertyBag.Properties.Blubber("MobileSummary").InitializeValues(drHtmlText("MobileSummary"))
-                    oPropertyBag.Properties.Blubber("MobileDetails").InitializeValues(drHtmlText("MobileDetails"))
-                    oPropertyBag.Properties.Blubber("PortalID").InitializeValues(drHtmlText("PortalID"))
-                    oPropertyBag.Properties.Blubber("Release").InitializeValues(drHtmlText("Release"))
-                    oPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(drHtmlText("LastUpdated"))
-                    oPropertyBag.Properties.Blubber("HTMLTypeID").InitializeValues(drHtmlText("HTMLTypeID"))
-                    oPropertyBag.Properties.Blubber("SuggestedFlag").InitializeValues(drHtmlText("SuggestedFlag"))
-                    oPropertyBag.Properties.Blubber("AutoActivate").InitializeValues(drHtmlText("AutoActivate"))
-                    oPropertyBag.Properties.Blubber("cssContainer").InitializeValues(drHtmlText("cssContainer"))
+                    oPropertyBag.Properties.Item("IDHtmlText").InitializeValues(drHtmlText("IDHtmlText"))
+                    oPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(drHtmlText("CreatedByUsersID"))
+                    oPropertyBag.Properties.Item("OwnerUserID").InitializeValues(drHtmlText("OwnerUserID"))
+                    oPropertyBag.Properties.Item("CreatedDate").InitializeValues(drHtmlText("CreatedDate"))
+                    oPropertyBag.Properties.Item("Title").InitializeValues(drHtmlText("Title"))
+                    oPropertyBag.Properties.Item("DesktopHtml").InitializeValues(drHtmlText("DesktopHtml"))
+                    oPropertyBag.Properties.Item("MobileSummary").InitializeValues(drHtmlText("MobileSummary"))
+                    oPropertyBag.Properties.Item("MobileDetails").InitializeValues(drHtmlText("MobileDetails"))
+                    oPropertyBag.Properties.Item("PortalID").InitializeValues(drHtmlText("PortalID"))
+                    oPropertyBag.Properties.Item("Release").InitializeValues(drHtmlText("Release"))
+                    oPropertyBag.Properties.Item("LastUpdated").InitializeValues(drHtmlText("LastUpdated"))
+                    oPropertyBag.Properties.Item("HTMLTypeID").InitializeValues(drHtmlText("HTMLTypeID"))
+                    oPropertyBag.Properties.Item("SuggestedFlag").InitializeValues(drHtmlText("SuggestedFlag"))
+                    oPropertyBag.Properties.Item("AutoActivate").InitializeValues(drHtmlText("AutoActivate"))
+                    oPropertyBag.Properties.Item("cssContainer").InitializeValues(drHtmlText("cssContainer"))
 					' The id is matched as a string key, so aHash must be keyed by CStr of the id.
 					' Each bag maps to the entry's value when the id is present, otherwise to the
 					' row's Title.
@@ -793,43 +793,43 @@ Namespace Transport
 				' fields. No PropertyChange is raised, _IsDirty is not set, and Validate is not
 				' called.
 				If objHtmlText Is Nothing Then
-                    Me._IDHtmlText = pbHtmlText.Properties.Blubber("IDHtmlText").Value
+                    Me._IDHtmlText = pbHtmlText.Properties.Item("IDHtmlText").Value
                     ' CreatedByUsersID, OwnerUserID, PortalID and HTMLTypeID are read from
                     ' RawValue.ToInt32, while the other fields use Value. A field moved between
                     ' the two forms reads a different member of the bag entry.
-                    Me._CreatedByUsersID = pbHtmlText.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    Me._OwnerUserID = pbHtmlText.Properties.Blubber("OwnerUserID").RawValue.ToInt32
-                    Me._CreatedDate = pbHtmlText.Properties.Blubber("CreatedDate").Value
-                    Me._Title = pbHtmlText.Properties.Blubber("Title").Value
-                    Me._DesktopHtml = pbHtmlText.Properties.Blubber("DesktopHtml").Value
-                    Me._MobileSummary = pbHtmlText.Properties.Blubber("MobileSummary").Value
-                    Me._MobileDetails = pbHtmlText.Properties.Blubber("MobileDetails").Value
-                    Me._PortalID = pbHtmlText.Properties.Blubber("PortalID").RawValue.ToInt32
-                    Me._Release = pbHtmlText.Properties.Blubber("Release").Value
-                    Me._LastUpdated = pbHtmlText.Properties.Blubber("LastUpdated").Value
-                    Me._HTMLTypeID = pbHtmlText.Properties.Blubber("HTMLTypeID").RawValue.ToInt32
-                    Me._SuggestedFlag = pbHtmlText.Properties.Blubber("SuggestedFlag").Value
-                    Me._AutoActivate = pbHtmlText.Properties.Blubber("AutoActivate").Value
-                    Me._cssContainer = pbHtmlText.Properties.Blubber("cssContainer").Value
+                    Me._CreatedByUsersID = pbHtmlText.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    Me._OwnerUserID = pbHtmlText.Properties.Item("OwnerUserID").RawValue.ToInt32
+                    Me._CreatedDate = pbHtmlText.Properties.Item("CreatedDate").Value
+                    Me._Title = pbHtmlText.Properties.Item("Title").Value
+                    Me._DesktopHtml = pbHtmlText.Properties.Item("DesktopHtml").Value
+                    Me._MobileSummary = pbHtmlText.Properties.Item("MobileSummary").Value
+                    Me._MobileDetails = pbHtmlText.Properties.Item("MobileDetails").Value
+                    Me._PortalID = pbHtmlText.Properties.Item("PortalID").RawValue.ToInt32
+                    Me._Release = pbHtmlText.Properties.Item("Release").Value
+                    Me._LastUpdated = pbHtmlText.Properties.Item("LastUpdated").Value
+                    Me._HTMLTypeID = pbHtmlText.Properties.Item("HTMLTypeID").RawValue.ToInt32
+                    Me._SuggestedFlag = pbHtmlText.Properties.Item("SuggestedFlag").Value
+                    Me._AutoActivate = pbHtmlText.Properties.Item("AutoActivate").Value
+                    Me._cssContainer = pbHtmlText.Properties.Item("cssContainer").Value
 				Else
                     ' Here each value goes through the public setter. Every field that actually
                     ' changes raises PropertyChange and marks the target dirty, and a handler can
                     ' cancel individual fields while the others still apply.
-                    objHtmlText.IDHtmlText = pbHtmlText.Properties.Blubber("IDHtmlText").Value
-                    objHtmlText.CreatedByUsersID = pbHtmlText.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    objHtmlText.OwnerUserID = pbHtmlText.Properties.Blubber("OwnerUserID").RawValue.ToInt32
-                    objHtmlText.CreatedDate = pbHtmlText.Properties.Blubber("CreatedDate").Value
-                    objHtmlText.Title = pbHtmlText.Properties.Blubber("Title").Value
-                    objHtmlText.DesktopHtml = pbHtmlText.Properties.Blubber("DesktopHtml").Value
-                    objHtmlText.MobileSummary = pbHtmlText.Properties.Blubber("MobileSummary").Value
-                    objHtmlText.MobileDetails = pbHtmlText.Properties.Blubber("MobileDetails").Value
-                    objHtmlText.PortalID = pbHtmlText.Properties.Blubber("PortalID").RawValue.ToInt32
-                    objHtmlText.Release = pbHtmlText.Properties.Blubber("Release").Value
-                    objHtmlText.LastUpdated = pbHtmlText.Properties.Blubber("LastUpdated").Value
-                    objHtmlText.HTMLTypeID = pbHtmlText.Properties.Blubber("HTMLTypeID").RawValue.ToInt32
-                    objHtmlText.SuggestedFlag = pbHtmlText.Properties.Blubber("SuggestedFlag").Value
-                    objHtmlText.AutoActivate = pbHtmlText.Properties.Blubber("AutoActivate").Value
-                    objHtmlText.cssContainer = pbHtmlText.Properties.Blubber("cssContainer").Value
+                    objHtmlText.IDHtmlText = pbHtmlText.Properties.Item("IDHtmlText").Value
+                    objHtmlText.CreatedByUsersID = pbHtmlText.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    objHtmlText.OwnerUserID = pbHtmlText.Properties.Item("OwnerUserID").RawValue.ToInt32
+                    objHtmlText.CreatedDate = pbHtmlText.Properties.Item("CreatedDate").Value
+                    objHtmlText.Title = pbHtmlText.Properties.Item("Title").Value
+                    objHtmlText.DesktopHtml = pbHtmlText.Properties.Item("DesktopHtml").Value
+                    objHtmlText.MobileSummary = pbHtmlText.Properties.Item("MobileSummary").Value
+                    objHtmlText.MobileDetails = pbHtmlText.Properties.Item("MobileDetails").Value
+                    objHtmlText.PortalID = pbHtmlText.Properties.Item("PortalID").RawValue.ToInt32
+                    objHtmlText.Release = pbHtmlText.Properties.Item("Release").Value
+                    objHtmlText.LastUpdated = pbHtmlText.Properties.Item("LastUpdated").Value
+                    objHtmlText.HTMLTypeID = pbHtmlText.Properties.Item("HTMLTypeID").RawValue.ToInt32
+                    objHtmlText.SuggestedFlag = pbHtmlText.Properties.Item("SuggestedFlag").Value
+                    objHtmlText.AutoActivate = pbHtmlText.Properties.Item("AutoActivate").Value
+                    objHtmlText.cssContainer = pbHtmlText.Properties.Item("cssContainer").Value
 				End If
 			Catch ex As Exception
 				If Me.ThrowErrors Then

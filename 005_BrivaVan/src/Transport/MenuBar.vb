@@ -1516,103 +1516,103 @@ tmpMenuBar("CssClass"))
 
             If objMenuBar Is Nothing Then
                 ' Fill the Bag
-                ToPropertyBag.Properties.Blubber("IDMenuBar").InitializeValues(_IDMenuBar)
-                ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
-                ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(_CreatedDate)
-                ToPropertyBag.Properties.Blubber("Title").InitializeValues(_Title)
-                ToPropertyBag.Properties.Blubber("StartItemID").InitializeValues(_StartItemID)
-                ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(_PortalID)
-                ToPropertyBag.Properties.Blubber("Release").InitializeValues(_Release)
-                ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(_AppendVars)
-                ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
-                ToPropertyBag.Properties.Blubber("Alignment").InitializeValues(_Alignment)
-                ToPropertyBag.Properties.Blubber("CauseValiation").InitializeValues(_CauseValiation)
-                ToPropertyBag.Properties.Blubber("DefaultGChildSelectedCss").InitializeValues(_DefaultGChildSelectedCss)
-                ToPropertyBag.Properties.Blubber("DefaultIChildExpandedCss").InitializeValues(_DefaultIChildExpandedCss)
-                ToPropertyBag.Properties.Blubber("DefaultIChildSelectedCss").InitializeValues(_DefaultIChildSelectedCss)
-                ToPropertyBag.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(_DefaultISelectedCssDown)
-                ToPropertyBag.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(_DefaultISelectedCssOver)
-                ToPropertyBag.Properties.Blubber("DefaultGroupCss").InitializeValues(_DefaultGroupCss)
-                ToPropertyBag.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(_DefaultGroupSelectedCss)
-                ToPropertyBag.Properties.Blubber("DefaultItemCss").InitializeValues(_DefaultItemCss)
-                ToPropertyBag.Properties.Blubber("DefaultItemCssDown").InitializeValues(_DefaultItemCssDown)
-                ToPropertyBag.Properties.Blubber("DefaultItemCssOver").InitializeValues(_DefaultItemCssOver)
-                ToPropertyBag.Properties.Blubber("DefaultISelectCss").InitializeValues(_DefaultISelectCss)
-                ToPropertyBag.Properties.Blubber("DefaultISelectCssDown").InitializeValues(_DefaultISelectCssDown)
-                ToPropertyBag.Properties.Blubber("DefaultISelectCssOver").InitializeValues(_DefaultISelectCssOver)
-                ToPropertyBag.Properties.Blubber("DefaultItemSpacing").InitializeValues(_DefaultItemSpacing)
-                ToPropertyBag.Properties.Blubber("DefaultTarget").InitializeValues(_DefaultTarget)
-                ToPropertyBag.Properties.Blubber("EffectDuration").InitializeValues(_EffectDuration)
-                ToPropertyBag.Properties.Blubber("ExpandDelay").InitializeValues(_ExpandDelay)
-                ToPropertyBag.Properties.Blubber("ExpandEffect").InitializeValues(_ExpandEffect)
-                ToPropertyBag.Properties.Blubber("FloatingAlignment").InitializeValues(_FloatingAlignment)
-                ToPropertyBag.Properties.Blubber("FloatingOffsetX").InitializeValues(_FloatingOffsetX)
-                ToPropertyBag.Properties.Blubber("FloatingOffsetY").InitializeValues(_FloatingOffsetY)
-                ToPropertyBag.Properties.Blubber("mHeight").InitializeValues(_mHeight)
-                ToPropertyBag.Properties.Blubber("HideSelectElements").InitializeValues(_HideSelectElements)
-                ToPropertyBag.Properties.Blubber("HighlightExpandPath").InitializeValues(_HighlightExpandPath)
-                ToPropertyBag.Properties.Blubber("HighlightSelectedPath").InitializeValues(_HighlightSelectedPath)
-                ToPropertyBag.Properties.Blubber("IsContextMenu").InitializeValues(_IsContextMenu)
-                ToPropertyBag.Properties.Blubber("IsMovable").InitializeValues(_IsMovable)
-                ToPropertyBag.Properties.Blubber("MenuData").InitializeValues(_MenuData)
-                ToPropertyBag.Properties.Blubber("MenuStyle").InitializeValues(_MenuStyle)
-                ToPropertyBag.Properties.Blubber("OffsetX").InitializeValues(_OffsetX)
-                ToPropertyBag.Properties.Blubber("OffsetY").InitializeValues(_OffsetY)
-                ToPropertyBag.Properties.Blubber("ShadowColor").InitializeValues(_ShadowColor)
-                ToPropertyBag.Properties.Blubber("ShadowEnabled").InitializeValues(_ShadowEnabled)
-                ToPropertyBag.Properties.Blubber("ShadowOffset").InitializeValues(_ShadowOffset)
-                ToPropertyBag.Properties.Blubber("mWidth").InitializeValues(_mWidth)
-                ToPropertyBag.Properties.Blubber("CssClass").InitializeValues(_CssClass)
+                ToPropertyBag.Properties.Item("IDMenuBar").InitializeValues(_IDMenuBar)
+                ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
+                ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(_CreatedDate)
+                ToPropertyBag.Properties.Item("Title").InitializeValues(_Title)
+                ToPropertyBag.Properties.Item("StartItemID").InitializeValues(_StartItemID)
+                ToPropertyBag.Properties.Item("PortalID").InitializeValues(_PortalID)
+                ToPropertyBag.Properties.Item("Release").InitializeValues(_Release)
+                ToPropertyBag.Properties.Item("AppendVars").InitializeValues(_AppendVars)
+                ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
+                ToPropertyBag.Properties.Item("Alignment").InitializeValues(_Alignment)
+                ToPropertyBag.Properties.Item("CauseValiation").InitializeValues(_CauseValiation)
+                ToPropertyBag.Properties.Item("DefaultGChildSelectedCss").InitializeValues(_DefaultGChildSelectedCss)
+                ToPropertyBag.Properties.Item("DefaultIChildExpandedCss").InitializeValues(_DefaultIChildExpandedCss)
+                ToPropertyBag.Properties.Item("DefaultIChildSelectedCss").InitializeValues(_DefaultIChildSelectedCss)
+                ToPropertyBag.Properties.Item("DefaultISelectedCssDown").InitializeValues(_DefaultISelectedCssDown)
+                ToPropertyBag.Properties.Item("DefaultISelectedCssOver").InitializeValues(_DefaultISelectedCssOver)
+                ToPropertyBag.Properties.Item("DefaultGroupCss").InitializeValues(_DefaultGroupCss)
+                ToPropertyBag.Properties.Item("DefaultGroupSelectedCss").InitializeValues(_DefaultGroupSelectedCss)
+                ToPropertyBag.Properties.Item("DefaultItemCss").InitializeValues(_DefaultItemCss)
+                ToPropertyBag.Properties.Item("DefaultItemCssDown").InitializeValues(_DefaultItemCssDown)
+                ToPropertyBag.Properties.Item("DefaultItemCssOver").InitializeValues(_DefaultItemCssOver)
+                ToPropertyBag.Properties.Item("DefaultISelectCss").InitializeValues(_DefaultISelectCss)
+                ToPropertyBag.Properties.Item("DefaultISelectCssDown").InitializeValues(_DefaultISelectCssDown)
+                ToPropertyBag.Properties.Item("DefaultISelectCssOver").InitializeValues(_DefaultISelectCssOver)
+                ToPropertyBag.Properties.Item("DefaultItemSpacing").InitializeValues(_DefaultItemSpacing)
+                ToPropertyBag.Properties.Item("DefaultTarget").InitializeValues(_DefaultTarget)
+                ToPropertyBag.Properties.Item("EffectDuration").InitializeValues(_EffectDuration)
+                ToPropertyBag.Properties.Item("ExpandDelay").InitializeValues(_ExpandDelay)
+                ToPropertyBag.Properties.Item("ExpandEffect").InitializeValues(_ExpandEffect)
+                ToPropertyBag.Properties.Item("FloatingAlignment").InitializeValues(_FloatingAlignment)
+                ToPropertyBag.Properties.Item("FloatingOffsetX").InitializeValues(_FloatingOffsetX)
+                ToPropertyBag.Properties.Item("FloatingOffsetY").InitializeValues(_FloatingOffsetY)
+                ToPropertyBag.Properties.Item("mHeight").InitializeValues(_mHeight)
+                ToPropertyBag.Properties.Item("HideSelectElements").InitializeValues(_HideSelectElements)
+                ToPropertyBag.Properties.Item("HighlightExpandPath").InitializeValues(_HighlightExpandPath)
+                ToPropertyBag.Properties.Item("HighlightSelectedPath").InitializeValues(_HighlightSelectedPath)
+                ToPropertyBag.Properties.Item("IsContextMenu").InitializeValues(_IsContextMenu)
+                ToPropertyBag.Properties.Item("IsMovable").InitializeValues(_IsMovable)
+                ToPropertyBag.Properties.Item("MenuData").InitializeValues(_MenuData)
+                ToPropertyBag.Properties.Item("MenuStyle").InitializeValues(_MenuStyle)
+                ToPropertyBag.Properties.Item("OffsetX").InitializeValues(_OffsetX)
+                ToPropertyBag.Properties.Item("OffsetY").InitializeValues(_OffsetY)
+                ToPropertyBag.Properties.Item("ShadowColor").InitializeValues(_ShadowColor)
+                ToPropertyBag.Properties.Item("ShadowEnabled").InitializeValues(_ShadowEnabled)
+                ToPropertyBag.Properties.Item("ShadowOffset").InitializeValues(_ShadowOffset)
+                ToPropertyBag.Properties.Item("mWidth").InitializeValues(_mWidth)
+                ToPropertyBag.Properties.Item("CssClass").InitializeValues(_CssClass)
             Else
                 ' Read through objMenuBar's public getters. Its cache manager and dirty state play
                 ' no part in the bag.
-                ToPropertyBag.Properties.Blubber("IDMenuBar").InitializeValues(objMenuBar.IDMenuBar)
-                ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(objMenuBar.CreatedByUsersID)
-                ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(objMenuBar.CreatedDate)
-                ToPropertyBag.Properties.Blubber("Title").InitializeValues(objMenuBar.Title)
-                ToPropertyBag.Properties.Blubber("StartItemID").InitializeValues(objMenuBar.StartItemID)
-                ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(objMenuBar.PortalID)
-                ToPropertyBag.Properties.Blubber("Release").InitializeValues(objMenuBar.Release)
-                ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(objMenuBar.AppendVars)
-                ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(objMenuBar.LastUpdated)
-                ToPropertyBag.Properties.Blubber("Alignment").InitializeValues(objMenuBar.Alignment)
-                ToPropertyBag.Properties.Blubber("CauseValiation").InitializeValues(objMenuBar.CauseValiation)
-                ToPropertyBag.Properties.Blubber("DefaultGChildSelectedCss").InitializeValues(objMenuBar.DefaultGChildSelectedCss)
-                ToPropertyBag.Properties.Blubber("DefaultIChildExpandedCss").InitializeValues(objMenuBar.DefaultIChildExpandedCss)
-                ToPropertyBag.Properties.Blubber("DefaultIChildSelectedCss").InitializeValues(objMenuBar.DefaultIChildSelectedCss)
-                ToPropertyBag.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(objMenuBar.DefaultISelectedCssDown)
-                ToPropertyBag.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(objMenuBar.DefaultISelectedCssOver)
-                ToPropertyBag.Properties.Blubber("DefaultGroupCss").InitializeValues(objMenuBar.DefaultGroupCss)
-                ToPropertyBag.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(objMenuBar.DefaultGroupSelectedCss)
-                ToPropertyBag.Properties.Blubber("DefaultItemCss").InitializeValues(objMenuBar.DefaultItemCss)
-                ToPropertyBag.Properties.Blubber("DefaultItemCssDown").InitializeValues(objMenuBar.DefaultItemCssDown)
-                ToPropertyBag.Properties.Blubber("DefaultItemCssOver").InitializeValues(objMenuBar.DefaultItemCssOver)
-                ToPropertyBag.Properties.Blubber("DefaultISelectCss").InitializeValues(objMenuBar.DefaultISelectCss)
-                ToPropertyBag.Properties.Blubber("DefaultISelectCssDown").InitializeValues(objMenuBar.DefaultISelectCssDown)
-                ToPropertyBag.Properties.Blubber("DefaultISelectCssOver").InitializeValues(objMenuBar.DefaultISelectCssOver)
-                ToPropertyBag.Properties.Blubber("DefaultItemSpacing").InitializeValues(objMenuBar.DefaultItemSpacing)
-                ToPropertyBag.Properties.Blubber("DefaultTarget").InitializeValues(objMenuBar.DefaultTarget)
-                ToPropertyBag.Properties.Blubber("EffectDuration").InitializeValues(objMenuBar.EffectDuration)
-                ToPropertyBag.Properties.Blubber("ExpandDelay").InitializeValues(objMenuBar.ExpandDelay)
-                ToPropertyBag.Properties.Blubber("ExpandEffect").InitializeValues(objMenuBar.ExpandEffect)
-                ToPropertyBag.Properties.Blubber("FloatingAlignment").InitializeValues(objMenuBar.FloatingAlignment)
-                ToPropertyBag.Properties.Blubber("FloatingOffsetX").InitializeValues(objMenuBar.FloatingOffsetX)
-                ToPropertyBag.Properties.Blubber("FloatingOffsetY").InitializeValues(objMenuBar.FloatingOffsetY)
-                ToPropertyBag.Properties.Blubber("mHeight").InitializeValues(objMenuBar.mHeight)
-                ToPropertyBag.Properties.Blubber("HideSelectElements").InitializeValues(objMenuBar.HideSelectElements)
-                ToPropertyBag.Properties.Blubber("HighlightExpandPath").InitializeValues(objMenuBar.HighlightExpandPath)
-                ToPropertyBag.Properties.Blubber("HighlightSelectedPath").InitializeValues(objMenuBar.HighlightSelectedPath)
-                ToPropertyBag.Properties.Blubber("IsContextMenu").InitializeValues(objMenuBar.IsContextMenu)
-                ToPropertyBag.Properties.Blubber("IsMovable").InitializeValues(objMenuBar.IsMovable)
-                ToPropertyBag.Properties.Blubber("MenuData").InitializeValues(objMenuBar.MenuData)
-                ToPropertyBag.Properties.Blubber("MenuStyle").InitializeValues(objMenuBar.MenuStyle)
-                ToPropertyBag.Properties.Blubber("OffsetX").InitializeValues(objMenuBar.OffsetX)
-                ToPropertyBag.Properties.Blubber("OffsetY").InitializeValues(objMenuBar.OffsetY)
-                ToPropertyBag.Properties.Blubber("ShadowColor").InitializeValues(objMenuBar.ShadowColor)
-                ToPropertyBag.Properties.Blubber("ShadowEnabled").InitializeValues(objMenuBar.ShadowEnabled)
-                ToPropertyBag.Properties.Blubber("ShadowOffset").InitializeValues(objMenuBar.ShadowOffset)
-                ToPropertyBag.Properties.Blubber("mWidth").InitializeValues(objMenuBar.mWidth)
-                ToPropertyBag.Properties.Blubber("CssClass").InitializeValues(objMenuBar.CssClass)
+                ToPropertyBag.Properties.Item("IDMenuBar").InitializeValues(objMenuBar.IDMenuBar)
+                ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(objMenuBar.CreatedByUsersID)
+                ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(objMenuBar.CreatedDate)
+                ToPropertyBag.Properties.Item("Title").InitializeValues(objMenuBar.Title)
+                ToPropertyBag.Properties.Item("StartItemID").InitializeValues(objMenuBar.StartItemID)
+                ToPropertyBag.Properties.Item("PortalID").InitializeValues(objMenuBar.PortalID)
+                ToPropertyBag.Properties.Item("Release").InitializeValues(objMenuBar.Release)
+                ToPropertyBag.Properties.Item("AppendVars").InitializeValues(objMenuBar.AppendVars)
+                ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(objMenuBar.LastUpdated)
+                ToPropertyBag.Properties.Item("Alignment").InitializeValues(objMenuBar.Alignment)
+                ToPropertyBag.Properties.Item("CauseValiation").InitializeValues(objMenuBar.CauseValiation)
+                ToPropertyBag.Properties.Item("DefaultGChildSelectedCss").InitializeValues(objMenuBar.DefaultGChildSelectedCss)
+                ToPropertyBag.Properties.Item("DefaultIChildExpandedCss").InitializeValues(objMenuBar.DefaultIChildExpandedCss)
+                ToPropertyBag.Properties.Item("DefaultIChildSelectedCss").InitializeValues(objMenuBar.DefaultIChildSelectedCss)
+                ToPropertyBag.Properties.Item("DefaultISelectedCssDown").InitializeValues(objMenuBar.DefaultISelectedCssDown)
+                ToPropertyBag.Properties.Item("DefaultISelectedCssOver").InitializeValues(objMenuBar.DefaultISelectedCssOver)
+                ToPropertyBag.Properties.Item("DefaultGroupCss").InitializeValues(objMenuBar.DefaultGroupCss)
+                ToPropertyBag.Properties.Item("DefaultGroupSelectedCss").InitializeValues(objMenuBar.DefaultGroupSelectedCss)
+                ToPropertyBag.Properties.Item("DefaultItemCss").InitializeValues(objMenuBar.DefaultItemCss)
+                ToPropertyBag.Properties.Item("DefaultItemCssDown").InitializeValues(objMenuBar.DefaultItemCssDown)
+                ToPropertyBag.Properties.Item("DefaultItemCssOver").InitializeValues(objMenuBar.DefaultItemCssOver)
+                ToPropertyBag.Properties.Item("DefaultISelectCss").InitializeValues(objMenuBar.DefaultISelectCss)
+                ToPropertyBag.Properties.Item("DefaultISelectCssDown").InitializeValues(objMenuBar.DefaultISelectCssDown)
+                ToPropertyBag.Properties.Item("DefaultISelectCssOver").InitializeValues(objMenuBar.DefaultISelectCssOver)
+                ToPropertyBag.Properties.Item("DefaultItemSpacing").InitializeValues(objMenuBar.DefaultItemSpacing)
+                ToPropertyBag.Properties.Item("DefaultTarget").InitializeValues(objMenuBar.DefaultTarget)
+                ToPropertyBag.Properties.Item("EffectDuration").InitializeValues(objMenuBar.EffectDuration)
+                ToPropertyBag.Properties.Item("ExpandDelay").InitializeValues(objMenuBar.ExpandDelay)
+                ToPropertyBag.Properties.Item("ExpandEffect").InitializeValues(objMenuBar.ExpandEffect)
+                ToPropertyBag.Properties.Item("FloatingAlignment").InitializeValues(objMenuBar.FloatingAlignment)
+                ToPropertyBag.Properties.Item("FloatingOffsetX").InitializeValues(objMenuBar.FloatingOffsetX)
+                ToPropertyBag.Properties.Item("FloatingOffsetY").InitializeValues(objMenuBar.FloatingOffsetY)
+                ToPropertyBag.Properties.Item("mHeight").InitializeValues(objMenuBar.mHeight)
+                ToPropertyBag.Properties.Item("HideSelectElements").InitializeValues(objMenuBar.HideSelectElements)
+                ToPropertyBag.Properties.Item("HighlightExpandPath").InitializeValues(objMenuBar.HighlightExpandPath)
+                ToPropertyBag.Properties.Item("HighlightSelectedPath").InitializeValues(objMenuBar.HighlightSelectedPath)
+                ToPropertyBag.Properties.Item("IsContextMenu").InitializeValues(objMenuBar.IsContextMenu)
+                ToPropertyBag.Properties.Item("IsMovable").InitializeValues(objMenuBar.IsMovable)
+                ToPropertyBag.Properties.Item("MenuData").InitializeValues(objMenuBar.MenuData)
+                ToPropertyBag.Properties.Item("MenuStyle").InitializeValues(objMenuBar.MenuStyle)
+                ToPropertyBag.Properties.Item("OffsetX").InitializeValues(objMenuBar.OffsetX)
+                ToPropertyBag.Properties.Item("OffsetY").InitializeValues(objMenuBar.OffsetY)
+                ToPropertyBag.Properties.Item("ShadowColor").InitializeValues(objMenuBar.ShadowColor)
+                ToPropertyBag.Properties.Item("ShadowEnabled").InitializeValues(objMenuBar.ShadowEnabled)
+                ToPropertyBag.Properties.Item("ShadowOffset").InitializeValues(objMenuBar.ShadowOffset)
+                ToPropertyBag.Properties.Item("mWidth").InitializeValues(objMenuBar.mWidth)
+                ToPropertyBag.Properties.Item("CssClass").InitializeValues(objMenuBar.CssClass)
             End If
         Catch ex As Exception
             If ThrowErrors = True Then
@@ -1652,53 +1652,53 @@ tmpMenuBar("CssClass"))
                 ' Get the RowIndex record from the DataView
                 Dim row As DataRowView = dv.Item(RowIndex)
                 ' Populate the bag from the DataValue
-                ToPropertyBag.Properties.Blubber("IDMenuBar").InitializeValues(row("IDMenuBar"))
-                ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(row("CreatedByUsersID"))
-                ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(row("CreatedDate"))
-                ToPropertyBag.Properties.Blubber("Title").InitializeValues(row("Title"))
-                ToPropertyBag.Properties.Blubber("StartItemID").InitializeValues(row("StartItemID"))
-                ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(row("PortalID"))
-                ToPropertyBag.Properties.Blubber("Release").InitializeValues(row("Release"))
-                ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(row("AppendVars"))
-                ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(row("LastUpdated"))
-                ToPropertyBag.Properties.Blubber("Alignment").InitializeValues(row("Alignment"))
-                ToPropertyBag.Properties.Blubber("CauseValiation").InitializeValues(row("CauseValiation"))
-                ToPropertyBag.Properties.Blubber("DefaultGChildSelectedCss").InitializeValues(row("DefaultGChildSelectedCss"))
-                ToPropertyBag.Properties.Blubber("DefaultIChildExpandedCss").InitializeValues(row("DefaultIChildExpandedCss"))
-                ToPropertyBag.Properties.Blubber("DefaultIChildSelectedCss").InitializeValues(row("DefaultIChildSelectedCss"))
-                ToPropertyBag.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(row("DefaultISelectedCssDown"))
-                ToPropertyBag.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(row("DefaultISelectedCssOver"))
-                ToPropertyBag.Properties.Blubber("DefaultGroupCss").InitializeValues(row("DefaultGroupCss"))
-                ToPropertyBag.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(row("DefaultGroupSelectedCss"))
-                ToPropertyBag.Properties.Blubber("DefaultItemCss").InitializeValues(row("DefaultItemCss"))
-                ToPropertyBag.Properties.Blubber("DefaultItemCssDown").InitializeValues(row("DefaultItemCssDown"))
-                ToPropertyBag.Properties.Blubber("DefaultItemCssOver").InitializeValues(row("DefaultItemCssOver"))
-                ToPropertyBag.Properties.Blubber("DefaultISelectCss").InitializeValues(row("DefaultISelectCss"))
-                ToPropertyBag.Properties.Blubber("DefaultISelectCssDown").InitializeValues(row("DefaultISelectCssDown"))
-                ToPropertyBag.Properties.Blubber("DefaultISelectCssOver").InitializeValues(row("DefaultISelectCssOver"))
-                ToPropertyBag.Properties.Blubber("DefaultItemSpacing").InitializeValues(row("DefaultItemSpacing"))
-                ToPropertyBag.Properties.Blubber("DefaultTarget").InitializeValues(row("DefaultTarget"))
-                ToPropertyBag.Properties.Blubber("EffectDuration").InitializeValues(row("EffectDuration"))
-                ToPropertyBag.Properties.Blubber("ExpandDelay").InitializeValues(row("ExpandDelay"))
-                ToPropertyBag.Properties.Blubber("ExpandEffect").InitializeValues(row("ExpandEffect"))
-                ToPropertyBag.Properties.Blubber("FloatingAlignment").InitializeValues(row("FloatingAlignment"))
-                ToPropertyBag.Properties.Blubber("FloatingOffsetX").InitializeValues(row("FloatingOffsetX"))
-                ToPropertyBag.Properties.Blubber("FloatingOffsetY").InitializeValues(row("FloatingOffsetY"))
-                ToPropertyBag.Properties.Blubber("mHeight").InitializeValues(row("mHeight"))
-                ToPropertyBag.Properties.Blubber("HideSelectElements").InitializeValues(row("HideSelectElements"))
-                ToPropertyBag.Properties.Blubber("HighlightExpandPath").InitializeValues(row("HighlightExpandPath"))
-                ToPropertyBag.Properties.Blubber("HighlightSelectedPath").InitializeValues(row("HighlightSelectedPath"))
-                ToPropertyBag.Properties.Blubber("IsContextMenu").InitializeValues(row("IsContextMenu"))
-                ToPropertyBag.Properties.Blubber("IsMovable").InitializeValues(row("IsMovable"))
-                ToPropertyBag.Properties.Blubber("MenuData").InitializeValues(row("MenuData"))
-                ToPropertyBag.Properties.Blubber("MenuStyle").InitializeValues(row("MenuStyle"))
-                ToPropertyBag.Properties.Blubber("OffsetX").InitializeValues(row("OffsetX"))
-                ToPropertyBag.Properties.Blubber("OffsetY").InitializeValues(row("OffsetY"))
-                ToPropertyBag.Properties.Blubber("ShadowColor").InitializeValues(row("ShadowColor"))
-                ToPropertyBag.Properties.Blubber("ShadowEnabled").InitializeValues(row("ShadowEnabled"))
-                ToPropertyBag.Properties.Blubber("ShadowOffset").InitializeValues(row("ShadowOffset"))
-                ToPropertyBag.Properties.Blubber("mWidth").InitializeValues(row("mWidth"))
-                ToPropertyBag.Properties.Blubber("CssClass").InitializeValues(row("CssClass"))
+                ToPropertyBag.Properties.Item("IDMenuBar").InitializeValues(row("IDMenuBar"))
+                ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(row("CreatedByUsersID"))
+                ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(row("CreatedDate"))
+                ToPropertyBag.Properties.Item("Title").InitializeValues(row("Title"))
+                ToPropertyBag.Properties.Item("StartItemID").InitializeValues(row("StartItemID"))
+                ToPropertyBag.Properties.Item("PortalID").InitializeValues(row("PortalID"))
+                ToPropertyBag.Properties.Item("Release").InitializeValues(row("Release"))
+                ToPropertyBag.Properties.Item("AppendVars").InitializeValues(row("AppendVars"))
+                ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(row("LastUpdated"))
+                ToPropertyBag.Properties.Item("Alignment").InitializeValues(row("Alignment"))
+                ToPropertyBag.Properties.Item("CauseValiation").InitializeValues(row("CauseValiation"))
+                ToPropertyBag.Properties.Item("DefaultGChildSelectedCss").InitializeValues(row("DefaultGChildSelectedCss"))
+                ToPropertyBag.Properties.Item("DefaultIChildExpandedCss").InitializeValues(row("DefaultIChildExpandedCss"))
+                ToPropertyBag.Properties.Item("DefaultIChildSelectedCss").InitializeValues(row("DefaultIChildSelectedCss"))
+                ToPropertyBag.Properties.Item("DefaultISelectedCssDown").InitializeValues(row("DefaultISelectedCssDown"))
+                ToPropertyBag.Properties.Item("DefaultISelectedCssOver").InitializeValues(row("DefaultISelectedCssOver"))
+                ToPropertyBag.Properties.Item("DefaultGroupCss").InitializeValues(row("DefaultGroupCss"))
+                ToPropertyBag.Properties.Item("DefaultGroupSelectedCss").InitializeValues(row("DefaultGroupSelectedCss"))
+                ToPropertyBag.Properties.Item("DefaultItemCss").InitializeValues(row("DefaultItemCss"))
+                ToPropertyBag.Properties.Item("DefaultItemCssDown").InitializeValues(row("DefaultItemCssDown"))
+                ToPropertyBag.Properties.Item("DefaultItemCssOver").InitializeValues(row("DefaultItemCssOver"))
+                ToPropertyBag.Properties.Item("DefaultISelectCss").InitializeValues(row("DefaultISelectCss"))
+                ToPropertyBag.Properties.Item("DefaultISelectCssDown").InitializeValues(row("DefaultISelectCssDown"))
+                ToPropertyBag.Properties.Item("DefaultISelectCssOver").InitializeValues(row("DefaultISelectCssOver"))
+                ToPropertyBag.Properties.Item("DefaultItemSpacing").InitializeValues(row("DefaultItemSpacing"))
+                ToPropertyBag.Properties.Item("DefaultTarget").InitializeValues(row("DefaultTarget"))
+                ToPropertyBag.Properties.Item("EffectDuration").InitializeValues(row("EffectDuration"))
+                ToPropertyBag.Properties.Item("ExpandDelay").InitializeValues(row("ExpandDelay"))
+                ToPropertyBag.Properties.Item("ExpandEffect").InitializeValues(row("ExpandEffect"))
+                ToPropertyBag.Properties.Item("FloatingAlignment").InitializeValues(row("FloatingAlignment"))
+                ToPropertyBag.Properties.Item("FloatingOffsetX").InitializeValues(row("FloatingOffsetX"))
+                ToPropertyBag.Properties.Item("FloatingOffsetY").InitializeValues(row("FloatingOffsetY"))
+                ToPropertyBag.Properties.Item("mHeight").InitializeValues(row("mHeight"))
+                ToPropertyBag.Properties.Item("HideSelectElements").InitializeValues(row("HideSelectElements"))
+                ToPropertyBag.Properties.Item("HighlightExpandPath").InitializeValues(row("HighlightExpandPath"))
+                ToPropertyBag.Properties.Item("HighlightSelectedPath").InitializeValues(row("HighlightSelectedPath"))
+                ToPropertyBag.Properties.Item("IsContextMenu").InitializeValues(row("IsContextMenu"))
+                ToPropertyBag.Properties.Item("IsMovable").InitializeValues(row("IsMovable"))
+                ToPropertyBag.Properties.Item("MenuData").InitializeValues(row("MenuData"))
+                ToPropertyBag.Properties.Item("MenuStyle").InitializeValues(row("MenuStyle"))
+                ToPropertyBag.Properties.Item("OffsetX").InitializeValues(row("OffsetX"))
+                ToPropertyBag.Properties.Item("OffsetY").InitializeValues(row("OffsetY"))
+                ToPropertyBag.Properties.Item("ShadowColor").InitializeValues(row("ShadowColor"))
+                ToPropertyBag.Properties.Item("ShadowEnabled").InitializeValues(row("ShadowEnabled"))
+                ToPropertyBag.Properties.Item("ShadowOffset").InitializeValues(row("ShadowOffset"))
+                ToPropertyBag.Properties.Item("mWidth").InitializeValues(row("mWidth"))
+                ToPropertyBag.Properties.Item("CssClass").InitializeValues(row("CssClass"))
             End If
         Catch ex As Exception
             If ThrowErrors = True Then
@@ -1736,53 +1736,53 @@ tmpMenuBar("CssClass"))
                 ' Get the RowIndex record from the DataView
                 Dim row As DataRowView = dv.Item(RowIndex)
                 ' Populate the bag from the DataValue
-                ToPreviewBag.Properties.Blubber("IDMenuBar").InitializeValues(row("IDMenuBar"))
-                ToPreviewBag.Properties.Blubber("CreatedByUsersID").InitializeValues(row("CreatedByUsersID"))
-                ToPreviewBag.Properties.Blubber("CreatedDate").InitializeValues(row("CreatedDate"))
-                ToPreviewBag.Properties.Blubber("Title").InitializeValues(row("Title"))
-                ToPreviewBag.Properties.Blubber("StartItemID").InitializeValues(row("StartItemID"))
-                ToPreviewBag.Properties.Blubber("PortalID").InitializeValues(row("PortalID"))
-                ToPreviewBag.Properties.Blubber("Release").InitializeValues(row("Release"))
-                ToPreviewBag.Properties.Blubber("AppendVars").InitializeValues(row("AppendVars"))
-                ToPreviewBag.Properties.Blubber("LastUpdated").InitializeValues(row("LastUpdated"))
-                ToPreviewBag.Properties.Blubber("Alignment").InitializeValues(row("Alignment"))
-                ToPreviewBag.Properties.Blubber("CauseValiation").InitializeValues(row("CauseValiation"))
-                ToPreviewBag.Properties.Blubber("DefaultGChildSelectedCss").InitializeValues(row("DefaultGChildSelectedCss"))
-                ToPreviewBag.Properties.Blubber("DefaultIChildExpandedCss").InitializeValues(row("DefaultIChildExpandedCss"))
-                ToPreviewBag.Properties.Blubber("DefaultIChildSelectedCss").InitializeValues(row("DefaultIChildSelectedCss"))
-                ToPreviewBag.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(row("DefaultISelectedCssDown"))
-                ToPreviewBag.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(row("DefaultISelectedCssOver"))
-                ToPreviewBag.Properties.Blubber("DefaultGroupCss").InitializeValues(row("DefaultGroupCss"))
-                ToPreviewBag.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(row("DefaultGroupSelectedCss"))
-                ToPreviewBag.Properties.Blubber("DefaultItemCss").InitializeValues(row("DefaultItemCss"))
-                ToPreviewBag.Properties.Blubber("DefaultItemCssDown").InitializeValues(row("DefaultItemCssDown"))
-                ToPreviewBag.Properties.Blubber("DefaultItemCssOver").InitializeValues(row("DefaultItemCssOver"))
-                ToPreviewBag.Properties.Blubber("DefaultISelectCss").InitializeValues(row("DefaultISelectCss"))
-                ToPreviewBag.Properties.Blubber("DefaultISelectCssDown").InitializeValues(row("DefaultISelectCssDown"))
-                ToPreviewBag.Properties.Blubber("DefaultISelectCssOver").InitializeValues(row("DefaultISelectCssOver"))
-                ToPreviewBag.Properties.Blubber("DefaultItemSpacing").InitializeValues(row("DefaultItemSpacing"))
-                ToPreviewBag.Properties.Blubber("DefaultTarget").InitializeValues(row("DefaultTarget"))
-                ToPreviewBag.Properties.Blubber("EffectDuration").InitializeValues(row("EffectDuration"))
-                ToPreviewBag.Properties.Blubber("ExpandDelay").InitializeValues(row("ExpandDelay"))
-                ToPreviewBag.Properties.Blubber("ExpandEffect").InitializeValues(row("ExpandEffect"))
-                ToPreviewBag.Properties.Blubber("FloatingAlignment").InitializeValues(row("FloatingAlignment"))
-                ToPreviewBag.Properties.Blubber("FloatingOffsetX").InitializeValues(row("FloatingOffsetX"))
-                ToPreviewBag.Properties.Blubber("FloatingOffsetY").InitializeValues(row("FloatingOffsetY"))
-                ToPreviewBag.Properties.Blubber("mHeight").InitializeValues(row("mHeight"))
-                ToPreviewBag.Properties.Blubber("HideSelectElements").InitializeValues(row("HideSelectElements"))
-                ToPreviewBag.Properties.Blubber("HighlightExpandPath").InitializeValues(row("HighlightExpandPath"))
-                ToPreviewBag.Properties.Blubber("HighlightSelectedPath").InitializeValues(row("HighlightSelectedPath"))
-                ToPreviewBag.Properties.Blubber("IsContextMenu").InitializeValues(row("IsContextMenu"))
-                ToPreviewBag.Properties.Blubber("IsMovable").InitializeValues(row("IsMovable"))
-                ToPreviewBag.Properties.Blubber("MenuData").InitializeValues(row("MenuData"))
-                ToPreviewBag.Properties.Blubber("MenuStyle").InitializeValues(row("MenuStyle"))
-                ToPreviewBag.Properties.Blubber("OffsetX").InitializeValues(row("OffsetX"))
-                ToPreviewBag.Properties.Blubber("OffsetY").InitializeValues(row("OffsetY"))
-                ToPreviewBag.Properties.Blubber("ShadowColor").InitializeValues(row("ShadowColor"))
-                ToPreviewBag.Properties.Blubber("ShadowEnabled").InitializeValues(row("ShadowEnabled"))
-                ToPreviewBag.Properties.Blubber("ShadowOffset").InitializeValues(row("ShadowOffset"))
-                ToPreviewBag.Properties.Blubber("mWidth").InitializeValues(row("mWidth"))
-                ToPreviewBag.Properties.Blubber("CssClass").InitializeValues(row("CssClass"))
+                ToPreviewBag.Properties.Item("IDMenuBar").InitializeValues(row("IDMenuBar"))
+                ToPreviewBag.Properties.Item("CreatedByUsersID").InitializeValues(row("CreatedByUsersID"))
+                ToPreviewBag.Properties.Item("CreatedDate").InitializeValues(row("CreatedDate"))
+                ToPreviewBag.Properties.Item("Title").InitializeValues(row("Title"))
+                ToPreviewBag.Properties.Item("StartItemID").InitializeValues(row("StartItemID"))
+                ToPreviewBag.Properties.Item("PortalID").InitializeValues(row("PortalID"))
+                ToPreviewBag.Properties.Item("Release").InitializeValues(row("Release"))
+                ToPreviewBag.Properties.Item("AppendVars").InitializeValues(row("AppendVars"))
+                ToPreviewBag.Properties.Item("LastUpdated").InitializeValues(row("LastUpdated"))
+                ToPreviewBag.Properties.Item("Alignment").InitializeValues(row("Alignment"))
+                ToPreviewBag.Properties.Item("CauseValiation").InitializeValues(row("CauseValiation"))
+                ToPreviewBag.Properties.Item("DefaultGChildSelectedCss").InitializeValues(row("DefaultGChildSelectedCss"))
+                ToPreviewBag.Properties.Item("DefaultIChildExpandedCss").InitializeValues(row("DefaultIChildExpandedCss"))
+                ToPreviewBag.Properties.Item("DefaultIChildSelectedCss").InitializeValues(row("DefaultIChildSelectedCss"))
+                ToPreviewBag.Properties.Item("DefaultISelectedCssDown").InitializeValues(row("DefaultISelectedCssDown"))
+                ToPreviewBag.Properties.Item("DefaultISelectedCssOver").InitializeValues(row("DefaultISelectedCssOver"))
+                ToPreviewBag.Properties.Item("DefaultGroupCss").InitializeValues(row("DefaultGroupCss"))
+                ToPreviewBag.Properties.Item("DefaultGroupSelectedCss").InitializeValues(row("DefaultGroupSelectedCss"))
+                ToPreviewBag.Properties.Item("DefaultItemCss").InitializeValues(row("DefaultItemCss"))
+                ToPreviewBag.Properties.Item("DefaultItemCssDown").InitializeValues(row("DefaultItemCssDown"))
+                ToPreviewBag.Properties.Item("DefaultItemCssOver").InitializeValues(row("DefaultItemCssOver"))
+                ToPreviewBag.Properties.Item("DefaultISelectCss").InitializeValues(row("DefaultISelectCss"))
+                ToPreviewBag.Properties.Item("DefaultISelectCssDown").InitializeValues(row("DefaultISelectCssDown"))
+                ToPreviewBag.Properties.Item("DefaultISelectCssOver").InitializeValues(row("DefaultISelectCssOver"))
+                ToPreviewBag.Properties.Item("DefaultItemSpacing").InitializeValues(row("DefaultItemSpacing"))
+                ToPreviewBag.Properties.Item("DefaultTarget").InitializeValues(row("DefaultTarget"))
+                ToPreviewBag.Properties.Item("EffectDuration").InitializeValues(row("EffectDuration"))
+                ToPreviewBag.Properties.Item("ExpandDelay").InitializeValues(row("ExpandDelay"))
+                ToPreviewBag.Properties.Item("ExpandEffect").InitializeValues(row("ExpandEffect"))
+                ToPreviewBag.Properties.Item("FloatingAlignment").InitializeValues(row("FloatingAlignment"))
+                ToPreviewBag.Properties.Item("FloatingOffsetX").InitializeValues(row("FloatingOffsetX"))
+                ToPreviewBag.Properties.Item("FloatingOffsetY").InitializeValues(row("FloatingOffsetY"))
+                ToPreviewBag.Properties.Item("mHeight").InitializeValues(row("mHeight"))
+                ToPreviewBag.Properties.Item("HideSelectElements").InitializeValues(row("HideSelectElements"))
+                ToPreviewBag.Properties.Item("HighlightExpandPath").InitializeValues(row("HighlightExpandPath"))
+                ToPreviewBag.Properties.Item("HighlightSelectedPath").InitializeValues(row("HighlightSelectedPath"))
+                ToPreviewBag.Properties.Item("IsContextMenu").InitializeValues(row("IsContextMenu"))
+                ToPreviewBag.Properties.Item("IsMovable").InitializeValues(row("IsMovable"))
+                ToPreviewBag.Properties.Item("MenuData").InitializeValues(row("MenuData"))
+                ToPreviewBag.Properties.Item("MenuStyle").InitializeValues(row("MenuStyle"))
+                ToPreviewBag.Properties.Item("OffsetX").InitializeValues(row("OffsetX"))
+                ToPreviewBag.Properties.Item("OffsetY").InitializeValues(row("OffsetY"))
+                ToPreviewBag.Properties.Item("ShadowColor").InitializeValues(row("ShadowColor"))
+                ToPreviewBag.Properties.Item("ShadowEnabled").InitializeValues(row("ShadowEnabled"))
+                ToPreviewBag.Properties.Item("ShadowOffset").InitializeValues(row("ShadowOffset"))
+                ToPreviewBag.Properties.Item("mWidth").InitializeValues(row("mWidth"))
+                ToPreviewBag.Properties.Item("CssClass").InitializeValues(row("CssClass"))
             End If
         Catch ex As Exception
             If ThrowErrors = True Then
@@ -1821,53 +1821,53 @@ tmpMenuBar("CssClass"))
                     Return Nothing
                 End If
 
-                aItem.Properties.Blubber("IDMenuBar").InitializeValues(row("IDMenuBar"))
-                aItem.Properties.Blubber("CreatedByUsersID").InitializeValues(row("CreatedByUsersID"))
-                aItem.Properties.Blubber("CreatedDate").InitializeValues(row("CreatedDate"))
-                aItem.Properties.Blubber("Title").InitializeValues(row("Title"))
-                aItem.Properties.Blubber("StartItemID").InitializeValues(row("StartItemID"))
-                aItem.Properties.Blubber("PortalID").InitializeValues(row("PortalID"))
-                aItem.Properties.Blubber("Release").InitializeValues(row("Release"))
-                aItem.Properties.Blubber("AppendVars").InitializeValues(row("AppendVars"))
-                aItem.Properties.Blubber("LastUpdated").InitializeValues(row("LastUpdated"))
-                aItem.Properties.Blubber("Alignment").InitializeValues(row("Alignment"))
-                aItem.Properties.Blubber("CauseValiation").InitializeValues(row("CauseValiation"))
-                aItem.Properties.Blubber("DefaultGChildSelectedCss").InitializeValues(row("DefaultGChildSelectedCss"))
-                aItem.Properties.Blubber("DefaultIChildExpandedCss").InitializeValues(row("DefaultIChildExpandedCss"))
-                aItem.Properties.Blubber("DefaultIChildSelectedCss").InitializeValues(row("DefaultIChildSelectedCss"))
-                aItem.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(row("DefaultISelectedCssDown"))
-                aItem.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(row("DefaultISelectedCssOver"))
-                aItem.Properties.Blubber("DefaultGroupCss").InitializeValues(row("DefaultGroupCss"))
-                aItem.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(row("DefaultGroupSelectedCss"))
-                aItem.Properties.Blubber("DefaultItemCss").InitializeValues(row("DefaultItemCss"))
-                aItem.Properties.Blubber("DefaultItemCssDown").InitializeValues(row("DefaultItemCssDown"))
-                aItem.Properties.Blubber("DefaultItemCssOver").InitializeValues(row("DefaultItemCssOver"))
-                aItem.Properties.Blubber("DefaultISelectCss").InitializeValues(row("DefaultISelectCss"))
-                aItem.Properties.Blubber("DefaultISelectCssDown").InitializeValues(row("DefaultISelectCssDown"))
-                aItem.Properties.Blubber("DefaultISelectCssOver").InitializeValues(row("DefaultISelectCssOver"))
-                aItem.Properties.Blubber("DefaultItemSpacing").InitializeValues(row("DefaultItemSpacing"))
-                aItem.Properties.Blubber("DefaultTarget").InitializeValues(row("DefaultTarget"))
-                aItem.Properties.Blubber("EffectDuration").InitializeValues(row("EffectDuration"))
-                aItem.Properties.Blubber("ExpandDelay").InitializeValues(row("ExpandDelay"))
-                aItem.Properties.Blubber("ExpandEffect").InitializeValues(row("ExpandEffect"))
-                aItem.Properties.Blubber("FloatingAlignment").InitializeValues(row("FloatingAlignment"))
-                aItem.Properties.Blubber("FloatingOffsetX").InitializeValues(row("FloatingOffsetX"))
-                aItem.Properties.Blubber("FloatingOffsetY").InitializeValues(row("FloatingOffsetY"))
-                aItem.Properties.Blubber("mHeight").InitializeValues(row("mHeight"))
-                aItem.Properties.Blubber("HideSelectElements").InitializeValues(row("HideSelectElements"))
-                aItem.Properties.Blubber("HighlightExpandPath").InitializeValues(row("HighlightExpandPath"))
-                aItem.Properties.Blubber("HighlightSelectedPath").InitializeValues(row("HighlightSelectedPath"))
-                aItem.Properties.Blubber("IsContextMenu").InitializeValues(row("IsContextMenu"))
-                aItem.Properties.Blubber("IsMovable").InitializeValues(row("IsMovable"))
-                aItem.Properties.Blubber("MenuData").InitializeValues(row("MenuData"))
-                aItem.Properties.Blubber("MenuStyle").InitializeValues(row("MenuStyle"))
-                aItem.Properties.Blubber("OffsetX").InitializeValues(row("OffsetX"))
-                aItem.Properties.Blubber("OffsetY").InitializeValues(row("OffsetY"))
-                aItem.Properties.Blubber("ShadowColor").InitializeValues(row("ShadowColor"))
-                aItem.Properties.Blubber("ShadowEnabled").InitializeValues(row("ShadowEnabled"))
-                aItem.Properties.Blubber("ShadowOffset").InitializeValues(row("ShadowOffset"))
-                aItem.Properties.Blubber("mWidth").InitializeValues(row("mWidth"))
-                aItem.Properties.Blubber("CssClass").InitializeValues(row("CssClass"))
+                aItem.Properties.Item("IDMenuBar").InitializeValues(row("IDMenuBar"))
+                aItem.Properties.Item("CreatedByUsersID").InitializeValues(row("CreatedByUsersID"))
+                aItem.Properties.Item("CreatedDate").InitializeValues(row("CreatedDate"))
+                aItem.Properties.Item("Title").InitializeValues(row("Title"))
+                aItem.Properties.Item("StartItemID").InitializeValues(row("StartItemID"))
+                aItem.Properties.Item("PortalID").InitializeValues(row("PortalID"))
+                aItem.Properties.Item("Release").InitializeValues(row("Release"))
+                aItem.Properties.Item("AppendVars").InitializeValues(row("AppendVars"))
+                aItem.Properties.Item("LastUpdated").InitializeValues(row("LastUpdated"))
+                aItem.Properties.Item("Alignment").InitializeValues(row("Alignment"))
+                aItem.Properties.Item("CauseValiation").InitializeValues(row("CauseValiation"))
+                aItem.Properties.Item("DefaultGChildSelectedCss").InitializeValues(row("DefaultGChildSelectedCss"))
+                aItem.Properties.Item("DefaultIChildExpandedCss").InitializeValues(row("DefaultIChildExpandedCss"))
+                aItem.Properties.Item("DefaultIChildSelectedCss").InitializeValues(row("DefaultIChildSelectedCss"))
+                aItem.Properties.Item("DefaultISelectedCssDown").InitializeValues(row("DefaultISelectedCssDown"))
+                aItem.Properties.Item("DefaultISelectedCssOver").InitializeValues(row("DefaultISelectedCssOver"))
+                aItem.Properties.Item("DefaultGroupCss").InitializeValues(row("DefaultGroupCss"))
+                aItem.Properties.Item("DefaultGroupSelectedCss").InitializeValues(row("DefaultGroupSelectedCss"))
+                aItem.Properties.Item("DefaultItemCss").InitializeValues(row("DefaultItemCss"))
+                aItem.Properties.Item("DefaultItemCssDown").InitializeValues(row("DefaultItemCssDown"))
+                aItem.Properties.Item("DefaultItemCssOver").InitializeValues(row("DefaultItemCssOver"))
+                aItem.Properties.Item("DefaultISelectCss").InitializeValues(row("DefaultISelectCss"))
+                aItem.Properties.Item("DefaultISelectCssDown").InitializeValues(row("DefaultISelectCssDown"))
+                aItem.Properties.Item("DefaultISelectCssOver").InitializeValues(row("DefaultISelectCssOver"))
+                aItem.Properties.Item("DefaultItemSpacing").InitializeValues(row("DefaultItemSpacing"))
+                aItem.Properties.Item("DefaultTarget").InitializeValues(row("DefaultTarget"))
+                aItem.Properties.Item("EffectDuration").InitializeValues(row("EffectDuration"))
+                aItem.Properties.Item("ExpandDelay").InitializeValues(row("ExpandDelay"))
+                aItem.Properties.Item("ExpandEffect").InitializeValues(row("ExpandEffect"))
+                aItem.Properties.Item("FloatingAlignment").InitializeValues(row("FloatingAlignment"))
+                aItem.Properties.Item("FloatingOffsetX").InitializeValues(row("FloatingOffsetX"))
+                aItem.Properties.Item("FloatingOffsetY").InitializeValues(row("FloatingOffsetY"))
+                aItem.Properties.Item("mHeight").InitializeValues(row("mHeight"))
+                aItem.Properties.Item("HideSelectElements").InitializeValues(row("HideSelectElements"))
+                aItem.Properties.Item("HighlightExpandPath").InitializeValues(row("HighlightExpandPath"))
+                aItem.Properties.Item("HighlightSelectedPath").InitializeValues(row("HighlightSelectedPath"))
+                aItem.Properties.Item("IsContextMenu").InitializeValues(row("IsContextMenu"))
+                aItem.Properties.Item("IsMovable").InitializeValues(row("IsMovable"))
+                aItem.Properties.Item("MenuData").InitializeValues(row("MenuData"))
+                aItem.Properties.Item("MenuStyle").InitializeValues(row("MenuStyle"))
+                aItem.Properties.Item("OffsetX").InitializeValues(row("OffsetX"))
+                aItem.Properties.Item("OffsetY").InitializeValues(row("OffsetY"))
+                aItem.Properties.Item("ShadowColor").InitializeValues(row("ShadowColor"))
+                aItem.Properties.Item("ShadowEnabled").InitializeValues(row("ShadowEnabled"))
+                aItem.Properties.Item("ShadowOffset").InitializeValues(row("ShadowOffset"))
+                aItem.Properties.Item("mWidth").InitializeValues(row("mWidth"))
+                aItem.Properties.Item("CssClass").InitializeValues(row("CssClass"))
                 ' The label comes from aHash's entry for the row's IDMenuBar when aHash is given
                 ' and holds that key. Otherwise the row's Title is used.
                 If Not aHash Is Nothing AndAlso aHash.ContainsKey(row("IDMenuBar")) Then
@@ -1915,105 +1915,105 @@ tmpMenuBar("CssClass"))
             ' _IsDirty, and no Validate call.
             If objMenuBar Is Nothing Then
                 ' Popluate the intrinsic property from the DataValue
-                _IDMenuBar = pbMenuBar.Properties.Blubber("IDMenuBar").Value
+                _IDMenuBar = pbMenuBar.Properties.Item("IDMenuBar").Value
                 ' CreatedByUsersID, StartItemID and PortalID are read through RawValue.ToInt32,
                 ' while the other properties use Value. Keep both branches reading each property
                 ' the same way so the two targets get identical values.
-                _CreatedByUsersID = pbMenuBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                _CreatedDate = pbMenuBar.Properties.Blubber("CreatedDate").Value
-                _Title = pbMenuBar.Properties.Blubber("Title").Value
-                _StartItemID = pbMenuBar.Properties.Blubber("StartItemID").RawValue.ToInt32
-                _PortalID = pbMenuBar.Properties.Blubber("PortalID").RawValue.ToInt32
-                _Release = pbMenuBar.Properties.Blubber("Release").Value
-                _AppendVars = pbMenuBar.Properties.Blubber("AppendVars").Value
-                _LastUpdated = pbMenuBar.Properties.Blubber("LastUpdated").Value
-                _Alignment = pbMenuBar.Properties.Blubber("Alignment").Value
-                _CauseValiation = pbMenuBar.Properties.Blubber("CauseValiation").Value
-                _DefaultGChildSelectedCss = pbMenuBar.Properties.Blubber("DefaultGChildSelectedCss").Value
-                _DefaultIChildExpandedCss = pbMenuBar.Properties.Blubber("DefaultIChildExpandedCss").Value
-                _DefaultIChildSelectedCss = pbMenuBar.Properties.Blubber("DefaultIChildSelectedCss").Value
-                _DefaultISelectedCssDown = pbMenuBar.Properties.Blubber("DefaultISelectedCssDown").Value
-                _DefaultISelectedCssOver = pbMenuBar.Properties.Blubber("DefaultISelectedCssOver").Value
-                _DefaultGroupCss = pbMenuBar.Properties.Blubber("DefaultGroupCss").Value
-                _DefaultGroupSelectedCss = pbMenuBar.Properties.Blubber("DefaultGroupSelectedCss").Value
-                _DefaultItemCss = pbMenuBar.Properties.Blubber("DefaultItemCss").Value
-                _DefaultItemCssDown = pbMenuBar.Properties.Blubber("DefaultItemCssDown").Value
-                _DefaultItemCssOver = pbMenuBar.Properties.Blubber("DefaultItemCssOver").Value
-                _DefaultISelectCss = pbMenuBar.Properties.Blubber("DefaultISelectCss").Value
-                _DefaultISelectCssDown = pbMenuBar.Properties.Blubber("DefaultISelectCssDown").Value
-                _DefaultISelectCssOver = pbMenuBar.Properties.Blubber("DefaultISelectCssOver").Value
-                _DefaultItemSpacing = pbMenuBar.Properties.Blubber("DefaultItemSpacing").Value
-                _DefaultTarget = pbMenuBar.Properties.Blubber("DefaultTarget").Value
-                _EffectDuration = pbMenuBar.Properties.Blubber("EffectDuration").Value
-                _ExpandDelay = pbMenuBar.Properties.Blubber("ExpandDelay").Value
-                _ExpandEffect = pbMenuBar.Properties.Blubber("ExpandEffect").Value
-                _FloatingAlignment = pbMenuBar.Properties.Blubber("FloatingAlignment").Value
-                _FloatingOffsetX = pbMenuBar.Properties.Blubber("FloatingOffsetX").Value
-                _FloatingOffsetY = pbMenuBar.Properties.Blubber("FloatingOffsetY").Value
-                _mHeight = pbMenuBar.Properties.Blubber("mHeight").Value
-                _HideSelectElements = pbMenuBar.Properties.Blubber("HideSelectElements").Value
-                _HighlightExpandPath = pbMenuBar.Properties.Blubber("HighlightExpandPath").Value
-                _HighlightSelectedPath = pbMenuBar.Properties.Blubber("HighlightSelectedPath").Value
-                _IsContextMenu = pbMenuBar.Properties.Blubber("IsContextMenu").Value
-                _IsMovable = pbMenuBar.Properties.Blubber("IsMovable").Value
-                _MenuData = pbMenuBar.Properties.Blubber("MenuData").Value
-                _MenuStyle = pbMenuBar.Properties.Blubber("MenuStyle").Value
-                _OffsetX = pbMenuBar.Properties.Blubber("OffsetX").Value
-                _OffsetY = pbMenuBar.Properties.Blubber("OffsetY").Value
-                _ShadowColor = pbMenuBar.Properties.Blubber("ShadowColor").Value
-                _ShadowEnabled = pbMenuBar.Properties.Blubber("ShadowEnabled").Value
-                _ShadowOffset = pbMenuBar.Properties.Blubber("ShadowOffset").Value
-                _mWidth = pbMenuBar.Properties.Blubber("mWidth").Value
-                _CssClass = pbMenuBar.Properties.Blubber("CssClass").Value
+                _CreatedByUsersID = pbMenuBar.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                _CreatedDate = pbMenuBar.Properties.Item("CreatedDate").Value
+                _Title = pbMenuBar.Properties.Item("Title").Value
+                _StartItemID = pbMenuBar.Properties.Item("StartItemID").RawValue.ToInt32
+                _PortalID = pbMenuBar.Properties.Item("PortalID").RawValue.ToInt32
+                _Release = pbMenuBar.Properties.Item("Release").Value
+                _AppendVars = pbMenuBar.Properties.Item("AppendVars").Value
+                _LastUpdated = pbMenuBar.Properties.Item("LastUpdated").Value
+                _Alignment = pbMenuBar.Properties.Item("Alignment").Value
+                _CauseValiation = pbMenuBar.Properties.Item("CauseValiation").Value
+                _DefaultGChildSelectedCss = pbMenuBar.Properties.Item("DefaultGChildSelectedCss").Value
+                _DefaultIChildExpandedCss = pbMenuBar.Properties.Item("DefaultIChildExpandedCss").Value
+                _DefaultIChildSelectedCss = pbMenuBar.Properties.Item("DefaultIChildSelectedCss").Value
+                _DefaultISelectedCssDown = pbMenuBar.Properties.Item("DefaultISelectedCssDown").Value
+                _DefaultISelectedCssOver = pbMenuBar.Properties.Item("DefaultISelectedCssOver").Value
+                _DefaultGroupCss = pbMenuBar.Properties.Item("DefaultGroupCss").Value
+                _DefaultGroupSelectedCss = pbMenuBar.Properties.Item("DefaultGroupSelectedCss").Value
+                _DefaultItemCss = pbMenuBar.Properties.Item("DefaultItemCss").Value
+                _DefaultItemCssDown = pbMenuBar.Properties.Item("DefaultItemCssDown").Value
+                _DefaultItemCssOver = pbMenuBar.Properties.Item("DefaultItemCssOver").Value
+                _DefaultISelectCss = pbMenuBar.Properties.Item("DefaultISelectCss").Value
+                _DefaultISelectCssDown = pbMenuBar.Properties.Item("DefaultISelectCssDown").Value
+                _DefaultISelectCssOver = pbMenuBar.Properties.Item("DefaultISelectCssOver").Value
+                _DefaultItemSpacing = pbMenuBar.Properties.Item("DefaultItemSpacing").Value
+                _DefaultTarget = pbMenuBar.Properties.Item("DefaultTarget").Value
+                _EffectDuration = pbMenuBar.Properties.Item("EffectDuration").Value
+                _ExpandDelay = pbMenuBar.Properties.Item("ExpandDelay").Value
+                _ExpandEffect = pbMenuBar.Properties.Item("ExpandEffect").Value
+                _FloatingAlignment = pbMenuBar.Properties.Item("FloatingAlignment").Value
+                _FloatingOffsetX = pbMenuBar.Properties.Item("FloatingOffsetX").Value
+                _FloatingOffsetY = pbMenuBar.Properties.Item("FloatingOffsetY").Value
+                _mHeight = pbMenuBar.Properties.Item("mHeight").Value
+                _HideSelectElements = pbMenuBar.Properties.Item("HideSelectElements").Value
+                _HighlightExpandPath = pbMenuBar.Properties.Item("HighlightExpandPath").Value
+                _HighlightSelectedPath = pbMenuBar.Properties.Item("HighlightSelectedPath").Value
+                _IsContextMenu = pbMenuBar.Properties.Item("IsContextMenu").Value
+                _IsMovable = pbMenuBar.Properties.Item("IsMovable").Value
+                _MenuData = pbMenuBar.Properties.Item("MenuData").Value
+                _MenuStyle = pbMenuBar.Properties.Item("MenuStyle").Value
+                _OffsetX = pbMenuBar.Properties.Item("OffsetX").Value
+                _OffsetY = pbMenuBar.Properties.Item("OffsetY").Value
+                _ShadowColor = pbMenuBar.Properties.Item("ShadowColor").Value
+                _ShadowEnabled = pbMenuBar.Properties.Item("ShadowEnabled").Value
+                _ShadowOffset = pbMenuBar.Properties.Item("ShadowOffset").Value
+                _mWidth = pbMenuBar.Properties.Item("mWidth").Value
+                _CssClass = pbMenuBar.Properties.Item("CssClass").Value
             Else
                 ' Popluate the intrinsic property from the DataValue
-                objMenuBar.IDMenuBar = pbMenuBar.Properties.Blubber("IDMenuBar").Value
-                objMenuBar.CreatedByUsersID = pbMenuBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                objMenuBar.CreatedDate = pbMenuBar.Properties.Blubber("CreatedDate").Value
-                objMenuBar.Title = pbMenuBar.Properties.Blubber("Title").Value
-                objMenuBar.StartItemID = pbMenuBar.Properties.Blubber("StartItemID").RawValue.ToInt32
-                objMenuBar.PortalID = pbMenuBar.Properties.Blubber("PortalID").RawValue.ToInt32
-                objMenuBar.Release = pbMenuBar.Properties.Blubber("Release").Value
-                objMenuBar.AppendVars = pbMenuBar.Properties.Blubber("AppendVars").Value
-                objMenuBar.LastUpdated = pbMenuBar.Properties.Blubber("LastUpdated").Value
-                objMenuBar.Alignment = pbMenuBar.Properties.Blubber("Alignment").Value
-                objMenuBar.CauseValiation = pbMenuBar.Properties.Blubber("CauseValiation").Value
-                objMenuBar.DefaultGChildSelectedCss = pbMenuBar.Properties.Blubber("DefaultGChildSelectedCss").Value
-                objMenuBar.DefaultIChildExpandedCss = pbMenuBar.Properties.Blubber("DefaultIChildExpandedCss").Value
-                objMenuBar.DefaultIChildSelectedCss = pbMenuBar.Properties.Blubber("DefaultIChildSelectedCss").Value
-                objMenuBar.DefaultISelectedCssDown = pbMenuBar.Properties.Blubber("DefaultISelectedCssDown").Value
-                objMenuBar.DefaultISelectedCssOver = pbMenuBar.Properties.Blubber("DefaultISelectedCssOver").Value
-                objMenuBar.DefaultGroupCss = pbMenuBar.Properties.Blubber("DefaultGroupCss").Value
-                objMenuBar.DefaultGroupSelectedCss = pbMenuBar.Properties.Blubber("DefaultGroupSelectedCss").Value
-                objMenuBar.DefaultItemCss = pbMenuBar.Properties.Blubber("DefaultItemCss").Value
-                objMenuBar.DefaultItemCssDown = pbMenuBar.Properties.Blubber("DefaultItemCssDown").Value
-                objMenuBar.DefaultItemCssOver = pbMenuBar.Properties.Blubber("DefaultItemCssOver").Value
-                objMenuBar.DefaultISelectCss = pbMenuBar.Properties.Blubber("DefaultISelectCss").Value
-                objMenuBar.DefaultISelectCssDown = pbMenuBar.Properties.Blubber("DefaultISelectCssDown").Value
-                objMenuBar.DefaultISelectCssOver = pbMenuBar.Properties.Blubber("DefaultISelectCssOver").Value
-                objMenuBar.DefaultItemSpacing = pbMenuBar.Properties.Blubber("DefaultItemSpacing").Value
-                objMenuBar.DefaultTarget = pbMenuBar.Properties.Blubber("DefaultTarget").Value
-                objMenuBar.EffectDuration = pbMenuBar.Properties.Blubber("EffectDuration").Value
-                objMenuBar.ExpandDelay = pbMenuBar.Properties.Blubber("ExpandDelay").Value
-                objMenuBar.ExpandEffect = pbMenuBar.Properties.Blubber("ExpandEffect").Value
-                objMenuBar.FloatingAlignment = pbMenuBar.Properties.Blubber("FloatingAlignment").Value
-                objMenuBar.FloatingOffsetX = pbMenuBar.Properties.Blubber("FloatingOffsetX").Value
-                objMenuBar.FloatingOffsetY = pbMenuBar.Properties.Blubber("FloatingOffsetY").Value
-                objMenuBar.mHeight = pbMenuBar.Properties.Blubber("mHeight").Value
-                objMenuBar.HideSelectElements = pbMenuBar.Properties.Blubber("HideSelectElements").Value
-                objMenuBar.HighlightExpandPath = pbMenuBar.Properties.Blubber("HighlightExpandPath").Value
-                objMenuBar.HighlightSelectedPath = pbMenuBar.Properties.Blubber("HighlightSelectedPath").Value
-                objMenuBar.IsContextMenu = pbMenuBar.Properties.Blubber("IsContextMenu").Value
-                objMenuBar.IsMovable = pbMenuBar.Properties.Blubber("IsMovable").Value
-                objMenuBar.MenuData = pbMenuBar.Properties.Blubber("MenuData").Value
-                objMenuBar.MenuStyle = pbMenuBar.Properties.Blubber("MenuStyle").Value
-                objMenuBar.OffsetX = pbMenuBar.Properties.Blubber("OffsetX").Value
-                objMenuBar.OffsetY = pbMenuBar.Properties.Blubber("OffsetY").Value
-                objMenuBar.ShadowColor = pbMenuBar.Properties.Blubber("ShadowColor").Value
-                objMenuBar.ShadowEnabled = pbMenuBar.Properties.Blubber("ShadowEnabled").Value
-                objMenuBar.ShadowOffset = pbMenuBar.Properties.Blubber("ShadowOffset").Value
-                objMenuBar.mWidth = pbMenuBar.Properties.Blubber("mWidth").Value
-                objMenuBar.CssClass = pbMenuBar.Properties.Blubber("CssClass").Value
+                objMenuBar.IDMenuBar = pbMenuBar.Properties.Item("IDMenuBar").Value
+                objMenuBar.CreatedByUsersID = pbMenuBar.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                objMenuBar.CreatedDate = pbMenuBar.Properties.Item("CreatedDate").Value
+                objMenuBar.Title = pbMenuBar.Properties.Item("Title").Value
+                objMenuBar.StartItemID = pbMenuBar.Properties.Item("StartItemID").RawValue.ToInt32
+                objMenuBar.PortalID = pbMenuBar.Properties.Item("PortalID").RawValue.ToInt32
+                objMenuBar.Release = pbMenuBar.Properties.Item("Release").Value
+                objMenuBar.AppendVars = pbMenuBar.Properties.Item("AppendVars").Value
+                objMenuBar.LastUpdated = pbMenuBar.Properties.Item("LastUpdated").Value
+                objMenuBar.Alignment = pbMenuBar.Properties.Item("Alignment").Value
+                objMenuBar.CauseValiation = pbMenuBar.Properties.Item("CauseValiation").Value
+                objMenuBar.DefaultGChildSelectedCss = pbMenuBar.Properties.Item("DefaultGChildSelectedCss").Value
+                objMenuBar.DefaultIChildExpandedCss = pbMenuBar.Properties.Item("DefaultIChildExpandedCss").Value
+                objMenuBar.DefaultIChildSelectedCss = pbMenuBar.Properties.Item("DefaultIChildSelectedCss").Value
+                objMenuBar.DefaultISelectedCssDown = pbMenuBar.Properties.Item("DefaultISelectedCssDown").Value
+                objMenuBar.DefaultISelectedCssOver = pbMenuBar.Properties.Item("DefaultISelectedCssOver").Value
+                objMenuBar.DefaultGroupCss = pbMenuBar.Properties.Item("DefaultGroupCss").Value
+                objMenuBar.DefaultGroupSelectedCss = pbMenuBar.Properties.Item("DefaultGroupSelectedCss").Value
+                objMenuBar.DefaultItemCss = pbMenuBar.Properties.Item("DefaultItemCss").Value
+                objMenuBar.DefaultItemCssDown = pbMenuBar.Properties.Item("DefaultItemCssDown").Value
+                objMenuBar.DefaultItemCssOver = pbMenuBar.Properties.Item("DefaultItemCssOver").Value
+                objMenuBar.DefaultISelectCss = pbMenuBar.Properties.Item("DefaultISelectCss").Value
+                objMenuBar.DefaultISelectCssDown = pbMenuBar.Properties.Item("DefaultISelectCssDown").Value
+                objMenuBar.DefaultISelectCssOver = pbMenuBar.Properties.Item("DefaultISelectCssOver").Value
+                objMenuBar.DefaultItemSpacing = pbMenuBar.Properties.Item("DefaultItemSpacing").Value
+                objMenuBar.DefaultTarget = pbMenuBar.Properties.Item("DefaultTarget").Value
+                objMenuBar.EffectDuration = pbMenuBar.Properties.Item("EffectDuration").Value
+                objMenuBar.ExpandDelay = pbMenuBar.Properties.Item("ExpandDelay").Value
+                objMenuBar.ExpandEffect = pbMenuBar.Properties.Item("ExpandEffect").Value
+                objMenuBar.FloatingAlignment = pbMenuBar.Properties.Item("FloatingAlignment").Value
+                objMenuBar.FloatingOffsetX = pbMenuBar.Properties.Item("FloatingOffsetX").Value
+                objMenuBar.FloatingOffsetY = pbMenuBar.Properties.Item("FloatingOffsetY").Value
+                objMenuBar.mHeight = pbMenuBar.Properties.Item("mHeight").Value
+                objMenuBar.HideSelectElements = pbMenuBar.Properties.Item("HideSelectElements").Value
+                objMenuBar.HighlightExpandPath = pbMenuBar.Properties.Item("HighlightExpandPath").Value
+                objMenuBar.HighlightSelectedPath = pbMenuBar.Properties.Item("HighlightSelectedPath").Value
+                objMenuBar.IsContextMenu = pbMenuBar.Properties.Item("IsContextMenu").Value
+                objMenuBar.IsMovable = pbMenuBar.Properties.Item("IsMovable").Value
+                objMenuBar.MenuData = pbMenuBar.Properties.Item("MenuData").Value
+                objMenuBar.MenuStyle = pbMenuBar.Properties.Item("MenuStyle").Value
+                objMenuBar.OffsetX = pbMenuBar.Properties.Item("OffsetX").Value
+                objMenuBar.OffsetY = pbMenuBar.Properties.Item("OffsetY").Value
+                objMenuBar.ShadowColor = pbMenuBar.Properties.Item("ShadowColor").Value
+                objMenuBar.ShadowEnabled = pbMenuBar.Properties.Item("ShadowEnabled").Value
+                objMenuBar.ShadowOffset = pbMenuBar.Properties.Item("ShadowOffset").Value
+                objMenuBar.mWidth = pbMenuBar.Properties.Item("mWidth").Value
+                objMenuBar.CssClass = pbMenuBar.Properties.Item("CssClass").Value
             End If
         Catch ex As Exception
             If ThrowErrors = True Then

@@ -463,19 +463,19 @@ Public Class PopupState
 			If CreatePropertyBag(ToPropertyBag, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
 	        
 			If objPopupState Is Nothing Then
-				ToPropertyBag.Properties.Blubber("IDPopupState").InitializeValues(_IDPopupState)
-				ToPropertyBag.Properties.Blubber("PopupBarID").InitializeValues(_PopupBarID)
-				ToPropertyBag.Properties.Blubber("UsersID").InitializeValues(_UsersID)
-				ToPropertyBag.Properties.Blubber("CustomersID").InitializeValues(_CustomersID)
-				ToPropertyBag.Properties.Blubber("Release").InitializeValues(_Release)
-				ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
+				ToPropertyBag.Properties.Item("IDPopupState").InitializeValues(_IDPopupState)
+				ToPropertyBag.Properties.Item("PopupBarID").InitializeValues(_PopupBarID)
+				ToPropertyBag.Properties.Item("UsersID").InitializeValues(_UsersID)
+				ToPropertyBag.Properties.Item("CustomersID").InitializeValues(_CustomersID)
+				ToPropertyBag.Properties.Item("Release").InitializeValues(_Release)
+				ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
 			Else
-				ToPropertyBag.Properties.Blubber("IDPopupState").InitializeValues(objPopupState.IDPopupState)
-				ToPropertyBag.Properties.Blubber("PopupBarID").InitializeValues(objPopupState.PopupBarID)
-				ToPropertyBag.Properties.Blubber("UsersID").InitializeValues(objPopupState.UsersID)
-				ToPropertyBag.Properties.Blubber("CustomersID").InitializeValues(objPopupState.CustomersID)
-				ToPropertyBag.Properties.Blubber("Release").InitializeValues(objPopupState.Release)
-				ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(objPopupState.LastUpdated)
+				ToPropertyBag.Properties.Item("IDPopupState").InitializeValues(objPopupState.IDPopupState)
+				ToPropertyBag.Properties.Item("PopupBarID").InitializeValues(objPopupState.PopupBarID)
+				ToPropertyBag.Properties.Item("UsersID").InitializeValues(objPopupState.UsersID)
+				ToPropertyBag.Properties.Item("CustomersID").InitializeValues(objPopupState.CustomersID)
+				ToPropertyBag.Properties.Item("Release").InitializeValues(objPopupState.Release)
+				ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(objPopupState.LastUpdated)
 			End If
 		Catch ex As Exception
 			If ThrowErrors Then
@@ -507,12 +507,12 @@ Public Class PopupState
 			If dv.Count > RowIndex Then
 				rdv = dv.Item(RowIndex)
 
-				ToPropertyBag.Properties.Blubber("IDPopupState").InitializeValues(rdv("IDPopupState"))
-				ToPropertyBag.Properties.Blubber("PopupBarID").InitializeValues(rdv("PopupBarID"))
-				ToPropertyBag.Properties.Blubber("UsersID").InitializeValues(rdv("UsersID"))
-				ToPropertyBag.Properties.Blubber("CustomersID").InitializeValues(rdv("CustomersID"))
-				ToPropertyBag.Properties.Blubber("Release").InitializeValues(rdv("Release"))
-				ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(rdv("LastUpdated"))
+				ToPropertyBag.Properties.Item("IDPopupState").InitializeValues(rdv("IDPopupState"))
+				ToPropertyBag.Properties.Item("PopupBarID").InitializeValues(rdv("PopupBarID"))
+				ToPropertyBag.Properties.Item("UsersID").InitializeValues(rdv("UsersID"))
+				ToPropertyBag.Properties.Item("CustomersID").InitializeValues(rdv("CustomersID"))
+				ToPropertyBag.Properties.Item("Release").InitializeValues(rdv("Release"))
+				ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(rdv("LastUpdated"))
 			End If
         Catch ex As Exception
 			If ThrowErrors Then
@@ -541,12 +541,12 @@ Public Class PopupState
 			If dv.Count > RowIndex Then
 				rdv = dv.Item(RowIndex)
 
-				ToPreviewBag.Properties.Blubber("IDPopupState").InitializeValues(rdv("IDPopupState"))
-				ToPreviewBag.Properties.Blubber("PopupBarID").InitializeValues(rdv("PopupBarID"))
-				ToPreviewBag.Properties.Blubber("UsersID").InitializeValues(rdv("UsersID"))
-				ToPreviewBag.Properties.Blubber("CustomersID").InitializeValues(rdv("CustomersID"))
-				ToPreviewBag.Properties.Blubber("Release").InitializeValues(rdv("Release"))
-				ToPreviewBag.Properties.Blubber("LastUpdated").InitializeValues(rdv("LastUpdated"))
+				ToPreviewBag.Properties.Item("IDPopupState").InitializeValues(rdv("IDPopupState"))
+				ToPreviewBag.Properties.Item("PopupBarID").InitializeValues(rdv("PopupBarID"))
+				ToPreviewBag.Properties.Item("UsersID").InitializeValues(rdv("UsersID"))
+				ToPreviewBag.Properties.Item("CustomersID").InitializeValues(rdv("CustomersID"))
+				ToPreviewBag.Properties.Item("Release").InitializeValues(rdv("Release"))
+				ToPreviewBag.Properties.Item("LastUpdated").InitializeValues(rdv("LastUpdated"))
 			End If
         Catch ex As Exception
 			If ThrowErrors Then
@@ -577,12 +577,12 @@ Public Class PopupState
 				' earlier rows are dropped. An exception instead yields an empty Hashtable.
 				If CreatePreviewBag(bag, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
 				
-				bag.Properties.Blubber("IDPopupState").InitializeValues(rdv("IDPopupState"))
-				bag.Properties.Blubber("PopupBarID").InitializeValues(rdv("PopupBarID"))
-				bag.Properties.Blubber("UsersID").InitializeValues(rdv("UsersID"))
-				bag.Properties.Blubber("CustomersID").InitializeValues(rdv("CustomersID"))
-				bag.Properties.Blubber("Release").InitializeValues(rdv("Release"))
-				bag.Properties.Blubber("LastUpdated").InitializeValues(rdv("LastUpdated"))
+				bag.Properties.Item("IDPopupState").InitializeValues(rdv("IDPopupState"))
+				bag.Properties.Item("PopupBarID").InitializeValues(rdv("PopupBarID"))
+				bag.Properties.Item("UsersID").InitializeValues(rdv("UsersID"))
+				bag.Properties.Item("CustomersID").InitializeValues(rdv("CustomersID"))
+				bag.Properties.Item("Release").InitializeValues(rdv("Release"))
+				bag.Properties.Item("LastUpdated").InitializeValues(rdv("LastUpdated"))
 		        
 				' Each bag is a key. Its value is the entry aHash holds for the row's id as a
 				' string, or the raw id when aHash is absent or lacks that key. For id 42 the
@@ -619,19 +619,19 @@ Public Class PopupState
 			If objPopupState Is Nothing Then
 				' Filling Me writes the fields directly with no change events or dirty marking. A
 				' failure part way through leaves the earlier fields assigned and returns False.
-				_IDPopupState = CType(pbPopupState.Properties.Blubber("IDPopupState").Value, Integer)
-				_PopupBarID = pbPopupState.Properties.Blubber("PopupBarID").RawValue.toInt32
-				_UsersID = pbPopupState.Properties.Blubber("UsersID").RawValue.toInt32
-				_CustomersID = pbPopupState.Properties.Blubber("CustomersID").RawValue.toInt32
-				_Release = CType(pbPopupState.Properties.Blubber("Release").Value, Integer)
-				_LastUpdated = CType(pbPopupState.Properties.Blubber("LastUpdated").Value, Date)
+				_IDPopupState = CType(pbPopupState.Properties.Item("IDPopupState").Value, Integer)
+				_PopupBarID = pbPopupState.Properties.Item("PopupBarID").RawValue.toInt32
+				_UsersID = pbPopupState.Properties.Item("UsersID").RawValue.toInt32
+				_CustomersID = pbPopupState.Properties.Item("CustomersID").RawValue.toInt32
+				_Release = CType(pbPopupState.Properties.Item("Release").Value, Integer)
+				_LastUpdated = CType(pbPopupState.Properties.Item("LastUpdated").Value, Date)
 			Else
-				objPopupState.IDPopupState = CType(pbPopupState.Properties.Blubber("IDPopupState").Value, Integer)
-				objPopupState.PopupBarID = pbPopupState.Properties.Blubber("PopupBarID").RawValue.toInt32
-				objPopupState.UsersID = pbPopupState.Properties.Blubber("UsersID").RawValue.toInt32
-				objPopupState.CustomersID = pbPopupState.Properties.Blubber("CustomersID").RawValue.toInt32
-				objPopupState.Release = CType(pbPopupState.Properties.Blubber("Release").Value, Integer)
-				objPopupState.LastUpdated = CType(pbPopupState.Properties.Blubber("LastUpdated").Value, Date)
+				objPopupState.IDPopupState = CType(pbPopupState.Properties.Item("IDPopupState").Value, Integer)
+				objPopupState.PopupBarID = pbPopupState.Properties.Item("PopupBarID").RawValue.toInt32
+				objPopupState.UsersID = pbPopupState.Properties.Item("UsersID").RawValue.toInt32
+				objPopupState.CustomersID = pbPopupState.Properties.Item("CustomersID").RawValue.toInt32
+				objPopupState.Release = CType(pbPopupState.Properties.Item("Release").Value, Integer)
+				objPopupState.LastUpdated = CType(pbPopupState.Properties.Item("LastUpdated").Value, Date)
 		    End If
 		Catch ex As Exception
 			If ThrowErrors Then

@@ -375,17 +375,17 @@ Public Class RSSGUID
 			' result that is returned.
 			If CreatePropertyBag(ToPropertyBag, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
 			If objRSSGUID Is Nothing Then
-				ToPropertyBag.Properties.Blubber("IDRSSGUID").InitializeValues(_IDRSSGUID)
-				ToPropertyBag.Properties.Blubber("rssType").InitializeValues(_rssType)
-				ToPropertyBag.Properties.Blubber("rssItemID").InitializeValues(_rssItemID)
-				ToPropertyBag.Properties.Blubber("rssGUID").InitializeValues(_rssGUID)
-				ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
+				ToPropertyBag.Properties.Item("IDRSSGUID").InitializeValues(_IDRSSGUID)
+				ToPropertyBag.Properties.Item("rssType").InitializeValues(_rssType)
+				ToPropertyBag.Properties.Item("rssItemID").InitializeValues(_rssItemID)
+				ToPropertyBag.Properties.Item("rssGUID").InitializeValues(_rssGUID)
+				ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
 			Else
-				ToPropertyBag.Properties.Blubber("IDRSSGUID").InitializeValues(objRSSGUID.IDRSSGUID)
-				ToPropertyBag.Properties.Blubber("rssType").InitializeValues(objRSSGUID.rssType)
-				ToPropertyBag.Properties.Blubber("rssItemID").InitializeValues(objRSSGUID.rssItemID)
-				ToPropertyBag.Properties.Blubber("rssGUID").InitializeValues(objRSSGUID.rssGUID)
-				ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(objRSSGUID.LastUpdated)
+				ToPropertyBag.Properties.Item("IDRSSGUID").InitializeValues(objRSSGUID.IDRSSGUID)
+				ToPropertyBag.Properties.Item("rssType").InitializeValues(objRSSGUID.rssType)
+				ToPropertyBag.Properties.Item("rssItemID").InitializeValues(objRSSGUID.rssItemID)
+				ToPropertyBag.Properties.Item("rssGUID").InitializeValues(objRSSGUID.rssGUID)
+				ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(objRSSGUID.LastUpdated)
 			End If
 
 		Catch ex As Exception
@@ -412,11 +412,11 @@ Public Class RSSGUID
 			If RSSGUIDView.Count > RowIndex Then
 				rowx = RSSGUIDView.Item(RowIndex)
 				' Row values go in as stored, so a null column arrives as DBNull.
-				ToPropertyBag.Properties.Blubber("IDRSSGUID").InitializeValues(rowx("IDRSSGUID"))
-				ToPropertyBag.Properties.Blubber("rssType").InitializeValues(rowx("rssType"))
-				ToPropertyBag.Properties.Blubber("rssItemID").InitializeValues(rowx("rssItemID"))
-				ToPropertyBag.Properties.Blubber("rssGUID").InitializeValues(rowx("rssGUID"))
-				ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(rowx("LastUpdated"))
+				ToPropertyBag.Properties.Item("IDRSSGUID").InitializeValues(rowx("IDRSSGUID"))
+				ToPropertyBag.Properties.Item("rssType").InitializeValues(rowx("rssType"))
+				ToPropertyBag.Properties.Item("rssItemID").InitializeValues(rowx("rssItemID"))
+				ToPropertyBag.Properties.Item("rssGUID").InitializeValues(rowx("rssGUID"))
+				ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(rowx("LastUpdated"))
 			End If
 
 		Catch ex As Exception
@@ -439,11 +439,11 @@ Public Class RSSGUID
 			RSSGUIDView = New DataView(dsRSSGUID.Tables(TableIndex))
 			If RSSGUIDView.Count > RowIndex Then
 				rowx = RSSGUIDView.Item(RowIndex)
-				ToPreviewBag.Properties.Blubber("IDRSSGUID").InitializeValues(rowx("IDRSSGUID"))
-				ToPreviewBag.Properties.Blubber("rssType").InitializeValues(rowx("rssType"))
-				ToPreviewBag.Properties.Blubber("rssItemID").InitializeValues(rowx("rssItemID"))
-				ToPreviewBag.Properties.Blubber("rssGUID").InitializeValues(rowx("rssGUID"))
-				ToPreviewBag.Properties.Blubber("LastUpdated").InitializeValues(rowx("LastUpdated"))
+				ToPreviewBag.Properties.Item("IDRSSGUID").InitializeValues(rowx("IDRSSGUID"))
+				ToPreviewBag.Properties.Item("rssType").InitializeValues(rowx("rssType"))
+				ToPreviewBag.Properties.Item("rssItemID").InitializeValues(rowx("rssItemID"))
+				ToPreviewBag.Properties.Item("rssGUID").InitializeValues(rowx("rssGUID"))
+				ToPreviewBag.Properties.Item("LastUpdated").InitializeValues(rowx("LastUpdated"))
 			End If
 
 		Catch ex As Exception
@@ -472,11 +472,11 @@ Public Class RSSGUID
 				' failure returns an empty Hashtable with all gathered rows dropped. Callers must
 				' allow for both.
 				If CreatePreviewBag(bag, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-				bag.Properties.Blubber("IDRSSGUID").InitializeValues(rowx("IDRSSGUID"))
-				bag.Properties.Blubber("rssType").InitializeValues(rowx("rssType"))
-				bag.Properties.Blubber("rssItemID").InitializeValues(rowx("rssItemID"))
-				bag.Properties.Blubber("rssGUID").InitializeValues(rowx("rssGUID"))
-				bag.Properties.Blubber("LastUpdated").InitializeValues(rowx("LastUpdated"))
+				bag.Properties.Item("IDRSSGUID").InitializeValues(rowx("IDRSSGUID"))
+				bag.Properties.Item("rssType").InitializeValues(rowx("rssType"))
+				bag.Properties.Item("rssItemID").InitializeValues(rowx("rssItemID"))
+				bag.Properties.Item("rssGUID").InitializeValues(rowx("rssGUID"))
+				bag.Properties.Item("LastUpdated").InitializeValues(rowx("LastUpdated"))
 				If Not aHash Is Nothing Then
 					' Each bag maps to the id, or to the aHash entry whose key is the id as text;
 					' for id 7 the lookup key is "7".
@@ -518,17 +518,17 @@ Public Class RSSGUID
 				' The id and item id go through RawValue.ToInt32, the rest by late-bound
 				' assignment from Value. A failed conversion is published and False returned, and
 				' fields assigned before it stay changed.
-				_IDRSSGUID = pbRSSGUID.Properties.Blubber("IDRSSGUID").RawValue.ToInt32
-				_rssType = pbRSSGUID.Properties.Blubber("rssType").Value
-				_rssItemID = pbRSSGUID.Properties.Blubber("rssItemID").RawValue.ToInt32
-				_rssGUID = pbRSSGUID.Properties.Blubber("rssGUID").Value
-				_LastUpdated = pbRSSGUID.Properties.Blubber("LastUpdated").Value
+				_IDRSSGUID = pbRSSGUID.Properties.Item("IDRSSGUID").RawValue.ToInt32
+				_rssType = pbRSSGUID.Properties.Item("rssType").Value
+				_rssItemID = pbRSSGUID.Properties.Item("rssItemID").RawValue.ToInt32
+				_rssGUID = pbRSSGUID.Properties.Item("rssGUID").Value
+				_LastUpdated = pbRSSGUID.Properties.Item("LastUpdated").Value
 			Else
-				objRSSGUID.IDRSSGUID = pbRSSGUID.Properties.Blubber("IDRSSGUID").RawValue.ToInt32
-				objRSSGUID.rssType = pbRSSGUID.Properties.Blubber("rssType").Value
-				objRSSGUID.rssItemID = pbRSSGUID.Properties.Blubber("rssItemID").RawValue.ToInt32
-				objRSSGUID.rssGUID = pbRSSGUID.Properties.Blubber("rssGUID").Value
-				objRSSGUID.LastUpdated = pbRSSGUID.Properties.Blubber("LastUpdated").Value
+				objRSSGUID.IDRSSGUID = pbRSSGUID.Properties.Item("IDRSSGUID").RawValue.ToInt32
+				objRSSGUID.rssType = pbRSSGUID.Properties.Item("rssType").Value
+				objRSSGUID.rssItemID = pbRSSGUID.Properties.Item("rssItemID").RawValue.ToInt32
+				objRSSGUID.rssGUID = pbRSSGUID.Properties.Item("rssGUID").Value
+				objRSSGUID.LastUpdated = pbRSSGUID.Properties.Item("LastUpdated").Value
 			End If
 
 		Catch ex As Exception

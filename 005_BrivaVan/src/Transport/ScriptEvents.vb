@@ -538,27 +538,27 @@ Namespace Transport
                 If Me.CreatePropertyBag(pbBag, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
 
                 If objScriptEvents Is Nothing Then
-                    pbBag.Properties.Blubber("IDScriptEvents").InitializeValues(_IDScriptEvents)
-                    pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
-                    pbBag.Properties.Blubber("CreatedDate").InitializeValues(_CreatedDate)
-                    pbBag.Properties.Blubber("Title").InitializeValues(_Title)
-                    pbBag.Properties.Blubber("ScriptName").InitializeValues(_ScriptName)
-                    pbBag.Properties.Blubber("ScriptFunction").InitializeValues(_ScriptFunction)
-                    pbBag.Properties.Blubber("ScriptType").InitializeValues(_ScriptType)
-                    pbBag.Properties.Blubber("PortalID").InitializeValues(_PortalID)
-                    pbBag.Properties.Blubber("Release").InitializeValues(_Release)
-                    pbBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
+                    pbBag.Properties.Item("IDScriptEvents").InitializeValues(_IDScriptEvents)
+                    pbBag.Properties.Item("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
+                    pbBag.Properties.Item("CreatedDate").InitializeValues(_CreatedDate)
+                    pbBag.Properties.Item("Title").InitializeValues(_Title)
+                    pbBag.Properties.Item("ScriptName").InitializeValues(_ScriptName)
+                    pbBag.Properties.Item("ScriptFunction").InitializeValues(_ScriptFunction)
+                    pbBag.Properties.Item("ScriptType").InitializeValues(_ScriptType)
+                    pbBag.Properties.Item("PortalID").InitializeValues(_PortalID)
+                    pbBag.Properties.Item("Release").InitializeValues(_Release)
+                    pbBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
                 Else
-                    pbBag.Properties.Blubber("IDScriptEvents").InitializeValues(objScriptEvents.IDScriptEvents)
-                    pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(objScriptEvents.CreatedByUsersID)
-                    pbBag.Properties.Blubber("CreatedDate").InitializeValues(objScriptEvents.CreatedDate)
-                    pbBag.Properties.Blubber("Title").InitializeValues(objScriptEvents.Title)
-                    pbBag.Properties.Blubber("ScriptName").InitializeValues(objScriptEvents.ScriptName)
-                    pbBag.Properties.Blubber("ScriptFunction").InitializeValues(objScriptEvents.ScriptFunction)
-                    pbBag.Properties.Blubber("ScriptType").InitializeValues(objScriptEvents.ScriptType)
-                    pbBag.Properties.Blubber("PortalID").InitializeValues(objScriptEvents.PortalID)
-                    pbBag.Properties.Blubber("Release").InitializeValues(objScriptEvents.Release)
-                    pbBag.Properties.Blubber("LastUpdated").InitializeValues(objScriptEvents.LastUpdated)
+                    pbBag.Properties.Item("IDScriptEvents").InitializeValues(objScriptEvents.IDScriptEvents)
+                    pbBag.Properties.Item("CreatedByUsersID").InitializeValues(objScriptEvents.CreatedByUsersID)
+                    pbBag.Properties.Item("CreatedDate").InitializeValues(objScriptEvents.CreatedDate)
+                    pbBag.Properties.Item("Title").InitializeValues(objScriptEvents.Title)
+                    pbBag.Properties.Item("ScriptName").InitializeValues(objScriptEvents.ScriptName)
+                    pbBag.Properties.Item("ScriptFunction").InitializeValues(objScriptEvents.ScriptFunction)
+                    pbBag.Properties.Item("ScriptType").InitializeValues(objScriptEvents.ScriptType)
+                    pbBag.Properties.Item("PortalID").InitializeValues(objScriptEvents.PortalID)
+                    pbBag.Properties.Item("Release").InitializeValues(objScriptEvents.Release)
+                    pbBag.Properties.Item("LastUpdated").InitializeValues(objScriptEvents.LastUpdated)
                 End If
             Catch ex As Exception
                 If Me.ThrowErrors Then
@@ -593,16 +593,16 @@ Namespace Transport
                 ' the error path returns Nothing.
                 If dtView.Count > RowIndex Then
                     drrView = dtView(RowIndex)
-                    pbBag.Properties.Blubber("IDScriptEvents").InitializeValues(drrView("IDScriptEvents"))
-                    pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(drrView("CreatedByUsersID"))
-                    pbBag.Properties.Blubber("CreatedDate").InitializeValues(drrView("CreatedDate"))
-                    pbBag.Properties.Blubber("Title").InitializeValues(drrView("Title"))
-                    pbBag.Properties.Blubber("ScriptName").InitializeValues(drrView("ScriptName"))
-                    pbBag.Properties.Blubber("ScriptFunction").InitializeValues(drrView("ScriptFunction"))
-                    pbBag.Properties.Blubber("ScriptType").InitializeValues(drrView("ScriptType"))
-                    pbBag.Properties.Blubber("PortalID").InitializeValues(drrView("PortalID"))
-                    pbBag.Properties.Blubber("Release").InitializeValues(drrView("Release"))
-                    pbBag.Properties.Blubber("LastUpdated").InitializeValues(drrView("LastUpdated"))
+                    pbBag.Properties.Item("IDScriptEvents").InitializeValues(drrView("IDScriptEvents"))
+                    pbBag.Properties.Item("CreatedByUsersID").InitializeValues(drrView("CreatedByUsersID"))
+                    pbBag.Properties.Item("CreatedDate").InitializeValues(drrView("CreatedDate"))
+                    pbBag.Properties.Item("Title").InitializeValues(drrView("Title"))
+                    pbBag.Properties.Item("ScriptName").InitializeValues(drrView("ScriptName"))
+                    pbBag.Properties.Item("ScriptFunction").InitializeValues(drrView("ScriptFunction"))
+                    pbBag.Properties.Item("ScriptType").InitializeValues(drrView("ScriptType"))
+                    pbBag.Properties.Item("PortalID").InitializeValues(drrView("PortalID"))
+                    pbBag.Properties.Item("Release").InitializeValues(drrView("Release"))
+                    pbBag.Properties.Item("LastUpdated").InitializeValues(drrView("LastUpdated"))
                 End If
 
             Catch ex As Exception
@@ -635,16 +635,16 @@ Namespace Transport
                 dtView = New DataView(dsScriptEvents.Tables(TableIndex))
                 If dtView.Count > RowIndex Then
                     drrView = dtView(RowIndex)
-                    pbBag.Properties.Blubber("IDScriptEvents").InitializeValues(drrView("IDScriptEvents"))
-                    pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(drrView("CreatedByUsersID"))
-                    pbBag.Properties.Blubber("CreatedDate").InitializeValues(drrView("CreatedDate"))
-                    pbBag.Properties.Blubber("Title").InitializeValues(drrView("Title"))
-                    pbBag.Properties.Blubber("ScriptName").InitializeValues(drrView("ScriptName"))
-                    pbBag.Properties.Blubber("ScriptFunction").InitializeValues(drrView("ScriptFunction"))
-                    pbBag.Properties.Blubber("ScriptType").InitializeValues(drrView("ScriptType"))
-                    pbBag.Properties.Blubber("PortalID").InitializeValues(drrView("PortalID"))
-                    pbBag.Properties.Blubber("Release").InitializeValues(drrView("Release"))
-                    pbBag.Properties.Blubber("LastUpdated").InitializeValues(drrView("LastUpdated"))
+                    pbBag.Properties.Item("IDScriptEvents").InitializeValues(drrView("IDScriptEvents"))
+                    pbBag.Properties.Item("CreatedByUsersID").InitializeValues(drrView("CreatedByUsersID"))
+                    pbBag.Properties.Item("CreatedDate").InitializeValues(drrView("CreatedDate"))
+                    pbBag.Properties.Item("Title").InitializeValues(drrView("Title"))
+                    pbBag.Properties.Item("ScriptName").InitializeValues(drrView("ScriptName"))
+                    pbBag.Properties.Item("ScriptFunction").InitializeValues(drrView("ScriptFunction"))
+                    pbBag.Properties.Item("ScriptType").InitializeValues(drrView("ScriptType"))
+                    pbBag.Properties.Item("PortalID").InitializeValues(drrView("PortalID"))
+                    pbBag.Properties.Item("Release").InitializeValues(drrView("Release"))
+                    pbBag.Properties.Item("LastUpdated").InitializeValues(drrView("LastUpdated"))
                 End If
 
             Catch ex As Exception
@@ -674,16 +674,16 @@ Namespace Transport
                     ' A failed bag creation here returns Nothing, whereas the other failure paths
                     ' in this method return an empty Hashtable.
                     If Me.CreatePreviewBag(pbBag,True,DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-                    pbBag.Properties.Blubber("IDScriptEvents").InitializeValues(drrView("IDScriptEvents"))
-                    pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(drrView("CreatedByUsersID"))
-                    pbBag.Properties.Blubber("CreatedDate").InitializeValues(drrView("CreatedDate"))
-                    pbBag.Properties.Blubber("Title").InitializeValues(drrView("Title"))
-                    pbBag.Properties.Blubber("ScriptName").InitializeValues(drrView("ScriptName"))
-                    pbBag.Properties.Blubber("ScriptFunction").InitializeValues(drrView("ScriptFunction"))
-                    pbBag.Properties.Blubber("ScriptType").InitializeValues(drrView("ScriptType"))
-                    pbBag.Properties.Blubber("PortalID").InitializeValues(drrView("PortalID"))
-                    pbBag.Properties.Blubber("Release").InitializeValues(drrView("Release"))
-                    pbBag.Properties.Blubber("LastUpdated").InitializeValues(drrView("LastUpdated"))
+                    pbBag.Properties.Item("IDScriptEvents").InitializeValues(drrView("IDScriptEvents"))
+                    pbBag.Properties.Item("CreatedByUsersID").InitializeValues(drrView("CreatedByUsersID"))
+                    pbBag.Properties.Item("CreatedDate").InitializeValues(drrView("CreatedDate"))
+                    pbBag.Properties.Item("Title").InitializeValues(drrView("Title"))
+                    pbBag.Properties.Item("ScriptName").InitializeValues(drrView("ScriptName"))
+                    pbBag.Properties.Item("ScriptFunction").InitializeValues(drrView("ScriptFunction"))
+                    pbBag.Properties.Item("ScriptType").InitializeValues(drrView("ScriptType"))
+                    pbBag.Properties.Item("PortalID").InitializeValues(drrView("PortalID"))
+                    pbBag.Properties.Item("Release").InitializeValues(drrView("Release"))
+                    pbBag.Properties.Item("LastUpdated").InitializeValues(drrView("LastUpdated"))
                     ' The ID is turned into a string key, e.g. 42 becomes "42", so aHash must be
                     ' keyed by that text. Rows found there are labelled with its value; all other
                     ' rows fall back to their Title.
@@ -721,31 +721,31 @@ Namespace Transport
                 ' flag. The other branch goes through the setters, so a listener can veto each
                 ' value, and each accepted change marks that record dirty.
                 If objScriptEvents Is Nothing Then
-                    _IDScriptEvents = CType(pbScriptEvents.Properties.Blubber("IDScriptEvents").Value, Integer)
+                    _IDScriptEvents = CType(pbScriptEvents.Properties.Item("IDScriptEvents").Value, Integer)
                     ' CreatedByUsersID and PortalID are read through RawValue.ToInt32, unlike the
                     ' other fields, which are read through Value.
-                    _CreatedByUsersID = pbScriptEvents.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    _CreatedDate = CType(pbScriptEvents.Properties.Blubber("CreatedDate").Value, DateTime)
-                    _Title = CType(pbScriptEvents.Properties.Blubber("Title").Value, String)
-                    _ScriptName = CType(pbScriptEvents.Properties.Blubber("ScriptName").Value, String)
-                    _ScriptFunction = CType(pbScriptEvents.Properties.Blubber("ScriptFunction").Value, String)
-                    _ScriptType = CType(pbScriptEvents.Properties.Blubber("ScriptType").Value, Integer)
-                    _PortalID = pbScriptEvents.Properties.Blubber("PortalID").RawValue.ToInt32
-                    _Release = CType(pbScriptEvents.Properties.Blubber("Release").Value, Integer)
-                    _LastUpdated = CType(pbScriptEvents.Properties.Blubber("LastUpdated").Value, DateTime)
+                    _CreatedByUsersID = pbScriptEvents.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    _CreatedDate = CType(pbScriptEvents.Properties.Item("CreatedDate").Value, DateTime)
+                    _Title = CType(pbScriptEvents.Properties.Item("Title").Value, String)
+                    _ScriptName = CType(pbScriptEvents.Properties.Item("ScriptName").Value, String)
+                    _ScriptFunction = CType(pbScriptEvents.Properties.Item("ScriptFunction").Value, String)
+                    _ScriptType = CType(pbScriptEvents.Properties.Item("ScriptType").Value, Integer)
+                    _PortalID = pbScriptEvents.Properties.Item("PortalID").RawValue.ToInt32
+                    _Release = CType(pbScriptEvents.Properties.Item("Release").Value, Integer)
+                    _LastUpdated = CType(pbScriptEvents.Properties.Item("LastUpdated").Value, DateTime)
                 Else
                     ' Each assignment runs its setter, which may raise a change event and calls
                     ' Validate. A failure partway leaves the earlier fields already updated.
-                    objScriptEvents.IDScriptEvents = CType(pbScriptEvents.Properties.Blubber("IDScriptEvents").Value, Integer)
-                    objScriptEvents.CreatedByUsersID = pbScriptEvents.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    objScriptEvents.CreatedDate = CType(pbScriptEvents.Properties.Blubber("CreatedDate").Value, DateTime)
-                    objScriptEvents.Title = CType(pbScriptEvents.Properties.Blubber("Title").Value, String)
-                    objScriptEvents.ScriptName = CType(pbScriptEvents.Properties.Blubber("ScriptName").Value, String)
-                    objScriptEvents.ScriptFunction = CType(pbScriptEvents.Properties.Blubber("ScriptFunction").Value, String)
-                    objScriptEvents.ScriptType = CType(pbScriptEvents.Properties.Blubber("ScriptType").Value, Integer)
-                    objScriptEvents.PortalID = pbScriptEvents.Properties.Blubber("PortalID").RawValue.ToInt32
-                    objScriptEvents.Release = CType(pbScriptEvents.Properties.Blubber("Release").Value, Integer)
-                    objScriptEvents.LastUpdated = CType(pbScriptEvents.Properties.Blubber("LastUpdated").Value, DateTime)
+                    objScriptEvents.IDScriptEvents = CType(pbScriptEvents.Properties.Item("IDScriptEvents").Value, Integer)
+                    objScriptEvents.CreatedByUsersID = pbScriptEvents.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    objScriptEvents.CreatedDate = CType(pbScriptEvents.Properties.Item("CreatedDate").Value, DateTime)
+                    objScriptEvents.Title = CType(pbScriptEvents.Properties.Item("Title").Value, String)
+                    objScriptEvents.ScriptName = CType(pbScriptEvents.Properties.Item("ScriptName").Value, String)
+                    objScriptEvents.ScriptFunction = CType(pbScriptEvents.Properties.Item("ScriptFunction").Value, String)
+                    objScriptEvents.ScriptType = CType(pbScriptEvents.Properties.Item("ScriptType").Value, Integer)
+                    objScriptEvents.PortalID = pbScriptEvents.Properties.Item("PortalID").RawValue.ToInt32
+                    objScriptEvents.Release = CType(pbScriptEvents.Properties.Item("Release").Value, Integer)
+                    objScriptEvents.LastUpdated = CType(pbScriptEvents.Properties.Item("LastUpdated").Value, DateTime)
                 End If
 
             Catch ex As Exception
@@ -766,7 +766,7 @@ Namespace Transport
             Try
                 pbBag = New beldaVan.Core.Support.PropertyBag
                 ' These Properties lookups need the keys added in LoadProperties. The spec names
-                ' must also match the names used by the Blubber lookups in the ToPropertyBag,
+                ' must also match the names used by the Item lookups in the ToPropertyBag,
                 ' ToPreviewBag and FromPropertyBag methods.
                 pbSpec = New beldaVan.Core.Support.PropertySpec("IDScriptEvents",Properties("IDScriptEvents").Title, GetType(Integer),Properties("IDScriptEvents").Category, Properties("IDScriptEvents").Description)
                 ' Only the ID entry is locked; every other entry in this bag stays editable.

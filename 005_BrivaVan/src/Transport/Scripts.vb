@@ -563,27 +563,27 @@ Namespace Transport
                 ' Values come from this object when no object is passed, otherwise from the object
                 ' given.
                 If objScripts Is Nothing Then
-                    ToPropertyBag.Properties.Blubber("IDScripts").InitializeValues(_IDScripts)
-                    ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
-                    ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(_CreatedDate)
-                    ToPropertyBag.Properties.Blubber("Title").InitializeValues(_Title)
-                    ToPropertyBag.Properties.Blubber("ScriptLang").InitializeValues(_ScriptLang)
-                    ToPropertyBag.Properties.Blubber("ScriptSrc").InitializeValues(_ScriptSrc)
-                    ToPropertyBag.Properties.Blubber("ScriptType").InitializeValues(_ScriptType)
-                    ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(_PortalID)
-                    ToPropertyBag.Properties.Blubber("Release").InitializeValues(_Release)
-                    ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
+                    ToPropertyBag.Properties.Item("IDScripts").InitializeValues(_IDScripts)
+                    ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
+                    ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(_CreatedDate)
+                    ToPropertyBag.Properties.Item("Title").InitializeValues(_Title)
+                    ToPropertyBag.Properties.Item("ScriptLang").InitializeValues(_ScriptLang)
+                    ToPropertyBag.Properties.Item("ScriptSrc").InitializeValues(_ScriptSrc)
+                    ToPropertyBag.Properties.Item("ScriptType").InitializeValues(_ScriptType)
+                    ToPropertyBag.Properties.Item("PortalID").InitializeValues(_PortalID)
+                    ToPropertyBag.Properties.Item("Release").InitializeValues(_Release)
+                    ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
                 Else
-                    ToPropertyBag.Properties.Blubber("IDScripts").InitializeValues(objScripts.IDScripts)
-                    ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(objScripts.CreatedByUsersID)
-                    ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(objScripts.CreatedDate)
-                    ToPropertyBag.Properties.Blubber("Title").InitializeValues(objScripts.Title)
-                    ToPropertyBag.Properties.Blubber("ScriptLang").InitializeValues(objScripts.ScriptLang)
-                    ToPropertyBag.Properties.Blubber("ScriptSrc").InitializeValues(objScripts.ScriptSrc)
-                    ToPropertyBag.Properties.Blubber("ScriptType").InitializeValues(objScripts.ScriptType)
-                    ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(objScripts.PortalID)
-                    ToPropertyBag.Properties.Blubber("Release").InitializeValues(objScripts.Release)
-                    ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(objScripts.LastUpdated)
+                    ToPropertyBag.Properties.Item("IDScripts").InitializeValues(objScripts.IDScripts)
+                    ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(objScripts.CreatedByUsersID)
+                    ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(objScripts.CreatedDate)
+                    ToPropertyBag.Properties.Item("Title").InitializeValues(objScripts.Title)
+                    ToPropertyBag.Properties.Item("ScriptLang").InitializeValues(objScripts.ScriptLang)
+                    ToPropertyBag.Properties.Item("ScriptSrc").InitializeValues(objScripts.ScriptSrc)
+                    ToPropertyBag.Properties.Item("ScriptType").InitializeValues(objScripts.ScriptType)
+                    ToPropertyBag.Properties.Item("PortalID").InitializeValues(objScripts.PortalID)
+                    ToPropertyBag.Properties.Item("Release").InitializeValues(objScripts.Release)
+                    ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(objScripts.LastUpdated)
                 End If
 
             Catch ex As Exception
@@ -620,16 +620,16 @@ Namespace Transport
                 If dvScripts.Count > RowIndex Then
 
                     drvScripts = dvScripts(RowIndex)
-                    ToPropertyBag.Properties.Blubber("IDScripts").InitializeValues(drvScripts("IDScripts"))
-                    ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(drvScripts("CreatedByUsersID"))
-                    ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(drvScripts("CreatedDate"))
-                    ToPropertyBag.Properties.Blubber("Title").InitializeValues(drvScripts("Title"))
-                    ToPropertyBag.Properties.Blubber("ScriptLang").InitializeValues(drvScripts("ScriptLang"))
-                    ToPropertyBag.Properties.Blubber("ScriptSrc").InitializeValues(drvScripts("ScriptSrc"))
-                    ToPropertyBag.Properties.Blubber("ScriptType").InitializeValues(drvScripts("ScriptType"))
-                    ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(drvScripts("PortalID"))
-                    ToPropertyBag.Properties.Blubber("Release").InitializeValues(drvScripts("Release"))
-                    ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(drvScripts("LastUpdated"))
+                    ToPropertyBag.Properties.Item("IDScripts").InitializeValues(drvScripts("IDScripts"))
+                    ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(drvScripts("CreatedByUsersID"))
+                    ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(drvScripts("CreatedDate"))
+                    ToPropertyBag.Properties.Item("Title").InitializeValues(drvScripts("Title"))
+                    ToPropertyBag.Properties.Item("ScriptLang").InitializeValues(drvScripts("ScriptLang"))
+                    ToPropertyBag.Properties.Item("ScriptSrc").InitializeValues(drvScripts("ScriptSrc"))
+                    ToPropertyBag.Properties.Item("ScriptType").InitializeValues(drvScripts("ScriptType"))
+                    ToPropertyBag.Properties.Item("PortalID").InitializeValues(drvScripts("PortalID"))
+                    ToPropertyBag.Properties.Item("Release").InitializeValues(drvScripts("Release"))
+                    ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(drvScripts("LastUpdated"))
                 End If
 
             Catch ex As Exception
@@ -662,16 +662,16 @@ Namespace Transport
                 ' As in ToPropertyBag, an out-of-range RowIndex returns a bag with no values set.
                 If dvScripts.Count > RowIndex Then
                     drvScripts = dvScripts(RowIndex)
-                    ToPreviewBag.Properties.Blubber("IDScripts").InitializeValues(drvScripts("IDScripts"))
-                    ToPreviewBag.Properties.Blubber("CreatedByUsersID").InitializeValues(drvScripts("CreatedByUsersID"))
-                    ToPreviewBag.Properties.Blubber("CreatedDate").InitializeValues(drvScripts("CreatedDate"))
-                    ToPreviewBag.Properties.Blubber("Title").InitializeValues(drvScripts("Title"))
-                    ToPreviewBag.Properties.Blubber("ScriptLang").InitializeValues(drvScripts("ScriptLang"))
-                    ToPreviewBag.Properties.Blubber("ScriptSrc").InitializeValues(drvScripts("ScriptSrc"))
-                    ToPreviewBag.Properties.Blubber("ScriptType").InitializeValues(drvScripts("ScriptType"))
-                    ToPreviewBag.Properties.Blubber("PortalID").InitializeValues(drvScripts("PortalID"))
-                    ToPreviewBag.Properties.Blubber("Release").InitializeValues(drvScripts("Release"))
-                    ToPreviewBag.Properties.Blubber("LastUpdated").InitializeValues(drvScripts("LastUpdated"))
+                    ToPreviewBag.Properties.Item("IDScripts").InitializeValues(drvScripts("IDScripts"))
+                    ToPreviewBag.Properties.Item("CreatedByUsersID").InitializeValues(drvScripts("CreatedByUsersID"))
+                    ToPreviewBag.Properties.Item("CreatedDate").InitializeValues(drvScripts("CreatedDate"))
+                    ToPreviewBag.Properties.Item("Title").InitializeValues(drvScripts("Title"))
+                    ToPreviewBag.Properties.Item("ScriptLang").InitializeValues(drvScripts("ScriptLang"))
+                    ToPreviewBag.Properties.Item("ScriptSrc").InitializeValues(drvScripts("ScriptSrc"))
+                    ToPreviewBag.Properties.Item("ScriptType").InitializeValues(drvScripts("ScriptType"))
+                    ToPreviewBag.Properties.Item("PortalID").InitializeValues(drvScripts("PortalID"))
+                    ToPreviewBag.Properties.Item("Release").InitializeValues(drvScripts("Release"))
+                    ToPreviewBag.Properties.Item("LastUpdated").InitializeValues(drvScripts("LastUpdated"))
                 End If
 
             Catch ex As Exception
@@ -709,16 +709,16 @@ Namespace Transport
                     If CreatePreviewBag(pb, True, DefaultProperty, DisplayProperty) Is Nothing Then
                         Return Nothing
                     End If
-                    pb.Properties.Blubber("IDScripts").InitializeValues(drvScripts("IDScripts"))
-                    pb.Properties.Blubber("CreatedByUsersID").InitializeValues(drvScripts("CreatedByUsersID"))
-                    pb.Properties.Blubber("CreatedDate").InitializeValues(drvScripts("CreatedDate"))
-                    pb.Properties.Blubber("Title").InitializeValues(drvScripts("Title"))
-                    pb.Properties.Blubber("ScriptLang").InitializeValues(drvScripts("ScriptLang"))
-                    pb.Properties.Blubber("ScriptSrc").InitializeValues(drvScripts("ScriptSrc"))
-                    pb.Properties.Blubber("ScriptType").InitializeValues(drvScripts("ScriptType"))
-                    pb.Properties.Blubber("PortalID").InitializeValues(drvScripts("PortalID"))
-                    pb.Properties.Blubber("Release").InitializeValues(drvScripts("Release"))
-                    pb.Properties.Blubber("LastUpdated").InitializeValues(drvScripts("LastUpdated"))
+                    pb.Properties.Item("IDScripts").InitializeValues(drvScripts("IDScripts"))
+                    pb.Properties.Item("CreatedByUsersID").InitializeValues(drvScripts("CreatedByUsersID"))
+                    pb.Properties.Item("CreatedDate").InitializeValues(drvScripts("CreatedDate"))
+                    pb.Properties.Item("Title").InitializeValues(drvScripts("Title"))
+                    pb.Properties.Item("ScriptLang").InitializeValues(drvScripts("ScriptLang"))
+                    pb.Properties.Item("ScriptSrc").InitializeValues(drvScripts("ScriptSrc"))
+                    pb.Properties.Item("ScriptType").InitializeValues(drvScripts("ScriptType"))
+                    pb.Properties.Item("PortalID").InitializeValues(drvScripts("PortalID"))
+                    pb.Properties.Item("Release").InitializeValues(drvScripts("Release"))
+                    pb.Properties.Item("LastUpdated").InitializeValues(drvScripts("LastUpdated"))
 
                     ' if we are provided with an overriding dictionary of labels, use those - otherwise, use what we have in the table
                     If Not (aHash Is Nothing) AndAlso aHash.ContainsKey(CStr(drvScripts("IDScripts"))) Then
@@ -759,33 +759,33 @@ Namespace Transport
                 If objScripts Is Nothing Then
                     ' This fills the current object without events or the dirty flag. A failing
                     ' cast leaves earlier fields already overwritten and returns False.
-                    _IDScripts = CType(pbScripts.Properties.Blubber("IDScripts").Value, Integer)
+                    _IDScripts = CType(pbScripts.Properties.Item("IDScripts").Value, Integer)
                     ' CreatedByUsersID and PortalID are read through RawValue.ToInt32, while the
                     ' other fields use Value. CreatedByUsersID is built as a PropertyUserSpec in
                     ' both bag builders.
-                    _CreatedByUsersID = pbScripts.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    _CreatedDate = CType(pbScripts.Properties.Blubber("CreatedDate").Value, Date)
-                    _Title = CType(pbScripts.Properties.Blubber("Title").Value, String)
-                    _ScriptLang = CType(pbScripts.Properties.Blubber("ScriptLang").Value, String)
-                    _ScriptSrc = CType(pbScripts.Properties.Blubber("ScriptSrc").Value, String)
-                    _ScriptType = CType(pbScripts.Properties.Blubber("ScriptType").Value, String)
-                    _PortalID = pbScripts.Properties.Blubber("PortalID").RawValue.ToInt32
-                    _Release = CType(pbScripts.Properties.Blubber("Release").Value, Integer)
-                    _LastUpdated = CType(pbScripts.Properties.Blubber("LastUpdated").Value, Date)
+                    _CreatedByUsersID = pbScripts.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    _CreatedDate = CType(pbScripts.Properties.Item("CreatedDate").Value, Date)
+                    _Title = CType(pbScripts.Properties.Item("Title").Value, String)
+                    _ScriptLang = CType(pbScripts.Properties.Item("ScriptLang").Value, String)
+                    _ScriptSrc = CType(pbScripts.Properties.Item("ScriptSrc").Value, String)
+                    _ScriptType = CType(pbScripts.Properties.Item("ScriptType").Value, String)
+                    _PortalID = pbScripts.Properties.Item("PortalID").RawValue.ToInt32
+                    _Release = CType(pbScripts.Properties.Item("Release").Value, Integer)
+                    _LastUpdated = CType(pbScripts.Properties.Item("LastUpdated").Value, Date)
                 Else
                     ' These go through the public setters. Each field raises PropertyChange, can
                     ' be cancelled on its own by a listener and marks the target dirty. The direct
                     ' field writes in the other branch do none of that.
-                    objScripts.IDScripts = CType(pbScripts.Properties.Blubber("IDScripts").Value, Integer)
-                    objScripts.CreatedByUsersID = pbScripts.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                    objScripts.CreatedDate = CType(pbScripts.Properties.Blubber("CreatedDate").Value, Date)
-                    objScripts.Title = CType(pbScripts.Properties.Blubber("Title").Value, String)
-                    objScripts.ScriptLang = CType(pbScripts.Properties.Blubber("ScriptLang").Value, String)
-                    objScripts.ScriptSrc = CType(pbScripts.Properties.Blubber("ScriptSrc").Value, String)
-                    objScripts.ScriptType = CType(pbScripts.Properties.Blubber("ScriptType").Value, String)
-                    objScripts.PortalID = pbScripts.Properties.Blubber("PortalID").RawValue.ToInt32
-                    objScripts.Release = CType(pbScripts.Properties.Blubber("Release").Value, Integer)
-                    objScripts.LastUpdated = CType(pbScripts.Properties.Blubber("LastUpdated").Value, Date)
+                    objScripts.IDScripts = CType(pbScripts.Properties.Item("IDScripts").Value, Integer)
+                    objScripts.CreatedByUsersID = pbScripts.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                    objScripts.CreatedDate = CType(pbScripts.Properties.Item("CreatedDate").Value, Date)
+                    objScripts.Title = CType(pbScripts.Properties.Item("Title").Value, String)
+                    objScripts.ScriptLang = CType(pbScripts.Properties.Item("ScriptLang").Value, String)
+                    objScripts.ScriptSrc = CType(pbScripts.Properties.Item("ScriptSrc").Value, String)
+                    objScripts.ScriptType = CType(pbScripts.Properties.Item("ScriptType").Value, String)
+                    objScripts.PortalID = pbScripts.Properties.Item("PortalID").RawValue.ToInt32
+                    objScripts.Release = CType(pbScripts.Properties.Item("Release").Value, Integer)
+                    objScripts.LastUpdated = CType(pbScripts.Properties.Item("LastUpdated").Value, Date)
                 End If
 
 

@@ -737,41 +737,41 @@ Namespace Transport
             ' record is read.
             If objStatusBar Is Nothing Then
 
-                ToPropertyBag.Properties.Blubber("IDStatusBar").InitializeValues(_IDStatusBar)
-                ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
-                ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(_CreatedDate)
-                ToPropertyBag.Properties.Blubber("Title").InitializeValues(_Title)
-                ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(_PortalID)
-                ToPropertyBag.Properties.Blubber("Release").InitializeValues(_Release)
-                ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(_AppendVars)
-                ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
-                ToPropertyBag.Properties.Blubber("BackgroundImage").InitializeValues(_BackgroundImage)
-                ToPropertyBag.Properties.Blubber("CssClass").InitializeValues(_CssClass)
-                ToPropertyBag.Properties.Blubber("BackgroundColor").InitializeValues(_BackgroundColor)
-                ToPropertyBag.Properties.Blubber("xWidth").InitializeValues(_xWidth)
-                ToPropertyBag.Properties.Blubber("xHeight").InitializeValues(_xHeight)
-                ToPropertyBag.Properties.Blubber("CellPadding").InitializeValues(_CellPadding)
-                ToPropertyBag.Properties.Blubber("CellSpacing").InitializeValues(_CellSpacing)
-                ToPropertyBag.Properties.Blubber("Border").InitializeValues(_Border)
+                ToPropertyBag.Properties.Item("IDStatusBar").InitializeValues(_IDStatusBar)
+                ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
+                ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(_CreatedDate)
+                ToPropertyBag.Properties.Item("Title").InitializeValues(_Title)
+                ToPropertyBag.Properties.Item("PortalID").InitializeValues(_PortalID)
+                ToPropertyBag.Properties.Item("Release").InitializeValues(_Release)
+                ToPropertyBag.Properties.Item("AppendVars").InitializeValues(_AppendVars)
+                ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
+                ToPropertyBag.Properties.Item("BackgroundImage").InitializeValues(_BackgroundImage)
+                ToPropertyBag.Properties.Item("CssClass").InitializeValues(_CssClass)
+                ToPropertyBag.Properties.Item("BackgroundColor").InitializeValues(_BackgroundColor)
+                ToPropertyBag.Properties.Item("xWidth").InitializeValues(_xWidth)
+                ToPropertyBag.Properties.Item("xHeight").InitializeValues(_xHeight)
+                ToPropertyBag.Properties.Item("CellPadding").InitializeValues(_CellPadding)
+                ToPropertyBag.Properties.Item("CellSpacing").InitializeValues(_CellSpacing)
+                ToPropertyBag.Properties.Item("Border").InitializeValues(_Border)
 
             Else
 
-                ToPropertyBag.Properties.Blubber("IDStatusBar").InitializeValues(objStatusBar.IDStatusBar)
-                ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(objStatusBar.CreatedByUsersID)
-                ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(objStatusBar.CreatedDate)
-                ToPropertyBag.Properties.Blubber("Title").InitializeValues(objStatusBar.Title)
-                ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(objStatusBar.PortalID)
-                ToPropertyBag.Properties.Blubber("Release").InitializeValues(objStatusBar.Release)
-                ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(objStatusBar.AppendVars)
-                ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(objStatusBar.LastUpdated)
-                ToPropertyBag.Properties.Blubber("BackgroundImage").InitializeValues(objStatusBar.BackgroundImage)
-                ToPropertyBag.Properties.Blubber("CssClass").InitializeValues(objStatusBar.CssClass)
-                ToPropertyBag.Properties.Blubber("BackgroundColor").InitializeValues(objStatusBar.BackgroundColor)
-                ToPropertyBag.Properties.Blubber("xWidth").InitializeValues(objStatusBar.xWidth)
-                ToPropertyBag.Properties.Blubber("xHeight").InitializeValues(objStatusBar.xHeight)
-                ToPropertyBag.Properties.Blubber("CellPadding").InitializeValues(objStatusBar.CellPadding)
-                ToPropertyBag.Properties.Blubber("CellSpacing").InitializeValues(objStatusBar.CellSpacing)
-                ToPropertyBag.Properties.Blubber("Border").InitializeValues(objStatusBar.Border)
+                ToPropertyBag.Properties.Item("IDStatusBar").InitializeValues(objStatusBar.IDStatusBar)
+                ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(objStatusBar.CreatedByUsersID)
+                ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(objStatusBar.CreatedDate)
+                ToPropertyBag.Properties.Item("Title").InitializeValues(objStatusBar.Title)
+                ToPropertyBag.Properties.Item("PortalID").InitializeValues(objStatusBar.PortalID)
+                ToPropertyBag.Properties.Item("Release").InitializeValues(objStatusBar.Release)
+                ToPropertyBag.Properties.Item("AppendVars").InitializeValues(objStatusBar.AppendVars)
+                ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(objStatusBar.LastUpdated)
+                ToPropertyBag.Properties.Item("BackgroundImage").InitializeValues(objStatusBar.BackgroundImage)
+                ToPropertyBag.Properties.Item("CssClass").InitializeValues(objStatusBar.CssClass)
+                ToPropertyBag.Properties.Item("BackgroundColor").InitializeValues(objStatusBar.BackgroundColor)
+                ToPropertyBag.Properties.Item("xWidth").InitializeValues(objStatusBar.xWidth)
+                ToPropertyBag.Properties.Item("xHeight").InitializeValues(objStatusBar.xHeight)
+                ToPropertyBag.Properties.Item("CellPadding").InitializeValues(objStatusBar.CellPadding)
+                ToPropertyBag.Properties.Item("CellSpacing").InitializeValues(objStatusBar.CellSpacing)
+                ToPropertyBag.Properties.Item("Border").InitializeValues(objStatusBar.Border)
 
             End If
 
@@ -810,22 +810,22 @@ Namespace Transport
 
                 Dim rw As DataRowView = aView(RowIndex)
 
-                ToPropertyBag.Properties.Blubber("IDStatusBar").InitializeValues(rw("IDStatusBar"))
-                ToPropertyBag.Properties.Blubber("CreatedByUsersID").InitializeValues(rw("CreatedByUsersID"))
-                ToPropertyBag.Properties.Blubber("CreatedDate").InitializeValues(rw("CreatedDate"))
-                ToPropertyBag.Properties.Blubber("Title").InitializeValues(rw("Title"))
-                ToPropertyBag.Properties.Blubber("PortalID").InitializeValues(rw("PortalID"))
-                ToPropertyBag.Properties.Blubber("Release").InitializeValues(rw("Release"))
-                ToPropertyBag.Properties.Blubber("AppendVars").InitializeValues(rw("AppendVars"))
-                ToPropertyBag.Properties.Blubber("LastUpdated").InitializeValues(rw("LastUpdated"))
-                ToPropertyBag.Properties.Blubber("BackgroundImage").InitializeValues(rw("BackgroundImage"))
-                ToPropertyBag.Properties.Blubber("CssClass").InitializeValues(rw("CssClass"))
-                ToPropertyBag.Properties.Blubber("BackgroundColor").InitializeValues(rw("BackgroundColor"))
-                ToPropertyBag.Properties.Blubber("xWidth").InitializeValues(rw("xWidth"))
-                ToPropertyBag.Properties.Blubber("xHeight").InitializeValues(rw("xHeight"))
-                ToPropertyBag.Properties.Blubber("CellPadding").InitializeValues(rw("CellPadding"))
-                ToPropertyBag.Properties.Blubber("CellSpacing").InitializeValues(rw("CellSpacing"))
-                ToPropertyBag.Properties.Blubber("Border").InitializeValues(rw("Border"))
+                ToPropertyBag.Properties.Item("IDStatusBar").InitializeValues(rw("IDStatusBar"))
+                ToPropertyBag.Properties.Item("CreatedByUsersID").InitializeValues(rw("CreatedByUsersID"))
+                ToPropertyBag.Properties.Item("CreatedDate").InitializeValues(rw("CreatedDate"))
+                ToPropertyBag.Properties.Item("Title").InitializeValues(rw("Title"))
+                ToPropertyBag.Properties.Item("PortalID").InitializeValues(rw("PortalID"))
+                ToPropertyBag.Properties.Item("Release").InitializeValues(rw("Release"))
+                ToPropertyBag.Properties.Item("AppendVars").InitializeValues(rw("AppendVars"))
+                ToPropertyBag.Properties.Item("LastUpdated").InitializeValues(rw("LastUpdated"))
+                ToPropertyBag.Properties.Item("BackgroundImage").InitializeValues(rw("BackgroundImage"))
+                ToPropertyBag.Properties.Item("CssClass").InitializeValues(rw("CssClass"))
+                ToPropertyBag.Properties.Item("BackgroundColor").InitializeValues(rw("BackgroundColor"))
+                ToPropertyBag.Properties.Item("xWidth").InitializeValues(rw("xWidth"))
+                ToPropertyBag.Properties.Item("xHeight").InitializeValues(rw("xHeight"))
+                ToPropertyBag.Properties.Item("CellPadding").InitializeValues(rw("CellPadding"))
+                ToPropertyBag.Properties.Item("CellSpacing").InitializeValues(rw("CellSpacing"))
+                ToPropertyBag.Properties.Item("Border").InitializeValues(rw("Border"))
 
             End If
 
@@ -863,22 +863,22 @@ Namespace Transport
 
                 Dim rw As DataRowView = aView(RowIndex)
 
-                ToPreviewBag.Properties.Blubber("IDStatusBar").InitializeValues(rw("IDStatusBar"))
-                ToPreviewBag.Properties.Blubber("CreatedByUsersID").InitializeValues(rw("CreatedByUsersID"))
-                ToPreviewBag.Properties.Blubber("CreatedDate").InitializeValues(rw("CreatedDate"))
-                ToPreviewBag.Properties.Blubber("Title").InitializeValues(rw("Title"))
-                ToPreviewBag.Properties.Blubber("PortalID").InitializeValues(rw("PortalID"))
-                ToPreviewBag.Properties.Blubber("Release").InitializeValues(rw("Release"))
-                ToPreviewBag.Properties.Blubber("AppendVars").InitializeValues(rw("AppendVars"))
-                ToPreviewBag.Properties.Blubber("LastUpdated").InitializeValues(rw("LastUpdated"))
-                ToPreviewBag.Properties.Blubber("BackgroundImage").InitializeValues(rw("BackgroundImage"))
-                ToPreviewBag.Properties.Blubber("CssClass").InitializeValues(rw("CssClass"))
-                ToPreviewBag.Properties.Blubber("BackgroundColor").InitializeValues(rw("BackgroundColor"))
-                ToPreviewBag.Properties.Blubber("xWidth").InitializeValues(rw("xWidth"))
-                ToPreviewBag.Properties.Blubber("xHeight").InitializeValues(rw("xHeight"))
-                ToPreviewBag.Properties.Blubber("CellPadding").InitializeValues(rw("CellPadding"))
-                ToPreviewBag.Properties.Blubber("CellSpacing").InitializeValues(rw("CellSpacing"))
-                ToPreviewBag.Properties.Blubber("Border").InitializeValues(rw("Border"))
+                ToPreviewBag.Properties.Item("IDStatusBar").InitializeValues(rw("IDStatusBar"))
+                ToPreviewBag.Properties.Item("CreatedByUsersID").InitializeValues(rw("CreatedByUsersID"))
+                ToPreviewBag.Properties.Item("CreatedDate").InitializeValues(rw("CreatedDate"))
+                ToPreviewBag.Properties.Item("Title").InitializeValues(rw("Title"))
+                ToPreviewBag.Properties.Item("PortalID").InitializeValues(rw("PortalID"))
+                ToPreviewBag.Properties.Item("Release").InitializeValues(rw("Release"))
+                ToPreviewBag.Properties.Item("AppendVars").InitializeValues(rw("AppendVars"))
+                ToPreviewBag.Properties.Item("LastUpdated").InitializeValues(rw("LastUpdated"))
+                ToPreviewBag.Properties.Item("BackgroundImage").InitializeValues(rw("BackgroundImage"))
+                ToPreviewBag.Properties.Item("CssClass").InitializeValues(rw("CssClass"))
+                ToPreviewBag.Properties.Item("BackgroundColor").InitializeValues(rw("BackgroundColor"))
+                ToPreviewBag.Properties.Item("xWidth").InitializeValues(rw("xWidth"))
+                ToPreviewBag.Properties.Item("xHeight").InitializeValues(rw("xHeight"))
+                ToPreviewBag.Properties.Item("CellPadding").InitializeValues(rw("CellPadding"))
+                ToPreviewBag.Properties.Item("CellSpacing").InitializeValues(rw("CellSpacing"))
+                ToPreviewBag.Properties.Item("Border").InitializeValues(rw("Border"))
 
             End If
 
@@ -920,22 +920,22 @@ Namespace Transport
                 ' If a bag cannot be built, the caller gets Nothing rather than the partly filled
                 ' table. A missing DataSet or an error gives an empty Hashtable instead.
                 If CreatePreviewBag(pbBag, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
-                pbBag.Properties.Blubber("IDStatusBar").InitializeValues(aRow("IDStatusBar"))
-                pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(aRow("CreatedByUsersID"))
-                pbBag.Properties.Blubber("CreatedDate").InitializeValues(aRow("CreatedDate"))
-                pbBag.Properties.Blubber("Title").InitializeValues(aRow("Title"))
-                pbBag.Properties.Blubber("PortalID").InitializeValues(aRow("PortalID"))
-                pbBag.Properties.Blubber("Release").InitializeValues(aRow("Release"))
-                pbBag.Properties.Blubber("AppendVars").InitializeValues(aRow("AppendVars"))
-                pbBag.Properties.Blubber("LastUpdated").InitializeValues(aRow("LastUpdated"))
-                pbBag.Properties.Blubber("BackgroundImage").InitializeValues(aRow("BackgroundImage"))
-                pbBag.Properties.Blubber("CssClass").InitializeValues(aRow("CssClass"))
-                pbBag.Properties.Blubber("BackgroundColor").InitializeValues(aRow("BackgroundColor"))
-                pbBag.Properties.Blubber("xWidth").InitializeValues(aRow("xWidth"))
-                pbBag.Properties.Blubber("xHeight").InitializeValues(aRow("xHeight"))
-                pbBag.Properties.Blubber("CellPadding").InitializeValues(aRow("CellPadding"))
-                pbBag.Properties.Blubber("CellSpacing").InitializeValues(aRow("CellSpacing"))
-                pbBag.Properties.Blubber("Border").InitializeValues(aRow("Border"))
+                pbBag.Properties.Item("IDStatusBar").InitializeValues(aRow("IDStatusBar"))
+                pbBag.Properties.Item("CreatedByUsersID").InitializeValues(aRow("CreatedByUsersID"))
+                pbBag.Properties.Item("CreatedDate").InitializeValues(aRow("CreatedDate"))
+                pbBag.Properties.Item("Title").InitializeValues(aRow("Title"))
+                pbBag.Properties.Item("PortalID").InitializeValues(aRow("PortalID"))
+                pbBag.Properties.Item("Release").InitializeValues(aRow("Release"))
+                pbBag.Properties.Item("AppendVars").InitializeValues(aRow("AppendVars"))
+                pbBag.Properties.Item("LastUpdated").InitializeValues(aRow("LastUpdated"))
+                pbBag.Properties.Item("BackgroundImage").InitializeValues(aRow("BackgroundImage"))
+                pbBag.Properties.Item("CssClass").InitializeValues(aRow("CssClass"))
+                pbBag.Properties.Item("BackgroundColor").InitializeValues(aRow("BackgroundColor"))
+                pbBag.Properties.Item("xWidth").InitializeValues(aRow("xWidth"))
+                pbBag.Properties.Item("xHeight").InitializeValues(aRow("xHeight"))
+                pbBag.Properties.Item("CellPadding").InitializeValues(aRow("CellPadding"))
+                pbBag.Properties.Item("CellSpacing").InitializeValues(aRow("CellSpacing"))
+                pbBag.Properties.Item("Border").InitializeValues(aRow("Border"))
 
                 If Not aHash Is Nothing AndAlso aHash.ContainsKey(CStr(aRow("IDStatusBar"))) Then
                     rValue.Add(pbBag, aHash.Items(CStr(aRow("IDStatusBar"))).value)
@@ -983,46 +983,46 @@ Namespace Transport
                 ' Direct field writes here skip change notices, the dirty flag and Validate. The
                 ' branch below goes through the setters, so each changed value can be cancelled
                 ' and marks the target dirty.
-                _IDStatusBar = pbStatusBar.Properties.Blubber("IDStatusBar").Value
+                _IDStatusBar = pbStatusBar.Properties.Item("IDStatusBar").Value
                 ' CreatedByUsersID and PortalID are read through RawValue.ToInt32 while the rest
                 ' use Value. Both branches use the same accessor for each field and must stay in
                 ' step.
-                _CreatedByUsersID = pbStatusBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                _CreatedDate = pbStatusBar.Properties.Blubber("CreatedDate").Value
-                _Title = pbStatusBar.Properties.Blubber("Title").Value
-                _PortalID = pbStatusBar.Properties.Blubber("PortalID").RawValue.ToInt32
-                _Release = pbStatusBar.Properties.Blubber("Release").Value
-                _AppendVars = pbStatusBar.Properties.Blubber("AppendVars").Value
-                _LastUpdated = pbStatusBar.Properties.Blubber("LastUpdated").Value
-                _BackgroundImage = pbStatusBar.Properties.Blubber("BackgroundImage").Value
-                _CssClass = pbStatusBar.Properties.Blubber("CssClass").Value
-                _BackgroundColor = pbStatusBar.Properties.Blubber("BackgroundColor").Value
-                _xWidth = pbStatusBar.Properties.Blubber("xWidth").Value
-                _xHeight = pbStatusBar.Properties.Blubber("xHeight").Value
-                _CellPadding = pbStatusBar.Properties.Blubber("CellPadding").Value
-                _CellSpacing = pbStatusBar.Properties.Blubber("CellSpacing").Value
-                _Border = pbStatusBar.Properties.Blubber("Border").Value
+                _CreatedByUsersID = pbStatusBar.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                _CreatedDate = pbStatusBar.Properties.Item("CreatedDate").Value
+                _Title = pbStatusBar.Properties.Item("Title").Value
+                _PortalID = pbStatusBar.Properties.Item("PortalID").RawValue.ToInt32
+                _Release = pbStatusBar.Properties.Item("Release").Value
+                _AppendVars = pbStatusBar.Properties.Item("AppendVars").Value
+                _LastUpdated = pbStatusBar.Properties.Item("LastUpdated").Value
+                _BackgroundImage = pbStatusBar.Properties.Item("BackgroundImage").Value
+                _CssClass = pbStatusBar.Properties.Item("CssClass").Value
+                _BackgroundColor = pbStatusBar.Properties.Item("BackgroundColor").Value
+                _xWidth = pbStatusBar.Properties.Item("xWidth").Value
+                _xHeight = pbStatusBar.Properties.Item("xHeight").Value
+                _CellPadding = pbStatusBar.Properties.Item("CellPadding").Value
+                _CellSpacing = pbStatusBar.Properties.Item("CellSpacing").Value
+                _Border = pbStatusBar.Properties.Item("Border").Value
 
             Else
 
                 ' Setters run in this order, so change notices arrive in this order too. An error
                 ' part way leaves the earlier fields already assigned.
-                objStatusBar.IDStatusBar = pbStatusBar.Properties.Blubber("IDStatusBar").Value
-                objStatusBar.CreatedByUsersID = pbStatusBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32
-                objStatusBar.CreatedDate = pbStatusBar.Properties.Blubber("CreatedDate").Value
-                objStatusBar.Title = pbStatusBar.Properties.Blubber("Title").Value
-                objStatusBar.PortalID = pbStatusBar.Properties.Blubber("PortalID").RawValue.ToInt32
-                objStatusBar.Release = pbStatusBar.Properties.Blubber("Release").Value
-                objStatusBar.AppendVars = pbStatusBar.Properties.Blubber("AppendVars").Value
-                objStatusBar.LastUpdated = pbStatusBar.Properties.Blubber("LastUpdated").Value
-                objStatusBar.BackgroundImage = pbStatusBar.Properties.Blubber("BackgroundImage").Value
-                objStatusBar.CssClass = pbStatusBar.Properties.Blubber("CssClass").Value
-                objStatusBar.BackgroundColor = pbStatusBar.Properties.Blubber("BackgroundColor").Value
-                objStatusBar.xWidth = pbStatusBar.Properties.Blubber("xWidth").Value
-                objStatusBar.xHeight = pbStatusBar.Properties.Blubber("xHeight").Value
-                objStatusBar.CellPadding = pbStatusBar.Properties.Blubber("CellPadding").Value
-                objStatusBar.CellSpacing = pbStatusBar.Properties.Blubber("CellSpacing").Value
-                objStatusBar.Border = pbStatusBar.Properties.Blubber("Border").Value
+                objStatusBar.IDStatusBar = pbStatusBar.Properties.Item("IDStatusBar").Value
+                objStatusBar.CreatedByUsersID = pbStatusBar.Properties.Item("CreatedByUsersID").RawValue.ToInt32
+                objStatusBar.CreatedDate = pbStatusBar.Properties.Item("CreatedDate").Value
+                objStatusBar.Title = pbStatusBar.Properties.Item("Title").Value
+                objStatusBar.PortalID = pbStatusBar.Properties.Item("PortalID").RawValue.ToInt32
+                objStatusBar.Release = pbStatusBar.Properties.Item("Release").Value
+                objStatusBar.AppendVars = pbStatusBar.Properties.Item("AppendVars").Value
+                objStatusBar.LastUpdated = pbStatusBar.Properties.Item("LastUpdated").Value
+                objStatusBar.BackgroundImage = pbStatusBar.Properties.Item("BackgroundImage").Value
+                objStatusBar.CssClass = pbStatusBar.Properties.Item("CssClass").Value
+                objStatusBar.BackgroundColor = pbStatusBar.Properties.Item("BackgroundColor").Value
+                objStatusBar.xWidth = pbStatusBar.Properties.Item("xWidth").Value
+                objStatusBar.xHeight = pbStatusBar.Properties.Item("xHeight").Value
+                objStatusBar.CellPadding = pbStatusBar.Properties.Item("CellPadding").Value
+                objStatusBar.CellSpacing = pbStatusBar.Properties.Item("CellSpacing").Value
+                objStatusBar.Border = pbStatusBar.Properties.Item("Border").Value
 
             End If
 
@@ -1041,7 +1041,7 @@ Namespace Transport
 
     ''' <summary>
     ''' Every name looked up in Properties here must be one that LoadProperties registers, and each
-    ''' spec name must match the keys used with Blubber in the To and From bag methods.
+    ''' spec name must match the keys used with Item in the To and From bag methods.
     ''' </summary>
     Public Function CreatePropertyBag(ByRef pbBag As beldaVan.Core.Support.PropertyBag, _
                         Optional ByVal DefaultProperty As String = Nothing, _

@@ -1419,87 +1419,87 @@ Public Class ToolBar
             If objToolBar Is Nothing Then
 
                 ' Every name used here must match one added by CreatePropertyBag.
-                pbBag.Properties.Blubber("IDToolBar").InitializeValues(_IDToolBar)
-                pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
-                pbBag.Properties.Blubber("CreatedDate").InitializeValues(_CreatedDate)
-                pbBag.Properties.Blubber("Title").InitializeValues(_Title)
-                pbBag.Properties.Blubber("PortalID").InitializeValues(_PortalID)
-                pbBag.Properties.Blubber("Release").InitializeValues(_Release)
-                pbBag.Properties.Blubber("AppendVars").InitializeValues(_AppendVars)
-                pbBag.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
-                pbBag.Properties.Blubber("Alignment").InitializeValues(_Alignment)
-                pbBag.Properties.Blubber("CauseValiation").InitializeValues(_CauseValiation)
-                pbBag.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(_DefaultISelectedCssDown)
-                pbBag.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(_DefaultISelectedCssOver)
-                pbBag.Properties.Blubber("DefaultGroupCss").InitializeValues(_DefaultGroupCss)
-                pbBag.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(_DefaultGroupSelectedCss)
-                pbBag.Properties.Blubber("DefaultItemCss").InitializeValues(_DefaultItemCss)
-                pbBag.Properties.Blubber("DefaultItemCssDown").InitializeValues(_DefaultItemCssDown)
-                pbBag.Properties.Blubber("DefaultItemCssOver").InitializeValues(_DefaultItemCssOver)
-                pbBag.Properties.Blubber("DefaultISelectCss").InitializeValues(_DefaultISelectCss)
-                pbBag.Properties.Blubber("DefaultISelectCssDown").InitializeValues(_DefaultISelectCssDown)
-                pbBag.Properties.Blubber("DefaultISelectCssOver").InitializeValues(_DefaultISelectCssOver)
-                pbBag.Properties.Blubber("DefaultItemSpacing").InitializeValues(_DefaultItemSpacing)
-                pbBag.Properties.Blubber("DefaultTarget").InitializeValues(_DefaultTarget)
-                pbBag.Properties.Blubber("FloatingAlignment").InitializeValues(_FloatingAlignment)
-                pbBag.Properties.Blubber("FloatingOffsetX").InitializeValues(_FloatingOffsetX)
-                pbBag.Properties.Blubber("FloatingOffsetY").InitializeValues(_FloatingOffsetY)
-                pbBag.Properties.Blubber("mHeight").InitializeValues(_mHeight)
-                pbBag.Properties.Blubber("HideSelectElements").InitializeValues(_HideSelectElements)
-                pbBag.Properties.Blubber("HighlightExpandPath").InitializeValues(_HighlightExpandPath)
-                pbBag.Properties.Blubber("HighlightSelectedPath").InitializeValues(_HighlightSelectedPath)
-                pbBag.Properties.Blubber("IsContextMenu").InitializeValues(_IsContextMenu)
-                pbBag.Properties.Blubber("IsMovable").InitializeValues(_IsMovable)
-                pbBag.Properties.Blubber("MenuData").InitializeValues(_MenuData)
-                pbBag.Properties.Blubber("MenuStyle").InitializeValues(_MenuStyle)
-                pbBag.Properties.Blubber("OffsetX").InitializeValues(_OffsetX)
-                pbBag.Properties.Blubber("OffsetY").InitializeValues(_OffsetY)
-                pbBag.Properties.Blubber("ShadowColor").InitializeValues(_ShadowColor)
-                pbBag.Properties.Blubber("ShadowEnabled").InitializeValues(_ShadowEnabled)
-                pbBag.Properties.Blubber("ShadowOffset").InitializeValues(_ShadowOffset)
-                pbBag.Properties.Blubber("mWidth").InitializeValues(_mWidth)
-                pbBag.Properties.Blubber("CssClass").InitializeValues(_CssClass)
+                pbBag.Properties.Item("IDToolBar").InitializeValues(_IDToolBar)
+                pbBag.Properties.Item("CreatedByUsersID").InitializeValues(_CreatedByUsersID)
+                pbBag.Properties.Item("CreatedDate").InitializeValues(_CreatedDate)
+                pbBag.Properties.Item("Title").InitializeValues(_Title)
+                pbBag.Properties.Item("PortalID").InitializeValues(_PortalID)
+                pbBag.Properties.Item("Release").InitializeValues(_Release)
+                pbBag.Properties.Item("AppendVars").InitializeValues(_AppendVars)
+                pbBag.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
+                pbBag.Properties.Item("Alignment").InitializeValues(_Alignment)
+                pbBag.Properties.Item("CauseValiation").InitializeValues(_CauseValiation)
+                pbBag.Properties.Item("DefaultISelectedCssDown").InitializeValues(_DefaultISelectedCssDown)
+                pbBag.Properties.Item("DefaultISelectedCssOver").InitializeValues(_DefaultISelectedCssOver)
+                pbBag.Properties.Item("DefaultGroupCss").InitializeValues(_DefaultGroupCss)
+                pbBag.Properties.Item("DefaultGroupSelectedCss").InitializeValues(_DefaultGroupSelectedCss)
+                pbBag.Properties.Item("DefaultItemCss").InitializeValues(_DefaultItemCss)
+                pbBag.Properties.Item("DefaultItemCssDown").InitializeValues(_DefaultItemCssDown)
+                pbBag.Properties.Item("DefaultItemCssOver").InitializeValues(_DefaultItemCssOver)
+                pbBag.Properties.Item("DefaultISelectCss").InitializeValues(_DefaultISelectCss)
+                pbBag.Properties.Item("DefaultISelectCssDown").InitializeValues(_DefaultISelectCssDown)
+                pbBag.Properties.Item("DefaultISelectCssOver").InitializeValues(_DefaultISelectCssOver)
+                pbBag.Properties.Item("DefaultItemSpacing").InitializeValues(_DefaultItemSpacing)
+                pbBag.Properties.Item("DefaultTarget").InitializeValues(_DefaultTarget)
+                pbBag.Properties.Item("FloatingAlignment").InitializeValues(_FloatingAlignment)
+                pbBag.Properties.Item("FloatingOffsetX").InitializeValues(_FloatingOffsetX)
+                pbBag.Properties.Item("FloatingOffsetY").InitializeValues(_FloatingOffsetY)
+                pbBag.Properties.Item("mHeight").InitializeValues(_mHeight)
+                pbBag.Properties.Item("HideSelectElements").InitializeValues(_HideSelectElements)
+                pbBag.Properties.Item("HighlightExpandPath").InitializeValues(_HighlightExpandPath)
+                pbBag.Properties.Item("HighlightSelectedPath").InitializeValues(_HighlightSelectedPath)
+                pbBag.Properties.Item("IsContextMenu").InitializeValues(_IsContextMenu)
+                pbBag.Properties.Item("IsMovable").InitializeValues(_IsMovable)
+                pbBag.Properties.Item("MenuData").InitializeValues(_MenuData)
+                pbBag.Properties.Item("MenuStyle").InitializeValues(_MenuStyle)
+                pbBag.Properties.Item("OffsetX").InitializeValues(_OffsetX)
+                pbBag.Properties.Item("OffsetY").InitializeValues(_OffsetY)
+                pbBag.Properties.Item("ShadowColor").InitializeValues(_ShadowColor)
+                pbBag.Properties.Item("ShadowEnabled").InitializeValues(_ShadowEnabled)
+                pbBag.Properties.Item("ShadowOffset").InitializeValues(_ShadowOffset)
+                pbBag.Properties.Item("mWidth").InitializeValues(_mWidth)
+                pbBag.Properties.Item("CssClass").InitializeValues(_CssClass)
             Else
-                pbBag.Properties.Blubber("IDToolBar").InitializeValues(objToolBar.IDToolBar)
-                pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(objToolBar.CreatedByUsersID)
-                pbBag.Properties.Blubber("CreatedDate").InitializeValues(objToolBar.CreatedDate)
-                pbBag.Properties.Blubber("Title").InitializeValues(objToolBar.Title)
-                pbBag.Properties.Blubber("PortalID").InitializeValues(objToolBar.PortalID)
-                pbBag.Properties.Blubber("Release").InitializeValues(objToolBar.Release)
-                pbBag.Properties.Blubber("AppendVars").InitializeValues(objToolBar.AppendVars)
-                pbBag.Properties.Blubber("LastUpdated").InitializeValues(objToolBar.LastUpdated)
-                pbBag.Properties.Blubber("Alignment").InitializeValues(objToolBar.Alignment)
-                pbBag.Properties.Blubber("CauseValiation").InitializeValues(objToolBar.CauseValiation)
-                pbBag.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(objToolBar.DefaultISelectedCssDown)
-                pbBag.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(objToolBar.DefaultISelectedCssOver)
-                pbBag.Properties.Blubber("DefaultGroupCss").InitializeValues(objToolBar.DefaultGroupCss)
-                pbBag.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(objToolBar.DefaultGroupSelectedCss)
-                pbBag.Properties.Blubber("DefaultItemCss").InitializeValues(objToolBar.DefaultItemCss)
-                pbBag.Properties.Blubber("DefaultItemCssDown").InitializeValues(objToolBar.DefaultItemCssDown)
-                pbBag.Properties.Blubber("DefaultItemCssOver").InitializeValues(objToolBar.DefaultItemCssOver)
-                pbBag.Properties.Blubber("DefaultISelectCss").InitializeValues(objToolBar.DefaultISelectCss)
-                pbBag.Properties.Blubber("DefaultISelectCssDown").InitializeValues(objToolBar.DefaultISelectCssDown)
-                pbBag.Properties.Blubber("DefaultISelectCssOver").InitializeValues(objToolBar.DefaultISelectCssOver)
-                pbBag.Properties.Blubber("DefaultItemSpacing").InitializeValues(objToolBar.DefaultItemSpacing)
-                pbBag.Properties.Blubber("DefaultTarget").InitializeValues(objToolBar.DefaultTarget)
-                pbBag.Properties.Blubber("FloatingAlignment").InitializeValues(objToolBar.FloatingAlignment)
-                pbBag.Properties.Blubber("FloatingOffsetX").InitializeValues(objToolBar.FloatingOffsetX)
-                pbBag.Properties.Blubber("FloatingOffsetY").InitializeValues(objToolBar.FloatingOffsetY)
-                pbBag.Properties.Blubber("mHeight").InitializeValues(objToolBar.mHeight)
-                pbBag.Properties.Blubber("HideSelectElements").InitializeValues(objToolBar.HideSelectElements)
-                pbBag.Properties.Blubber("HighlightExpandPath").InitializeValues(objToolBar.HighlightExpandPath)
-                pbBag.Properties.Blubber("HighlightSelectedPath").InitializeValues(objToolBar.HighlightSelectedPath)
-                pbBag.Properties.Blubber("IsContextMenu").InitializeValues(objToolBar.IsContextMenu)
-                pbBag.Properties.Blubber("IsMovable").InitializeValues(objToolBar.IsMovable)
-                pbBag.Properties.Blubber("MenuData").InitializeValues(objToolBar.MenuData)
-                pbBag.Properties.Blubber("MenuStyle").InitializeValues(objToolBar.MenuStyle)
-                pbBag.Properties.Blubber("OffsetX").InitializeValues(objToolBar.OffsetX)
-                pbBag.Properties.Blubber("OffsetY").InitializeValues(objToolBar.OffsetY)
-                pbBag.Properties.Blubber("ShadowColor").InitializeValues(objToolBar.ShadowColor)
-                pbBag.Properties.Blubber("ShadowEnabled").InitializeValues(objToolBar.ShadowEnabled)
-                pbBag.Properties.Blubber("ShadowOffset").InitializeValues(objToolBar.ShadowOffset)
-                pbBag.Properties.Blubber("mWidth").InitializeValues(objToolBar.mWidth)
-                pbBag.Properties.Blubber("CssClass").InitializeValues(objToolBar.CssClass)
+                pbBag.Properties.Item("IDToolBar").InitializeValues(objToolBar.IDToolBar)
+                pbBag.Properties.Item("CreatedByUsersID").InitializeValues(objToolBar.CreatedByUsersID)
+                pbBag.Properties.Item("CreatedDate").InitializeValues(objToolBar.CreatedDate)
+                pbBag.Properties.Item("Title").InitializeValues(objToolBar.Title)
+                pbBag.Properties.Item("PortalID").InitializeValues(objToolBar.PortalID)
+                pbBag.Properties.Item("Release").InitializeValues(objToolBar.Release)
+                pbBag.Properties.Item("AppendVars").InitializeValues(objToolBar.AppendVars)
+                pbBag.Properties.Item("LastUpdated").InitializeValues(objToolBar.LastUpdated)
+                pbBag.Properties.Item("Alignment").InitializeValues(objToolBar.Alignment)
+                pbBag.Properties.Item("CauseValiation").InitializeValues(objToolBar.CauseValiation)
+                pbBag.Properties.Item("DefaultISelectedCssDown").InitializeValues(objToolBar.DefaultISelectedCssDown)
+                pbBag.Properties.Item("DefaultISelectedCssOver").InitializeValues(objToolBar.DefaultISelectedCssOver)
+                pbBag.Properties.Item("DefaultGroupCss").InitializeValues(objToolBar.DefaultGroupCss)
+                pbBag.Properties.Item("DefaultGroupSelectedCss").InitializeValues(objToolBar.DefaultGroupSelectedCss)
+                pbBag.Properties.Item("DefaultItemCss").InitializeValues(objToolBar.DefaultItemCss)
+                pbBag.Properties.Item("DefaultItemCssDown").InitializeValues(objToolBar.DefaultItemCssDown)
+                pbBag.Properties.Item("DefaultItemCssOver").InitializeValues(objToolBar.DefaultItemCssOver)
+                pbBag.Properties.Item("DefaultISelectCss").InitializeValues(objToolBar.DefaultISelectCss)
+                pbBag.Properties.Item("DefaultISelectCssDown").InitializeValues(objToolBar.DefaultISelectCssDown)
+                pbBag.Properties.Item("DefaultISelectCssOver").InitializeValues(objToolBar.DefaultISelectCssOver)
+                pbBag.Properties.Item("DefaultItemSpacing").InitializeValues(objToolBar.DefaultItemSpacing)
+                pbBag.Properties.Item("DefaultTarget").InitializeValues(objToolBar.DefaultTarget)
+                pbBag.Properties.Item("FloatingAlignment").InitializeValues(objToolBar.FloatingAlignment)
+                pbBag.Properties.Item("FloatingOffsetX").InitializeValues(objToolBar.FloatingOffsetX)
+                pbBag.Properties.Item("FloatingOffsetY").InitializeValues(objToolBar.FloatingOffsetY)
+                pbBag.Properties.Item("mHeight").InitializeValues(objToolBar.mHeight)
+                pbBag.Properties.Item("HideSelectElements").InitializeValues(objToolBar.HideSelectElements)
+                pbBag.Properties.Item("HighlightExpandPath").InitializeValues(objToolBar.HighlightExpandPath)
+                pbBag.Properties.Item("HighlightSelectedPath").InitializeValues(objToolBar.HighlightSelectedPath)
+                pbBag.Properties.Item("IsContextMenu").InitializeValues(objToolBar.IsContextMenu)
+                pbBag.Properties.Item("IsMovable").InitializeValues(objToolBar.IsMovable)
+                pbBag.Properties.Item("MenuData").InitializeValues(objToolBar.MenuData)
+                pbBag.Properties.Item("MenuStyle").InitializeValues(objToolBar.MenuStyle)
+                pbBag.Properties.Item("OffsetX").InitializeValues(objToolBar.OffsetX)
+                pbBag.Properties.Item("OffsetY").InitializeValues(objToolBar.OffsetY)
+                pbBag.Properties.Item("ShadowColor").InitializeValues(objToolBar.ShadowColor)
+                pbBag.Properties.Item("ShadowEnabled").InitializeValues(objToolBar.ShadowEnabled)
+                pbBag.Properties.Item("ShadowOffset").InitializeValues(objToolBar.ShadowOffset)
+                pbBag.Properties.Item("mWidth").InitializeValues(objToolBar.mWidth)
+                pbBag.Properties.Item("CssClass").InitializeValues(objToolBar.CssClass)
             End If
         Catch ex As Exception
             If ThrowErrors Then
@@ -1536,46 +1536,46 @@ Public Class ToolBar
 
                 ' Column values are passed on unchanged, including DBNull; no CType conversion is
                 ' applied on this path.
-                pbBag.Properties.Blubber("IDToolBar").InitializeValues(j("IDToolBar"))
-                pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(j("CreatedByUsersID"))
-                pbBag.Properties.Blubber("CreatedDate").InitializeValues(j("CreatedDate"))
-                pbBag.Properties.Blubber("Title").InitializeValues(j("Title"))
-                pbBag.Properties.Blubber("PortalID").InitializeValues(j("PortalID"))
-                pbBag.Properties.Blubber("Release").InitializeValues(j("Release"))
-                pbBag.Properties.Blubber("AppendVars").InitializeValues(j("AppendVars"))
-                pbBag.Properties.Blubber("LastUpdated").InitializeValues(j("LastUpdated"))
-                pbBag.Properties.Blubber("Alignment").InitializeValues(j("Alignment"))
-                pbBag.Properties.Blubber("CauseValiation").InitializeValues(j("CauseValiation"))
-                pbBag.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(j("DefaultISelectedCssDown"))
-                pbBag.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(j("DefaultISelectedCssOver"))
-                pbBag.Properties.Blubber("DefaultGroupCss").InitializeValues(j("DefaultGroupCss"))
-                pbBag.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(j("DefaultGroupSelectedCss"))
-                pbBag.Properties.Blubber("DefaultItemCss").InitializeValues(j("DefaultItemCss"))
-                pbBag.Properties.Blubber("DefaultItemCssDown").InitializeValues(j("DefaultItemCssDown"))
-                pbBag.Properties.Blubber("DefaultItemCssOver").InitializeValues(j("DefaultItemCssOver"))
-                pbBag.Properties.Blubber("DefaultISelectCss").InitializeValues(j("DefaultISelectCss"))
-                pbBag.Properties.Blubber("DefaultISelectCssDown").InitializeValues(j("DefaultISelectCssDown"))
-                pbBag.Properties.Blubber("DefaultISelectCssOver").InitializeValues(j("DefaultISelectCssOver"))
-                pbBag.Properties.Blubber("DefaultItemSpacing").InitializeValues(j("DefaultItemSpacing"))
-                pbBag.Properties.Blubber("DefaultTarget").InitializeValues(j("DefaultTarget"))
-                pbBag.Properties.Blubber("FloatingAlignment").InitializeValues(j("FloatingAlignment"))
-                pbBag.Properties.Blubber("FloatingOffsetX").InitializeValues(j("FloatingOffsetX"))
-                pbBag.Properties.Blubber("FloatingOffsetY").InitializeValues(j("FloatingOffsetY"))
-                pbBag.Properties.Blubber("mHeight").InitializeValues(j("mHeight"))
-                pbBag.Properties.Blubber("HideSelectElements").InitializeValues(j("HideSelectElements"))
-                pbBag.Properties.Blubber("HighlightExpandPath").InitializeValues(j("HighlightExpandPath"))
-                pbBag.Properties.Blubber("HighlightSelectedPath").InitializeValues(j("HighlightSelectedPath"))
-                pbBag.Properties.Blubber("IsContextMenu").InitializeValues(j("IsContextMenu"))
-                pbBag.Properties.Blubber("IsMovable").InitializeValues(j("IsMovable"))
-                pbBag.Properties.Blubber("MenuData").InitializeValues(j("MenuData"))
-                pbBag.Properties.Blubber("MenuStyle").InitializeValues(j("MenuStyle"))
-                pbBag.Properties.Blubber("OffsetX").InitializeValues(j("OffsetX"))
-                pbBag.Properties.Blubber("OffsetY").InitializeValues(j("OffsetY"))
-                pbBag.Properties.Blubber("ShadowColor").InitializeValues(j("ShadowColor"))
-                pbBag.Properties.Blubber("ShadowEnabled").InitializeValues(j("ShadowEnabled"))
-                pbBag.Properties.Blubber("ShadowOffset").InitializeValues(j("ShadowOffset"))
-                pbBag.Properties.Blubber("mWidth").InitializeValues(j("mWidth"))
-                pbBag.Properties.Blubber("CssClass").InitializeValues(j("CssClass"))
+                pbBag.Properties.Item("IDToolBar").InitializeValues(j("IDToolBar"))
+                pbBag.Properties.Item("CreatedByUsersID").InitializeValues(j("CreatedByUsersID"))
+                pbBag.Properties.Item("CreatedDate").InitializeValues(j("CreatedDate"))
+                pbBag.Properties.Item("Title").InitializeValues(j("Title"))
+                pbBag.Properties.Item("PortalID").InitializeValues(j("PortalID"))
+                pbBag.Properties.Item("Release").InitializeValues(j("Release"))
+                pbBag.Properties.Item("AppendVars").InitializeValues(j("AppendVars"))
+                pbBag.Properties.Item("LastUpdated").InitializeValues(j("LastUpdated"))
+                pbBag.Properties.Item("Alignment").InitializeValues(j("Alignment"))
+                pbBag.Properties.Item("CauseValiation").InitializeValues(j("CauseValiation"))
+                pbBag.Properties.Item("DefaultISelectedCssDown").InitializeValues(j("DefaultISelectedCssDown"))
+                pbBag.Properties.Item("DefaultISelectedCssOver").InitializeValues(j("DefaultISelectedCssOver"))
+                pbBag.Properties.Item("DefaultGroupCss").InitializeValues(j("DefaultGroupCss"))
+                pbBag.Properties.Item("DefaultGroupSelectedCss").InitializeValues(j("DefaultGroupSelectedCss"))
+                pbBag.Properties.Item("DefaultItemCss").InitializeValues(j("DefaultItemCss"))
+                pbBag.Properties.Item("DefaultItemCssDown").InitializeValues(j("DefaultItemCssDown"))
+                pbBag.Properties.Item("DefaultItemCssOver").InitializeValues(j("DefaultItemCssOver"))
+                pbBag.Properties.Item("DefaultISelectCss").InitializeValues(j("DefaultISelectCss"))
+                pbBag.Properties.Item("DefaultISelectCssDown").InitializeValues(j("DefaultISelectCssDown"))
+                pbBag.Properties.Item("DefaultISelectCssOver").InitializeValues(j("DefaultISelectCssOver"))
+                pbBag.Properties.Item("DefaultItemSpacing").InitializeValues(j("DefaultItemSpacing"))
+                pbBag.Properties.Item("DefaultTarget").InitializeValues(j("DefaultTarget"))
+                pbBag.Properties.Item("FloatingAlignment").InitializeValues(j("FloatingAlignment"))
+                pbBag.Properties.Item("FloatingOffsetX").InitializeValues(j("FloatingOffsetX"))
+                pbBag.Properties.Item("FloatingOffsetY").InitializeValues(j("FloatingOffsetY"))
+                pbBag.Properties.Item("mHeight").InitializeValues(j("mHeight"))
+                pbBag.Properties.Item("HideSelectElements").InitializeValues(j("HideSelectElements"))
+                pbBag.Properties.Item("HighlightExpandPath").InitializeValues(j("HighlightExpandPath"))
+                pbBag.Properties.Item("HighlightSelectedPath").InitializeValues(j("HighlightSelectedPath"))
+                pbBag.Properties.Item("IsContextMenu").InitializeValues(j("IsContextMenu"))
+                pbBag.Properties.Item("IsMovable").InitializeValues(j("IsMovable"))
+                pbBag.Properties.Item("MenuData").InitializeValues(j("MenuData"))
+                pbBag.Properties.Item("MenuStyle").InitializeValues(j("MenuStyle"))
+                pbBag.Properties.Item("OffsetX").InitializeValues(j("OffsetX"))
+                pbBag.Properties.Item("OffsetY").InitializeValues(j("OffsetY"))
+                pbBag.Properties.Item("ShadowColor").InitializeValues(j("ShadowColor"))
+                pbBag.Properties.Item("ShadowEnabled").InitializeValues(j("ShadowEnabled"))
+                pbBag.Properties.Item("ShadowOffset").InitializeValues(j("ShadowOffset"))
+                pbBag.Properties.Item("mWidth").InitializeValues(j("mWidth"))
+                pbBag.Properties.Item("CssClass").InitializeValues(j("CssClass"))
             End If
         Catch ex As Exception
             If ThrowErrors Then
@@ -1607,46 +1607,46 @@ Public Class ToolBar
             If dv.Count > RowIndex Then
                 Dim j As DataRowView = dv.Item(RowIndex)
 
-                pbBag.Properties.Blubber("IDToolBar").InitializeValues(j("IDToolBar"))
-                pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(j("CreatedByUsersID"))
-                pbBag.Properties.Blubber("CreatedDate").InitializeValues(j("CreatedDate"))
-                pbBag.Properties.Blubber("Title").InitializeValues(j("Title"))
-                pbBag.Properties.Blubber("PortalID").InitializeValues(j("PortalID"))
-                pbBag.Properties.Blubber("Release").InitializeValues(j("Release"))
-                pbBag.Properties.Blubber("AppendVars").InitializeValues(j("AppendVars"))
-                pbBag.Properties.Blubber("LastUpdated").InitializeValues(j("LastUpdated"))
-                pbBag.Properties.Blubber("Alignment").InitializeValues(j("Alignment"))
-                pbBag.Properties.Blubber("CauseValiation").InitializeValues(j("CauseValiation"))
-                pbBag.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(j("DefaultISelectedCssDown"))
-                pbBag.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(j("DefaultISelectedCssOver"))
-                pbBag.Properties.Blubber("DefaultGroupCss").InitializeValues(j("DefaultGroupCss"))
-                pbBag.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(j("DefaultGroupSelectedCss"))
-                pbBag.Properties.Blubber("DefaultItemCss").InitializeValues(j("DefaultItemCss"))
-                pbBag.Properties.Blubber("DefaultItemCssDown").InitializeValues(j("DefaultItemCssDown"))
-                pbBag.Properties.Blubber("DefaultItemCssOver").InitializeValues(j("DefaultItemCssOver"))
-                pbBag.Properties.Blubber("DefaultISelectCss").InitializeValues(j("DefaultISelectCss"))
-                pbBag.Properties.Blubber("DefaultISelectCssDown").InitializeValues(j("DefaultISelectCssDown"))
-                pbBag.Properties.Blubber("DefaultISelectCssOver").InitializeValues(j("DefaultISelectCssOver"))
-                pbBag.Properties.Blubber("DefaultItemSpacing").InitializeValues(j("DefaultItemSpacing"))
-                pbBag.Properties.Blubber("DefaultTarget").InitializeValues(j("DefaultTarget"))
-                pbBag.Properties.Blubber("FloatingAlignment").InitializeValues(j("FloatingAlignment"))
-                pbBag.Properties.Blubber("FloatingOffsetX").InitializeValues(j("FloatingOffsetX"))
-                pbBag.Properties.Blubber("FloatingOffsetY").InitializeValues(j("FloatingOffsetY"))
-                pbBag.Properties.Blubber("mHeight").InitializeValues(j("mHeight"))
-                pbBag.Properties.Blubber("HideSelectElements").InitializeValues(j("HideSelectElements"))
-                pbBag.Properties.Blubber("HighlightExpandPath").InitializeValues(j("HighlightExpandPath"))
-                pbBag.Properties.Blubber("HighlightSelectedPath").InitializeValues(j("HighlightSelectedPath"))
-                pbBag.Properties.Blubber("IsContextMenu").InitializeValues(j("IsContextMenu"))
-                pbBag.Properties.Blubber("IsMovable").InitializeValues(j("IsMovable"))
-                pbBag.Properties.Blubber("MenuData").InitializeValues(j("MenuData"))
-                pbBag.Properties.Blubber("MenuStyle").InitializeValues(j("MenuStyle"))
-                pbBag.Properties.Blubber("OffsetX").InitializeValues(j("OffsetX"))
-                pbBag.Properties.Blubber("OffsetY").InitializeValues(j("OffsetY"))
-                pbBag.Properties.Blubber("ShadowColor").InitializeValues(j("ShadowColor"))
-                pbBag.Properties.Blubber("ShadowEnabled").InitializeValues(j("ShadowEnabled"))
-                pbBag.Properties.Blubber("ShadowOffset").InitializeValues(j("ShadowOffset"))
-                pbBag.Properties.Blubber("mWidth").InitializeValues(j("mWidth"))
-                pbBag.Properties.Blubber("CssClass").InitializeValues(j("CssClass"))
+                pbBag.Properties.Item("IDToolBar").InitializeValues(j("IDToolBar"))
+                pbBag.Properties.Item("CreatedByUsersID").InitializeValues(j("CreatedByUsersID"))
+                pbBag.Properties.Item("CreatedDate").InitializeValues(j("CreatedDate"))
+                pbBag.Properties.Item("Title").InitializeValues(j("Title"))
+                pbBag.Properties.Item("PortalID").InitializeValues(j("PortalID"))
+                pbBag.Properties.Item("Release").InitializeValues(j("Release"))
+                pbBag.Properties.Item("AppendVars").InitializeValues(j("AppendVars"))
+                pbBag.Properties.Item("LastUpdated").InitializeValues(j("LastUpdated"))
+                pbBag.Properties.Item("Alignment").InitializeValues(j("Alignment"))
+                pbBag.Properties.Item("CauseValiation").InitializeValues(j("CauseValiation"))
+                pbBag.Properties.Item("DefaultISelectedCssDown").InitializeValues(j("DefaultISelectedCssDown"))
+                pbBag.Properties.Item("DefaultISelectedCssOver").InitializeValues(j("DefaultISelectedCssOver"))
+                pbBag.Properties.Item("DefaultGroupCss").InitializeValues(j("DefaultGroupCss"))
+                pbBag.Properties.Item("DefaultGroupSelectedCss").InitializeValues(j("DefaultGroupSelectedCss"))
+                pbBag.Properties.Item("DefaultItemCss").InitializeValues(j("DefaultItemCss"))
+                pbBag.Properties.Item("DefaultItemCssDown").InitializeValues(j("DefaultItemCssDown"))
+                pbBag.Properties.Item("DefaultItemCssOver").InitializeValues(j("DefaultItemCssOver"))
+                pbBag.Properties.Item("DefaultISelectCss").InitializeValues(j("DefaultISelectCss"))
+                pbBag.Properties.Item("DefaultISelectCssDown").InitializeValues(j("DefaultISelectCssDown"))
+                pbBag.Properties.Item("DefaultISelectCssOver").InitializeValues(j("DefaultISelectCssOver"))
+                pbBag.Properties.Item("DefaultItemSpacing").InitializeValues(j("DefaultItemSpacing"))
+                pbBag.Properties.Item("DefaultTarget").InitializeValues(j("DefaultTarget"))
+                pbBag.Properties.Item("FloatingAlignment").InitializeValues(j("FloatingAlignment"))
+                pbBag.Properties.Item("FloatingOffsetX").InitializeValues(j("FloatingOffsetX"))
+                pbBag.Properties.Item("FloatingOffsetY").InitializeValues(j("FloatingOffsetY"))
+                pbBag.Properties.Item("mHeight").InitializeValues(j("mHeight"))
+                pbBag.Properties.Item("HideSelectElements").InitializeValues(j("HideSelectElements"))
+                pbBag.Properties.Item("HighlightExpandPath").InitializeValues(j("HighlightExpandPath"))
+                pbBag.Properties.Item("HighlightSelectedPath").InitializeValues(j("HighlightSelectedPath"))
+                pbBag.Properties.Item("IsContextMenu").InitializeValues(j("IsContextMenu"))
+                pbBag.Properties.Item("IsMovable").InitializeValues(j("IsMovable"))
+                pbBag.Properties.Item("MenuData").InitializeValues(j("MenuData"))
+                pbBag.Properties.Item("MenuStyle").InitializeValues(j("MenuStyle"))
+                pbBag.Properties.Item("OffsetX").InitializeValues(j("OffsetX"))
+                pbBag.Properties.Item("OffsetY").InitializeValues(j("OffsetY"))
+                pbBag.Properties.Item("ShadowColor").InitializeValues(j("ShadowColor"))
+                pbBag.Properties.Item("ShadowEnabled").InitializeValues(j("ShadowEnabled"))
+                pbBag.Properties.Item("ShadowOffset").InitializeValues(j("ShadowOffset"))
+                pbBag.Properties.Item("mWidth").InitializeValues(j("mWidth"))
+                pbBag.Properties.Item("CssClass").InitializeValues(j("CssClass"))
             End If
         Catch ex As Exception
             If ThrowErrors Then
@@ -1684,46 +1684,46 @@ Public Class ToolBar
                     ' different results for these three cases.
                     Return Nothing
                 End If
-                pbBag.Properties.Blubber("IDToolBar").InitializeValues(j("IDToolBar"))
-                pbBag.Properties.Blubber("CreatedByUsersID").InitializeValues(j("CreatedByUsersID"))
-                pbBag.Properties.Blubber("CreatedDate").InitializeValues(j("CreatedDate"))
-                pbBag.Properties.Blubber("Title").InitializeValues(j("Title"))
-                pbBag.Properties.Blubber("PortalID").InitializeValues(j("PortalID"))
-                pbBag.Properties.Blubber("Release").InitializeValues(j("Release"))
-                pbBag.Properties.Blubber("AppendVars").InitializeValues(j("AppendVars"))
-                pbBag.Properties.Blubber("LastUpdated").InitializeValues(j("LastUpdated"))
-                pbBag.Properties.Blubber("Alignment").InitializeValues(j("Alignment"))
-                pbBag.Properties.Blubber("CauseValiation").InitializeValues(j("CauseValiation"))
-                pbBag.Properties.Blubber("DefaultISelectedCssDown").InitializeValues(j("DefaultISelectedCssDown"))
-                pbBag.Properties.Blubber("DefaultISelectedCssOver").InitializeValues(j("DefaultISelectedCssOver"))
-                pbBag.Properties.Blubber("DefaultGroupCss").InitializeValues(j("DefaultGroupCss"))
-                pbBag.Properties.Blubber("DefaultGroupSelectedCss").InitializeValues(j("DefaultGroupSelectedCss"))
-                pbBag.Properties.Blubber("DefaultItemCss").InitializeValues(j("DefaultItemCss"))
-                pbBag.Properties.Blubber("DefaultItemCssDown").InitializeValues(j("DefaultItemCssDown"))
-                pbBag.Properties.Blubber("DefaultItemCssOver").InitializeValues(j("DefaultItemCssOver"))
-                pbBag.Properties.Blubber("DefaultISelectCss").InitializeValues(j("DefaultISelectCss"))
-                pbBag.Properties.Blubber("DefaultISelectCssDown").InitializeValues(j("DefaultISelectCssDown"))
-                pbBag.Properties.Blubber("DefaultISelectCssOver").InitializeValues(j("DefaultISelectCssOver"))
-                pbBag.Properties.Blubber("DefaultItemSpacing").InitializeValues(j("DefaultItemSpacing"))
-                pbBag.Properties.Blubber("DefaultTarget").InitializeValues(j("DefaultTarget"))
-                pbBag.Properties.Blubber("FloatingAlignment").InitializeValues(j("FloatingAlignment"))
-                pbBag.Properties.Blubber("FloatingOffsetX").InitializeValues(j("FloatingOffsetX"))
-                pbBag.Properties.Blubber("FloatingOffsetY").InitializeValues(j("FloatingOffsetY"))
-                pbBag.Properties.Blubber("mHeight").InitializeValues(j("mHeight"))
-                pbBag.Properties.Blubber("HideSelectElements").InitializeValues(j("HideSelectElements"))
-                pbBag.Properties.Blubber("HighlightExpandPath").InitializeValues(j("HighlightExpandPath"))
-                pbBag.Properties.Blubber("HighlightSelectedPath").InitializeValues(j("HighlightSelectedPath"))
-                pbBag.Properties.Blubber("IsContextMenu").InitializeValues(j("IsContextMenu"))
-                pbBag.Properties.Blubber("IsMovable").InitializeValues(j("IsMovable"))
-                pbBag.Properties.Blubber("MenuData").InitializeValues(j("MenuData"))
-                pbBag.Properties.Blubber("MenuStyle").InitializeValues(j("MenuStyle"))
-                pbBag.Properties.Blubber("OffsetX").InitializeValues(j("OffsetX"))
-                pbBag.Properties.Blubber("OffsetY").InitializeValues(j("OffsetY"))
-                pbBag.Properties.Blubber("ShadowColor").InitializeValues(j("ShadowColor"))
-                pbBag.Properties.Blubber("ShadowEnabled").InitializeValues(j("ShadowEnabled"))
-                pbBag.Properties.Blubber("ShadowOffset").InitializeValues(j("ShadowOffset"))
-                pbBag.Properties.Blubber("mWidth").InitializeValues(j("mWidth"))
-                pbBag.Properties.Blubber("CssClass").InitializeValues(j("CssClass"))
+                pbBag.Properties.Item("IDToolBar").InitializeValues(j("IDToolBar"))
+                pbBag.Properties.Item("CreatedByUsersID").InitializeValues(j("CreatedByUsersID"))
+                pbBag.Properties.Item("CreatedDate").InitializeValues(j("CreatedDate"))
+                pbBag.Properties.Item("Title").InitializeValues(j("Title"))
+                pbBag.Properties.Item("PortalID").InitializeValues(j("PortalID"))
+                pbBag.Properties.Item("Release").InitializeValues(j("Release"))
+                pbBag.Properties.Item("AppendVars").InitializeValues(j("AppendVars"))
+                pbBag.Properties.Item("LastUpdated").InitializeValues(j("LastUpdated"))
+                pbBag.Properties.Item("Alignment").InitializeValues(j("Alignment"))
+                pbBag.Properties.Item("CauseValiation").InitializeValues(j("CauseValiation"))
+                pbBag.Properties.Item("DefaultISelectedCssDown").InitializeValues(j("DefaultISelectedCssDown"))
+                pbBag.Properties.Item("DefaultISelectedCssOver").InitializeValues(j("DefaultISelectedCssOver"))
+                pbBag.Properties.Item("DefaultGroupCss").InitializeValues(j("DefaultGroupCss"))
+                pbBag.Properties.Item("DefaultGroupSelectedCss").InitializeValues(j("DefaultGroupSelectedCss"))
+                pbBag.Properties.Item("DefaultItemCss").InitializeValues(j("DefaultItemCss"))
+                pbBag.Properties.Item("DefaultItemCssDown").InitializeValues(j("DefaultItemCssDown"))
+                pbBag.Properties.Item("DefaultItemCssOver").InitializeValues(j("DefaultItemCssOver"))
+                pbBag.Properties.Item("DefaultISelectCss").InitializeValues(j("DefaultISelectCss"))
+                pbBag.Properties.Item("DefaultISelectCssDown").InitializeValues(j("DefaultISelectCssDown"))
+                pbBag.Properties.Item("DefaultISelectCssOver").InitializeValues(j("DefaultISelectCssOver"))
+                pbBag.Properties.Item("DefaultItemSpacing").InitializeValues(j("DefaultItemSpacing"))
+                pbBag.Properties.Item("DefaultTarget").InitializeValues(j("DefaultTarget"))
+                pbBag.Properties.Item("FloatingAlignment").InitializeValues(j("FloatingAlignment"))
+                pbBag.Properties.Item("FloatingOffsetX").InitializeValues(j("FloatingOffsetX"))
+                pbBag.Properties.Item("FloatingOffsetY").InitializeValues(j("FloatingOffsetY"))
+                pbBag.Properties.Item("mHeight").InitializeValues(j("mHeight"))
+                pbBag.Properties.Item("HideSelectElements").InitializeValues(j("HideSelectElements"))
+                pbBag.Properties.Item("HighlightExpandPath").InitializeValues(j("HighlightExpandPath"))
+                pbBag.Properties.Item("HighlightSelectedPath").InitializeValues(j("HighlightSelectedPath"))
+                pbBag.Properties.Item("IsContextMenu").InitializeValues(j("IsContextMenu"))
+                pbBag.Properties.Item("IsMovable").InitializeValues(j("IsMovable"))
+                pbBag.Properties.Item("MenuData").InitializeValues(j("MenuData"))
+                pbBag.Properties.Item("MenuStyle").InitializeValues(j("MenuStyle"))
+                pbBag.Properties.Item("OffsetX").InitializeValues(j("OffsetX"))
+                pbBag.Properties.Item("OffsetY").InitializeValues(j("OffsetY"))
+                pbBag.Properties.Item("ShadowColor").InitializeValues(j("ShadowColor"))
+                pbBag.Properties.Item("ShadowEnabled").InitializeValues(j("ShadowEnabled"))
+                pbBag.Properties.Item("ShadowOffset").InitializeValues(j("ShadowOffset"))
+                pbBag.Properties.Item("mWidth").InitializeValues(j("mWidth"))
+                pbBag.Properties.Item("CssClass").InitializeValues(j("CssClass"))
                 ' CStr on a DBNull IDToolBar throws, and that ends in the empty-Hashtable result
                 ' below.
                 If Not aHash Is Nothing AndAlso aHash.ContainsKey(CStr(j("IDToolBar"))) Then
@@ -1762,100 +1762,100 @@ Public Class ToolBar
             ' not call Validate.
             If objToolBar Is Nothing Then
 
-                _IDToolBar = pbToolBar.Properties.Blubber("IDToolBar").Value
+                _IDToolBar = pbToolBar.Properties.Item("IDToolBar").Value
                 ' CreatedByUsersID and PortalID are read through RawValue.ToInt32(). Every other
                 ' entry takes Value and relies on Visual Basic's late conversion from Object to
                 ' the field's type. A value that cannot be converted throws; that is handled below
                 ' and returns False, and fields assigned before the failing one keep their new
                 ' values.
-                _CreatedByUsersID = pbToolBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32()
-                _CreatedDate = pbToolBar.Properties.Blubber("CreatedDate").Value
-                _Title = pbToolBar.Properties.Blubber("Title").Value
-                _PortalID = pbToolBar.Properties.Blubber("PortalID").RawValue.ToInt32()
-                _Release = pbToolBar.Properties.Blubber("Release").Value
-                _AppendVars = pbToolBar.Properties.Blubber("AppendVars").Value
-                _LastUpdated = pbToolBar.Properties.Blubber("LastUpdated").Value
-                _Alignment = pbToolBar.Properties.Blubber("Alignment").Value
-                _CauseValiation = pbToolBar.Properties.Blubber("CauseValiation").Value
-                _DefaultISelectedCssDown = pbToolBar.Properties.Blubber("DefaultISelectedCssDown").Value
-                _DefaultISelectedCssOver = pbToolBar.Properties.Blubber("DefaultISelectedCssOver").Value
-                _DefaultGroupCss = pbToolBar.Properties.Blubber("DefaultGroupCss").Value
-                _DefaultGroupSelectedCss = pbToolBar.Properties.Blubber("DefaultGroupSelectedCss").Value
-                _DefaultItemCss = pbToolBar.Properties.Blubber("DefaultItemCss").Value
-                _DefaultItemCssDown = pbToolBar.Properties.Blubber("DefaultItemCssDown").Value
-                _DefaultItemCssOver = pbToolBar.Properties.Blubber("DefaultItemCssOver").Value
-                _DefaultISelectCss = pbToolBar.Properties.Blubber("DefaultISelectCss").Value
-                _DefaultISelectCssDown = pbToolBar.Properties.Blubber("DefaultISelectCssDown").Value
-                _DefaultISelectCssOver = pbToolBar.Properties.Blubber("DefaultISelectCssOver").Value
-                _DefaultItemSpacing = pbToolBar.Properties.Blubber("DefaultItemSpacing").Value
-                _DefaultTarget = pbToolBar.Properties.Blubber("DefaultTarget").Value
-                _FloatingAlignment = pbToolBar.Properties.Blubber("FloatingAlignment").Value
-                _FloatingOffsetX = pbToolBar.Properties.Blubber("FloatingOffsetX").Value
-                _FloatingOffsetY = pbToolBar.Properties.Blubber("FloatingOffsetY").Value
-                _mHeight = pbToolBar.Properties.Blubber("mHeight").Value
-                _HideSelectElements = pbToolBar.Properties.Blubber("HideSelectElements").Value
-                _HighlightExpandPath = pbToolBar.Properties.Blubber("HighlightExpandPath").Value
-                _HighlightSelectedPath = pbToolBar.Properties.Blubber("HighlightSelectedPath").Value
-                _IsContextMenu = pbToolBar.Properties.Blubber("IsContextMenu").Value
-                _IsMovable = pbToolBar.Properties.Blubber("IsMovable").Value
-                _MenuData = pbToolBar.Properties.Blubber("MenuData").Value
-                _MenuStyle = pbToolBar.Properties.Blubber("MenuStyle").Value
-                _OffsetX = pbToolBar.Properties.Blubber("OffsetX").Value
-                _OffsetY = pbToolBar.Properties.Blubber("OffsetY").Value
-                _ShadowColor = pbToolBar.Properties.Blubber("ShadowColor").Value
-                _ShadowEnabled = pbToolBar.Properties.Blubber("ShadowEnabled").Value
-                _ShadowOffset = pbToolBar.Properties.Blubber("ShadowOffset").Value
-                _mWidth = pbToolBar.Properties.Blubber("mWidth").Value
-                _CssClass = pbToolBar.Properties.Blubber("CssClass").Value
+                _CreatedByUsersID = pbToolBar.Properties.Item("CreatedByUsersID").RawValue.ToInt32()
+                _CreatedDate = pbToolBar.Properties.Item("CreatedDate").Value
+                _Title = pbToolBar.Properties.Item("Title").Value
+                _PortalID = pbToolBar.Properties.Item("PortalID").RawValue.ToInt32()
+                _Release = pbToolBar.Properties.Item("Release").Value
+                _AppendVars = pbToolBar.Properties.Item("AppendVars").Value
+                _LastUpdated = pbToolBar.Properties.Item("LastUpdated").Value
+                _Alignment = pbToolBar.Properties.Item("Alignment").Value
+                _CauseValiation = pbToolBar.Properties.Item("CauseValiation").Value
+                _DefaultISelectedCssDown = pbToolBar.Properties.Item("DefaultISelectedCssDown").Value
+                _DefaultISelectedCssOver = pbToolBar.Properties.Item("DefaultISelectedCssOver").Value
+                _DefaultGroupCss = pbToolBar.Properties.Item("DefaultGroupCss").Value
+                _DefaultGroupSelectedCss = pbToolBar.Properties.Item("DefaultGroupSelectedCss").Value
+                _DefaultItemCss = pbToolBar.Properties.Item("DefaultItemCss").Value
+                _DefaultItemCssDown = pbToolBar.Properties.Item("DefaultItemCssDown").Value
+                _DefaultItemCssOver = pbToolBar.Properties.Item("DefaultItemCssOver").Value
+                _DefaultISelectCss = pbToolBar.Properties.Item("DefaultISelectCss").Value
+                _DefaultISelectCssDown = pbToolBar.Properties.Item("DefaultISelectCssDown").Value
+                _DefaultISelectCssOver = pbToolBar.Properties.Item("DefaultISelectCssOver").Value
+                _DefaultItemSpacing = pbToolBar.Properties.Item("DefaultItemSpacing").Value
+                _DefaultTarget = pbToolBar.Properties.Item("DefaultTarget").Value
+                _FloatingAlignment = pbToolBar.Properties.Item("FloatingAlignment").Value
+                _FloatingOffsetX = pbToolBar.Properties.Item("FloatingOffsetX").Value
+                _FloatingOffsetY = pbToolBar.Properties.Item("FloatingOffsetY").Value
+                _mHeight = pbToolBar.Properties.Item("mHeight").Value
+                _HideSelectElements = pbToolBar.Properties.Item("HideSelectElements").Value
+                _HighlightExpandPath = pbToolBar.Properties.Item("HighlightExpandPath").Value
+                _HighlightSelectedPath = pbToolBar.Properties.Item("HighlightSelectedPath").Value
+                _IsContextMenu = pbToolBar.Properties.Item("IsContextMenu").Value
+                _IsMovable = pbToolBar.Properties.Item("IsMovable").Value
+                _MenuData = pbToolBar.Properties.Item("MenuData").Value
+                _MenuStyle = pbToolBar.Properties.Item("MenuStyle").Value
+                _OffsetX = pbToolBar.Properties.Item("OffsetX").Value
+                _OffsetY = pbToolBar.Properties.Item("OffsetY").Value
+                _ShadowColor = pbToolBar.Properties.Item("ShadowColor").Value
+                _ShadowEnabled = pbToolBar.Properties.Item("ShadowEnabled").Value
+                _ShadowOffset = pbToolBar.Properties.Item("ShadowOffset").Value
+                _mWidth = pbToolBar.Properties.Item("mWidth").Value
+                _CssClass = pbToolBar.Properties.Item("CssClass").Value
             Else
                 ' With a target, every value goes through the public setters. Each changed
                 ' property raises its own cancellable notification, marks the target dirty and
                 ' revalidates it. A cancelled property keeps its old value without any signal, and
                 ' the function still returns True. Properties are applied in the order listed,
                 ' starting with IDToolBar.
-                objToolBar.IDToolBar = pbToolBar.Properties.Blubber("IDToolBar").Value
+                objToolBar.IDToolBar = pbToolBar.Properties.Item("IDToolBar").Value
                 ' This branch also reads these two fields through RawValue.ToInt32(). Both
                 ' branches have to read each field the same way, or loading into this instance and
                 ' loading into a target give different values.
-                objToolBar.CreatedByUsersID = pbToolBar.Properties.Blubber("CreatedByUsersID").RawValue.ToInt32()
-                objToolBar.CreatedDate = pbToolBar.Properties.Blubber("CreatedDate").Value
-                objToolBar.Title = pbToolBar.Properties.Blubber("Title").Value
-                objToolBar.PortalID = pbToolBar.Properties.Blubber("PortalID").RawValue.ToInt32()
-                objToolBar.Release = pbToolBar.Properties.Blubber("Release").Value
-                objToolBar.AppendVars = pbToolBar.Properties.Blubber("AppendVars").Value
-                objToolBar.LastUpdated = pbToolBar.Properties.Blubber("LastUpdated").Value
-                objToolBar.Alignment = pbToolBar.Properties.Blubber("Alignment").Value
-                objToolBar.CauseValiation = pbToolBar.Properties.Blubber("CauseValiation").Value
-                objToolBar.DefaultISelectedCssDown = pbToolBar.Properties.Blubber("DefaultISelectedCssDown").Value
-                objToolBar.DefaultISelectedCssOver = pbToolBar.Properties.Blubber("DefaultISelectedCssOver").Value
-                objToolBar.DefaultGroupCss = pbToolBar.Properties.Blubber("DefaultGroupCss").Value
-                objToolBar.DefaultGroupSelectedCss = pbToolBar.Properties.Blubber("DefaultGroupSelectedCss").Value
-                objToolBar.DefaultItemCss = pbToolBar.Properties.Blubber("DefaultItemCss").Value
-                objToolBar.DefaultItemCssDown = pbToolBar.Properties.Blubber("DefaultItemCssDown").Value
-                objToolBar.DefaultItemCssOver = pbToolBar.Properties.Blubber("DefaultItemCssOver").Value
-                objToolBar.DefaultISelectCss = pbToolBar.Properties.Blubber("DefaultISelectCss").Value
-                objToolBar.DefaultISelectCssDown = pbToolBar.Properties.Blubber("DefaultISelectCssDown").Value
-                objToolBar.DefaultISelectCssOver = pbToolBar.Properties.Blubber("DefaultISelectCssOver").Value
-                objToolBar.DefaultItemSpacing = pbToolBar.Properties.Blubber("DefaultItemSpacing").Value
-                objToolBar.DefaultTarget = pbToolBar.Properties.Blubber("DefaultTarget").Value
-                objToolBar.FloatingAlignment = pbToolBar.Properties.Blubber("FloatingAlignment").Value
-                objToolBar.FloatingOffsetX = pbToolBar.Properties.Blubber("FloatingOffsetX").Value
-                objToolBar.FloatingOffsetY = pbToolBar.Properties.Blubber("FloatingOffsetY").Value
-                objToolBar.mHeight = pbToolBar.Properties.Blubber("mHeight").Value
-                objToolBar.HideSelectElements = pbToolBar.Properties.Blubber("HideSelectElements").Value
-                objToolBar.HighlightExpandPath = pbToolBar.Properties.Blubber("HighlightExpandPath").Value
-                objToolBar.HighlightSelectedPath = pbToolBar.Properties.Blubber("HighlightSelectedPath").Value
-                objToolBar.IsContextMenu = pbToolBar.Properties.Blubber("IsContextMenu").Value
-                objToolBar.IsMovable = pbToolBar.Properties.Blubber("IsMovable").Value
-                objToolBar.MenuData = pbToolBar.Properties.Blubber("MenuData").Value
-                objToolBar.MenuStyle = pbToolBar.Properties.Blubber("MenuStyle").Value
-                objToolBar.OffsetX = pbToolBar.Properties.Blubber("OffsetX").Value
-                objToolBar.OffsetY = pbToolBar.Properties.Blubber("OffsetY").Value
-                objToolBar.ShadowColor = pbToolBar.Properties.Blubber("ShadowColor").Value
-                objToolBar.ShadowEnabled = pbToolBar.Properties.Blubber("ShadowEnabled").Value
-                objToolBar.ShadowOffset = pbToolBar.Properties.Blubber("ShadowOffset").Value
-                objToolBar.mWidth = pbToolBar.Properties.Blubber("mWidth").Value
-                objToolBar.CssClass = pbToolBar.Properties.Blubber("CssClass").Value
+                objToolBar.CreatedByUsersID = pbToolBar.Properties.Item("CreatedByUsersID").RawValue.ToInt32()
+                objToolBar.CreatedDate = pbToolBar.Properties.Item("CreatedDate").Value
+                objToolBar.Title = pbToolBar.Properties.Item("Title").Value
+                objToolBar.PortalID = pbToolBar.Properties.Item("PortalID").RawValue.ToInt32()
+                objToolBar.Release = pbToolBar.Properties.Item("Release").Value
+                objToolBar.AppendVars = pbToolBar.Properties.Item("AppendVars").Value
+                objToolBar.LastUpdated = pbToolBar.Properties.Item("LastUpdated").Value
+                objToolBar.Alignment = pbToolBar.Properties.Item("Alignment").Value
+                objToolBar.CauseValiation = pbToolBar.Properties.Item("CauseValiation").Value
+                objToolBar.DefaultISelectedCssDown = pbToolBar.Properties.Item("DefaultISelectedCssDown").Value
+                objToolBar.DefaultISelectedCssOver = pbToolBar.Properties.Item("DefaultISelectedCssOver").Value
+                objToolBar.DefaultGroupCss = pbToolBar.Properties.Item("DefaultGroupCss").Value
+                objToolBar.DefaultGroupSelectedCss = pbToolBar.Properties.Item("DefaultGroupSelectedCss").Value
+                objToolBar.DefaultItemCss = pbToolBar.Properties.Item("DefaultItemCss").Value
+                objToolBar.DefaultItemCssDown = pbToolBar.Properties.Item("DefaultItemCssDown").Value
+                objToolBar.DefaultItemCssOver = pbToolBar.Properties.Item("DefaultItemCssOver").Value
+                objToolBar.DefaultISelectCss = pbToolBar.Properties.Item("DefaultISelectCss").Value
+                objToolBar.DefaultISelectCssDown = pbToolBar.Properties.Item("DefaultISelectCssDown").Value
+                objToolBar.DefaultISelectCssOver = pbToolBar.Properties.Item("DefaultISelectCssOver").Value
+                objToolBar.DefaultItemSpacing = pbToolBar.Properties.Item("DefaultItemSpacing").Value
+                objToolBar.DefaultTarget = pbToolBar.Properties.Item("DefaultTarget").Value
+                objToolBar.FloatingAlignment = pbToolBar.Properties.Item("FloatingAlignment").Value
+                objToolBar.FloatingOffsetX = pbToolBar.Properties.Item("FloatingOffsetX").Value
+                objToolBar.FloatingOffsetY = pbToolBar.Properties.Item("FloatingOffsetY").Value
+                objToolBar.mHeight = pbToolBar.Properties.Item("mHeight").Value
+                objToolBar.HideSelectElements = pbToolBar.Properties.Item("HideSelectElements").Value
+                objToolBar.HighlightExpandPath = pbToolBar.Properties.Item("HighlightExpandPath").Value
+                objToolBar.HighlightSelectedPath = pbToolBar.Properties.Item("HighlightSelectedPath").Value
+                objToolBar.IsContextMenu = pbToolBar.Properties.Item("IsContextMenu").Value
+                objToolBar.IsMovable = pbToolBar.Properties.Item("IsMovable").Value
+                objToolBar.MenuData = pbToolBar.Properties.Item("MenuData").Value
+                objToolBar.MenuStyle = pbToolBar.Properties.Item("MenuStyle").Value
+                objToolBar.OffsetX = pbToolBar.Properties.Item("OffsetX").Value
+                objToolBar.OffsetY = pbToolBar.Properties.Item("OffsetY").Value
+                objToolBar.ShadowColor = pbToolBar.Properties.Item("ShadowColor").Value
+                objToolBar.ShadowEnabled = pbToolBar.Properties.Item("ShadowEnabled").Value
+                objToolBar.ShadowOffset = pbToolBar.Properties.Item("ShadowOffset").Value
+                objToolBar.mWidth = pbToolBar.Properties.Item("mWidth").Value
+                objToolBar.CssClass = pbToolBar.Properties.Item("CssClass").Value
             End If
         Catch ex As Exception
             If ThrowErrors Then

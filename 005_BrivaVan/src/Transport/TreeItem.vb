@@ -959,56 +959,56 @@ Public Class TreeItem
             ' have nowhere to go.
             If CreatePropertyBag(pbTreeItem, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
             If objTreeItem Is Nothing Then
-                ' Each name passed to Blubber must match a spec name added in CreatePropertyBag.
-                pbTreeItem.Properties.Blubber("IDTreeItem").InitializeValues(_IDTreeItem)
-                pbTreeItem.Properties.Blubber("NodeName").InitializeValues(_NodeName)
-                pbTreeItem.Properties.Blubber("StartItemID").InitializeValues(_StartItemID)
-                pbTreeItem.Properties.Blubber("ParentItemID").InitializeValues(_ParentItemID)
-                pbTreeItem.Properties.Blubber("SortOrder").InitializeValues(_SortOrder)
-                pbTreeItem.Properties.Blubber("PortalID").InitializeValues(_PortalID)
-                pbTreeItem.Properties.Blubber("Release").InitializeValues(_Release)
-                pbTreeItem.Properties.Blubber("LastUpdated").InitializeValues(_LastUpdated)
-                pbTreeItem.Properties.Blubber("NodeIcon").InitializeValues(_NodeIcon)
-                pbTreeItem.Properties.Blubber("NodeClose").InitializeValues(_NodeClose)
-                pbTreeItem.Properties.Blubber("NodeOpen").InitializeValues(_NodeOpen)
-                pbTreeItem.Properties.Blubber("Filter").InitializeValues(_Filter)
-                pbTreeItem.Properties.Blubber("NodeURL").InitializeValues(_NodeURL)
-                pbTreeItem.Properties.Blubber("AppendVars").InitializeValues(_AppendVars)
-                pbTreeItem.Properties.Blubber("NodeType").InitializeValues(_NodeType)
-                pbTreeItem.Properties.Blubber("NodeItemID").InitializeValues(_NodeItemID)
-                pbTreeItem.Properties.Blubber("Selected").InitializeValues(_Selected)
-                pbTreeItem.Properties.Blubber("Internal").InitializeValues(_Internal)
-                pbTreeItem.Properties.Blubber("tabid").InitializeValues(_tabid)
-                pbTreeItem.Properties.Blubber("elid").InitializeValues(_elid)
-                pbTreeItem.Properties.Blubber("NodePortalID").InitializeValues(_NodePortalID)
-                pbTreeItem.Properties.Blubber("EnableCounts").InitializeValues(_EnableCounts)
-                pbTreeItem.Properties.Blubber("spCountType").InitializeValues(_spCountType)
-                pbTreeItem.Properties.Blubber("AuthorizedRoles").InitializeValues(_AuthorizedRoles)
+                ' Each name passed to Item must match a spec name added in CreatePropertyBag.
+                pbTreeItem.Properties.Item("IDTreeItem").InitializeValues(_IDTreeItem)
+                pbTreeItem.Properties.Item("NodeName").InitializeValues(_NodeName)
+                pbTreeItem.Properties.Item("StartItemID").InitializeValues(_StartItemID)
+                pbTreeItem.Properties.Item("ParentItemID").InitializeValues(_ParentItemID)
+                pbTreeItem.Properties.Item("SortOrder").InitializeValues(_SortOrder)
+                pbTreeItem.Properties.Item("PortalID").InitializeValues(_PortalID)
+                pbTreeItem.Properties.Item("Release").InitializeValues(_Release)
+                pbTreeItem.Properties.Item("LastUpdated").InitializeValues(_LastUpdated)
+                pbTreeItem.Properties.Item("NodeIcon").InitializeValues(_NodeIcon)
+                pbTreeItem.Properties.Item("NodeClose").InitializeValues(_NodeClose)
+                pbTreeItem.Properties.Item("NodeOpen").InitializeValues(_NodeOpen)
+                pbTreeItem.Properties.Item("Filter").InitializeValues(_Filter)
+                pbTreeItem.Properties.Item("NodeURL").InitializeValues(_NodeURL)
+                pbTreeItem.Properties.Item("AppendVars").InitializeValues(_AppendVars)
+                pbTreeItem.Properties.Item("NodeType").InitializeValues(_NodeType)
+                pbTreeItem.Properties.Item("NodeItemID").InitializeValues(_NodeItemID)
+                pbTreeItem.Properties.Item("Selected").InitializeValues(_Selected)
+                pbTreeItem.Properties.Item("Internal").InitializeValues(_Internal)
+                pbTreeItem.Properties.Item("tabid").InitializeValues(_tabid)
+                pbTreeItem.Properties.Item("elid").InitializeValues(_elid)
+                pbTreeItem.Properties.Item("NodePortalID").InitializeValues(_NodePortalID)
+                pbTreeItem.Properties.Item("EnableCounts").InitializeValues(_EnableCounts)
+                pbTreeItem.Properties.Item("spCountType").InitializeValues(_spCountType)
+                pbTreeItem.Properties.Item("AuthorizedRoles").InitializeValues(_AuthorizedRoles)
             Else
-                pbTreeItem.Properties.Blubber("IDTreeItem").InitializeValues(objTreeItem.IDTreeItem)
-                pbTreeItem.Properties.Blubber("NodeName").InitializeValues(objTreeItem.NodeName)
-                pbTreeItem.Properties.Blubber("StartItemID").InitializeValues(objTreeItem.StartItemID)
-                pbTreeItem.Properties.Blubber("ParentItemID").InitializeValues(objTreeItem.ParentItemID)
-                pbTreeItem.Properties.Blubber("SortOrder").InitializeValues(objTreeItem.SortOrder)
-                pbTreeItem.Properties.Blubber("PortalID").InitializeValues(objTreeItem.PortalID)
-                pbTreeItem.Properties.Blubber("Release").InitializeValues(objTreeItem.Release)
-                pbTreeItem.Properties.Blubber("LastUpdated").InitializeValues(objTreeItem.LastUpdated)
-                pbTreeItem.Properties.Blubber("NodeIcon").InitializeValues(objTreeItem.NodeIcon)
-                pbTreeItem.Properties.Blubber("NodeClose").InitializeValues(objTreeItem.NodeClose)
-                pbTreeItem.Properties.Blubber("NodeOpen").InitializeValues(objTreeItem.NodeOpen)
-                pbTreeItem.Properties.Blubber("Filter").InitializeValues(objTreeItem.Filter)
-                pbTreeItem.Properties.Blubber("NodeURL").InitializeValues(objTreeItem.NodeURL)
-                pbTreeItem.Properties.Blubber("AppendVars").InitializeValues(objTreeItem.AppendVars)
-                pbTreeItem.Properties.Blubber("NodeType").InitializeValues(objTreeItem.NodeType)
-                pbTreeItem.Properties.Blubber("NodeItemID").InitializeValues(objTreeItem.NodeItemID)
-                pbTreeItem.Properties.Blubber("Selected").InitializeValues(objTreeItem.Selected)
-                pbTreeItem.Properties.Blubber("Internal").InitializeValues(objTreeItem.Internal)
-                pbTreeItem.Properties.Blubber("tabid").InitializeValues(objTreeItem.tabid)
-                pbTreeItem.Properties.Blubber("elid").InitializeValues(objTreeItem.elid)
-                pbTreeItem.Properties.Blubber("NodePortalID").InitializeValues(objTreeItem.NodePortalID)
-                pbTreeItem.Properties.Blubber("EnableCounts").InitializeValues(objTreeItem.EnableCounts)
-                pbTreeItem.Properties.Blubber("spCountType").InitializeValues(objTreeItem.spCountType)
-                pbTreeItem.Properties.Blubber("AuthorizedRoles").InitializeValues(objTreeItem.AuthorizedRoles)
+                pbTreeItem.Properties.Item("IDTreeItem").InitializeValues(objTreeItem.IDTreeItem)
+                pbTreeItem.Properties.Item("NodeName").InitializeValues(objTreeItem.NodeName)
+                pbTreeItem.Properties.Item("StartItemID").InitializeValues(objTreeItem.StartItemID)
+                pbTreeItem.Properties.Item("ParentItemID").InitializeValues(objTreeItem.ParentItemID)
+                pbTreeItem.Properties.Item("SortOrder").InitializeValues(objTreeItem.SortOrder)
+                pbTreeItem.Properties.Item("PortalID").InitializeValues(objTreeItem.PortalID)
+                pbTreeItem.Properties.Item("Release").InitializeValues(objTreeItem.Release)
+                pbTreeItem.Properties.Item("LastUpdated").InitializeValues(objTreeItem.LastUpdated)
+                pbTreeItem.Properties.Item("NodeIcon").InitializeValues(objTreeItem.NodeIcon)
+                pbTreeItem.Properties.Item("NodeClose").InitializeValues(objTreeItem.NodeClose)
+                pbTreeItem.Properties.Item("NodeOpen").InitializeValues(objTreeItem.NodeOpen)
+                pbTreeItem.Properties.Item("Filter").InitializeValues(objTreeItem.Filter)
+                pbTreeItem.Properties.Item("NodeURL").InitializeValues(objTreeItem.NodeURL)
+                pbTreeItem.Properties.Item("AppendVars").InitializeValues(objTreeItem.AppendVars)
+                pbTreeItem.Properties.Item("NodeType").InitializeValues(objTreeItem.NodeType)
+                pbTreeItem.Properties.Item("NodeItemID").InitializeValues(objTreeItem.NodeItemID)
+                pbTreeItem.Properties.Item("Selected").InitializeValues(objTreeItem.Selected)
+                pbTreeItem.Properties.Item("Internal").InitializeValues(objTreeItem.Internal)
+                pbTreeItem.Properties.Item("tabid").InitializeValues(objTreeItem.tabid)
+                pbTreeItem.Properties.Item("elid").InitializeValues(objTreeItem.elid)
+                pbTreeItem.Properties.Item("NodePortalID").InitializeValues(objTreeItem.NodePortalID)
+                pbTreeItem.Properties.Item("EnableCounts").InitializeValues(objTreeItem.EnableCounts)
+                pbTreeItem.Properties.Item("spCountType").InitializeValues(objTreeItem.spCountType)
+                pbTreeItem.Properties.Item("AuthorizedRoles").InitializeValues(objTreeItem.AuthorizedRoles)
             End If
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -1040,30 +1040,30 @@ Public Class TreeItem
             If dv.Count > RowIndex Then
 
                 drView = dv.Item(RowIndex)
-                pbTreeItem.Properties.Blubber("IDTreeItem").InitializeValues(drView("IDTreeItem"))
-                pbTreeItem.Properties.Blubber("NodeName").InitializeValues(drView("NodeName"))
-                pbTreeItem.Properties.Blubber("StartItemID").InitializeValues(drView("StartItemID"))
-                pbTreeItem.Properties.Blubber("ParentItemID").InitializeValues(drView("ParentItemID"))
-                pbTreeItem.Properties.Blubber("SortOrder").InitializeValues(drView("SortOrder"))
-                pbTreeItem.Properties.Blubber("PortalID").InitializeValues(drView("PortalID"))
-                pbTreeItem.Properties.Blubber("Release").InitializeValues(drView("Release"))
-                pbTreeItem.Properties.Blubber("LastUpdated").InitializeValues(drView("LastUpdated"))
-                pbTreeItem.Properties.Blubber("NodeIcon").InitializeValues(drView("NodeIcon"))
-                pbTreeItem.Properties.Blubber("NodeClose").InitializeValues(drView("NodeClose"))
-                pbTreeItem.Properties.Blubber("NodeOpen").InitializeValues(drView("NodeOpen"))
-                pbTreeItem.Properties.Blubber("Filter").InitializeValues(drView("Filter"))
-                pbTreeItem.Properties.Blubber("NodeURL").InitializeValues(drView("NodeURL"))
-                pbTreeItem.Properties.Blubber("AppendVars").InitializeValues(drView("AppendVars"))
-                pbTreeItem.Properties.Blubber("NodeType").InitializeValues(drView("NodeType"))
-                pbTreeItem.Properties.Blubber("NodeItemID").InitializeValues(drView("NodeItemID"))
-                pbTreeItem.Properties.Blubber("Selected").InitializeValues(drView("Selected"))
-                pbTreeItem.Properties.Blubber("Internal").InitializeValues(drView("Internal"))
-                pbTreeItem.Properties.Blubber("tabid").InitializeValues(drView("tabid"))
-                pbTreeItem.Properties.Blubber("elid").InitializeValues(drView("elid"))
-                pbTreeItem.Properties.Blubber("NodePortalID").InitializeValues(drView("NodePortalID"))
-                pbTreeItem.Properties.Blubber("EnableCounts").InitializeValues(drView("EnableCounts"))
-                pbTreeItem.Properties.Blubber("spCountType").InitializeValues(drView("spCountType"))
-                pbTreeItem.Properties.Blubber("AuthorizedRoles").InitializeValues(drView("AuthorizedRoles"))
+                pbTreeItem.Properties.Item("IDTreeItem").InitializeValues(drView("IDTreeItem"))
+                pbTreeItem.Properties.Item("NodeName").InitializeValues(drView("NodeName"))
+                pbTreeItem.Properties.Item("StartItemID").InitializeValues(drView("StartItemID"))
+                pbTreeItem.Properties.Item("ParentItemID").InitializeValues(drView("ParentItemID"))
+                pbTreeItem.Properties.Item("SortOrder").InitializeValues(drView("SortOrder"))
+                pbTreeItem.Properties.Item("PortalID").InitializeValues(drView("PortalID"))
+                pbTreeItem.Properties.Item("Release").InitializeValues(drView("Release"))
+                pbTreeItem.Properties.Item("LastUpdated").InitializeValues(drView("LastUpdated"))
+                pbTreeItem.Properties.Item("NodeIcon").InitializeValues(drView("NodeIcon"))
+                pbTreeItem.Properties.Item("NodeClose").InitializeValues(drView("NodeClose"))
+                pbTreeItem.Properties.Item("NodeOpen").InitializeValues(drView("NodeOpen"))
+                pbTreeItem.Properties.Item("Filter").InitializeValues(drView("Filter"))
+                pbTreeItem.Properties.Item("NodeURL").InitializeValues(drView("NodeURL"))
+                pbTreeItem.Properties.Item("AppendVars").InitializeValues(drView("AppendVars"))
+                pbTreeItem.Properties.Item("NodeType").InitializeValues(drView("NodeType"))
+                pbTreeItem.Properties.Item("NodeItemID").InitializeValues(drView("NodeItemID"))
+                pbTreeItem.Properties.Item("Selected").InitializeValues(drView("Selected"))
+                pbTreeItem.Properties.Item("Internal").InitializeValues(drView("Internal"))
+                pbTreeItem.Properties.Item("tabid").InitializeValues(drView("tabid"))
+                pbTreeItem.Properties.Item("elid").InitializeValues(drView("elid"))
+                pbTreeItem.Properties.Item("NodePortalID").InitializeValues(drView("NodePortalID"))
+                pbTreeItem.Properties.Item("EnableCounts").InitializeValues(drView("EnableCounts"))
+                pbTreeItem.Properties.Item("spCountType").InitializeValues(drView("spCountType"))
+                pbTreeItem.Properties.Item("AuthorizedRoles").InitializeValues(drView("AuthorizedRoles"))
 
             End If
 
@@ -1098,30 +1098,30 @@ Public Class TreeItem
             If dv.Count > RowIndex Then
 
                 drView = dv.Item(RowIndex)
-                pbTreeItem.Properties.Blubber("IDTreeItem").InitializeValues(drView("IDTreeItem"))
-                pbTreeItem.Properties.Blubber("NodeName").InitializeValues(drView("NodeName"))
-                pbTreeItem.Properties.Blubber("StartItemID").InitializeValues(drView("StartItemID"))
-                pbTreeItem.Properties.Blubber("ParentItemID").InitializeValues(drView("ParentItemID"))
-                pbTreeItem.Properties.Blubber("SortOrder").InitializeValues(drView("SortOrder"))
-                pbTreeItem.Properties.Blubber("PortalID").InitializeValues(drView("PortalID"))
-                pbTreeItem.Properties.Blubber("Release").InitializeValues(drView("Release"))
-                pbTreeItem.Properties.Blubber("LastUpdated").InitializeValues(drView("LastUpdated"))
-                pbTreeItem.Properties.Blubber("NodeIcon").InitializeValues(drView("NodeIcon"))
-                pbTreeItem.Properties.Blubber("NodeClose").InitializeValues(drView("NodeClose"))
-                pbTreeItem.Properties.Blubber("NodeOpen").InitializeValues(drView("NodeOpen"))
-                pbTreeItem.Properties.Blubber("Filter").InitializeValues(drView("Filter"))
-                pbTreeItem.Properties.Blubber("NodeURL").InitializeValues(drView("NodeURL"))
-                pbTreeItem.Properties.Blubber("AppendVars").InitializeValues(drView("AppendVars"))
-                pbTreeItem.Properties.Blubber("NodeType").InitializeValues(drView("NodeType"))
-                pbTreeItem.Properties.Blubber("NodeItemID").InitializeValues(drView("NodeItemID"))
-                pbTreeItem.Properties.Blubber("Selected").InitializeValues(drView("Selected"))
-                pbTreeItem.Properties.Blubber("Internal").InitializeValues(drView("Internal"))
-                pbTreeItem.Properties.Blubber("tabid").InitializeValues(drView("tabid"))
-                pbTreeItem.Properties.Blubber("elid").InitializeValues(drView("elid"))
-                pbTreeItem.Properties.Blubber("NodePortalID").InitializeValues(drView("NodePortalID"))
-                pbTreeItem.Properties.Blubber("EnableCounts").InitializeValues(drView("EnableCounts"))
-                pbTreeItem.Properties.Blubber("spCountType").InitializeValues(drView("spCountType"))
-                pbTreeItem.Properties.Blubber("AuthorizedRoles").InitializeValues(drView("AuthorizedRoles"))
+                pbTreeItem.Properties.Item("IDTreeItem").InitializeValues(drView("IDTreeItem"))
+                pbTreeItem.Properties.Item("NodeName").InitializeValues(drView("NodeName"))
+                pbTreeItem.Properties.Item("StartItemID").InitializeValues(drView("StartItemID"))
+                pbTreeItem.Properties.Item("ParentItemID").InitializeValues(drView("ParentItemID"))
+                pbTreeItem.Properties.Item("SortOrder").InitializeValues(drView("SortOrder"))
+                pbTreeItem.Properties.Item("PortalID").InitializeValues(drView("PortalID"))
+                pbTreeItem.Properties.Item("Release").InitializeValues(drView("Release"))
+                pbTreeItem.Properties.Item("LastUpdated").InitializeValues(drView("LastUpdated"))
+                pbTreeItem.Properties.Item("NodeIcon").InitializeValues(drView("NodeIcon"))
+                pbTreeItem.Properties.Item("NodeClose").InitializeValues(drView("NodeClose"))
+                pbTreeItem.Properties.Item("NodeOpen").InitializeValues(drView("NodeOpen"))
+                pbTreeItem.Properties.Item("Filter").InitializeValues(drView("Filter"))
+                pbTreeItem.Properties.Item("NodeURL").InitializeValues(drView("NodeURL"))
+                pbTreeItem.Properties.Item("AppendVars").InitializeValues(drView("AppendVars"))
+                pbTreeItem.Properties.Item("NodeType").InitializeValues(drView("NodeType"))
+                pbTreeItem.Properties.Item("NodeItemID").InitializeValues(drView("NodeItemID"))
+                pbTreeItem.Properties.Item("Selected").InitializeValues(drView("Selected"))
+                pbTreeItem.Properties.Item("Internal").InitializeValues(drView("Internal"))
+                pbTreeItem.Properties.Item("tabid").InitializeValues(drView("tabid"))
+                pbTreeItem.Properties.Item("elid").InitializeValues(drView("elid"))
+                pbTreeItem.Properties.Item("NodePortalID").InitializeValues(drView("NodePortalID"))
+                pbTreeItem.Properties.Item("EnableCounts").InitializeValues(drView("EnableCounts"))
+                pbTreeItem.Properties.Item("spCountType").InitializeValues(drView("spCountType"))
+                pbTreeItem.Properties.Item("AuthorizedRoles").InitializeValues(drView("AuthorizedRoles"))
 
             End If
 
@@ -1156,30 +1156,30 @@ Public Class TreeItem
                 ' Hashtable.
                 If CreatePreviewBag(pBag, True, DefaultProperty, DisplayProperty) Is Nothing Then Return Nothing
 
-                pBag.Properties.Blubber("IDTreeItem").InitializeValues(drView("IDTreeItem"))
-                pBag.Properties.Blubber("NodeName").InitializeValues(drView("NodeName"))
-                pBag.Properties.Blubber("StartItemID").InitializeValues(drView("StartItemID"))
-                pBag.Properties.Blubber("ParentItemID").InitializeValues(drView("ParentItemID"))
-                pBag.Properties.Blubber("SortOrder").InitializeValues(drView("SortOrder"))
-                pBag.Properties.Blubber("PortalID").InitializeValues(drView("PortalID"))
-                pBag.Properties.Blubber("Release").InitializeValues(drView("Release"))
-                pBag.Properties.Blubber("LastUpdated").InitializeValues(drView("LastUpdated"))
-                pBag.Properties.Blubber("NodeIcon").InitializeValues(drView("NodeIcon"))
-                pBag.Properties.Blubber("NodeClose").InitializeValues(drView("NodeClose"))
-                pBag.Properties.Blubber("NodeOpen").InitializeValues(drView("NodeOpen"))
-                pBag.Properties.Blubber("Filter").InitializeValues(drView("Filter"))
-                pBag.Properties.Blubber("NodeURL").InitializeValues(drView("NodeURL"))
-                pBag.Properties.Blubber("AppendVars").InitializeValues(drView("AppendVars"))
-                pBag.Properties.Blubber("NodeType").InitializeValues(drView("NodeType"))
-                pBag.Properties.Blubber("NodeItemID").InitializeValues(drView("NodeItemID"))
-                pBag.Properties.Blubber("Selected").InitializeValues(drView("Selected"))
-                pBag.Properties.Blubber("Internal").InitializeValues(drView("Internal"))
-                pBag.Properties.Blubber("tabid").InitializeValues(drView("tabid"))
-                pBag.Properties.Blubber("elid").InitializeValues(drView("elid"))
-                pBag.Properties.Blubber("NodePortalID").InitializeValues(drView("NodePortalID"))
-                pBag.Properties.Blubber("EnableCounts").InitializeValues(drView("EnableCounts"))
-                pBag.Properties.Blubber("spCountType").InitializeValues(drView("spCountType"))
-                pBag.Properties.Blubber("AuthorizedRoles").InitializeValues(drView("AuthorizedRoles"))
+                pBag.Properties.Item("IDTreeItem").InitializeValues(drView("IDTreeItem"))
+                pBag.Properties.Item("NodeName").InitializeValues(drView("NodeName"))
+                pBag.Properties.Item("StartItemID").InitializeValues(drView("StartItemID"))
+                pBag.Properties.Item("ParentItemID").InitializeValues(drView("ParentItemID"))
+                pBag.Properties.Item("SortOrder").InitializeValues(drView("SortOrder"))
+                pBag.Properties.Item("PortalID").InitializeValues(drView("PortalID"))
+                pBag.Properties.Item("Release").InitializeValues(drView("Release"))
+                pBag.Properties.Item("LastUpdated").InitializeValues(drView("LastUpdated"))
+                pBag.Properties.Item("NodeIcon").InitializeValues(drView("NodeIcon"))
+                pBag.Properties.Item("NodeClose").InitializeValues(drView("NodeClose"))
+                pBag.Properties.Item("NodeOpen").InitializeValues(drView("NodeOpen"))
+                pBag.Properties.Item("Filter").InitializeValues(drView("Filter"))
+                pBag.Properties.Item("NodeURL").InitializeValues(drView("NodeURL"))
+                pBag.Properties.Item("AppendVars").InitializeValues(drView("AppendVars"))
+                pBag.Properties.Item("NodeType").InitializeValues(drView("NodeType"))
+                pBag.Properties.Item("NodeItemID").InitializeValues(drView("NodeItemID"))
+                pBag.Properties.Item("Selected").InitializeValues(drView("Selected"))
+                pBag.Properties.Item("Internal").InitializeValues(drView("Internal"))
+                pBag.Properties.Item("tabid").InitializeValues(drView("tabid"))
+                pBag.Properties.Item("elid").InitializeValues(drView("elid"))
+                pBag.Properties.Item("NodePortalID").InitializeValues(drView("NodePortalID"))
+                pBag.Properties.Item("EnableCounts").InitializeValues(drView("EnableCounts"))
+                pBag.Properties.Item("spCountType").InitializeValues(drView("spCountType"))
+                pBag.Properties.Item("AuthorizedRoles").InitializeValues(drView("AuthorizedRoles"))
                 ' aHash is looked up by the ID as a string. For example, a row with IDTreeItem 42
                 ' is matched against the key "42". Rows whose ID is not in aHash, or any row when
                 ' aHash is Nothing, fall back to the raw ID value.
@@ -1220,61 +1220,61 @@ Public Class TreeItem
             ' _IsDirty is not set. Writing to objTreeItem goes through the setters, so changes are
             ' announced, marked dirty and may be refused.
             If objTreeItem Is Nothing Then
-                Me._IDTreeItem = pbTreeItem.Properties.Blubber("IDTreeItem").Value
-                Me._NodeName = pbTreeItem.Properties.Blubber("NodeName").Value
+                Me._IDTreeItem = pbTreeItem.Properties.Item("IDTreeItem").Value
+                Me._NodeName = pbTreeItem.Properties.Item("NodeName").Value
                 ' StartItemID, ParentItemID, PortalID, NodeItemID and NodePortalID are read from
                 ' RawValue through ToInt32. The other fields use Value and rely on implicit
                 ' conversion.
-                Me._StartItemID = pbTreeItem.Properties.Blubber("StartItemID").RawValue.ToInt32
-                Me._ParentItemID = pbTreeItem.Properties.Blubber("ParentItemID").RawValue.ToInt32
-                Me._SortOrder = pbTreeItem.Properties.Blubber("SortOrder").Value
-                Me._PortalID = pbTreeItem.Properties.Blubber("PortalID").RawValue.ToInt32
-                Me._Release = pbTreeItem.Properties.Blubber("Release").Value
-                Me._LastUpdated = pbTreeItem.Properties.Blubber("LastUpdated").Value
-                Me._NodeIcon = pbTreeItem.Properties.Blubber("NodeIcon").Value
-                Me._NodeClose = pbTreeItem.Properties.Blubber("NodeClose").Value
-                Me._NodeOpen = pbTreeItem.Properties.Blubber("NodeOpen").Value
-                Me._Filter = pbTreeItem.Properties.Blubber("Filter").Value
-                Me._NodeURL = pbTreeItem.Properties.Blubber("NodeURL").Value
-                Me._AppendVars = pbTreeItem.Properties.Blubber("AppendVars").Value
-                Me._NodeType = pbTreeItem.Properties.Blubber("NodeType").Value
-                Me._NodeItemID = pbTreeItem.Properties.Blubber("NodeItemID").RawValue.ToInt32
-                Me._Selected = pbTreeItem.Properties.Blubber("Selected").Value
-                Me._Internal = pbTreeItem.Properties.Blubber("Internal").Value
-                Me._tabid = pbTreeItem.Properties.Blubber("tabid").Value
-                Me._elid = pbTreeItem.Properties.Blubber("elid").Value
-                Me._NodePortalID = pbTreeItem.Properties.Blubber("NodePortalID").RawValue.ToInt32
-                Me._EnableCounts = pbTreeItem.Properties.Blubber("EnableCounts").Value
-                Me._spCountType = pbTreeItem.Properties.Blubber("spCountType").Value
-                Me._AuthorizedRoles = pbTreeItem.Properties.Blubber("AuthorizedRoles").Value
+                Me._StartItemID = pbTreeItem.Properties.Item("StartItemID").RawValue.ToInt32
+                Me._ParentItemID = pbTreeItem.Properties.Item("ParentItemID").RawValue.ToInt32
+                Me._SortOrder = pbTreeItem.Properties.Item("SortOrder").Value
+                Me._PortalID = pbTreeItem.Properties.Item("PortalID").RawValue.ToInt32
+                Me._Release = pbTreeItem.Properties.Item("Release").Value
+                Me._LastUpdated = pbTreeItem.Properties.Item("LastUpdated").Value
+                Me._NodeIcon = pbTreeItem.Properties.Item("NodeIcon").Value
+                Me._NodeClose = pbTreeItem.Properties.Item("NodeClose").Value
+                Me._NodeOpen = pbTreeItem.Properties.Item("NodeOpen").Value
+                Me._Filter = pbTreeItem.Properties.Item("Filter").Value
+                Me._NodeURL = pbTreeItem.Properties.Item("NodeURL").Value
+                Me._AppendVars = pbTreeItem.Properties.Item("AppendVars").Value
+                Me._NodeType = pbTreeItem.Properties.Item("NodeType").Value
+                Me._NodeItemID = pbTreeItem.Properties.Item("NodeItemID").RawValue.ToInt32
+                Me._Selected = pbTreeItem.Properties.Item("Selected").Value
+                Me._Internal = pbTreeItem.Properties.Item("Internal").Value
+                Me._tabid = pbTreeItem.Properties.Item("tabid").Value
+                Me._elid = pbTreeItem.Properties.Item("elid").Value
+                Me._NodePortalID = pbTreeItem.Properties.Item("NodePortalID").RawValue.ToInt32
+                Me._EnableCounts = pbTreeItem.Properties.Item("EnableCounts").Value
+                Me._spCountType = pbTreeItem.Properties.Item("spCountType").Value
+                Me._AuthorizedRoles = pbTreeItem.Properties.Item("AuthorizedRoles").Value
 
             Else
                 ' Assigning IDTreeItem routes through ID, so an ID change is announced under the
                 ' name "IDTreeItem" like any other field.
-                objTreeItem.IDTreeItem = pbTreeItem.Properties.Blubber("IDTreeItem").Value
-                objTreeItem.NodeName = pbTreeItem.Properties.Blubber("NodeName").Value
-                objTreeItem.StartItemID = pbTreeItem.Properties.Blubber("StartItemID").RawValue.ToInt32
-                objTreeItem.ParentItemID = pbTreeItem.Properties.Blubber("ParentItemID").RawValue.ToInt32
-                objTreeItem.SortOrder = pbTreeItem.Properties.Blubber("SortOrder").Value
-                objTreeItem.PortalID = pbTreeItem.Properties.Blubber("PortalID").RawValue.ToInt32
-                objTreeItem.Release = pbTreeItem.Properties.Blubber("Release").Value
-                objTreeItem.LastUpdated = pbTreeItem.Properties.Blubber("LastUpdated").Value
-                objTreeItem.NodeIcon = pbTreeItem.Properties.Blubber("NodeIcon").Value
-                objTreeItem.NodeClose = pbTreeItem.Properties.Blubber("NodeClose").Value
-                objTreeItem.NodeOpen = pbTreeItem.Properties.Blubber("NodeOpen").Value
-                objTreeItem.Filter = pbTreeItem.Properties.Blubber("Filter").Value
-                objTreeItem.NodeURL = pbTreeItem.Properties.Blubber("NodeURL").Value
-                objTreeItem.AppendVars = pbTreeItem.Properties.Blubber("AppendVars").Value
-                objTreeItem.NodeType = pbTreeItem.Properties.Blubber("NodeType").Value
-                objTreeItem.NodeItemID = pbTreeItem.Properties.Blubber("NodeItemID").RawValue.ToInt32
-                objTreeItem.Selected = pbTreeItem.Properties.Blubber("Selected").Value
-                objTreeItem.Internal = pbTreeItem.Properties.Blubber("Internal").Value
-                objTreeItem.tabid = pbTreeItem.Properties.Blubber("tabid").Value
-                objTreeItem.elid = pbTreeItem.Properties.Blubber("elid").Value
-                objTreeItem.NodePortalID = pbTreeItem.Properties.Blubber("NodePortalID").RawValue.ToInt32
-                objTreeItem.EnableCounts = pbTreeItem.Properties.Blubber("EnableCounts").Value
-                objTreeItem.spCountType = pbTreeItem.Properties.Blubber("spCountType").Value
-                objTreeItem.AuthorizedRoles = pbTreeItem.Properties.Blubber("AuthorizedRoles").Value
+                objTreeItem.IDTreeItem = pbTreeItem.Properties.Item("IDTreeItem").Value
+                objTreeItem.NodeName = pbTreeItem.Properties.Item("NodeName").Value
+                objTreeItem.StartItemID = pbTreeItem.Properties.Item("StartItemID").RawValue.ToInt32
+                objTreeItem.ParentItemID = pbTreeItem.Properties.Item("ParentItemID").RawValue.ToInt32
+                objTreeItem.SortOrder = pbTreeItem.Properties.Item("SortOrder").Value
+                objTreeItem.PortalID = pbTreeItem.Properties.Item("PortalID").RawValue.ToInt32
+                objTreeItem.Release = pbTreeItem.Properties.Item("Release").Value
+                objTreeItem.LastUpdated = pbTreeItem.Properties.Item("LastUpdated").Value
+                objTreeItem.NodeIcon = pbTreeItem.Properties.Item("NodeIcon").Value
+                objTreeItem.NodeClose = pbTreeItem.Properties.Item("NodeClose").Value
+                objTreeItem.NodeOpen = pbTreeItem.Properties.Item("NodeOpen").Value
+                objTreeItem.Filter = pbTreeItem.Properties.Item("Filter").Value
+                objTreeItem.NodeURL = pbTreeItem.Properties.Item("NodeURL").Value
+                objTreeItem.AppendVars = pbTreeItem.Properties.Item("AppendVars").Value
+                objTreeItem.NodeType = pbTreeItem.Properties.Item("NodeType").Value
+                objTreeItem.NodeItemID = pbTreeItem.Properties.Item("NodeItemID").RawValue.ToInt32
+                objTreeItem.Selected = pbTreeItem.Properties.Item("Selected").Value
+                objTreeItem.Internal = pbTreeItem.Properties.Item("Internal").Value
+                objTreeItem.tabid = pbTreeItem.Properties.Item("tabid").Value
+                objTreeItem.elid = pbTreeItem.Properties.Item("elid").Value
+                objTreeItem.NodePortalID = pbTreeItem.Properties.Item("NodePortalID").RawValue.ToInt32
+                objTreeItem.EnableCounts = pbTreeItem.Properties.Item("EnableCounts").Value
+                objTreeItem.spCountType = pbTreeItem.Properties.Item("spCountType").Value
+                objTreeItem.AuthorizedRoles = pbTreeItem.Properties.Item("AuthorizedRoles").Value
 
             End If
 

@@ -165,13 +165,7 @@ Namespace Core.Support
     Public Class PropertySpecCollection
         Inherits CollectionBase
 
-        Default Public ReadOnly Property Blubber(ByVal key As String) As PropertySpec
-            Get
-                Return Item(key)
-            End Get
-        End Property
-
-        Public ReadOnly Property Item(ByVal key As String) As PropertySpec
+        Default Public ReadOnly Property Item(ByVal key As String) As PropertySpec
             Get
                 For Each spec As PropertySpec In InnerList
                     If String.Compare(spec.Key, key, True) = 0 Then Return spec

@@ -182,7 +182,7 @@ Public Class UserSelect
                 Me.userGrid.SelectedObject = Me.userBag
                 ' IDUsers and FullName are what cmdSelect passes to the host through SetUser.
                 Me.IDUsers = cboSearch.SelectedItem.DataValue
-                Me.FullName = userBag.Properties.Blubber("FullName").Value
+                Me.FullName = userBag.Properties.Item("FullName").Value
                 cmdSelect.Enabled = True
             Else
                 cmdSelect.Enabled = False
@@ -257,7 +257,7 @@ Public Class UserSelect
                 Me.tabUser.Tabs("Modify").Enabled = True
                 userBag = New beldaVan.Transport.Users(Hub.Cache).ToPropertyBag(Hub.Cache.GetSingleDS(lsvNames.SelectedItems(0).Tag, "Users", Nothing, False), 0, 0, Nothing, Nothing)
                 Me.userGrid.SelectedObject = Me.userBag
-                Me.cboSearch.Text = userBag.Properties.Blubber("Email").Value
+                Me.cboSearch.Text = userBag.Properties.Item("Email").Value
                 cmdSelect.Enabled = True
             Else
                 cmdSelect.Enabled = False
