@@ -272,7 +272,7 @@ Public Class NewRole
 			Else
 				txtName.BackColor = SystemColors.Window
 			End If
-			If ScanHubs(aRoleList.Parent.Parent.Parent, CType(cboPortal.SelectedItem, Factory.Portal.PortalMaster).ID) Then
+			If ScanHubs(If(_IsSystem, aConfigRoleList.Parent.Parent.Parent.Parent, aRoleList.Parent.Parent.Parent), If(_IsSystem, -1, CType(cboPortal.SelectedItem, Factory.Portal.PortalMaster).ID)) Then
 				txtCode.ForeColor = SystemColors.WindowText
 			Else
 				txtCode.ForeColor = Color.Red
