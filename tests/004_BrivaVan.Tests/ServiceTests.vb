@@ -44,15 +44,18 @@ Public Class ServiceTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub AConnectorCallCarriesAUsernameToken()
+    ''' <summary>Also with an empty password: a user the site cannot look up has no password for a token to match.</summary>
+    <Theory>
+    <InlineData("secret")>
+    <InlineData("")>
+    Public Sub AConnectorCallCarriesAUsernameToken(ByVal password As String)
         Dim settings As New beldaVan.Connector.AppSettings()
         settings.TypeOfConnection = "WS"
         settings.WSLocation = _site.Url
         settings.WSServer = "localhost"
         settings.WSPort = 8080
         settings.EmailAddress = "admin@localhost"
-        settings.Password = "secret"
+        settings.Password = password
         Dim connector As New beldaVan.Connector.BaseClass()
         connector.Settings = settings
         Dim ex As ApplicationException = Assert.Throws(Of ApplicationException)(Function() connector.TestWebServiceConnection(_site.Url))

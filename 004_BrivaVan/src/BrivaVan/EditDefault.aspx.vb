@@ -395,11 +395,12 @@ general:
                 End If
 
             Catch exc As Exception
-                ' Catch any errors - just return empty password as auth key.
+                ' Catch any errors - no password is found, so the token is refused.
                 ExceptionManager.Publish(exc)
             End Try
 
-            ' Return key as strPassword.
+            ' Return key as strPassword; Nothing when none was found, which refuses the token.
+            If strPassword = "" Then Return Nothing
             Return strPassword
 
         End Function
