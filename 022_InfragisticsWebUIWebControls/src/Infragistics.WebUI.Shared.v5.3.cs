@@ -745,14 +745,14 @@ namespace Infragistics.WebUI.WebControls {
                 string fileName = path[path.Length - 1];
                 string pathStr = StyleSheetFileName.Replace(fileName, "");
 
-                string ssLink = string.Format("<link href='{0}' type='text/css' rel='stylesheet' />" ,Infragistics.WebUI.Shared.Util.ClientScript.ResolveCSSDirectory(pathStr,this)  + fileName) ;
+                string ssLink = string.Format("<link href='{0}' type='text/css' rel='stylesheet' />" ,HttpUtility.HtmlAttributeEncode(Infragistics.WebUI.Shared.Util.ClientScript.ResolveCSSDirectory(pathStr,this)  + fileName)) ;
                 if (styleRepoRef != null)
                     this.styleRepoRef.AddInclusion(ssLink);
                 else
                     base.Page.RegisterClientScriptBlock(this.GetType().Name, ssLink);
             }
             
-            Infragistics.WebUI.Shared.Util.ClientScript.RegisterCommonScriptResource(base.Page, JavaScriptFileNameCommon);
+            Infragistics.WebUI.Shared.Util.ClientScript.RegisterCommonScriptResource(base.Page, HttpUtility.HtmlAttributeEncode(JavaScriptFileNameCommon));
 
             // the resource name needs to be unique
             string fileNameOnly = defaultJavaScriptFileName.Split('/')[defaultJavaScriptFileName.Split('/').Length-1];
@@ -762,7 +762,7 @@ namespace Infragistics.WebUI.WebControls {
 
 
             Infragistics.WebUI.Shared.Util.ClientScript.ResolveAndRegisterClientScriptInclude(defaultJavaScriptFileName, string.Empty, 
-                this.JavaScriptFileName, fileNameOnly, this, cslKeyUnique);
+                HttpUtility.HtmlAttributeEncode(this.JavaScriptFileName), fileNameOnly, this, cslKeyUnique);
 
 			EnsureRenderer();
             this.EnsureChildControls();
