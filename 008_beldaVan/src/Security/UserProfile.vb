@@ -120,7 +120,7 @@ Namespace Security
 		''' <remarks>This is used to check for admin and programmer access</remarks>
 		Public Shared Function IsInRole(ByVal role As String) As Boolean
 			Try
-				If Not role Is Nothing AndAlso role <> "" AndAlso (role.ToLower.IndexOf("all") > -1 Or HttpContext.Current.User.IsInRole(role)) Then
+				If Not role Is Nothing AndAlso role <> "" AndAlso (role.ToLower = "all" Or HttpContext.Current.User.IsInRole(role)) Then
 					Return True
 				End If
 			Catch objException As Exception
