@@ -582,6 +582,12 @@ Partial Public Class UsersDB
         Try
             userSignature = Regex.Replace(userSignature, GetCaseInsensitiveSearch("<script"), "&lt;script")
             userSignature = Regex.Replace(userSignature, GetCaseInsensitiveSearch("</script>"), "&lt;/script&gt;")
+            ' Event-handler attributes (onclick=) and javascript:/vbscript: addresses are renamed (x-onclick=, x-javascript:),
+            ' which browsers ignore. Before that, character references to letters, colons, tabs or line breaks are escaped
+            ' and tabs and lone line breaks become spaces, so that such an address can't be spelled past the renaming.
+            userSignature = Regex.Replace(userSignature, "&(?=#0*(?:9|1[03]|58|6[5-9]|[7-9]\d|1[01]\d|12[0-2])(?!\d)|#x0*(?:[9ad]|3a|4[1-9a-f]|5[0-9a]|6[1-9a-f]|7[0-9a])(?![0-9a-f])|colon;|tab;|newline;)", "&amp;", RegexOptions.IgnoreCase)
+            userSignature = Regex.Replace(userSignature, "\t|\r(?!\n)|(?<!\r)\n", " ")
+            userSignature = Regex.Replace(userSignature, "\b(?<!x-)(?=on\w+\s*=|(?:java|vb)script\s*:)", "x-", RegexOptions.IgnoreCase)
 
             Dim sqlConn As New SqlConnection(ConnectionString)
             Dim sqlCmd As New SqlCommand("nortatra_UpdateUserSignature", sqlConn)
