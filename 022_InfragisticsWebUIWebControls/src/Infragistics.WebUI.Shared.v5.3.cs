@@ -752,7 +752,7 @@ namespace Infragistics.WebUI.WebControls {
                     base.Page.RegisterClientScriptBlock(this.GetType().Name, ssLink);
             }
             
-            Infragistics.WebUI.Shared.Util.ClientScript.RegisterCommonScriptResource(base.Page, HttpUtility.HtmlAttributeEncode(JavaScriptFileNameCommon));
+            Infragistics.WebUI.Shared.Util.ClientScript.RegisterCommonScriptResource(base.Page, JavaScriptFileNameCommon);
 
             // the resource name needs to be unique
             string fileNameOnly = defaultJavaScriptFileName.Split('/')[defaultJavaScriptFileName.Split('/').Length-1];
@@ -762,7 +762,7 @@ namespace Infragistics.WebUI.WebControls {
 
 
             Infragistics.WebUI.Shared.Util.ClientScript.ResolveAndRegisterClientScriptInclude(defaultJavaScriptFileName, string.Empty, 
-                HttpUtility.HtmlAttributeEncode(this.JavaScriptFileName), fileNameOnly, this, cslKeyUnique);
+                this.JavaScriptFileName, fileNameOnly, this, cslKeyUnique);
 
 			EnsureRenderer();
             this.EnsureChildControls();

@@ -33,7 +33,7 @@ Namespace Infragistics.WebUI.Shared.Util
         ''' <summary>Includes the suite's shared script in the page once.</summary>
         Public Shared Sub RegisterCommonScriptResource(ByVal page As Page, ByVal scriptFile As String)
             If page Is Nothing OrElse String.IsNullOrEmpty(scriptFile) Then Return
-            page.ClientScript.RegisterClientScriptInclude(GetType(ClientScript), "igCommon", ResolveUrl(scriptFile, page))
+            page.ClientScript.RegisterClientScriptInclude(GetType(ClientScript), "igCommon", HttpUtility.HtmlAttributeEncode(ResolveUrl(scriptFile, page)))
         End Sub
 
         ''' <summary>
@@ -45,7 +45,7 @@ Namespace Infragistics.WebUI.Shared.Util
             Dim file As String = If(String.IsNullOrEmpty(scriptFile), defaultScript, scriptFile)
             If String.IsNullOrEmpty(file) Then Return
             If file.EndsWith("/") Then file &= defaultFileName
-            control.Page.ClientScript.RegisterClientScriptInclude(GetType(ClientScript), key, ResolveUrl(file, control))
+            control.Page.ClientScript.RegisterClientScriptInclude(GetType(ClientScript), key, HttpUtility.HtmlAttributeEncode(ResolveUrl(file, control)))
         End Sub
     End Class
 
