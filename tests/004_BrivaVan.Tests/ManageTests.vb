@@ -13,9 +13,11 @@ Partial Public Class SiteHost
 End Class
 
 Partial Public Class RequestTests
-    ''' <summary>A save of the HTML item that fails tells the user so, as the screen stays open.</summary>
+    ''' <summary>A save of the HTML item that fails tells the user so, as an error, as the screen stays open.</summary>
     <Fact>
     Public Sub AFailedSaveOfAnHtmlItemIsShown()
-        Assert.Contains("The html text could not be saved.", _site.Host.SaveHtml())
+        Dim html As String = _site.Host.SaveHtml()
+        Assert.Contains("The html text could not be saved.", html)
+        Assert.Contains("CLASS=""errorMessage""", html)
     End Sub
 End Class

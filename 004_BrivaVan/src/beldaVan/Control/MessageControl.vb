@@ -164,7 +164,7 @@ Namespace beldaVan.Control
                 nameLink.Text = _TextMessage
                 nameLink.ToolTip = _TextMessage
                 Select Case _MessageType
-                    Case TypMessages.Warning
+                    Case TypMessages.Error
                         Me.Attributes.Add("CLASS", _ErrorClass)
                         imgLink.ToolTip = "Error"
                         If _AutoIcon Then imgLink.ImageUrl = _ImageURL & "icons/error.gif"
@@ -176,7 +176,7 @@ Namespace beldaVan.Control
                         Me.Attributes.Add("CLASS", _SuccessClass)
                         imgLink.ToolTip = "Success"
                         If _AutoIcon Then imgLink.ImageUrl = _ImageURL & "icons/success.gif"
-                    Case TypMessages.Error
+                    Case TypMessages.Warning
                         Me.Attributes.Add("CLASS", _WarningClass)
                         imgLink.ToolTip = "Warning"
                         If _AutoIcon Then imgLink.ImageUrl = _ImageURL & "icons/warn.gif"
