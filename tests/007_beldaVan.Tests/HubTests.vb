@@ -47,4 +47,11 @@ Partial Public Class HubTests
         Assert.Equal(-1, settings.IDPortal)
         Assert.Equal(-1, settings.IDUsers)
     End Sub
+
+    <Fact>
+    Public Sub UpdatesAPageHistoryWithItsRelease()
+        Dim stats As New Stats(NewSettings(Known.Password))
+
+        Assert.True(stats.UpdatePageHistory(5, 0, Known.IDUsers, Known.PortalID, 0, "", "/", "127.0.0.1", Date.Now, 0, 1))
+    End Sub
 End Class

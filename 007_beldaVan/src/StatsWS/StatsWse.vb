@@ -302,14 +302,14 @@ Public Class StatsWse
     End Function
 
     <SoapDocumentMethodAttribute("http://tempuri.org/services/stats/UpdatePageHistory", RequestNamespace:="http://tempuri.org/services/stats", ResponseNamespace:="http://tempuri.org/services/stats", Use:=SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-    Public Function UpdatePageHistory(ByVal IDPageHistory As Integer, ByVal CustomersID As Integer, ByVal UsersID As Integer, ByVal PortalID As Integer, ByVal ElementsID As Integer, ByVal PreLocation As String, ByVal Location As String, ByVal IPAddress As String, ByVal DateStamp As Date, ByVal ReturnTo As Integer) As Boolean
-        ' Same fields as AddPageHistory with the record id in front and without IncludeCount.
-        Dim results() As Object = Me.Invoke("UpdatePageHistory", New Object() {IDPageHistory, CustomersID, UsersID, PortalID, ElementsID, PreLocation, Location, IPAddress, DateStamp, ReturnTo})
+    Public Function UpdatePageHistory(ByVal IDPageHistory As Integer, ByVal CustomersID As Integer, ByVal UsersID As Integer, ByVal PortalID As Integer, ByVal ElementsID As Integer, ByVal PreLocation As String, ByVal Location As String, ByVal IPAddress As String, ByVal DateStamp As Date, ByVal ReturnTo As Integer, ByVal Release As Integer) As Boolean
+        ' Same fields as AddPageHistory with the record id in front, Release at the end and without IncludeCount.
+        Dim results() As Object = Me.Invoke("UpdatePageHistory", New Object() {IDPageHistory, CustomersID, UsersID, PortalID, ElementsID, PreLocation, Location, IPAddress, DateStamp, ReturnTo, Release})
         Return CType(results(0), Boolean)
     End Function
 
-    Public Function BeginUpdatePageHistory(ByVal IDPageHistory As Integer, ByVal CustomersID As Integer, ByVal UsersID As Integer, ByVal PortalID As Integer, ByVal ElementsID As Integer, ByVal PreLocation As String, ByVal Location As String, ByVal IPAddress As String, ByVal DateStamp As Date, ByVal ReturnTo As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
-        Return Me.BeginInvoke("UpdatePageHistory", New Object() {IDPageHistory, CustomersID, UsersID, PortalID, ElementsID, PreLocation, Location, IPAddress, DateStamp, ReturnTo}, callback, asyncState)
+    Public Function BeginUpdatePageHistory(ByVal IDPageHistory As Integer, ByVal CustomersID As Integer, ByVal UsersID As Integer, ByVal PortalID As Integer, ByVal ElementsID As Integer, ByVal PreLocation As String, ByVal Location As String, ByVal IPAddress As String, ByVal DateStamp As Date, ByVal ReturnTo As Integer, ByVal Release As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+        Return Me.BeginInvoke("UpdatePageHistory", New Object() {IDPageHistory, CustomersID, UsersID, PortalID, ElementsID, PreLocation, Location, IPAddress, DateStamp, ReturnTo, Release}, callback, asyncState)
     End Function
 
     Public Function EndUpdatePageHistory(ByVal asyncResult As System.IAsyncResult) As Boolean

@@ -1,4 +1,4 @@
-' Test double of the site's config and users web services (part 004), for the connector's tests: the same SOAP
+' Test double of the site's config, users and stats web services (part 004), for the connector's tests: the same SOAP
 ' namespaces and methods, on part 008's service base (Ping, and the check of the WSE token and signature).
 Imports System.Web.Services
 Imports System.Xml
@@ -79,5 +79,15 @@ Public Class UsersService
             Return ds
         End If
         Return Nothing
+    End Function
+End Class
+
+<WebService(Namespace:="http://tempuri.org/services/stats")> _
+Public Class StatsService
+    Inherits beldaVan.Services.BaseClass
+
+    ''' <summary>True when the update arrives with Release 1, the one release the double takes.</summary>
+    <WebMethod()> Public Function UpdatePageHistory(ByVal IDPageHistory As Integer, ByVal CustomersID As Integer, ByVal UsersID As Integer, ByVal PortalID As Integer, ByVal ElementsID As Integer, ByVal PreLocation As String, ByVal Location As String, ByVal IPAddress As String, ByVal DateStamp As Date, ByVal ReturnTo As Integer, ByVal Release As Integer) As Boolean
+        Return Authenticater() AndAlso Release = 1
     End Function
 End Class

@@ -180,7 +180,8 @@ Namespace beldaVan.Connector
 								Location, _
 								IPAddress, _
 								DateStamp, _
-								ReturnTo)
+								ReturnTo, _
+								Release)
 					Case "LAN"
 						Dim DB As New Data.StatsDB(Settings.LANLocation)
 						DB.ThrowErrors = True
