@@ -71,13 +71,15 @@ Public Class AsyncResultMessageSource
         ' information to the specific object instance.
         Dim source As AsyncResultMessageSource
         Dim mo As Object
-        For Each mo In AsyncList
-            source = DirectCast(mo, AsyncResultMessageSource)
-            If source.MyAsyncResult Is ar Then
-                source.AsyncCallbackFunction(ar)
-                Exit Sub
-            End If
-        Next
+        SyncLock AsyncList.SyncRoot
+            For Each mo In AsyncList
+                source = DirectCast(mo, AsyncResultMessageSource)
+                If source.MyAsyncResult Is ar Then
+                    source.AsyncCallbackFunction(ar)
+                    Exit Sub
+                End If
+            Next
+        End SyncLock
     End Sub
 
     Public Overridable Sub AsyncCallbackFunction(ByVal ar As System.IAsyncResult)

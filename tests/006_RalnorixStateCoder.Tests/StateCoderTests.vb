@@ -18,6 +18,36 @@ Public Class StateCoderTests
     End Sub
 
     <Fact>
+    Public Sub AsyncCallbackReachesItsSourceWhileOtherSourcesComeAndGo()
+        Dim waiting As New List(Of AsyncResultMessageSource)
+        For i As Integer = 1 To 1000
+            waiting.Add(New AsyncResultMessageSource(Threading.Tasks.Task.FromResult(i)))
+        Next
+        Dim done As IAsyncResult = Threading.Tasks.Task.FromResult(0)
+        Dim target As New AsyncResultMessageSource(done)
+        Dim stopping As Boolean
+        Dim churn As New Threading.Thread(Sub()
+                                              Do Until Threading.Volatile.Read(stopping)
+                                                  Call New AsyncResultMessageSource(done).Dispose()
+                                              Loop
+                                          End Sub)
+        churn.Start()
+
+        Dim callback As AsyncCallback = AsyncResultMessageSource.GetAsyncCallbackFunction()
+        Dim failure As Exception = Record.Exception(Sub()
+                                                         For i As Integer = 1 To 500
+                                                             callback(done)
+                                                         Next
+                                                     End Sub)
+        Threading.Volatile.Write(stopping, True)
+        churn.Join()
+        target.Dispose()
+        waiting.ForEach(Sub(s) s.Dispose())
+
+        Assert.Null(failure)
+    End Sub
+
+    <Fact>
     Public Sub MessageMovesStateToTheStateItNames()
         Dim m As New Harness
         Dim seen As New List(Of String)
