@@ -102,16 +102,6 @@ Partial Friend Class ExecThread
               If source.MessageReady Then
                 ' This source is available - take whatever action is appropriate
                 If (source.Flags And MessageSourceFlags.OneShot) <> 0 Then
-                  ' A OneShot source is disposed here only if AutoDispose is also set. Errors
-                  ' from Dispose are ignored.
-                  If (source.Flags And MessageSourceFlags.AutoDispose) <> 0 Then
-                    Try
-                      CType(source, IDisposable).Dispose()
-                    Catch
-                      'Do nothing
-                    End Try
-                  End If
-
                   ' The firing source is removed before its message is delivered. Example: with
                   ' sources {A,B,C}, if B fires at index 1, C shifts down and the array becomes
                   ' {A,C}. Removing the last source leaves Nothing.
@@ -143,6 +133,16 @@ Partial Friend Class ExecThread
                     Catch ex2 As Exception
                     End Try
                   End Try
+
+                  ' A OneShot source is disposed once its message is retrieved, only if
+                  ' AutoDispose is also set. Errors from Dispose are ignored.
+                  If (source.Flags And MessageSourceFlags.OneShot) <> 0 AndAlso (source.Flags And MessageSourceFlags.AutoDispose) <> 0 Then
+                    Try
+                      CType(source, IDisposable).Dispose()
+                    Catch
+                      'Do nothing
+                    End Try
+                  End If
 
                   ' A machine left with no sources outside the end state could never be woken,
                   ' so it is sent InvalidMessageSource.
