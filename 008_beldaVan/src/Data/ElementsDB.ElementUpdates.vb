@@ -693,7 +693,7 @@ Namespace Data
 
         ''' <summary>
         ''' Loads one skin by ID into a Transport.Skins object. Returns Nothing when the procedure
-        ''' yields no row.
+        ''' yields no row or on error.
         ''' </summary>
         Public Function GetSingleSkinsOBJ( _
             ByVal IDSkins As Integer _
@@ -756,6 +756,7 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+                objSkins = Nothing
 
             Finally
                 If Not sqlDR Is Nothing Then sqlDR.Close()

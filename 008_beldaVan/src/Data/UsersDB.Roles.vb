@@ -161,6 +161,7 @@ Partial Public Class UsersDB
             Else
                 ExceptionManager.Publish(ex)
             End If
+            objRoles = Nothing
         End Try
         ' Nothing is returned when no row matches the ID.
         Return objRoles
