@@ -418,10 +418,10 @@ Namespace Core.Support
 			tempScript = tempScript & vbTab & vbTab & "var el = document.getElementById(box);" & vbCrLf
 			tempScript = tempScript & vbTab & vbTab & "if (!el) return;" & vbCrLf
 			tempScript = tempScript & vbTab & vbTab & "var info = el.value;" & vbCrLf
-			' The box is cleared and focused only when its value does not begin with searchText; a
-			' value starting with it is left untouched. searchText sits in a double-quoted script
+			' The box is cleared and focused only when its value begins with searchText; text the
+			' user typed is left untouched. searchText sits in a double-quoted script
 			' string and must not contain double quotes.
-			tempScript = tempScript & vbTab & vbTab & "if (info.indexOf(""" & searchText & """) != 0) {" & vbCrLf
+			tempScript = tempScript & vbTab & vbTab & "if (info.indexOf(""" & searchText & """) == 0) {" & vbCrLf
 			tempScript = tempScript & vbTab & "        el.value = '';" & vbCrLf
 			tempScript = tempScript & vbTab & "        el.focus();" & vbCrLf
 			tempScript = tempScript & vbTab & "    }" & vbCrLf
