@@ -77,7 +77,7 @@ Public Class Encryption
     End Function
 
     Public Shared Function Encrypt(ByVal pToEncrypt As String) As String
-        Return Encrypt(pToEncrypt, "abc")
+        Return Encrypt(pToEncrypt, "abc".PadRight(8))
     End Function
 
     Public Shared Function Encrypt(ByVal pToEncrypt As String, ByVal sKey As String) As String
@@ -99,7 +99,7 @@ Public Class Encryption
     End Function ' Encrypt fn
 
     Public Shared Function Decrypt(ByVal pToDecrypt As String) As String
-        Return Decrypt(pToDecrypt, "abc")
+        Return Decrypt(pToDecrypt, "abc".PadRight(8))
     End Function
 
     Public Shared Function Decrypt(ByVal pToDecrypt As String, ByVal sKey As String) As String
