@@ -22,21 +22,18 @@ Public Class Configuration
     Public Event VerboseEvent(ByVal sender As Object, ByRef e As beldaVan.Core.IEventable)
     Public Event ProgressEvent(ByVal sender As Object, ByVal aMessage As String, ByVal Record As Integer, ByVal Total As Integer)
 
-    Private Sub SendConfigVerbose(ByVal sender As Object, ByRef e As beldaVan.Core.IEventable) Handles _FileList.VerboseEvent, _SectionList.VerboseEvent, _
-        _SettingList.VerboseEvent, _PageList.VerboseEvent, _TaskList.VerboseEvent, _TableList.VerboseEvent, _SPList.VerboseEvent, _ModuleDefList.VerboseEvent
+    Private Sub SendConfigVerbose(ByVal sender As Object, ByRef e As beldaVan.Core.IEventable)
         ' The sender is passed on unchanged, so handlers see the list that raised the event, not
         ' this configuration. e is passed ByRef, so a handler that replaces it hands the new value
         ' back to the raising list.
         RaiseEvent VerboseEvent(sender, e)
     End Sub
 
-    Private Sub SendConfigError(ByVal sender As Object, ByVal e As beldaVan.Core.IEventable) Handles _FileList.FileListError, _SectionList.SectionListError, _
-        _SettingList.SettingListError, _PageList.PageListError, _TaskList.TaskListError, _TableList.TableListError, _SPList.SPListError, _ModuleDefList.ModuleDefListError
+    Private Sub SendConfigError(ByVal sender As Object, ByVal e As beldaVan.Core.IEventable)
         RaiseEvent ConfigError(sender, e)
     End Sub
 
-    Private Sub SendProgress(ByVal sender As Object, ByVal aMessage As String, ByVal Record As Integer, ByVal Total As Integer) Handles _FileList.ProgressEvent, _SectionList.ProgressEvent, _
-        _SettingList.ProgressEvent, _PageList.ProgressEvent, _TaskList.ProgressEvent, _TableList.ProgressEvent, _SPList.ProgressEvent, _ModuleDefList.ProgressEvent
+    Private Sub SendProgress(ByVal sender As Object, ByVal aMessage As String, ByVal Record As Integer, ByVal Total As Integer)
         RaiseEvent ProgressEvent(sender, aMessage, Record, Total)
     End Sub
 
