@@ -1453,6 +1453,7 @@ Namespace Configuration
                 ' configuration.
                 If Not ConfigPacks Is Nothing Then _hasPacks = ConfigPacks
                 SetPacks()
+                _hasTables = New System.Collections.Hashtable
 
                 objConfig = New ConfigDB(_ConnectionString)
                 objElement = New ElementsDB(_ConnectionString)
@@ -1502,8 +1503,8 @@ Namespace Configuration
 
         ''' <summary>
         ''' Works like CopyTable but stays within configurations flagged in _hasPacks. Reference
-        ''' fields into other tables get SkipField set and are not followed. _hasTables must already
-        ''' exist, since Pack does not create it, and tables already in it are skipped.
+        ''' fields into other tables get SkipField set and are not followed. Pack starts _hasTables
+        ''' afresh, and tables already in it are skipped.
         ''' </summary>
         Private Function PackTable(ByRef aTable As Table) As Boolean
             Dim aSQL, cSQL As String, aField As Field, syncTable As System.Collections.Hashtable
