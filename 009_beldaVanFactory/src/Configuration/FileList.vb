@@ -247,15 +247,18 @@ Public Class FileList
                 Dim oDR As SqlDataReader
                 oCDB = New Data.ConfigDB(_ConnectionString)
                 ' A match by ID updates the row. Otherwise the row is looked for by name and path
-                ' within this configuration (_ID). Only when both miss is a new row inserted and
-                ' its returned ID written back into the caller's File.
+                ' within this configuration (_ID), and that row's ID is written back into the caller's
+                ' File before it is updated. Only when both miss is a new row inserted and its
+                ' returned ID written back.
                 oDR = oCDB.GetSingleConfigFile(aFile.ID)
                 If oDR.Read Then
                     oCDB.UpdateConfigFile(aFile.ID, _ID, aFile.Title, aFile.Name, aFile.Size, aFile.FileDate, aFile.Major, aFile.Minor, aFile.Description, aFile.Path, aFile.Status, aFile.MD5, aFile.ConfigFileID, aFile.Revision, aFile.Build, aFile.Ignore, aFile.Release)
                 Else
                     'Check to see if file exists by filename and path within the filelist
+                    oDR.Close()
                     oDR = oCDB.GetSingleConfigFile(aFile.Name, aFile.Path, _ID)
                     If oDR.Read Then
+                        aFile.ID = oDR("IDConfigFile")
                         oCDB.UpdateConfigFile(aFile.ID, _ID, aFile.Title, aFile.Name, aFile.Size, aFile.FileDate, aFile.Major, aFile.Minor, aFile.Description, aFile.Path, aFile.Status, aFile.MD5, aFile.ConfigFileID, aFile.Revision, aFile.Build, aFile.Ignore, aFile.Release)
                     Else
                         'New Entry lets add it and check what is returned if blank nothing added
