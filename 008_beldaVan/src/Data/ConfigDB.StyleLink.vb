@@ -390,6 +390,7 @@ Partial Public Class ConfigDB
 
     Public Function GetSingleConfigStyleAttrOBJ(ByVal IDConfigStyleAttr As Integer) As ConfigStyleAttr
         Dim obj As ConfigStyleAttr
+        Dim dr As SqlDataReader
         Try
             Dim cn As New SqlConnection(ConnectionString)
             Dim cm As New SqlCommand("lgk_GetSingleConfigStyleAttr", cn)
@@ -406,7 +407,7 @@ Partial Public Class ConfigDB
             'Execute the Command
             cn.Open()
             ' The reader closes the connection when it is closed below.
-            Dim dr As SqlDataReader = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
 
             If Not dr Is Nothing Then
                 ' If no row matches, obj stays Nothing and Nothing is returned. With ThrowErrors
@@ -433,6 +434,8 @@ Partial Public Class ConfigDB
             If Not dr Is Nothing Then dr.Close()
 
         Catch ex As Exception
+            If Not dr Is Nothing Then dr.Close()
+            obj = Nothing
             If ThrowErrors Then RaiseError(Me, ex) Else ExceptionManager.Publish(ex)
         End Try
         Return obj
