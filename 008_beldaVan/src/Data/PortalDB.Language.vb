@@ -394,6 +394,7 @@ Namespace Data
         ''' </summary>
         Public Function GetSingleFailuresOBJ(ByVal IDFailures As Integer) As Transport.Failures
             Dim objFailures As Transport.Failures = Nothing
+            Dim dr As SqlClient.SqlDataReader = Nothing
             Try
                 Dim Conn As New SqlClient.SqlConnection(ConnectionString)
                 Dim Cmd As New SqlClient.SqlCommand("lgk_GetSingleFailures", Conn)
@@ -402,7 +403,7 @@ Namespace Data
                 paramIDFailures.Value = IDFailures
                 Cmd.Parameters.Add(paramIDFailures)
                 Conn.Open()
-                Dim dr As SqlClient.SqlDataReader = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                dr = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
                 ' Only the first row is read. With no row, objFailures stays Nothing, the same
                 ' value callers get on error.
                 If Not dr Is Nothing AndAlso dr.Read Then
@@ -437,6 +438,8 @@ Namespace Data
                 ' Closing the reader also closes the connection because of CloseConnection.
                 If Not dr Is Nothing Then : dr.Close() : End If
             Catch ex As Exception
+                If Not dr Is Nothing Then : dr.Close() : End If
+                objFailures = Nothing
                 If Me.ThrowErrors Then
                     RaiseError(Me, ex)
                 Else
