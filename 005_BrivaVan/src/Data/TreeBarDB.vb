@@ -417,6 +417,7 @@ Namespace Data
 
                 Dim objReader As SqlDataReader
                 objReader = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
 
                 If objReader Is Nothing = False Then
                     If objReader.Read Then
@@ -461,8 +462,10 @@ Namespace Data
                     End If
                 End If
 
+                Finally
                 ' Because of CloseConnection, closing the reader also closes the connection.
                 If objReader Is Nothing = False Then objReader.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
@@ -1491,6 +1494,7 @@ Namespace Data
 
                 Dim objReader As SqlDataReader
                 objReader = objCmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Try
 
                 If objReader Is Nothing = False Then
                     If objReader.Read Then
@@ -1524,8 +1528,10 @@ Namespace Data
                         objTreeItem.AuthorizedRoles = CStr(objReader("AuthorizedRoles"))
                     End If
                 End If
+                Finally
                 ' Closing the reader also closes the connection opened above.
                 If objReader Is Nothing = False Then objReader.Close()
+                End Try
 
             Catch ex As Exception
                 If ThrowErrors Then
