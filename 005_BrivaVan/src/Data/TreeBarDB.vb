@@ -473,6 +473,7 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+                objTreeBar = Nothing
             End Try
 
             Return objTreeBar
@@ -1539,6 +1540,7 @@ Namespace Data
                 Else
                     ExceptionManager.Publish(ex)
                 End If
+                objTreeItem = Nothing
             End Try
 
             Return objTreeItem
