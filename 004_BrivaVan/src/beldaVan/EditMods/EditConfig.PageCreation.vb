@@ -97,6 +97,7 @@ Partial Class EditConfig
                             Dim ObjElementsByModuleDefID As SqlClient.SqlDataReader
                             ' Element lookup is limited to the selected portal.
                             ObjElementsByModuleDefID = objHub.Modules.GetElementsByModuleDefID(objPages("ModuleDefID"), CInt(cfPortals.SelectedValue))
+                            Try
                             If Not ObjElementsByModuleDefID Is Nothing AndAlso ObjElementsByModuleDefID.HasRows Then
                                 counter = 0
                                 Do While ObjElementsByModuleDefID.Read
@@ -132,9 +133,11 @@ Partial Class EditConfig
                                     errors += 1
                                 End If
                             End If
+                            Finally
                             If Not ObjElementsByModuleDefID Is Nothing Then
                                 ObjElementsByModuleDefID.Close()
                             End If
+                            End Try
                         End If
                     End If
                 Loop
