@@ -152,4 +152,18 @@ Public Class SupportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UpdaterCancelledDuringADownloadStaysOpen()
+        Using form As New Updater()
+            form.Show()
+            ' Upgrade disables OK while the download it started runs.
+            Dim ok = DirectCast(form.Controls.Find("cmdOk", True)(0), Button)
+            ok.Enabled = False
+            DirectCast(form.Controls.Find("cmdCancel", True)(0), Button).PerformClick()
+
+            Assert.False(form.IsDisposed)
+            Assert.False(ok.Enabled)
+        End Using
+    End Sub
+
 End Class

@@ -91,8 +91,10 @@ Public Class Updater
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         RaiseEvent EndUpdate(Me, New System.EventArgs)
-        SetState(UpdateState.NoUpdate)
+        ' A disabled OK button marks a download under way: the form then stays as it is, so the
+        ' download and its activation still finish.
         If cmdOk.Enabled Then
+            SetState(UpdateState.NoUpdate)
             Me.Close()
         End If
     End Sub
