@@ -386,7 +386,7 @@ Public Class PDF
                 gdi.DrawImage(tmpImage, 2, 2, tWidth, tHeight)
                 ' The template is drawn after the page so that it lies over it, at its own size
                 ' from the corner.
-                gdi.DrawImage(templateImage, 0, 0)
+                gdi.DrawImage(myBitmap, 0, 0)
                 tImage.Save(thumbFile, _ExportFormat)
                 gdi.Dispose()
 

@@ -54,4 +54,32 @@ Public Class PdfTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ExportThumbnailShowsThePageThroughAnOpaqueTemplate()
+        Dim file As String = MakePdf()
+        Dim thumb As String = Path.ChangeExtension(file, ".png")
+        Dim doc As New PDF(file)
+        ' A plain white template, without a transparent pixel, in the template folder beside the shipped ones.
+        Dim template As String = Path.Combine(doc.TemplateFolder, Guid.NewGuid().ToString("N") & ".png")
+        Try
+            Using frame As New Bitmap(83, 111)
+                Using g As Graphics = Graphics.FromImage(frame)
+                    g.Clear(Color.White)
+                End Using
+                frame.Save(template, Imaging.ImageFormat.Png)
+            End Using
+            doc.RaiseErrors = True
+            doc.PortraitFile = Path.GetFileName(template)
+            Assert.True(doc.Open())
+            Assert.True(doc.ExportThumbnail(thumb))
+            Using image As New Bitmap(thumb)
+                Assert.Equal(Color.Red.ToArgb(), image.GetPixel(40, 55).ToArgb())
+            End Using
+        Finally
+            IO.File.Delete(file)
+            IO.File.Delete(thumb)
+            IO.File.Delete(template)
+        End Try
+    End Sub
+
 End Class
