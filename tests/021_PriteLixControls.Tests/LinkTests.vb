@@ -21,4 +21,13 @@ Public Class LinkTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ComposesAMailLinkFromAPlainAddress()
+        Using dlg As New PriteLix.Controls.Helpers.Link
+            dlg.Controls.Find("cboType", True)(0).Text = "MAIL"
+            dlg.Controls.Find("txtLink", True)(0).Text = "someone@mail.example"
+            Assert.Equal("mailto:someone@mail.example", dlg.Hyperlink)
+        End Using
+    End Sub
+
 End Class

@@ -41,7 +41,7 @@ Public Class Link
                     Case "FTP"
                         Return "ftp://" & txtLink.Text
                     Case "MAIL"
-                        Return "mailto://" & txtLink.Text
+                        Return "mailto:" & txtLink.Text
                     Case Else :
                 End Select
 
