@@ -339,13 +339,13 @@ namespace Infragistics.WebUI.WebDropDown
 			if ( this.viewState != null )
 			{
 				((IStateManager)viewState).TrackViewState();
-			
-				if ( this.style != null )
-					((IStateManager)Style).TrackViewState();
-
-				if ( this.hoverStyle != null )
-					((IStateManager)HoverStyle).TrackViewState();
 			}
+			
+			if ( this.style != null )
+				((IStateManager)Style).TrackViewState();
+
+			if ( this.hoverStyle != null )
+				((IStateManager)HoverStyle).TrackViewState();
 		}
 		#endregion // IStateManager Members
 	}
