@@ -110,8 +110,8 @@ Namespace StatesMachines.Views
         End Sub
 
         ''' <summary>
-        ''' Returns False only when SyncFields or the configuration save reports failure. On success
-        ''' all three version parts go up by one, so 2.5.10 becomes 3.6.11.
+        ''' Returns False when SyncFields or the configuration save reports failure, or when an exception
+        ''' is thrown. On success all three version parts go up by one, so 2.5.10 becomes 3.6.11.
         ''' </summary>
         Private Function SyncTables() As Boolean
             SyncTables = True
@@ -142,6 +142,7 @@ Namespace StatesMachines.Views
                 End If
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
+                SyncTables = False
             End Try
         End Function
 
