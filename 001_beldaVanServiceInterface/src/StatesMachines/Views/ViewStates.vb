@@ -147,8 +147,8 @@ Namespace StatesMachines.Views
         End Function
 
         ''' <summary>
-        ''' Returns True on every path. Failures and findings are shown through the caption bar or
-        ''' the warnings window instead.
+        ''' Returns False when the scan fails or throws, True otherwise. Failures and findings are also
+        ''' shown through the caption bar or the warnings window.
         ''' </summary>
         Private Function ScanDepends() As Boolean
             ScanDepends = True
@@ -163,6 +163,7 @@ Namespace StatesMachines.Views
                 If Not Machine.qPack.ScanDependency(Machine.ConfigID, spDepends) Then
                     Machine.SetCaptionBar("Failed to scan dependencies.", EventLogEntryType.Error, _
                     True, "Dependency Manager", MessageBoxButtons.OK, MessageBoxIcon.Stop, False)
+                    ScanDepends = False
                     Exit Function
                 End If
                 'verify whether or not the delta is empty
@@ -186,6 +187,7 @@ Namespace StatesMachines.Views
                 Machine.winWarnings.ShowDialog(Machine.ownerWindow)
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
+                ScanDepends = False
             End Try
         End Function
 
