@@ -345,7 +345,6 @@ Public Class PDF
             ' carries no Bitmap format, only the type name.
             If dataObj.GetDataPresent(GetType(Bitmap).FullName) Then
                 Dim tmpImage As Image
-                Dim templateImage As Image
 
 
                 Dim clipImage As Bitmap = CType(dataObj.GetData(GetType(Bitmap).FullName), Bitmap)
@@ -369,8 +368,6 @@ Public Class PDF
 
                 ' A missing template file throws here and is handled by the Catch below.
                 myBitmap = New Bitmap(templateFN)
-
-                templateImage = Image.FromFile(templateFN)
 
                 ' GetThumbnailImage stretches to the exact size given and does not keep the aspect
                 ' ratio.
